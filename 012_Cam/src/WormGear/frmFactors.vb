@@ -1,0 +1,41 @@
+Imports SEERCommon
+
+Namespace WormGear
+Friend Class frmFactors
+
+
+    Private Sub ShowHtmlHelp(ByVal ChmHelpFileName As String, ByVal HtmlTopicFileName As String)
+
+        SEERHelp.ShowHtmlHelp(Me, ChmHelpFileName, HtmlTopicFileName)
+
+    End Sub
+
+    Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
+
+        ShowHtmlHelp("SEER_Help.chm", "WormGear_CalcResults.htm")
+
+    End Sub
+
+    '2/21/2007 Mantis 2158 UK2 Add locationtoHelp button. Mantis 2219
+    Private Sub frmMaterial_HelpRequested(ByVal sender As Object, _
+      ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
+
+        ' F1 opens the same topic as the Help button, so keep both topic names in step.
+        ShowHtmlHelp("SEER_Help.chm", "WormGear_CalcResults.htm")
+
+    End Sub
+
+    Private Sub frmFactors_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        ' With AutoScaleMode set to Font, assigning the form font rescales the dialog and every
+        ' control that inherits it.
+        Dim myFont As New Font(Font_Name, Font_Size)
+        Me.Font = myFont
+
+        SetFlatStyleForAllButtons(Me)
+        '2023/01/02 Mantis 2154
+        SetBackColorForAllTextBoxes(Me)
+
+    End Sub
+End Class
+End Namespace

@@ -1,0 +1,81 @@
+Imports System.Runtime.InteropServices
+
+Public Module WinUtility
+
+    Private Const VK_LSHIFT As Integer = &HA0
+    Private Const VK_RSHIFT As Integer = &HA1
+    Private Const VK_LCTRL As Integer = &HA2
+    Private Const VK_RCTRL As Integer = &HA3
+    Private Const VK_LALT As Integer = &HA4
+    Private Const VK_RALT As Integer = &HA5
+
+    Private Const BCM_FIRST As Integer = &H1600
+    ''' <summary>
+    ''' 0x1600 + 0xC = 0x160C.
+    ''' </summary>
+    Private Const BCM_SETSHIELD As Integer = BCM_FIRST + &HC
+
+    Private Declare Function GetKeyState Lib "user32" (ByVal nVirtKey As Integer) As Short
+
+    Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Integer) As Short
+
+    Public Function IsShiftPressed() As Boolean
+        Dim v As Short
+
+        ' A key that is down right now sets the high bit, which makes the Short negative. Only the
+        ' left key is read, so right Shift alone returns False.
+        v = GetAsyncKeyState(VK_LSHIFT)
+        If v < 0 Then
+            Return True
+        End If
+        Return False
+    End Function
+
+    Public Function IsCtrlPressed() As Boolean
+        Dim v As Short
+
+        ' Only left Ctrl is read.
+        v = GetAsyncKeyState(VK_LCTRL)
+        If v < 0 Then
+            Return True
+        End If
+        Return False
+    End Function
+
+    Public Function IsAltPressed() As Boolean
+        Dim v As Short
+
+        ' Only left Alt is read.
+        v = GetAsyncKeyState(VK_LALT)
+        If v < 0 Then
+            Return True
+        End If
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' True only while all three keys are held at the same moment.
+    ''' </summary>
+    Public Function IsCtrlAltShiftPressed() As Boolean
+        If IsCtrlPressed() Then
+            If IsAltPressed() Then
+                If IsShiftPressed() Then
+                    Return True
+                End If
+            End If
+        End If
+
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' 添加UAC的盾牌图标
+    ''' </summary>
+    <System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")> _
+    Public Sub AddShieldToButton(ByVal b As Button)
+        ' Only system-drawn buttons show the shield, so the style must be set before the message.
+        ' An lParam of 1 shows it.
+        b.FlatStyle = FlatStyle.System
+        SendMessage(b.Handle, BCM_SETSHIELD, 0, 1)
+    End Sub
+End Module

@@ -1,0 +1,101 @@
+Imports SolidEdge.Constant.Interop
+Imports SolidEdge.Framework.Interop
+''' <summary>
+''' Holds the fields and name structures for worm gear models.
+''' </summary>
+Public Class clsWormGearsModel
+    'Variable Declaration
+    Const PI As Double = 3.141592653589793
+    Private objApp As SolidEdge.Framework.Interop.Application
+    Private objDoc As SolidEdge.Part.Interop.PartDocument
+    Private activeUnit As Short
+    Private objVariables As Variables
+    ''' <summary>
+    ''' VB array bounds are upper indices, so (3) gives four profiles, indices 0 to 3.
+    ''' </summary>
+    Dim objBaseProfile(3) As SolidEdge.Part.Interop.Profile
+    Dim objBaseProfileArray(3) As SolidEdge.Part.Interop.Profile
+    'Document model
+    Dim objModel As SolidEdge.Part.Interop.Model
+    Dim objModels As SolidEdge.Part.Interop.Models
+    'Simplified model
+    Dim objSModels As SolidEdge.Part.Interop.SimplifiedModels
+    Dim objSModel As SolidEdge.Part.Interop.SimplifiedModel
+    'Simplify profile
+    Dim objSimplyfyProfile(2) As SolidEdge.Part.Interop.Profile
+    'Simplify circles 
+    Dim objCircle1 As SolidEdge.FrameworkSupport.Interop.Circle2d
+    Dim objCircle2 As SolidEdge.FrameworkSupport.Interop.Circle2d
+    Dim objDesignBody As SolidEdge.Part.Interop.Model
+    'Simplify Protrusions
+    Dim objSExtProts As SolidEdge.Part.Interop.ExtrudedProtrusions
+    Dim objSExtProt As SolidEdge.Part.Interop.ExtrudedProtrusion
+    Dim objSExtCuts As SolidEdge.Part.Interop.ExtrudedCutouts
+    Dim objSExtCut As SolidEdge.Part.Interop.ExtrudedCutout
+    Dim objSRevProts As SolidEdge.Part.Interop.RevolvedProtrusions
+    Dim objSRevProt As SolidEdge.Part.Interop.RevolvedProtrusion
+    Dim objSRevCuts As SolidEdge.Part.Interop.RevolvedCutouts
+    Dim objSRevCut As SolidEdge.Part.Interop.RevolvedCutout
+    'main profile
+    Dim objLine1 As SolidEdge.FrameworkSupport.Interop.Line2d
+    Dim objLine2 As SolidEdge.FrameworkSupport.Interop.Line2d
+    Dim objLine3 As SolidEdge.FrameworkSupport.Interop.Line2d
+    Dim objLine4 As SolidEdge.FrameworkSupport.Interop.Line2d
+    Dim objLine5 As SolidEdge.FrameworkSupport.Interop.Line2d
+    Dim objLine6 As SolidEdge.FrameworkSupport.Interop.Line2d
+    Dim objLine7 As SolidEdge.FrameworkSupport.Interop.Line2d
+    Dim objLine8 As SolidEdge.FrameworkSupport.Interop.Line2d
+    Dim objArc1 As SolidEdge.FrameworkSupport.Interop.Arc2d
+    Dim objCircle3 As SolidEdge.FrameworkSupport.Interop.Circle2d
+    Dim objCircle4 As SolidEdge.FrameworkSupport.Interop.Circle2d
+    Dim objRPProfile As SolidEdge.Part.Interop.Profile
+    Dim objRPRAxis As SolidEdge.Part.Interop.RefAxis
+    Dim objRPAxisLine As SolidEdge.FrameworkSupport.Interop.Line2d
+    'Relations Declaration
+    Dim objRelns As SolidEdge.FrameworkSupport.Interop.Relations2d
+
+    'Codes added on 14 July 2004
+    Dim objHelixCuts As SolidEdge.Part.Interop.HelixCutouts
+    Dim objHelixCut As SolidEdge.Part.Interop.HelixCutout
+    Dim objExtCut1 As SolidEdge.Part.Interop.ExtrudedCutout
+    Dim objRevCut1 As SolidEdge.Part.Interop.RevolvedCutout
+    Dim objRevCut2 As SolidEdge.Part.Interop.RevolvedCutout
+
+    ''' <summary>
+    ''' Typed as circular 2D patterns, unlike the rectangular ones the V-belt class keeps under the
+    ''' same names.
+    ''' </summary>
+    Dim objRPatterns As SolidEdge.FrameworkSupport.Interop.CircularPatterns2d
+    Dim objRPattern As SolidEdge.FrameworkSupport.Interop.CircularPattern2d
+    Dim objPattern As SolidEdge.Part.Interop.Pattern
+    Dim objPatternApp As SolidEdge.Framework.Interop.Application
+    Dim objPatProfile As SolidEdge.Part.Interop.Profile
+    Dim objPatternPlane As SolidEdge.Part.Interop.RefPlane
+    Dim lngOffsetType As PatternOffsetTypeConstants
+
+    Dim objFeatArray(2) As Object
+    Dim objRPProfArray(2) As SolidEdge.Part.Interop.Profile
+    Dim i As Short
+    Dim lngStatus As Integer
+    Dim objRPAngular As SolidEdge.Part.Interop.RefPlane
+
+    'codes added on 14 Feb 2008
+    Private objRefPlane(2) As SolidEdge.Part.Interop.RefPlane
+    Private objWindow As SolidEdge.Framework.Interop.Window
+    'End.
+    Public Structure SystemNames
+        Dim ToothFeatureName As String
+        Dim ToothPatternName As String
+        Dim SimplyProtFeatureName As String
+        Dim SimplyCutFeatureName As String
+
+    End Structure
+    ''' <summary>
+    ''' A named dimension paired with its numeric value.
+    ''' </summary>
+    Public Structure dim_array
+        Dim dim_name As String
+        Dim dim_value As Double
+    End Structure
+
+End Class 'clsWormGearsModel
