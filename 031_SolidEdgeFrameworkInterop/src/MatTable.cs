@@ -11,7 +11,6 @@ namespace SolidEdge.Framework.Interop
     /// </summary>
     [Guid("E25441E6-A8EC-4907-B3C5-0454EE164E1D"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [DefaultMember("GetMaterialList")]
-    [TypeIdentifier()]
     [ComImport()]
     public interface MatTable
     {

@@ -6,7 +6,6 @@ using System.Runtime.InteropServices.ComTypes;
 namespace SolidEdge.Assembly.Interop
 {
    [ComImport]
-   [TypeIdentifier]
    [Guid("E0DB57E8-57C9-44C2-8F02-BDABDD85060E")]
    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
    public interface AdjustablePart

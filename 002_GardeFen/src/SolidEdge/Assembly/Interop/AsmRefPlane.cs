@@ -8,7 +8,6 @@ namespace SolidEdge.Assembly.Interop
    /// Late-bound dispatch interface; member calls resolve through the DispId, not the vtable order.
    /// </summary>
    [ComImport]
-   [TypeIdentifier]
    [Guid("AA0C3292-667E-11D3-AED8-00500471C49E")]
    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
    public interface AsmRefPlane

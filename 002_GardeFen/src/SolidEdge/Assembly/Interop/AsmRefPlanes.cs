@@ -11,7 +11,6 @@ namespace SolidEdge.Assembly.Interop
    /// the planes.
    /// </summary>
    [ComImport]
-   [TypeIdentifier]
    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
    [Guid("AA0C3293-667E-11D3-AED8-00500471C49E")]
    [DefaultMember("Item")]

@@ -6,7 +6,7 @@ namespace SolidEdge.Assembly.Interop
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
 
-    [ComImport, Guid("72BA62EE-89F1-4326-9676-4EFCF2CF1F66"), TypeIdentifier, InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [ComImport, Guid("72BA62EE-89F1-4326-9676-4EFCF2CF1F66"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface AssemblyFamilyMembers : IEnumerable
     {
         [IndexerName("Variable"), DispId(11)]
@@ -37,7 +37,7 @@ namespace SolidEdge.Assembly.Interop
         AlternateAssemblyTypeConstants AlternateAssemblyType { [DispId(15), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] get; }
     }
 
-    [ComImport, DefaultMember("Item"), Guid("F9BD12A7-6AC8-4BB8-AB14-9A6F00E0B6F7"), TypeIdentifier, InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [ComImport, DefaultMember("Item"), Guid("F9BD12A7-6AC8-4BB8-AB14-9A6F00E0B6F7"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface AssemblyFeaturesExtrudedCutouts : IEnumerable
     {
         [DispId(0), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)]
@@ -49,7 +49,7 @@ namespace SolidEdge.Assembly.Interop
         int Count { [DispId(3), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] get; }
     }
 
-    [ComImport, Guid("46140580-2EB5-4A7D-A84B-259E5895F1B9"), TypeIdentifier, InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [ComImport, Guid("46140580-2EB5-4A7D-A84B-259E5895F1B9"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface AssemblyFeaturesExtrudedProtrusions : IEnumerable
     {
         [DispId(-4), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.CustomMarshaler, MarshalType="System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler, CustomMarshalers, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a")]
@@ -59,7 +59,7 @@ namespace SolidEdge.Assembly.Interop
         int Count { [DispId(4), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] get; }
     }
 
-    [ComImport, Guid("F9BD12A7-6AC8-4BB8-AB14-9A6F00E0B6F6"), DefaultMember("Item"), TypeIdentifier, InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [ComImport, Guid("F9BD12A7-6AC8-4BB8-AB14-9A6F00E0B6F6"), DefaultMember("Item"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface AssemblyFeaturesHoles : IEnumerable
     {
         [DispId(0), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)]
@@ -71,7 +71,7 @@ namespace SolidEdge.Assembly.Interop
         int Count { [DispId(3), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] get; }
     }
 
-    [ComImport, Guid("F9BD12A7-6AC8-4BB8-AB14-9A6F00E0B6F1"), DefaultMember("Item"), TypeIdentifier, InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [ComImport, Guid("F9BD12A7-6AC8-4BB8-AB14-9A6F00E0B6F1"), DefaultMember("Item"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface AssemblyFeaturesMirrors : IEnumerable
     {
         [DispId(0), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)]
@@ -83,7 +83,7 @@ namespace SolidEdge.Assembly.Interop
         int Count { [DispId(3), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] get; }
     }
 
-    [ComImport, Guid("F9BD12A7-6AC8-4BB8-AB14-9A6F00E0B6F2"), DefaultMember("Item"), TypeIdentifier, InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [ComImport, Guid("F9BD12A7-6AC8-4BB8-AB14-9A6F00E0B6F2"), DefaultMember("Item"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface AssemblyFeaturesPatterns : IEnumerable
     {
         [DispId(0), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)]
@@ -95,7 +95,7 @@ namespace SolidEdge.Assembly.Interop
         int Count { [DispId(3), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] get; }
     }
 
-    [ComImport, Guid("F9BD12A7-6AC8-4BB8-AB14-9A6F00E0B6F5"), TypeIdentifier, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), DefaultMember("Item")]
+    [ComImport, Guid("F9BD12A7-6AC8-4BB8-AB14-9A6F00E0B6F5"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), DefaultMember("Item")]
     public interface AssemblyFeaturesRevolvedCutouts : IEnumerable
     {
         [DispId(0), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)]
@@ -107,7 +107,7 @@ namespace SolidEdge.Assembly.Interop
         int Count { [DispId(3), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] get; }
     }
 
-    [ComImport, Guid("CD32E37A-471C-475C-BD78-E628DAC1A79A"), TypeIdentifier, InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [ComImport, Guid("CD32E37A-471C-475C-BD78-E628DAC1A79A"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface AssemblyFeaturesRevolvedProtrusions : IEnumerable
     {
         [DispId(-4), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.CustomMarshaler, MarshalType="System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler, CustomMarshalers, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a")]
@@ -117,7 +117,7 @@ namespace SolidEdge.Assembly.Interop
         int Count { [DispId(4), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] get; }
     }
 
-    [ComImport, Guid("AA1ED4ED-767C-4B1C-9F09-52385756E192"), TypeIdentifier, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), DefaultMember("Item")]
+    [ComImport, Guid("AA1ED4ED-767C-4B1C-9F09-52385756E192"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), DefaultMember("Item")]
     public interface AssemblyFeaturesSweptProtrusions : IEnumerable
     {
         [DispId(0), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)]
@@ -129,14 +129,13 @@ namespace SolidEdge.Assembly.Interop
         int Count { [DispId(3), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] get; }
     }
 
-    [ComImport, Guid("AE397250-071D-42E9-94AB-7725140A5D98"), TypeIdentifier, InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [ComImport, Guid("AE397250-071D-42E9-94AB-7725140A5D98"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface AssemblyPatternOccurrence
     {
         [DispId(5), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         void GetOccurrences([MarshalAs(UnmanagedType.SafeArray, SafeArraySubType=VarEnum.VT_DISPATCH), Out, In] ref System.Array Occurrences);
     }
 
-    [TypeIdentifier("3E2B3BD4-F0B9-11D1-BDFD-080036B4D502", "SolidEdge.Assembly.Interop.AssemblyPathfinderUpdateConstants")]
     public enum AssemblyPathfinderUpdateConstants
     {
         seUpdate = 1,
@@ -147,7 +146,7 @@ namespace SolidEdge.Assembly.Interop
         seCollapse = 6
     }
 
-    [ComImport, Guid("282CF056-A43A-453D-9C3A-DEC7CE854411"), TypeIdentifier, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), DefaultMember("Item")]
+    [ComImport, Guid("282CF056-A43A-453D-9C3A-DEC7CE854411"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), DefaultMember("Item")]
     public interface AssemblyProperties : IEnumerable
     {
         [DispId(-4), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.CustomMarshaler, MarshalType="System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler, CustomMarshalers, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a")]

@@ -12,7 +12,6 @@ namespace SolidEdge.Assembly.Interop
    [ComImport]
    [Guid("CEAFF9A2-30FC-4B1E-B993-819724D0BAE3")]
    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-   [TypeIdentifier]
    [DefaultMember("ItemEx")]
    public interface AssemblyCopies : IEnumerable
    {

@@ -9,7 +9,6 @@ namespace SolidEdge.Assembly.Interop
    /// </summary>
    [ComImport]
    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-   [TypeIdentifier]
    [Guid("07094198-5FE4-4622-9EAA-B1D1E4604DA4")]
    public interface AssemblyCopy
    {

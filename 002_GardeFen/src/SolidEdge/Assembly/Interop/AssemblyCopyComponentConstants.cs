@@ -7,7 +7,6 @@ namespace SolidEdge.Assembly.Interop
    /// Values must match the type library; the Specified options pair with the component arguments
    /// of ChangeSource.
    /// </summary>
-   [TypeIdentifier("3E2B3BD4-F0B9-11D1-BDFD-080036B4D502", "SolidEdge.Assembly.Interop.AssemblyCopyComponentConstants")]
    public enum AssemblyCopyComponentConstants
    {
       seAssemblyCopyComponentsIncludeAll = 0,

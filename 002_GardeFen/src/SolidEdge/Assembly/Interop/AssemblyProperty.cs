@@ -8,7 +8,7 @@ namespace SolidEdge.Assembly.Interop
     /// Embedded interop type matched to the COM interface by its Guid, so the Guid and DispIds must
     /// stay exactly as they are or late-bound calls reach the wrong member.
     /// </summary>
-    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeIdentifier, Guid("59C0A0E8-E6C9-47B9-B8FC-C808EEC586F3")]
+    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("59C0A0E8-E6C9-47B9-B8FC-C808EEC586F3")]
     public interface AssemblyProperty
     {
         [DispId(3)]

@@ -8,7 +8,7 @@ namespace SolidEdge.Assembly.Interop
     /// Calls go through IDispatch by DispId, so member order here does not matter but each DispId
     /// must match the COM type.
     /// </summary>
-    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeIdentifier, Guid("7BF47882-0E78-11D5-B9BD-0004AC969177")]
+    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("7BF47882-0E78-11D5-B9BD-0004AC969177")]
     public interface Configuration
     {
         /// <summary>

@@ -10,7 +10,7 @@ namespace SolidEdge.Assembly.Interop
     /// DefaultMember lets late-bound code index the collection directly, which routes to Item at
     /// DispId 0.
     /// </summary>
-    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeIdentifier, DefaultMember("Item"), Guid("62BA35E0-0E79-11D5-B9BD-0004AC969177")]
+    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), DefaultMember("Item"), Guid("62BA35E0-0E79-11D5-B9BD-0004AC969177")]
     public interface Configurations : IEnumerable
     {
         /// <summary>

@@ -10,7 +10,7 @@ namespace SolidEdge.Assembly.Interop
     /// Indexing and enumeration go through IDispatch, and Item is the default member for late-bound
     /// access.
     /// </summary>
-    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeIdentifier, Guid("E4766118-0958-4441-896A-22A8CE1C6853"), DefaultMember("Item")]
+    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("E4766118-0958-4441-896A-22A8CE1C6853"), DefaultMember("Item")]
     public interface DefaultCustomOccurrenceProperties : IEnumerable
     {
         /// <summary>

@@ -8,7 +8,7 @@ namespace SolidEdge.Assembly.Interop
     /// Embedded interop type; the Guid and DispId must match the COM interface exactly for calls to
     /// bind.
     /// </summary>
-    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeIdentifier, Guid("7C4A9134-D124-4EEE-A233-AAE354844A24")]
+    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("7C4A9134-D124-4EEE-A233-AAE354844A24")]
     public interface InternalComponent
     {
         /// <summary>

@@ -7,7 +7,7 @@ namespace SolidEdge.Assembly.Interop
     /// <summary>
     /// Layout members are reached by DispId, so 5 and 8 must stay as they are.
     /// </summary>
-    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeIdentifier, Guid("3C883F03-9BDF-11D3-A473-00500471D7AC")]
+    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("3C883F03-9BDF-11D3-A473-00500471D7AC")]
     public interface Layout
     {
         /// <summary>

@@ -14,7 +14,6 @@ namespace SolidEdge.Assembly.Interop
     [ComImport()]
     [Guid("4BAAA61F-14EF-4F61-8D70-26599F8D4328")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    [TypeIdentifier()]
     public interface StructuralFrame
     {
         [DispId(11)]

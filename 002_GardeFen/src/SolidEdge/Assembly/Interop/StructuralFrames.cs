@@ -17,7 +17,6 @@ namespace SolidEdge.Assembly.Interop
     [Guid("D38D0CC0-92D3-46FE-A3F0-27831CD78946")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [DefaultMember("Item")]
-    [TypeIdentifier()]
     public interface StructuralFrames : System.Collections.IEnumerable
     {
         /// <summary>

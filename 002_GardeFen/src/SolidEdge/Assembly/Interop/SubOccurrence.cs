@@ -14,7 +14,6 @@ namespace SolidEdge.Assembly.Interop
     [ComImport()]
     [Guid("C32A477B-8C85-11D3-9737-0060973828B5")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    [TypeIdentifier()]
     public interface SubOccurrence
     {
         [DispId(3)]

@@ -17,7 +17,6 @@ namespace SolidEdge.Assembly.Interop
     [Guid("C32A477A-8C85-11D3-9737-0060973828B5")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [DefaultMember("Item")]
-    [TypeIdentifier()]
     public interface SubOccurrences : System.Collections.IEnumerable
     {
         /// <summary>

@@ -8,7 +8,6 @@ namespace SolidEdge.Constant.Interop
     /// <summary>
     /// Chooses which drawing sheets a PDF export writes; 0 is the default value of the enum.
     /// </summary>
-    [TypeIdentifier("C467A6F5-27ED-11D2-BE30-080036B4D502", "SolidEdge.Constant.Interop.DraftSaveAsPDFSheetOptionsConstants")]
     public enum DraftSaveAsPDFSheetOptionsConstants
     {
         seDraftSaveAsPDFSheetOptionsConstantsActiveSheet = 0,

@@ -9,7 +9,6 @@ namespace SolidEdge.Constant.Interop
     /// Bit flags, combined with OR; 32 and 128 to 256 are not defined. Example: Enabled | Checked =
     /// 3.
     /// </summary>
-    [TypeIdentifier("C467A6F5-27ED-11D2-BE30-080036B4D502", "SolidEdge.Constant.Interop.SECommandActivation")]
     public enum SECommandActivation
     {
         seCmdActive_Enabled = 1,

@@ -9,7 +9,6 @@ namespace SolidEdge.Constant.Interop
     /// Values 0 to 9 are sequential; each Abbr entry matches the full form with 5 added, from 1 to
     /// 6 up to 4 to 9.
     /// </summary>
-    [TypeIdentifier("C467A6F5-27ED-11D2-BE30-080036B4D502", "SolidEdge.Constant.Interop.UnitOfMeasureAngleReadoutConstants")]
     public enum UnitOfMeasureAngleReadoutConstants
     {
         seAngleRadian = 0,

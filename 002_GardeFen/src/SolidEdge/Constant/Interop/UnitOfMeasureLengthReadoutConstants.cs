@@ -8,7 +8,6 @@ namespace SolidEdge.Constant.Interop
     /// <summary>
     /// Values run without gaps from 0 to 19; imperial units come before metric, from 15 up.
     /// </summary>
-    [TypeIdentifier("C467A6F5-27ED-11D2-BE30-080036B4D502", "SolidEdge.Constant.Interop.UnitOfMeasureLengthReadoutConstants")]
     public enum UnitOfMeasureLengthReadoutConstants
     {
         seLengthInch = 0,

@@ -9,7 +9,6 @@ namespace SolidEdge.Constant.Interop
     /// Bit flags: Both = 3 = Dimension | Variable; the entries from 4 up are single bits and can be
     /// combined.
     /// </summary>
-    [TypeIdentifier("C467A6F5-27ED-11D2-BE30-080036B4D502", "SolidEdge.Constant.Interop.VariableVarType")]
     public enum VariableVarType
     {
         SeVariableVarTypeDimension = 1,

@@ -9,7 +9,7 @@ namespace SolidEdge.Draft.Interop
     /// its DispId through IDispatch, so a DispId must stay as it is even if members are reordered
     /// or renamed.
     /// </summary>
-    [ComImport, TypeIdentifier, Guid("016B11FB-CDC0-11CE-A035-08003601E53B"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [ComImport, Guid("016B11FB-CDC0-11CE-A035-08003601E53B"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface DraftDocument
     {
         [DispId(4199)]

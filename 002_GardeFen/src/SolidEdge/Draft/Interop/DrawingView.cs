@@ -9,7 +9,7 @@ namespace SolidEdge.Draft.Interop
     /// Embedded interop type bound late through IDispatch; each DispId is what the call resolves
     /// by, so changing one sends the call to another member or fails at run time.
     /// </summary>
-    [ComImport, Guid("61F55450-5269-11CE-9CFE-08003637FB01"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeIdentifier]
+    [ComImport, Guid("61F55450-5269-11CE-9CFE-08003637FB01"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface DrawingView
     {
         [DispId(1)]

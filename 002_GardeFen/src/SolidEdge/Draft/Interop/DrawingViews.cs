@@ -9,7 +9,7 @@ namespace SolidEdge.Draft.Interop
     /// <summary>
     /// DefaultMember Item lets views[i] call Item; a foreach walks the COM enumerator at DispId -4.
     /// </summary>
-    [ComImport, DefaultMember("Item"), TypeIdentifier, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("61F55454-5269-11CE-9CFE-08003637FB01")]
+    [ComImport, DefaultMember("Item"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("61F55454-5269-11CE-9CFE-08003637FB01")]
     public interface DrawingViews : IEnumerable
     {
         [DispId(2)]

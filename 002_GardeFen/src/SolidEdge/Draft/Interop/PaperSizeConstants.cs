@@ -6,7 +6,6 @@ namespace SolidEdge.Draft.Interop
     /// Embedded enum; the numbers are sent to the application as they stand, so they must not be
     /// renumbered.
     /// </summary>
-    [TypeIdentifier("3E2B3BDC-F0B9-11D1-BDFD-080036B4D502", "SolidEdge.Draft.Interop.PaperSizeConstants")]
     public enum PaperSizeConstants
     {
         /// <summary>

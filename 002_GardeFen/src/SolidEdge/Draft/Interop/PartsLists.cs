@@ -10,7 +10,7 @@ namespace SolidEdge.Draft.Interop
     /// DefaultMember Item gives indexer access; foreach goes through the COM enumerator at DispId
     /// -4.
     /// </summary>
-    [ComImport, TypeIdentifier, Guid("86F045DB-AD81-11D3-A431-0004AC9695CB"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), DefaultMember("Item")]
+    [ComImport, Guid("86F045DB-AD81-11D3-A431-0004AC9695CB"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), DefaultMember("Item")]
     public interface PartsLists : IEnumerable
     {
         [DispId(103)]

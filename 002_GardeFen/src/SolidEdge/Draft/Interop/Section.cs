@@ -7,7 +7,7 @@ namespace SolidEdge.Draft.Interop
     /// <summary>
     /// Embedded interop type; only Sheets is declared and it binds by DispId 104.
     /// </summary>
-    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("2F364920-5EB1-11CE-956A-08003601DFE5"), TypeIdentifier]
+    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("2F364920-5EB1-11CE-956A-08003601DFE5")]
     public interface Section
     {
         [DispId(104)]

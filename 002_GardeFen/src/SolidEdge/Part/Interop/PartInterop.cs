@@ -11,7 +11,6 @@ namespace SolidEdge.Part.Interop {
     [ComImport()]
     [Guid("A71C54E7-F998-11D2-BEE5-080036B4D502")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    [TypeIdentifier()]
     public interface CoordinateSystem {
         [DispId(3)]
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
@@ -44,7 +43,6 @@ namespace SolidEdge.Part.Interop {
     [ComImport()]
     [Guid("A71C54F3-F998-11D2-BEE5-080036B4D502")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    [TypeIdentifier()]
     [DefaultMember("Item")]
     public interface CoordinateSystems : System.Collections.IEnumerable {
         [DispId(7)]
@@ -84,7 +82,6 @@ namespace SolidEdge.Part.Interop {
     [ComImport()]
     [Guid("906F3EB4-61BF-11D1-8851-080036E8B802")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    [TypeIdentifier()]
     public interface CopiedPart {
         [DispId(15)]
         string FileName {
@@ -116,7 +113,6 @@ namespace SolidEdge.Part.Interop {
     [ComImport()]
     [Guid("0555C350-A996-4B17-AC61-DA58B328A53B")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    [TypeIdentifier()]
     [DefaultMember("Item")]
     public interface CopiedParts : System.Collections.IEnumerable {
         [DispId(5)]
@@ -139,7 +135,6 @@ namespace SolidEdge.Part.Interop {
     [ComImport()]
     [Guid("2F1D1DB0-FE35-4B99-91AB-86A7BCF3F685")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    [TypeIdentifier()]
     [DefaultMember("Item")]
     public interface EdgebarFeatures : System.Collections.IEnumerable {
         [DispId(5)]
@@ -166,7 +161,6 @@ namespace SolidEdge.Part.Interop {
     [ComImport()]
     [Guid("777E2640-3331-11CF-81E1-080036C20002")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    [TypeIdentifier()]
     [DefaultMember("Item")]
     public interface Features : System.Collections.IEnumerable {
         [DispId(-4)]
@@ -186,7 +180,6 @@ namespace SolidEdge.Part.Interop {
     [ComImport()]
     [Guid("671F500A-8E11-40F2-A50F-AEB52D0A5E14")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    [TypeIdentifier()]
     public interface FlatPatternModel {
         /// <summary>
         /// Read this before exporting; a stale flat pattern would export outdated geometry, and
@@ -206,7 +199,6 @@ namespace SolidEdge.Part.Interop {
     [ComImport()]
     [Guid("2DFE01A2-B6B8-458A-B628-1B85F2178ABC")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    [TypeIdentifier()]
     [DefaultMember("Item")]
     public interface FlatPatternModels : System.Collections.IEnumerable {
         [DispId(5)]
@@ -229,7 +221,6 @@ namespace SolidEdge.Part.Interop {
     /// Enum embedded by type identifier; its values are sent to the application as plain integers,
     /// so they must keep the numbers 1 to 3 exactly.
     /// </summary>
-    [TypeIdentifier("8A7EFA42-F000-11D1-BDFC-080036B4D502", "SolidEdge.Part.Interop.MeasureDistanceTypeConstants")]
     public enum MeasureDistanceTypeConstants {
         MeasureDistanceTypeConstants_MinimumDistance = 1,
         MeasureDistanceTypeConstants_MaximumDistance = 2,
@@ -239,7 +230,6 @@ namespace SolidEdge.Part.Interop {
     [ComImport()]
     [Guid("49852F8C-A403-11CE-818E-0800363A1E02")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    [TypeIdentifier()]
     [DefaultMember("Item")]
     public interface Models : System.Collections.IEnumerable {
         /// <summary>

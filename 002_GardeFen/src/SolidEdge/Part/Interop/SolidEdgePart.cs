@@ -8,7 +8,6 @@ namespace SolidEdge.Part.Interop
     /// TypeIdentifier embeds this enum by the scope GUID and full name, so the name string must
     /// keep matching the type library name for type equivalence to hold across assemblies.
     /// </summary>
-    [TypeIdentifier("8A7EFA42-F000-11D1-BDFC-080036B4D502", "SolidEdge.Part.Interop.PartGlobalConstants")]
     public enum PartGlobalConstants
     {
         sePartGlobalDensity = 1,
@@ -25,7 +24,7 @@ namespace SolidEdge.Part.Interop
     /// Late-bound IDispatch interface: each member is called by its DispId, so the DispId values
     /// must not change, while member order and names can change freely.
     /// </summary>
-    [ComImport, Guid("23C52E80-4698-11CE-B307-0800363A1E02"), TypeIdentifier, InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [ComImport, Guid("23C52E80-4698-11CE-B307-0800363A1E02"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface PartDocument
     {
         /// <summary>
@@ -91,7 +90,7 @@ namespace SolidEdge.Part.Interop
         bool UpdateOnFileSave { get; set; }
     }
 
-    [ComImport, Guid("DD8522E0-2375-11D0-AC05-080036FD1802"), TypeIdentifier, InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [ComImport, Guid("DD8522E0-2375-11D0-AC05-080036FD1802"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface SheetMetalDocument
     {
         /// <summary>
@@ -161,7 +160,7 @@ namespace SolidEdge.Part.Interop
     /// Write Suppress = true to suppress the item and false to unsuppress it; the change goes
     /// straight to the open document through DispId 100.
     /// </summary>
-    [ComImport, TypeIdentifier, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("8576D504-0C31-467C-AC8E-618679DE103A")]
+    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("8576D504-0C31-467C-AC8E-618679DE103A")]
     public interface SuppressVariable
     {
         [DispId(100)]
@@ -172,7 +171,6 @@ namespace SolidEdge.Part.Interop
     /// The members take implicit values 0, 1 and 2, so inserting or reordering a member changes
     /// what the COM side receives; give explicit values before editing.
     /// </summary>
-    [TypeIdentifier("8A7EFA42-F000-11D1-BDFC-080036B4D502", "SolidEdge.Part.Interop.PhysicalPropertiesStatusConstants")]
     public enum PhysicalPropertiesStatusConstants
     {
         sePhysicalPropertiesStatus_None,
@@ -184,7 +182,6 @@ namespace SolidEdge.Part.Interop
     /// Values are sent to GetGlobalParameter as integers, so each must stay equal to the library
     /// constant; the mix of hex and decimal has no meaning.
     /// </summary>
-    [TypeIdentifier("8A7EFA42-F000-11D1-BDFC-080036B4D502", "SolidEdge.Part.Interop.SheetMetalGlobalConstants")]
     public enum SheetMetalGlobalConstants
     {
         seSheetMetalGlobalDensity = 1,

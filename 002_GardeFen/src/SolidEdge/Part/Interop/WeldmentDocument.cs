@@ -9,7 +9,6 @@ namespace SolidEdge.Part.Interop
   [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
   [ComImport()]
   [Guid("98CCDF9C-213B-11D4-B64C-00C04F79B2BF")]
-  [TypeIdentifier()]
   public interface WeldmentDocument
   {
     /// <summary>

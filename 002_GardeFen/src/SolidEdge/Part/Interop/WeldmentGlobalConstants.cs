@@ -6,7 +6,6 @@ namespace SolidEdge.Part.Interop
   /// Type equivalence ties this enum to the COM library identifier, so member values must match the
   /// server exactly.
   /// </summary>
-  [TypeIdentifier("8A7EFA42-F000-11D1-BDFC-080036B4D502", "SolidEdge.Part.Interop.WeldmentGlobalConstants")]
   public enum WeldmentGlobalConstants
   {
     /// <summary>

@@ -11,7 +11,6 @@ namespace SolidEdge.Part.Interop
   [ComImport]
   [Guid("A75FE42E-1BA6-11D4-A41E-0004AC96A939")]
   [DefaultMember("Item")]
-  [TypeIdentifier]
   public interface WeldmentModels : IEnumerable
   {
     /// <summary>

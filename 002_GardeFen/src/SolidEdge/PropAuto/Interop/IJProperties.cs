@@ -11,7 +11,6 @@ namespace SolidEdge.PropAuto.Interop
   /// </summary>
   [ComImport()]
   [Guid("AED8FE61-3129-11D1-BC83-0800360E1E02")]
-  [TypeIdentifier()]
   public interface IJProperties : IEnumerable
   {
     /// <summary>

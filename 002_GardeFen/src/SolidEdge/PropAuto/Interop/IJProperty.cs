@@ -12,7 +12,6 @@ namespace SolidEdge.PropAuto.Interop
   [ComImport()]
   [Guid("AED8FE63-3129-11D1-BC83-0800360E1E02")]
   [DefaultMember("Value")]
-  [TypeIdentifier()]
   public interface IJProperty
   {
     [DispId(1)]

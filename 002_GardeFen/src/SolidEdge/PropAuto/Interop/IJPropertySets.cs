@@ -10,7 +10,6 @@ namespace SolidEdge.PropAuto.Interop
   /// </summary>
   [ComImport()]
   [Guid("AED8FE5F-3129-11D1-BC83-0800360E1E02")]
-  [TypeIdentifier()]
   public interface IJPropertySets : IEnumerable
   {
     /// <summary>

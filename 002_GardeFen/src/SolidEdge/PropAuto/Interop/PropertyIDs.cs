@@ -6,7 +6,6 @@ namespace SolidEdge.PropAuto.Interop
   /// Ids repeat across groups, such as 2 for title, category, saving app and document number, so
   /// the owning property set must be known.
   /// </summary>
-  [TypeIdentifier("AED8FE52-3129-11D1-BC83-0800360E1E02", "SolidEdge.PropAuto.Interop.PropertyIDs")]
   public enum PropertyIDs
   {
     igSumInfoTitle = 2,

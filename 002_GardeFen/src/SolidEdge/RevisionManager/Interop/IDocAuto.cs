@@ -9,7 +9,6 @@ namespace SolidEdge.RevisionManager.Interop
   [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
   [ComImport()]
   [Guid("5CAC1972-0CD0-11D1-BC6F-0800360E1E02")]
-  [TypeIdentifier()]
   public interface IDocAuto
   {
     /// <summary>

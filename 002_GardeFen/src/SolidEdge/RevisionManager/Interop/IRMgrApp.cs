@@ -9,7 +9,6 @@ namespace SolidEdge.RevisionManager.Interop
   [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
   [ComImport()]
   [Guid("DF778D1B-0AA4-11D1-BC6E-0800360E1E02")]
-  [TypeIdentifier()]
   public interface IRMgrApp
   {
     /// <summary>

@@ -10,7 +10,6 @@ namespace SolidEdge.Constant.Interop
     /// same type as the host's interop definition. The scope GUID and the full name string must
     /// therefore stay exactly as written, or the types stop matching.
     /// </summary>
-    [TypeIdentifier("C467A6F5-27ED-11D2-BE30-080036B4D502", "SolidEdge.Constant.Interop.SheetMetalCommandConstants")]
     public enum SheetMetalCommandConstants
     {
 
@@ -403,7 +402,6 @@ namespace SolidEdge.Constant.Interop
     /// sheet metal codes, for example Undo 57643 and Select 45000. Because the types differ, a
     /// value from another enum still needs an explicit cast.
     /// </summary>
-    [TypeIdentifier("C467A6F5-27ED-11D2-BE30-080036B4D502", "SolidEdge.Constant.Interop.SimplifyCommandConstants")]
     public enum SimplifyCommandConstants
     {
 
@@ -580,7 +578,6 @@ namespace SolidEdge.Constant.Interop
     /// General commands not tied to one menu layout. Four select members share 45000. Converting
     /// 45000 back to this enum names only one of them, so compare numeric values rather than names.
     /// </summary>
-    [TypeIdentifier("C467A6F5-27ED-11D2-BE30-080036B4D502", "SolidEdge.Constant.Interop.SolidEdgeCommandConstants")]
     public enum SolidEdgeCommandConstants
     {
 
@@ -614,7 +611,6 @@ namespace SolidEdge.Constant.Interop
     /// 32821. RotateNegativeX/Y/Z are 32821, 32822 and 32823, which the sheet metal enum uses for
     /// Fit, nothing and Perspective. Pick codes from the enum of the active environment.
     /// </summary>
-    [TypeIdentifier("C467A6F5-27ED-11D2-BE30-080036B4D502", "SolidEdge.Constant.Interop.StudioCommandConstants")]
     public enum StudioCommandConstants
     {
 
@@ -766,7 +762,6 @@ namespace SolidEdge.Constant.Interop
     /// Tubing shares the studio view code set, for example Fit 33022 and Pan 33003, and also has
     /// its own route commands in the 65xxx range.
     /// </summary>
-    [TypeIdentifier("C467A6F5-27ED-11D2-BE30-080036B4D502", "SolidEdge.Constant.Interop.TubingCommandConstants")]
     public enum TubingCommandConstants
     {
 
@@ -1011,7 +1006,6 @@ namespace SolidEdge.Constant.Interop
     /// Weldment reuses most sheet metal codes. Its cutout, revolved cutout and hole codes are
     /// 45060, 45062 and 45061 rather than 45001 or 45003.
     /// </summary>
-    [TypeIdentifier("C467A6F5-27ED-11D2-BE30-080036B4D502", "SolidEdge.Constant.Interop.WeldmentCommandConstants")]
     public enum WeldmentCommandConstants
     {
 
@@ -1302,7 +1296,6 @@ namespace SolidEdge.Constant.Interop
     /// distinct bits, 1 and 2. The enum has no Flags attribute, so ORing both gives 3, which has no
     /// named member and prints as the bare number.
     /// </summary>
-    [TypeIdentifier("C467A6F5-27ED-11D2-BE30-080036B4D502", "SolidEdge.Constant.Interop.seCmdFlag")]
     public enum seCmdFlag
     {
 

@@ -1,0 +1,13 @@
+#!/usr/bin/env bash
+# Starts one program of the suite from out/ (build it first with ./test.sh or dotnet build Suite.slnx).
+#   ./start.sh NAME [args]     — NAME as listed in README.md
+set -u
+here="$(cd "$(dirname "$0")" && pwd)"
+out="$here/out"
+export MONO_IOMAP=all
+name="${1:-}"; shift || true
+gui() { if [ -n "${DISPLAY:-}" ]; then mono "$@"; else xvfb-run -a mono "$@"; fi; }
+case "$name" in
+  # one line per program
+  *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
+esac
