@@ -41,7 +41,19 @@ Public Module VBNetUtility
     ''' The "A" entry points take ANSI text, so characters outside the system code page are replaced
     ''' when the string is passed.
     ''' </summary>
-    Public Declare Sub OutputDebugString Lib "kernel32" Alias "OutputDebugStringA" (ByVal lpOutputString As String)
+    Private Declare Sub OutputDebugStringA Lib "kernel32" (ByVal lpOutputString As String)
+
+    ''' <summary>
+    ''' Sends the text to the debugger; where kernel32 is missing (Mono), to the managed debugger log.
+    ''' </summary>
+    Public Sub OutputDebugString(ByVal lpOutputString As String)
+        Try
+            OutputDebugStringA(lpOutputString)
+        Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+            Debugger.Log(0, Nothing, lpOutputString & vbLf)
+        End Try
+    End Sub
+
     Private Declare Function RegCloseKey Lib "advapi32.dll" (ByVal hKey As Integer) As Integer
     Private Declare Function RegEnumKey Lib "advapi32.dll" Alias "RegEnumKeyA" (ByVal hKey As Integer, ByVal dwIndex As Integer, ByVal lpName As String, ByVal cbName As Integer) As Integer
     Private Declare Function RegEnumValue Lib "advapi32.dll" Alias "RegEnumValueA" (ByVal hKey As Integer, ByVal dwIndex As Integer, ByVal lpValueName As String, ByRef lpcbValueName As Integer, ByVal lpReserved As Integer, ByRef lpType As Integer, ByVal lpData As String, ByRef lpcbData As Integer) As Integer

@@ -12,7 +12,7 @@ Public Module XmlUtility
 
     '\\檢查Attribute是否存在
     Public Function SafeAttributeExist(ByVal node As XmlNode, ByVal AttributeName As String) As Boolean
-        Dim oAttr As XmlAttribute
+        Dim oAttr As System.Xml.XmlAttribute
         ' node must be an element, since Attributes is Nothing for other node kinds.
         oAttr = node.Attributes(AttributeName)
         If oAttr Is Nothing Then
@@ -25,7 +25,7 @@ Public Module XmlUtility
     'I: AttributeName - attribute名稱
     'I: DefValue - 若該attribute不存在，則回傳DefValue。若不供指定，則為空字串。
     Public Function SafeReadAttribute(ByVal node As XmlNode, ByVal AttributeName As String, Optional ByVal DefValue As String = "") As String
-        Dim oAttr As XmlAttribute
+        Dim oAttr As System.Xml.XmlAttribute
         oAttr = node.Attributes(AttributeName)
         If oAttr Is Nothing Then
             Return DefValue
@@ -35,7 +35,7 @@ Public Module XmlUtility
 
     '\\寫入指定element的attribute值，若該attribute不存在，則新增。
     Public Sub SafeWriteAttribute(ByVal node As XmlNode, ByVal AttributeName As String, ByVal Value As String)
-        Dim oAttr As XmlAttribute
+        Dim oAttr As System.Xml.XmlAttribute
         oAttr = node.Attributes(AttributeName)
         If oAttr Is Nothing Then
             oAttr = node.OwnerDocument.CreateAttribute(AttributeName)
@@ -45,7 +45,7 @@ Public Module XmlUtility
     End Sub
 
     Public Sub SafeAddAttribute(ByVal oXmlNode As XmlNode, ByVal sAttributeName As String, ByVal sAttributeValue As String)
-        Dim oAttr As XmlAttribute
+        Dim oAttr As System.Xml.XmlAttribute
 
         ' Empty or Nothing values leave any existing attribute unchanged.
         If sAttributeValue = "" Then Exit Sub
