@@ -152,6 +152,7 @@ Public Module VBNetUtility
             GenericLicensingException = 1008
             GenericLibraryException = 1010
             GenericExecutingException = 1099
+            SafeInternalError = 1098
             GenericAritmeticException = 1199
         End Enum
 

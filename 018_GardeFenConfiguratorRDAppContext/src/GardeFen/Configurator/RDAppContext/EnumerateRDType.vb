@@ -603,6 +603,9 @@ Namespace Enumerate
         BREAKPOINTED = 2
         LOCKED = 3
         LINKED = 4
+        SUPPRESS = DISABLED
+        BREAKPOINT = BREAKPOINTED
+        LINK = LINKED
     End Enum
 
     ''' <summary>
