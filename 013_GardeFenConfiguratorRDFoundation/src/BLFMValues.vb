@@ -67,7 +67,7 @@ Public Class BLFMValues
             _Position = 320
           For Each fieldName As String In namedValue.Value.Structure.AllFieldNames
             _Position = 330
-            Dim fieldvalue As FMValue = namedValue.Value.Structure.Item(fieldName)
+            Dim fieldvalue As FMValue = namedValue.Value.Structure(fieldName)
             _Position = 340  
             ' Fields get the default listItemName, so a caller-supplied item name applies only to
             ' the top-level list's items.

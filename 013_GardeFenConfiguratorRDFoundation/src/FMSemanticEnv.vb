@@ -936,7 +936,7 @@ NormalExit:
                 Return False
             End If
 
-            Return ftype(eBaseType)
+            Return ftype.IsBaseType AndAlso ftype.baseType = eBaseType
         Catch ex As Exception
             ErrHandlerRaise(ex, "")
         End Try

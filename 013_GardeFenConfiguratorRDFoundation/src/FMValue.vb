@@ -3053,6 +3053,15 @@ nextVal:
     ' SUB X: EmptyStructureValue
     '
     '**************************************************************************
+    ''' <summary>
+    ''' A structure of the given type without fields; fields are added with Structure.AddField.
+    ''' </summary>
+    Public Shared Function EmptyStructureValue(ByVal typeName As String) As FMValue
+        Dim valstruct As New FMValue
+        valstruct.InitStructure(typeName)
+        Return valstruct
+    End Function
+
     Public Shared Function EmptyStructureValue(ByVal typeName As String, ByVal fieldsName() As String) As FMValue
         Dim valstruct As FMValue
         Dim fValues As FMValue()

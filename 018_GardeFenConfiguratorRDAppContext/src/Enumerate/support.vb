@@ -188,11 +188,11 @@ Namespace Enumerate
     Private Shared Sub PopulateCachesForEnum(ByVal enumType As Type)
       'serve a cachare la coppia con key = type piu descrizione a per convertire da enum a description
       If Not m_enum_to_des_cache.Contains(enumType.Name) Then
-        ' Boxed enums with the same type and underlying value are equal keys, so aliased members
-        ' make Add throw.
+        ' Boxed enums with the same type and underlying value are equal keys, so an aliased
+        ' member is entered once.
         Dim oChashTbleEnumToDes As New Hashtable([Enum].GetValues(enumType).Length)
         For Each oEnum As [Enum] In [Enum].GetValues(enumType)
-          oChashTbleEnumToDes.Add(oEnum, _GetDescriptionFromEnum(oEnum))
+          If Not oChashTbleEnumToDes.Contains(oEnum) Then oChashTbleEnumToDes.Add(oEnum, _GetDescriptionFromEnum(oEnum))
         Next
         'a questo punto aggiungo l'hashtable con lidentificatore enumtype name
         'e' = 1 --> creo la tavola (che e una ref)
@@ -202,10 +202,13 @@ Namespace Enumerate
       'serve a cachare la coppia con key= type piu description per convertire da description a enumum
       If Not m_des_to_enum_cache.Contains(enumType.Name) Then
         Dim oChashTbleDesToEnum As New Hashtable([Enum].GetValues(enumType).Length)
-        ' Two members whose descriptions are equal after lowercasing make Add throw.
+        ' Two members whose descriptions are equal after lowercasing make Add throw; an aliased
+        ' member, which repeats its value's description, is entered once.
         For Each oEnum As [Enum] In [Enum].GetValues(enumType)
           'le description sono case insensitive
-          oChashTbleDesToEnum.Add(_GetDescriptionFromEnum(oEnum).ToLowerInvariant(), oEnum)
+          Dim sDes As String = _GetDescriptionFromEnum(oEnum).ToLowerInvariant()
+          If oChashTbleDesToEnum.Contains(sDes) AndAlso oChashTbleDesToEnum(sDes).Equals(oEnum) Then Continue For
+          oChashTbleDesToEnum.Add(sDes, oEnum)
         Next
         'a questo punto aggiungo l'hashtable con lidentificatore enumtype name
         'e' = 1 --> creo la tavola (che e una ref)

@@ -217,6 +217,11 @@ Namespace Enumerate.TypeRD
         <[Description]("DropDownWithImages")> [DROPDOWNWITHIMAGES] = 20
         <[Description]("SimpleImage")> [SIMPLEIMAGE] = 21          ' "immagine statica"
         <[Description]("SimpleLabel")> [SIMPLELABEL] = 22          ' "label statica"
+        ' Other names of the same values, as callers spell them.
+        <[Description]("Text")> TextBox = [TEXT]
+        <[Description]("Date")> Calendar = [DATE]
+        <[Description]("None")> [NONE] = -1
+        <[Description]("None")> DEFAULT_UNDEF = [NONE]
     End Enum
 
     Public Enum E_VariantType
@@ -230,6 +235,13 @@ Namespace Enumerate.TypeRD
         <[Description]("base")> [BASE] = 0
         <[Description]("structure")> [STRUCTURE]
         <[Description]("list")> [LIST]
+        ' Other names of the same values, as callers spell them.
+        <[Description]("base")> SUBT_BASE = [BASE]
+        <[Description]("base")> BaseType = [BASE]
+        <[Description]("structure")> SUBT_STRUCTURE = [STRUCTURE]
+        <[Description]("structure")> RECORD = [STRUCTURE]
+        <[Description]("list")> SUBT_LIST = [LIST]
+        <[Description]("list")> COMPLEX = [LIST]
     End Enum
 
     ''' <summary>
@@ -262,6 +274,38 @@ Namespace Enumerate.TypeRD
         <[Description]("structure")> [STRUCTURE] = 301
         <[Description]("list")> LIST = 302
         <[Description]("fmtypename")> FMTYPENAME = 303
+        ' Other names of the same values, as callers spell them.
+        <[Description]("string")> T_STRING = [STRING]
+        <[Description]("string")> EString = [STRING]
+        <[Description]("string")> UnicodeString = [STRING]
+        <[Description]("integer")> T_INTEGER = [INTEGER]
+        <[Description]("integer")> EInteger = [INTEGER]
+        <[Description]("integer")> SignedInteger = [INTEGER]
+        <[Description]("double")> T_DOUBLE = [DOUBLE]
+        <[Description]("double")> EDouble = [DOUBLE]
+        <[Description]("double")> Float = [DOUBLE]
+        <[Description]("boolean")> T_BOOLEAN = [THREESTATE]
+        <[Description]("boolean")> EBoolean = [THREESTATE]
+        <[Description]("boolean")> [Boolean] = [THREESTATE]
+        <[Description]("date")> T_DATE = [DATE]
+        <[Description]("date")> EDate = [DATE]
+        <[Description]("variant")> T_VARIANT = [VARIANT]
+        <[Description]("variant")> EVariant = [VARIANT]
+        <[Description]("variant")> FMValue = [VARIANT]
+        <[Description]("structure")> EStructure = [STRUCTURE]
+        <[Description]("list")> EList = LIST
+        <[Description]("string[]")> StringList = LIST_STR
+        <[Description]("string[][]")> StringMatrix2D = TABLE_STR
+        <[Description]("double[]")> DoubleList = LIST_DBL
+        <[Description]("double[][]")> DoubleMatrix2D = TABLE_DBL
+        <[Description]("integer[]")> IntegerList = LIST_INT
+        <[Description]("integer[][]")> IntegerMatrix2D = TABLE_INT
+        <[Description]("date[]")> DateList = LIST_DATE
+        <[Description]("date[][]")> DateMatrix2D = TABLE_DATE
+        <[Description]("boolean[]")> BooleanList = LIST_BOOL
+        <[Description]("boolean[][]")> BooleanMatrix2D = TABLE_BOOL
+        <[Description]("runtime")> FMRuntimeEnv = RUNTIME
+        <[Description]("fmtypename")> RDType = FMTYPENAME
     End Enum
 
 End Namespace
@@ -425,7 +469,11 @@ Namespace Enumerate
         <[Description]("field_variant")> FIELD_VARIANT = 1
         <[Description]("value_exp")> FIELD_VARIANT_VALUE_EXP = 2
         <[Description]("boolean_exp")> FIELD_VARIANT_BOOLEAN_EXP = 3
+        <[Description]("base_field")> BASE_FIELD = 4
         <[Description]("profile")> PROFILE = 5
+        ' Other names of the same values, as callers spell them.
+        <[Description]("field_variant")> VARIANT_FIELD = FIELD_VARIANT
+        <[Description]("profile")> VARIANT_RELATED = PROFILE
     End Enum
 
     Public Enum E_INSERT_POS
@@ -496,6 +544,10 @@ Namespace Enumerate
         <[Description]("IN")> [IN] = 1
         <[Description]("IN_OUT")> IN_OUT = 2
         <[Description]("OUT")> OUT = 3
+        ' Other names of the same values, as callers spell them.
+        <[Description]("IN")> DIR_IN = [IN]
+        <[Description]("IN_OUT")> DIR_IN_OUT = IN_OUT
+        <[Description]("OUT")> DIR_OUT = OUT
     End Enum
 
     Public Enum E_EXP_TYPE
@@ -504,6 +556,18 @@ Namespace Enumerate
         <[Description]("$=$")> [EXP_EXPRESSION]
         <[Description]("$CT$")> [EXP_COSTANT_TAG]
         <[Description]("$=T$")> [EXP_EXPRESSION_TAG]
+        ' Other names of the same values, as callers spell them.
+        <[Description]("$C$")> Constant = [EXP_COSTANT]
+        <[Description]("$=$")> Expression = [EXP_EXPRESSION]
+        <[Description]("$V$")> VarRef = [EXP_VAR_REFERENCE]
+        <[Description]("$CT$")> TConstant = [EXP_COSTANT_TAG]
+        <[Description]("$=T$")> TExpression = [EXP_EXPRESSION_TAG]
+        <[Description]("$=$")> GENERIC_EXP = [EXP_EXPRESSION]
+        <[Description]("$=$")> EXP_COMMON = [EXP_EXPRESSION]
+        <[Description]("$V$")> LVALUE_EXP = [EXP_VAR_REFERENCE]
+        <[Description]("$V$")> EXTERN_OBJ = [EXP_VAR_REFERENCE]
+        <[Description]("$C$")> [NOTHING] = [EXP_COSTANT]
+        <[Description]("$V$")> PROP_NAME = [EXP_VAR_REFERENCE]
     End Enum
 
     Public Enum E_EXP_CONSTTYPE
@@ -530,6 +594,8 @@ Namespace Enumerate
         <[Description]("header")> HEADER                       ' header
         <[Description]("subprocess")> SUBPROCESS                  ' fase concatenata
         <[Description]("materialadd")> MATERIALADD
+        ' Other names of the same values, as callers spell them.
+        <[Description]("header")> BOM_NODE_ROOT = HEADER
     End Enum
 
     Public Enum E_TRACEMODE
@@ -547,6 +613,8 @@ Namespace Enumerate
         <[Description]("file")> FILE = 1
         <[Description]("incorporated")> INCORPORATED = 2
         <[Description]("resource")> RESOURCE = 3
+        ' Other names of the same values, as callers spell them.
+        <[Description]("resource")> eIbtBuiltinFENLEZO = RESOURCE
     End Enum
 
     Public Enum E_THREESTATE_VALUE
@@ -559,6 +627,10 @@ Namespace Enumerate
         <[Description]("False")> [FALSE] = 1
         <[Description]("Null")> [NULL] = 2
 
+        ' Other names of the same values, as callers spell them.
+        <[Description]("True")> TS_TRUE = [TRUE]
+        <[Description]("False")> TS_FALSE = [FALSE]
+        <[Description]("Null")> TS_UNDEF = [NULL]
     End Enum
 
     ''' <summary>
@@ -671,6 +743,10 @@ Namespace Enumerate
         <[Description]("RDENGINEERING")> RDENGINEERING = 0
         <[Description]("CUSTOM")> CUSTOM = 1
         <[Description]("BUILTIN")> BUILTIN = 2
+        ' Other names of the same values, as callers spell them.
+        <[Description]("RDENGINEERING")> eEgFENLEZO = RDENGINEERING
+        <[Description]("CUSTOM")> eEgCustom = CUSTOM
+        <[Description]("BUILTIN")> eEgBuiltin = BUILTIN
     End Enum
 
     Public Enum E_INPUT_VALIDATION
