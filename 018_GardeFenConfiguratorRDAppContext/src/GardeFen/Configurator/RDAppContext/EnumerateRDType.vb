@@ -242,6 +242,26 @@ Namespace Enumerate.TypeRD
         <[Description]("structure")> RECORD = [STRUCTURE]
         <[Description]("list")> SUBT_LIST = [LIST]
         <[Description]("list")> COMPLEX = [LIST]
+        <[Description]("base")> atomicType = [BASE]
+        <[Description]("base")> BASIC = [BASE]
+        <[Description]("base")> Scalar = [BASE]
+        <[Description]("base")> _BASE = [BASE]
+        <[Description]("base")> BASE_TYPE = [BASE]
+        <[Description]("base")> S_SINGLEVALUE = [BASE]
+        <[Description]("base")> Type = [BASE]
+        <[Description]("structure")> STRUCTURE_TYPE = [STRUCTURE]
+        <[Description]("structure")> structureType = [STRUCTURE]
+        <[Description]("structure")> STRUCT = [STRUCTURE]
+        <[Description]("structure")> _STRUCTURE = [STRUCTURE]
+        <[Description]("structure")> S_STRUCTURE = [STRUCTURE]
+        <[Description]("list")> E_LIST = [LIST]
+        <[Description]("list")> TY_LIST = [LIST]
+        <[Description]("list")> _Collection_Type = [LIST]
+        <[Description]("list")> LIST_TYPE = [LIST]
+        <[Description]("list")> listType = [LIST]
+        <[Description]("list")> _LIST = [LIST]
+        <[Description]("list")> S_LIST = [LIST]
+        <[Description]("list")> TABLE = [LIST]
     End Enum
 
     ''' <summary>
@@ -274,6 +294,7 @@ Namespace Enumerate.TypeRD
         <[Description]("structure")> [STRUCTURE] = 301
         <[Description]("list")> LIST = 302
         <[Description]("fmtypename")> FMTYPENAME = 303
+        <[Description]("void")> T_VOID = -1
         ' Other names of the same values, as callers spell them.
         <[Description]("string")> T_STRING = [STRING]
         <[Description]("string")> EString = [STRING]
@@ -306,6 +327,43 @@ Namespace Enumerate.TypeRD
         <[Description]("boolean[][]")> BooleanMatrix2D = TABLE_BOOL
         <[Description]("runtime")> FMRuntimeEnv = RUNTIME
         <[Description]("fmtypename")> RDType = FMTYPENAME
+        <[Description]("string")> _String_Type = [STRING]
+        <[Description]("string")> T_STR = [STRING]
+        <[Description]("string")> E_STRING = [STRING]
+        <[Description]("string")> tString = [STRING]
+        <[Description]("string")> bString = [STRING]
+        <[Description]("string")> TEXT = [STRING]
+        <[Description]("string")> STR = [STRING]
+        <[Description]("string")> String_ = [STRING]
+        <[Description]("integer")> T_INTE = [INTEGER]
+        <[Description]("integer")> E_NUM = [INTEGER]
+        <[Description]("integer")> _Number_Type = [INTEGER]
+        <[Description]("double")> T_DOUB = [DOUBLE]
+        <[Description]("double")> NUMBER = [DOUBLE]
+        <[Description]("double")> REAL = [DOUBLE]
+        <[Description]("boolean")> T_BOOL = [THREESTATE]
+        <[Description]("boolean")> _Bool_Type = [THREESTATE]
+        <[Description]("boolean")> bThreeState = [THREESTATE]
+        <[Description]("string[]")> T_STR_A = LIST_STR
+        <[Description]("string[][]")> T_STR_A_A = TABLE_STR
+        <[Description]("double[]")> T_DOUB_A = LIST_DBL
+        <[Description]("double[][]")> T_DOUB_A_A = TABLE_DBL
+        <[Description]("integer[]")> T_INTE_A = LIST_INT
+        <[Description]("integer[][]")> T_INTE_A_A = TABLE_INT
+        <[Description]("date[]")> T_DATE_A = LIST_DATE
+        <[Description]("boolean[]")> T_BOOL_A = LIST_BOOL
+        <[Description]("variant")> E_VARIANT = [VARIANT]
+        <[Description]("variant")> _RDFMValue_Type = [VARIANT]
+        <[Description]("variant")> T_RUNV = [VARIANT]
+        <[Description]("variant")> T_DATT = [VARIANT]
+        <[Description]("variant")> UNDEF = [VARIANT]
+        <[Description]("runtime")> _RDFMRuntimeEnv_Type = RUNTIME
+        <[Description]("list")> _RDFMCollection_Type = LIST
+        <[Description]("list")> _List_Type = LIST
+        <[Description]("fmtypename")> _RDFMTypedValue_Type = FMTYPENAME
+        <[Description]("fmtypename")> T_USER = FMTYPENAME
+        <[Description]("fmtypename")> E_CLASS = FMTYPENAME
+        <[Description]("fmtypename")> ObjectModelElement = FMTYPENAME
     End Enum
 
 End Namespace
@@ -556,6 +614,9 @@ Namespace Enumerate
         <[Description]("$=$")> [EXP_EXPRESSION]
         <[Description]("$CT$")> [EXP_COSTANT_TAG]
         <[Description]("$=T$")> [EXP_EXPRESSION_TAG]
+        ' Editor modes (EditorContext.ExpMode), not kinds of expression.
+        ALL_TYPES_DISABLED = 100
+        ONLY_CONDITIONS_ENABLED = 101
         ' Other names of the same values, as callers spell them.
         <[Description]("$C$")> Constant = [EXP_COSTANT]
         <[Description]("$=$")> Expression = [EXP_EXPRESSION]
@@ -568,6 +629,16 @@ Namespace Enumerate
         <[Description]("$V$")> EXTERN_OBJ = [EXP_VAR_REFERENCE]
         <[Description]("$C$")> [NOTHING] = [EXP_COSTANT]
         <[Description]("$V$")> PROP_NAME = [EXP_VAR_REFERENCE]
+        <[Description]("$V$")> EXP_VAR = [EXP_VAR_REFERENCE]
+        <[Description]("$V$")> Variable = [EXP_VAR_REFERENCE]
+        <[Description]("$V$")> Field = [EXP_VAR_REFERENCE]
+        <[Description]("$V$")> SystemVariable = [EXP_VAR_REFERENCE]
+        <[Description]("$V$")> VAL_EXP = [EXP_VAR_REFERENCE]
+        <[Description]("$=$")> ValueExpression = [EXP_EXPRESSION]
+        <[Description]("$=$")> BOOL_EXP = [EXP_EXPRESSION]
+        <[Description]("$C$")> [CONST] = [EXP_COSTANT]
+        <[Description]("$=$")> ExpressionOnly = [EXP_EXPRESSION]
+        <[Description]("$C$")> ConstantOnly = [EXP_COSTANT]
     End Enum
 
     Public Enum E_EXP_CONSTTYPE
@@ -631,6 +702,8 @@ Namespace Enumerate
         <[Description]("True")> TS_TRUE = [TRUE]
         <[Description]("False")> TS_FALSE = [FALSE]
         <[Description]("Null")> TS_UNDEF = [NULL]
+        <[Description]("Null")> undefined = [NULL]
+        <[Description]("Null")> TVA = [NULL]
     End Enum
 
     ''' <summary>
@@ -754,6 +827,8 @@ Namespace Enumerate
         <[Description]("list")> LIST = 1
         <[Description]("range")> RANGE = 2
         <[Description]("expression")> EXPR = 3
+        ' Other names of the same values, as callers spell them.
+        <[Description]("expression")> USER_DEF = EXPR
     End Enum
 
 End Namespace
