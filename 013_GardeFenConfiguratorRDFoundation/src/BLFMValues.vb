@@ -126,7 +126,7 @@ Public Class BLFMValues
       ' Elements without the subtype attribute are read as Structure if they have any child
       ' element, else as Base. A list written without the attribute therefore reads back as a
       ' structure.
-      tmpAttribute = xmlNode.Attributes.Item(DM.TYPE.SUBTYPE)
+      tmpAttribute = xmlNode.Attributes(DM.TYPE.SUBTYPE)
       If ( tmpAttribute IsNot Nothing) Then
         valueSubType = Support.GetEnumFromDescription(valueSubType.GetType,tmpAttribute.Value)
       Else

@@ -221,18 +221,19 @@ Public MustInherit Class FMTable
             End SyncLock
 
             ' Moving the marks into tmpScopeStack reverses them and moving them back restores
-            ' the order. The bottom mark keeps its value and the others move up by one, e.g.
-            ' bottom-to-top [2, 5, 9] becomes [2, 6, 10].
+            ' the order. Every mark past index 0 moves up by one with the entries it points at; a
+            ' mark of 0 keeps its value, so the new entry belongs to the scope starting there.
+            ' E.g. bottom-to-top [0, 5, 9] becomes [0, 6, 10] and [2, 5] becomes [3, 6].
             Dim tmpScopeStack As New Stack
             '1. Get scope stack into tmpScopeStack
             '2. Add the code for updating the table private member
 60:             While (m_scopeStack.Count > 0)
-                ' Count > 1 means the mark being popped is not the bottom one.
-                If (m_scopeStack.Count > 1) Then
-70:                     tmpScopeStack.Push(CType(m_scopeStack.Pop, Integer) + 1)
+                Dim iMark As Integer = CType(m_scopeStack.Pop, Integer)
+                If iMark > 0 Then
+70:                     tmpScopeStack.Push(iMark + 1)
                 Else
-                    'this is the first entry, so do not increment the value
-80:                     tmpScopeStack.Push(CType(m_scopeStack.Pop, Integer))
+                    'a scope starting at the first entry, so do not increment the value
+80:                     tmpScopeStack.Push(iMark)
                 End If
             End While
             '3. Rebuild the original stack

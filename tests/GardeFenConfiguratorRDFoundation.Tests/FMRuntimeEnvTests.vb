@@ -1,0 +1,21 @@
+Public Class FMRuntimeEnvTests
+
+    <Fact>
+    Public Sub InnerScopeVariablesGoAtLeaveScopeGlobalOnesStay()
+        Dim env As New FMRuntimeEnv()
+        env.AddVar("outer", FMValue.NewInteger(1))
+        env.EnterScope()
+        env.AddVar("inner", FMValue.NewInteger(2))
+        env.AddVar("outer", FMValue.NewInteger(20))
+        env.AddVarWithGlobalScope("shared", FMValue.NewInteger(3))
+        Assert.Equal(20, env.GetVar("outer").Base.GetInt())
+        env.LeaveScope()
+
+        Assert.False(env.ContainsVar("inner"))
+        Assert.Null(env.GetVar("inner"))
+        Assert.Equal(1, env.GetVar("outer").Base.GetInt())
+        Assert.Equal(3, env.GetVar("shared").Base.GetInt())
+        Assert.Equal(New String() {"shared", "outer"}, env.GetInScopeVarNames())
+    End Sub
+
+End Class
