@@ -98,7 +98,7 @@ Public Class IniManager
 Retry:
         ' A return of exactly size minus 2 means the names were cut off, so the buffer grows and
         ' the call is repeated: 200, 400, 800, 1600 characters.
-        RetVal = GetPrivateProfileSectionNames(Returned, Len(Returned), IniFile)
+        RetVal = ProfileRead(Nothing, Nothing, Nothing, Returned, IniFile, Function() GetPrivateProfileSectionNames(Returned, Len(Returned), IniFile))
         If RetVal = Len(Returned) - 2 Then
             Returned = Space(Len(Returned) + Buffersize)
             Buffersize = Buffersize * 2
@@ -133,7 +133,7 @@ Retry:
         Dim Returned As String = Space(Buffersize)
 
 Retry:
-        RetVal = GetPrivateProfileSection(section, Returned, Len(Returned), iniFile)
+        RetVal = ProfileRead(section, Nothing, Nothing, Returned, iniFile, Function() GetPrivateProfileSection(section, Returned, Len(Returned), iniFile))
         If RetVal = Len(Returned) - 2 Then
             Returned = Space(Len(Returned) + Buffersize)
             GoTo Retry
@@ -181,7 +181,7 @@ Retry:
         Dim Returned As String = Space(Buffersize)
 
 Retry:
-        RetVal = GetPrivateProfileSectionW(section, Returned, Len(Returned), iniFile)
+        RetVal = ProfileRead(section, Nothing, Nothing, Returned, iniFile, Function() GetPrivateProfileSectionW(section, Returned, Len(Returned), iniFile))
         ' Truncated result; the buffer doubles: 8192, 16384, 32768.
         If RetVal = Len(Returned) - 2 Then
             Buffersize = Buffersize * 2
@@ -233,7 +233,7 @@ Retry:
         Dim ErrNum As Integer
         Dim defval As String = Chr(127)
 
-        RetVal = GetPrivateProfileStringW(Section, Key, defval, Returned, Bufferedsize, IniFile)
+        RetVal = ProfileRead(Section, Key, defval, Returned, IniFile, Function() GetPrivateProfileStringW(Section, Key, defval, Returned, Bufferedsize, IniFile))
         ErrNum = Marshal.GetLastWin32Error()
 
         If RetVal > 1 Then
@@ -272,7 +272,7 @@ Retry:
                 Dim ErrNum As Integer
                 Dim missingVal As String = Chr(127)
 
-                RetVal = GetPrivateProfileStringW(Section, Key, missingVal, Returned, Bufferedsize, IniFile)
+                RetVal = ProfileRead(Section, Key, missingVal, Returned, IniFile, Function() GetPrivateProfileStringW(Section, Key, missingVal, Returned, Bufferedsize, IniFile))
                 ErrNum = Marshal.GetLastWin32Error()
 
                 If RetVal > 1 Then
@@ -310,10 +310,118 @@ Retry:
         Dim RetVal As Integer
 
         ' Returns nonzero on success and zero on failure; Nothing as Value deletes the key.
-        RetVal = WritePrivateProfileStringW(Section, Key, Value, IniFile)
+        RetVal = ProfileWrite(Section, Key, Value, IniFile, Function() WritePrivateProfileStringW(Section, Key, Value, IniFile))
 
         Return RetVal
 
     End Function
+
+#Region " Profile API where kernel32 is missing (Mono) "
+
+    ''' <summary>
+    ''' Runs the profile API call; where kernel32 is missing, reads the file itself the same way:
+    ''' section Nothing gives the section names, key Nothing the lines of the section, otherwise
+    ''' the key's value or def. The result goes into returned, null-separated and null-padded to
+    ''' its length, and the count of characters is returned (buffer length - 2 when cut off).
+    ''' </summary>
+    Private Shared Function ProfileRead(ByVal section As String, ByVal key As String, ByVal def As String,
+                                        ByRef returned As String, ByVal iniFile As String,
+                                        ByVal nativeCall As Func(Of Integer)) As Integer
+        Try
+            Return nativeCall()
+        Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+        End Try
+
+        Dim items As New List(Of String)
+        Dim found As Boolean = False
+        Dim current As String = Nothing
+        If IO.File.Exists(iniFile) Then
+            For Each rawLine As String In IO.File.ReadAllLines(iniFile)
+                Dim line As String = rawLine.Trim()
+                If line = "" Then Continue For
+                If line.StartsWith("[") AndAlso line.EndsWith("]") Then
+                    current = line.Substring(1, line.Length - 2).Trim()
+                    If section Is Nothing Then items.Add(current)
+                    Continue For
+                End If
+                If section Is Nothing OrElse current Is Nothing OrElse Not String.Equals(current, section, StringComparison.OrdinalIgnoreCase) Then Continue For
+                If key Is Nothing Then
+                    items.Add(line)
+                ElseIf Not found AndAlso line.Contains("=") AndAlso String.Equals(line.Substring(0, line.IndexOf("="c)).Trim(), key, StringComparison.OrdinalIgnoreCase) Then
+                    items.Add(line.Substring(line.IndexOf("="c) + 1).Trim())
+                    found = True
+                End If
+            Next
+        End If
+
+        Dim content As String
+        If key Is Nothing Then
+            content = String.Join(vbNullChar, items) & If(items.Count > 0, vbNullChar, "")
+        Else
+            content = If(found, items(0), If(def, ""))
+        End If
+        Dim size As Integer = Len(returned)
+        If content.Length > size - 2 Then
+            returned = content.Substring(0, Math.Max(size - 2, 0)) & New String(vbNullChar, Math.Min(size, 2))
+            Return Math.Max(size - 2, 0)
+        End If
+        returned = content & New String(vbNullChar, size - content.Length)
+        Return content.Length
+    End Function
+
+    ''' <summary>
+    ''' Runs the profile API write; where kernel32 is missing, sets the key in the file itself
+    ''' (value Nothing removes the key, key Nothing the whole section). Returns 1.
+    ''' </summary>
+    Private Shared Function ProfileWrite(ByVal section As String, ByVal key As String, ByVal value As String,
+                                         ByVal iniFile As String, ByVal nativeCall As Func(Of Integer)) As Integer
+        Try
+            Return nativeCall()
+        Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+        End Try
+
+        Dim lines As New List(Of String)
+        If IO.File.Exists(iniFile) Then lines.AddRange(IO.File.ReadAllLines(iniFile))
+        Dim sectionStart As Integer = -1
+        Dim sectionEnd As Integer = lines.Count
+        For i As Integer = 0 To lines.Count - 1
+            Dim line As String = lines(i).Trim()
+            If line.StartsWith("[") AndAlso line.EndsWith("]") Then
+                If sectionStart >= 0 Then sectionEnd = i : Exit For
+                If String.Equals(line.Substring(1, line.Length - 2).Trim(), section, StringComparison.OrdinalIgnoreCase) Then sectionStart = i
+            End If
+        Next
+
+        If key Is Nothing Then
+            If sectionStart >= 0 Then lines.RemoveRange(sectionStart, sectionEnd - sectionStart)
+        Else
+            If sectionStart < 0 Then
+                If value Is Nothing Then Return 1
+                lines.Add("[" & section & "]")
+                sectionStart = lines.Count - 1
+                sectionEnd = lines.Count
+            End If
+            Dim keyLine As Integer = -1
+            For i As Integer = sectionStart + 1 To sectionEnd - 1
+                Dim line As String = lines(i)
+                If line.Contains("=") AndAlso String.Equals(line.Substring(0, line.IndexOf("="c)).Trim(), key, StringComparison.OrdinalIgnoreCase) Then keyLine = i : Exit For
+            Next
+            If value Is Nothing Then
+                If keyLine >= 0 Then lines.RemoveAt(keyLine)
+            ElseIf keyLine >= 0 Then
+                lines(keyLine) = key & "=" & value
+            Else
+                Dim insertAt As Integer = sectionEnd
+                While insertAt - 1 > sectionStart AndAlso lines(insertAt - 1).Trim() = ""
+                    insertAt -= 1
+                End While
+                lines.Insert(insertAt, key & "=" & value)
+            End If
+        End If
+        IO.File.WriteAllLines(iniFile, lines)
+        Return 1
+    End Function
+
+#End Region
 
 End Class
