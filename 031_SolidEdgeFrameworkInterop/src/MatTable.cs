@@ -12,7 +12,7 @@ namespace SolidEdge.Framework.Interop
     [Guid("E25441E6-A8EC-4907-B3C5-0454EE164E1D"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [DefaultMember("GetMaterialList")]
     [ComImport()]
-    public interface MatTable
+    public partial interface MatTable
     {
         /// <summary>
         /// Get List of Materials and Their Number

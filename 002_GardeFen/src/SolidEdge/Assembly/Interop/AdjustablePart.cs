@@ -8,7 +8,7 @@ namespace SolidEdge.Assembly.Interop
    [ComImport]
    [Guid("E0DB57E8-57C9-44C2-8F02-BDABDD85060E")]
    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-   public interface AdjustablePart
+   public partial interface AdjustablePart
    {
       /// <summary>
       /// Both arrays are ref SafeArrays, so the callee may replace or rewrite them; NumberOfEntries

@@ -10,7 +10,7 @@ namespace SolidEdge.Assembly.Interop
    [ComImport]
    [Guid("AA0C3292-667E-11D3-AED8-00500471C49E")]
    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-   public interface AsmRefPlane
+   public partial interface AsmRefPlane
    {
       /// <summary>
       /// Dispatch id 8 must match the type library or the property call fails.

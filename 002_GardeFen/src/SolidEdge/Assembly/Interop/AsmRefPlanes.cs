@@ -14,7 +14,7 @@ namespace SolidEdge.Assembly.Interop
    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
    [Guid("AA0C3293-667E-11D3-AED8-00500471C49E")]
    [DefaultMember("Item")]
-   public interface AsmRefPlanes : IEnumerable
+   public partial interface AsmRefPlanes : IEnumerable
    {
       /// <summary>
       /// Index is marshalled as a VARIANT, so an index number or a name object may be passed.

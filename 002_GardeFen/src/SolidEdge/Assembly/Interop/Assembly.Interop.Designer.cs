@@ -7,7 +7,7 @@ namespace SolidEdge.Assembly.Interop
     using System.Runtime.InteropServices;
 
     [ComImport, Guid("72BA62EE-89F1-4326-9676-4EFCF2CF1F66"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface AssemblyFamilyMembers : IEnumerable
+    public partial interface AssemblyFamilyMembers : IEnumerable
     {
         [IndexerName("Variable"), DispId(11)]
         object this[[In] int Index] { [DispId(11), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.IDispatch)] get; }
@@ -38,7 +38,7 @@ namespace SolidEdge.Assembly.Interop
     }
 
     [ComImport, DefaultMember("Item"), Guid("F9BD12A7-6AC8-4BB8-AB14-9A6F00E0B6F7"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface AssemblyFeaturesExtrudedCutouts : IEnumerable
+    public partial interface AssemblyFeaturesExtrudedCutouts : IEnumerable
     {
         [DispId(0), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)]
         AssemblyFeaturesExtrudedCutout Item([MarshalAs(UnmanagedType.Struct), In] object Index);
@@ -50,7 +50,7 @@ namespace SolidEdge.Assembly.Interop
     }
 
     [ComImport, Guid("46140580-2EB5-4A7D-A84B-259E5895F1B9"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface AssemblyFeaturesExtrudedProtrusions : IEnumerable
+    public partial interface AssemblyFeaturesExtrudedProtrusions : IEnumerable
     {
         [DispId(-4), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.CustomMarshaler, MarshalType="System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler, CustomMarshalers, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a")]
         IEnumerator GetEnumerator();
@@ -60,7 +60,7 @@ namespace SolidEdge.Assembly.Interop
     }
 
     [ComImport, Guid("F9BD12A7-6AC8-4BB8-AB14-9A6F00E0B6F6"), DefaultMember("Item"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface AssemblyFeaturesHoles : IEnumerable
+    public partial interface AssemblyFeaturesHoles : IEnumerable
     {
         [DispId(0), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)]
         AssemblyFeaturesHole Item([MarshalAs(UnmanagedType.Struct), In] object Index);
@@ -72,7 +72,7 @@ namespace SolidEdge.Assembly.Interop
     }
 
     [ComImport, Guid("F9BD12A7-6AC8-4BB8-AB14-9A6F00E0B6F1"), DefaultMember("Item"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface AssemblyFeaturesMirrors : IEnumerable
+    public partial interface AssemblyFeaturesMirrors : IEnumerable
     {
         [DispId(0), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)]
         AssemblyFeaturesMirror Item([MarshalAs(UnmanagedType.Struct), In] object Index);
@@ -84,7 +84,7 @@ namespace SolidEdge.Assembly.Interop
     }
 
     [ComImport, Guid("F9BD12A7-6AC8-4BB8-AB14-9A6F00E0B6F2"), DefaultMember("Item"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface AssemblyFeaturesPatterns : IEnumerable
+    public partial interface AssemblyFeaturesPatterns : IEnumerable
     {
         [DispId(0), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)]
         AssemblyFeaturesPattern Item([MarshalAs(UnmanagedType.Struct), In] object Index);
@@ -96,7 +96,7 @@ namespace SolidEdge.Assembly.Interop
     }
 
     [ComImport, Guid("F9BD12A7-6AC8-4BB8-AB14-9A6F00E0B6F5"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), DefaultMember("Item")]
-    public interface AssemblyFeaturesRevolvedCutouts : IEnumerable
+    public partial interface AssemblyFeaturesRevolvedCutouts : IEnumerable
     {
         [DispId(0), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)]
         AssemblyFeaturesRevolvedCutout Item([MarshalAs(UnmanagedType.Struct), In] object Index);
@@ -108,7 +108,7 @@ namespace SolidEdge.Assembly.Interop
     }
 
     [ComImport, Guid("CD32E37A-471C-475C-BD78-E628DAC1A79A"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface AssemblyFeaturesRevolvedProtrusions : IEnumerable
+    public partial interface AssemblyFeaturesRevolvedProtrusions : IEnumerable
     {
         [DispId(-4), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.CustomMarshaler, MarshalType="System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler, CustomMarshalers, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a")]
         IEnumerator GetEnumerator();
@@ -118,7 +118,7 @@ namespace SolidEdge.Assembly.Interop
     }
 
     [ComImport, Guid("AA1ED4ED-767C-4B1C-9F09-52385756E192"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), DefaultMember("Item")]
-    public interface AssemblyFeaturesSweptProtrusions : IEnumerable
+    public partial interface AssemblyFeaturesSweptProtrusions : IEnumerable
     {
         [DispId(0), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.Interface)]
         AssemblyFeaturesSweptProtrusion Item([MarshalAs(UnmanagedType.Struct), In] object Index);
@@ -130,7 +130,7 @@ namespace SolidEdge.Assembly.Interop
     }
 
     [ComImport, Guid("AE397250-071D-42E9-94AB-7725140A5D98"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface AssemblyPatternOccurrence
+    public partial interface AssemblyPatternOccurrence
     {
         [DispId(5), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         void GetOccurrences([MarshalAs(UnmanagedType.SafeArray, SafeArraySubType=VarEnum.VT_DISPATCH), Out, In] ref System.Array Occurrences);
@@ -147,7 +147,7 @@ namespace SolidEdge.Assembly.Interop
     }
 
     [ComImport, Guid("282CF056-A43A-453D-9C3A-DEC7CE854411"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), DefaultMember("Item")]
-    public interface AssemblyProperties : IEnumerable
+    public partial interface AssemblyProperties : IEnumerable
     {
         [DispId(-4), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.CustomMarshaler, MarshalType="System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler, CustomMarshalers, Version=4.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a")]
         IEnumerator GetEnumerator();

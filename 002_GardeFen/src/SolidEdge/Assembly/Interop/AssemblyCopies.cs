@@ -13,7 +13,7 @@ namespace SolidEdge.Assembly.Interop
    [Guid("CEAFF9A2-30FC-4B1E-B993-819724D0BAE3")]
    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
    [DefaultMember("ItemEx")]
-   public interface AssemblyCopies : IEnumerable
+   public partial interface AssemblyCopies : IEnumerable
    {
       /// <summary>
       /// Item and ItemEx take the same VARIANT index but use separate dispatch ids.

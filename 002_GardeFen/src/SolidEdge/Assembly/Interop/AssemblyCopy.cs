@@ -10,7 +10,7 @@ namespace SolidEdge.Assembly.Interop
    [ComImport]
    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
    [Guid("07094198-5FE4-4622-9EAA-B1D1E4604DA4")]
-   public interface AssemblyCopy
+   public partial interface AssemblyCopy
    {
       /// <summary>
       /// Read-only, returned as a BSTR.

@@ -9,7 +9,7 @@ namespace SolidEdge.Assembly.Interop
     /// stay exactly as they are or late-bound calls reach the wrong member.
     /// </summary>
     [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("59C0A0E8-E6C9-47B9-B8FC-C808EEC586F3")]
-    public interface AssemblyProperty
+    public partial interface AssemblyProperty
     {
         [DispId(3)]
         string Name { [DispId(3), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] [return: MarshalAs(UnmanagedType.BStr)] get; [param: In, MarshalAs(UnmanagedType.BStr)] [DispId(3), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)] set; }

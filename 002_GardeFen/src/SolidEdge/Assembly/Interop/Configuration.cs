@@ -9,7 +9,7 @@ namespace SolidEdge.Assembly.Interop
     /// must match the COM type.
     /// </summary>
     [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("7BF47882-0E78-11D5-B9BD-0004AC969177")]
-    public interface Configuration
+    public partial interface Configuration
     {
         /// <summary>
         /// Both overrides are optional VARIANTs, and an omitted argument is passed as missing

@@ -11,7 +11,7 @@ namespace SolidEdge.Assembly.Interop
     /// DispId 0.
     /// </summary>
     [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), DefaultMember("Item"), Guid("62BA35E0-0E79-11D5-B9BD-0004AC969177")]
-    public interface Configurations : IEnumerable
+    public partial interface Configurations : IEnumerable
     {
         /// <summary>
         /// The index is a VARIANT, so callers may pass either a number or a name.

@@ -11,7 +11,7 @@ namespace SolidEdge.Assembly.Interop
     /// access.
     /// </summary>
     [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("E4766118-0958-4441-896A-22A8CE1C6853"), DefaultMember("Item")]
-    public interface DefaultCustomOccurrenceProperties : IEnumerable
+    public partial interface DefaultCustomOccurrenceProperties : IEnumerable
     {
         /// <summary>
         /// The index is a VARIANT and may be a position or a name.

@@ -9,7 +9,7 @@ namespace SolidEdge.Assembly.Interop
     /// bind.
     /// </summary>
     [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("7C4A9134-D124-4EEE-A233-AAE354844A24")]
-    public interface InternalComponent
+    public partial interface InternalComponent
     {
         /// <summary>
         /// Name can be both read and written, and is marshalled as a BSTR in both directions.

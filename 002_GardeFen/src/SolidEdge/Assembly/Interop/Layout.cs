@@ -8,7 +8,7 @@ namespace SolidEdge.Assembly.Interop
     /// Layout members are reached by DispId, so 5 and 8 must stay as they are.
     /// </summary>
     [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("3C883F03-9BDF-11D3-A473-00500471D7AC")]
-    public interface Layout
+    public partial interface Layout
     {
         /// <summary>
         /// Read-only; the reference plane is returned as a COM interface.

@@ -10,7 +10,7 @@ namespace SolidEdge.Assembly.Interop
     /// The Guid differs from Layout only in its first group, so take care when copying it.
     /// </summary>
     [ComImport, DefaultMember("Item"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("3C883F04-9BDF-11D3-A473-00500471D7AC")]
-    public interface Layouts : IEnumerable
+    public partial interface Layouts : IEnumerable
     {
         [DispId(0), MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         [return: MarshalAs(UnmanagedType.Interface)]

@@ -17,7 +17,7 @@ namespace SolidEdge.Assembly.Interop
     [Guid("E0046380-54C4-11CE-951A-08003601BE52")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [DefaultMember("Item")]
-    public interface Relations3d : System.Collections.IEnumerable
+    public partial interface Relations3d : System.Collections.IEnumerable
     {
         [DispId(3)]
         int Count

@@ -14,7 +14,7 @@ namespace SolidEdge.Assembly.Interop
     [ComImport()]
     [Guid("4BAAA61F-14EF-4F61-8D70-26599F8D4328")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface StructuralFrame
+    public partial interface StructuralFrame
     {
         [DispId(11)]
         string GlobalDocument

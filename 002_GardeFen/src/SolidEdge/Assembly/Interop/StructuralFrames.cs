@@ -17,7 +17,7 @@ namespace SolidEdge.Assembly.Interop
     [Guid("D38D0CC0-92D3-46FE-A3F0-27831CD78946")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [DefaultMember("Item")]
-    public interface StructuralFrames : System.Collections.IEnumerable
+    public partial interface StructuralFrames : System.Collections.IEnumerable
     {
         /// <summary>
         /// Index is a VARIANT, so a position or a name can be passed; the item comes back already

@@ -14,7 +14,7 @@ namespace SolidEdge.Assembly.Interop
     [ComImport()]
     [Guid("C32A477B-8C85-11D3-9737-0060973828B5")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface SubOccurrence
+    public partial interface SubOccurrence
     {
         [DispId(3)]
         SolidEdge.Framework.Interop.Application Application

@@ -17,7 +17,7 @@ namespace SolidEdge.Assembly.Interop
     [Guid("C32A477A-8C85-11D3-9737-0060973828B5")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [DefaultMember("Item")]
-    public interface SubOccurrences : System.Collections.IEnumerable
+    public partial interface SubOccurrences : System.Collections.IEnumerable
     {
         /// <summary>
         /// Index is a VARIANT, either a position or a name, and the result is typed as

@@ -13,7 +13,7 @@ namespace SolidEdge.Assembly.Interop
     [ComImport()]
     [Guid("2052B07C-7514-46AC-BA34-39D0D12A4CC7")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface SuppressComponent
+    public partial interface SuppressComponent
     {
         [DispId(2)]
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]

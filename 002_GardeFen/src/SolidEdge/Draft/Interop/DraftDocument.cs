@@ -10,7 +10,7 @@ namespace SolidEdge.Draft.Interop
     /// or renamed.
     /// </summary>
     [ComImport, Guid("016B11FB-CDC0-11CE-A035-08003601E53B"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface DraftDocument
+    public partial interface DraftDocument
     {
         [DispId(4199)]
         Sections Sections { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(4199)] [return: MarshalAs(UnmanagedType.Interface)] get; }

@@ -10,7 +10,7 @@ namespace SolidEdge.Draft.Interop
     /// by, so changing one sends the call to another member or fails at run time.
     /// </summary>
     [ComImport, Guid("61F55450-5269-11CE-9CFE-08003637FB01"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface DrawingView
+    public partial interface DrawingView
     {
         [DispId(1)]
         double ScaleFactor { [DispId(1), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] get; [param: In] [DispId(1), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] set; }

@@ -10,7 +10,7 @@ namespace SolidEdge.Draft.Interop
     /// DefaultMember Item lets views[i] call Item; a foreach walks the COM enumerator at DispId -4.
     /// </summary>
     [ComImport, DefaultMember("Item"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("61F55454-5269-11CE-9CFE-08003637FB01")]
-    public interface DrawingViews : IEnumerable
+    public partial interface DrawingViews : IEnumerable
     {
         [DispId(2)]
         int Count { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(2)] get; }

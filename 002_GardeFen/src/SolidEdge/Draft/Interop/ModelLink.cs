@@ -8,7 +8,7 @@ namespace SolidEdge.Draft.Interop
     /// Embedded interop type; both calls bind by DispId through IDispatch.
     /// </summary>
     [ComImport, Guid("A32FC151-10C7-11D0-A1C3-08003627CF02"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface ModelLink
+    public partial interface ModelLink
     {
         [DispId(107), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]
         void UpdateViews();

@@ -11,7 +11,7 @@ namespace SolidEdge.Draft.Interop
     /// -4.
     /// </summary>
     [ComImport, Guid("86F045DB-AD81-11D3-A431-0004AC9695CB"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), DefaultMember("Item")]
-    public interface PartsLists : IEnumerable
+    public partial interface PartsLists : IEnumerable
     {
         [DispId(103)]
         int Count { [DispId(103), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] get; }

@@ -11,7 +11,7 @@ namespace SolidEdge.Part.Interop {
     [ComImport()]
     [Guid("A71C54E7-F998-11D2-BEE5-080036B4D502")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface CoordinateSystem {
+    public partial interface CoordinateSystem {
         [DispId(3)]
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         void GetOrientation([Optional()] [MarshalAs(UnmanagedType.Struct)] out object XOffset, [Optional()] [MarshalAs(UnmanagedType.Struct)] out object YOffset, [Optional()] [MarshalAs(UnmanagedType.Struct)] out object ZOffset, [Optional()] [MarshalAs(UnmanagedType.Struct)] out object XRotation, [Optional()] [MarshalAs(UnmanagedType.Struct)] out object YRotation, [Optional()] [MarshalAs(UnmanagedType.Struct)] out object ZRotation, [In()] [Optional()] [MarshalAs(UnmanagedType.Struct)] object RelativeToParent, [In()] [Optional()] [MarshalAs(UnmanagedType.Struct)] object ZFirstRotation);
@@ -44,7 +44,7 @@ namespace SolidEdge.Part.Interop {
     [Guid("A71C54F3-F998-11D2-BEE5-080036B4D502")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [DefaultMember("Item")]
-    public interface CoordinateSystems : System.Collections.IEnumerable {
+    public partial interface CoordinateSystems : System.Collections.IEnumerable {
         [DispId(7)]
         bool Visible {
             [DispId(7)]
@@ -82,7 +82,7 @@ namespace SolidEdge.Part.Interop {
     [ComImport()]
     [Guid("906F3EB4-61BF-11D1-8851-080036E8B802")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface CopiedPart {
+    public partial interface CopiedPart {
         [DispId(15)]
         string FileName {
             [DispId(15)]
@@ -114,7 +114,7 @@ namespace SolidEdge.Part.Interop {
     [Guid("0555C350-A996-4B17-AC61-DA58B328A53B")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [DefaultMember("Item")]
-    public interface CopiedParts : System.Collections.IEnumerable {
+    public partial interface CopiedParts : System.Collections.IEnumerable {
         [DispId(5)]
         int Count {
             [DispId(5)]
@@ -136,7 +136,7 @@ namespace SolidEdge.Part.Interop {
     [Guid("2F1D1DB0-FE35-4B99-91AB-86A7BCF3F685")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [DefaultMember("Item")]
-    public interface EdgebarFeatures : System.Collections.IEnumerable {
+    public partial interface EdgebarFeatures : System.Collections.IEnumerable {
         [DispId(5)]
         int Count {
             [DispId(5)]
@@ -162,7 +162,7 @@ namespace SolidEdge.Part.Interop {
     [Guid("777E2640-3331-11CF-81E1-080036C20002")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [DefaultMember("Item")]
-    public interface Features : System.Collections.IEnumerable {
+    public partial interface Features : System.Collections.IEnumerable {
         [DispId(-4)]
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall)]
         [return: MarshalAs(UnmanagedType.CustomMarshaler, MarshalType="System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler"+
@@ -180,7 +180,7 @@ namespace SolidEdge.Part.Interop {
     [ComImport()]
     [Guid("671F500A-8E11-40F2-A50F-AEB52D0A5E14")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface FlatPatternModel {
+    public partial interface FlatPatternModel {
         /// <summary>
         /// Read this before exporting; a stale flat pattern would export outdated geometry, and
         /// Update() below rebuilds it.
@@ -200,7 +200,7 @@ namespace SolidEdge.Part.Interop {
     [Guid("2DFE01A2-B6B8-458A-B628-1B85F2178ABC")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [DefaultMember("Item")]
-    public interface FlatPatternModels : System.Collections.IEnumerable {
+    public partial interface FlatPatternModels : System.Collections.IEnumerable {
         [DispId(5)]
         int Count {
             [DispId(5)]
@@ -231,7 +231,7 @@ namespace SolidEdge.Part.Interop {
     [Guid("49852F8C-A403-11CE-818E-0800363A1E02")]
     [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [DefaultMember("Item")]
-    public interface Models : System.Collections.IEnumerable {
+    public partial interface Models : System.Collections.IEnumerable {
         /// <summary>
         /// Declared before Count, which is harmless because dispatch binding uses DispIds and not
         /// slot order.

@@ -25,7 +25,7 @@ namespace SolidEdge.Part.Interop
     /// must not change, while member order and names can change freely.
     /// </summary>
     [ComImport, Guid("23C52E80-4698-11CE-B307-0800363A1E02"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface PartDocument
+    public partial interface PartDocument
     {
         /// <summary>
         /// Only NewName is required. Optional object parameters left out are passed as missing, so
@@ -52,7 +52,7 @@ namespace SolidEdge.Part.Interop
         void GetGlobalParameter([In] PartGlobalConstants Parameter, [MarshalAs(UnmanagedType.Struct)] out object Value);
 
         [DispId(0x6087)]
-        object FaceStyles { [return: MarshalAs(UnmanagedType.IDispatch)] get; }
+        SolidEdge.Framework.Interop.FaceStyles FaceStyles { [return: MarshalAs(UnmanagedType.IDispatch)] get; }
 
         /// <summary>
         /// Each SAFEARRAY of doubles comes back as a System.Array, not a double[]; read it with
@@ -91,7 +91,7 @@ namespace SolidEdge.Part.Interop
     }
 
     [ComImport, Guid("DD8522E0-2375-11D0-AC05-080036FD1802"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
-    public interface SheetMetalDocument
+    public partial interface SheetMetalDocument
     {
         /// <summary>
         /// Only the sheet-metal interface declares Application here; code that needs the
@@ -129,7 +129,7 @@ namespace SolidEdge.Part.Interop
         FlatPatternModels FlatPatternModels { [return: MarshalAs(UnmanagedType.Interface)] get; }
 
         [DispId(0x6087)]
-        object FaceStyles { [return: MarshalAs(UnmanagedType.IDispatch)] get; }
+        SolidEdge.Framework.Interop.FaceStyles FaceStyles { [return: MarshalAs(UnmanagedType.IDispatch)] get; }
 
         [DispId(0x1398)]
         void GetUserPhysicalProperties(out double Volume, out double Area, out double Mass, [MarshalAs(UnmanagedType.SafeArray, SafeArraySubType=VarEnum.VT_R8)] out Array CenterOfGravity, [MarshalAs(UnmanagedType.SafeArray, SafeArraySubType=VarEnum.VT_R8)] out Array CenterOfVolume, [MarshalAs(UnmanagedType.SafeArray, SafeArraySubType=VarEnum.VT_R8)] out Array GlobalMomentsOfInertia, [MarshalAs(UnmanagedType.SafeArray, SafeArraySubType=VarEnum.VT_R8)] out Array PrincipalMomentsOfInertia, [MarshalAs(UnmanagedType.SafeArray, SafeArraySubType=VarEnum.VT_R8)] out Array PrincipalAxes, [MarshalAs(UnmanagedType.SafeArray, SafeArraySubType=VarEnum.VT_R8)] out Array RadiiOfGyration);
@@ -161,7 +161,7 @@ namespace SolidEdge.Part.Interop
     /// straight to the open document through DispId 100.
     /// </summary>
     [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("8576D504-0C31-467C-AC8E-618679DE103A")]
-    public interface SuppressVariable
+    public partial interface SuppressVariable
     {
         [DispId(100)]
         bool Suppress { get; set; }

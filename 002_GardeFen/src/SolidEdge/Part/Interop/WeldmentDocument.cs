@@ -9,7 +9,7 @@ namespace SolidEdge.Part.Interop
   [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
   [ComImport()]
   [Guid("98CCDF9C-213B-11D4-B64C-00C04F79B2BF")]
-  public interface WeldmentDocument
+  public partial interface WeldmentDocument
   {
     /// <summary>
     /// Every option after NewName is optional; COM fills omitted ones with the server's defaults,

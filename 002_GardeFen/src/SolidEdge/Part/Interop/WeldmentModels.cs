@@ -11,7 +11,7 @@ namespace SolidEdge.Part.Interop
   [ComImport]
   [Guid("A75FE42E-1BA6-11D4-A41E-0004AC96A939")]
   [DefaultMember("Item")]
-  public interface WeldmentModels : IEnumerable
+  public partial interface WeldmentModels : IEnumerable
   {
     /// <summary>
     /// DispId 0 makes Item the default member; index is a VARIANT, so it may be a position or a

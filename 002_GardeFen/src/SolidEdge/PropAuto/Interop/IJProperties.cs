@@ -11,7 +11,7 @@ namespace SolidEdge.PropAuto.Interop
   /// </summary>
   [ComImport()]
   [Guid("AED8FE61-3129-11D1-BC83-0800360E1E02")]
-  public interface IJProperties : IEnumerable
+  public partial interface IJProperties : IEnumerable
   {
     /// <summary>
     /// The indexer takes a VARIANT index and returns an IDispatch that must be cast to IJProperty

@@ -12,7 +12,7 @@ namespace SolidEdge.PropAuto.Interop
   [ComImport()]
   [Guid("AED8FE63-3129-11D1-BC83-0800360E1E02")]
   [DefaultMember("Value")]
-  public interface IJProperty
+  public partial interface IJProperty
   {
     [DispId(1)]
     string Name { [DispId(1), MethodImplAttribute(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.BStr)] get; }

@@ -10,7 +10,7 @@ namespace SolidEdge.PropAuto.Interop
   /// </summary>
   [ComImport()]
   [Guid("AED8FE5F-3129-11D1-BC83-0800360E1E02")]
-  public interface IJPropertySets : IEnumerable
+  public partial interface IJPropertySets : IEnumerable
   {
     /// <summary>
     /// OpenReadOnly is optional; omitting it lets the server choose the mode, and Save needs a

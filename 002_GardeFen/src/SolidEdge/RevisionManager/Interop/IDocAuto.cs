@@ -9,7 +9,7 @@ namespace SolidEdge.RevisionManager.Interop
   [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
   [ComImport()]
   [Guid("5CAC1972-0CD0-11D1-BC6F-0800360E1E02")]
-  public interface IDocAuto
+  public partial interface IDocAuto
   {
     /// <summary>
     /// FullName and _FullName expose the same path through different DispIds; 0 makes _FullName the

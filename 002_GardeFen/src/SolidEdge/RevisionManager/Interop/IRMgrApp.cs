@@ -9,7 +9,7 @@ namespace SolidEdge.RevisionManager.Interop
   [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
   [ComImport()]
   [Guid("DF778D1B-0AA4-11D1-BC6E-0800360E1E02")]
-  public interface IRMgrApp
+  public partial interface IRMgrApp
   {
     /// <summary>
     /// Returns an IDispatch to cast to IDocAuto; both revision-rule arguments are optional and left
