@@ -26,7 +26,7 @@ namespace SolidEdgeHost
             application.DocumentsChanged += (s, e) => ConnectToEnvironment(EnvironmentCatIds.For(application.ActiveDocumentType));
         }
 
-        internal List<AddIn> List { get; } = new List<AddIn>();
+        public List<AddIn> List { get; } = new List<AddIn>();
 
         public int Count => List.Count;
 

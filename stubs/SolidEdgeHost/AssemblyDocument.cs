@@ -22,9 +22,9 @@ namespace SolidEdgeHost
         public override string ProgId => "SolidEdge.AssemblyDocument";
         public override SEF.DocumentTypeConstants Type => SEF.DocumentTypeConstants.igAssemblyDocument;
 
-        internal Occurrences OccurrenceList { get; }
+        public Occurrences OccurrenceList { get; }
 
-        internal Relations3d RelationList { get; }
+        public Relations3d RelationList { get; }
 
         public SEA.Occurrences Occurrences => OccurrenceList;
 
@@ -49,7 +49,7 @@ namespace SolidEdgeHost
             this.assembly = assembly;
         }
 
-        internal List<Occurrence> List { get; } = new List<Occurrence>();
+        public List<Occurrence> List { get; } = new List<Occurrence>();
 
         public int Count => List.Count;
 
@@ -75,7 +75,7 @@ namespace SolidEdgeHost
             return occurrence;
         }
 
-        internal Occurrence Add(string name, string path)
+        public Occurrence Add(string name, string path)
         {
             var occurrence = new Occurrence(assembly, name, path);
             List.Add(occurrence);
@@ -143,7 +143,7 @@ namespace SolidEdgeHost
     [System.Reflection.DefaultMember("Item")]
     public partial class Relations3d : SEA.Relations3d
     {
-        internal List<Relation3d> List { get; } = new List<Relation3d>();
+        public List<Relation3d> List { get; } = new List<Relation3d>();
 
         public int Count => List.Count;
 

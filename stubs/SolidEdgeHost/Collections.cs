@@ -20,7 +20,7 @@ namespace SolidEdgeHost
             this.document = document;
         }
 
-        internal List<Variable> List { get; } = new List<Variable>();
+        public List<Variable> List { get; } = new List<Variable>();
 
         public int Count => List.Count;
 
@@ -28,7 +28,7 @@ namespace SolidEdgeHost
 
         public IEnumerator GetEnumerator() => List.GetEnumerator();
 
-        internal Variable Find(string name) => List.FirstOrDefault(v => string.Equals(v.Name, name, StringComparison.OrdinalIgnoreCase));
+        public Variable Find(string name) => List.FirstOrDefault(v => string.Equals(v.Name, name, StringComparison.OrdinalIgnoreCase));
 
         /// <summary>A new variable; a numeric formula is read in the document's unit of <paramref name="UnitsType"/> (default: no unit).</summary>
         public object Add(string pName, string pFormula, object UnitsType = null)
@@ -83,7 +83,7 @@ namespace SolidEdgeHost
     [System.Reflection.DefaultMember("Item")]
     public partial class VariableList : IEnumerable
     {
-        internal List<Variable> List { get; } = new List<Variable>();
+        public List<Variable> List { get; } = new List<Variable>();
 
         public int Count => List.Count;
 
@@ -161,7 +161,7 @@ namespace SolidEdgeHost
             }
         }
 
-        internal List<Properties> List { get; } = new List<Properties>();
+        public List<Properties> List { get; } = new List<Properties>();
 
         public int Count => List.Count;
 
@@ -169,7 +169,7 @@ namespace SolidEdgeHost
 
         public IEnumerator GetEnumerator() => List.GetEnumerator();
 
-        internal Properties Set(string name) => List.First(p => p.Name == name);
+        public Properties Set(string name) => List.First(p => p.Name == name);
 
         /// <summary>The file the sets were opened from (file-properties use); Save writes them back to it.</summary>
         public string FileName { get; protected set; }
@@ -196,7 +196,7 @@ namespace SolidEdgeHost
             Name = name;
         }
 
-        internal List<Property> List { get; } = new List<Property>();
+        public List<Property> List { get; } = new List<Property>();
 
         public string Name { get; }
 
@@ -206,7 +206,7 @@ namespace SolidEdgeHost
 
         public IEnumerator GetEnumerator() => List.GetEnumerator();
 
-        internal Property Find(string name) => List.FirstOrDefault(p => string.Equals(p.Name, name, StringComparison.OrdinalIgnoreCase));
+        public Property Find(string name) => List.FirstOrDefault(p => string.Equals(p.Name, name, StringComparison.OrdinalIgnoreCase));
 
         /// <summary>Adds a property; a property of that name already there takes the new value.</summary>
         public object Add(object Name, object Value)
@@ -284,7 +284,7 @@ namespace SolidEdgeHost
     [System.Reflection.DefaultMember("Item")]
     public partial class SelectSet : SEF.SelectSet
     {
-        internal List<object> List { get; } = new List<object>();
+        public List<object> List { get; } = new List<object>();
 
         /// <summary>Raised (for the host window) when the selection changes.</summary>
         public event EventHandler Changed;
@@ -317,7 +317,7 @@ namespace SolidEdgeHost
     [System.Reflection.DefaultMember("Item")]
     public partial class FaceStyles : SEF.FaceStyles
     {
-        internal List<FaceStyle> List { get; } = new List<FaceStyle>();
+        public List<FaceStyle> List { get; } = new List<FaceStyle>();
 
         public int Count => List.Count;
 

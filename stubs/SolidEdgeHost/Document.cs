@@ -73,7 +73,7 @@ namespace SolidEdgeHost
 
         public SEF.FaceStyles FaceStyles => FaceStylesList;
 
-        internal FaceStyles FaceStylesList { get; }
+        public FaceStyles FaceStylesList { get; }
 
         /// <summary>The document's one window.</summary>
         public Window Window { get; }
@@ -173,7 +173,7 @@ namespace SolidEdgeHost
     [System.Reflection.DefaultMember("Item")]
     public partial class Windows : SEF.Windows
     {
-        internal List<object> List { get; } = new List<object>();
+        public List<object> List { get; } = new List<object>();
 
         public int Count => List.Count;
 
@@ -185,7 +185,7 @@ namespace SolidEdgeHost
     [System.Reflection.DefaultMember("Item")]
     public partial class Environments : SEF.Environments
     {
-        internal List<Environment> List { get; } = new List<Environment>();
+        public List<Environment> List { get; } = new List<Environment>();
 
         public int Count => List.Count;
 

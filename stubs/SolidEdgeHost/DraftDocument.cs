@@ -29,9 +29,9 @@ namespace SolidEdgeHost
 
         protected override Window CreateWindow() => new SheetWindow(this);
 
-        internal SheetGroups SheetGroupList { get; }
+        public SheetGroups SheetGroupList { get; }
 
-        internal Sheets WorkingSheets => SheetGroupList.List[0].SheetList;
+        public Sheets WorkingSheets => SheetGroupList.List[0].SheetList;
 
         public SED.SheetGroups SheetGroups => SheetGroupList;
 
@@ -85,7 +85,7 @@ namespace SolidEdgeHost
     [System.Reflection.DefaultMember("Item")]
     public partial class SheetGroups : SED.SheetGroups
     {
-        internal List<SheetGroup> List { get; } = new List<SheetGroup>();
+        public List<SheetGroup> List { get; } = new List<SheetGroup>();
 
         public int Count => List.Count;
 
@@ -103,7 +103,7 @@ namespace SolidEdgeHost
 
         public string Name { get; }
 
-        internal Sheets SheetList { get; } = new Sheets();
+        public Sheets SheetList { get; } = new Sheets();
 
         public SED.Sheets Sheets => SheetList;
     }
@@ -111,7 +111,7 @@ namespace SolidEdgeHost
     [System.Reflection.DefaultMember("Item")]
     public partial class Sheets : SED.Sheets
     {
-        internal List<Sheet> List { get; } = new List<Sheet>();
+        public List<Sheet> List { get; } = new List<Sheet>();
 
         public int Count => List.Count;
 

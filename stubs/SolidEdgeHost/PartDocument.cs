@@ -19,11 +19,11 @@ namespace SolidEdgeHost
             foreach (var plane in new[] { "Top (XY)", "Right (YZ)", "Front (XZ)" }) RefPlaneList.List.Add(new RefPlane { Name = plane });
         }
 
-        internal Models ModelList { get; }
+        public Models ModelList { get; }
 
-        internal RefPlanes RefPlaneList { get; }
+        public RefPlanes RefPlaneList { get; }
 
-        internal SimplifiedModels SimplifiedModelList { get; } = new SimplifiedModels();
+        public SimplifiedModels SimplifiedModelList { get; } = new SimplifiedModels();
 
         public SEP.Models Models => ModelList;
 
@@ -109,7 +109,7 @@ namespace SolidEdgeHost
             this.document = document;
         }
 
-        internal List<Model> List { get; } = new List<Model>();
+        public List<Model> List { get; } = new List<Model>();
 
         public int Count => List.Count;
 
@@ -118,7 +118,7 @@ namespace SolidEdgeHost
         public IEnumerator GetEnumerator() => List.GetEnumerator();
 
         /// <summary>The body a feature goes into: the first, made on demand.</summary>
-        internal Model First
+        public Model First
         {
             get
             {
@@ -143,7 +143,7 @@ namespace SolidEdgeHost
 
         public string Name { get; }
 
-        internal List<Feature> List { get; } = new List<Feature>();
+        public List<Feature> List { get; } = new List<Feature>();
 
         /// <summary>The feature the model is rolled to (null: none).</summary>
         public Feature RolledTo { get; private set; }
@@ -252,7 +252,7 @@ namespace SolidEdgeHost
     [System.Reflection.DefaultMember("Item")]
     public partial class SimplifiedModels : SEP.SimplifiedModels
     {
-        internal List<Model> List { get; } = new List<Model>();
+        public List<Model> List { get; } = new List<Model>();
 
         public int Count => List.Count;
 
@@ -264,7 +264,7 @@ namespace SolidEdgeHost
     [System.Reflection.DefaultMember("Item")]
     public partial class RefPlanes : SEP.RefPlanes
     {
-        internal List<RefPlane> List { get; } = new List<RefPlane>();
+        public List<RefPlane> List { get; } = new List<RefPlane>();
 
         public int Count => List.Count;
 

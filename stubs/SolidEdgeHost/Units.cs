@@ -42,7 +42,7 @@ namespace SolidEdgeHost
 
         public IEnumerator GetEnumerator() => list.GetEnumerator();
 
-        internal UnitOfMeasure Of(int unitType) => list.FirstOrDefault(u => u.Type == unitType);
+        public UnitOfMeasure Of(int unitType) => list.FirstOrDefault(u => u.Type == unitType);
 
         /// <summary>The database value as text in the document's unit for that kind, with <paramref name="PrecisionConstant"/> decimals.</summary>
         public object FormatUnit(int UnitType, double Value, object PrecisionConstant = null)
