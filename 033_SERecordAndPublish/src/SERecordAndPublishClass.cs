@@ -214,8 +214,9 @@ namespace SERecordAndPublish
 
         #region OAuth2
 
-        const string authorizationEndpoint = "https://accounts.google.com/o/oauth2/v2/auth";
-        const string tokenEndpoint = "https://www.googleapis.com/oauth2/v4/token";
+        // Sign-in addresses come from the settings; their defaults are the service's own.
+        string authorizationEndpoint = Properties.Settings.Default.AuthorizationEndpoint;
+        string tokenEndpoint = Properties.Settings.Default.TokenEndpoint;
         const string userInfoEndpoint = "https://www.googleapis.com/oauth2/v3/userinfo";
 
         [ComVisible(true)]
@@ -245,7 +246,7 @@ namespace SERecordAndPublish
 
             if (m_AuthCodeReqURI == null)
             {
-                m_AuthCodeReqURI = new GoogleAuthorizationCodeRequestUrl(new Uri("https://accounts.google.com/o/oauth2/auth"))
+                m_AuthCodeReqURI = new GoogleAuthorizationCodeRequestUrl(new Uri(Properties.Settings.Default.AuthorizationUrl))
                 {
                     ClientId = m_strClientID,
                     Scope = YouTubeService.Scope.YoutubeForceSsl,
@@ -279,11 +280,20 @@ namespace SERecordAndPublish
             return (m_ClientSecrets);
         }
 
+        // The flow's token address is fixed by its initializer's constructor; this one takes it from the settings.
+        private class TokenEndpointInitializer : GoogleAuthorizationCodeFlow.Initializer
+        {
+            internal TokenEndpointInitializer(string tokenServerUrl)
+                : base(GoogleAuthConsts.OidcAuthorizationUrl, tokenServerUrl, GoogleAuthConsts.RevokeTokenUrl)
+            {
+            }
+        }
+
         private UserCredential GetUserCredentials()
         {
             if ((m_OAuth2Credentials == null) || ((m_OAuth2Credentials != null) && (string.IsNullOrEmpty(m_OAuth2Credentials.Token.RefreshToken))))
             {
-                var initializer = new GoogleAuthorizationCodeFlow.Initializer
+                var initializer = new TokenEndpointInitializer(tokenEndpoint)
                 {
                     ClientSecrets = GetClientSecrets(),
                     Scopes = new[] { YouTubeService.Scope.YoutubeForceSsl, YouTubeService.Scope.YoutubeUpload }
@@ -623,10 +633,10 @@ namespace SERecordAndPublish
             videosInsertRequest.ResponseReceived += OnDone;
 
             videosInsertRequest.ChunkSize = 1024 * 1024;
-            videosInsertRequest.UploadAsync(m_cts.Token);
             m_nUploadProgress = 0;
             m_bUploadComplete = false;
             m_bUploadFailed = false;
+            videosInsertRequest.UploadAsync(m_cts.Token);
             return Error_NoError;
         }
 
@@ -717,7 +727,7 @@ namespace SERecordAndPublish
             VideoAbuseReport abuseReport = new VideoAbuseReport();
             abuseReport.VideoId = strVideoID;
             abuseReport.ReasonId = "S";
-            youtubeService.Videos.ReportAbuse(abuseReport);
+            youtubeService.Videos.ReportAbuse(abuseReport).Execute();
 
             return (Error_NoError);
         }
@@ -1256,13 +1266,13 @@ namespace SERecordAndPublish
             if (IsRecordingProcRunning() == false)
             {
                 string encoderExePath = "SERecordWrapper.exe";
-                encoderExePath = AppDomain.CurrentDomain.BaseDirectory + "\\" + encoderExePath;
+                encoderExePath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, encoderExePath);
                 ProcessStartInfo processInfo = new ProcessStartInfo();
                 m_pipeInstance++;
                 processInfo.Arguments = m_pipeName + m_pipeInstance;
                 if (string.IsNullOrEmpty(m_LogFileDir) == false)
                 {
-                    processInfo.Arguments += " " + "\"" + m_LogFileDir + "\\\"";
+                    processInfo.Arguments += " " + "\"" + m_LogFileDir + Path.DirectorySeparatorChar + "\"";
                 }
                 processInfo.FileName = encoderExePath;
                 processInfo.WindowStyle = ProcessWindowStyle.Hidden;
@@ -1271,6 +1281,10 @@ namespace SERecordAndPublish
             }
             return (Error_NoError);
         }
+
+        // Message-mode pipes and WaitForPipeDrain exist on Windows only; elsewhere the recorder
+        // closes its end after a reply, so a reply ends where the stream ends.
+        private static readonly bool s_bMessagePipes = (Environment.OSVersion.Platform == PlatformID.Win32NT);
 
         private int SendMessageToRecordingExe(string msg)
         {
@@ -1283,7 +1297,8 @@ namespace SERecordAndPublish
                     var sw = new StreamWriter(pipeClient);
                     sw.WriteLine(msg);
                     sw.Flush();
-                    pipeClient.WaitForPipeDrain();
+                    if (s_bMessagePipes)
+                        pipeClient.WaitForPipeDrain();
                     pipeClient.Close();
                 }
 
@@ -1312,7 +1327,8 @@ namespace SERecordAndPublish
                     pipeClient.Connect();
                     sw.WriteLine(msg);
                     sw.Flush();
-                    pipeClient.ReadMode = PipeTransmissionMode.Message;
+                    if (s_bMessagePipes)
+                        pipeClient.ReadMode = PipeTransmissionMode.Message;
 
                     byte[] inBuffer = new byte[10];
                     int bytesRead;
@@ -1325,10 +1341,11 @@ namespace SERecordAndPublish
                         int charLen = decoder.GetChars(inBuffer, 0, bytesRead, sPipeMessage, 0);
                         strReturn += new string(sPipeMessage, 0, charLen);
                     }
-                    while (!pipeClient.IsMessageComplete);
+                    while (s_bMessagePipes ? !pipeClient.IsMessageComplete : bytesRead > 0);
 
                     decoder.Reset();
-                    pipeClient.WaitForPipeDrain();
+                    if (s_bMessagePipes)
+                        pipeClient.WaitForPipeDrain();
                     pipeClient.Close();
 
                     if (strReturn.Equals("errInScreenCapture") == true)
@@ -1822,7 +1839,14 @@ namespace SERecordAndPublish
                     m_accToken = access_token;
 
                     m_refToken = tokenEndpointDecoded["refresh_token"];
-                    JSendMessageToCommunitWindows(RegisterWindowMessage("SE Communit Login Updated"));
+                    try
+                    {
+                        JSendMessageToCommunitWindows(RegisterWindowMessage("SE Communit Login Updated"));
+                    }
+                    catch (Exception e) when (e is DllNotFoundException || e is EntryPointNotFoundException)
+                    {
+                        // No host windows to tell outside Windows.
+                    }
                 }
             }
             catch (WebException ex)
