@@ -468,7 +468,9 @@ namespace SERecordAndPublish
         {
             try
             {
-                GetUserCredentials().Token = GetUserCredentials().Flow.ExchangeCodeForTokenAsync("", strAccessCode,
+                // One credential: a second GetUserCredentials() call would replace the one the token is set on.
+                UserCredential credentials = GetUserCredentials();
+                credentials.Token = credentials.Flow.ExchangeCodeForTokenAsync("", strAccessCode,
                         m_strRedirectUri, CancellationToken.None).Result;
 
                 UpdateAccessToken(false);
