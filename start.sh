@@ -9,5 +9,7 @@ name="${1:-}"; shift || true
 gui() { if [ -n "${DISPLAY:-}" ]; then mono "$@"; else xvfb-run -a mono "$@"; fi; }
 case "$name" in
   # one line per program
+  storage-list) mono "$out/StructuredStorageExample.exe" "$@" ;;
+  dotnetexcel) mono "$out/DotNetExcelExample.exe" "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac

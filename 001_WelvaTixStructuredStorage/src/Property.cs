@@ -4,8 +4,7 @@ using System.Diagnostics;
 namespace WelvaTix.StructuredStorage
 {
     /// <summary>
-    /// Read-only view of one property: the accessors expose only stored fields, and Value has no
-    /// setter here.
+    /// One property: the accessors expose the stored fields; setting Value writes it to the set.
     /// </summary>
     public sealed class Property : IDisposable
     {
@@ -16,11 +15,25 @@ namespace WelvaTix.StructuredStorage
         PropertySet m_parent;
         PropertyType m_type;
 
+        internal Property(PropertySet parent, int id, string name, object value, PropertyType type)
+        {
+            this.m_parent = parent;
+            this.m_id = id;
+            this.m_name = name;
+            this.m_value = value;
+            this.m_type = type;
+        }
+
         public object Value
         {
             get
             {
                 return this.m_value;
+            }
+            set
+            {
+                this.m_parent.Add_(this.m_id, value);
+                this.m_value = value;
             }
         }
 

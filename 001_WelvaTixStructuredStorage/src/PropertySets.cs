@@ -7,6 +7,7 @@ using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 using System.Security.Principal;
 using System.Runtime.ExceptionServices;
+using OpenMcdf;
 
 namespace WelvaTix.StructuredStorage
 {
@@ -38,11 +39,11 @@ namespace WelvaTix.StructuredStorage
         Dictionary<string, PropertySets> m_familyMembers;
 
         /// <summary>
-        /// Raw COM pointers that are not reference-counted by the runtime. ReleaseStorage must
-        /// release them even on the finalizer path.
+        /// The storage holding the sets and the file it lies in. ReleaseStorage must release them
+        /// even on the finalizer path.
         /// </summary>
-        unsafe IStorage* m_storage;
-        unsafe IStorage* m_masterStorage;
+        Storage m_storage;
+        RootStorage m_masterStorage;
 
         IPropertySetStorage m_propSetStorage;
 

@@ -1,4 +1,6 @@
 using System;
+using System.Runtime.InteropServices;
+using OpenMcdf;
 
 namespace WelvaTix.StructuredStorage
 {
@@ -12,9 +14,9 @@ namespace WelvaTix.StructuredStorage
         public static int STATUS_READWRITE = 0;
         public static int STATUS_READONLY = 1;
 
-        unsafe IStorage* pRootStorage;
-        unsafe IStorage* pStorage;
-        unsafe IStream* pStream;
+        RootStorage pRootStorage;
+        Storage pStorage;
+        CfbStream pStream;
         unsafe sbyte* pBuf;
         int szBuf;
         int incBuf;
@@ -213,7 +215,7 @@ namespace WelvaTix.StructuredStorage
         {
             // The caller's stream pointer is adopted as is; with pStorage null, GetStatus reports
             // this object as closed.
-            pStream = (IStream*)(stream.ToPointer());
+            pStream = (CfbStream)GCHandle.FromIntPtr(stream).Target;
             pStorage = null;
             int returnValue = -1;
             if (AllocBuffer())
