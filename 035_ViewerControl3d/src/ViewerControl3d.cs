@@ -16,7 +16,7 @@ namespace ViewerControl3d
         /// <summary>
         /// Managed viewercontrol3dCli object
         /// </summary>
-        private СViewerControl3dCli _viewerControl3dCli;
+        private CViewerControl3dCli _viewerControl3dCli;
         /// <summary>
         /// The address of the host CAD application, for loading objects
         /// </summary>
@@ -37,7 +37,7 @@ namespace ViewerControl3d
         {
             InitializeComponent();
 
-            this._viewerControl3dCli = new СViewerControl3dCli();
+            this._viewerControl3dCli = new CViewerControl3dCli();
             // Reading Handle creates the window handle if it does not exist yet, and the native
             // viewer is bound to that window.
             this._viewerControl3dCli.Initialize(Handle);
