@@ -11,5 +11,7 @@ case "$name" in
   # one line per program
   host) gui "$out/SEHost.exe" "$@" ;;
   recordpublish) gui "$out/RecordPublishExample.exe" "$@" ;;
+  storage-list) mono "$out/StructuredStorageExample.exe" "$@" ;;
+  dotnetexcel) mono "$out/DotNetExcelExample.exe" "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac
