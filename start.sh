@@ -9,5 +9,6 @@ name="${1:-}"; shift || true
 gui() { if [ -n "${DISPLAY:-}" ]; then mono "$@"; else xvfb-run -a mono "$@"; fi; }
 case "$name" in
   # one line per program
+  stdpartsloader) mono "$out/StandardPartsDBLoader.exe" "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac

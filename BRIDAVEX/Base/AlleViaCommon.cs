@@ -95,14 +95,4 @@ namespace AlleVia.Common.Streams
    {
       public static string UnitToString(UNIT_CLASS unitClass, UNIT unit) { return UnitMan.UnitToString(unitClass, unit); }
    }
-
-   public static class Guids
-   {
-      /// <summary>Accepts the GUID with or without braces; an empty or bad text gives Guid.Empty.</summary>
-      public static Guid GuidFromString(string s)
-      {
-         Guid g;
-         return Guid.TryParse((s ?? "").Trim(), out g) ? g : Guid.Empty;
-      }
-   }
 }

@@ -56,8 +56,10 @@ namespace BRIDAVEX.Base.DB.Executive
       }
    }
 
-   public static class LocalDbSupport
+   public class LocalDbSupport
    {
+      protected LocalDbSupport() { }
+
       /// <summary>The catalog name of an attached database file: its full path in upper case with
       /// every character other than a letter or digit turned into an underscore.</summary>
       public static string GetNormalizedNameFromPath(string path)
@@ -72,6 +74,18 @@ namespace BRIDAVEX.Base.DB.Executive
       public static void CreateNamedInstanceST()
       {
          Directory.CreateDirectory(Settings.DBServer);
+      }
+   }
+}
+
+namespace BRIDAVEX.Base
+{
+   /// <summary>The Executive classes as the loader names them from BRIDAVEX.Base (Executive.LocalDbSupport).</summary>
+   public static class Executive
+   {
+      public class LocalDbSupport : DB.Executive.LocalDbSupport
+      {
+         private LocalDbSupport() { }
       }
    }
 }

@@ -58,6 +58,18 @@ namespace BRIDAVEX.GUIDS
 {
    using BRIDAVEX.Base;
 
+   /// <summary>GUID helpers, called as BRIDAVEX.GUIDS members (a VB module).</summary>
+   [Microsoft.VisualBasic.CompilerServices.StandardModule]
+   public static class GuidFunctions
+   {
+      /// <summary>Accepts the GUID with or without braces; an empty or bad text gives Guid.Empty.</summary>
+      public static Guid GuidFromString(string s)
+      {
+         Guid g;
+         return Guid.TryParse((s ?? "").Trim(), out g) ? g : Guid.Empty;
+      }
+   }
+
    /// <summary>Gives a part without a GUID a new one.</summary>
    public class DataGuide
    {
