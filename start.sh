@@ -13,5 +13,6 @@ case "$name" in
   recordpublish) gui "$out/RecordPublishExample.exe" "$@" ;;
   storage-list) mono "$out/StructuredStorageExample.exe" "$@" ;;
   dotnetexcel) mono "$out/DotNetExcelExample.exe" "$@" ;;
+  stdpartsloader) mono "$out/StandardPartsDBLoader.exe" "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac
