@@ -2,7 +2,7 @@
 // the exception classes. Only the members the expression-language parts call, written from
 // those callers.
 using System;
-using antlr.collections;
+using CAST = antlr.collections.AST;
 
 namespace antlr
 {
@@ -29,7 +29,7 @@ namespace antlr
     {
         protected internal ParserSharedInputState inputState;
         protected internal string[] tokenNames;
-        protected internal AST returnAST;
+        protected internal CAST returnAST;
         protected internal ASTFactory astFactory = null;
 
         protected Parser() : this(new ParserSharedInputState()) { }
@@ -39,7 +39,7 @@ namespace antlr
         public abstract int LA(int i);
         public abstract Token LT(int i);
 
-        public virtual AST getAST() { return returnAST; }
+        public virtual CAST getAST() { return returnAST; }
         public virtual ASTFactory getASTFactory() { return astFactory; }
         public virtual void setASTFactory(ASTFactory f) { astFactory = f; }
         public virtual string getFilename() { return inputState.filename; }
@@ -95,27 +95,27 @@ namespace antlr
     {
         public static ASTNULLType ASTNULL = new ASTNULLType();
 
-        protected internal AST retTree_;
+        protected internal CAST retTree_;
         protected internal TreeParserSharedInputState inputState;
         protected internal string[] tokenNames;
-        protected internal AST returnAST;
+        protected internal CAST returnAST;
         protected internal ASTFactory astFactory = new ASTFactory();
 
         public TreeParser() { inputState = new TreeParserSharedInputState(); }
 
-        public virtual AST getAST() { return returnAST; }
+        public virtual CAST getAST() { return returnAST; }
         public virtual ASTFactory getASTFactory() { return astFactory; }
         public virtual string getTokenName(int num) { return tokenNames[num]; }
         public virtual string[] getTokenNames() { return tokenNames; }
 
         /// <summary>Throws MismatchedTokenException when t is missing or not of type ttype.</summary>
-        protected internal virtual void match(AST t, int ttype)
+        protected internal virtual void match(CAST t, int ttype)
         {
             if (t == null || t == ASTNULL || t.Type != ttype)
                 throw new MismatchedTokenException(tokenNames, t, ttype, false);
         }
 
-        protected internal virtual void matchNot(AST t, int ttype)
+        protected internal virtual void matchNot(CAST t, int ttype)
         {
             if (t == null || t == ASTNULL || t.Type == ttype)
                 throw new MismatchedTokenException(tokenNames, t, ttype, true);
@@ -170,9 +170,9 @@ namespace antlr
     public class NoViableAltException : RecognitionException
     {
         public Token token;
-        public AST node;
+        public CAST node;
 
-        public NoViableAltException(AST t) : base("NoViableAlt", "<AST>", -1, -1) { node = t; }
+        public NoViableAltException(CAST t) : base("NoViableAlt", "<AST>", -1, -1) { node = t; }
 
         public NoViableAltException(Token t, string fileName_)
             : base("NoViableAlt", fileName_, t == null ? -1 : t.getLine(), t == null ? -1 : t.getColumn())
@@ -184,7 +184,7 @@ namespace antlr
         {
             get
             {
-                if (token != null) return "unexpected token: " + token.getText();
+                if (token != null) return "unexpected token: " + (token.getText() ?? "<EOF>");
                 if (node == null || node == TreeParser.ASTNULL) return "unexpected end of subtree";
                 return "unexpected AST node: " + node.ToString();
             }
@@ -196,14 +196,14 @@ namespace antlr
     {
         internal string[] tokenNames;
         public Token token;
-        public AST node;
+        public CAST node;
         internal string tokenText = null;
         public int mismatchType;
         public int expecting;
 
         public MismatchedTokenException() : base("Mismatched Token: expecting any AST node", "<AST>", -1, -1) { }
 
-        public MismatchedTokenException(string[] tokenNames_, AST node_, int expecting_, bool matchNot)
+        public MismatchedTokenException(string[] tokenNames_, CAST node_, int expecting_, bool matchNot)
             : base("Mismatched Token", "<AST>", -1, -1)
         {
             tokenNames = tokenNames_;

@@ -4,6 +4,7 @@
 using System;
 using System.Reflection;
 using antlr.collections;
+using CAST = antlr.collections.AST;
 using antlr.collections.impl;
 
 namespace antlr.collections
@@ -77,6 +78,14 @@ namespace antlr.collections.impl
 
 namespace antlr
 {
+    /// <summary>
+    /// The node type as generated parsers name it with only "using antlr;" in scope; every node
+    /// class implements it, and the factory returns it.
+    /// </summary>
+    public interface AST : antlr.collections.AST
+    {
+    }
+
     public abstract class BaseAST : AST
     {
         protected BaseAST down;
@@ -86,12 +95,12 @@ namespace antlr
         public abstract string getText();
         public abstract void setText(string text);
         public abstract void initialize(int t, string txt);
-        public abstract void initialize(AST t);
+        public abstract void initialize(CAST t);
         public abstract void initialize(Token t);
 
         public virtual void setType(int ttype) { Type = ttype; }
 
-        public virtual void addChild(AST node)
+        public virtual void addChild(CAST node)
         {
             if (node == null) return;
             BaseAST t = down;
@@ -106,15 +115,15 @@ namespace antlr
             }
         }
 
-        public virtual AST getFirstChild() { return down; }
-        public virtual AST getNextSibling() { return right; }
-        public virtual void setFirstChild(AST c) { down = (BaseAST)c; }
-        public virtual void setNextSibling(AST n) { right = (BaseAST)n; }
+        public virtual CAST getFirstChild() { return down; }
+        public virtual CAST getNextSibling() { return right; }
+        public virtual void setFirstChild(CAST c) { down = (BaseAST)c; }
+        public virtual void setNextSibling(CAST n) { right = (BaseAST)n; }
 
         public virtual int getNumberOfChildren()
         {
             int n = 0;
-            for (AST t = down; t != null; t = t.getNextSibling()) n++;
+            for (CAST t = down; t != null; t = t.getNextSibling()) n++;
             return n;
         }
 
@@ -126,7 +135,7 @@ namespace antlr
             string ts = "";
             if (down != null) ts += " (";
             ts += " " + ToString();
-            for (AST t = down; t != null; t = t.getNextSibling()) ts += t.ToStringTree();
+            for (CAST t = down; t != null; t = t.getNextSibling()) ts += t.ToStringTree();
             if (down != null) ts += " )";
             return ts;
         }
@@ -150,7 +159,7 @@ namespace antlr
             setText(txt);
         }
 
-        public override void initialize(AST t)
+        public override void initialize(CAST t)
         {
             setText(t.getText());
             Type = t.Type;
@@ -191,17 +200,17 @@ namespace antlr
     public class ASTNULLType : AST
     {
         public int Type { get { return Token.NULL_TREE_LOOKAHEAD; } set { } }
-        public void addChild(AST c) { }
-        public AST getFirstChild() { return this; }
-        public AST getNextSibling() { return this; }
+        public void addChild(CAST c) { }
+        public CAST getFirstChild() { return this; }
+        public CAST getNextSibling() { return this; }
         public string getText() { return "<ASTNULL>"; }
         public void setText(string text) { }
         public void setType(int ttype) { }
-        public void setFirstChild(AST c) { }
-        public void setNextSibling(AST n) { }
+        public void setFirstChild(CAST c) { }
+        public void setNextSibling(CAST n) { }
         public int getNumberOfChildren() { return 0; }
         public void initialize(int t, string txt) { }
-        public void initialize(AST t) { }
+        public void initialize(CAST t) { }
         public void initialize(Token t) { }
         public string ToStringTree() { return getText(); }
         public override string ToString() { return getText(); }
@@ -210,8 +219,8 @@ namespace antlr
     /// <summary>Root and last child of the tree a generated rule is building.</summary>
     public class ASTPair
     {
-        public AST root;
-        public AST child;
+        public CAST root;
+        public CAST child;
 
         public void advanceChildToEnd()
         {
@@ -321,7 +330,7 @@ namespace antlr
             return t;
         }
 
-        public virtual AST create(AST tr)
+        public virtual AST create(CAST tr)
         {
             if (tr == null) return null;
             AST t = createFromType(tr.Type);
@@ -337,10 +346,10 @@ namespace antlr
             return t;
         }
 
-        public virtual AST dup(AST t) { return create(t); }
+        public virtual AST dup(CAST t) { return create(t); }
 
         /// <summary>Adds a child to the current tree (or starts it) and moves the child pointer.</summary>
-        public virtual void addASTChild(ASTPair currentAST, AST child)
+        public virtual void addASTChild(ASTPair currentAST, CAST child)
         {
             if (child == null) return;
             if (currentAST.root == null)
@@ -357,7 +366,7 @@ namespace antlr
         }
 
         /// <summary>Makes root the new root of the current tree; the old tree becomes its first child.</summary>
-        public virtual void makeASTRoot(ASTPair currentAST, AST root)
+        public virtual void makeASTRoot(ASTPair currentAST, CAST root)
         {
             if (root == null) return;
             root.addChild(currentAST.root);
@@ -367,11 +376,11 @@ namespace antlr
         }
 
         /// <summary>Tree from a root (nodes[0]) and children; a null root makes the first child the root.</summary>
-        public virtual AST make(params AST[] nodes)
+        public virtual CAST make(params CAST[] nodes)
         {
             if (nodes == null || nodes.Length == 0) return null;
-            AST root = nodes[0];
-            AST tail = null;
+            CAST root = nodes[0];
+            CAST tail = null;
             if (root != null) root.setFirstChild(null);
             for (int i = 1; i < nodes.Length; i++)
             {
@@ -392,9 +401,9 @@ namespace antlr
             return root;
         }
 
-        public virtual AST make(ASTArray nodes)
+        public virtual CAST make(ASTArray nodes)
         {
-            AST[] a = new AST[nodes.size];
+            CAST[] a = new CAST[nodes.size];
             Array.Copy(nodes.array, a, nodes.size);
             return make(a);
         }
