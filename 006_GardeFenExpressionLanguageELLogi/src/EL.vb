@@ -209,6 +209,14 @@ Public Class EL
         Return Nothing
     End Function
 
+    ''' <summary>
+    ''' Type of the text in the environment, read from the type cache when there; Nothing on error.
+    ''' </summary>
+    Public Function SemanticCheck(ByVal sText As String, ByVal oSemanticEnv As FMSemanticEnv) As FMType
+        Dim oAst As Object = Nothing
+        Return SemanticCheck(sText, oSemanticEnv, False, True, Nothing, oAst)
+    End Function
+
 #Region "Antlr Parser"
     ''' <summary>
     ''' Tokens are created as CommonHiddenStreamToken, the class TokenStreamHiddenTokenFilter

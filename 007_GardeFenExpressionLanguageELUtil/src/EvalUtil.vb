@@ -1402,7 +1402,7 @@ copy:
               If (rt <> E_BASETYPE.T_INTE_A_A) And (rt <> E_BASETYPE.T_DOUB_A_A) Then Throw New Exception(
                 "Cannot marshall integer[][] to function: " + f.Name + "()")
               ' Jagged arrays are built row by row, so each row keeps its own length.
-              Dim outList(0 To (a.List.Count - 1)) As Double()
+              Dim outList(0 To (a.List.Count - 1))() As Double
               Dim j, jj, ie As Integer
               For j = 0 To a.List.Count - 1 Step 1
                 ie = a.List(j).List.Count - 1
@@ -1415,7 +1415,7 @@ copy:
             Case "double[][]"
               If (rt <> E_BASETYPE.T_DOUB_A_A) Then Throw New Exception(
                 "Cannot marshall double[][] to function: " + f.Name + "()")
-              Dim outList(0 To (a.List.Count - 1)) As Double()
+              Dim outList(0 To (a.List.Count - 1))() As Double
               Dim j, jj, ie As Integer
               For j = 0 To a.List.Count - 1 Step 1
                 ie = a.List(j).List.Count - 1
@@ -1428,7 +1428,7 @@ copy:
             Case "string[][]"
               If (rt <> E_BASETYPE.T_STR_A_A) Then Throw New Exception(
                 "Cannot marshall string[][] to function: " + f.Name + "()")
-              Dim outList(0 To (a.List.Count - 1)) As String()
+              Dim outList(0 To (a.List.Count - 1))() As String
               Dim j, jj, ie As Integer
               For j = 0 To a.List.Count - 1 Step 1
                 ie = a.List(j).List.Count - 1
@@ -1486,7 +1486,7 @@ copy:
             Case Else
               'Default assumption: string[][]...
               If a.List.ItemListTypeName.ToLowerInvariant() = "string[]" Then
-                Dim outList(0 To (a.List.Count - 1)) As String()
+                Dim outList(0 To (a.List.Count - 1))() As String
                 Dim j, jj, ie As Integer
                 For j = 0 To a.List.Count - 1 Step 1
                   ie = a.List(j).List.Count - 1

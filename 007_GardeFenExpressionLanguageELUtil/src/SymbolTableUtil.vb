@@ -35,14 +35,27 @@ Public Class SymbolTableUtil
 
 20:         AddRDBasicFunctions()
 
-25:
+25:         AddRDCustomFunctions(AppDomain.CurrentDomain.BaseDirectory)
 30:         ' System module functions
             ' These hand-built entries are added after the reflected ones. If a reflected method
             ' has the same name ignoring case, its Add throws, the Catch is reached, and the
             ' remaining system functions in this Try are not added.
             AddCountFunction()
+            AddCountByExpFunction()
+            AddExistByExpFunction()
+            AddIndexOfFunction()
+            AddIndexOfByExpFunction()
+            AddIndexesOfByExpFunction()
+            AddFilterByExpFunction()
+            AddExecOnValuesFunction()
             AddContainsFunction()
             AddEvalFunction()
+            AddCallFunction()
+            AddIsSystemProcessFunction()
+            AddIsSubprocessFunction()
+            AddIsMainprocessFunction()
+            AddIsDebugModeFunction()
+            AddIsRasModeFunction()
 
 40:         AddProcPathFunction()
             AddProcNameFunction()
@@ -55,6 +68,13 @@ Public Class SymbolTableUtil
 
 50:         ' Misc module functions
             AddIIFFunction()
+
+            ' Process, web and trace module functions
+            AddContextIdFunction()
+            AddWebPlayerUrlFunction()
+            AddWebUserAgentFunction()
+            AddProcLogFunction()
+            AddProcSpoolFunction()
 
 70:
 80:

@@ -64,7 +64,7 @@ Partial Public Class RDBasicFunctions
 			Else
 				F = outstruct.Structure.FieldValue(fieldmask.Base.GetStr())
 			End If
-			If IsSameString(setval.ToString(), "NOTHING", True) Then
+			If VBNetUtility.IsSameString(setval.ToString(), "NOTHING", True) Then
 				F.Clear()
 			Else
 				Select Case F.SubType

@@ -423,10 +423,10 @@ Partial Public Class RDBasicFunctions
                         ' the check below skips the row, so the result is empty.
                         For i As Integer = colI1 To colI2
                             Dim cellval As Object = excelReader.GetValue(i)
-                            ' Numbers go through ValToStr and all other values through CStr, so
+                            ' Numbers go through DblToStr and all other values through CStr, so
                             ' every cell comes back as text.
                             If TypeOf cellval Is Double Then
-                                lst.Add(ValToStr(CDbl(cellval)))
+                                lst.Add(DblToStr(CDbl(cellval)))
                             Else
                                 lst.Add(CStr(cellval))
                             End If

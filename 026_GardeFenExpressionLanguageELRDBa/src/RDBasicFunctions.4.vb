@@ -184,13 +184,13 @@ Partial Public Class RDBasicFunctions
             ' A weekend start is first moved to the nearest working day in the direction of
             ' travel: Monday going forward, Friday going backward.
             Select Case DateValue.DayOfWeek
-                Case DayOfWeek.Saturday : DateValue = DateValue.AddDays(2)
-                Case DayOfWeek.Sunday : DateValue = DateValue.AddDays(1)
+                Case System.DayOfWeek.Saturday : DateValue = DateValue.AddDays(2)
+                Case System.DayOfWeek.Sunday : DateValue = DateValue.AddDays(1)
             End Select
         Else
             Select Case DateValue.DayOfWeek
-                Case DayOfWeek.Saturday : DateValue = DateValue.AddDays(-1)
-                Case DayOfWeek.Sunday : DateValue = DateValue.AddDays(-2)
+                Case System.DayOfWeek.Saturday : DateValue = DateValue.AddDays(-1)
+                Case System.DayOfWeek.Sunday : DateValue = DateValue.AddDays(-2)
             End Select
         End If
 
@@ -204,8 +204,8 @@ Repeat1:
             If WorkDays > 0 Then
 
                 Select Case DateValue.DayOfWeek
-                    Case DayOfWeek.Saturday : DateValue = DateValue.AddDays(2)
-                    Case DayOfWeek.Sunday : DateValue = DateValue.AddDays(1)
+                    Case System.DayOfWeek.Saturday : DateValue = DateValue.AddDays(2)
+                    Case System.DayOfWeek.Sunday : DateValue = DateValue.AddDays(1)
                 End Select
 
                 If Not Holidays Is Nothing Then
@@ -221,8 +221,8 @@ Repeat1:
             Else
 
                 Select Case DateValue.DayOfWeek
-                    Case DayOfWeek.Saturday : DateValue = DateValue.AddDays(-1)
-                    Case DayOfWeek.Sunday : DateValue = DateValue.AddDays(-2)
+                    Case System.DayOfWeek.Saturday : DateValue = DateValue.AddDays(-1)
+                    Case System.DayOfWeek.Sunday : DateValue = DateValue.AddDays(-2)
                 End Select
 
                 If Not Holidays Is Nothing Then
@@ -246,8 +246,8 @@ Repeat2:
 
         If WorkDays > 0 Then
             Select Case DateValue.DayOfWeek
-                Case DayOfWeek.Saturday : DateValue = DateValue.AddDays(2)
-                Case DayOfWeek.Sunday : DateValue = DateValue.AddDays(1)
+                Case System.DayOfWeek.Saturday : DateValue = DateValue.AddDays(2)
+                Case System.DayOfWeek.Sunday : DateValue = DateValue.AddDays(1)
             End Select
             If Not Holidays Is Nothing Then
                 For Each hd As Date In Holidays
@@ -259,8 +259,8 @@ Repeat2:
             End If
         Else
             Select Case DateValue.DayOfWeek
-                Case DayOfWeek.Saturday : DateValue = DateValue.AddDays(-1)
-                Case DayOfWeek.Sunday : DateValue = DateValue.AddDays(-2)
+                Case System.DayOfWeek.Saturday : DateValue = DateValue.AddDays(-1)
+                Case System.DayOfWeek.Sunday : DateValue = DateValue.AddDays(-2)
             End Select
             If Not Holidays Is Nothing Then
                 For Each hd As Date In Holidays
