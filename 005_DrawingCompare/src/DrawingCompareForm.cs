@@ -714,7 +714,9 @@ namespace DrawingCompare
             cmb_ViewMode.SelectedIndex = 0;
 
             this.Location = getWindowPosition();
-            this.Size = getWindowSize();
+            // A stored size below the minimum (0x0 when nothing is stored) is raised to it.
+            Size storedSize = getWindowSize();
+            this.Size = new Size(Math.Max(storedSize.Width, MinimumSize.Width), Math.Max(storedSize.Height, MinimumSize.Height));
 
             // TrackBar.Value must lie between Minimum (0) and Maximum (3). A stored value outside
             // that range makes the setter throw ArgumentOutOfRangeException.
@@ -1333,8 +1335,7 @@ namespace DrawingCompare
 
             try
             {
-                // 0x0 comes back when nothing is stored. The Form clamps it to the MinimumSize set
-                // in Load.
+                // 0x0 comes back when nothing is stored. Load raises it to the MinimumSize it sets.
                 size.Width = (int)Microsoft.Win32.Registry.GetValue(m_HKCUPath, "WindowSizeWidth", 0);
                 size.Height = (int)Microsoft.Win32.Registry.GetValue(m_HKCUPath, "WindowSizeHeight", 0);
             }

@@ -214,7 +214,7 @@ namespace DrawingCompare
         public void OnCommand(int CommandID)
         {
             Console.WriteLine();
-            Console.WriteLine("CommandLine: {0}", Environment.CommandLine);
+            Console.WriteLine("CommandLine: {0}", System.Environment.CommandLine);
 
             // Only the command registered by this add-in opens the comparison dialog; other IDs
             // are ignored.
