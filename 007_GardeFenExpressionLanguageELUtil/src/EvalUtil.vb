@@ -1331,7 +1331,8 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
   If (Not f.HasParamarray) AndAlso (actualArgCount > argCount) Then
     Throw New Exception("Too many argument passed to function: Expected " + argCount.ToString() + " Args.")
   End If
-  Dim fargs As Object() = Array.CreateInstance(GetType(Object), argCount)
+  ' A ParamArray function gets one slot per argument passed, so the binder can fill the array.
+  Dim fargs As Object() = Array.CreateInstance(GetType(Object), If(f.HasParamarray, Math.Max(CInt(argCount), actualArgCount), CInt(argCount)))
   Dim k As Integer
 
 300:  For k = 0 To actualArgCount - 1
@@ -1344,7 +1345,7 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
         GoTo copy
       End If
       'Last argument is a paramarray, create temp args type array
-      ReDim Preserve args(0 To fargs.Length)
+      ReDim Preserve args(0 To fargs.Length - 1)
       Dim kk As Integer
       ' Each ParamArray position gets the element type of the declared array type, for example
       ' T_DOUB_A gives T_DOUB. T_DATT becomes a variant, and any other type becomes a string.

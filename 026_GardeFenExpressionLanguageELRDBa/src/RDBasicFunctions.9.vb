@@ -458,7 +458,7 @@ Partial Public Class RDBasicFunctions
         ' An empty mask selects every field.
         If fieldmask = "" Then fieldmask = "*"
 
-        Dim IsClearMode As Boolean = VBNetUtility.IsSameString(fieldvalue.ToString, "NOTHING", True)
+        Dim IsClearMode As Boolean = GardeFen.VisualBasic.Utility.VBNetUtility.IsSameString(fieldvalue.ToString, "NOTHING", True)
 
         Select Case struct.SubType
             ' A structure needs no work here and falls through to the field loop after the
