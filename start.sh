@@ -14,5 +14,7 @@ case "$name" in
   storage-list) mono "$out/StructuredStorageExample.exe" "$@" ;;
   dotnetexcel) mono "$out/DotNetExcelExample.exe" "$@" ;;
   stdpartsloader) mono "$out/StandardPartsDBLoader.exe" "$@" ;;
+  partcompare-group) mono "$out/PartCompareExample.exe" "$@" ;;
+  viewer3d) gui "$out/ViewerControl3dExample.exe" "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac

@@ -7,7 +7,7 @@ using System.Runtime.CompilerServices;
 using PartCompare.Domain.Enumerations;
 using SolidEdge.Constant.Interop;
 using DocumentStatus = SolidEdge.Constant.Interop.DocumentStatus;
-using PhysicalPropertiesStatusConstants = SolidEdge.Constant.Interop.PhysicalPropertiesStatusConstants;
+using PhysicalPropertiesStatusConstants = SolidEdge.Part.Interop.PhysicalPropertiesStatusConstants;
 
 namespace PartCompare
 {
