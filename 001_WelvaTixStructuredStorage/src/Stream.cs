@@ -213,7 +213,7 @@ namespace WelvaTix.StructuredStorage
 
         public unsafe int OpenExternal(IntPtr stream)
         {
-            // The caller's stream pointer is adopted as is; with pStorage null, GetStatus reports
+            // The caller's stream (a GCHandle of an OpenMcdf stream) is adopted as is; with pStorage null, GetStatus reports
             // this object as closed.
             pStream = (CfbStream)GCHandle.FromIntPtr(stream).Target;
             pStorage = null;
