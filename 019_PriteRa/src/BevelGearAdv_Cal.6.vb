@@ -5,6 +5,7 @@ Imports System.Math
 Imports PriteRa.clsBevelGearC
 Imports PriteRa.clsBevelGearC.Struct_BevelGearInputs
 Imports PriteRa.clsBevelGearC.Struct_BevelGearOutPuts
+Imports Module1 = PriteRa.BevelGearAdv_Cal
 
 Partial Module BevelGearAdv_Cal
 

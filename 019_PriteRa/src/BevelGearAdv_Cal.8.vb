@@ -1,6 +1,5 @@
 Partial Module BevelGearAdv_Cal
 
-    Const PI = Math.PI
 
     ''' <summary>
     ''' Results go only to module-level fields, and no return value is assigned. Any exception jumps

@@ -45,10 +45,6 @@ Partial Module SpurGearAdv_Cal
 #End Region
 
 #Region " Variables "
-    ''' <summary>
-    ''' Same value as Math.PI.
-    ''' </summary>
-    Const PI As Double = 3.1415926535897931
 #End Region
 
 

@@ -5,7 +5,6 @@ Imports Microsoft.VisualBasic.FileIO.FileSystem
 
 Partial Module SpurGearAdv_Cal
 
-    Dim rado As SQLiteConnection : Dim SS_1() As SelectSet
 
     Private Function EX_CG3_SC1(ByVal inputs As Struct_SpurGearInputs) As Struct_SpurGearOutPuts
         ' Any runtime error jumps to FunctionError and returns the default structure with no

@@ -1,13 +1,6 @@
-Module VBelts_Cal
+Partial Module VBelts_Cal
     Dim BT, BL_max, MinCD_12, MinCD_13, MinCD_23, FoulLength As Double
-    Dim FailureNumber As Integer
-    Dim FailureString As String
 
-    Dim out_PitchDiameter_P1, out_PitchDiameter_P2, out_PitchDiameter_P3 As Double
-    Dim out_OutsideDiameter_P1 As Double
-    Dim out_CenterDistance_12, out_CenterDistance_13, out_CenterDistance_23 As Double
-    Dim out_BeltPitchLength As Double
-    Dim out_stdBeltPitchLength As Double
 
     Public Function Criteria_2(ByVal t2StdChoosen As Short, t2GrooveProfile As Short, ByVal t2SectionID As Short, ByVal t2PitchDiameter_P1 As Double, ByVal t2PitchDiameter_P2 As Double, ByVal t2PitchDiameter_P3 As Double, ByVal t2CenterDistance12 As Double, ByVal t2CenterDistance13 As Double, ByVal t2CDFlag13 As Integer, ByVal t2CDFlag23 As Integer, ByVal t2out_BeltPitchLength As Double)
         out_PitchDiameter_P1 = t2PitchDiameter_P1 : out_PitchDiameter_P2 = t2PitchDiameter_P2 : out_PitchDiameter_P3 = t2PitchDiameter_P3 : out_CenterDistance_12 = t2CenterDistance12 : out_CenterDistance_13 = t2CenterDistance13

@@ -9,7 +9,6 @@ Imports System.Windows.Forms
 Imports PriteRa.VBelts
 Imports SEERCommon
 Partial Module VBelts_Cal
-    Private Const PI As Double = 3.1415926535897931
     'STD Declaration
 
     ''' <summary>

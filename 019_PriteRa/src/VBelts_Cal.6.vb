@@ -7,7 +7,7 @@ Imports SEERCommon
 ''' Module-level state for one V-belt calculation. Its fields are shared by every caller, so only
 ''' one calculation's results can be held at a time.
 ''' </summary>
-Module VBelts_Cal
+Partial Module VBelts_Cal
 
     '////////////////////////////////OUTPUT//////////////////////////////////
     Dim FailureNumber As Integer

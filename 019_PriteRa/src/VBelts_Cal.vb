@@ -13,7 +13,6 @@ Imports PriteRa.clsVBeltsC
 Imports PriteRa.VBelts
 
 Partial Module VBelts_Cal
-    Private Const PI As Double = 3.14159265358979
 
     Private E1 As Double
     Private E2 As Double

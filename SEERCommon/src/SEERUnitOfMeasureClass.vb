@@ -6,11 +6,6 @@
 ''' </summary>
 Public Class SEERUnitOfMeasureClass
 
-    ' Unit kinds of the host's UnitsOfMeasure (UnitTypeConstants).
-    Private Const UnitDistance As Integer = 1
-    Private Const UnitAngle As Integer = 2
-    Private Const UnitTorque As Integer = 6
-
     Private mPassword As String
     Private mLengthPrecision As Short = 2
     Private mAnglePrecision As Short = 2
@@ -43,17 +38,17 @@ Public Class SEERUnitOfMeasureClass
     ' Reads the precisions from the units of the host's active document.
     '***************************************************************************
     Public Sub GetActiveDocumentUOM()
-        Dim lApplication As Object
-        Dim lDocument As Object
+        Dim lApplication As SolidEdge.Framework.Interop.Application
+        Dim lDocument As SolidEdge.Framework.Interop.SolidEdgeDocument
         Try
             lApplication = GetObject(, "SolidEdge.Application")
             lDocument = lApplication.ActiveDocument
             If lDocument Is Nothing Then Return
-            For Each lUnit As Object In lDocument.UnitsOfMeasure
-                Select Case CInt(lUnit.Type)
-                    Case UnitDistance : mLengthPrecision = CShort(lUnit.Precision)
-                    Case UnitAngle : mAnglePrecision = CShort(lUnit.Precision)
-                    Case UnitTorque : mTorquePrecision = CShort(lUnit.Precision)
+            For Each lUnit As SolidEdge.Framework.Interop.UnitOfMeasure In lDocument.UnitsOfMeasure
+                Select Case lUnit.Type
+                    Case SolidEdge.Framework.Interop.UnitTypeConstants.igUnitDistance : mLengthPrecision = CShort(lUnit.Precision)
+                    Case SolidEdge.Framework.Interop.UnitTypeConstants.igUnitAngle : mAnglePrecision = CShort(lUnit.Precision)
+                    Case SolidEdge.Framework.Interop.UnitTypeConstants.igUnitTorque : mTorquePrecision = CShort(lUnit.Precision)
                 End Select
             Next
         Catch ex As Exception
