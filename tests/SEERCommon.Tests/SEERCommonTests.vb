@@ -121,4 +121,24 @@ Public Class SEERCommonTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub PrecisionsComeFromTheActiveDocument()
+        Dim lUom As New SEERUnitOfMeasureClass(Password)
+        lUom.GetActiveDocumentUOM()
+        Assert.Equal(2S, lUom.LengthPrecision)
+        Dim lHost As New SolidEdgeHost.Application()
+        Try
+            Dim lDoc As Object = lHost.Documents.Add("SolidEdge.PartDocument")
+            For Each lUnit As SolidEdgeHost.UnitOfMeasure In lDoc.UnitsOfMeasure
+                If lUnit.Type = SolidEdge.Framework.Interop.UnitTypeConstants.igUnitDistance Then lUnit.Precision = 4
+                If lUnit.Type = SolidEdge.Framework.Interop.UnitTypeConstants.igUnitAngle Then lUnit.Precision = 1
+            Next
+            lUom.GetActiveDocumentUOM()
+            Assert.Equal(4S, lUom.LengthPrecision)
+            Assert.Equal(1S, lUom.AnglePrecision)
+        Finally
+            lHost.Quit()
+        End Try
+    End Sub
+
 End Class
