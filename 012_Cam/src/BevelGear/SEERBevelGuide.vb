@@ -12,17 +12,20 @@ Public Class SEERBevelGuide
     Enum BevelStrengthCalulation
         Simple
         Advanced
+        CheckStrength = Simple
     End Enum
 
     Enum BevelStrengthCalculation2
         StrengthCheck
         MaterialValues
         GeometryDesign
+        All = StrengthCheck
     End Enum
 
     Enum BevelDistributionCorrection
         User
         Design
+        FindTotalUnitCorrection = User
     End Enum
 
     Enum BevelLoadCalculation

@@ -308,7 +308,7 @@ Partial Friend Class frmBevelGear
 
         On Error GoTo ErrAddRows
 
-        If BevelGear.Guide.StrengthCalculation = SEERBevelGuide.BevelStrengthCalculation.CheckStrength Then
+        If BevelGear.Guide.StrengthCalculation = SEERBevelGuide.BevelStrengthCalulation.CheckStrength Then
             'AddRows flag as per guide
             modIOVariables.GearAccuracyFlag = modIOVariables.AddRowAsPerGuide.DoNotAddRow
             modIOVariables.ApplicationFactorFlag = modIOVariables.AddRowAsPerGuide.DoNotAddRow
