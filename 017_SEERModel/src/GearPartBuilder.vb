@@ -47,34 +47,55 @@ Friend Module GearPartBuilder
     End Function
 
     ''' <summary>
-    ''' Adds the tooth feature (of the given host feature kind, e.g. "SweptCutout") and its circular
-    ''' pattern of <paramref name="teeth"/> occurrences to the first design model, and suppresses
-    ''' the pattern when there is only one tooth. Gives back the new features' system names and the
-    ''' system names of the simplified model's blank (first protrusion) and cut (first cutout).
-    ''' Returns 0, or 1 when the document has no design model.
+    ''' Adds the tooth feature (of the given host feature kind, e.g. "SweptCutout") and its pattern
+    ''' of <paramref name="teeth"/> occurrences to the first design model, the pattern suppressed
+    ''' when there is only one tooth, and the tooth count as variable NoOfTeeth. When the part has
+    ''' a simplified model, the simplified body (an extruded protrusion) and its bore (an extruded
+    ''' cutout) are added there. Gives back the new features' system names. Returns 0, or 1 when
+    ''' the document has no design model.
     ''' </summary>
     Friend Function AddToothAndPattern(ByVal objDoc As Object, ByVal toothKind As String, ByVal teeth As Double,
                                        ByRef toothSystemName As String, ByRef patternSystemName As String,
                                        ByRef simplyProtSystemName As String, ByRef simplyCutSystemName As String) As Short
         If objDoc.Models.Count < 1 Then Return 1
         Dim objModel As Object = objDoc.Models.Item(1)
-        Dim n As Integer = objModel.List.Count
 
-        Dim tooth As Object = objModel.AddFeature(toothKind, "Tooth", toothKind & "_" & (n + 1).ToString(CultureInfo.InvariantCulture))
-        Dim pattern As Object = objModel.AddFeature("Pattern", "ToothPattern", "Pattern_" & (n + 2).ToString(CultureInfo.InvariantCulture))
+        toothSystemName = AddFeature(objDoc, objModel, toothKind, "Tooth").SystemName
+        Dim pattern As Object = AddFeature(objDoc, objModel, "Pattern", "ToothPattern")
         pattern.Suppress = (teeth < 2)
-        EditVariable(objDoc, "NoOfTeeth", Math.Round(teeth))
-
-        toothSystemName = tooth.SystemName
         patternSystemName = pattern.SystemName
+        EditVariable(objDoc, "NoOfTeeth", Math.Round(teeth))
 
         simplyProtSystemName = ""
         simplyCutSystemName = ""
-        For Each f As Object In objModel.List
-            If simplyProtSystemName = "" AndAlso f.Kind.EndsWith("Protrusion") Then simplyProtSystemName = f.SystemName
-            If simplyCutSystemName = "" AndAlso f.Kind.EndsWith("Cutout") AndAlso f IsNot tooth Then simplyCutSystemName = f.SystemName
-        Next
+        If objDoc.SimplifiedModels.Count >= 1 Then
+            Dim objSimple As Object = objDoc.SimplifiedModels.Item(1)
+            simplyProtSystemName = AddFeature(objDoc, objSimple, "ExtrudedProtrusion", "SimplifiedBody").SystemName
+            simplyCutSystemName = AddFeature(objDoc, objSimple, "ExtrudedCutout", "SimplifiedBore").SystemName
+        End If
         Return 0
+    End Function
+
+    ''' <summary>Adds a feature with a system name no other feature of the part has (kind_number).</summary>
+    Friend Function AddFeature(ByVal objDoc As Object, ByVal objModel As Object, ByVal kind As String, ByVal name As String) As Object
+        Dim n As Integer = 0
+        Dim systemName As String
+        Do
+            n += 1
+            systemName = kind & "_" & n.ToString(CultureInfo.InvariantCulture)
+        Loop While HasSystemName(objDoc, systemName)
+        Return objModel.AddFeature(kind, name, systemName)
+    End Function
+
+    Private Function HasSystemName(ByVal objDoc As Object, ByVal systemName As String) As Boolean
+        For Each models As Object In New Object() {objDoc.Models, objDoc.SimplifiedModels}
+            For Each m As Object In models
+                For Each f As Object In m.List
+                    If f.SystemName = systemName Then Return True
+                Next
+            Next
+        Next
+        Return False
     End Function
 
     ''' <summary>Sets the suppressed state of the first feature of the design model with this edge-bar name.</summary>

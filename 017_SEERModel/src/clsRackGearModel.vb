@@ -155,12 +155,12 @@ Public Class clsRackGearModel
 
 
     ''' <summary>
-    ''' Returns the text after the last backslash. A string without a backslash comes back whole.
+    ''' Returns the text after the last backslash or slash. A string without one comes back whole.
     ''' </summary>
     Private Function ExtractFileNameFromPath(ByVal FNameWithFullPath As String) As String
         Dim strarray() As String
         Dim strTemp As String
-        strarray = FNameWithFullPath.Split("\")
+        strarray = FNameWithFullPath.Split("\"c, "/"c)
         strTemp = strarray(UBound(strarray))
         ExtractFileNameFromPath = strTemp
     End Function
@@ -177,5 +177,103 @@ Public Class clsRackGearModel
     End Function
 
 
+
+    ''' <summary>
+    ''' External gear (the pinion, or a circular external rack): the involute flank (x, y pairs in
+    ''' metres, AR points), tooth counts, and the diameters, face width and root fillet in mm. Sets
+    ''' the part's variables from DimArray and the tip and base diameters and root fillet, adds the
+    ''' tooth (extruded protrusion) and its pattern and gives back their system names. Returns 0,
+    ''' or 1 when the flank is unusable or the part cannot be edited.
+    ''' </summary>
+    Public Function RSE_ExternalGear(ByVal Arr_AlphaInvolute() As Double, ByVal AR As Integer, ByVal NoOfTeeth As Double, ByVal EffectiveNoOfTeeth As Double,
+                                     ByVal FaceWidth As Double, ByVal PitchDiameter As Double, ByVal RootDiameter As Double, ByVal RootFillet As Double,
+                                     ByVal BaseDiameter As Double, ByVal MountingHoleDia As Double, ByVal DimArray() As dim_array,
+                                     ByVal TipDiameter As Double, ByRef ColName As SystemNames) As Integer
+        Try
+            If Not ProfileIsUsable(Arr_AlphaInvolute) OrElse AR < 2 Then Return 1
+            Dim objDoc As Object = ActiveDocument()
+            EditVariables(objDoc, DimArray)
+            EditVariable(objDoc, "TD", TipDiameter)
+            EditVariable(objDoc, "BD", BaseDiameter)
+            EditVariable(objDoc, "RF", RootFillet)
+            ' A circular rack is a sector: its pattern covers the effective tooth count.
+            Return AddRackTeeth(objDoc, EffectiveNoOfTeeth, ColName)
+        Catch ex As Exception
+            Return 1
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Internal circular rack: the flank, tooth counts, diameters (mm), sector angle (degrees) and
+    ''' outside diameter. Sets the variables and the sector angle SA, adds the tooth and its
+    ''' pattern. Returns 0, or 1.
+    ''' </summary>
+    Public Function RSE_InternalGear(ByVal Arr_AlphaInvolute() As Double, ByVal AR As Integer, ByVal NoOfTeeth As Double, ByVal EffectiveNoOfTeeth As Double,
+                                     ByVal FaceWidth As Double, ByVal RootDiameter As Double, ByVal RootFillet As Double, ByVal BaseDiameter As Double,
+                                     ByVal TipDiameter As Double, ByVal PitchDiameter As Double, ByVal SectorAngle As Double, ByVal OutsideDiameter As Double,
+                                     ByVal DimArray() As dim_array, ByRef ColName As SystemNames) As Integer
+        Try
+            If Not ProfileIsUsable(Arr_AlphaInvolute) OrElse AR < 2 Then Return 1
+            Dim objDoc As Object = ActiveDocument()
+            EditVariables(objDoc, DimArray)
+            EditVariable(objDoc, "RD", RootDiameter)
+            EditVariable(objDoc, "TD", TipDiameter)
+            EditVariable(objDoc, "RF", RootFillet)
+            EditVariable(objDoc, "SA", SectorAngle)
+            Return AddRackTeeth(objDoc, EffectiveNoOfTeeth, ColName)
+        Catch ex As Exception
+            Return 1
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Straight rack: face width, root fillet, module (mm), tooth count and pressure angle
+    ''' (degrees). Sets the variables (b, H, l, hf of DimArray), the module m and pressure angle PA,
+    ''' adds the tooth and its linear pattern. Returns 0, or 1 when a dimension is not positive.
+    ''' </summary>
+    Public Function RectangularRackGear(ByVal FaceWidth As Double, ByVal RootFillet As Double, ByVal DimArray() As dim_array, ByRef ColName As SystemNames,
+                                        ByVal ModuleValue As Double, ByVal NoOfTeeth As Double, ByVal PressureAngle As Double) As Integer
+        Try
+            If Not (FaceWidth > 0 AndAlso ModuleValue > 0 AndAlso NoOfTeeth >= 1) Then Return 1
+            Dim objDoc As Object = ActiveDocument()
+            EditVariables(objDoc, DimArray)
+            EditVariable(objDoc, "m", ModuleValue)
+            EditVariable(objDoc, "PA", PressureAngle)
+            EditVariable(objDoc, "RF", RootFillet)
+            Return AddRackTeeth(objDoc, NoOfTeeth, ColName)
+        Catch ex As Exception
+            Return 1
+        End Try
+    End Function
+
+    Private Function AddRackTeeth(ByVal objDoc As Object, ByVal Teeth As Double, ByRef ColName As SystemNames) As Integer
+        ColName.ToothCutName = ""
+        ColName.RackSectorCutOff = ""
+        ColName.BossForRack = ""
+        ColName.HoleCutAgain = ""
+        Return AddToothAndPattern(objDoc, "ExtrudedProtrusion", Teeth, ColName.ToothFeatureName, ColName.ToothPatternName,
+                                  ColName.SimplyProtFeatureName, ColName.SimplyCutFeatureName)
+    End Function
+
+    ''' <summary>
+    ''' Adds the relations of a pinion (cStrFileName(0)) and its rack (cStrFileName(1)) in the
+    ''' active assembly, the rack-and-pinion relation tagged SEERAsmRel_Gear and the tangent
+    ''' relation tagged SEERAsmRel_Tangent, then sets them through RSE_EditAssemblyRelations. False
+    ''' when the two parts are not placed.
+    ''' </summary>
+    Public Function RSE_PlaceAssemblyRelations(ByVal cStrFileName() As String, ByVal cGearRatio As Double, ByVal TypeOfRack As RackType,
+                                               ByVal PinionPitchDiameter As Double, ByVal PinionTeeth As Double) As Boolean
+        Try
+            Dim objAsm As Object = ActiveDocument()
+            Dim occ1 As String = OccurrenceOf(objAsm, cStrFileName(0))
+            Dim occ2 As String = OccurrenceOf(objAsm, cStrFileName(1))
+            If occ1 = "" OrElse occ2 = "" Then Return False
+            TaggedRelation(objAsm, "SEERAsmRel_Gear", If(TypeOfRack = RackType.RectangularRack, "RackAndPinion", "Gear"), occ1, occ2, True)
+            TaggedRelation(objAsm, "SEERAsmRel_Tangent", "Tangent", occ1, occ2, True)
+            Return RSE_EditAssemblyRelations(cStrFileName, cGearRatio, TypeOfRack, PinionPitchDiameter)
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
 
 End Class

@@ -11,27 +11,37 @@ Friend Class SEERRackGuide
         RectangularRack
         CircularRackExternal
         CircularRackInternal
+        LinearRack = RectangularRack
+        SpurRack = RectangularRack
     End Enum
 
     Enum SpanCalculation
         FindNoOfTeethOnRack
         FindAngularRackTravel
         FindLinearRackTravel
+        NonSpecified = FindNoOfTeethOnRack
+        NoSpanCalculations = FindNoOfTeethOnRack
     End Enum
 
     Enum RackUnitCorrection
         Standard
         User
+        NonSpecified = Standard
+        Zero = Standard
     End Enum
 
     Enum RackFaceWidth
         Standard
         User
+        NonSpecified = Standard
+        Zero = Standard
     End Enum
 
     Enum RackOutGeometricalParameters
         FindCenterDistance
         FindNoOfTeeth
+        NonSpecified = FindCenterDistance
+        Defined = FindCenterDistance
     End Enum
 
     ''' <summary>
@@ -41,6 +51,10 @@ Friend Class SEERRackGuide
         Yes
         No
         Locked
+        Mate = Yes
+        Collinear = Locked
+        Independent = No
+        AssemblyWithMates = Yes
     End Enum
 
     ''' <summary>

@@ -194,7 +194,7 @@ Partial Friend Class frmRackGear
             CreatePart()
 
             ' Assembly relations are added only after CreatePart and only when mates were chosen.
-            If RackGear.Guide.AssemblyRelation = SEERRackGuide.AssemblyRelations.AssemblyWithMates Then
+            If RackGear.Guide.AssemblyRelation = SEERRackGuide.RackAssemblyRelation.AssemblyWithMates Then
                 CreateAssemblyRelations()
             End If
 

@@ -196,6 +196,14 @@ Module modIOVariables
 
     End Enum
 
+    ''' <summary>The desired gear ratio and centre distance rows are shown while the value is not defined by the guide (RowDecesion.Add).</summary>
+    Public Enum DesiredGearRatio
+        NotDefine = RowDecesion.Add
+    End Enum
+    Public Enum DesiredCenterDist
+        NotDefine = RowDecesion.Add
+    End Enum
+
     Public DesiredGearRatioFlag_Inp As RowDecesion
     Public DesiredCenterDistFlag_Inp As RowDecesion
     Public MountingHoleDiaRackFlag_Inp As RowDecesion
