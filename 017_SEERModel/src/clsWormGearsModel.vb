@@ -98,4 +98,56 @@ Public Class clsWormGearsModel
         Dim dim_value As Double
     End Structure
 
+    ''' <summary>
+    ''' Worm: width and length, outside and pitch diameters, tooth depth and width (mm), pressure
+    ''' angle (degrees), axial pitch (mm), lead hand (0 right, 1 left) and the blank dimensions
+    ''' (R1, PD, L1, R2). Sets the part's variables, adds the thread (helix cutout) and gives back
+    ''' its system name; a worm has one thread start, so its pattern is added suppressed. Returns
+    ''' 0, or 1 when a dimension is not positive or the part cannot be edited.
+    ''' </summary>
+    Public Function RSE_Worm(ByVal WormWidth As Double, ByVal WormLength As Double, ByVal OutsideDiameter As Double, ByVal PitchDiameter As Double,
+                             ByVal PressureAngle As Double, ByVal AxialPitch As Double, ByVal ToothWidth As Double, ByVal ToothDepth As Double,
+                             ByVal LeadDirection As Short, ByVal cvalue_arr() As dim_array, ByRef ToothNames As SystemNames) As Short
+        Try
+            If Not (WormLength > 0 AndAlso OutsideDiameter > 0 AndAlso PitchDiameter > 0 AndAlso AxialPitch > 0 AndAlso ToothDepth > 0) Then Return 1
+            Dim objDoc As Object = ActiveDocument()
+            EditVariables(objDoc, cvalue_arr)
+            EditVariable(objDoc, "PA", PressureAngle)
+            EditVariable(objDoc, "P", AxialPitch)
+            EditVariable(objDoc, "TW", ToothWidth)
+            EditVariable(objDoc, "TD", ToothDepth)
+            EditVariable(objDoc, "LeadHand", LeadDirection)
+            Return AddToothAndPattern(objDoc, "HelixCutout", 1, ToothNames.ToothFeatureName, ToothNames.ToothPatternName,
+                                      ToothNames.SimplyProtFeatureName, ToothNames.SimplyCutFeatureName)
+        Catch ex As Exception
+            Return 1
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Worm gear: widths, outside and pitch diameters, tooth width and depth, centre distance and
+    ''' worm radius (mm), pressure and helix angles (degrees), axial pitch, worm root diameter and
+    ''' the blank dimensions (GW, D2, CD, HD, PD, D1, CH1, CH2). Sets the variables, adds the tooth
+    ''' space (revolved cutout) and its pattern of π·d2 / pitch teeth. Returns 0, or 1.
+    ''' </summary>
+    Public Function RSE_WormGear(ByVal WormWidth As Double, ByVal GearWidth As Double, ByVal OutsideDiameter As Double, ByVal PitchDiameter As Double,
+                                 ByVal PressureAngle As Double, ByVal AxialPitch As Double, ByVal ToothWidth As Double, ByVal ToothDepth As Double,
+                                 ByVal CentreDistance As Double, ByVal WormRadius As Double, ByVal HelixAngle As Double, ByVal WormRootDiameter As Double,
+                                 ByVal cvalue_arr() As dim_array, ByRef ToothNames As SystemNames) As Short
+        Try
+            If Not (GearWidth > 0 AndAlso PitchDiameter > 0 AndAlso AxialPitch > 0 AndAlso CentreDistance > 0) Then Return 1
+            Dim objDoc As Object = ActiveDocument()
+            EditVariables(objDoc, cvalue_arr)
+            EditVariable(objDoc, "PA", PressureAngle)
+            EditVariable(objDoc, "P", AxialPitch)
+            EditVariable(objDoc, "TW", ToothWidth)
+            EditVariable(objDoc, "TD", ToothDepth)
+            EditVariable(objDoc, "HA", HelixAngle)
+            Return AddToothAndPattern(objDoc, "RevolvedCutout", Math.Round(PI * PitchDiameter / AxialPitch), ToothNames.ToothFeatureName,
+                                      ToothNames.ToothPatternName, ToothNames.SimplyProtFeatureName, ToothNames.SimplyCutFeatureName)
+        Catch ex As Exception
+            Return 1
+        End Try
+    End Function
+
 End Class 'clsWormGearsModel

@@ -15,6 +15,8 @@ Friend Class SEERWormGearGuide
     Public Enum WormGearDesignMethod
         BasedOnWormDiametralQuotient = 0
         BasedOnTransmissionRatio = 1
+        BasedOnDiametralRatio = BasedOnWormDiametralQuotient
+        BasedOnDiametralQuotien = BasedOnWormDiametralQuotient
     End Enum
     Public Enum WormGearDriver
         Worm = 0
@@ -23,6 +25,7 @@ Friend Class SEERWormGearGuide
     Public Enum WormGearGeometricalParameters
         FindModule = 0
         FindCenterDistance = 1
+        FindAxialModule = FindModule
     End Enum
     Public Enum WormGearLoad
         FindPower = 0

@@ -151,18 +151,18 @@ Partial Friend Class frmWormGear
             ' Any non-empty failure string marks the strength check as failed. The string is kept
             ' so the failure form can show the reasons.
             If ResultStructure.Struct_FailureString <> "" Then
-                Me.WormGear.StrengthCheckOutput = SEERModel.SEERWormGear.WormGearStrengthChceck.Failed
+                Me.WormGear.StrengthCheckOutput = SEERWormGear.WormGearStrengthChceck.Failed
                 FailureReasonNumbers = ResultStructure.Struct_FailureString
                 btnDisplayFailuerForm.Enabled = True
                 btnCreate.Enabled = False
             Else
-                Me.WormGear.StrengthCheckOutput = SEERModel.SEERWormGear.WormGearStrengthChceck.Success
+                Me.WormGear.StrengthCheckOutput = SEERWormGear.WormGearStrengthChceck.Success
                 btnDisplayFailuerForm.Enabled = False
                 btnCreate.Enabled = True
             End If
 
             'Write success/Failure.
-            If Me.WormGear.StrengthCheckOutput = SEERModel.SEERWormGear.WormGearStrengthChceck.Success Then
+            If Me.WormGear.StrengthCheckOutput = SEERWormGear.WormGearStrengthChceck.Success Then
                 txtStrengthCheck.Text = ArrayStrengthCheck(0)
                 txtStrengthCheck.BackColor = System.Drawing.Color.Green
 
