@@ -1,6 +1,7 @@
 // Stand-in: declarations of the CAD host's automation types that the SEER gear calculators (012
 // SpurGear, BevelGear, WormGear, RackGear) call beside the others: the unit kinds under the older
-// namespace name SolidEdgeConstants, the object kinds under SolidEdge.Constant.Interop, and
+// namespace name SolidEdgeConstants, the object kinds and AssemblyRelationConstants under
+// SolidEdge.Constant.Interop, and
 // Model.RollToFeature with its second argument. Compiled into 031's interop assembly.
 #pragma warning disable CS1591
 namespace SolidEdgeConstants
@@ -39,5 +40,14 @@ namespace SolidEdge.Part.Interop
     {
         /// <summary>Rolls the model to a feature; the second argument tells whether to stop after it.</summary>
         void RollToFeature(object pFeature, object AfterFeature);
+    }
+}
+
+namespace SolidEdge.Constant.Interop
+{
+    /// <summary>The host's true/false constant of assembly relation settings.</summary>
+    public enum AssemblyRelationConstants
+    {
+        seFalse = 0,
     }
 }

@@ -11,15 +11,18 @@ Friend Class SEERSpurGuide
     Public Enum SpurGearType
         ExternalGear = 0
         InternalGear = 1
+        Independent = ExternalGear
     End Enum
     Public Enum SpurOutputGeometricParameter
         TeethAndModule = 0
         Teeth = 1
         CenterDistance = 2
+        Diameter = TeethAndModule
     End Enum
     Public Enum SpurStrengthCalulation
         Simple = 0
         Advanced = 1
+        Power = Simple
     End Enum
     Public Enum SpurReachingCenterDistance
         TeethCorrection = 0
@@ -29,6 +32,7 @@ Friend Class SEERSpurGuide
         FindTorque = 0
         FindPower = 1
         FindSpeed = 2
+        FindForce = FindTorque
     End Enum
     Public Enum SpurDistributionCorrection
         User = 0
@@ -39,10 +43,12 @@ Friend Class SEERSpurGuide
     Public Enum SpurStrengthCalculation2
         StrengthCheck = 0
         MaterialValues = 1
+        Force = StrengthCheck
     End Enum
     Public Enum SpurFaceWidthValues
         UserValues = 0
         Designed = 1
+        NonStandard = UserValues
     End Enum
     Public Enum SpurAssemblyRelations
         Yes = 0

@@ -312,7 +312,7 @@ Partial Friend Class frmSpurGear
 
         ' Only Independent selects option 1; every other gear type falls to option 2. The later
         ' rows use the same pattern, with the last Else covering all remaining values.
-        If SpurGear.Guide.GearType = SEERSpurGuide.SpurType.Independent Then
+        If SpurGear.Guide.GearType = SEERSpurGuide.SpurGearType.Independent Then
             lRows(X).RowValue = GuideOptionTypeGear_1
         Else
             lRows(X).RowValue = GuideOptionTypeGear_2
@@ -342,7 +342,7 @@ Partial Friend Class frmSpurGear
         lRows(X).SubSectionType = lSubSection(ArrayIndex).SubSectionType
         lRows(X).RowText = GuideFrameStrengthCal
 
-        If SpurGear.Guide.StrengthCalculation = SEERSpurGuide.SpurStrengthCalculation.Power Then
+        If SpurGear.Guide.StrengthCalculation = SEERSpurGuide.SpurStrengthCalulation.Power Then
             lRows(X).RowValue = GuideOptionStrengthCal_1
         Else
             lRows(X).RowValue = GuideOptionStrengthCal_2
@@ -403,7 +403,7 @@ Partial Friend Class frmSpurGear
 
         ' strYesNo must hold at least two entries, index 0 for No and index 1 for any other
         ' relation value.
-        If SpurGear.Guide.AssemblyRelation = SEERSpurGuide.AssemblyRelationType.No Then
+        If SpurGear.Guide.AssemblyRelation = SEERSpurGuide.SpurAssemblyRelations.No Then
             lRows(X).RowValue = strYesNo(0)
         Else
             lRows(X).RowValue = strYesNo(1)

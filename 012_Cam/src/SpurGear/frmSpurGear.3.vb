@@ -20,7 +20,7 @@ Partial Friend Class frmSpurGear
 
             CreatePart()
 
-            If SpurGear.Guide.AssemblyRelation = SEERSpurGear.AssemblyRelationConstants.seFalse Then
+            If SpurGear.Guide.AssemblyRelation = SolidEdge.Constant.Interop.AssemblyRelationConstants.seFalse Then
                 CreateAssemblyRelations()
             End If
 

@@ -140,7 +140,7 @@ Partial Friend Class frmSpurGear
             Inputs.LC = SpurGear.Guide.LoadCalculation + 1
             ' Only Advanced maps to 3. Every other setting is sent as 1, so code 2 is never sent
             ' from here.
-            If SpurGear.Guide.StrengthCalculation = SEERModel.SEERSpurGuide.SpurStrengthCalulation.Advanced Then
+            If SpurGear.Guide.StrengthCalculation = SEERSpurGuide.SpurStrengthCalulation.Advanced Then
                 Inputs.SC = 3
             Else
                 Inputs.SC = 1

@@ -33,6 +33,18 @@ Module modIOVariables
     Public Enum AddRowAsPerGuide As Integer
         AddRow
         DoNotAddRow
+        Calculate = AddRow
+    End Enum
+
+    ''' <summary>The kind of the pair (the guide's GearType): a spur (external) pair or an internal gear.</summary>
+    Public Enum enumGearType
+        Spur = SEERSpurGuide.SpurGearType.ExternalGear
+        Internal = SEERSpurGuide.SpurGearType.InternalGear
+    End Enum
+
+    ''' <summary>Subsection kinds of the spur gear report, as SEERReportClass.SubSection values.</summary>
+    Public Enum DefineSubSection
+        ERROR_WARNING = SEERCommon.SEERReportClass.SubSection.FailureReasons
     End Enum
     ''' <summary>
     ''' This is a compile-time constant, so its value is inlined wherever it is referenced and
