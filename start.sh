@@ -17,5 +17,6 @@ case "$name" in
   expr) mono "$out/ExprDemo.exe" "$@" ;;
   partcompare-group) mono "$out/PartCompareExample.exe" "$@" ;;
   viewer3d) gui "$out/ViewerControl3dExample.exe" "$@" ;;
+  seer-calc) gui "$out/SeerCalcExample.exe" "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac

@@ -1,0 +1,83 @@
+Option Strict Off
+Option Explicit On
+
+    ''' <summary>
+    ''' Starts the CAD host stand-in with a new assembly as the active document and opens one SEER
+    ''' calculator for a new design, as the add-in's command N does (3 spur gear, 4 bevel gear,
+    ''' 5 worm gear, 6 rack gear), for a standard (1 ANSI, 2 ISO, 3 DIN, 4 JIS; default 2). The
+    ''' assembly is saved first (the calculators need a saved assembly) as Gears.asm in the folder
+    ''' given with --dir (default /tmp/seer-calc).
+    ''' With --press the named buttons of the dialog are clicked in turn once it shows (e.g.
+    ''' Calculate,Create), each after the last one's work is done; the dialog then stays open
+    ''' (closing it ends the program) unless Create closed it. At the end the host's documents and
+    ''' their variables are printed.
+    ''' </summary>
+    Module SeerCalcExample
+
+        Private Presses As New Queue(Of String)
+
+        Public Function Main(ByVal args() As String) As Integer
+            If args.Length < 1 Then
+                Console.WriteLine("usage: SeerCalcExample N [standard] [--press Button,Button...]   (N: 3 spur, 4 bevel, 5 worm, 6 rack gear)")
+                Return 2
+            End If
+            Dim Command As Integer = CInt(args(0))
+            Dim Standard As Short = 2
+            Dim Folder As String = "/tmp/seer-calc"
+            For i As Integer = 1 To args.Length - 1
+                If args(i) = "--press" AndAlso i + 1 < args.Length Then
+                    For Each b As String In args(i + 1).Split(","c)
+                        Presses.Enqueue(b.Trim())
+                    Next
+                    i += 1
+                ElseIf args(i) = "--dir" AndAlso i + 1 < args.Length Then
+                    Folder = args(i + 1)
+                    i += 1
+                ElseIf IsNumeric(args(i)) Then
+                    Standard = CShort(args(i))
+                End If
+            Next
+
+            Dim Host As New SolidEdgeHost.Application()
+            Try
+                IO.Directory.CreateDirectory(Folder)
+                Host.Documents.Add("SolidEdge.AssemblyDocument").SaveAs(IO.Path.Combine(Folder, "Gears.asm"))
+                AddHandler Application.Idle, AddressOf PressNext
+                Select Case Command
+                    Case 3 : Call New SpurGear.clsSpurGear().StartSpurGear(Standard)
+                    Case 4 : Call New BevelGear.clsBevelGear().StartBevelGear(Standard)
+                    Case 5 : Call New WormGear.clsWormGear().StartWormGear(Standard)
+                    Case 6 : Call New RackGear.clsRackGear().StartRackGear(Standard)
+                    Case Else
+                        Console.WriteLine("no calculator for command " & Command)
+                        Return 2
+                End Select
+                For Each Doc As Object In Host.Documents
+                    Console.WriteLine(Doc.Name & "  " & Doc.FullName)
+                    For Each V As Object In Doc.Variables
+                        Console.WriteLine("  " & V.Name & " = " & V.Formula)
+                    Next
+                Next
+                Return 0
+            Finally
+                Host.Quit()
+            End Try
+        End Function
+
+        ''' <summary>Clicks the next named button of the open dialog when the program is idle.</summary>
+        Private Sub PressNext(ByVal sender As Object, ByVal e As EventArgs)
+            If Presses.Count = 0 Then Exit Sub
+            Dim Dialog As Form = Form.ActiveForm
+            If Dialog Is Nothing OrElse Not Dialog.Visible Then Exit Sub
+            Dim Name As String = Presses.Dequeue()
+            Dim Found() As Control = Dialog.Controls.Find("btn" & Name, True)
+            If Found.Length = 0 Then
+                Console.WriteLine("no button " & Name & " on " & Dialog.Text)
+            Else
+                Console.WriteLine("press " & Name)
+                CType(Found(0), Button).PerformClick()
+            End If
+        End Sub
+
+    End Module
+
