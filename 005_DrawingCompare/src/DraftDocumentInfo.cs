@@ -5,7 +5,6 @@ using System.Linq;
 using System.Drawing;
 using System.Drawing.Imaging;
 using SolidEdge.Draft.Interop;
-using SolidEdge.FrameworkSupport.Interop;
 
 namespace DrawingCompare
 {
