@@ -14,5 +14,6 @@ case "$name" in
   storage-list) mono "$out/StructuredStorageExample.exe" "$@" ;;
   dotnetexcel) mono "$out/DotNetExcelExample.exe" "$@" ;;
   stdpartsloader) mono "$out/StandardPartsDBLoader.exe" "$@" ;;
+  drawingcompare) gui "$out/SEHost.exe" --addin DrawingCompare.dll "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac
