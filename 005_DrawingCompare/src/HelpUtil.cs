@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using System.Reflection;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
@@ -44,7 +45,8 @@ namespace DrawingCompare
             }
 
             Type driver = typeof(Control).Assembly.GetType("System.Windows.Forms.XplatUI");
-            MethodInfo post = driver == null ? null : driver.GetMethod("PostMessage", BindingFlags.Static | BindingFlags.NonPublic | BindingFlags.Public);
+            MethodInfo post = driver == null ? null : driver.GetMethods(BindingFlags.Static | BindingFlags.NonPublic | BindingFlags.Public)
+                .FirstOrDefault(m => m.Name == "PostMessage" && m.GetParameters().Length == 4 && m.GetParameters()[0].ParameterType == typeof(IntPtr));
             if (post == null)
             {
                 return false;
