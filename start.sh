@@ -10,5 +10,6 @@ gui() { if [ -n "${DISPLAY:-}" ]; then mono "$@"; else xvfb-run -a mono "$@"; fi
 case "$name" in
   # one line per program
   stdpartsloader) mono "$out/StandardPartsDBLoader.exe" "$@" ;;
+  bridavexprogress) gui "$out/BRIDAVEXProgressExample.exe" "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac
