@@ -215,7 +215,6 @@ Public Class QSServer
             If IsRuleUsed(parameter.RuleRow) Then
                 Throw New QSException(String.Format("Cannot remove parameter '{0}' from rule '{1}' because the rule is used.", parameter.Name, parameter.RuleRow.Name))
             Else
-                QSList.Parameter.RemoveParameterRow(parameter)
                 Dim rule As QSListSet.RuleRow = parameter.RuleRow
 
                 ' Unlinking either moves the tail back to the removed parameter's PrevName, or
@@ -232,6 +231,8 @@ Public Class QSServer
                         End If
                     Next
                 End If
+                ' Removed only after relinking, while its rule and names can still be read.
+                QSList.Parameter.RemoveParameterRow(parameter)
             End If
         End If
     End Sub

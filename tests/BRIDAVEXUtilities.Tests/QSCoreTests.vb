@@ -60,6 +60,14 @@ Public Class QSCoreTests
             Assert.Equal("SELECT * FROM CatElement WHERE (InCatGUID='{IN}') AND (Coordinate='CS''1')",
                          QSFilterProbe.Filter60(qs, info, "CS'1"))
 
+            ' Removing a parameter of an unused rule relinks the chain: a <- c.
+            Dim r2 As QSListSet.RuleRow = srv.AddRule(New QSServer.Name_Type("Sum", QSCore.CharType.T_DOUBLE), "Return a + c",
+                New QSServer.Name_Type() {New QSServer.Name_Type("a", QSCore.CharType.T_DOUBLE), New QSServer.Name_Type("b", QSCore.CharType.T_DOUBLE), New QSServer.Name_Type("c", QSCore.CharType.T_DOUBLE)})
+            srv.RemoveRuleParameter(qs.Parameter.FindByNameIDRule("b", r2.ID))
+            Assert.Equal("a", qs.Parameter.FindByNameIDRule("c", r2.ID).PrevName)
+            srv.RemoveRuleParameter(qs.Parameter.FindByNameIDRule("c", r2.ID))
+            Assert.Equal("a", r2.LastParamName)
+
             ' Removing the last output characteristic removes its step with it.
             srv.RemoveQSElement(oc)
             Assert.Equal(0, qs.CatElement.Rows.Count)
