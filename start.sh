@@ -9,6 +9,10 @@ name="${1:-}"; shift || true
 gui() { if [ -n "${DISPLAY:-}" ]; then mono "$@"; else xvfb-run -a mono "$@"; fi; }
 case "$name" in
   # one line per program
+  host) gui "$out/SEHost.exe" "$@" ;;
+  recordpublish) gui "$out/RecordPublishExample.exe" "$@" ;;
+  storage-list) mono "$out/StructuredStorageExample.exe" "$@" ;;
+  dotnetexcel) mono "$out/DotNetExcelExample.exe" "$@" ;;
   stdpartsloader) mono "$out/StandardPartsDBLoader.exe" "$@" ;;
   bridavexprogress) gui "$out/BRIDAVEXProgressExample.exe" "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;

@@ -67,7 +67,7 @@ Public Class BLFMValues
             _Position = 320
           For Each fieldName As String In namedValue.Value.Structure.AllFieldNames
             _Position = 330
-            Dim fieldvalue As FMValue = namedValue.Value.Structure.Item(fieldName)
+            Dim fieldvalue As FMValue = namedValue.Value.Structure(fieldName)
             _Position = 340  
             ' Fields get the default listItemName, so a caller-supplied item name applies only to
             ' the top-level list's items.
@@ -126,7 +126,7 @@ Public Class BLFMValues
       ' Elements without the subtype attribute are read as Structure if they have any child
       ' element, else as Base. A list written without the attribute therefore reads back as a
       ' structure.
-      tmpAttribute = xmlNode.Attributes.Item(DM.TYPE.SUBTYPE)
+      tmpAttribute = xmlNode.Attributes(DM.TYPE.SUBTYPE)
       If ( tmpAttribute IsNot Nothing) Then
         valueSubType = Support.GetEnumFromDescription(valueSubType.GetType,tmpAttribute.Value)
       Else

@@ -217,6 +217,11 @@ Namespace Enumerate.TypeRD
         <[Description]("DropDownWithImages")> [DROPDOWNWITHIMAGES] = 20
         <[Description]("SimpleImage")> [SIMPLEIMAGE] = 21          ' "immagine statica"
         <[Description]("SimpleLabel")> [SIMPLELABEL] = 22          ' "label statica"
+        ' Other names of the same values, as callers spell them.
+        <[Description]("Text")> TextBox = [TEXT]
+        <[Description]("Date")> Calendar = [DATE]
+        <[Description]("None")> [NONE] = -1
+        <[Description]("None")> DEFAULT_UNDEF = [NONE]
     End Enum
 
     Public Enum E_VariantType
@@ -230,6 +235,33 @@ Namespace Enumerate.TypeRD
         <[Description]("base")> [BASE] = 0
         <[Description]("structure")> [STRUCTURE]
         <[Description]("list")> [LIST]
+        ' Other names of the same values, as callers spell them.
+        <[Description]("base")> SUBT_BASE = [BASE]
+        <[Description]("base")> BaseType = [BASE]
+        <[Description]("structure")> SUBT_STRUCTURE = [STRUCTURE]
+        <[Description]("structure")> RECORD = [STRUCTURE]
+        <[Description]("list")> SUBT_LIST = [LIST]
+        <[Description]("list")> COMPLEX = [LIST]
+        <[Description]("base")> atomicType = [BASE]
+        <[Description]("base")> BASIC = [BASE]
+        <[Description]("base")> Scalar = [BASE]
+        <[Description]("base")> _BASE = [BASE]
+        <[Description]("base")> BASE_TYPE = [BASE]
+        <[Description]("base")> S_SINGLEVALUE = [BASE]
+        <[Description]("base")> Type = [BASE]
+        <[Description]("structure")> STRUCTURE_TYPE = [STRUCTURE]
+        <[Description]("structure")> structureType = [STRUCTURE]
+        <[Description]("structure")> STRUCT = [STRUCTURE]
+        <[Description]("structure")> _STRUCTURE = [STRUCTURE]
+        <[Description]("structure")> S_STRUCTURE = [STRUCTURE]
+        <[Description]("list")> E_LIST = [LIST]
+        <[Description]("list")> TY_LIST = [LIST]
+        <[Description]("list")> _Collection_Type = [LIST]
+        <[Description]("list")> LIST_TYPE = [LIST]
+        <[Description]("list")> listType = [LIST]
+        <[Description]("list")> _LIST = [LIST]
+        <[Description]("list")> S_LIST = [LIST]
+        <[Description]("list")> TABLE = [LIST]
     End Enum
 
     ''' <summary>
@@ -262,6 +294,76 @@ Namespace Enumerate.TypeRD
         <[Description]("structure")> [STRUCTURE] = 301
         <[Description]("list")> LIST = 302
         <[Description]("fmtypename")> FMTYPENAME = 303
+        <[Description]("void")> T_VOID = -1
+        ' Other names of the same values, as callers spell them.
+        <[Description]("string")> T_STRING = [STRING]
+        <[Description]("string")> EString = [STRING]
+        <[Description]("string")> UnicodeString = [STRING]
+        <[Description]("integer")> T_INTEGER = [INTEGER]
+        <[Description]("integer")> EInteger = [INTEGER]
+        <[Description]("integer")> SignedInteger = [INTEGER]
+        <[Description]("double")> T_DOUBLE = [DOUBLE]
+        <[Description]("double")> EDouble = [DOUBLE]
+        <[Description]("double")> Float = [DOUBLE]
+        <[Description]("boolean")> T_BOOLEAN = [THREESTATE]
+        <[Description]("boolean")> EBoolean = [THREESTATE]
+        <[Description]("boolean")> [Boolean] = [THREESTATE]
+        <[Description]("date")> T_DATE = [DATE]
+        <[Description]("date")> EDate = [DATE]
+        <[Description]("variant")> T_VARIANT = [VARIANT]
+        <[Description]("variant")> EVariant = [VARIANT]
+        <[Description]("variant")> FMValue = [VARIANT]
+        <[Description]("structure")> EStructure = [STRUCTURE]
+        <[Description]("list")> EList = LIST
+        <[Description]("string[]")> StringList = LIST_STR
+        <[Description]("string[][]")> StringMatrix2D = TABLE_STR
+        <[Description]("double[]")> DoubleList = LIST_DBL
+        <[Description]("double[][]")> DoubleMatrix2D = TABLE_DBL
+        <[Description]("integer[]")> IntegerList = LIST_INT
+        <[Description]("integer[][]")> IntegerMatrix2D = TABLE_INT
+        <[Description]("date[]")> DateList = LIST_DATE
+        <[Description]("date[][]")> DateMatrix2D = TABLE_DATE
+        <[Description]("boolean[]")> BooleanList = LIST_BOOL
+        <[Description]("boolean[][]")> BooleanMatrix2D = TABLE_BOOL
+        <[Description]("runtime")> FMRuntimeEnv = RUNTIME
+        <[Description]("fmtypename")> RDType = FMTYPENAME
+        <[Description]("string")> _String_Type = [STRING]
+        <[Description]("string")> T_STR = [STRING]
+        <[Description]("string")> E_STRING = [STRING]
+        <[Description]("string")> tString = [STRING]
+        <[Description]("string")> bString = [STRING]
+        <[Description]("string")> TEXT = [STRING]
+        <[Description]("string")> STR = [STRING]
+        <[Description]("string")> String_ = [STRING]
+        <[Description]("integer")> T_INTE = [INTEGER]
+        <[Description]("integer")> E_NUM = [INTEGER]
+        <[Description]("integer")> _Number_Type = [INTEGER]
+        <[Description]("double")> T_DOUB = [DOUBLE]
+        <[Description]("double")> NUMBER = [DOUBLE]
+        <[Description]("double")> REAL = [DOUBLE]
+        <[Description]("boolean")> T_BOOL = [THREESTATE]
+        <[Description]("boolean")> _Bool_Type = [THREESTATE]
+        <[Description]("boolean")> bThreeState = [THREESTATE]
+        <[Description]("string[]")> T_STR_A = LIST_STR
+        <[Description]("string[][]")> T_STR_A_A = TABLE_STR
+        <[Description]("double[]")> T_DOUB_A = LIST_DBL
+        <[Description]("double[][]")> T_DOUB_A_A = TABLE_DBL
+        <[Description]("integer[]")> T_INTE_A = LIST_INT
+        <[Description]("integer[][]")> T_INTE_A_A = TABLE_INT
+        <[Description]("date[]")> T_DATE_A = LIST_DATE
+        <[Description]("boolean[]")> T_BOOL_A = LIST_BOOL
+        <[Description]("variant")> E_VARIANT = [VARIANT]
+        <[Description]("variant")> _RDFMValue_Type = [VARIANT]
+        <[Description]("variant")> T_RUNV = [VARIANT]
+        <[Description]("variant")> T_DATT = [VARIANT]
+        <[Description]("variant")> UNDEF = [VARIANT]
+        <[Description]("runtime")> _RDFMRuntimeEnv_Type = RUNTIME
+        <[Description]("list")> _RDFMCollection_Type = LIST
+        <[Description]("list")> _List_Type = LIST
+        <[Description]("fmtypename")> _RDFMTypedValue_Type = FMTYPENAME
+        <[Description]("fmtypename")> T_USER = FMTYPENAME
+        <[Description]("fmtypename")> E_CLASS = FMTYPENAME
+        <[Description]("fmtypename")> ObjectModelElement = FMTYPENAME
     End Enum
 
 End Namespace
@@ -425,7 +527,11 @@ Namespace Enumerate
         <[Description]("field_variant")> FIELD_VARIANT = 1
         <[Description]("value_exp")> FIELD_VARIANT_VALUE_EXP = 2
         <[Description]("boolean_exp")> FIELD_VARIANT_BOOLEAN_EXP = 3
+        <[Description]("base_field")> BASE_FIELD = 4
         <[Description]("profile")> PROFILE = 5
+        ' Other names of the same values, as callers spell them.
+        <[Description]("field_variant")> VARIANT_FIELD = FIELD_VARIANT
+        <[Description]("profile")> VARIANT_RELATED = PROFILE
     End Enum
 
     Public Enum E_INSERT_POS
@@ -496,6 +602,10 @@ Namespace Enumerate
         <[Description]("IN")> [IN] = 1
         <[Description]("IN_OUT")> IN_OUT = 2
         <[Description]("OUT")> OUT = 3
+        ' Other names of the same values, as callers spell them.
+        <[Description]("IN")> DIR_IN = [IN]
+        <[Description]("IN_OUT")> DIR_IN_OUT = IN_OUT
+        <[Description]("OUT")> DIR_OUT = OUT
     End Enum
 
     Public Enum E_EXP_TYPE
@@ -504,6 +614,31 @@ Namespace Enumerate
         <[Description]("$=$")> [EXP_EXPRESSION]
         <[Description]("$CT$")> [EXP_COSTANT_TAG]
         <[Description]("$=T$")> [EXP_EXPRESSION_TAG]
+        ' Editor modes (EditorContext.ExpMode), not kinds of expression.
+        ALL_TYPES_DISABLED = 100
+        ONLY_CONDITIONS_ENABLED = 101
+        ' Other names of the same values, as callers spell them.
+        <[Description]("$C$")> Constant = [EXP_COSTANT]
+        <[Description]("$=$")> Expression = [EXP_EXPRESSION]
+        <[Description]("$V$")> VarRef = [EXP_VAR_REFERENCE]
+        <[Description]("$CT$")> TConstant = [EXP_COSTANT_TAG]
+        <[Description]("$=T$")> TExpression = [EXP_EXPRESSION_TAG]
+        <[Description]("$=$")> GENERIC_EXP = [EXP_EXPRESSION]
+        <[Description]("$=$")> EXP_COMMON = [EXP_EXPRESSION]
+        <[Description]("$V$")> LVALUE_EXP = [EXP_VAR_REFERENCE]
+        <[Description]("$V$")> EXTERN_OBJ = [EXP_VAR_REFERENCE]
+        <[Description]("$C$")> [NOTHING] = [EXP_COSTANT]
+        <[Description]("$V$")> PROP_NAME = [EXP_VAR_REFERENCE]
+        <[Description]("$V$")> EXP_VAR = [EXP_VAR_REFERENCE]
+        <[Description]("$V$")> Variable = [EXP_VAR_REFERENCE]
+        <[Description]("$V$")> Field = [EXP_VAR_REFERENCE]
+        <[Description]("$V$")> SystemVariable = [EXP_VAR_REFERENCE]
+        <[Description]("$V$")> VAL_EXP = [EXP_VAR_REFERENCE]
+        <[Description]("$=$")> ValueExpression = [EXP_EXPRESSION]
+        <[Description]("$=$")> BOOL_EXP = [EXP_EXPRESSION]
+        <[Description]("$C$")> [CONST] = [EXP_COSTANT]
+        <[Description]("$=$")> ExpressionOnly = [EXP_EXPRESSION]
+        <[Description]("$C$")> ConstantOnly = [EXP_COSTANT]
     End Enum
 
     Public Enum E_EXP_CONSTTYPE
@@ -530,6 +665,8 @@ Namespace Enumerate
         <[Description]("header")> HEADER                       ' header
         <[Description]("subprocess")> SUBPROCESS                  ' fase concatenata
         <[Description]("materialadd")> MATERIALADD
+        ' Other names of the same values, as callers spell them.
+        <[Description]("header")> BOM_NODE_ROOT = HEADER
     End Enum
 
     Public Enum E_TRACEMODE
@@ -547,6 +684,8 @@ Namespace Enumerate
         <[Description]("file")> FILE = 1
         <[Description]("incorporated")> INCORPORATED = 2
         <[Description]("resource")> RESOURCE = 3
+        ' Other names of the same values, as callers spell them.
+        <[Description]("resource")> eIbtBuiltinFENLEZO = RESOURCE
     End Enum
 
     Public Enum E_THREESTATE_VALUE
@@ -559,6 +698,12 @@ Namespace Enumerate
         <[Description]("False")> [FALSE] = 1
         <[Description]("Null")> [NULL] = 2
 
+        ' Other names of the same values, as callers spell them.
+        <[Description]("True")> TS_TRUE = [TRUE]
+        <[Description]("False")> TS_FALSE = [FALSE]
+        <[Description]("Null")> TS_UNDEF = [NULL]
+        <[Description]("Null")> undefined = [NULL]
+        <[Description]("Null")> TVA = [NULL]
     End Enum
 
     ''' <summary>
@@ -603,6 +748,9 @@ Namespace Enumerate
         BREAKPOINTED = 2
         LOCKED = 3
         LINKED = 4
+        SUPPRESS = DISABLED
+        BREAKPOINT = BREAKPOINTED
+        LINK = LINKED
     End Enum
 
     ''' <summary>
@@ -668,6 +816,10 @@ Namespace Enumerate
         <[Description]("RDENGINEERING")> RDENGINEERING = 0
         <[Description]("CUSTOM")> CUSTOM = 1
         <[Description]("BUILTIN")> BUILTIN = 2
+        ' Other names of the same values, as callers spell them.
+        <[Description]("RDENGINEERING")> eEgFENLEZO = RDENGINEERING
+        <[Description]("CUSTOM")> eEgCustom = CUSTOM
+        <[Description]("BUILTIN")> eEgBuiltin = BUILTIN
     End Enum
 
     Public Enum E_INPUT_VALIDATION
@@ -675,6 +827,8 @@ Namespace Enumerate
         <[Description]("list")> LIST = 1
         <[Description]("range")> RANGE = 2
         <[Description]("expression")> EXPR = 3
+        ' Other names of the same values, as callers spell them.
+        <[Description]("expression")> USER_DEF = EXPR
     End Enum
 
 End Namespace
