@@ -93,18 +93,21 @@ namespace BRIDAVEX.Base.Cad
 
    /// <summary>
    /// Drives the CAD host through late binding: CAD_Create_Object creates the host application
-   /// object by the ProgID of the machine setting CADProgID.
+   /// object by its ProgID (machine setting CADProgID). On this machine the host is the stand-in
+   /// of stubs/SolidEdgeHost, whose assembly is loaded from the program folder first so that
+   /// CreateObject finds its class.
    /// </summary>
    public class CADClient
    {
       public object App;
 
-      public static string ProgID { get { return RegServer.GetMachineTopSetting("CADProgID", ""); } }
+      public static string ProgID { get { return RegServer.GetMachineTopSetting("CADProgID", "SolidEdge.Application"); } }
 
       public void CAD_Create_Object(bool visible)
       {
          if (App != null) return;
-         if (string.IsNullOrEmpty(ProgID)) throw new InvalidOperationException("No CAD host is set up (machine setting CADProgID).");
+         try { System.Reflection.Assembly.Load("SolidEdgeHost"); }
+         catch (Exception) { }
          App = Microsoft.VisualBasic.Interaction.CreateObject(ProgID);
          try { Microsoft.VisualBasic.CompilerServices.NewLateBinding.LateSet(App, null, "Visible", new object[] { visible }, null, null); }
          catch (Exception) { }
