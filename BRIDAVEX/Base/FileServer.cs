@@ -162,7 +162,7 @@ namespace BRIDAVEX.Base
 
       public static string GetLocalPath(string path) { return path; }
 
-      /// <summary>Reads at most the first line of a text file; code 8 reads UTF-8, others the default encoding.</summary>
+      /// <summary>Reads a text file; code 8 reads UTF-8, others the default encoding.</summary>
       public static string ReadFromTextFile(string path, int code)
       {
          using (var r = new StreamReader(Norm(path), code == 8 ? Encoding.UTF8 : Encoding.Default))
