@@ -15,5 +15,8 @@ case "$name" in
   dotnetexcel) mono "$out/DotNetExcelExample.exe" "$@" ;;
   stdpartsloader) mono "$out/StandardPartsDBLoader.exe" "$@" ;;
   bridavexprogress) gui "$out/BRIDAVEXProgressExample.exe" "$@" ;;
+  expr) mono "$out/ExprDemo.exe" "$@" ;;
+  partcompare-group) mono "$out/PartCompareExample.exe" "$@" ;;
+  viewer3d) gui "$out/ViewerControl3dExample.exe" "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac
