@@ -16,5 +16,6 @@ case "$name" in
   stdpartsloader) mono "$out/StandardPartsDBLoader.exe" "$@" ;;
   partcompare-group) mono "$out/PartCompareExample.exe" "$@" ;;
   viewer3d) gui "$out/ViewerControl3dExample.exe" "$@" ;;
+  cedmat2semat) mono "$out/CEDmat2SEMat.exe" "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac

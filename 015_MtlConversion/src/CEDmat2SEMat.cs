@@ -200,7 +200,7 @@ namespace MtlConversion
             }
             if (helpFlag == 1)
             {
-                Console.WriteLine(MtlConversion.Resource1.HelpString);
+                Console.WriteLine(MtlConversion.Resource1.HelpString, Assembly.GetExecutingAssembly().GetName().Version);
             }
         }
         public static void quitUtility()
@@ -229,8 +229,8 @@ namespace MtlConversion
                 else
                 {
                     Type seApplication_type;
-                    seApplication_type = Type.GetTypeFromProgID("SolidEdge.Application");
-                    application = (SolidEdge.Framework.Interop.Application)Marshal.GetActiveObject("SolidEdge.Application");
+                    seApplication_type = SolidEdgeHost.Activation.GetTypeFromProgID("SolidEdge.Application");
+                    application = (SolidEdge.Framework.Interop.Application)SolidEdgeHost.Activation.GetActiveObject("SolidEdge.Application");
                 }
                 if (application == null)
                 {
@@ -268,7 +268,7 @@ namespace MtlConversion
         {
             try
             {
-                Type seApplication_type = Type.GetTypeFromProgID("SolidEdge.Application");
+                Type seApplication_type = SolidEdgeHost.Activation.GetTypeFromProgID("SolidEdge.Application");
                 application = (SolidEdge.Framework.Interop.Application)Activator.CreateInstance(seApplication_type);
                 application.Visible = false;
                 application.DisplayAlerts = false;
@@ -286,7 +286,7 @@ namespace MtlConversion
             {
                 SolidEdge.InstallData.Interop.SEInstallData SEInstallDataUtil = null;
                 Type SEInstallDataUtil_type;
-                SEInstallDataUtil_type = Type.GetTypeFromProgID("SolidEdge.InstallData");
+                SEInstallDataUtil_type = SolidEdgeHost.Activation.GetTypeFromProgID("SolidEdge.InstallData");
                 SEInstallDataUtil = (SolidEdge.InstallData.Interop.SEInstallData)Activator.CreateInstance(SEInstallDataUtil_type);
                 defaultPath = SEInstallDataUtil.GetInstalledPath();
             }
@@ -413,8 +413,8 @@ namespace MtlConversion
                 else
                 {
                     Type seApplication_type;
-                    seApplication_type = Type.GetTypeFromProgID("SolidEdge.Application");
-                    application = (SolidEdge.Framework.Interop.Application)Marshal.GetActiveObject("SolidEdge.Application");
+                    seApplication_type = SolidEdgeHost.Activation.GetTypeFromProgID("SolidEdge.Application");
+                    application = (SolidEdge.Framework.Interop.Application)SolidEdgeHost.Activation.GetActiveObject("SolidEdge.Application");
                 }
                 MatTable materialsTable = application.GetMaterialTable();
                 materialsTable.ImportMaterialDataFromFile(xmlFilePath, mtlFilePath);
