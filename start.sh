@@ -17,5 +17,6 @@ case "$name" in
   partcompare-group) mono "$out/PartCompareExample.exe" "$@" ;;
   viewer3d) gui "$out/ViewerControl3dExample.exe" "$@" ;;
   cedmat2semat) mono "$out/CEDmat2SEMat.exe" "$@" ;;
+  invmat2semat) gui "$out/INVmat2SEMat.exe" "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac

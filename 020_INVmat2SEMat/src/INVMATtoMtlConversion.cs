@@ -112,7 +112,9 @@ namespace INVmat2SEMat
             // This must be registered before any localized resource is loaded, so that the
             // satellite DLLs under resdlls are found.
             AppDomain.CurrentDomain.AssemblyResolve += ResolveAssembly;
-            IntPtr _HideWindow = GetConsoleWindow();
+            // The console window and the thread UI language are Windows calls (kernel32/user32).
+            bool bIsWindows = Environment.OSVersion.Platform == PlatformID.Win32NT;
+            IntPtr _HideWindow = bIsWindows ? GetConsoleWindow() : IntPtr.Zero;
             int iCount = 0;
 
             // With no arguments the dialog is shown. Otherwise every argument is treated as a
@@ -162,9 +164,12 @@ namespace INVmat2SEMat
                                 System.Threading.Thread.CurrentThread.CurrentUICulture = System.Globalization.CultureInfo.GetCultureInfo(strLangCulture);
                                 // The Win32 thread UI language is set to match the .NET UI
                                 // culture, so native dialogs use the same language.
-                                SetThreadUILanguage((ushort)new System.Globalization.CultureInfo(strLangCulture, false).LCID);
                                 // The console window is hidden only in dialog mode.
-                                ShowWindow(_HideWindow, SW_HIDE);
+                                if (bIsWindows)
+                                {
+                                    SetThreadUILanguage((ushort)new System.Globalization.CultureInfo(strLangCulture, false).LCID);
+                                    ShowWindow(_HideWindow, SW_HIDE);
+                                }
                                 bIsUIApplication = true;
                                 // This blocks until the form closes. The closing handler calls
                                 // Environment.Exit, so the call below only does the work in
@@ -270,7 +275,7 @@ namespace INVmat2SEMat
             }
             try
             {
-                _invApp = Activator.CreateInstance(Type.GetTypeFromProgID("Inventor.Application")) as Inventor.Application;
+                _invApp = Activator.CreateInstance(SolidEdgeHost.Activation.GetTypeFromProgID("Inventor.Application")) as Inventor.Application;
 
                 //  To return a document, create a new parts document.
                 _invApp.Documents.Add(Inventor.DocumentTypeEnum.kPartDocumentObject, "", true);
@@ -459,7 +464,7 @@ namespace INVmat2SEMat
                 else
                 {
                     //Get a reference to existing application
-                    application = (SolidEdge.Framework.Interop.Application)Marshal.GetActiveObject("SolidEdge.Application");
+                    application = (SolidEdge.Framework.Interop.Application)SolidEdgeHost.Activation.GetActiveObject("SolidEdge.Application");
                 }
 
                 if (application == null)
@@ -560,7 +565,7 @@ namespace INVmat2SEMat
                     return ErrorCode.SEProcExists;
                 }
 
-                application = (SolidEdge.Framework.Interop.Application)Activator.CreateInstance(Type.GetTypeFromProgID("SolidEdge.Application"));
+                application = (SolidEdge.Framework.Interop.Application)Activator.CreateInstance(SolidEdgeHost.Activation.GetTypeFromProgID("SolidEdge.Application"));
                 application.Visible = false;
                 application.DisplayAlerts = false;
                 // This gives the newly created instance a moment before the first call on it.
@@ -602,7 +607,7 @@ namespace INVmat2SEMat
                 else
                 {
                     //Get a reference to existing application
-                    application = (SolidEdge.Framework.Interop.Application)Marshal.GetActiveObject("SolidEdge.Application");
+                    application = (SolidEdge.Framework.Interop.Application)SolidEdgeHost.Activation.GetActiveObject("SolidEdge.Application");
                 }
                 SolidEdge.Framework.Interop.MatTable pMTable = application.GetMaterialTable();
 
@@ -1238,6 +1243,10 @@ namespace INVmat2SEMat
                 Status = ErrorCode.Exception;
                 return false;
             }
+            catch (PlatformNotSupportedException) // no access rules outside Windows (Mono): the read-only mark tells whether the user may write
+            {
+                return (me.Attributes & FileAttributes.ReadOnly) == 0;
+            }
 
             bool isAllow = false;
             string currentUserIdentityName = identity.User.Value;
@@ -1295,7 +1304,7 @@ namespace INVmat2SEMat
                 bool bIsInvOpened = false;
                 try
                 {
-                    oInventer = (Inventor.Application)Marshal.GetActiveObject("Inventor.Application");
+                    oInventer = (Inventor.Application)SolidEdgeHost.Activation.GetActiveObject("Inventor.Application");
                     if (oInventer != null)
                     {
                         bIsInvOpened = true;
@@ -1303,7 +1312,7 @@ namespace INVmat2SEMat
                 }
                 catch (Exception)
                 {
-                    oInventer = (Inventor.Application)Activator.CreateInstance(Type.GetTypeFromProgID("Inventor.Application"));
+                    oInventer = (Inventor.Application)Activator.CreateInstance(SolidEdgeHost.Activation.GetTypeFromProgID("Inventor.Application"));
                 }
                 oInventer.Visible = false;
                 Thread.Sleep(1000);
