@@ -14,6 +14,7 @@ case "$name" in
   storage-list) mono "$out/StructuredStorageExample.exe" "$@" ;;
   dotnetexcel) mono "$out/DotNetExcelExample.exe" "$@" ;;
   stdpartsloader) mono "$out/StandardPartsDBLoader.exe" "$@" ;;
+  expr) mono "$out/ExprDemo.exe" "$@" ;;
   partcompare-group) mono "$out/PartCompareExample.exe" "$@" ;;
   viewer3d) gui "$out/ViewerControl3dExample.exe" "$@" ;;
   cedmat2semat) mono "$out/CEDmat2SEMat.exe" "$@" ;;
