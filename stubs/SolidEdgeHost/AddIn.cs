@@ -15,7 +15,6 @@ namespace SolidEdgeHost
     using System.Windows.Forms;
     using SEF = SolidEdge.Framework.Interop;
 
-    [System.Reflection.DefaultMember("Item")]
     public partial class AddIns : SEF.AddIns
     {
         private readonly Application application;
@@ -31,6 +30,11 @@ namespace SolidEdgeHost
         public int Count => List.Count;
 
         public SEF.AddIn Item(object Index) => Collection.Get(List, Index, a => a.ProgID);
+
+
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+
+        public SEF.AddIn this[object Index] => Item(Index);
 
         public IEnumerator GetEnumerator() => List.GetEnumerator();
 
@@ -205,7 +209,7 @@ namespace SolidEdgeHost
         internal void ConnectToEnvironment(string catId)
         {
             bool first = environments.Add(catId);
-            ((SEF.ISolidEdgeAddIn)Object).OnConnectToEnvironment(catId, application.ActiveEnvironment, first);
+            ((SEF.ISolidEdgeAddIn)Object).OnConnectToEnvironment(catId, new Environment(catId), first);
         }
 
         /// <summary>Asks the edge-bar sinks for the active document's pages (once per document).</summary>

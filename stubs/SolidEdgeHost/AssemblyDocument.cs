@@ -39,7 +39,6 @@ namespace SolidEdgeHost
         }
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial class Occurrences : SEA.Occurrences
     {
         private readonly AssemblyDocument assembly;
@@ -54,6 +53,11 @@ namespace SolidEdgeHost
         public int Count => List.Count;
 
         public SEA.Occurrence Item(object Index) => Collection.Get(List, Index, o => o.Name);
+
+
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+
+        public SEA.Occurrence this[object Index] => Item(Index);
 
         public IEnumerator GetEnumerator() => List.GetEnumerator();
 
@@ -122,6 +126,16 @@ namespace SolidEdgeHost
         public bool Visible { get; set; } = true;
 
         public object Parent => assembly;
+
+        public SEA.Relations3d Relations3d
+        {
+            get
+            {
+                var relations = new Relations3d();
+                relations.List.AddRange(assembly.RelationList.List.Where(r => r.Occurrence1 == Name || r.Occurrence2 == Name));
+                return relations;
+            }
+        }
 
         public int Type => (int)(Subassembly ? SEF.ObjectType.igSubAssembly : SEF.ObjectType.igPart);
 

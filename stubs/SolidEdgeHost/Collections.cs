@@ -10,7 +10,6 @@ namespace SolidEdgeHost
     using System.Text.RegularExpressions;
     using SEF = SolidEdge.Framework.Interop;
 
-    [System.Reflection.DefaultMember("Item")]
     public partial class Variables : SEF.Variables
     {
         private readonly Document document;
@@ -25,6 +24,11 @@ namespace SolidEdgeHost
         public int Count => List.Count;
 
         public object Item(object Index) => Collection.Get(List, Index, v => v.Name);
+
+
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+
+        public object this[object Index] => Item(Index);
 
         public IEnumerator GetEnumerator() => List.GetEnumerator();
 
@@ -137,7 +141,6 @@ namespace SolidEdgeHost
     }
 
     /// <summary>The property sets of a document, in the order the callers index them (4 = Custom, 7 = MechanicalModeling).</summary>
-    [System.Reflection.DefaultMember("Item")]
     public partial class PropertySets : SEF.PropertySets
     {
         internal static readonly string[][] Standard =
@@ -167,6 +170,11 @@ namespace SolidEdgeHost
 
         public object Item(object Index) => Collection.Get(List, Index, p => p.Name);
 
+
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+
+        public object this[object Index] => Item(Index);
+
         public IEnumerator GetEnumerator() => List.GetEnumerator();
 
         public Properties Set(string name) => List.First(p => p.Name == name);
@@ -188,7 +196,6 @@ namespace SolidEdgeHost
         }
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial class Properties : SEF.Properties
     {
         internal Properties(string name)
@@ -203,6 +210,11 @@ namespace SolidEdgeHost
         public int Count => List.Count;
 
         public object Item(object Index) => Collection.Get(List, Index, p => p.Name);
+
+
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+
+        public object this[object Index] => Item(Index);
 
         public IEnumerator GetEnumerator() => List.GetEnumerator();
 
@@ -281,7 +293,6 @@ namespace SolidEdgeHost
         public string ProjectName { get => Project.Get("Project Name"); set => Project.Put("Project Name", value); }
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial class SelectSet : SEF.SelectSet
     {
         public List<object> List { get; } = new List<object>();
@@ -292,6 +303,11 @@ namespace SolidEdgeHost
         public int Count => List.Count;
 
         public object Item(object Index) => Collection.Get(List, Index, o => o.ToString());
+
+
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+
+        public object this[object Index] => Item(Index);
 
         public IEnumerator GetEnumerator() => List.GetEnumerator();
 
@@ -314,7 +330,6 @@ namespace SolidEdgeHost
         }
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial class FaceStyles : SEF.FaceStyles
     {
         public List<FaceStyle> List { get; } = new List<FaceStyle>();
@@ -322,6 +337,11 @@ namespace SolidEdgeHost
         public int Count => List.Count;
 
         public SEF.FaceStyle Item(object Index) => Collection.Get(List, Index, f => f.StyleName);
+
+
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+
+        public SEF.FaceStyle this[object Index] => Item(Index);
 
         public IEnumerator GetEnumerator() => List.GetEnumerator();
 

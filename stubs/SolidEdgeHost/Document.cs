@@ -170,7 +170,6 @@ namespace SolidEdgeHost
         public SEF.SeRenderModeType RenderModeType { get; set; } = SEF.SeRenderModeType.seRenderModeSmoothVHL;
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial class Windows : SEF.Windows
     {
         public List<object> List { get; } = new List<object>();
@@ -179,10 +178,14 @@ namespace SolidEdgeHost
 
         public object Item(object Index) => Collection.Get(List, Index, w => ((Window)w).Caption);
 
+
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+
+        public object this[object Index] => Item(Index);
+
         public IEnumerator GetEnumerator() => List.GetEnumerator();
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial class Environments : SEF.Environments
     {
         public List<Environment> List { get; } = new List<Environment>();
@@ -190,6 +193,11 @@ namespace SolidEdgeHost
         public int Count => List.Count;
 
         public object Item(object Index) => Collection.Get(List, Index, e => e.Name);
+
+
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+
+        public object this[object Index] => Item(Index);
 
         public IEnumerator GetEnumerator() => List.GetEnumerator();
     }

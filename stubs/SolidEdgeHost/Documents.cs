@@ -8,7 +8,6 @@ namespace SolidEdgeHost
     using System.Linq;
     using SEF = SolidEdge.Framework.Interop;
 
-    [System.Reflection.DefaultMember("Item")]
     public partial class Documents : SEF.Documents
     {
         private readonly Application application;
@@ -28,6 +27,11 @@ namespace SolidEdgeHost
         public object Application => application;
 
         public object Item(object Index) => Collection.Get(list, Index, d => d.Name);
+
+
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+
+        public object this[object Index] => Item(Index);
 
         public IEnumerator GetEnumerator() => list.ToList().GetEnumerator();
 

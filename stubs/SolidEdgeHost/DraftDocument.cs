@@ -82,7 +82,6 @@ namespace SolidEdgeHost
         SED.PartsList SED.PartsLists.Item(object Index) => (SED.PartsList)Item(Index);
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial class SheetGroups : SED.SheetGroups
     {
         public List<SheetGroup> List { get; } = new List<SheetGroup>();
@@ -91,7 +90,14 @@ namespace SolidEdgeHost
 
         public SED.SheetGroup Item(object Index) => Collection.Get(List, Index, g => g.Name);
 
+
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+
+        public SED.SheetGroup this[object Index] => Item(Index);
+
         public IEnumerator GetEnumerator() => List.GetEnumerator();
+
+        IEnumerator<SED.SheetGroup> IEnumerable<SED.SheetGroup>.GetEnumerator() => List.Cast<SED.SheetGroup>().GetEnumerator();
     }
 
     public partial class SheetGroup : SED.SheetGroup
@@ -108,7 +114,6 @@ namespace SolidEdgeHost
         public SED.Sheets Sheets => SheetList;
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial class Sheets : SED.Sheets
     {
         public List<Sheet> List { get; } = new List<Sheet>();
@@ -117,7 +122,14 @@ namespace SolidEdgeHost
 
         public SED.Sheet Item(object Index) => Collection.Get(List, Index, s => s.Name);
 
+
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+
+        public SED.Sheet this[object Index] => Item(Index);
+
         public IEnumerator GetEnumerator() => List.GetEnumerator();
+
+        IEnumerator<SED.Sheet> IEnumerable<SED.Sheet>.GetEnumerator() => List.Cast<SED.Sheet>().GetEnumerator();
 
         public SED.Sheet AddSheet(object Name = null, object SheetSectionType = null, object Template = null)
         {

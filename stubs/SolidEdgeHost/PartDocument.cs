@@ -31,6 +31,9 @@ namespace SolidEdgeHost
 
         public SEP.SimplifiedModels SimplifiedModels => SimplifiedModelList;
 
+        /// <summary>The stand-in keeps no sketches: the list is empty.</summary>
+        public SEP.ProfileSets ProfileSets { get; } = new ProfileSets();
+
         public SEP.CoordinateSystems CoordinateSystems { get; } = new CoordinateSystems();
 
         public SEP.EdgebarFeatures DesignEdgebarFeatures => new EdgebarFeatures(ModelList.List.SelectMany(m => m.List));
@@ -198,7 +201,6 @@ namespace SolidEdgeHost
         public override string ToString() => Name;
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial class FeatureList : SEP.Features, SEP.ExtrudedProtrusions, SEP.ExtrudedCutouts, SEP.RevolvedProtrusions, SEP.RevolvedCutouts, SEP.SweptCutouts, SEP.HelixCutouts, SEP.Patterns
     {
         private readonly List<Feature> list;
@@ -221,6 +223,9 @@ namespace SolidEdgeHost
             return Collection.Get(list, index, f => f.Name);
         }
 
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+        public object this[object Index] => Item(Index);
+
         public IEnumerator GetEnumerator() => list.GetEnumerator();
 
         SEP.ExtrudedProtrusion SEP.ExtrudedProtrusions.Item(object index) => (Feature)Item(index);
@@ -230,6 +235,13 @@ namespace SolidEdgeHost
         SEP.SweptCutout SEP.SweptCutouts.Item(object index) => (Feature)Item(index);
         SEP.HelixCutout SEP.HelixCutouts.Item(object index) => (Feature)Item(index);
         SEP.Pattern SEP.Patterns.Item(object index) => (Feature)Item(index);
+        SEP.ExtrudedProtrusion SEP.ExtrudedProtrusions.this[object index] => (Feature)Item(index);
+        SEP.ExtrudedCutout SEP.ExtrudedCutouts.this[object index] => (Feature)Item(index);
+        SEP.RevolvedProtrusion SEP.RevolvedProtrusions.this[object index] => (Feature)Item(index);
+        SEP.RevolvedCutout SEP.RevolvedCutouts.this[object index] => (Feature)Item(index);
+        SEP.SweptCutout SEP.SweptCutouts.this[object index] => (Feature)Item(index);
+        SEP.HelixCutout SEP.HelixCutouts.this[object index] => (Feature)Item(index);
+        SEP.Pattern SEP.Patterns.this[object index] => (Feature)Item(index);
     }
 
     [System.Reflection.DefaultMember("Item")]
@@ -249,7 +261,6 @@ namespace SolidEdgeHost
         public IEnumerator GetEnumerator() => list.GetEnumerator();
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial class SimplifiedModels : SEP.SimplifiedModels
     {
         public List<Model> List { get; } = new List<Model>();
@@ -258,10 +269,14 @@ namespace SolidEdgeHost
 
         public SEP.SimplifiedModel Item(object Index) => Collection.Get(List, Index, m => m.Name);
 
+
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+
+        public SEP.SimplifiedModel this[object Index] => Item(Index);
+
         public IEnumerator GetEnumerator() => List.GetEnumerator();
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial class RefPlanes : SEP.RefPlanes
     {
         public List<RefPlane> List { get; } = new List<RefPlane>();
@@ -269,6 +284,11 @@ namespace SolidEdgeHost
         public int Count => List.Count;
 
         public SEP.RefPlane Item(object Index) => Collection.Get(List, Index, p => p.Name);
+
+
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+
+        public SEP.RefPlane this[object Index] => Item(Index);
 
         public IEnumerator GetEnumerator() => List.GetEnumerator();
 
@@ -294,6 +314,20 @@ namespace SolidEdgeHost
         public IEnumerator GetEnumerator() => Enumerable.Empty<object>().GetEnumerator();
 
         public SEP.CoordinateSystem Item(object index) => throw new ArgumentOutOfRangeException(nameof(index), "The document has no coordinate systems.");
+    }
+
+    public partial class ProfileSets : SEP.ProfileSets
+    {
+        public int Count => 0;
+
+        public IEnumerator GetEnumerator() => Enumerable.Empty<object>().GetEnumerator();
+
+        public SEP.ProfileSet Item(object Index) => throw new ArgumentOutOfRangeException(nameof(Index), "The document has no sketches.");
+
+
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+
+        public SEP.ProfileSet this[object Index] => Item(Index);
     }
 
     /// <summary>The stand-in keeps no flat patterns: the list is empty.</summary>

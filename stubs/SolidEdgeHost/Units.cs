@@ -9,7 +9,6 @@ namespace SolidEdgeHost
     using System.Linq;
     using SEF = SolidEdge.Framework.Interop;
 
-    [System.Reflection.DefaultMember("Item")]
     public partial class UnitsOfMeasure : SEF.UnitsOfMeasure
     {
         /// <summary>Length readouts (codes of UnitOfMeasureLengthReadoutConstants): metres per unit and the text shown.</summary>
@@ -39,6 +38,11 @@ namespace SolidEdgeHost
         public int Count => list.Count;
 
         public object Item(object Index) => Collection.Get(list, Index, u => u.Type.ToString(CultureInfo.InvariantCulture));
+
+
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+
+        public object this[object Index] => Item(Index);
 
         public IEnumerator GetEnumerator() => list.GetEnumerator();
 

@@ -20,6 +20,7 @@ namespace SolidEdge.Assembly.Interop
     {
         int Count { get; }
         Occurrence Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] Occurrence this[object Index] { get; }
         Occurrence AddByFilename(string OccurrenceFileName, object ReferenceKey = null);
         Occurrence AddWithTransform(string OccurrenceFileName, double OriginX, double OriginY, double OriginZ, double AngleX, double AngleY, double AngleZ);
     }
@@ -34,6 +35,8 @@ namespace SolidEdge.Assembly.Interop
         bool Visible { get; set; }
         object Parent { get; }
         int Type { get; }
+        /// <summary>The relations this occurrence takes part in.</summary>
+        Relations3d Relations3d { get; }
         void Delete();
         void GetTransform(out double OriginX, out double OriginY, out double OriginZ, out double AngleX, out double AngleY, out double AngleZ);
     }

@@ -16,11 +16,11 @@ namespace SolidEdge.Draft.Interop
         string LastSavedVersion { get; }
     }
 
-    [System.Reflection.DefaultMember("Item")]
-    public partial interface SheetGroups : IEnumerable
+    public partial interface SheetGroups : System.Collections.Generic.IEnumerable<SheetGroup>
     {
         int Count { get; }
         SheetGroup Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] SheetGroup this[object Index] { get; }
     }
 
     public partial interface SheetGroup
@@ -29,11 +29,11 @@ namespace SolidEdge.Draft.Interop
         Sheets Sheets { get; }
     }
 
-    [System.Reflection.DefaultMember("Item")]
-    public partial interface Sheets : IEnumerable
+    public partial interface Sheets : System.Collections.Generic.IEnumerable<Sheet>
     {
         int Count { get; }
         Sheet Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] Sheet this[object Index] { get; }
         Sheet AddSheet(object Name = null, object SheetSectionType = null, object Template = null);
     }
 

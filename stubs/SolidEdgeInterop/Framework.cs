@@ -107,7 +107,8 @@ namespace SolidEdge.Framework.Interop
         Documents Documents { get; }
         object ActiveDocument { get; }
         DocumentTypeConstants ActiveDocumentType { get; }
-        object ActiveEnvironment { get; }
+        /// <summary>Name of the active environment ("Part", "SheetMetal", "Assembly", "Detail").</summary>
+        string ActiveEnvironment { get; }
         SelectSet ActiveSelectSet { get; }
         object ActiveWindow { get; }
         Windows Windows { get; }
@@ -129,14 +130,16 @@ namespace SolidEdge.Framework.Interop
         void GetGlobalParameter(ApplicationGlobalConstants Parameter, ref object Value);
         void SetGlobalParameter(ApplicationGlobalConstants Parameter, object Value);
         MatTable GetMaterialTable();
+        /// <summary>The host's file-open dialog: the chosen file, or null when cancelled.</summary>
+        object GetOpenFileNameWithOptions(uint Options, out LinksUpdateOption LinksUpdate, out string FileName, out DocumentAccess Access, out NotifyOption Notify, out object Reserved, string Filter, object InitialFolder = null, object Title = null, object DefaultExtension = null);
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial interface Documents : IEnumerable
     {
         int Count { get; }
         object Application { get; }
         object Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] object this[object Index] { get; }
         object Add(string ProgID = null, object TemplateDoc = null);
         object Open(string Filename, object DocRelationAutoServer = null, object AltPath = null, object RecognizeFeaturesIfPartTemplate = null, object RevisionRuleOption = null, object StopFileOpenIfRevisionRuleNotApplicable = null);
         void Close();
@@ -165,11 +168,11 @@ namespace SolidEdge.Framework.Interop
         void Close(object SaveChanges = null, object FileName = null, object RouteWorkbook = null);
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial interface Variables : IEnumerable
     {
         int Count { get; }
         object Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] object this[object Index] { get; }
         object Add(string pName, string pFormula, object UnitsType = null);
         void Edit(string Name, string Formula);
         object Translate(string VariableName);
@@ -187,22 +190,22 @@ namespace SolidEdge.Framework.Interop
         void Delete();
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial interface PropertySets : IEnumerable
     {
         int Count { get; }
         object Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] object this[object Index] { get; }
         void Save();
         void Open(string Filename, bool ReadOnly = false);
         void Close();
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial interface Properties : IEnumerable
     {
         int Count { get; }
         string Name { get; }
         object Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] object this[object Index] { get; }
         object Add(object Name, object Value);
         void Save();
     }
@@ -226,11 +229,11 @@ namespace SolidEdge.Framework.Interop
         string RevisionNumber { get; set; }
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial interface UnitsOfMeasure : IEnumerable
     {
         int Count { get; }
         object Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] object this[object Index] { get; }
         /// <summary>Database value (metres, radians) to text in the document's units.</summary>
         object FormatUnit(int UnitType, double Value, object PrecisionConstant = null);
         /// <summary>Text in the document's units (or with a unit suffix) to the database value.</summary>
@@ -244,21 +247,21 @@ namespace SolidEdge.Framework.Interop
         int Precision { get; set; }
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial interface SelectSet : IEnumerable
     {
         int Count { get; }
         object Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] object this[object Index] { get; }
         void Add(object Dispatch);
         void Remove(object Index);
         void RemoveAll();
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial interface Windows : IEnumerable
     {
         int Count { get; }
         object Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] object this[object Index] { get; }
     }
 
     public partial interface Window
@@ -277,11 +280,11 @@ namespace SolidEdge.Framework.Interop
         SeRenderModeType RenderModeType { get; set; }
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial interface FaceStyles : IEnumerable
     {
         int Count { get; }
         FaceStyle Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] FaceStyle this[object Index] { get; }
         FaceStyle Add(string StyleName, string ParentName);
     }
 
@@ -297,11 +300,11 @@ namespace SolidEdge.Framework.Interop
         double Opacity { get; set; }
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial interface AddIns : IEnumerable
     {
         int Count { get; }
         AddIn Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] AddIn this[object Index] { get; }
     }
 
     /// <summary>The host's handle of one loaded add-in.</summary>
@@ -334,11 +337,11 @@ namespace SolidEdge.Framework.Interop
         string Caption { get; }
     }
 
-    [System.Reflection.DefaultMember("Item")]
     public partial interface Environments : IEnumerable
     {
         int Count { get; }
         object Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] object this[object Index] { get; }
     }
 
     public partial interface Environment

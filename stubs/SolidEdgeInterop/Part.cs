@@ -11,6 +11,31 @@ namespace SolidEdge.Part.Interop
     {
         RefPlanes RefPlanes { get; }
         SimplifiedModels SimplifiedModels { get; }
+        ProfileSets ProfileSets { get; }
+    }
+
+    public partial interface ProfileSets : IEnumerable
+    {
+        int Count { get; }
+        ProfileSet Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] ProfileSet this[object Index] { get; }
+    }
+
+    public partial interface ProfileSet
+    {
+        Profiles Profiles { get; }
+    }
+
+    public partial interface Profiles : IEnumerable
+    {
+        int Count { get; }
+        Profile Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] Profile this[object Index] { get; }
+    }
+
+    public partial interface Profile
+    {
+        bool Visible { get; set; }
     }
 
     public partial interface SheetMetalDocument : SolidEdgeDocument
@@ -37,6 +62,7 @@ namespace SolidEdge.Part.Interop
     {
         int Count { get; }
         SimplifiedModel Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] SimplifiedModel this[object Index] { get; }
     }
 
     public partial interface SimplifiedModel : Model
@@ -57,18 +83,19 @@ namespace SolidEdge.Part.Interop
     public partial interface HelixCutout { string Name { get; set; } string EdgebarName { get; } string SystemName { get; } bool Suppress { get; set; } int Type { get; } void Delete(); }
     public partial interface Pattern { string Name { get; set; } string EdgebarName { get; } string SystemName { get; } bool Suppress { get; set; } int Type { get; } void Delete(); }
 
-    public partial interface ExtrudedProtrusions : IEnumerable { int Count { get; } ExtrudedProtrusion Item(object Index); }
-    public partial interface ExtrudedCutouts : IEnumerable { int Count { get; } ExtrudedCutout Item(object Index); }
-    public partial interface RevolvedProtrusions : IEnumerable { int Count { get; } RevolvedProtrusion Item(object Index); }
-    public partial interface RevolvedCutouts : IEnumerable { int Count { get; } RevolvedCutout Item(object Index); }
-    public partial interface SweptCutouts : IEnumerable { int Count { get; } SweptCutout Item(object Index); }
-    public partial interface HelixCutouts : IEnumerable { int Count { get; } HelixCutout Item(object Index); }
-    public partial interface Patterns : IEnumerable { int Count { get; } Pattern Item(object Index); }
+    public partial interface ExtrudedProtrusions : IEnumerable { int Count { get; } ExtrudedProtrusion Item(object Index); [System.Runtime.CompilerServices.IndexerName("Default")] ExtrudedProtrusion this[object Index] { get; } }
+    public partial interface ExtrudedCutouts : IEnumerable { int Count { get; } ExtrudedCutout Item(object Index); [System.Runtime.CompilerServices.IndexerName("Default")] ExtrudedCutout this[object Index] { get; } }
+    public partial interface RevolvedProtrusions : IEnumerable { int Count { get; } RevolvedProtrusion Item(object Index); [System.Runtime.CompilerServices.IndexerName("Default")] RevolvedProtrusion this[object Index] { get; } }
+    public partial interface RevolvedCutouts : IEnumerable { int Count { get; } RevolvedCutout Item(object Index); [System.Runtime.CompilerServices.IndexerName("Default")] RevolvedCutout this[object Index] { get; } }
+    public partial interface SweptCutouts : IEnumerable { int Count { get; } SweptCutout Item(object Index); [System.Runtime.CompilerServices.IndexerName("Default")] SweptCutout this[object Index] { get; } }
+    public partial interface HelixCutouts : IEnumerable { int Count { get; } HelixCutout Item(object Index); [System.Runtime.CompilerServices.IndexerName("Default")] HelixCutout this[object Index] { get; } }
+    public partial interface Patterns : IEnumerable { int Count { get; } Pattern Item(object Index); [System.Runtime.CompilerServices.IndexerName("Default")] Pattern this[object Index] { get; } }
 
     public partial interface RefPlanes : IEnumerable
     {
         int Count { get; }
         RefPlane Item(object Index);
+        [System.Runtime.CompilerServices.IndexerName("Default")] RefPlane this[object Index] { get; }
         bool Visible { get; set; }
     }
 
