@@ -1,10 +1,8 @@
 // Stand-in (CAD host): the members the drawing compare add-in (005_DrawingCompare) calls beyond the
 // host's own (see stubs/SolidEdgeInterop/More.DrawingCompare.cs): the host's open dialog with
-// options, and the sheet groups of a draft enumerated as SheetGroup.
+// options.
 namespace SolidEdgeHost
 {
-    using System.Collections.Generic;
-    using System.Linq;
     using System.Windows.Forms;
     using SEF = SolidEdge.Framework.Interop;
     using SED = SolidEdge.Draft.Interop;
@@ -38,8 +36,4 @@ namespace SolidEdgeHost
         }
     }
 
-    public partial class SheetGroups : IEnumerable<SED.SheetGroup>
-    {
-        IEnumerator<SED.SheetGroup> IEnumerable<SED.SheetGroup>.GetEnumerator() => List.Cast<SED.SheetGroup>().GetEnumerator();
-    }
 }

@@ -1,8 +1,5 @@
 // Stand-in (CAD host): the members the SEER gear calculators call beside the others:
-// Model.RollToFeature with its second argument (declared in stubs/SolidEdgeInterop/More.SeerGears.cs)
-// and Occurrence.Relations3d, the assembly's relations that involve the occurrence, which the
-// model routines of 017 read late-bound to edit a pair's relations.
-using System.Linq;
+// Model.RollToFeature with its second argument (declared in stubs/SolidEdgeInterop/More.SeerGears.cs).
 
 namespace SolidEdgeHost
 {
@@ -15,17 +12,4 @@ namespace SolidEdgeHost
         }
     }
 
-    public partial class Occurrence
-    {
-        /// <summary>The relations of the assembly between this occurrence and another (the same relation objects).</summary>
-        public Relations3d Relations3d
-        {
-            get
-            {
-                var relations = new Relations3d();
-                relations.List.AddRange(assembly.RelationList.List.Where(r => r.Occurrence1 == Name || r.Occurrence2 == Name));
-                return relations;
-            }
-        }
-    }
 }

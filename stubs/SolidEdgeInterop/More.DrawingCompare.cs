@@ -1,6 +1,5 @@
 // Stand-in: the host members the drawing compare add-in (005_DrawingCompare) calls beyond the
-// host's own declarations (Framework.cs, Draft.cs): the host's open-file dialog with options, and
-// sheet groups enumerated as SheetGroup. Written from 005's callers; implemented by
+// host's own declarations (Framework.cs, Draft.cs): the host's open-file dialog with options. Written from 005's callers; implemented by
 // stubs/SolidEdgeHost/More.DrawingCompare.cs.
 #pragma warning disable CS1591
 namespace SolidEdge.Framework.Interop
@@ -14,15 +13,5 @@ namespace SolidEdge.Framework.Interop
         object GetOpenFileNameWithOptions(uint Options, out LinksUpdateOption LinksUpdate, out string FileName,
             out DocumentAccess Access, out NotifyOption Notify, out object Reserved,
             object Filter = null, object InitialFolder = null, object DefaultExtension = null, object Title = null);
-    }
-}
-
-namespace SolidEdge.Draft.Interop
-{
-    using System.Collections.Generic;
-
-    // 005 walks the groups with "foreach (var group in draft.SheetGroups)" and reads group.Sheets.
-    public partial interface SheetGroups : IEnumerable<SheetGroup>
-    {
     }
 }

@@ -29,8 +29,3 @@ namespace SolidEdge.Geometry.Interop
     public partial interface Face { }
     public partial interface Faces { }
 }
-
-namespace SolidEdge.Constant.Interop
-{
-    public enum PatternOffsetTypeConstants { }
-}

@@ -23,17 +23,6 @@ namespace SolidEdgeConstants
     }
 }
 
-namespace SolidEdge.Constant.Interop
-{
-    /// <summary>The object kinds of SolidEdge.Framework.Interop.ObjectType, same values.</summary>
-    public enum ObjectType
-    {
-        igPart = SolidEdge.Framework.Interop.ObjectType.igPart,
-        igSubAssembly = SolidEdge.Framework.Interop.ObjectType.igSubAssembly,
-        igOccurrence = SolidEdge.Framework.Interop.ObjectType.igOccurrence,
-    }
-}
-
 namespace SolidEdge.Part.Interop
 {
     public partial interface Model
