@@ -46,12 +46,13 @@ namespace SERecordWrapper
                 s_logFile = Path.Combine(dir, "SERecordWrapper.log");
             }
             Log("started, pipe " + args[0]);
+            NamedPipeServerStream pipe = NewPipe(args[0]);
             while (true)
             {
-                using (NamedPipeServerStream pipe = new NamedPipeServerStream(args[0], PipeDirection.InOut, 1, PipeTransmissionMode.Byte))
+                using (NamedPipeServerStream current = pipe)
                 {
-                    pipe.WaitForConnection();
-                    string message = new StreamReader(pipe, Encoding.UTF8).ReadLine() ?? "";
+                    current.WaitForConnection();
+                    string message = new StreamReader(current, Encoding.UTF8).ReadLine() ?? "";
                     Log(message);
                     string[] f = message.Split('|');
                     string reply = null;
@@ -88,12 +89,20 @@ namespace SERecordWrapper
                     if (reply != null)
                     {
                         byte[] bytes = Encoding.UTF8.GetBytes(reply);
-                        pipe.Write(bytes, 0, bytes.Length);
-                        pipe.Flush();
+                        current.Write(bytes, 0, bytes.Length);
+                        current.Flush();
                         Log("replied " + reply);
                     }
+                    // The next instance is made before this one closes, so that the pipe name stays
+                    // served and a client that connects meanwhile waits for it.
+                    pipe = NewPipe(args[0]);
                 }
             }
+        }
+
+        private static NamedPipeServerStream NewPipe(string name)
+        {
+            return new NamedPipeServerStream(name, PipeDirection.InOut, NamedPipeServerStream.MaxAllowedServerInstances, PipeTransmissionMode.Byte);
         }
 
         private static void Start(string file, Rectangle? area, Size outSize)
