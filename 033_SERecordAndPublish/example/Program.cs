@@ -47,7 +47,10 @@ namespace RecordPublishExample
                 }
                 Console.WriteLine("recording 320x240 at (0,0) with codec {0} into {1}", codec, file);
                 recorder.StartRecordingRegion(file, 0, 0, 320, 240, 320, 240, (string)codec, "");
-                Thread.Sleep(1000);
+                for (DateTime end = DateTime.Now.AddSeconds(1); DateTime.Now < end; Thread.Sleep(20))
+                {
+                    System.Windows.Forms.Application.DoEvents(); // the host's message loop: shows the recording border
+                }
                 recorder.StopRecording();
                 object[] size = null;
                 recorder.GetFileSize(file, ref size);

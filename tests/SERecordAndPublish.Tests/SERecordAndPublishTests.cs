@@ -160,6 +160,68 @@ namespace SERecordAndPublish.Tests
         }
 
         [Fact]
+        public void GetVideoCodecs_ListsTheRecordersCodecs_AndTheCurrentOne()
+        {
+            ISERecord recorder = NewComponent();
+            object[] codecs = null;
+            object current = null;
+
+            recorder.GetVideoCodecs(ref codecs, ref current);
+            recorder.CleanUp();
+
+            Assert.Equal(new object[] { "PNG" }, codecs);
+            Assert.Equal("PNG", current);
+        }
+
+        [Fact]
+        public void SearchVideos_PagesByTwenty_WithGetNextAndGetPrev()
+        {
+            ISEPublishAndSearchVideos publisher = NewComponent();
+            SignIn(publisher);
+            for (int i = 0; i < 21; i++)
+            {
+                Upload(publisher, "Flange " + i, "flange");
+            }
+            object[] page = null;
+            bool hasMore = false;
+
+            publisher.SearchVideos("flange", ref page, ref hasMore, "", false, false, false, false, false, false, false);
+            Assert.Equal(20, page.Length);
+            Assert.True(hasMore);
+            publisher.GetNext(ref page, ref hasMore);
+            Assert.Single(page);
+            Assert.False(hasMore);
+            Assert.Equal(1, publisher.GetPrev(ref page));
+            Assert.Equal(20, page.Length);
+        }
+
+        [Fact]
+        public void AddLike_IsCountedInTheSearchResult_AndFlagAsInappropriate_FilesAReport()
+        {
+            ISEPublishAndSearchVideos publisher = NewComponent();
+            SignIn(publisher);
+            string id = Upload(publisher, "Clevis pin", "clevis");
+
+            Assert.Equal(0, publisher.AddLike(id));
+            Assert.Equal(0, publisher.FlagAsInappropriate(id));
+
+            Assert.Equal("1", Search(publisher, "clevis")[0][5]);
+            Assert.True(File.Exists(Path.Combine(m_dir, "youtube", "reports", id + ".json")));
+        }
+
+        [Fact]
+        public void Logout_SignsOut()
+        {
+            ISEPublishAndSearchVideos publisher = NewComponent();
+            SignIn(publisher);
+            Assert.True(IsLoggedIn(publisher));
+
+            publisher.Logout();
+
+            Assert.False(IsLoggedIn(publisher));
+        }
+
+        [Fact]
         public void Upload_WithoutSignIn_IsRefused()
         {
             ISEPublishAndSearchVideos publisher = NewComponent();

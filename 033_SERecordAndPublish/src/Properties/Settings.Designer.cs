@@ -1,8 +1,8 @@
 namespace SERecordAndPublish.Properties
 {
     /// <summary>
-    /// The component's settings. User scope (kept per user, keyed by the config folder the host
-    /// passes to InitSECOMComponent): KeepMeSignedIn, RefreshToken (encrypted, base64) and
+    /// The component's settings. User scope (kept per user; the config folder the host passes to
+    /// InitSECOMComponent is their SettingsKey): KeepMeSignedIn, RefreshToken (encrypted, base64) and
     /// UpgradeRequired. Application scope (the host program's .config may set them): the sign-in
     /// addresses, whose defaults are the service's own.
     /// </summary>
