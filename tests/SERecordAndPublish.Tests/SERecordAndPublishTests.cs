@@ -127,7 +127,13 @@ namespace SERecordAndPublish.Tests
             recorder.Resume();
             recorder.StopRecording();
 
-            string[] messages = File.ReadAllLines(Path.Combine(log, "SERecordWrapper.log"))
+            // The recorder logs "exit" after StopRecording has returned.
+            string logFile = Path.Combine(log, "SERecordWrapper.log");
+            for (int i = 0; i < 100 && !File.ReadAllText(logFile).TrimEnd().EndsWith(" exit"); i++)
+            {
+                Thread.Sleep(50);
+            }
+            string[] messages = File.ReadAllLines(logFile)
                 .Select(l => l.Substring(l.IndexOf(' ') + 1))
                 .Where(l => !l.StartsWith("started") && !l.StartsWith("replied"))
                 .ToArray();
