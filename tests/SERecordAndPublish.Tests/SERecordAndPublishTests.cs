@@ -58,6 +58,7 @@ namespace SERecordAndPublish.Tests
             {
                 ((ISEPublishAndSearchVideos)component).Logout();
             }
+            Directory.Delete(m_dir, true);
         }
 
         // A component as the host makes it. Its finalizer would store its refresh token at some
