@@ -8,7 +8,8 @@ Option Explicit On
     ''' assembly is saved first (the calculators need a saved assembly) as Gears.asm in the folder
     ''' given with --dir (default /tmp/seer-calc).
     ''' With --press the named buttons of the dialog are clicked in turn once it shows (e.g.
-    ''' Calculate,Create), each after the last one's work is done; the dialog then stays open
+    ''' Calculate,Tab2,Create: Tab2 shows the second tab page), two seconds apart, each after the
+    ''' last one's work is done; the dialog then stays open
     ''' (closing it ends the program) unless Create closed it. At the end the host's documents and
     ''' their variables are printed.
     ''' </summary>
@@ -42,7 +43,9 @@ Option Explicit On
             Try
                 IO.Directory.CreateDirectory(Folder)
                 Host.Documents.Add("SolidEdge.AssemblyDocument").SaveAs(IO.Path.Combine(Folder, "Gears.asm"))
-                AddHandler Application.Idle, AddressOf PressNext
+                Dim Clock As New Timer() With {.Interval = 2000}
+                AddHandler Clock.Tick, AddressOf PressNext
+                Clock.Start()
                 Select Case Command
                     Case 3 : Call New SpurGear.clsSpurGear().StartSpurGear(Standard)
                     Case 4 : Call New BevelGear.clsBevelGear().StartBevelGear(Standard)
@@ -64,12 +67,20 @@ Option Explicit On
             End Try
         End Function
 
-        ''' <summary>Clicks the next named button of the open dialog when the program is idle.</summary>
+        ''' <summary>
+        ''' Every two seconds: clicks the next named button of the last open dialog, or with TabN
+        ''' shows its tab page N.
+        ''' </summary>
         Private Sub PressNext(ByVal sender As Object, ByVal e As EventArgs)
-            If Presses.Count = 0 Then Exit Sub
-            Dim Dialog As Form = Form.ActiveForm
-            If Dialog Is Nothing OrElse Not Dialog.Visible Then Exit Sub
+            If Presses.Count = 0 OrElse Application.OpenForms.Count = 0 Then Exit Sub
+            Dim Dialog As Form = Application.OpenForms(Application.OpenForms.Count - 1)
+            If Not Dialog.Visible Then Exit Sub
             Dim Name As String = Presses.Dequeue()
+            Dim Tabs() As Control = Dialog.Controls.Find("TabControl1", True)
+            If Name.StartsWith("Tab") AndAlso Tabs.Length > 0 Then
+                CType(Tabs(0), TabControl).SelectedIndex = CInt(Name.Substring(3)) - 1
+                Exit Sub
+            End If
             Dim Found() As Control = Dialog.Controls.Find("btn" & Name, True)
             If Found.Length = 0 Then
                 Console.WriteLine("no button " & Name & " on " & Dialog.Text)
