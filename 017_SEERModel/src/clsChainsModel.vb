@@ -260,13 +260,13 @@ oops:
         RSE_EditAssemblyRelationships_3Sprockets = 1
     End Function
     ''' <summary>
-    ''' Returns the text after the last backslash. A string without a backslash comes back whole,
-    ''' and forward slashes are not treated as separators.
+    ''' Returns the text after the last backslash or slash. A string without either comes back
+    ''' whole.
     ''' </summary>
     Private Function ExtractFileNameFromPath(ByVal FNameWithFullPath As String) As String
         Dim strarray() As String
         Dim strTemp As String
-        strarray = FNameWithFullPath.Split("\")
+        strarray = FNameWithFullPath.Split("\"c, "/"c)
         strTemp = strarray(UBound(strarray))
         ExtractFileNameFromPath = strTemp
     End Function
@@ -281,5 +281,83 @@ oops:
         strarray = OccuranceName.Split(":")
         strTemp = strarray(0)
         ExtractFileNameFromOccuranceName = strTemp
+    End Function
+
+    ''' <summary>
+    ''' Builds the sprocket in the active part (made from the sprocket template): writes the dimension
+    ''' table (OD, PD, GW in mm) and the sprocket's other sizes into the part's variables (mm and
+    ''' degrees: HD mounting hole, CP chain pitch, RD roller diameter, TW tooth width, WT width over
+    ''' teeth, RC radial clearance, SA roller seating angle, NS strands), then adds the tooth gap with
+    ''' its pattern of NoOfTeeth, the bore, the two tooth-side chamfers and the simplified body, and
+    ''' gives their system names back in ModelResult. Returns 0, or 1 when there is no host, no active
+    ''' part or no design model.
+    ''' </summary>
+    Public Function RSE_ChainsModel(ByVal dims() As dim_array, ByVal cNoOfTeeth As Double, ByVal cTipDiameter_Max As Double, ByVal cPCD As Double,
+                                    ByVal cMinRollerDiameter As Double, ByVal cAbsMaxShroudDia As Double, ByVal cMountingHole As Double,
+                                    ByVal cMaxSeatingRollerAngle As Double, ByVal cToothWidth As Double, ByVal cWidthOverTeeth As Double,
+                                    ByVal cChainPitch As Double, ByVal cRadialClearance As Double, ByVal cChainStrands As Short,
+                                    ByRef ModelResult As SystemNames, ByVal SprocketNum As Short) As Object
+        Try
+            Dim objPart As Object = ActiveDocument()
+            If objPart Is Nothing OrElse objPart.Models.Count < 1 Then Return 1
+            EditVariables(objPart, dims)
+            EditVariable(objPart, "HD", cMountingHole * 1000.0)
+            EditVariable(objPart, "CP", cChainPitch)
+            EditVariable(objPart, "RD", cMinRollerDiameter)
+            EditVariable(objPart, "TW", cToothWidth)
+            EditVariable(objPart, "WT", cWidthOverTeeth)
+            EditVariable(objPart, "RC", cRadialClearance * 1000.0)
+            EditVariable(objPart, "SA", cMaxSeatingRollerAngle)
+            EditVariable(objPart, "NS", cChainStrands)
+
+            If AddToothAndPattern(objPart, "ExtrudedCutout", cNoOfTeeth, ModelResult.ToothFeatureName, ModelResult.ToothPatternName,
+                                  ModelResult.SimplyProtFeatureName, ModelResult.SimplyCutFeatureName) <> 0 Then Return 1
+            Dim objDesign As Object = objPart.Models.Item(1)
+            ModelResult.HoleFeatureName = AddFeature(objPart, objDesign, "ExtrudedCutout", "Hole").SystemName
+            ModelResult.CutFeatureName1 = AddFeature(objPart, objDesign, "RevolvedCutout", "ToothSide1").SystemName
+            ModelResult.CutFeatureName2 = AddFeature(objPart, objDesign, "RevolvedCutout", "ToothSide2").SystemName
+            Return 0
+        Catch ex As Exception
+            Return 1
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Places the relations of a two-sprocket drive between the occurrences of cStrFileName(0) and (1)
+    ''' in the active assembly, tagged as RSE_EditAssemblyRelationships_2Sprockets finds them: the gear
+    ''' relation (SEERAsmRel_Gear, ratio teeth 2 / teeth 1 : 1) and the axial relation
+    ''' (SEERAsmRel_Axial, offset the centre distance). Returns 0, or 1 on failure.
+    ''' </summary>
+    Public Function RSE_PlaceAssemblyRelationships_2Sprockets(ByVal cStrFileName() As String, ByVal cTeeth_P1 As Double, ByVal cTeeth_P2 As Double,
+                                                              ByVal cCenterDistance12 As Double) As Object
+        Try
+            objAssembly = ActiveDocument()
+            PlaceDrivePair(objAssembly, cStrFileName(0), cStrFileName(1), "SEERAsmRel_Gear", cTeeth_P2 / cTeeth_P1, 1, "SEERAsmRel_Axial", cCenterDistance12)
+            objAssembly.UpdateAll()
+            Return 0
+        Catch ex As Exception
+            Return 1
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Places the relations of a three-sprocket drive, tagged as RSE_EditAssemblyRelationships_3Sprockets
+    ''' finds them: gear relations 1-2 and 1-3 (SEERAsmRel_Gear12/13, ratio 1 : teeth n / teeth 1) and
+    ''' axial relations 1-2, 1-3 and 2-3 (SEERAsmRel_Axial12/13/23, offsets the centre distances).
+    ''' Returns 0, or 1 on failure.
+    ''' </summary>
+    Public Function RSE_PlaceAssemblyRelationships_3Sprockets(ByVal cStrFileName() As String, ByVal cTeeth_P1 As Double, ByVal cTeeth_P2 As Double,
+                                                              ByVal cTeeth_P3 As Double, ByVal cCenterDistance12 As Double, ByVal cCenterDistance13 As Double,
+                                                              ByVal cCenterDistance23 As Double) As Object
+        Try
+            objAssembly = ActiveDocument()
+            PlaceDrivePair(objAssembly, cStrFileName(0), cStrFileName(1), "SEERAsmRel_Gear12", 1, cTeeth_P2 / cTeeth_P1, "SEERAsmRel_Axial12", cCenterDistance12)
+            PlaceDrivePair(objAssembly, cStrFileName(0), cStrFileName(2), "SEERAsmRel_Gear13", 1, cTeeth_P3 / cTeeth_P1, "SEERAsmRel_Axial13", cCenterDistance13)
+            PlaceDrivePair(objAssembly, cStrFileName(1), cStrFileName(2), "", 1, 1, "SEERAsmRel_Axial23", cCenterDistance23)
+            objAssembly.UpdateAll()
+            Return 0
+        Catch ex As Exception
+            Return 1
+        End Try
     End Function
 End Class

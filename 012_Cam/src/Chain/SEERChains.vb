@@ -533,6 +533,15 @@ Friend Class SEERChains
             mSprocets(cindex) = Value
         End Set
     End Property
+    ''' <summary>The callers' name of the default property Sprocets.</summary>
+    Public Property Item(ByVal cindex As Short) As SEERSprocket
+        Get
+            Return Sprocets(cindex)
+        End Get
+        Set(ByVal Value As SEERSprocket)
+            Sprocets(cindex) = Value
+        End Set
+    End Property
     ''' <summary>
     ''' The Guide setter accepts Nothing as well, and reads then return Nothing.
     ''' </summary>

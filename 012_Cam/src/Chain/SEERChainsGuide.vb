@@ -14,6 +14,7 @@ Friend Class SEERChainsGuide
     Public Enum ChainsDesignMethod
         BasedOnSprocketTeeth
         BasedOnTransmissionRatio
+        BasedOnSprocketPCD = BasedOnSprocketTeeth
     End Enum
     Public Enum ChainsLoadCalculation
         CalculateTorque
@@ -23,6 +24,7 @@ Friend Class SEERChainsGuide
     Public Enum ChainsNumOfChainLinks
         OddOREven
         OnlyEven
+        OddEven = OddOREven
     End Enum
     ''' <summary>
     ''' Yes is the zero value, so reordering these members changes the default.

@@ -491,7 +491,7 @@ Namespace Chain
             Try
                 lReportHeader.StrengthValidation = txtStrengthCheck.Text
                 lReportHeader.DateCreated = Now()
-                lReportHeader.GeneratedBy = Environment.UserName
+                lReportHeader.GeneratedBy = System.Environment.UserName
                 lReportHeader.ComponentName = ComponentName
                 lReportHeader.Standard = StdChoosen
 

@@ -125,31 +125,31 @@ Partial Friend Class frmChains
             row1 = SEListControl8.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SEListControl8_row1, 0, 0, 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 0)
             ' Passing LengthPrecision keeps every row at the same number of decimals. Changing it
             ' changes all nine rows together.
-            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Constants.UnitTypeConstants.igUnitDistance, Chains.ChainPitchResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 1)
+            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igUnitDistance, Chains.ChainPitchResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 1)
 
             row1 = SEListControl8.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SEListControl8_row2, 0, 0, 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 0)
-            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Constants.UnitTypeConstants.igUnitDistance, Chains.MinRollerDiameterResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 2)
+            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igUnitDistance, Chains.MinRollerDiameterResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 2)
 
             row1 = SEListControl8.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SEListControl8_row3, 0, 0, 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 0)
-            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Constants.UnitTypeConstants.igUnitDistance, Chains.MinWidthOverInnerPlateResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 3)
+            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igUnitDistance, Chains.MinWidthOverInnerPlateResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 3)
 
             row1 = SEListControl8.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SEListControl8_row4, 0, 0, 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 0)
-            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Constants.UnitTypeConstants.igUnitDistance, Chains.MaxBearingPinBodyDiaResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 4)
+            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igUnitDistance, Chains.MaxBearingPinBodyDiaResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 4)
 
             row1 = SEListControl8.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SEListControl8_row5, 0, 0, 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 0)
-            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Constants.UnitTypeConstants.igUnitDistance, Chains.MinBushBoreResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 5)
+            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igUnitDistance, Chains.MinBushBoreResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 5)
 
             row1 = SEListControl8.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SEListControl8_row6, 0, 0, 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 0)
-            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Constants.UnitTypeConstants.igUnitDistance, Chains.MinChainPitchDepthResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 6)
+            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igUnitDistance, Chains.MinChainPitchDepthResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 6)
 
             row1 = SEListControl8.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SEListControl8_row7, 0, 0, 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 0)
-            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Constants.UnitTypeConstants.igUnitDistance, Chains.MaxInnerPlateDepthResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 7)
+            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igUnitDistance, Chains.MaxInnerPlateDepthResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 7)
 
             row1 = SEListControl8.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SEListControl8_row8, 0, 0, 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 0)
-            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Constants.UnitTypeConstants.igUnitDistance, Chains.MaxWidthOverInnerLinkResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 8)
+            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igUnitDistance, Chains.MaxWidthOverInnerLinkResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 8)
 
             row1 = SEListControl8.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SEListControl8_row9, 0, 0, 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 0)
-            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Constants.UnitTypeConstants.igUnitDistance, Chains.MinWidthBetweenOuterPlateResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 9)
+            SEListControl8.SetItem(row1, 1, 5, 0, 0, Convert.ToString(dctDocument.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igUnitDistance, Chains.MinWidthBetweenOuterPlateResult, Chains.UOM.LengthPrecision)), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 9)
 
         Catch ex As Exception
 
