@@ -257,11 +257,11 @@ ErrorHandler:
     End Function
 
     ''' <summary>
-    ''' Keeps the text after the last backslash, so "C:\Drive\p1.par" gives "p1.par". A path with no
-    ''' backslash is returned whole, and forward slashes are not split.
+    ''' Keeps the text after the last backslash or slash, so "C:\Drive\p1.par" and "/drive/p1.par"
+    ''' give "p1.par". A path with neither is returned whole.
     ''' </summary>
     Private Function ExtractFileNameFromPath(ByVal FNameWithFullPath As String) As String
-        Dim s() As String = FNameWithFullPath.Split("\")
+        Dim s() As String = FNameWithFullPath.Split("\"c, "/"c)
         ExtractFileNameFromPath = s(UBound(s))
     End Function
 
@@ -275,4 +275,64 @@ ErrorHandler:
     End Function
 
 
+
+    ''' <summary>
+    ''' Builds the timing-belt pulley in the active part (made from the pulley template): writes the
+    ''' dimension table (OD, HD, PW, PD in mm) and the groove sizes (GD depth and GB bottom width in
+    ''' mm, GA angle in degrees) into the part's variables, then adds the tooth groove with its
+    ''' pattern of NoOfTeeth and the simplified body, and gives their system names back. Returns 0, or
+    ''' 1 when there is no host, no active part or no design model.
+    ''' </summary>
+    Public Function RSE_SyncBeltsModel(ByVal dims() As dim_array, ByVal cNoOfTeeth As Double, ByVal cPitchDiameter As Double,
+                                       ByVal cOutsideDiameter As Double, ByVal cGrooveDepth As Double, ByVal cGrooveBottomWidth As Double,
+                                       ByVal cGrooveAngle As Double, ByVal cPulleyWidth As Double, ByRef ModelResult As SystemNames) As Short
+        Try
+            Dim objPart As Object = ActiveDocument()
+            If objPart Is Nothing OrElse objPart.Models.Count < 1 Then Return 1
+            EditVariables(objPart, dims)
+            EditVariable(objPart, "GD", cGrooveDepth * 1000.0)
+            EditVariable(objPart, "GB", cGrooveBottomWidth * 1000.0)
+            EditVariable(objPart, "GA", cGrooveAngle)
+            Return AddToothAndPattern(objPart, "ExtrudedCutout", cNoOfTeeth, ModelResult.ToothFeatureName, ModelResult.ToothPatternName,
+                                      ModelResult.SimplyProtFeatureName, ModelResult.SimplyCutFeatureName)
+        Catch ex As Exception
+            Return 1
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Places the relations of a two-pulley drive between the occurrences of cStrFileName(0) and (1),
+    ''' tagged as RSE_EditAssemblyRelationships_2Pulleys finds them (SEERAsmRel_Gear with the teeth
+    ''' ratio, SEERAsmRel_Axial with the centre distance). Returns 0, or 1 on failure.
+    ''' </summary>
+    Public Function RSE_PlaceAssemblyRelationships_2Pulleys(ByVal cStrFileName() As String, ByVal cTeeth_P1 As Double, ByVal cTeeth_P2 As Double,
+                                                            ByVal cCenterDistance12 As Double) As Object
+        Try
+            objAssembly = ActiveDocument()
+            PlaceDrivePair(objAssembly, cStrFileName(0), cStrFileName(1), "SEERAsmRel_Gear", cTeeth_P2 / cTeeth_P1, 1, "SEERAsmRel_Axial", cCenterDistance12)
+            objAssembly.UpdateAll()
+            Return 0
+        Catch ex As Exception
+            Return 1
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Places the relations of a three-pulley drive, tagged as RSE_EditAssemblyRelationships_3Pulleys
+    ''' finds them (gear 1-2 and 1-3, axial 1-2, 1-3 and 2-3). Returns 0, or 1 on failure.
+    ''' </summary>
+    Public Function RSE_PlaceAssemblyRelationships_3Pulleys(ByVal cStrFileName() As String, ByVal cTeeth_P1 As Double, ByVal cTeeth_P2 As Double,
+                                                            ByVal cTeeth_P3 As Double, ByVal cCenterDistance12 As Double, ByVal cCenterDistance13 As Double,
+                                                            ByVal cCenterDistance23 As Double) As Object
+        Try
+            objAssembly = ActiveDocument()
+            PlaceDrivePair(objAssembly, cStrFileName(0), cStrFileName(1), "SEERAsmRel_Gear12", 1, cTeeth_P2 / cTeeth_P1, "SEERAsmRel_Axial12", cCenterDistance12)
+            PlaceDrivePair(objAssembly, cStrFileName(0), cStrFileName(2), "SEERAsmRel_Gear13", 1, cTeeth_P3 / cTeeth_P1, "SEERAsmRel_Axial13", cCenterDistance13)
+            PlaceDrivePair(objAssembly, cStrFileName(1), cStrFileName(2), "", 1, 1, "SEERAsmRel_Axial23", cCenterDistance23)
+            objAssembly.UpdateAll()
+            Return 0
+        Catch ex As Exception
+            Return 1
+        End Try
+    End Function
 End Class

@@ -20,6 +20,7 @@ namespace SolidEdgeConstants
         igUnitAngularVelocity = SolidEdge.Framework.Interop.UnitTypeConstants.igUnitAngularVelocity,
         igUnitLinearVelocity = SolidEdge.Framework.Interop.UnitTypeConstants.igUnitLinearVelocity,
         igUnitScalar = SolidEdge.Framework.Interop.UnitTypeConstants.igUnitScalar,
+        igUnitLength = igUnitDistance,
     }
 }
 

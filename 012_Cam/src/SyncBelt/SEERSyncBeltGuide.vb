@@ -24,6 +24,7 @@ Friend Class SEERSyncBeltGuide
         No = 0
         Yes = 1
         Locked = 2
+        NotSelected = No
     End Enum
     Private mAssemblyRelation As SyncBeltAssemblyRelation
     Public Property AssemblyRelation() As SyncBeltAssemblyRelation
@@ -39,6 +40,7 @@ Friend Class SEERSyncBeltGuide
     Public Enum SyncBeltDesignCriteria
         BasedOnCenterDistance = 0
         BasedOnBeltPitchLength = 1
+        NotSelected = BasedOnCenterDistance
     End Enum
     Private mDesignCriteria As SyncBeltDesignCriteria
     Public Property DesignCriteria() As SyncBeltDesignCriteria
@@ -53,6 +55,7 @@ Friend Class SEERSyncBeltGuide
     Public Enum SyncBeltDesignMethod
         BasedOnPulleyTeeth = 0
         BasedOnTransmissionRatio = 1
+        NotSelected = BasedOnPulleyTeeth
     End Enum
     Private mDesignMethod As SyncBeltDesignMethod
     Public Property DesignMethod() As SyncBeltDesignMethod
@@ -68,6 +71,7 @@ Friend Class SEERSyncBeltGuide
         CalculatePower = 0
         CalculateTorque = 1
         CalculateSpeed = 2
+        NotSelected = CalculatePower
     End Enum
     Private mLoadCalculation As SyncBeltLoadCalculation
     Public Property LoadCalculation() As SyncBeltLoadCalculation

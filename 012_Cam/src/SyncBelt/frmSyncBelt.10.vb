@@ -385,7 +385,7 @@ Partial Friend Class frmSyncBelt
             lReportHeader.StrengthValidation = txtStrengthCheck.Text
             ' The date text follows the current culture's format.
             lReportHeader.DateCreated = CStr(Now)
-            lReportHeader.GeneratedBy = Environment.UserName
+            lReportHeader.GeneratedBy = System.Environment.UserName
             lReportHeader.ComponentName = ComponentName
             lReportHeader.Standard = StdChoosen
 
