@@ -223,15 +223,14 @@ L0:
 
     End Function
     ''' <summary>
-    ''' Returns the text after the last backslash, for example "C:\Parts\Pulley1.par" gives
-    ''' "Pulley1.par". A path with no backslash is returned whole, and forward slashes are not
-    ''' split.
+    ''' Returns the text after the last backslash or slash, for example "C:\Parts\Pulley1.par" gives
+    ''' "Pulley1.par". A path with neither is returned whole.
     ''' </summary>
     Private Function ExtractFileNameFromPath(ByVal FNameWithFullPath As String) As String
         Dim StrArray() As String = Nothing
         Dim FName As String
 
-        StrArray = FNameWithFullPath.Split("\"c)
+        StrArray = FNameWithFullPath.Split("\"c, "/"c)
         FName = StrArray(UBound(StrArray))
         ExtractFileNameFromPath = FName
     End Function
@@ -247,5 +246,72 @@ L0:
         SubFileName = StrArray(0)
         ExtractFileNameFromOccuranceName = SubFileName
 
+    End Function
+
+    ''' <summary>
+    ''' Builds the V-belt pulley in the active part (made from the pulley template): writes the
+    ''' dimension table (OD, HD, PW, PD in mm) and the groove sizes into the part's variables (mm and
+    ''' degrees: SH edge of the pulley, BW nominal belt width, GD least groove depth, GA groove angle,
+    ''' GP groove pitch, NoOfGrooves), then adds the groove and its pattern of one groove per belt
+    ''' (suppressed for one belt) and gives their system names back. Returns 0, or 1 when there is
+    ''' no host, no active part or no design model.
+    ''' </summary>
+    Public Function RSE_VBeltsPulleyModel(ByVal dims() As dim_array, ByVal cOutsideDiameter As Double, ByVal cEdgeOfPulley As Double,
+                                          ByVal cBeltWidth As Double, ByVal cMinGrooveDepth As Double, ByVal cNumberOfBelts As Double,
+                                          ByVal cGrooveAngle As Double, ByVal cGroovePitch As Double, ByVal cPulleyWidth As Double,
+                                          ByVal cPitchDiameter As Double, ByRef ModelResult As SystemNames) As Short
+        Try
+            Dim objPart As Object = ActiveDocument()
+            If objPart Is Nothing OrElse objPart.Models.Count < 1 Then Return 1
+            EditVariables(objPart, dims)
+            EditVariable(objPart, "SH", cEdgeOfPulley)
+            EditVariable(objPart, "BW", cBeltWidth)
+            EditVariable(objPart, "GD", cMinGrooveDepth)
+            EditVariable(objPart, "GA", cGrooveAngle)
+            EditVariable(objPart, "GP", cGroovePitch)
+            EditVariable(objPart, "NoOfGrooves", Math.Round(cNumberOfBelts))
+            Dim objDesign As Object = objPart.Models.Item(1)
+            ModelResult.GrooveFeatureName = AddFeature(objPart, objDesign, "RevolvedCutout", "Groove").SystemName
+            Dim objPattern As Object = AddFeature(objPart, objDesign, "Pattern", "GroovePattern")
+            objPattern.Suppress = (cNumberOfBelts < 2)
+            ModelResult.GroovePatternName = objPattern.SystemName
+            Return 0
+        Catch ex As Exception
+            Return 1
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Places the relations of a two-pulley drive between the occurrences of cStrFileName(0) and (1),
+    ''' tagged as RSE_EditAssemblyRelationships_2Pulleys finds them (SEERAsmRel_Gear with the pitch
+    ''' diameter ratio, SEERAsmRel_Axial with the centre distance). Returns False, or True on failure,
+    ''' as the edit routine does.
+    ''' </summary>
+    Public Function RSE_PlaceAssemblyRelationships_2Pulleys(ByVal cStrFileName() As String, ByVal cPitchDia_P1 As Double, ByVal cPitchDia_P2 As Double, ByVal cCenterDistance12 As Double) As Boolean
+        Try
+            objAssembly = ActiveDocument()
+            PlaceDrivePair(objAssembly, cStrFileName(0), cStrFileName(1), "SEERAsmRel_Gear", cPitchDia_P2 / cPitchDia_P1, 1, "SEERAsmRel_Axial", cCenterDistance12)
+            objAssembly.UpdateAll()
+            Return False
+        Catch ex As Exception
+            Return True
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Places the relations of a three-pulley drive, tagged as RSE_EditAssemblyRelationships_3Pulleys
+    ''' finds them (gear 1-2 and 1-3, axial 1-2, 1-3 and 2-3). Returns False, or True on failure.
+    ''' </summary>
+    Public Function RSE_PlaceAssemblyRelationships_3Pulleys(ByVal cStrFileName() As String, ByVal cPitchDia_P1 As Double, ByVal cPitchDia_P2 As Double, ByVal cPitchDia_P3 As Double, ByVal cCenterDistance12 As Double, ByVal cCenterDistance13 As Double, ByVal cCenterDistance23 As Double) As Boolean
+        Try
+            objAssembly = ActiveDocument()
+            PlaceDrivePair(objAssembly, cStrFileName(0), cStrFileName(1), "SEERAsmRel_Gear12", 1, cPitchDia_P2 / cPitchDia_P1, "SEERAsmRel_Axial12", cCenterDistance12)
+            PlaceDrivePair(objAssembly, cStrFileName(0), cStrFileName(2), "SEERAsmRel_Gear13", 1, cPitchDia_P3 / cPitchDia_P1, "SEERAsmRel_Axial13", cCenterDistance13)
+            PlaceDrivePair(objAssembly, cStrFileName(1), cStrFileName(2), "", 1, 1, "SEERAsmRel_Axial23", cCenterDistance23)
+            objAssembly.UpdateAll()
+            Return False
+        Catch ex As Exception
+            Return True
+        End Try
     End Function
 End Class 'clsVBeltsModel

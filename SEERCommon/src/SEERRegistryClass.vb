@@ -22,6 +22,7 @@ Public Class SEERRegistryClass
         SEERIOTEMPLATES
         ActiveTemplatePath
         GeneralStartTopPlusDataDir
+        DataTransferPath
     End Enum
 
     Public Const SettingsFileName As String = "SEER.settings"

@@ -160,6 +160,15 @@ Friend Class SEERVBelt
 			mPulley(cindex) = Value
 		End Set
 	End Property
+	''' <summary>The callers' name of the default property Pulley.</summary>
+	Public Property Item(ByVal cindex As Short) As SEERPulley
+	    Get
+	        Return Pulley(cindex)
+	    End Get
+	    Set(ByVal Value As SEERPulley)
+	        Pulley(cindex) = Value
+	    End Set
+	End Property
 
 	Public ReadOnly Property UOM() As SEERCommon.SEERUnitOfMeasureClass
 		Get

@@ -36,7 +36,7 @@ Partial Friend Class frmVBelt
         Dim ActiveDocFound As Boolean
         Dim FinalPath As String
 
-        Dim CalrotorProperties As New CALROTORCommon.SELDALIXProperties
+        Dim CalrotorProperties As New SEERCommon.SEERIOProperties
 
         SolidEdgeApplication = CType(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
 
@@ -61,9 +61,9 @@ Partial Friend Class frmVBelt
             ' A new part is created from the template file in the registry's data transfer folder.
             If EditFlag = False Then
                 'new part........
-                Dim objRegistry = New CALROTORCommon.CALROTORRegistryClass("DTSEERV19")
+                Dim objRegistry = New SEERCommon.SEERRegistryClass("DTSEERV19")
 
-                FilePath = objRegistry.ReadRegistryKey(CALROTORCommon.CALROTORRegistryClass.RegistryKeyString.DataTransferPath) & "\CALROTOR_VBeltsPulley.par"
+                FilePath = objRegistry.ReadRegistryKey(SEERCommon.SEERRegistryClass.RegistryKeyString.DataTransferPath) & "\CALROTOR_VBeltsPulley.par"
                 objRegistry = Nothing
 
                 SolidEdgePartDocument = CType(SolidEdgeApplication.Documents.Add("solidedge.partdocument", FilePath), SolidEdge.Part.Interop.PartDocument)
@@ -304,7 +304,7 @@ Partial Friend Class frmVBelt
     Private Sub CreateAssemblyRelations()
         On Error Resume Next
 
-        Dim vBeltModel As New CALROTORModel.clsVBeltsModel
+        Dim vBeltModel As New SEERModel.clsVBeltsModel
 
         Dim Pulley1Diameter As Double
         Dim Pulley2Diameter As Double
