@@ -69,7 +69,7 @@ Partial Friend Class frmChains
                     Call FillArrayChainSelectionInput(Chains.ChainType)
                     ' Attaches to the running Solid Edge instance and throws if none is running,
                     ' which lands in the Catch below.
-                    SEAppObject = VB.GetObject(, "SolidEdge.Application")
+                    SEAppObject = GetObject(, "SolidEdge.Application")
                     SeDocument = SEAppObject.ActiveDocument
 
                     ' The document checks run only while loadStatus is still 0, so a status
@@ -386,7 +386,7 @@ Partial Friend Class frmChains
         Me.Cursor = Windows.Forms.Cursors.WaitCursor
 
         btnCreate.Enabled = False
-        SEAppObject = VB.GetObject(, "SolidEdge.Application")
+        SEAppObject = GetObject(, "SolidEdge.Application")
         SeDocument = SEAppObject.ActiveDocument
 
 
@@ -451,7 +451,7 @@ Partial Friend Class frmChains
         ' stays open after Create, even on error.
         Call Me.Hide()
         Try
-            SEAppObject = VB.GetObject(, "SolidEdge.Application")
+            SEAppObject = GetObject(, "SolidEdge.Application")
 
             CreatePart()
 
