@@ -96,9 +96,10 @@ Namespace AxSELISTCTRLXLib
         End Sub
 
         '***************************************************************************
-        ' Adds a column at Index with its header text and width (pixels).
+        ' Adds a column at Index with its header text and width (pixels); returns
+        ' the column's handle (its index), which SetItem and GetItem take.
         '***************************************************************************
-        Public Function InsertColumn(ByVal Index As Object, ByVal HeaderText As Object, ByVal Format As Object, ByVal Width As Object, ByVal Param5 As Object, Optional ByVal Param6 As Object = Nothing, Optional ByVal Param7 As Object = Nothing, Optional ByVal HeaderFormat As Object = Nothing, Optional ByVal ColumnDefault As Object = Nothing) As Boolean
+        Public Function InsertColumn(ByVal Index As Object, ByVal HeaderText As Object, ByVal Format As Object, ByVal Width As Object, ByVal Param5 As Object, Optional ByVal Param6 As Object = Nothing, Optional ByVal Param7 As Object = Nothing, Optional ByVal HeaderFormat As Object = Nothing, Optional ByVal ColumnDefault As Object = Nothing) As Integer
             Dim lColumn As New DataGridViewTextBoxColumn()
             lColumn.HeaderText = CStr(If(HeaderText, ""))
             lColumn.SortMode = DataGridViewColumnSortMode.NotSortable
@@ -107,7 +108,7 @@ Namespace AxSELISTCTRLXLib
             Dim lIndex As Integer = Math.Max(0, Math.Min(CInt(Val(If(Index, 0))), mGrid.Columns.Count))
             mGrid.Columns.Insert(lIndex, lColumn)
             lColumn.ReadOnly = (lIndex = 0)
-            Return True
+            Return lIndex
         End Function
 
         '***************************************************************************

@@ -44,6 +44,8 @@ Namespace Column
             I_Beam = 6
             L_Beam = 7
             C_Channel = 8
+            Pipe = 9
+            BoxTube = 10
         End Enum
 
         Private mSectionType As eSectionTpe

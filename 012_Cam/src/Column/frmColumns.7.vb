@@ -349,7 +349,7 @@ Partial Friend Class frmColumns
             With lReportHeader
                 .StrengthValidation = txtStrengthValidation.Text
                 .DateCreated = Now
-                .GeneratedBy = Environment.UserName
+                .GeneratedBy = System.Environment.UserName
                 .ComponentName = modMapStrings.ComponentName
                 .Standard = modStartUpStub.StdChoosen
                 If EditFlag = True Then

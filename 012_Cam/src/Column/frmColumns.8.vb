@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports OM = Operations.Model
+Imports OM = Column
 
 Namespace Column
 Partial Friend Class frmColumns

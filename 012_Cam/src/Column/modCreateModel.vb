@@ -64,11 +64,11 @@ Module modCreateModel
         Dim iStrTemplates As String
         Dim obj As New SEERCommon.SEERRegistryClass(SEER_Password)
         ' The template folder comes from the registry. The file name is joined to it with a single
-        ' backslash.
+        ' separator of the system.
         iStrTemplates = obj.ReadRegistryKey(SEERCommon.SEERRegistryClass.RegistryKeyString.Template_Directory)
         obj = Nothing
         Dim iStrSETemplateFileName As String
-        iStrSETemplateFileName = iStrTemplates + "\" + iStrPartFileName
+        iStrSETemplateFileName = System.IO.Path.Combine(iStrTemplates, iStrPartFileName)
         ' A new part is made from the template. In edit mode the part file behind the first
         ' selected occurrence is opened instead, so at least one item must be selected (SelectSet
         ' is 1-based).
