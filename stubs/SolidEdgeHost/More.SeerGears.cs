@@ -1,5 +1,6 @@
 // Stand-in (CAD host): the members the SEER gear calculators call beside the others:
 // Model.RollToFeature with its second argument (declared in stubs/SolidEdgeInterop/More.SeerGears.cs).
+
 namespace SolidEdgeHost
 {
     public partial class Model
@@ -10,4 +11,5 @@ namespace SolidEdgeHost
             RollToFeature(pFeature);
         }
     }
+
 }

@@ -1,6 +1,7 @@
 // Stand-in: declarations of the CAD host's automation types that the SEER gear calculators (012
 // SpurGear, BevelGear, WormGear, RackGear) call beside the others: the unit kinds under the older
-// namespace name SolidEdgeConstants, the object kinds under SolidEdge.Constant.Interop, and
+// namespace name SolidEdgeConstants, the object kinds and AssemblyRelationConstants under
+// SolidEdge.Constant.Interop, and
 // Model.RollToFeature with its second argument. Compiled into 031's interop assembly.
 #pragma warning disable CS1591
 namespace SolidEdgeConstants
@@ -22,22 +23,20 @@ namespace SolidEdgeConstants
     }
 }
 
-namespace SolidEdge.Constant.Interop
-{
-    /// <summary>The object kinds of SolidEdge.Framework.Interop.ObjectType, same values.</summary>
-    public enum ObjectType
-    {
-        igPart = SolidEdge.Framework.Interop.ObjectType.igPart,
-        igSubAssembly = SolidEdge.Framework.Interop.ObjectType.igSubAssembly,
-        igOccurrence = SolidEdge.Framework.Interop.ObjectType.igOccurrence,
-    }
-}
-
 namespace SolidEdge.Part.Interop
 {
     public partial interface Model
     {
         /// <summary>Rolls the model to a feature; the second argument tells whether to stop after it.</summary>
         void RollToFeature(object pFeature, object AfterFeature);
+    }
+}
+
+namespace SolidEdge.Constant.Interop
+{
+    /// <summary>The host's true/false constant of assembly relation settings.</summary>
+    public enum AssemblyRelationConstants
+    {
+        seFalse = 0,
     }
 }
