@@ -93,6 +93,7 @@ namespace SolidEdgeHost
 
         public void Save()
         {
+            if (string.IsNullOrEmpty(fullName) && application != null && application.DisplayAlerts) SetFile(application.SaveAsPrompt(this));
             if (string.IsNullOrEmpty(fullName)) throw new InvalidOperationException("The document " + name + " has no file yet; use SaveAs.");
             if (ReadOnly) throw new UnauthorizedAccessException("The document " + name + " is open read-only.");
             application?.ConnectionPoints.Raise<SEF.ISEApplicationEvents>(s => s.BeforeDocumentSave(this));
