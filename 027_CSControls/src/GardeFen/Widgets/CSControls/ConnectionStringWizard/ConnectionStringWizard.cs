@@ -306,42 +306,42 @@ namespace GardeFen.Widgets.CSControls.ConnectionStringWizard {
 					switch(DBUtility.GetConnectionStringType(value)) {
 						// Here the whole value is a file path, so it goes straight into Data
 						// Source and the other fields keep their previous contents.
-						case DBUtility.CONN_STRING_TYPE.AccessFileName:
+						case DBUtility.CONN_STRING_TYPE.ACCESS_FILE:
 							rbAccess.Checked = true;
 							tbDataSource.Text = value;
 							break;
-						case DBUtility.CONN_STRING_TYPE.ACCESS:
+						case DBUtility.CONN_STRING_TYPE.ACCESS_JET:
 							rbAccess.Checked = true;
-							tbDataSource.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.DataSource );
-							tbInitialCatalog.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.InitialCatalog );
-							tbUserId.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.UserId );
-							tbPassword.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.Password );
+							tbDataSource.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.DATA_SOURCE );
+							tbInitialCatalog.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.INITIAL_CATALOG );
+							tbUserId.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.USER_ID );
+							tbPassword.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.PASSWORD );
 							chkReadOnly.Checked = DBUtility.IsReadOnlyConnectionString( value );
 							break;
-						case DBUtility.CONN_STRING_TYPE.MySQL:
+						case DBUtility.CONN_STRING_TYPE.MYSQL:
 							rbMySQL.Checked = true;
-							tbDataSource.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.DataSource );
-							tbInitialCatalog.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.InitialCatalog );
-							tbUserId.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.UserId );
-							tbPassword.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.Password );
+							tbDataSource.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.DATA_SOURCE );
+							tbInitialCatalog.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.INITIAL_CATALOG );
+							tbUserId.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.USER_ID );
+							tbPassword.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.PASSWORD );
 							chkReadOnly.Checked = DBUtility.IsReadOnlyConnectionString( value );
 							break;
 						// Both Oracle forms load into the single Oracle choice.
-						case DBUtility.CONN_STRING_TYPE.OracleOledb:
-						case DBUtility.CONN_STRING_TYPE.Oracle:
+						case DBUtility.CONN_STRING_TYPE.ORACLE_MICROSOFT:
+						case DBUtility.CONN_STRING_TYPE.ORACLE_CLIENT:
 							rbOracle.Checked = true;
-							tbDataSource.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.DataSource );
-							tbInitialCatalog.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.InitialCatalog );
-							tbUserId.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.UserId );
-							tbPassword.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.Password );
+							tbDataSource.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.DATA_SOURCE );
+							tbInitialCatalog.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.INITIAL_CATALOG );
+							tbUserId.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.USER_ID );
+							tbPassword.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.PASSWORD );
 							chkReadOnly.Checked = DBUtility.IsReadOnlyConnectionString( value );
 							break;
-						case DBUtility.CONN_STRING_TYPE.SQLServer:
+						case DBUtility.CONN_STRING_TYPE.SQLSERVER:
 							rbSQLServer.Checked = true;
-							tbDataSource.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.DataSource );
-							tbInitialCatalog.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.InitialCatalog );
-							tbUserId.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.UserId );
-							tbPassword.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.Password );
+							tbDataSource.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.DATA_SOURCE );
+							tbInitialCatalog.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.INITIAL_CATALOG );
+							tbUserId.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.USER_ID );
+							tbPassword.Text = DBUtility.GetConnectionStringParam( value, DBUtility.CONN_STRING_PARAM.PASSWORD );
 							chkReadOnly.Checked = DBUtility.IsReadOnlyConnectionString( value );
 							break;
 					}

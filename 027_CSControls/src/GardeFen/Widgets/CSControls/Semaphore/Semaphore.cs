@@ -163,9 +163,9 @@ namespace GardeFen.Widgets.CSControls.Semaphore
         {
             try
             {
-                colorRedStd = ColorUtil.ChangeLColor(Color.Red, 0.2f);
-                colorYellowStd = ColorUtil.ChangeLColor(Color.Yellow, 0.2f);
-                colorGreenStd = ColorUtil.ChangeLColor(Color.Green, 0.5f);
+                colorRedStd = ColorUtility.ChangeLColor(Color.Red, 0.2f);
+                colorYellowStd = ColorUtility.ChangeLColor(Color.Yellow, 0.2f);
+                colorGreenStd = ColorUtility.ChangeLColor(Color.Green, 0.5f);
 
                 // All three lights share the same gray when off.
                 colorRedLite = Color.LightGray;
@@ -174,9 +174,9 @@ namespace GardeFen.Widgets.CSControls.Semaphore
 
                 // The gradient colors are derived from the standard ones, so those must be set
                 // first.
-                colorRedGradient = ColorUtil.ChangeLColor(this.colorRedStd, -0.5f);
-                colorYellowGradient = ColorUtil.ChangeLColor(this.colorYellowStd, -0.5f);
-                colorGreenGradient = ColorUtil.ChangeLColor(this.colorGreenStd, -0.5f);
+                colorRedGradient = ColorUtility.ChangeLColor(this.colorRedStd, -0.5f);
+                colorYellowGradient = ColorUtility.ChangeLColor(this.colorYellowStd, -0.5f);
+                colorGreenGradient = ColorUtility.ChangeLColor(this.colorGreenStd, -0.5f);
             }
             catch(Exception exp)
             {
