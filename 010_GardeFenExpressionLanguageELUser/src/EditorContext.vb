@@ -18,14 +18,14 @@ Public Class EditorContext
 	Private m_Description As String
 
 	Public Delegate Sub SearchMenuClickDelegate(ByVal sText As String)
-	Public Event SearchMenuClick As SearchMenuClickDelegate
+	Public SearchMenuClick As SearchMenuClickDelegate
 
 	Public Delegate Sub DefinitionMenuClickDelegate(ByVal sText As String)
-	Public Event DefinitionMenuClick As DefinitionMenuClickDelegate
+	Public DefinitionMenuClick As DefinitionMenuClickDelegate
 
 
 	Public Delegate Sub EvalMenuClickDelegate(ByVal sScript As String, ByRef IsRunEnvActive As Boolean)
-	Public Event EvalMenuClick As EvalMenuClickDelegate
+	Public EvalMenuClick As EvalMenuClickDelegate
 
 
 	' Couleurs d'affichage

@@ -633,7 +633,7 @@ Public Class ucRTB
             tokenSimple = tokenStream.NextToken()
 
             kind = 120
-            While Not tokenSimple Is Nothing AndAlso tokenSimple.Type <> ELTokens.EOF
+            While Not tokenSimple Is Nothing AndAlso tokenSimple.Type <> Token.EOF_TYPE
                 kind = 130
                 absPos = GetAbsolutePositionFromLineCol(tokenSimple.getLine, tokenSimple.getColumn)
                 If absPos < 0 Then Exit While
@@ -783,7 +783,7 @@ Public Class ucRTB
 
     Private Function HaveToAttachList(ByRef oList As GListBox, ByVal tokenAtCurrentPosition As Token, ByVal sIntellisenseContext As String) As Boolean
         Dim iKind As Integer
-        Dim okList As Collections.Specialized.ListDictionary = Nothing
+        Dim okList As System.Collections.Specialized.ListDictionary = Nothing
         Dim vi As ValueInfo
         Dim elxpr As ELLogic.EL
         Dim fmt As Configurator.RDFoundationModel.FMType
