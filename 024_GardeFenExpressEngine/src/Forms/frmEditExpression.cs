@@ -1,13 +1,13 @@
 using GardeFen.Configurator.RDAppContext.GlobalsRD.Enumerate;
 using GardeFen.Configurator.RDBusinessLogic;
 using GardeFen.Configurator.RDFoundationModel;
-using GardeFen.ExpressionLanguage.ELFunctions;
+using GardeFen.ExpressionLanguage.ELRDBasicFunctions;
 using GardeFen.ExpressionLanguage.ELLogic;
 using GardeFen.ExpressionLanguage.ELUserInterface;
 using System;
 using System.Drawing;
 using System.Windows.Forms;
-using BF = GardeFen.ExpressionLanguage.ELFunctions.BasicFunctions.BasicFunctions;
+using BF = GardeFen.ExpressionLanguage.ELRDBasicFunctions.RDBasicFunctions;
 
 namespace GardeFen.ExpressEngine.Forms
 {
