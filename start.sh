@@ -15,6 +15,7 @@ case "$name" in
   dotnetexcel) mono "$out/DotNetExcelExample.exe" "$@" ;;
   stdpartsloader) mono "$out/StandardPartsDBLoader.exe" "$@" ;;
   expr) mono "$out/ExprDemo.exe" "$@" ;;
+  expr-editor) gui "$out/ExprEditorExample.exe" "$@" ;;
   partcompare-group) mono "$out/PartCompareExample.exe" "$@" ;;
   viewer3d) gui "$out/ViewerControl3dExample.exe" "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;

@@ -943,19 +943,30 @@ Public Class ucRTB
                         Dim plist As API_Win.RECTAPI
                         Dim ptlist As API_Win.POINTAPI
 
-                        VisualBasic.Utility.API_Win.GetWindowRect(Me.oList.Handle, plist)
+                        Try
+                            VisualBasic.Utility.API_Win.GetWindowRect(Me.oList.Handle, plist)
 
-                        ptlist.x = plist.left
-                        ptlist.y = plist.top
+                            ptlist.x = plist.left
+                            ptlist.y = plist.top
 
-                        VisualBasic.Utility.API_Win.ClientToScreen(Me.Handle, ptlist)
-                        ' With the desktop window as parent, the list is no longer clipped by
-                        ' the editor or its form.
-                        OldP = VisualBasic.Utility.API_Win.SetParent(Me.oList.Handle, VisualBasic.Utility.API_Win.GetDesktopWindow())
+                            VisualBasic.Utility.API_Win.ClientToScreen(Me.Handle, ptlist)
+                            ' With the desktop window as parent, the list is no longer clipped by
+                            ' the editor or its form.
+                            OldP = VisualBasic.Utility.API_Win.SetParent(Me.oList.Handle, VisualBasic.Utility.API_Win.GetDesktopWindow())
 
-                        'sposta la finestra senza modificare le sue dimensioni
-                        VisualBasic.Utility.API_Win.MoveWindow(Me.oList.Handle, ptlist.x, ptlist.y - 40, Me.oList.Width, Me.oList.Height, 0)
-
+                            'sposta la finestra senza modificare le sue dimensioni
+                            VisualBasic.Utility.API_Win.MoveWindow(Me.oList.Handle, ptlist.x, ptlist.y - 40, Me.oList.Width, Me.oList.Height, 0)
+                        Catch exApi As Exception When TypeOf exApi Is DllNotFoundException OrElse TypeOf exApi Is EntryPointNotFoundException
+                            ' Without user32 (Mono) the list is shown on the editor's form, at the
+                            ' same place below the trigger character.
+                            Dim host As Control = Me.FindForm()
+                            If host Is Nothing Then host = Me.Parent
+                            If host IsNot Nothing Then
+                                If Me.oList.Parent IsNot host Then host.Controls.Add(Me.oList)
+                                Me.oList.Location = host.PointToClient(Me.PointToScreen(pt))
+                                Me.oList.BringToFront()
+                            End If
+                        End Try
                     End If
 
                     Me.oList.Visible = True
