@@ -99,6 +99,8 @@ Public Class ucExpressionEditor
     ''' </summary>
     Public Function CheckExpression() As Boolean
         Dim sText As String = rtbExpression.Text
+        Dim iStart As Integer = rtbExpression.SelectionStart
+        Dim iLength As Integer = rtbExpression.SelectionLength
         m_ErrorManager.ClearError()
         rtbExpression.ClearHighlightError()
         If sText.Trim() = "" Then
@@ -109,15 +111,18 @@ Public Class ucExpressionEditor
         Dim ast As Object = Nothing
         Dim oType As FMType = Nothing
         Try
+            ' An error reaches the editor box through the error manager's notification, which
+            ' underlines it there.
             oType = New EL().SemanticCheck(sText, m_EditorContext.Env, False, False, m_ErrorManager, ast)
         Catch ex As Exception
             lblStatus.ForeColor = Color.Red
             lblStatus.Text = ex.Message
             Return False
+        Finally
+            rtbExpression.Select(iStart, iLength)
         End Try
         Dim oErr As ELError = m_ErrorManager.ELError
         If oErr IsNot Nothing Then
-            rtbExpression.HighlightError(oErr)
             lblStatus.ForeColor = Color.Red
             lblStatus.Text = String.Format("{0} (line {1}, col {2})", oErr.Message, oErr.Line, oErr.Col)
             Return False

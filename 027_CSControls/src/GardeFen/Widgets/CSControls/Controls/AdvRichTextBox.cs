@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Drawing;
 using System.Windows.Forms;
 
@@ -6,7 +7,8 @@ namespace GardeFen.Widgets.CSControls.Controls
 {
     /// <summary>
     /// A RichTextBox with a readable and settable scroll position and an underline style and
-    /// colour for the selection (the expression editor underlines errors with them).
+    /// colour for the selection (the expression editor underlines errors with them). A wavy
+    /// underline is drawn over the text by the control itself, in its colour.
     /// </summary>
     public class AdvRichTextBox : RichTextBox
     {
@@ -64,33 +66,103 @@ namespace GardeFen.Widgets.CSControls.Controls
         }
 
         /// <summary>
-        /// The underline of the selected text. Any style other than None underlines the
-        /// selection in its font; None removes the underline.
+        /// The underline of the selected text. Normal and the other straight styles underline the
+        /// selection in its font; Wavy draws a wave in SelectionUnderlineColor below it; None
+        /// removes both.
         /// </summary>
         public UnderlineStyle SelectionUnderlineStyle
         {
             get
             {
+                if (FindWave(SelectionStart, SelectionLength) >= 0) return UnderlineStyle.Wavy;
                 Font f = SelectionFont ?? Font;
                 return f.Underline ? underlineStyle : UnderlineStyle.None;
             }
             set
             {
+                int start = SelectionStart, length = SelectionLength;
+                waves.RemoveAll(w => w.Start < start + Math.Max(length, 1) && start < w.Start + w.Length);
                 Font f = SelectionFont ?? Font;
-                FontStyle style = value == UnderlineStyle.None ? f.Style & ~FontStyle.Underline : f.Style | FontStyle.Underline;
+                bool underline = value != UnderlineStyle.None && value != UnderlineStyle.Wavy;
+                FontStyle style = underline ? f.Style | FontStyle.Underline : f.Style & ~FontStyle.Underline;
                 if (value != UnderlineStyle.None) underlineStyle = value;
                 if (style != f.Style) SelectionFont = new Font(f, style);
+                if (value == UnderlineStyle.Wavy && length > 0) waves.Add(new Wave { Start = start, Length = length, Color = underlineColor });
+                Invalidate();
             }
         }
 
         /// <summary>
-        /// The colour asked for the selection's underline; the underline is drawn in the text's
-        /// colour.
+        /// The colour of the selection's underline; a wavy underline set after it is drawn in it,
+        /// a straight one in the text's colour.
         /// </summary>
         public UnderlineColor SelectionUnderlineColor
         {
             get { return underlineColor; }
-            set { underlineColor = value; }
+            set
+            {
+                underlineColor = value;
+                int i = FindWave(SelectionStart, SelectionLength);
+                if (i >= 0) { waves[i].Color = value; Invalidate(); }
+            }
+        }
+
+        private class Wave
+        {
+            public int Start, Length;
+            public UnderlineColor Color;
+        }
+
+        private readonly List<Wave> waves = new List<Wave>();
+
+        private int FindWave(int start, int length)
+        {
+            return waves.FindIndex(w => w.Start == start && w.Length == length);
+        }
+
+        protected override void OnTextChanged(EventArgs e)
+        {
+            waves.RemoveAll(w => w.Start + w.Length > TextLength);
+            base.OnTextChanged(e);
+        }
+
+        private const int WM_PAINT = 0x000F;
+
+        protected override void WndProc(ref Message m)
+        {
+            base.WndProc(ref m);
+            if (m.Msg == WM_PAINT && waves.Count > 0)
+            {
+                using (Graphics g = CreateGraphics())
+                {
+                    foreach (Wave w in waves) DrawWave(g, w);
+                }
+            }
+        }
+
+        private void DrawWave(Graphics g, Wave w)
+        {
+            int lineHeight = Font.Height;
+            using (var pen = new Pen(Color.FromName(w.Color.ToString())))
+            {
+                int i = w.Start, end = Math.Min(w.Start + w.Length, TextLength);
+                while (i < end)
+                {
+                    // One run per line: the characters that share the first one's line.
+                    Point p0 = GetPositionFromCharIndex(i);
+                    int j = i + 1;
+                    while (j < end && GetPositionFromCharIndex(j).Y == p0.Y) j++;
+                    Point pLast = GetPositionFromCharIndex(j - 1);
+                    int x1 = p0.X, x2 = j < TextLength && GetPositionFromCharIndex(j).Y == p0.Y
+                        ? GetPositionFromCharIndex(j).X
+                        : pLast.X + TextRenderer.MeasureText(Text.Substring(j - 1, 1), Font).Width / 2 + 2;
+                    int y = p0.Y + lineHeight - 2;
+                    var pts = new List<Point>();
+                    for (int x = x1, k = 0; x <= x2; x += 2, k++) pts.Add(new Point(x, y + (k % 2 == 0 ? 0 : 2)));
+                    if (pts.Count > 1) g.DrawLines(pen, pts.ToArray());
+                    i = j;
+                }
+            }
         }
     }
 }
