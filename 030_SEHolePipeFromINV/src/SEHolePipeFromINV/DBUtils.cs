@@ -15,6 +15,7 @@ using System.Threading;
 using System.Text.RegularExpressions;
 using System.Globalization;
 using System.Windows.Forms;
+using SEholeTxt;
 
 #endregion
 
@@ -84,10 +85,13 @@ namespace SEHolePipeFromINV
             System.Threading.Thread.CurrentThread.CurrentUICulture = CultureInfo.GetCultureInfo(CultureName);
             // The Win32 thread UI language is set to the same LCID so that native dialogs match
             // the managed UI culture.
+            // kernel32 and user32 are there only on Windows.
+            bool bIsWindows = System.Environment.OSVersion.Platform == PlatformID.Win32NT;
             ushort LangId = (ushort)(new CultureInfo(CultureName, false).LCID);
-            SetThreadUILanguage(LangId);
+            if (bIsWindows)
+                SetThreadUILanguage(LangId);
 
-            IntPtr hWndCmdWindow = GetConsoleWindow();
+            IntPtr hWndCmdWindow = bIsWindows ? GetConsoleWindow() : IntPtr.Zero;
             foreach (string strArgument in args)
             {
                 // Write out the argument that is being processed
@@ -109,14 +113,14 @@ namespace SEHolePipeFromINV
                 SolidEdgeFilesFolder = args[1];
                 addTrailingSlash(ref SolidEdgeFilesFolder);
                 SolidEdgeInchTemplateFile = args[2];
-                // A template given without a backslash is treated as a file name inside the target
-                // folder.
-                if(!SolidEdgeInchTemplateFile.Contains("\\"))
+                // A template given without a backslash or slash is treated as a file name inside the
+                // target folder.
+                if(!SolidEdgeInchTemplateFile.Contains("\\") && !SolidEdgeInchTemplateFile.Contains("/"))
                 {
                     SolidEdgeInchTemplateFile = SolidEdgeFilesFolder + SolidEdgeInchTemplateFile;
                 }
                 SolidEdgeMMTemplateFile = args[3];
-                if(!SolidEdgeMMTemplateFile.Contains("\\"))
+                if(!SolidEdgeMMTemplateFile.Contains("\\") && !SolidEdgeMMTemplateFile.Contains("/"))
                 {
                     SolidEdgeMMTemplateFile = SolidEdgeFilesFolder + SolidEdgeMMTemplateFile;
                 }
@@ -127,7 +131,8 @@ namespace SEHolePipeFromINV
                 System.Threading.Thread.CurrentThread.CurrentUICulture = CultureInfo.GetCultureInfo(CultureName);
 
                 //  Removing the Console
-                ShowWindow(hWndCmdWindow, SW_HIDE);
+                if (bIsWindows)
+                    ShowWindow(hWndCmdWindow, SW_HIDE);
                 bIsUIApplication = true;
                 //Run UI
                 System.Windows.Forms.Application.Run(new INVHoleDBUI_Form());                

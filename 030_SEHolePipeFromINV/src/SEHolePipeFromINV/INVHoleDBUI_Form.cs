@@ -4,6 +4,7 @@ using System.IO;
 using System.Runtime.InteropServices;
 using System.Threading;
 using System.Windows.Forms;
+using vistaBStyleFolderBrw = VistaStyleFolderBrowser;
 
 namespace SEHolePipeFromINV
 {
@@ -200,7 +201,7 @@ namespace SEHolePipeFromINV
         {
             try
             {
-                application = (SolidEdge.Framework.Interop.Application)Activator.CreateInstance(Type.GetTypeFromProgID("SolidEdge.Application"));
+                application = (SolidEdge.Framework.Interop.Application)Activator.CreateInstance(SolidEdgeHost.Activation.GetTypeFromProgID("SolidEdge.Application"));
                 application.Visible = false;
                 application.DisplayAlerts = false;
                 Thread.Sleep(1000);
@@ -281,7 +282,7 @@ namespace SEHolePipeFromINV
                 //get hole file path
                 try
                 {
-                    inventorApp = (Inventor.Application)Marshal.GetActiveObject("Inventor.Application");
+                    inventorApp = (Inventor.Application)SolidEdgeHost.Activation.GetActiveObject("Inventor.Application");
                     if (inventorApp != null)
                     {
                         appAlreadyRunning = true;
@@ -289,7 +290,7 @@ namespace SEHolePipeFromINV
                 }
                 catch (Exception ex)
                 {
-                    inventorApp = (Inventor.Application)Activator.CreateInstance(Type.GetTypeFromProgID("Inventor.Application"));
+                    inventorApp = (Inventor.Application)Activator.CreateInstance(SolidEdgeHost.Activation.GetTypeFromProgID("Inventor.Application"));
                 }
                 inventorApp.Visible = false;
                 Thread.Sleep(1000);

@@ -31,11 +31,11 @@ namespace SEHolePipeFromINV
         public void getIniPathExist (ref String iniFIlePath)
         {
             //To Load the SE installation directory
-            Type seInstalldata = Type.GetTypeFromProgID("SolidEdge.InstallData");
+            Type seInstalldata = SolidEdgeHost.Activation.GetTypeFromProgID("SolidEdge.InstallData");
             dynamic installData = Activator.CreateInstance(seInstalldata);
             String seInstallDataPath = installData.GetInstalledPath();
             //Function to pick the INI file in the SE installation path - Starts
-            string[] splitSeInstalldataPath = seInstallDataPath.Split('\\');
+            string[] splitSeInstalldataPath = seInstallDataPath.Split('\\', '/');
             string finalString = null;
             List<string> arr = new List<string>();
             for (int i = 0; i < splitSeInstalldataPath.Length - 1; i++)
@@ -46,7 +46,8 @@ namespace SEHolePipeFromINV
                     arr.Add(strstr);
                 }
             }
-            finalString = string.Join("\\", arr.ToArray());
+            // A path from the root ("/…" off Windows) keeps its leading separator.
+            finalString = (seInstallDataPath.StartsWith("/") ? "\\" : "") + string.Join("\\", arr.ToArray());
             arr.Clear();
             arr = null;
             //Function to pick the INI file in the SE installation path - Ends

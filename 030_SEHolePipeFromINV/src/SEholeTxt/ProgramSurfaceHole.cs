@@ -3,9 +3,9 @@ using Inventor;
 namespace SEholeTxt
 {
     /// <summary>
-    /// OverWrite shares Write's value, so both mean the same mode.
+    /// Overwrite shares Write's value, so both mean the same mode.
     /// </summary>
-    enum WriteMode { Write, Append, OverWrite = Write }
+    enum WriteMode { Write, Append, Overwrite = Write }
     /// <summary>
     /// Starts at 1, so an unset ThreadType matches no member.
     /// </summary>
