@@ -21,5 +21,6 @@ case "$name" in
   cedmat2semat) mono "$out/CEDmat2SEMat.exe" "$@" ;;
   invmat2semat) gui "$out/INVmat2SEMat.exe" "$@" ;;
   seholepipefrominv) gui "$out/SEHolePipeFromINV.exe" "$@" ;;
+  seholexml) mono "$out/SEholeXML.exe" "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac

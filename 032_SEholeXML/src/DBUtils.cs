@@ -17,7 +17,7 @@ using System.Reflection;
         {
             // Late-bound COM connection through the ProgID, so no interop assembly is referenced;
             // this throws if the modeller is not registered.
-            return Activator.CreateInstance(Type.GetTypeFromProgID("CoCreate.OsdmServer"));
+            return Activator.CreateInstance(SolidEdgeHost.Activation.GetTypeFromProgID("CoCreate.OsdmServer"));
         }
         private static object SendCommand(object application, string str)
         {
@@ -53,12 +53,12 @@ using System.Reflection;
                 }
                 else
                 {
-                    // Any argument containing a backslash is taken as the output folder, and a
-                    // trailing backslash is ensured so file names can be appended, e.g. "C:\out"
-                    // becomes "C:\out\".
-                    if (arg.Contains("\\"))
+                    // Any argument containing a backslash (or a slash) is taken as the output folder,
+                    // and a trailing separator is ensured so file names can be appended, e.g.
+                    // "C:\out" becomes "C:\out\".
+                    if (arg.Contains("\\") || arg.Contains("/"))
                     {
-                        if (arg.EndsWith("\\"))
+                        if (arg.EndsWith("\\") || arg.EndsWith("/"))
                         {
                             excelPath = arg;
                         }
