@@ -4,8 +4,9 @@
 //   (STARTUP::ACTIVATE-PART-LIBRARY)          -> activates it: true
 //   (LISP::LOAD "CadCamAdapter")              -> loads the machining module: true
 //   (load "<file>")                           -> true when the file exists (its text is not run)
-//   (ExportThreadTables::ExportTable "<std>") -> the rows of ThreadTables/<std>.txt beside the program,
-//                                                or null (nil) when there is no such table
+//   (ExportThreadTables::ExportTable "<std>") -> the rows of <std>.txt in the tables folder (CREO_STANDIN_TABLES,
+//                                                default CreoStandIn/ThreadTables beside the program), or null
+//                                                (nil) when there is no such table
 // A table file holds one row per line, fields separated by ';' (family; size; major diameter; minor
 // diameter; pitch[; threads per inch]); the lines StartTapered and EndTapered are passed on as marker
 // strings around the tapered threads; empty lines and lines starting with '#' are skipped.
@@ -24,9 +25,11 @@ namespace CreoStandIn
     {
         private readonly HashSet<string> activeModules = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
 
-        /// <summary>The folder of the thread-table files (default: ThreadTables beside the program).</summary>
+        /// <summary>The folder of the thread-table files: CREO_STANDIN_TABLES, else CreoStandIn/ThreadTables beside the program.</summary>
         public static string TablesFolder { get; set; } =
-            Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CreoStandIn", "ThreadTables");
+            Environment.GetEnvironmentVariable("CREO_STANDIN_TABLES") is string folder && folder.Length > 0
+                ? folder
+                : Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "CreoStandIn", "ThreadTables");
 
         public object SendCommand(string command)
         {
