@@ -346,10 +346,9 @@ namespace SEHolePipeFromINV
                 // Directory.GetFiles throws DirectoryNotFoundException when the folder does not
                 // exist. With a literal pattern it returns at most the one exact name.
                 string[] INVInchtempFilePath = Directory.GetFiles(HOLE_DB_MIGRATED_SE, "ANSI Inch.xlsx");
-                // The match below needs the folder to be written exactly as GetFiles writes it. A
-                // trailing backslash gives "C:\H\\ANSI Inch.xlsx", which never equals the returned
-                // "C:\H\ANSI Inch.xlsx".
-                string strInchCheck = HOLE_DB_MIGRATED_SE + "\\" + "ANSI Inch.xlsx";
+                // The match below joins the folder and the name as GetFiles does, with the
+                // separator of the system.
+                string strInchCheck = Path.Combine(HOLE_DB_MIGRATED_SE, "ANSI Inch.xlsx");
                 foreach (string path in INVInchtempFilePath)
                 {
                     if (path == strInchCheck)
@@ -407,7 +406,7 @@ namespace SEHolePipeFromINV
             if (!string.IsNullOrEmpty(HOLE_DB_MIGRATED_SE))
             {
                 string[] INVMetrictempFilePath = Directory.GetFiles(HOLE_DB_MIGRATED_SE, "ANSI Metric.xlsx");
-                string strMetricCheck = HOLE_DB_MIGRATED_SE + "\\" + "ANSI Metric.xlsx";
+                string strMetricCheck = Path.Combine(HOLE_DB_MIGRATED_SE, "ANSI Metric.xlsx");
                 foreach (string path in INVMetrictempFilePath)
                 {
                     if (path == strMetricCheck)
