@@ -64,8 +64,13 @@ public class MigrationTests
         {
             string log = Run(Path.Combine(Samples, "Inventor"), target, Path.Combine(Samples, "ANSI Inch.xlsx"), Path.Combine(Samples, "ISO Metric.xlsx"));
             Assert.Contains("Hole Data is successfully Migrated", log);
-            Assert.Equal(new[] { "INV_ANSI Inch.xlsx", "INV_ISO Metric.xlsx", "INV_NPT Inch.xlsx" },
-                Directory.GetFiles(target).Select(Path.GetFileName).OrderBy(n => n, StringComparer.Ordinal));
+            // One database per standard (the first word of a known standard, else the whole sheet name) and unit system.
+            Assert.Equal(new[]
+            {
+                "INV_AFBMA Standard Locknuts Inch.xlsx", "INV_ANSI Inch.xlsx", "INV_ANSI Metric.xlsx", "INV_BSP Metric.xlsx",
+                "INV_DIN Metric.xlsx", "INV_GB Metric.xlsx", "INV_GOST Metric.xlsx", "INV_ISO Metric.xlsx", "INV_JIS Metric.xlsx",
+                "INV_NPT Inch.xlsx", "INV_NPT for PVC Pipe and Fitting Inch.xlsx",
+            }, Directory.GetFiles(target).Select(Path.GetFileName).OrderBy(n => n, StringComparer.Ordinal));
 
             IWorkbook inch = Open(Path.Combine(target, "INV_ANSI Inch.xlsx"));
             Assert.Equal("inch", inch.GetSheetAt(1).GetRow(0).GetCell(0).StringCellValue);
@@ -88,10 +93,18 @@ public class MigrationTests
 
             IWorkbook metric = Open(Path.Combine(target, "INV_ISO Metric.xlsx"));
             Assert.Equal("mm", metric.GetSheetAt(1).GetRow(0).GetCell(0).StringCellValue);
-            Assert.Equal(new[] { "1|Standard Thread|Mx1|6|1", "1|Standard Thread|Mx1.25|8|1.25" },
-                Rows(metric, 4, 22).Select(r => string.Join("|", r[0], r[1], r[2], r[3], r[21])));
-            Assert.Equal(3, Rows(metric, 5, 1).Length);
-            Assert.Empty(Rows(metric, 6, 1));
+            // The four ISO thread sheets one after the other: standard (metric names carry the pitch), trapezoidal
+            // without a known prefix (column D without digits, with the class), straight pipe (name with "Pipe"),
+            // tapered (A1 "MT").
+            Assert.Equal(new[]
+            {
+                "1|Standard Thread|Mx1|6|1", "1|Standard Thread|Mx1.25|8|1.25", "1|Standard Thread|Trx2_Class7H|Tr|2",
+                "2|Straight Pipe Thread|G|1/8|0.907", "3|Tapered Pipe Thread|Rcx0.907|Rc1/8|0.907",
+            }, Rows(metric, 4, 22).Select(r => string.Join("|", r[0], r[1], r[2], r[3], r[21])));
+            // The clearance sheets "ISO Metric" (counterbore) and "ISO" (countersink) both go into it.
+            Assert.Equal(6, Rows(metric, 3, 1).Length);
+            Assert.Equal(new[] { "M6", "M6", "M6" }, Rows(metric, 5, 1).Select(r => r[0]));
+            Assert.Equal(new[] { "M8", "M8", "M8" }, Rows(metric, 6, 1).Select(r => r[0]));
 
             // A tapered sheet (A1 "ITQ"): the full name goes to D, N and O.
             IWorkbook npt = Open(Path.Combine(target, "INV_NPT Inch.xlsx"));
@@ -119,8 +132,8 @@ public class MigrationTests
             Assert.Contains("Hole Data is successfully Migrated", log);
             Assert.Equal(before, File.ReadAllBytes(existing));
             // The others are still written, also the one of the clearance pass.
-            Assert.Equal(2, Rows(Open(Path.Combine(target, "INV_ISO Metric.xlsx")), 4, 1).Length);
-            Assert.Equal(3, Rows(Open(Path.Combine(target, "INV_ISO Metric.xlsx")), 3, 1).Length);
+            Assert.Equal(5, Rows(Open(Path.Combine(target, "INV_ISO Metric.xlsx")), 4, 1).Length);
+            Assert.Equal(6, Rows(Open(Path.Combine(target, "INV_ISO Metric.xlsx")), 3, 1).Length);
         }
         finally
         {
