@@ -227,9 +227,15 @@ namespace Microsoft.Office.Interop.Excel
 
         private readonly Worksheet worksheet;
 
-        internal Range(Worksheet worksheet, int row, int column, int lastRow, int lastColumn)
+        /// <summary>What Count counts: cells, or (for Rows and Columns) rows or columns.</summary>
+        internal enum Counting { Cells, Rows, Columns }
+
+        private readonly Counting counting;
+
+        internal Range(Worksheet worksheet, int row, int column, int lastRow, int lastColumn, Counting counting = Counting.Cells)
         {
             this.worksheet = worksheet;
+            this.counting = counting;
             Row = row;
             Column = column;
             LastRow = lastRow;
@@ -247,12 +253,13 @@ namespace Microsoft.Office.Interop.Excel
 
         internal int LastColumn { get; }
 
-        public int Count => (LastRow - Row + 1) * (LastColumn - Column + 1);
+        public int Count => counting == Counting.Rows ? LastRow - Row + 1 : counting == Counting.Columns ? LastColumn - Column + 1 : (LastRow - Row + 1) * (LastColumn - Column + 1);
 
         /// <summary>The rows of the range; Rows.Count is their number.</summary>
-        public Range Rows => this;
+        public Range Rows => new Range(worksheet, Row, Column, LastRow, LastColumn, Counting.Rows);
 
-        public Range Columns => this;
+        /// <summary>The columns of the range; Columns.Count is their number.</summary>
+        public Range Columns => new Range(worksheet, Row, Column, LastRow, LastColumn, Counting.Columns);
 
         public Range EntireRow => new Range(worksheet, Row, 1, LastRow, MaxColumns);
 
