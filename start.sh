@@ -14,6 +14,7 @@ case "$name" in
   storage-list) mono "$out/StructuredStorageExample.exe" "$@" ;;
   dotnetexcel) mono "$out/DotNetExcelExample.exe" "$@" ;;
   stdpartsloader) mono "$out/StandardPartsDBLoader.exe" "$@" ;;
+  drawingcompare) gui "$out/SEHost.exe" --addin DrawingCompare.dll "$@" ;;
   bridavexprogress) gui "$out/BRIDAVEXProgressExample.exe" "$@" ;;
   expr) mono "$out/ExprDemo.exe" "$@" ;;
   partcompare-group) mono "$out/PartCompareExample.exe" "$@" ;;
