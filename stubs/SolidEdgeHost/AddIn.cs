@@ -209,7 +209,23 @@ namespace SolidEdgeHost
         internal void ConnectToEnvironment(string catId)
         {
             bool first = environments.Add(catId);
-            ((SEF.ISolidEdgeAddIn)Object).OnConnectToEnvironment(catId, new Environment(catId), first);
+            Call(() => ((SEF.ISolidEdgeAddIn)Object).OnConnectToEnvironment(catId, new Environment(catId), first));
+        }
+
+        /// <summary>The last error an add-in callback gave the host (the host goes on, as with a failed COM call).</summary>
+        public Exception LastError { get; private set; }
+
+        private void Call(Action callback)
+        {
+            try
+            {
+                callback();
+            }
+            catch (Exception ex)
+            {
+                LastError = ex;
+                Console.Error.WriteLine(ProgID + ": " + ex);
+            }
         }
 
         /// <summary>Asks the edge-bar sinks for the active document's pages (once per document).</summary>
@@ -220,17 +236,20 @@ namespace SolidEdgeHost
             string catId = EnvironmentCatIds.For(application.ActiveDocumentType);
             foreach (var sink in ConnectionPoints.Sinks<SEF.ISEAddInEdgeBarEvents>())
             {
-                bool displayable = true;
-                sink.IsPageDisplayable(doc, catId, ref displayable);
-                if (displayable) sink.AddPage(doc);
+                Call(() =>
+                {
+                    bool displayable = true;
+                    sink.IsPageDisplayable(doc, catId, ref displayable);
+                    if (displayable) sink.AddPage(doc);
+                });
             }
         }
 
         internal void Disconnect(SEF.SeDisconnectMode mode)
         {
             foreach (var page in Pages.ToList())
-                foreach (var sink in ConnectionPoints.Sinks<SEF.ISEAddInEdgeBarEvents>()) sink.RemovePage(page.Document);
-            ((SEF.ISolidEdgeAddIn)Object).OnDisconnection(mode);
+                foreach (var sink in ConnectionPoints.Sinks<SEF.ISEAddInEdgeBarEvents>()) Call(() => sink.RemovePage(page.Document));
+            Call(() => ((SEF.ISolidEdgeAddIn)Object).OnDisconnection(mode));
         }
 
         public void FindConnectionPoint(ref Guid riid, out IConnectionPoint ppCP) => ConnectionPoints.FindConnectionPoint(ref riid, out ppCP);

@@ -36,7 +36,15 @@ namespace SolidEdgeHost
             foreach (var file in addIns)
             {
                 string path = File.Exists(file) ? file : Path.Combine(AppDomain.CurrentDomain.BaseDirectory, file);
-                window.Watch(((AddIns)app.AddIns).Load(path));
+                try
+                {
+                    window.Watch(((AddIns)app.AddIns).Load(path));
+                }
+                catch (Exception ex)
+                {
+                    Console.Error.WriteLine(file + ": " + ex);
+                    MessageBox.Show(file + " did not load: " + ex.Message, window.Text);
+                }
             }
             if (command != null) window.Shown += (s, e) => window.BeginInvoke(new Action(() => window.Run(command.Value)));
             System.Windows.Forms.Application.Run(window);
