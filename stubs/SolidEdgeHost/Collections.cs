@@ -74,6 +74,18 @@ namespace SolidEdgeHost
             return result;
         }
 
+        /// <summary>Sets a variable the host keeps itself (e.g. a physical property), adding it when missing.</summary>
+        public void SetSystemValue(string name, double value, int unitsType)
+        {
+            var variable = Find(name);
+            if (variable == null)
+            {
+                variable = new Variable(this, name, unitsType);
+                List.Add(variable);
+            }
+            variable.Restore("", value);
+        }
+
         /// <summary>The value in database units that a formula gives: a number in the document's unit, or another variable's name.</summary>
         internal double Evaluate(string formula, int unitsType)
         {
@@ -140,7 +152,7 @@ namespace SolidEdgeHost
         }
     }
 
-    /// <summary>The property sets of a document, in the order the callers index them (4 = Custom, 7 = MechanicalModeling).</summary>
+    /// <summary>The property sets of a document, in the order the callers index them (4 = Custom, 7 = MechanicalModeling: material, styles, then the material values the calculators report by position; the density is the part variable PhysicalProperties_Density).</summary>
     public partial class PropertySets : SEF.PropertySets
     {
         internal static readonly string[][] Standard =
@@ -151,7 +163,7 @@ namespace SolidEdgeHost
             new[] { "Custom" },
             new[] { "ProjectInformation", "Document Number", "Revision", "Project Name" },
             new[] { "DocumentStatus", "Status" },
-            new[] { "MechanicalModeling", "Material", "Face Style", "Fill Style", "VSPlus Style", "Density", "Coef. of Thermal Exp", "Thermal Conductivity", "Specific Heat", "Modulus of Elasticity", "Poisson's Ratio", "Yield Stress", "Ultimate Stress", "Elongation" },
+            new[] { "MechanicalModeling", "Material", "Face Style", "Fill Style", "VSPlus Style", "Coef. of Thermal Exp", "Thermal Conductivity", "Specific Heat", "Modulus of Elasticity", "Poisson's Ratio", "Yield Stress", "Ultimate Stress", "Elongation" },
         };
 
         public PropertySets()

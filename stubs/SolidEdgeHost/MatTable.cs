@@ -112,7 +112,10 @@ namespace SolidEdgeHost
             bstrMatName = ((PropertySets)((Document)(pDocument ?? ActiveDocument)).Properties).Set("MechanicalModeling").Get("Material");
         }
 
-        /// <summary>Writes the material's name and properties into the document's MechanicalModeling properties.</summary>
+        /// <summary>
+        /// Writes the material's name and properties into the document's MechanicalModeling properties
+        /// (numbers as numbers); its density goes into the part variable PhysicalProperties_Density.
+        /// </summary>
         public void ApplyMaterial(object pDocument, string bstrMatName)
         {
             var doc = (Document)(pDocument ?? ActiveDocument);
@@ -120,7 +123,18 @@ namespace SolidEdgeHost
                 ?? throw new ArgumentException("No library holds the material " + bstrMatName + ".");
             var set = ((PropertySets)doc.Properties).Set("MechanicalModeling");
             set.Put("Material", material.Name);
-            foreach (var property in material.Properties) set.Put(property.Key, property.Value);
+            foreach (var property in material.Properties)
+            {
+                bool number = double.TryParse(property.Value, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, out double value);
+                if (property.Key == "Density")
+                {
+                    if (number) ((Variables)doc.Variables).SetSystemValue(PartBase.DensityVariable, value, (int)SEF.UnitTypeConstants.igUnitDensity);
+                }
+                else
+                {
+                    set.Put(property.Key, number ? (object)value : property.Value);
+                }
+            }
             doc.Dirty = true;
         }
 

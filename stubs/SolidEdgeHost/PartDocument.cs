@@ -17,7 +17,11 @@ namespace SolidEdgeHost
             ModelList = new Models(this);
             RefPlaneList = new RefPlanes();
             foreach (var plane in new[] { "Top (XY)", "Right (YZ)", "Front (XZ)" }) RefPlaneList.List.Add(new RefPlane { Name = plane });
+            ((Variables)Variables).SetSystemValue(DensityVariable, 0, (int)SEF.UnitTypeConstants.igUnitDensity);
         }
+
+        /// <summary>The variable holding the density of the part's material (kg/m³; set by MatTable.ApplyMaterial).</summary>
+        public const string DensityVariable = "PhysicalProperties_Density";
 
         public Models ModelList { get; }
 

@@ -54,31 +54,37 @@ namespace SolidEdge.Framework.Interop
         igDocument,
     }
 
-    /// <summary>Unit kinds of UnitsOfMeasure; 1 = length and 2 = angle as the calculators pass them.</summary>
+    /// <summary>
+    /// Unit kinds of UnitsOfMeasure, numbered as the calculators pass them as plain numbers
+    /// (FormatUnit(1, …) lengths, 2 angles, 3 weights, 4 times, 12 speeds, 13 areas, 15 expansion
+    /// coefficients, 16 densities, 26 forces, 27 stresses, 30 specific heats, 37 velocities, 48 powers,
+    /// 53 conductivities, 58 plain numbers, 59 torques).
+    /// </summary>
     public enum UnitTypeConstants
     {
         igUnitDistance = 1,
         igUnitAngle = 2,
-        igUnitMass,
-        igUnitTime,
-        igUnitForce,
-        igUnitTorque,
-        igUnitPower,
-        igUnitPressureOrStress,
-        igUnitDensity,
-        igUnitMaterialDensity,
-        igUnitAngularVelocity,
-        igUnitLinearVelocity,
-        igUnitScalar,
-        igUnitForcePerArea,
-        igUnitHeatCapacity,
-        igUnitMolarHeatCapacity,
-        igUnitThermalConductivity,
-        igUnitCoefficientOfThermalExpansion,
-        igUnitLinearExpansivity,
+        igUnitMass = 3,
+        igUnitTime = 4,
+        igUnitAngularVelocity = 12,
+        igUnitArea = 13,
+        igUnitCoefficientOfThermalExpansion = 15,
+        igUnitDensity = 16,
+        igUnitForce = 26,
+        igUnitPressureOrStress = 27,
+        igUnitHeatCapacity = 30,
+        igUnitLinearVelocity = 37,
+        igUnitPower = 48,
+        igUnitThermalConductivity = 53,
+        igUnitScalar = 58,
+        igUnitTorque = 59,
+        igUnitMolarHeatCapacity = 100,
         igUnitLength = igUnitDistance,
         igDistanceUnits = igUnitDistance,
         igForceUnits = igUnitForce,
+        igUnitMaterialDensity = igUnitDensity,
+        igUnitForcePerArea = igUnitPressureOrStress,
+        igUnitLinearExpansivity = igUnitCoefficientOfThermalExpansion,
     }
 
     public enum SEUnitTypeConstants
