@@ -15,9 +15,9 @@ namespace HostStandInTests
     /// <summary>
     /// A minimal add-in as the parts write them: it advises itself on its AddIn for commands and edge-bar
     /// pages, registers one command, and on that command writes the command id into a variable of the
-    /// active document. (Also loadable by the host program: ./start.sh host --addin SolidEdgeHost.Tests.dll.)
+    /// active document; its right-click menu offers that command for one selected item. (Also loadable by the host program: ./start.sh host --addin SolidEdgeHost.Tests.dll.)
     /// </summary>
-    public class ProbeAddIn : ISolidEdgeAddIn, ISEAddInEvents, ISEAddInEdgeBarEvents
+    public class ProbeAddIn : ISolidEdgeAddIn, ISEAddInEvents, ISEAddInEdgeBarEvents, ISEShortCutMenuEvents
     {
         public const int CommandId = 7;
         private Application app;
@@ -35,6 +35,16 @@ namespace HostStandInTests
                 ((IConnectionPointContainer)addIn).FindConnectionPoint(ref guid, out IConnectionPoint point);
                 point.Advise(this, out int cookie);
             }
+            var menuEvents = typeof(ISEShortCutMenuEvents).GUID;
+            ((IConnectionPointContainer)app).FindConnectionPoint(ref menuEvents, out IConnectionPoint menuPoint);
+            menuPoint.Advise(this, out int menuCookie);
+        }
+
+        public void BuildMenu(string EnvCatID, ShortCutMenuContextConstants Context, object pGraphicDispatch, ref Array MenuStrings, ref Array CommandIDs)
+        {
+            if (app.ActiveSelectSet.Count != 1) return;
+            MenuStrings = new[] { "Probe " + app.ActiveSelectSet.Item(1) };
+            CommandIDs = new[] { CommandId };
         }
 
         public void OnConnectToEnvironment(string EnvCatID, object pEnvironmentDispatch, bool bFirstTime)
