@@ -158,11 +158,11 @@ namespace SolidEdgeHost
         internal static readonly string[][] Standard =
         {
             new[] { "SummaryInformation", "Title", "Subject", "Author", "Keywords", "Comments" },
-            new[] { "ExtendedSummaryInformation", "Username" },
+            new[] { "ExtendedSummaryInformation", "Status", "Username" },
             new[] { "DocumentSummaryInformation", "Category", "Manager", "Company" },
             new[] { "Custom" },
             new[] { "ProjectInformation", "Document Number", "Revision", "Project Name" },
-            new[] { "DocumentStatus", "Status" },
+            new[] { "Reserved" }, // the callers name no sixth set; they index the seventh by position
             new[] { "MechanicalModeling", "Material", "Face Style", "Fill Style", "VSPlus Style", "Coef. of Thermal Exp", "Thermal Conductivity", "Specific Heat", "Modulus of Elasticity", "Poisson's Ratio", "Yield Stress", "Ultimate Stress", "Elongation" },
         };
 
