@@ -164,26 +164,6 @@ namespace SolidEdgeHost
             return matTable ?? (matTable = new MatTable(this));
         }
 
-        /// <summary>A file-open dialog with the given filter (host filters use "|" between text and pattern).</summary>
-        public object GetOpenFileNameWithOptions(uint Options, out SEF.LinksUpdateOption LinksUpdate, out string FileName, out SEF.DocumentAccess Access, out SEF.NotifyOption Notify, out object Reserved, string Filter, object InitialFolder = null, object Title = null, object DefaultExtension = null)
-        {
-            LinksUpdate = SEF.LinksUpdateOption.seLinksUpdate;
-            Access = SEF.DocumentAccess.seReadWrite;
-            Notify = SEF.NotifyOption.seNotify;
-            Reserved = null;
-            FileName = null;
-            using (var dialog = new System.Windows.Forms.OpenFileDialog())
-            {
-                try { dialog.Filter = Filter ?? ""; }
-                catch (ArgumentException) { dialog.Filter = ""; }
-                if (InitialFolder is string folder && folder.Length > 0) dialog.InitialDirectory = folder;
-                if (Title is string title && title.Length > 0) dialog.Title = title;
-                if (dialog.ShowDialog() != System.Windows.Forms.DialogResult.OK) return null;
-                FileName = dialog.FileName;
-                return FileName;
-            }
-        }
-
         public void FindConnectionPoint(ref Guid riid, out IConnectionPoint ppCP) => ConnectionPoints.FindConnectionPoint(ref riid, out ppCP);
 
         public void EnumConnectionPoints(out IEnumConnectionPoints ppEnum) => ConnectionPoints.EnumConnectionPoints(out ppEnum);

@@ -39,27 +39,5 @@ namespace SolidEdge.Constant.Interop
 
 namespace SolidEdge.FrameworkSupport.Interop
 {
-    public partial interface Line2d { }
-    public partial interface Arc2d { }
-    public partial interface Circle2d { }
-    public partial interface BSplineCurve2d { }
-    public partial interface BSplineCurves2d { }
-    public partial interface CircularPattern2d { }
-    public partial interface CircularPatterns2d { }
-    public partial interface RectangularPattern2d { }
-    public partial interface RectangularPatterns2d { }
-    public partial interface Relations2d { }
     public partial interface Dimension { }
-}
-
-namespace SolidEdge.Geometry.Interop
-{
-    public partial interface Face { }
-    public partial interface Faces { }
-}
-
-namespace SolidEdge.Part.Interop
-{
-    public partial interface RefAxis { }
-    public partial interface Constructions { }
 }

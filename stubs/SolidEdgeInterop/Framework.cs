@@ -136,8 +136,6 @@ namespace SolidEdge.Framework.Interop
         void GetGlobalParameter(ApplicationGlobalConstants Parameter, ref object Value);
         void SetGlobalParameter(ApplicationGlobalConstants Parameter, object Value);
         MatTable GetMaterialTable();
-        /// <summary>The host's file-open dialog: the chosen file, or null when cancelled.</summary>
-        object GetOpenFileNameWithOptions(uint Options, out LinksUpdateOption LinksUpdate, out string FileName, out DocumentAccess Access, out NotifyOption Notify, out object Reserved, string Filter, object InitialFolder = null, object Title = null, object DefaultExtension = null);
     }
 
     public partial interface Documents : IEnumerable
