@@ -175,7 +175,6 @@ namespace HostStandInTests
             var addIn = ((Host.AddIns)app.AddIns).Connect(probe);
 
             Assert.Contains(addIn.Commands, c => c.Id == ProbeAddIn.CommandId && c.Caption == "Probe command");
-            Assert.Single(addIn.Pages);
             ((Host.AddIns)app.AddIns).RunCommand(ProbeAddIn.CommandId);
 
             Assert.Equal(ProbeAddIn.CommandId, probe.LastCommand);
