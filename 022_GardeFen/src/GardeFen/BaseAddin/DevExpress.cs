@@ -26,9 +26,16 @@ namespace GardeFen.BaseAddin
     {
         public AddInCultureAttribute(string culture)
         {
-            // An unknown culture name throws CultureNotFoundException when the attribute is
-            // instantiated by reflection.
-            this.Value = new System.Globalization.CultureInfo(culture);
+            // A name the runtime does not know (such as "en-EN" on Mono) falls back to the
+            // culture of its language part.
+            try
+            {
+                this.Value = new System.Globalization.CultureInfo(culture);
+            }
+            catch (System.Globalization.CultureNotFoundException)
+            {
+                this.Value = new System.Globalization.CultureInfo(culture.Split('-')[0]);
+            }
         }
 
         public System.Globalization.CultureInfo Value { get; private set; }
