@@ -2,6 +2,7 @@ namespace AddInStorage
 {
    using System;
    using System.Runtime.InteropServices;
+   using System.Runtime.InteropServices.ComTypes;
 
    /// <summary>
    /// Offers static methoc for manipulate ole structured storage files.

@@ -59,7 +59,7 @@ namespace AddInStorage
             }
             finally
             {
-                if (storage != null) { Marshal.ReleaseComObject(storage); }
+                if (storage != null && Marshal.IsComObject(storage)) { Marshal.ReleaseComObject(storage); }
             }
         }
 
@@ -117,7 +117,7 @@ namespace AddInStorage
             }
             finally
             {
-                if (storage != null) { Marshal.ReleaseComObject(storage); }
+                if (storage != null && Marshal.IsComObject(storage)) { Marshal.ReleaseComObject(storage); }
             }
         }
 
@@ -178,7 +178,7 @@ namespace AddInStorage
             }
             finally
             {
-                if (storage != null) { Marshal.ReleaseComObject(storage); }
+                if (storage != null && Marshal.IsComObject(storage)) { Marshal.ReleaseComObject(storage); }
             }
         }
         #endregion

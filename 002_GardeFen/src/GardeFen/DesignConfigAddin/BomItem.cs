@@ -1,5 +1,4 @@
 using Newtonsoft.Json;
-using GardeFen.DesignConfigAddin.Utility;
 using SolidEdge.Assembly.Interop;
 using SolidEdge.Framework.Interop;
 using System;

@@ -1,6 +1,5 @@
 using Newtonsoft.Json;
 using Newtonsoft.Json.Serialization;
-using GardeFen.DesignConfigControls;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -8,8 +7,6 @@ using System.Windows.Forms;
 using System.Drawing;
 using System.IO;
 using System.Drawing.Imaging;
-using GardeFen.ExpressEngine;
-using GardeFen.SolidEdgeUtil;
 
 namespace GardeFen.DesignConfigAddin
 {

@@ -1,4 +1,3 @@
-using GardeFen.ExpressEngine;
 using System;
 using System.Reflection;
 

@@ -1,5 +1,4 @@
 using System;
-using GardeFen.DesignConfigControls;
 using System.Collections.Generic;
 using System.Linq;
 using System.IO;

@@ -1,12 +1,9 @@
 using GardeFen.Configurator.RDFoundationModel;
-using GardeFen.DesignConfigApi.Models;
-using GardeFen.FloatLicenseManager;
 using GardeFen.Managers;
 using GardeFen.VisualBasic.Utility;
 using SolidEdge.Assembly.Interop;
 using SolidEdge.Framework.Interop;
 using SolidEdge.Part.Interop;
-using SolidEdge.PartBase.Interop;
 using System;
 using System.Collections.Generic;
 using System.Drawing;

@@ -5,7 +5,6 @@ using System.Linq;
 using System.Threading;
 using System.Threading.Tasks;
 using System.Windows;
-using GardeFen.DesignConfigApi;
 using GardeFen.VisualBasic.Utility;
 using SolidEdge.Framework.Interop; // refs to SEAPI interfaces and constants
 

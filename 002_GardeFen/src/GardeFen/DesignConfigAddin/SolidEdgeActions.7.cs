@@ -2,7 +2,6 @@ using SolidEdge.Assembly.Interop;
 using SolidEdge.Framework.Interop;
 using SolidEdge.Part.Interop;
 using SolidEdge.RevisionManager.Interop;
-using SolidEdgeUtil;
 using System;
 using System.Collections.Generic;
 using System.IO;

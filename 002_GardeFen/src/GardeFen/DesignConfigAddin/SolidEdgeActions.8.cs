@@ -4,19 +4,16 @@ using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using GardeFen.DesignConfigAddin.Models;
-using GardeFen.DesignConfigAddin.ExcelHelper;
-using GardeFen.ExpressEngine;
 using GardeFen.Managers;
 using SolidEdge.Assembly.Interop;
 using SolidEdge.Draft.Interop;
 using SolidEdge.Framework.Interop;
 using SolidEdge.Part.Interop;
-using SolidEdge.Constants;
 using System.Diagnostics;
 using System.Web;
 using System.Text;
 using System.Windows;
-using GardeFen.DesignConfigResources;
+using DesignConfigResources;
 
 namespace GardeFen.DesignConfigAddin
 {

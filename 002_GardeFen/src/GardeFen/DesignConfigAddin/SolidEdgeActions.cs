@@ -2,14 +2,12 @@ using System;
 using System.Linq;
 using System.Runtime.InteropServices;
 using GardeFen.DesignConfigAddin.Models;
-using GardeFen.Registration;
 using GardeFen.VisualBasic.Utility;
 using SolidEdge.Assembly.Interop;
 using SolidEdge.Framework.Interop;
 using SolidEdge.PropAuto.Interop;
 using GardeFen.Managers;
 using GardeFen.BaseAddIn;
-using GardeFen.BaseAddIn.Utility;
 
 namespace GardeFen.DesignConfigAddin
 {

@@ -1,4 +1,3 @@
-using DesignConfigControls;
 using SolidEdge.Assembly.Interop;
 using SolidEdge.Framework.Interop;
 using System;
@@ -9,25 +8,19 @@ using System.Reflection;
 using System.Threading;
 using System.Windows;
 using System.Windows.Forms;
-using SEC_Property = SolidEdge.Community.Property;
 using SE_Property = SolidEdge.Framework.Interop.Property;
-using SEC_Properties = SolidEdge.Community.Properties;
 using SE_Properties = SolidEdge.Framework.Interop.Properties;
 using ASO_Property = SolidEdge.Assembly.Interop.AssemblyProperty;
 using ASO_Properties = SolidEdge.Assembly.Interop.AssemblyProperties;
 using VB = Microsoft.VisualBasic;
 using System.Runtime.InteropServices;
-using SolidEdge.Application.Interop;
 using SolidEdge.PropAuto.Interop;
 using SE_Windows = SolidEdge.Framework.Interop.Windows;
 using System.IO;
 using SysWin = System.Windows;
 using SEDraft = SolidEdge.Draft.Interop;
 using RDVB = GardeFen.VisualBasic.Utility;
-using GardeFen.DesignConfigApi;
 using System.Runtime.InteropServices.ComTypes;
-using GardeFenAddin;
-using GardeFen.DesignConfigApi.GenController;
 
 namespace GardeFen.DesignConfigAddin
 {

@@ -8,7 +8,6 @@ using SolidEdge.Draft.Interop;
 using System.Runtime.InteropServices;
 
 using System.Windows.Forms;
-using SolidEdge.Constants;
 using GardeFen.VisualBasic.Utility;
 
 namespace GardeFen.DesignConfigAddin

@@ -2,18 +2,10 @@ using System;
 using System.Linq;
 using System.Windows.Forms;
 using SolidEdge.Framework.Interop;
-using SolidEdge.Utility.FeatureUtil;
-using SolidEdge.Utility.Extensions;
-using static SolidEdge.Assembly.Interop.AssemblyConstants;
-using SolidEdge.FileProperties.Interop;
 using System.Reflection;
 using System.Numerics;
 using Newtonsoft.Json;
 using SolidEdge.Assembly.Interop;
-using SolidEdge.Utility.FeatureUtil.Interfaces;
-using static SolidEdge.Utility.Extensions.FeatureExtensions;
-using GardeFen.DesignConfigControls;
-using CommandManager = GardeFen.BaseAddIn.Commands.CommandManager;
 
 
 namespace GardeFen.DesignConfigAddin

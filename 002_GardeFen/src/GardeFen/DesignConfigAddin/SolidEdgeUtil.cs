@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Windows;
-using System.Windows.Controls;
 using SolidEdge.Assembly.Interop;
 using System.Diagnostics;
 using System.Runtime.InteropServices;
@@ -14,7 +13,6 @@ using Binder = Microsoft.CSharp.RuntimeBinder.Binder;
 #if NEWTONSOFT_JSON
 using Newtonsoft.Json.Linq;
 #else
-using GardeFen.AddInHelper;
 #endif
 
 

@@ -1,5 +1,4 @@
 using GardeFen.DesignConfigAddin;
-using GardeFen.DesignConfigApi.WPF;
 using System;
 using System.Collections.Generic;
 using System.Linq;

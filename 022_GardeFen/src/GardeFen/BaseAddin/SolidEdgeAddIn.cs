@@ -30,6 +30,11 @@ namespace GardeFen.BaseAddin
             Console.Error.WriteLine(line);
         }
 
+        public static void LogDebug(Exception ex, int level = 1)
+        {
+            LogDebug(ex.GetType().Name + ": " + ex.Message, level);
+        }
+
         public Application Application { get; private set; }
 
         public AddIn AddIn { get; private set; }

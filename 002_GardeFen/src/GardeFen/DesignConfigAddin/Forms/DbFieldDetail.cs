@@ -6,7 +6,6 @@ using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
 using GardeFen.BaseAddIn;
-using GardeFen.ExpressEngine;
 
 namespace GardeFen.DesignConfigAddin.Forms
 {

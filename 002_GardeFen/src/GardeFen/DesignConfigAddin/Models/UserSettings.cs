@@ -1,4 +1,3 @@
-using GardeFen.DesignConfigAddin.Panels;
 using System.Drawing;
 
 namespace GardeFen.DesignConfigAddin.Models
