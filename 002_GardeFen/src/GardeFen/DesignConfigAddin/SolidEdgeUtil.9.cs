@@ -165,20 +165,6 @@ namespace GardeFen.DesignConfigAddin
             LoadUnactivatedIfMissing
         };
 
-        /// <summary>
-        /// Flags describing one occurrence: assembly, alternate, pattern, family, internal, copy,
-        /// and a missing file.
-        /// </summary>
-        public struct OccData
-        {
-            public Boolean isAsm;
-            public Boolean isAlt;
-            public Boolean isPat;
-            public Boolean isFam;
-            public Boolean isInt;
-            public Boolean isCpy;
-            public Boolean isFileMissing;
-        }
 
 
     }

@@ -863,7 +863,5 @@ namespace GardeFen.DesignConfigAddin
 
             return builddimension_;
         }
-
-        public delegate bool OccurrenceFilterDelegate(OccurrenceInfo parent, Occurrence occurrence);
     }
 }
