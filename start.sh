@@ -14,5 +14,8 @@ case "$name" in
   storage-list) mono "$out/StructuredStorageExample.exe" "$@" ;;
   dotnetexcel) mono "$out/DotNetExcelExample.exe" "$@" ;;
   stdpartsloader) mono "$out/StandardPartsDBLoader.exe" "$@" ;;
+  expr) mono "$out/ExprDemo.exe" "$@" ;;
+  partcompare-group) mono "$out/PartCompareExample.exe" "$@" ;;
+  viewer3d) gui "$out/ViewerControl3dExample.exe" "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac
