@@ -7,7 +7,6 @@ namespace GardeFen.DesignConfigAddin
 
    using System.Xml.Serialization;
 
-   using static VariableItem;
 
    /// <summary>
    /// Values are explicit so stored settings keep their meaning if members are reordered.

@@ -6,7 +6,6 @@ using GardeFen.DesignConfigAddin.Models;
 using System.Linq;
 using GardeFen.DesignConfigAddin.Engine;
 using System.Collections.Concurrent;
-using GardeFen.ExpressEngine;
 using GardeFen.VisualBasic.Utility;
 
 namespace GardeFen.Managers

@@ -2,7 +2,6 @@ using System;
 using System.IO;
 using System.Linq;
 using Microsoft.Win32;
-using GardeFen.DesignConfigAddin.Managers;
 using GardeFen.BaseAddin;
 using GardeFen.Managers;
 using GardeFen.DesignConfigAddin.Attributes;

@@ -1,6 +1,5 @@
 namespace GardeFen.DesignConfigAddin.Web
 {
-   using AddInErrorReport;
 
    using Microsoft.Web.WebView2.Core;
 
@@ -12,7 +11,6 @@ namespace GardeFen.DesignConfigAddin.Web
    using System;
    using System.Collections.Generic;
 
-   using static GardeFen.DesignConfigAddin.Web.WebBrowserProxy;
 
    /// <summary>
    /// Tracks which page the browser form is currently showing.

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Runtime.InteropServices;
 using System.Threading.Tasks;
 using Microsoft.Web.WebView2.Core;
-using GardeFen.DesignConfigAddin.DataModel.ConfigurationModel;
 
 
 namespace GardeFen.DesignConfigAddin.Web
