@@ -6,21 +6,15 @@ using System.Windows.Forms;
 using Json = Newtonsoft.Json;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Converters;
-using SolidEdgeUtil;
+using static GardeFen.DesignConfigAddin.SolidEdgeUtil;
 using SolidEdge.Framework.Interop;
 using SolidEdge.Assembly.Interop;
 using GardeFen.Managers;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
 using GardeFen.DesignConfigAddin.Actions;
-using GardeFen.DesignConfigAddin.Main;
-using GardeFen.DesignConfigAddin.Controls.ActionsEditor;
 using GardeFen.VisualBasic.Utility;
-using GardeFen.DesignConfigAddin.Dialogs;
 using GardeFen.DesignConfigAddin.Engine;
 using static GardeFen.VisualBasic.Utility.StringsUtil;
-using GardeFen.DesignConfigAddin.Common.Licensing;
-using GardeFen.Common.Attributes;
-using GardeFen.Common.Rdf;
 
 namespace GardeFen.DesignConfigAddin
 {
@@ -71,13 +65,13 @@ namespace GardeFen.DesignConfigAddin
                     mdlOcc.isSuppressed = true;
                     mdlOcc.sedoc = mdlOcc.supcomp.OccurrenceDocument as SolidEdgeDocument;
                     mdlOcc.SrcFile = mdlOcc.supcomp.OccurrenceFileName;
-                    mdlOcc.isAssembly = SolidEdgeUtil.SolidEdgeUtil.IsAssemblyDocument(mdlOcc.sedoc);
+                    mdlOcc.isAssembly = SolidEdgeUtil.IsAssemblyDocument(mdlOcc.sedoc);
                     mdlOcc.occ = null;
                     return mdlOcc; // SuppressedComponentDocument
                 }
                 else if (context.asmDoc.LocateOccurrence(mdlOcc.DocName, true, out mdlOcc.occ, out mdlOcc.subocc))
                 {
-                    mdlOcc.sedoc = SolidEdgeUtil.SolidEdgeUtil.GetOccurrenceDocument(mdlOcc.occ, mdlOcc.subocc);
+                    mdlOcc.sedoc = SolidEdgeUtil.GetOccurrenceDocument(mdlOcc.occ, mdlOcc.subocc);
                     mdlOcc.SrcFile = mdlOcc.sedoc?.FullName ?? mdlOcc.SrcFile;
                     return mdlOcc; // LocatedDocument
                 }
@@ -111,7 +105,7 @@ namespace GardeFen.DesignConfigAddin
                             mdlOcc.isSuppressed = true;
                             mdlOcc.sedoc = mdlOcc.supcomp.OccurrenceDocument as SolidEdgeDocument;
                             mdlOcc.SrcFile = mdlOcc.supcomp.OccurrenceFileName;
-                            mdlOcc.isAssembly = SolidEdgeUtil.SolidEdgeUtil.IsAssemblyDocument(mdlOcc.sedoc);
+                            mdlOcc.isAssembly = SolidEdgeUtil.IsAssemblyDocument(mdlOcc.sedoc);
 #pragma warning restore CS8629
                             mdlOcc.occ = null;
                             return mdlOcc; // SuppressedComponentDocument
@@ -151,7 +145,7 @@ namespace GardeFen.DesignConfigAddin
                                 mdlOcc.isSuppressed = true;
                                 mdlOcc.sedoc = mdlOcc.supcomp.OccurrenceDocument as SolidEdgeDocument;
                                 mdlOcc.SrcFile = mdlOcc.supcomp.OccurrenceFileName;
-                                mdlOcc.isAssembly = SolidEdgeUtil.SolidEdgeUtil.IsAssemblyDocument(mdlOcc.sedoc);
+                                mdlOcc.isAssembly = SolidEdgeUtil.IsAssemblyDocument(mdlOcc.sedoc);
                                 mdlOcc.subocc = null;
                                 return mdlOcc; // SuppressedComponentDocument
                             }
@@ -616,7 +610,7 @@ namespace GardeFen.DesignConfigAddin
     }
     internal static class TagsUtil
     {
-        public static bool IsTagInString(string str, string tag)
+        public static bool IsTagInString(this string str, string tag)
         {
             if (string.IsNullOrEmpty(str))
                 return false;
@@ -627,7 +621,7 @@ namespace GardeFen.DesignConfigAddin
                 return true;
             return false;
         }
-        public static string DecodeTagInString(string str, string tag)
+        public static string DecodeTagInString(this string str, string tag)
         {
             string value = "";
             // Returns null when the tag is absent or unbalanced, and "" when the tag is present
@@ -636,7 +630,7 @@ namespace GardeFen.DesignConfigAddin
                 return value;
             return null;
         }
-        public static bool DecodeTagInString(string str, string tag, ref string value)
+        public static bool DecodeTagInString(this string str, string tag, ref string value)
         {
             if (string.IsNullOrEmpty(str))
                 return false;
@@ -680,7 +674,7 @@ namespace GardeFen.DesignConfigAddin
             value = str.Substring(iStart + tag.Length, iList - iStart - tag.Length);
             return true;
         }
-        public static int DegodeTagInString_Int(string str, string tag)
+        public static int DegodeTagInString_Int(this string str, string tag)
         {
             string value = DecodeTagInString(str, tag);
             // -1 stands for missing, empty and non-numeric values alike, so a stored -1 cannot be
@@ -694,7 +688,7 @@ namespace GardeFen.DesignConfigAddin
             }
             return -1;
         }
-        public static bool DecodeFuncArgsInString(string str, string func, ref string value)
+        public static bool DecodeFuncArgsInString(this string str, string func, ref string value)
         {
             if (string.IsNullOrEmpty(str))
                 return false; // general not check

@@ -8,7 +8,7 @@ namespace GardeFen.DesignConfigAddin
     /// <summary>
     /// RuleUtil place for common methods for DesignConfigurator Rule Data Structure
     /// </summary>
-    class RuleUtil
+    static class RuleUtil
     {
         /// <summary>
         /// Create a compatible Variable name out of a text string
@@ -107,7 +107,7 @@ namespace GardeFen.DesignConfigAddin
         /// </summary>
         /// <param name="text">DesignConfigurator XML Text</param>
         /// <returns></returns>
-        public static bool IsHtmlText(string text)
+        public static bool IsHtmlText(this string text)
         {
             if (string.IsNullOrEmpty(text)) return false;
             else

@@ -350,7 +350,7 @@ namespace GardeFen.DesignConfigAddin
         /// <param name="string1"></param>
         /// <param name="string2"></param>
         /// <returns></returns>
-        public static bool IsSameString(string string1, string string2)
+        public static bool IsSameString(this string string1, string string2)
         {
             //Both are empty
             if (string.IsNullOrEmpty(string1) && string.IsNullOrEmpty(string2)) return true;

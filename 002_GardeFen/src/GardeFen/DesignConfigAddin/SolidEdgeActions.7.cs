@@ -2,6 +2,7 @@ using SolidEdge.Assembly.Interop;
 using SolidEdge.Framework.Interop;
 using SolidEdge.Part.Interop;
 using SolidEdge.RevisionManager.Interop;
+using static GardeFen.DesignConfigAddin.SolidEdgeUtil;
 using System;
 using System.Collections.Generic;
 using System.IO;

@@ -1,6 +1,5 @@
 using SWF = System.Windows.Forms;
 using SED = SolidEdge.Draft.Interop;
-using C1.Win.C1FlexGrid;
 using SolidEdge.Draft.Interop;
 using System.Windows;
 using SolidEdge.Framework.Interop;
