@@ -16,6 +16,9 @@ namespace SolidEdgeHost
     {
         private readonly Dictionary<string, AddInStorage> addInStorages = new Dictionary<string, AddInStorage>(StringComparer.OrdinalIgnoreCase);
 
+        /// <summary>Writes the document to another file; the document keeps its own file name.</summary>
+        public void SaveCopyAs(string NewName) => DocumentFile.Write(this, System.IO.Path.GetFullPath(NewName));
+
         public object this[string AddInName, int grfMode]
         {
             get
@@ -180,5 +183,184 @@ namespace SolidEdgeHost
         public void Stat(out STATSTG pstatstg, int grfStatFlag) => pstatstg = new STATSTG { pwcsName = name, type = 2, cbSize = data.Length };
 
         public void Clone(out IStream ppstm) => ppstm = new AddInStream(storage, name);
+    }
+}
+
+namespace SolidEdgeHost
+{
+    using System;
+    using System.IO;
+    using System.Linq;
+    using SEF = SolidEdge.Framework.Interop;
+
+    // Stand-in (CAD host) members for 002_GardeFen beside the host's own: variables, summary
+    // information, property types, selection display, template folder, occurrences.
+
+    public partial class Variable
+    {
+        public string SystemName => Name;
+
+        /// <summary>A variable whose value comes from a formula can't be set directly.</summary>
+        public bool IsReadOnly => !string.IsNullOrEmpty(Formula);
+
+        public bool IsSuppressVariable { get; set; }
+
+        public string Comment { get; set; } = "";
+
+        public string GetComment() => Comment;
+
+        /// <summary>The discrete values a variable may take (none are kept: an empty list).</summary>
+        public void GetValueDiscreteValues(out Array DiscreteValues) => DiscreteValues = new double[0];
+    }
+
+    public partial class SummaryInfo
+    {
+        private Properties DocumentSummary => sets.Set("DocumentSummaryInformation");
+
+        public string Category { get => DocumentSummary.Get("Category"); set => DocumentSummary.Put("Category", value); }
+    }
+
+    public partial class Property
+    {
+        /// <summary>The value's OLE variant type (VT_I4 3, VT_R8 5, VT_DATE 7, VT_BOOL 11, VT_LPWSTR 31).</summary>
+        public int Type
+        {
+            get
+            {
+                switch (Value)
+                {
+                    case int _: return 3;
+                    case double _: return 5;
+                    case DateTime _: return 7;
+                    case bool _: return 11;
+                    default: return 31;
+                }
+            }
+        }
+    }
+
+    public partial class SelectSet
+    {
+        /// <summary>True while the add-ins asked the host not to redraw the selection.</summary>
+        public bool DisplaySuspended { get; private set; }
+
+        public void SuspendDisplay() => DisplaySuspended = true;
+
+        public void ResumeDisplay() => DisplaySuspended = false;
+
+        public void RefreshDisplay() => Changed?.Invoke(this, EventArgs.Empty);
+    }
+
+    public partial class Documents
+    {
+        public string TemplatePath => Path.Combine(application.InstallFolder, "Templates");
+    }
+
+    /// <summary>
+    /// Occurrence members for 002. The stand-in keeps plain values: an occurrence is no adjustable
+    /// part, pattern item, copy, family member or internal component; display switches and quantities
+    /// are stored; the range is that of the occurrence's origin.
+    /// </summary>
+    public partial class Occurrence
+    {
+        public bool IsAdjustablePart => false;
+        public bool IsPatternItem => false;
+        public bool IsCopy => false;
+        public bool IsFamilyOfAssembly => false;
+        public bool IsFamilyOfParts => false;
+        public bool IsInternalComponent => false;
+        public bool IsStructuralFrameItem => false;
+        public bool IncludeInBom { get; set; } = true;
+        public double Quantity { get; set; } = 1;
+        public bool HasNongraphicQuantity => false;
+        public double NongraphicQuantity { get; set; }
+        public bool Activate { get; set; } = true;
+        public bool DisplayConstrCurves { get; set; }
+        public bool DisplayConstructions { get; set; }
+        public bool DisplayCoordinateSystems { get; set; }
+        public bool DisplayReferenceAxes { get; set; }
+        public bool DisplayReferencePlanes { get; set; }
+        public bool DisplaySketches { get; set; }
+        public bool CoordinateSystemsVisible { get; set; }
+        public bool ReferencePlanesVisible { get; set; }
+        public bool SketchesVisible { get; set; }
+        public string Style { get; set; } = "";
+
+        /// <summary>The assembly the occurrence is placed in (the stand-in has no nested placement).</summary>
+        public object TopLevelDocument => assembly;
+
+        public bool FileMissing() => !File.Exists(OccurrenceFileName);
+
+        public bool IsAlternateComponent() => false;
+
+        public void MakeWritable()
+        {
+        }
+
+        public void GetOrigin(out double OriginX, out double OriginY, out double OriginZ)
+        {
+            OriginX = Transform[0]; OriginY = Transform[1]; OriginZ = Transform[2];
+        }
+
+        /// <summary>The 4×4 placement matrix (row-major, translation in the last row) from the origin and angles.</summary>
+        public void GetMatrix(ref Array Matrix)
+        {
+            double cx = Math.Cos(Transform[3]), sx = Math.Sin(Transform[3]);
+            double cy = Math.Cos(Transform[4]), sy = Math.Sin(Transform[4]);
+            double cz = Math.Cos(Transform[5]), sz = Math.Sin(Transform[5]);
+            var m = new double[]
+            {
+                cy * cz, cy * sz, -sy, 0,
+                sx * sy * cz - cx * sz, sx * sy * sz + cx * cz, sx * cy, 0,
+                cx * sy * cz + sx * sz, cx * sy * sz - sx * cz, cx * cy, 0,
+                Transform[0], Transform[1], Transform[2], 1,
+            };
+            Matrix = m;
+        }
+
+        /// <summary>Places the occurrence by a 4×4 matrix as GetMatrix gives it.</summary>
+        public void PutMatrix(ref Array Matrix, bool ReplaceRelationships)
+        {
+            var m = Matrix.Cast<object>().Select(Convert.ToDouble).ToArray();
+            if (m.Length < 16) throw new ArgumentException("A placement matrix has 16 values.");
+            double ax = Math.Atan2(m[6], m[10]);
+            double ay = Math.Asin(Math.Max(-1, Math.Min(1, -m[2])));
+            double az = Math.Atan2(m[1], m[0]);
+            Transform = new[] { m[12], m[13], m[14], ax, ay, az };
+            if (ReplaceRelationships) assembly.RelationList.List.RemoveAll(r => r.Occurrence1 == Name || r.Occurrence2 == Name);
+        }
+
+        public void Range(out double x1, out double y1, out double z1, out double x2, out double y2, out double z2)
+        {
+            x1 = x2 = Transform[0]; y1 = y2 = Transform[1]; z1 = z2 = Transform[2];
+        }
+
+        /// <summary>The occurrence's reference key: its name in UTF-8 (KeySize is the byte count).</summary>
+        public void GetReferenceKey(ref Array ReferenceKey, out object KeySize)
+        {
+            var bytes = System.Text.Encoding.UTF8.GetBytes(Name);
+            ReferenceKey = bytes;
+            KeySize = bytes.Length;
+        }
+
+        /// <summary>Replaces the file of this occurrence (or of every occurrence of the same file).</summary>
+        public void Replace(string NewOccurrenceFileName, bool ReplaceAll)
+        {
+            var path = Path.GetFullPath(NewOccurrenceFileName);
+            var targets = ReplaceAll ? assembly.OccurrenceList.List.Where(o => string.Equals(o.OccurrenceFileName, OccurrenceFileName, StringComparison.OrdinalIgnoreCase)).ToList() : new System.Collections.Generic.List<Occurrence> { this };
+            foreach (var o in targets)
+            {
+                var replacement = new Occurrence(assembly, o.Name, path) { Transform = o.Transform, Visible = o.Visible };
+                assembly.OccurrenceList.List[assembly.OccurrenceList.List.IndexOf(o)] = replacement;
+            }
+        }
+
+        public void SwapFamilyMember(string MemberName) => throw new InvalidOperationException("The occurrence " + Name + " is no member of a family.");
+
+        public void GetAllAlternateComponents(out int NumberOfAlternates, out Array AlternateFileNames)
+        {
+            NumberOfAlternates = 0;
+            AlternateFileNames = new string[0];
+        }
     }
 }

@@ -7,6 +7,83 @@ namespace SolidEdge.Framework.Interop
     {
         /// <summary>The document's storage kept for the named add-in (an IStorage), created on first use.</summary>
         object this[string AddInName, int grfMode] { get; }
+        void SaveCopyAs(string NewName);
+    }
+
+    public partial interface variable
+    {
+        string SystemName { get; }
+        bool IsReadOnly { get; }
+        bool IsSuppressVariable { get; }
+        string GetComment();
+        void GetValueDiscreteValues(out System.Array DiscreteValues);
+    }
+
+    public partial interface SummaryInfo
+    {
+        string Category { get; set; }
+    }
+
+    public partial interface Property
+    {
+        int Type { get; }
+    }
+
+    public partial interface SelectSet
+    {
+        void SuspendDisplay();
+        void ResumeDisplay();
+        void RefreshDisplay();
+    }
+
+    public partial interface Documents
+    {
+        /// <summary>The folder of the host's templates.</summary>
+        string TemplatePath { get; }
+    }
+}
+
+namespace SolidEdge.Assembly.Interop
+{
+    using System;
+
+    /// <summary>Occurrence members 002 calls: kinds, display switches, quantities, placement, family and alternates.</summary>
+    public partial interface Occurrence
+    {
+        bool IsAdjustablePart { get; }
+        bool IsPatternItem { get; }
+        bool IsCopy { get; }
+        bool IsFamilyOfAssembly { get; }
+        bool IsFamilyOfParts { get; }
+        bool IsInternalComponent { get; }
+        bool IsStructuralFrameItem { get; }
+        bool IncludeInBom { get; set; }
+        double Quantity { get; set; }
+        bool HasNongraphicQuantity { get; }
+        double NongraphicQuantity { get; set; }
+        bool Activate { get; set; }
+        bool DisplayConstrCurves { get; set; }
+        bool DisplayConstructions { get; set; }
+        bool DisplayCoordinateSystems { get; set; }
+        bool DisplayReferenceAxes { get; set; }
+        bool DisplayReferencePlanes { get; set; }
+        bool DisplaySketches { get; set; }
+        bool CoordinateSystemsVisible { get; set; }
+        bool ReferencePlanesVisible { get; set; }
+        bool SketchesVisible { get; set; }
+        string Style { get; set; }
+        object TopLevelDocument { get; }
+        bool FileMissing();
+        bool IsAlternateComponent();
+        void MakeWritable();
+        void GetOrigin(out double OriginX, out double OriginY, out double OriginZ);
+        void GetMatrix(ref Array Matrix);
+        void PutMatrix(ref Array Matrix, bool ReplaceRelationships);
+        void Range(out double x1, out double y1, out double z1, out double x2, out double y2, out double z2);
+        void GetReferenceKey(ref Array ReferenceKey, out object KeySize);
+        void Replace(string NewOccurrenceFileName, bool ReplaceAll);
+        void SwapFamilyMember(string MemberName);
+        void GetAllAlternateComponents(out int NumberOfAlternates, out Array AlternateFileNames);
     }
 }
 
