@@ -3149,7 +3149,7 @@ namespace GardeFen.DesignConfigAddin
         private void InitializeComponent()
         {
             this.components = new System.ComponentModel.Container();
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(DesignConfigAddin.MyEdgeBarControl));
+            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(GardeFen.DesignConfigAddin.MyEdgeBarControl));
             this.toolStrip1 = new System.Windows.Forms.ToolStrip();
             this.tslSteps = new System.Windows.Forms.ToolStripLabel();
             this.toolStripSeparator1 = new System.Windows.Forms.ToolStripSeparator();

@@ -7,7 +7,6 @@ using System.Windows.Forms;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
 using GardeFen.DesignConfigAddin.Controls;
 using GardeFen.DesignConfigAddin.Engine;
-using GardeFen.DesignConfigApi;
 using GardeFen.Managers;
 
 namespace GardeFen.DesignConfigAddin.Actions

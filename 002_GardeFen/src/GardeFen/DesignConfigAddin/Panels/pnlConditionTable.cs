@@ -8,7 +8,7 @@ using System.Windows.Forms;
 using BrightIdeasSoftware;
 
 namespace GardeFen.DesignConfigAddin.Panels {
-    public partial class pnlConditionTable : UserControl, DesignConfigAddin.Panels.Interfaces.IRulePanel {
+    public partial class pnlConditionTable : UserControl, GardeFen.DesignConfigAddin.Panels.Interfaces.IRulePanel {
 
         void Translate() {
             toolTip1.SetToolTip(btnHelp, CommonStrings.Help);
@@ -147,12 +147,12 @@ namespace GardeFen.DesignConfigAddin.Panels {
         public List<string> CheckRule() {
             return new List<string>();
         }
-        public void OnSelectText(DesignConfigAddin.WizardPages.ucPageRules.RuleSearchItemFound found, string textSearch) {
+        public void OnSelectText(GardeFen.DesignConfigAddin.WizardPages.ucPageRules.RuleSearchItemFound found, string textSearch) {
             switch(found.eTarget) {
-            case DesignConfigAddin.WizardPages.ucPageRules.RuleSearchItemFound.E_RuleSearchTarget.Name:
+            case GardeFen.DesignConfigAddin.WizardPages.ucPageRules.RuleSearchItemFound.E_RuleSearchTarget.Name:
                 UIUtil.SelectInTextBox(this.tbRuleName, ref _lastTextBoxFound, textSearch);
                 break;
-            case DesignConfigAddin.WizardPages.ucPageRules.RuleSearchItemFound.E_RuleSearchTarget.Condition: {
+            case GardeFen.DesignConfigAddin.WizardPages.ucPageRules.RuleSearchItemFound.E_RuleSearchTarget.Condition: {
                     // Search results identify a condition by its hash code, so CondID must come
                     // from these same objects. With no match, null is assigned.
                     this.listViewConditions.SelectedObject = this.thisRule.Conditions.FirstOrDefault(c => c.GetHashCode() == found.CondID);
@@ -252,7 +252,7 @@ namespace GardeFen.DesignConfigAddin.Panels {
             }
         }
         Control _ConditionEditor(CellEditEventArgs arg) {
-            var tc = new DesignConfigAddin.Controls.TextBoxWithButton {
+            var tc = new GardeFen.DesignConfigAddin.Controls.TextBoxWithButton {
                 ButtonEnabled = true,
                 ButtonImage = Properties.Resources.formula_16,
                 ButtonTooltip = "Edit formula",

@@ -5,8 +5,6 @@ using GardeFen.DesignConfigAddin.WizardPages;
 using GardeFen.Managers;
 using GardeFen.DesignConfigAddin.Panels.Interfaces;
 using GardeFen.DesignConfigAddin.Properties;
-using GardeFen.DesignConfigApi;
-using GardeFen.DesignConfigApi.Editors;
 
 namespace GardeFen.DesignConfigAddin.Panels
 {

@@ -499,10 +499,10 @@ namespace GardeFen.DesignConfigAddin.Panels
             this.lblPropName = new System.Windows.Forms.Label();
             this.toolTip1 = new System.Windows.Forms.ToolTip(this.components);
             this.btnHelp = new System.Windows.Forms.Label();
-            this.tbPropRuleExp = new DesignConfigAddin.Controls.TextBoxWithButton();
+            this.tbPropRuleExp = new GardeFen.DesignConfigAddin.Controls.TextBoxWithButton();
             this.toolStripConditions = new System.Windows.Forms.ToolStrip();
             this.tsLabelDesc = new System.Windows.Forms.ToolStripLabel();
-            this.tbPropName = new DesignConfigAddin.Controls.TextBoxWithButton();
+            this.tbPropName = new GardeFen.DesignConfigAddin.Controls.TextBoxWithButton();
             this.toolStripConditions.SuspendLayout();
             this.SuspendLayout();
             // 

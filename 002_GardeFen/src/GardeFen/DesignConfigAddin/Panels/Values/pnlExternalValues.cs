@@ -4,7 +4,6 @@ using GardeFen.DesignConfigAddin.Common.EF.Compiler;
 using GardeFen.DesignConfigAddin.Common.EF.Database;
 using GardeFen.DesignConfigAddin.Forms;
 using GardeFen.DesignConfigAddin.Properties;
-using GardeFen.DesignConfigApi;
 using GardeFen.DesignConfigControls;
 using GardeFen.Managers;
 using GardeFen.VisualBasic.Utility;
