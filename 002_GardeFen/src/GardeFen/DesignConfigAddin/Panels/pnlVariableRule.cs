@@ -125,6 +125,11 @@ namespace GardeFen.DesignConfigAddin.Panels
       LoadRule();
     }
 
+    public List<string> CheckRule()
+    {
+      return new List<string>();
+    }
+
     public void OnSelectText(RuleSearchItemFound found, string textSearch)
     {
       switch (found.eTarget)
