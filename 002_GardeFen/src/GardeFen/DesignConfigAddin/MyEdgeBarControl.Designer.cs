@@ -4,7 +4,7 @@ namespace GardeFen.DesignConfigAddin
 	{
 		private System.ComponentModel.IContainer components;
 
-private System.Windows.Forms.ToolStrip toolStrip1;
+		private System.Windows.Forms.ToolStrip toolStrip1;
 		private System.Windows.Forms.ToolStripLabel tslSteps;
 		private System.Windows.Forms.ToolStripButton tsbStep1;
 		private System.Windows.Forms.ToolStripLabel tslStep1;

@@ -4,7 +4,7 @@ namespace GardeFen.DesignConfigAddin.Panels
     {
         private System.ComponentModel.IContainer components = null;
 
-private System.Windows.Forms.Label lblSource;
+        private System.Windows.Forms.Label lblSource;
         private System.Windows.Forms.ComboBox cbSourceModel;
         private System.Windows.Forms.Label lblExpression;
         private System.Windows.Forms.TextBox tbRuleName;
