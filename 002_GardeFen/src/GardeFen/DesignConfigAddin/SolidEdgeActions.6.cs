@@ -529,7 +529,7 @@ namespace GardeFen.DesignConfigAddin
             // A separate application instance is created from its CLSID and cast to the revision
             // manager type. It edits the links stored in the draft file without opening the draft
             // in the running CAD session, and the finally block quits it.
-            SE_RevMgr.Application appRev = (SE_RevMgr.Application)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid("DF778D19-0AA4-11d1-BC6E-0800360E1E02")));
+            SE_RevMgr.Application appRev = (SE_RevMgr.Application)SolidEdgeHost.Activation.CreateInstance(new Guid("DF778D19-0AA4-11d1-BC6E-0800360E1E02"));
             try {
                 SE_RevMgr.Document docRev = appRev.Open(sourceFile);
                 IEnumerable arrRev = (IEnumerable)docRev.DocAuto[Missing.Value];

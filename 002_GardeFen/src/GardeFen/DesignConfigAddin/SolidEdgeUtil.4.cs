@@ -227,8 +227,8 @@ namespace GardeFen.DesignConfigAddin
                 // Reads the properties straight from the file through a separately created
                 // property-sets object, so the document is never opened in the application; the
                 // file is opened with the read-only flag set.
-                propsets = (SolidEdge.PropAuto.Interop.PropertySets)System.Activator.CreateInstance(Marshal.GetTypeFromCLSID(
-                      new Guid("AED8FE60-3129-11D1-BC83-0800360E1E02")));
+                propsets = (SolidEdge.PropAuto.Interop.PropertySets)SolidEdgeHost.Activation.CreateInstance(
+                      new Guid("AED8FE60-3129-11D1-BC83-0800360E1E02"));
                 ((SolidEdge.PropAuto.Interop.IJPropertySets)propsets).Open(seFile, true);
                 props = propsets["ProjectInformation"];
                 if (props == null)

@@ -33,7 +33,7 @@ namespace GardeFen.DesignConfigAddin
 
             // Creates the property-set COM object from its class ID, then opens the file directly
             // without the CAD application.
-            var propertySets = (PropertySets)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid("AED8FE60-3129-11D1-BC83-0800360E1E02")));
+            var propertySets = (PropertySets)SolidEdgeHost.Activation.CreateInstance(new Guid("AED8FE60-3129-11D1-BC83-0800360E1E02"));
             ((IJPropertySets)propertySets).Open(seFile, true);
 
             var propertyItems = new List<PropertyItem>();
