@@ -1,5 +1,4 @@
 using GardeFen.Configurator.RDFoundationModel;
-using GardeFen.DesignConfigAddin.Actions.Attributes;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
 using GardeFen.DesignConfigAddin.Controls;
 using GardeFen.DesignConfigAddin.Engine;

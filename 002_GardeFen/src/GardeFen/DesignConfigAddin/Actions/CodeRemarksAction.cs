@@ -4,7 +4,6 @@ using System.Windows.Forms;
 using GardeFen.DesignConfigAddin.Engine;
 using GardeFen.DesignConfigAddin.Controls;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
-using GardeFen.DesignConfigAddin.Actions.Extras;
 using GardeFen.Managers;
 
 namespace GardeFen.DesignConfigAddin.Actions

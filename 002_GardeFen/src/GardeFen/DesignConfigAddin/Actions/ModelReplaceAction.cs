@@ -1,4 +1,3 @@
-using GardeFen.DesignConfigAddin.Actions.Abstract;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
 using GardeFen.DesignConfigAddin.Engine;
 using GardeFen.DesignConfigAddin.Controls;

@@ -10,7 +10,6 @@ using SolidEdge.Framework.Interop;
 using GardeFen.DesignConfigAddin.Engine;
 using GardeFen.DesignConfigAddin.Controls;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
-using GardeFen.DesignConfigAddin.Actions.Extras;
 using GardeFen.DesignConfigAddin.Forms;
 using GardeFen.DesignConfigAddin.Dialogs;
 using GardeFen.Managers;
