@@ -239,6 +239,61 @@ namespace SolidEdgeHost
         }
     }
 
+    /// <summary>The highlight sets of an assembly: objects kept with a colour (the stand-in draws nothing).</summary>
+    public partial class HighlightSets : SEF.HighlightSets
+    {
+        public System.Collections.Generic.List<HighlightSet> List { get; } = new System.Collections.Generic.List<HighlightSet>();
+
+        public int Count => List.Count;
+
+        public SEF.HighlightSet Add()
+        {
+            var set = new HighlightSet(this);
+            List.Add(set);
+            return set;
+        }
+    }
+
+    public partial class HighlightSet : SEF.HighlightSet
+    {
+        private readonly HighlightSets owner;
+
+        internal HighlightSet(HighlightSets owner)
+        {
+            this.owner = owner;
+        }
+
+        public System.Collections.Generic.List<object> Items { get; } = new System.Collections.Generic.List<object>();
+
+        public int Count => Items.Count;
+
+        /// <summary>The colour as 0x00BBGGRR.</summary>
+        public int Color { get; set; }
+
+        /// <summary>How often the set was drawn (the stand-in has no graphics window).</summary>
+        public int DrawCount { get; private set; }
+
+        public object Item(int Index) => Items[Index - 1];
+
+        public void AddItem(object Dispatch)
+        {
+            if (!Items.Contains(Dispatch)) Items.Add(Dispatch);
+        }
+
+        public void RemoveAll() => Items.Clear();
+
+        public void Draw() => DrawCount++;
+
+        public void Delete() => owner.List.Remove(this);
+    }
+
+    public partial class AssemblyDocument
+    {
+        private HighlightSets highlightSets;
+
+        public SEF.HighlightSets HighlightSets => highlightSets ?? (highlightSets = new HighlightSets());
+    }
+
     public partial class SelectSet
     {
         /// <summary>True while the add-ins asked the host not to redraw the selection.</summary>

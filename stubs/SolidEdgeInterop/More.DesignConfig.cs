@@ -10,6 +10,24 @@ namespace SolidEdge.Framework.Interop
         void SaveCopyAs(string NewName);
     }
 
+    /// <summary>A set of objects the host draws highlighted in a colour.</summary>
+    public partial interface HighlightSet
+    {
+        int Count { get; }
+        int Color { get; set; }
+        object Item(int Index);
+        void AddItem(object Dispatch);
+        void RemoveAll();
+        void Draw();
+        void Delete();
+    }
+
+    public partial interface HighlightSets
+    {
+        int Count { get; }
+        HighlightSet Add();
+    }
+
     public partial interface variable
     {
         string SystemName { get; }
@@ -46,6 +64,11 @@ namespace SolidEdge.Framework.Interop
 namespace SolidEdge.Assembly.Interop
 {
     using System;
+
+    public partial interface AssemblyDocument
+    {
+        SolidEdge.Framework.Interop.HighlightSets HighlightSets { get; }
+    }
 
     /// <summary>Occurrence members 002 calls: kinds, display switches, quantities, placement, family and alternates.</summary>
     public partial interface Occurrence
