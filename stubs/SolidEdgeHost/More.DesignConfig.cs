@@ -294,6 +294,66 @@ namespace SolidEdgeHost
         public SEF.HighlightSets HighlightSets => highlightSets ?? (highlightSets = new HighlightSets());
     }
 
+    /// <summary>The rendering properties of a face style, kept as given (the stand-in renders nothing).</summary>
+    public partial class FaceStyle
+    {
+        public bool AcceptsShadows { get; set; }
+        public string BumpmapFileName { get; set; }
+        public double BumpmapHeight { get; set; }
+        public bool BumpmapInvert { get; set; }
+        public bool BumpmapMirrorX { get; set; }
+        public bool BumpmapMirrorY { get; set; }
+        public double BumpmapOffsetX { get; set; }
+        public double BumpmapOffsetY { get; set; }
+        public double BumpmapRotation { get; set; }
+        public double BumpmapScaleX { get; set; }
+        public double BumpmapScaleY { get; set; }
+        public int BumpmapUnits { get; set; }
+        public bool CastsShadows { get; set; }
+        public double EmissionBlue { get; set; }
+        public double EmissionGreen { get; set; }
+        public double EmissionRed { get; set; }
+        public int Flags { get; set; }
+        public double LineWidth { get; set; }
+        public string Material { get; set; }
+        public double PointSize { get; set; }
+        public int PointSizeSpace { get; set; }
+        public double Reflectivity { get; set; }
+        public double Refraction { get; set; }
+        public SEF.SeRenderModeType RenderModeType { get; set; }
+        public int ShaderType { get; set; }
+        public double Shininess { get; set; }
+        public double SkyboxAltitude { get; set; }
+        public double SkyboxAzimuth { get; set; }
+        public double SkyboxConeAngle { get; set; }
+        public double SkyboxRoll { get; set; }
+        public int SkyboxType { get; set; }
+        public double SpecularBlue { get; set; }
+        public double SpecularGreen { get; set; }
+        public double SpecularRed { get; set; }
+        public int StipplePattern { get; set; }
+        public double StippleScale { get; set; }
+        public string TextureFileName { get; set; }
+        public bool TextureMirrorX { get; set; }
+        public bool TextureMirrorY { get; set; }
+        public double TextureOffsetX { get; set; }
+        public double TextureOffsetY { get; set; }
+        public bool TextureTransparent { get; set; }
+        public double TextureTransparentColorBlue { get; set; }
+        public double TextureTransparentColorGreen { get; set; }
+        public double TextureTransparentColorRed { get; set; }
+        public int TextureUnits { get; set; }
+        public double TextureWeight { get; set; }
+        public int WidthSpace { get; set; }
+        public double WireframeColorBlue { get; set; }
+        public double WireframeColorGreen { get; set; }
+        public double WireframeColorRed { get; set; }
+    }
+
+    public partial class VariableList : SEF.VariableList
+    {
+    }
+
     public partial class SelectSet
     {
         /// <summary>True while the add-ins asked the host not to redraw the selection.</summary>

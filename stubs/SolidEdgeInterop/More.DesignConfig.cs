@@ -28,6 +28,70 @@ namespace SolidEdge.Framework.Interop
         HighlightSet Add();
     }
 
+    /// <summary>The rendering properties of a face style that 002 copies from one style to another.</summary>
+    public partial interface FaceStyle
+    {
+        bool AcceptsShadows { get; set; }
+        string BumpmapFileName { get; set; }
+        double BumpmapHeight { get; set; }
+        bool BumpmapInvert { get; set; }
+        bool BumpmapMirrorX { get; set; }
+        bool BumpmapMirrorY { get; set; }
+        double BumpmapOffsetX { get; set; }
+        double BumpmapOffsetY { get; set; }
+        double BumpmapRotation { get; set; }
+        double BumpmapScaleX { get; set; }
+        double BumpmapScaleY { get; set; }
+        int BumpmapUnits { get; set; }
+        bool CastsShadows { get; set; }
+        double EmissionBlue { get; set; }
+        double EmissionGreen { get; set; }
+        double EmissionRed { get; set; }
+        int Flags { get; set; }
+        double LineWidth { get; set; }
+        string Material { get; set; }
+        double PointSize { get; set; }
+        int PointSizeSpace { get; set; }
+        double Reflectivity { get; set; }
+        double Refraction { get; set; }
+        SeRenderModeType RenderModeType { get; set; }
+        int ShaderType { get; set; }
+        double Shininess { get; set; }
+        double SkyboxAltitude { get; set; }
+        double SkyboxAzimuth { get; set; }
+        double SkyboxConeAngle { get; set; }
+        double SkyboxRoll { get; set; }
+        int SkyboxType { get; set; }
+        double SpecularBlue { get; set; }
+        double SpecularGreen { get; set; }
+        double SpecularRed { get; set; }
+        int StipplePattern { get; set; }
+        double StippleScale { get; set; }
+        string TextureFileName { get; set; }
+        bool TextureMirrorX { get; set; }
+        bool TextureMirrorY { get; set; }
+        double TextureOffsetX { get; set; }
+        double TextureOffsetY { get; set; }
+        bool TextureTransparent { get; set; }
+        double TextureTransparentColorBlue { get; set; }
+        double TextureTransparentColorGreen { get; set; }
+        double TextureTransparentColorRed { get; set; }
+        int TextureUnits { get; set; }
+        double TextureWeight { get; set; }
+        int WidthSpace { get; set; }
+        double WireframeColorBlue { get; set; }
+        double WireframeColorGreen { get; set; }
+        double WireframeColorRed { get; set; }
+    }
+
+    /// <summary>The variables a query of the document's variable table gives.</summary>
+    [System.Reflection.DefaultMember("Item")]
+    public partial interface VariableList : System.Collections.IEnumerable
+    {
+        int Count { get; }
+        object Item(object Index);
+    }
+
     public partial interface variable
     {
         string SystemName { get; }
@@ -136,5 +200,31 @@ namespace System.Runtime.InteropServices.ComTypes
         void SetClass(ref Guid clsid);
         void SetStateBits(int grfStateBits, int grfMask);
         void Stat(out STATSTG pstatstg, int grfStatFlag);
+    }
+}
+
+namespace SolidEdge.FrameworkSupport.Interop
+{
+    using System;
+
+    public enum DimTypeConstants { igDimTypeLinear = 1, igDimTypeRadial, igDimTypeAngular, igDimTypeRDiameter, igDimTypeCDiameter, igDimTypeSDiameter, igDimTypeArcAngle }
+
+    public enum DimStatusConstants { seDimStatusDriving = 1, seDimStatusDriven, seNonDrivablePMI }
+
+    /// <summary>A dimension of a document as the variable table lists it beside the variables.</summary>
+    public partial interface Dimension
+    {
+        string DisplayName { get; }
+        string SystemName { get; }
+        double Value { get; set; }
+        string Formula { get; set; }
+        int UnitsType { get; }
+        bool Constraint { get; set; }
+        bool IsReadOnly { get; }
+        DimTypeConstants DimensionType { get; }
+        DimStatusConstants StatusOfDimension { get; }
+        string GetComment();
+        void GetValueDiscreteValues(out Array DiscreteValues);
+        void UpdateStatus();
     }
 }

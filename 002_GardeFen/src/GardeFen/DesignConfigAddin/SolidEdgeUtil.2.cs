@@ -194,12 +194,12 @@ namespace GardeFen.DesignConfigAddin
         {
             return AsAssemblyDocument(GetOccurrenceDocument(subOcc.Parent));
         }
-        public static bool IsAssembly(Occurrence occ)
+        public static bool IsAssembly(this Occurrence occ)
         {
             if (occ == null) return false;
             return occ.Subassembly;
         }
-        public static bool IsAssembly(SubOccurrence subocc)
+        public static bool IsAssembly(this SubOccurrence subocc)
         {
             if (subocc == null) return false;
             return subocc.Subassembly;
@@ -274,7 +274,7 @@ namespace GardeFen.DesignConfigAddin
             if (suppComp == null) return null;
             return suppComp.OccurrenceDocument as SolidEdgeDocument;
         }
-        public static SuppressComponent GetSuppressedComponent(AssemblyDocument asm, string subPartName, string subFileName)
+        public static SuppressComponent GetSuppressedComponent(this AssemblyDocument asm, string subPartName, string subFileName)
         {
             // An empty part name means nothing is searched, even when a file name is given.
             if (String.IsNullOrEmpty(subPartName)) return null;
@@ -438,7 +438,7 @@ namespace GardeFen.DesignConfigAddin
             }
             return null;
         }
-        public static Occurrence LocateOccurrence(AssemblyDocument asmDoc, string partRef, bool recurse, out SubOccurrence outSubOcc)
+        public static Occurrence LocateOccurrence(this AssemblyDocument asmDoc, string partRef, bool recurse, out SubOccurrence outSubOcc)
         {
             outSubOcc = null;
             Occurrence occ;
@@ -448,7 +448,7 @@ namespace GardeFen.DesignConfigAddin
             }
             return null;
         }
-        public static bool LocateOccurrence(AssemblyDocument asmDoc, string partRef, bool recurse, out Occurrence outOcc, out SubOccurrence outSubOcc)
+        public static bool LocateOccurrence(this AssemblyDocument asmDoc, string partRef, bool recurse, out Occurrence outOcc, out SubOccurrence outSubOcc)
         {
             // A reference in the form "{M:name}" is unwrapped to "name" before matching. TrimEnd
             // removes every trailing "}".

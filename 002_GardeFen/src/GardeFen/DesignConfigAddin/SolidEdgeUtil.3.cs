@@ -150,7 +150,7 @@ namespace GardeFen.DesignConfigAddin
             return (SolidEdge.Draft.Interop.DraftDocument)doc;
         }
 
-        public static SolidEdge.Framework.Interop.SolidEdgeDocument GetDocumentFromFile(SolidEdge.Framework.Interop.Application seApp, string file, OpenModeEnum OpenMode, out bool HasBeenOpened)
+        public static SolidEdge.Framework.Interop.SolidEdgeDocument GetDocumentFromFile(this SolidEdge.Framework.Interop.Application seApp, string file, OpenModeEnum OpenMode, out bool HasBeenOpened)
         {
             HasBeenOpened = false;
             var filename = System.IO.Path.GetFileName(file);

@@ -19,7 +19,7 @@ using Newtonsoft.Json.Linq;
 
 namespace GardeFen.DesignConfigAddin
 {
-    public partial class SolidEdgeUtil
+    public static partial class SolidEdgeUtil
     {
 
         // Returns true if any files were saved and possibly modified
@@ -675,7 +675,7 @@ namespace GardeFen.DesignConfigAddin
             return outChildOccs;
         }
 
-        public static object GetAsmOrOccOrSuboccFromBase64Key(SolidEdgeContext context, string key)
+        public static object GetAsmOrOccOrSuboccFromBase64Key(this SolidEdgeContext context, string key)
         {
             if (string.IsNullOrEmpty(key))
                 return null;
@@ -819,7 +819,7 @@ namespace GardeFen.DesignConfigAddin
             return null;
         }
 
-        public static string GetBase64RefKey(Occurrence occ)
+        public static string GetBase64RefKey(this Occurrence occ)
         {
             string outkey = string.Empty;
             if (occ != null)
@@ -833,7 +833,7 @@ namespace GardeFen.DesignConfigAddin
             }
             return outkey;
         }
-        public static string GetBase64RefKey(SubOccurrence subocc)
+        public static string GetBase64RefKey(this SubOccurrence subocc)
         {
             string outkey = string.Empty;
             if (subocc != null)
