@@ -287,11 +287,196 @@ namespace SolidEdgeHost
         public void Delete() => owner.List.Remove(this);
     }
 
+    /// <summary>
+    /// Assembly members for 002. The stand-in has no geometry, features, configurations, families or
+    /// suppressed components: the late-bound collections are empty, measuring uses occurrence origins,
+    /// and the file exports the host can't make say so.
+    /// </summary>
     public partial class AssemblyDocument
     {
         private HighlightSets highlightSets;
+        private readonly AssemblyExtras extras = new AssemblyExtras();
 
         public SEF.HighlightSets HighlightSets => highlightSets ?? (highlightSets = new HighlightSets());
+        public SEF.InterDocumentUpdate InterDocumentUpdate { get; } = new InterDocumentUpdate();
+        public string DisplayName => Name;
+        public bool InPlaceActivated => false;
+        public bool IsFileAlternatePositionByDocument => false;
+        public bool IsFileFamilyByDocument => false;
+        public dynamic AsmRefPlanes => extras.RefPlanes;
+        public dynamic Constructions => extras.Constructions;
+        public dynamic CoordinateSystems => extras.CoordinateSystems;
+        public dynamic Layouts => extras.Layouts;
+        public dynamic AssemblyCopies => extras.Copies;
+        public dynamic AssemblyFamilyMembers => extras.FamilyMembers;
+        public dynamic AssemblyFeatures => extras.Features;
+        public dynamic AssemblyModel => extras.Model;
+        public dynamic AssemblyProperties => extras.Properties;
+        public dynamic Configurations => extras.Configurations;
+        public dynamic PhysicalProperties => extras.PhysicalProperties;
+        public dynamic StructuralFrames => extras.StructuralFrames;
+
+        /// <summary>The object of a reference key (an occurrence's key is its name in UTF-8, see Occurrence.GetReferenceKey).</summary>
+        public void BindKeyToObject(ref Array ReferenceKey, out object Object)
+        {
+            var name = System.Text.Encoding.UTF8.GetString(ReferenceKey.Cast<byte>().ToArray());
+            Object = OccurrenceList.List.FirstOrDefault(o => o.Name == name) ?? throw new System.Runtime.InteropServices.COMException("No object has the reference key " + name + ".");
+        }
+
+        public object CreateReference(object Occurrence, object Entity) => new Reference(Occurrence, Entity);
+
+        public void CreateFamilyFile(string MemberName, string FileName, bool Overwrite) => throw new NotSupportedException("The host stand-in keeps no assembly families.");
+
+        public void CreatePreview()
+        {
+        }
+
+        public void GetSuppressedComponents(SolidEdge.Assembly.Interop.AssemblyComponentTypeConstants Type, out int NumComponents, out Array Components)
+        {
+            NumComponents = 0;
+            Components = new object[0];
+        }
+
+        public void SetSuppressComponent(SolidEdge.Assembly.Interop.Occurrence Occurrence, out SolidEdge.Assembly.Interop.SuppressComponent SuppressComponent) => SuppressComponent = null;
+
+        private static double[] Origin(object o)
+        {
+            if (o is Occurrence occ) return occ.Transform.Take(3).ToArray();
+            throw new NotSupportedException("The host stand-in measures between occurrences only.");
+        }
+
+        /// <summary>The distance between the origins of two occurrences.</summary>
+        public void MeasureDistance(object Object1, object Object2, SolidEdge.Part.Interop.MeasureDistanceTypeConstants DistanceType, out double Distance, out double DeltaX, out double DeltaY, out double DeltaZ, ref Array Point1, ref Array Point2)
+        {
+            var a = Origin(Object1);
+            var b = Origin(Object2);
+            DeltaX = b[0] - a[0]; DeltaY = b[1] - a[1]; DeltaZ = b[2] - a[2];
+            Distance = Math.Sqrt(DeltaX * DeltaX + DeltaY * DeltaY + DeltaZ * DeltaZ);
+            Point1 = a;
+            Point2 = b;
+        }
+
+        /// <summary>The angle at the origin of the third occurrence (or of the model) between the origins of the first two.</summary>
+        public void MeasureAngle(object Object1, object Object2, out double Angle, out double SupplementaryAngle, object Object3)
+        {
+            var a = Origin(Object1);
+            var b = Origin(Object2);
+            var c = Object3 == null || Object3 == System.Type.Missing ? new double[3] : Origin(Object3);
+            var u = new[] { a[0] - c[0], a[1] - c[1], a[2] - c[2] };
+            var v = new[] { b[0] - c[0], b[1] - c[1], b[2] - c[2] };
+            double nu = Math.Sqrt(u.Sum(x => x * x)), nv = Math.Sqrt(v.Sum(x => x * x));
+            Angle = nu == 0 || nv == 0 ? 0 : Math.Acos(Math.Max(-1, Math.Min(1, (u[0] * v[0] + u[1] * v[1] + u[2] * v[2]) / (nu * nv))));
+            SupplementaryAngle = Math.PI - Angle;
+        }
+
+        /// <summary>The box around the occurrence origins.</summary>
+        public void Range(out double x1, out double y1, out double z1, out double x2, out double y2, out double z2)
+        {
+            var points = OccurrenceList.List.Select(o => o.Transform).DefaultIfEmpty(new double[6]).ToList();
+            x1 = points.Min(p => p[0]); y1 = points.Min(p => p[1]); z1 = points.Min(p => p[2]);
+            x2 = points.Max(p => p[0]); y2 = points.Max(p => p[1]); z2 = points.Max(p => p[2]);
+        }
+
+        public void SaveAsJT(string NewName, object Include, object TriangulationLevel, object IncludePMI, object IncludeSketches, object IncludeConstructions, object IncludeRefPlanes, object IncludeCoordinateSystems, object IncludeEdges, object IncludeHiddenParts, object SeparateLayers, object Author, object Comment, object ExportSelected, object ExportMaterials, object ExportColors, object Precision, object Units)
+            => throw new NotSupportedException("The host stand-in has no geometry to export as JT.");
+
+        public void UpdatePathfinder(SolidEdge.Assembly.Interop.AssemblyPathfinderUpdateConstants Update)
+        {
+        }
+
+        public void UpdateStructureCache(SolidEdge.Assembly.Interop.UpdateStructureCacheConstants Mode)
+        {
+        }
+    }
+
+    /// <summary>A reference to an entity inside an occurrence.</summary>
+    public partial class Reference : SEF.Reference
+    {
+        public Reference(object parent, object entity)
+        {
+            Parent = parent;
+            Object = entity;
+        }
+
+        public object Object { get; }
+        public object Parent { get; }
+    }
+
+    /// <summary>The late-bound collections of an assembly; the stand-in keeps none of their content.</summary>
+    public partial class AssemblyExtras
+    {
+        public DisplaySwitch RefPlanes { get; } = new DisplaySwitch();
+        public DisplaySwitch Constructions { get; } = new DisplaySwitch();
+        public DisplaySwitch CoordinateSystems { get; } = new DisplaySwitch();
+        public DisplaySwitch Layouts { get; } = new DisplaySwitch();
+        public EmptyCollection Copies { get; } = new EmptyCollection();
+        public FamilyMembers FamilyMembers { get; } = new FamilyMembers();
+        public Recomputable Features { get; } = new Recomputable();
+        public Recomputable Model { get; } = new Recomputable();
+        public AssemblyPropertiesStandIn Properties { get; } = new AssemblyPropertiesStandIn();
+        public ConfigurationsStandIn Configurations { get; } = new ConfigurationsStandIn();
+        public PhysicalPropertiesStandIn PhysicalProperties { get; } = new PhysicalPropertiesStandIn();
+        public StructuralFramesStandIn StructuralFrames { get; } = new StructuralFramesStandIn();
+    }
+
+    public partial class DisplaySwitch
+    {
+        public bool Visible { get; set; }
+    }
+
+    public partial class EmptyCollection : System.Collections.IEnumerable
+    {
+        public int Count => 0;
+        public int CountEx => 0;
+        public object Item(int Index) => throw new ArgumentOutOfRangeException(nameof(Index), "The collection is empty.");
+        public System.Collections.IEnumerator GetEnumerator() => Enumerable.Empty<object>().GetEnumerator();
+    }
+
+    public partial class FamilyMembers : EmptyCollection
+    {
+        public string ActiveMember => "";
+        public void ActivateMember(string MemberName) => throw new InvalidOperationException("The assembly has no family member " + MemberName + ".");
+    }
+
+    public partial class Recomputable
+    {
+        public int RecomputeCount { get; private set; }
+        public EmptyCollection Features { get; } = new EmptyCollection();
+        public void Recompute() => RecomputeCount++;
+    }
+
+    public partial class AssemblyPropertiesStandIn
+    {
+        public EmptyCollection DefaultCustomOccurrenceProperties { get; } = new EmptyCollection();
+        public void LoadCustomOccurrenceProperties()
+        {
+        }
+    }
+
+    public partial class ConfigurationsStandIn : EmptyCollection
+    {
+        public object Add(string Name) => throw new NotSupportedException("The host stand-in keeps no assembly configurations.");
+        public void GetConfigComponentList(string Name, ref Array Components) => throw new ArgumentException("No configuration " + Name + ".");
+    }
+
+    /// <summary>Physical properties of an assembly without geometry: empty, zero mass.</summary>
+    public partial class PhysicalPropertiesStandIn
+    {
+        public bool IsUpToDate => true;
+        public void Update()
+        {
+        }
+        public void GetAssemblyPhysicalProperties(out double Mass, out double Volume, out double Area, ref Array CenterOfMass, ref Array CenterOfVolume, ref Array Centroids, ref Array MomentsOfInertia, ref Array PrincipalMoments, ref Array PrincipalAxes, ref Array RadiiOfGyration, ref Array Axes, out bool AssemblyIsEmpty, out bool PropertiesAreCurrent)
+        {
+            Mass = Volume = Area = 0;
+            AssemblyIsEmpty = true;
+            PropertiesAreCurrent = true;
+        }
+    }
+
+    public partial class StructuralFramesStandIn : EmptyCollection
+    {
+        public object GetStructuralFrameByOccurrence(object Occurrence) => null;
     }
 
     /// <summary>The rendering properties of a face style, kept as given (the stand-in renders nothing).</summary>
@@ -352,6 +537,16 @@ namespace SolidEdgeHost
 
     public partial class VariableList : SEF.VariableList
     {
+    }
+
+    public partial class InterDocumentUpdate
+    {
+        public void Update(SEF.InterDocumentUpdateMode Mode)
+        {
+        }
+
+        /// <summary>The files out of date with their references (none: the stand-in updates at once).</summary>
+        public void GetFilesToUpdate(out Array FileList, object Reserved) => FileList = new string[0];
     }
 
     public partial class SelectSet

@@ -92,6 +92,12 @@ namespace SolidEdge.Framework.Interop
         object Item(object Index);
     }
 
+    public partial interface InterDocumentUpdate
+    {
+        void Update(InterDocumentUpdateMode Mode);
+        void GetFilesToUpdate(out System.Array FileList, object Reserved);
+    }
+
     public partial interface variable
     {
         string SystemName { get; }
@@ -129,9 +135,43 @@ namespace SolidEdge.Assembly.Interop
 {
     using System;
 
+    /// <summary>
+    /// Assembly members 002 calls. The collections it only reaches through (reference-plane and
+    /// construction display, copies, family members, features, model, properties, configurations,
+    /// physical properties, structural frames) are late-bound (dynamic), as the host hands them.
+    /// </summary>
     public partial interface AssemblyDocument
     {
         SolidEdge.Framework.Interop.HighlightSets HighlightSets { get; }
+        SolidEdge.Framework.Interop.InterDocumentUpdate InterDocumentUpdate { get; }
+        string DisplayName { get; }
+        bool InPlaceActivated { get; }
+        bool IsFileAlternatePositionByDocument { get; }
+        bool IsFileFamilyByDocument { get; }
+        dynamic AsmRefPlanes { get; }
+        dynamic Constructions { get; }
+        dynamic CoordinateSystems { get; }
+        dynamic Layouts { get; }
+        dynamic AssemblyCopies { get; }
+        dynamic AssemblyFamilyMembers { get; }
+        dynamic AssemblyFeatures { get; }
+        dynamic AssemblyModel { get; }
+        dynamic AssemblyProperties { get; }
+        dynamic Configurations { get; }
+        dynamic PhysicalProperties { get; }
+        dynamic StructuralFrames { get; }
+        void BindKeyToObject(ref Array ReferenceKey, out object Object);
+        object CreateReference(object Occurrence, object Entity);
+        void CreateFamilyFile(string MemberName, string FileName, bool Overwrite);
+        void CreatePreview();
+        void GetSuppressedComponents(AssemblyComponentTypeConstants Type, out int NumComponents, out Array Components);
+        void SetSuppressComponent(Occurrence Occurrence, out SuppressComponent SuppressComponent);
+        void MeasureDistance(object Object1, object Object2, SolidEdge.Part.Interop.MeasureDistanceTypeConstants DistanceType, out double Distance, out double DeltaX, out double DeltaY, out double DeltaZ, ref Array Point1, ref Array Point2);
+        void MeasureAngle(object Object1, object Object2, out double Angle, out double SupplementaryAngle, object Object3);
+        void Range(out double x1, out double y1, out double z1, out double x2, out double y2, out double z2);
+        void SaveAsJT(string NewName, object Include, object TriangulationLevel, object IncludePMI, object IncludeSketches, object IncludeConstructions, object IncludeRefPlanes, object IncludeCoordinateSystems, object IncludeEdges, object IncludeHiddenParts, object SeparateLayers, object Author, object Comment, object ExportSelected, object ExportMaterials, object ExportColors, object Precision, object Units);
+        void UpdatePathfinder(AssemblyPathfinderUpdateConstants Update);
+        void UpdateStructureCache(UpdateStructureCacheConstants Mode);
     }
 
     /// <summary>Occurrence members 002 calls: kinds, display switches, quantities, placement, family and alternates.</summary>
