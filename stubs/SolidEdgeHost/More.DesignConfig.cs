@@ -19,6 +19,11 @@ namespace SolidEdgeHost
         /// <summary>Writes the document to another file; the document keeps its own file name.</summary>
         public void SaveCopyAs(string NewName) => DocumentFile.Write(this, System.IO.Path.GetFullPath(NewName));
 
+        public void SaveAsPLMXML(string NewName, string Options) => throw new NotSupportedException("The host stand-in does not write PLM XML.");
+
+        /// <summary>The document's window (the stand-in has one window a document).</summary>
+        public object NewWindow(object Reserved1, object Reserved2) => Window;
+
         public object this[string AddInName, int grfMode]
         {
             get
@@ -539,6 +544,17 @@ namespace SolidEdgeHost
     {
     }
 
+    public partial class Window
+    {
+        /// <summary>A document's only window closes with the document.</summary>
+        public void Close(object SaveChanges, object FileName, object RouteWorkbook) => ((SEF.SolidEdgeDocument)Document).Close(SaveChanges, FileName, RouteWorkbook);
+    }
+
+    public partial class Documents
+    {
+        public string AutoCadConfigFile { get; set; } = "";
+    }
+
     public partial class InterDocumentUpdate
     {
         public void Update(SEF.InterDocumentUpdateMode Mode)
@@ -597,7 +613,42 @@ namespace SolidEdgeHost
         public string Style { get; set; } = "";
 
         /// <summary>The assembly the occurrence is placed in (the stand-in has no nested placement).</summary>
-        public object TopLevelDocument => assembly;
+        public dynamic TopLevelDocument => assembly;
+
+        /// <summary>Occurrences inside this one: the stand-in does not expand sub-assemblies (empty).</summary>
+        public dynamic SubOccurrences => new EmptyCollection();
+
+        /// <summary>The assembly's relations that involve this occurrence.</summary>
+        public dynamic Relations3d
+        {
+            get
+            {
+                var relations = new Relations3d();
+                relations.List.AddRange(assembly.RelationList.List.Where(r => r.Occurrence1 == Name || r.Occurrence2 == Name));
+                return relations;
+            }
+        }
+
+        /// <summary>An occurrence of the stand-in is never an internal component.</summary>
+        public dynamic InternalComponent => null;
+
+        private Variable suppressionVariable;
+
+        public bool HasSuppressionVariable() => suppressionVariable != null;
+
+        /// <summary>Adds the variable that suppresses the occurrence (1) or not (0) to the assembly's variables.</summary>
+        public void AddSuppressionVariable()
+        {
+            if (suppressionVariable != null) return;
+            var variables = (Variables)assembly.Variables;
+            suppressionVariable = (Variable)variables.Add(Name + "_Suppress", "0");
+            suppressionVariable.IsSuppressVariable = true;
+        }
+
+        public SEF.variable GetSuppressionVariable() => suppressionVariable;
+
+        /// <summary>No occurrence of the stand-in is adjustable.</summary>
+        public SolidEdge.Assembly.Interop.AdjustablePart GetAdjustablePart() => null;
 
         public bool FileMissing() => !File.Exists(OccurrenceFileName);
 

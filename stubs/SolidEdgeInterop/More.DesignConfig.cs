@@ -8,6 +8,13 @@ namespace SolidEdge.Framework.Interop
         /// <summary>The document's storage kept for the named add-in (an IStorage), created on first use.</summary>
         object this[string AddInName, int grfMode] { get; }
         void SaveCopyAs(string NewName);
+        void SaveAsPLMXML(string NewName, string Options);
+        object NewWindow(object Reserved1, object Reserved2);
+    }
+
+    public partial interface Window
+    {
+        void Close(object SaveChanges, object FileName, object RouteWorkbook);
     }
 
     /// <summary>A set of objects the host draws highlighted in a colour.</summary>
@@ -128,6 +135,8 @@ namespace SolidEdge.Framework.Interop
     {
         /// <summary>The folder of the host's templates.</summary>
         string TemplatePath { get; }
+        /// <summary>The translation settings file for drawing exchange formats.</summary>
+        string AutoCadConfigFile { get; set; }
     }
 }
 
@@ -199,7 +208,16 @@ namespace SolidEdge.Assembly.Interop
         bool ReferencePlanesVisible { get; set; }
         bool SketchesVisible { get; set; }
         string Style { get; set; }
-        object TopLevelDocument { get; }
+        dynamic TopLevelDocument { get; }
+        /// <summary>The occurrences inside a sub-assembly occurrence (late-bound).</summary>
+        dynamic SubOccurrences { get; }
+        /// <summary>The relations that position this occurrence (late-bound).</summary>
+        dynamic Relations3d { get; }
+        dynamic InternalComponent { get; }
+        bool HasSuppressionVariable();
+        void AddSuppressionVariable();
+        SolidEdge.Framework.Interop.variable GetSuppressionVariable();
+        AdjustablePart GetAdjustablePart();
         bool FileMissing();
         bool IsAlternateComponent();
         void MakeWritable();
