@@ -190,7 +190,7 @@ namespace GardeFen.DesignConfigAddin
                 return;
             }
             PropertySets propertySets = (PropertySets)doc.Properties;
-            Properties customProps = propertySets.Item("Custom");
+            SolidEdge.Framework.Interop.Properties customProps = propertySets.Item("Custom");
             foreach (string propName in Options.PropertyNames)
             {
                 // Starts as string.Empty so an unfound property is stored as an empty string

@@ -153,7 +153,7 @@ namespace GardeFen.DesignConfigAddin
                     }
                 }
 #pragma warning restore CS8629
-                mdlOcc.occ = mdlOcc.subocc.ThisAsOccurrence();
+                mdlOcc.occ = mdlOcc.subocc.ThisAsOccurrence;
                 mdlOcc.sedoc = mdlOcc.subocc.SubOccurrenceDocument;
                 mdlOcc.SrcFile = mdlOcc.subocc.SubOccurrenceFileName;
                 return mdlOcc; // SubOccurrenceDocument

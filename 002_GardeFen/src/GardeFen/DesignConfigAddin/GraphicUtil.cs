@@ -10,7 +10,7 @@ namespace GardeFen.DesignConfigAddin
 		/// <summary>
 		/// Returns a new bitmap the size of imgBack; the caller owns and must dispose it.
 		/// </summary>
-		public static Bitmap OverlayImages(Image imgBack, Image imgOver, Rectangle? overPos)
+		public static Bitmap OverlayImages(Image imgBack, Image imgOver, Rectangle? overPos = null)
 		{
 			Bitmap bitmapOut = null;
 			Graphics g = null;

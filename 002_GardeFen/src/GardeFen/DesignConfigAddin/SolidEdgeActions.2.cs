@@ -364,7 +364,7 @@ namespace GardeFen.DesignConfigAddin
         /// document. A null argument leaves that field unchanged, while an empty string clears it.
         /// Nothing is saved here; the values stay in the document until it is saved.
         /// </summary>
-        public static bool SetDocumentProperties(SolidEdge.Framework.Interop.SolidEdgeDocument doc, string PartNumber, string Revision, string ProjectName)
+        public static bool SetDocumentProperties(SolidEdge.Framework.Interop.SolidEdgeDocument doc, string PartNumber, string Revision = null, string ProjectName = null)
         {
             SolidEdge.Framework.Interop.PropertySets propertySets = null;
             SolidEdge.Framework.Interop.Properties projInfoProperties = null;

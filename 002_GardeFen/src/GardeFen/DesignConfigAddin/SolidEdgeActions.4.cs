@@ -221,7 +221,7 @@ namespace GardeFen.DesignConfigAddin
                         newOcc = placeAsmDoc.Occurrences.AddByFilename(newPartFile, Type.Missing);
                     }
 
-                    newModelKey = SolidEdgeUtil.GetBase64RefKeyFromOccurrence(newOcc);
+                    newModelKey = SolidEdgeUtil.GetBase64RefKeyFromOccurrence(newOcc, null);
                 }
                 else
                 {

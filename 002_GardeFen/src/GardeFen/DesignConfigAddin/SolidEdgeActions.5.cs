@@ -724,7 +724,7 @@ namespace GardeFen.DesignConfigAddin
                 intoDoc.PopulateQuicksheetTemplate(modelFile);
 
                 var uoption = DraftUpdateOptions.Default;
-                uoption.ViewMode = options.AutoscaleViews ? DraftUpdateOptions.E_ViewMode.AutoScale : DraftUpdateOptions.E_ViewMode.UpdateOriginalScale;
+                uoption.ViewMode = options.AutoscaleViews ? DraftUpdateOptions.E_ViewMode.AutoScale : DraftUpdateOptions.E_ViewMode.Default;
 
                 // ---- Draft View ---------------------------v
                 if (!DraftUpdateByDoc(seApp, intoDoc, uoption, out outError))

@@ -107,12 +107,12 @@ namespace GardeFen.DesignConfigAddin
             {
                 // For an internal component this returns null with no error, which callers see the
                 // same way as an unnamed material.
-                InternalComponent seIntComp = SolidEdgeUtil.SolidEdgeUtil.GetInternalComponentFromBase64Key(context, refKey);
+                InternalComponent seIntComp = SolidEdgeUtil.GetInternalComponentFromBase64Key(context, refKey);
                 if (seIntComp != null)
                 {
                     return null;
                 }
-                seDocument = SolidEdgeUtil.SolidEdgeUtil.GetDocumentFromBase64Key(context, refKey);
+                seDocument = SolidEdgeUtil.GetDocumentFromBase64Key(context, refKey);
                 if (seDocument == null)
                 {
                     outError = "GetMaterialName: " + ActionStrings.Unknown_Refkey;
@@ -177,12 +177,12 @@ namespace GardeFen.DesignConfigAddin
                 // Internal components are not handled here. They return false with an empty
                 // outError, so callers cannot tell this case apart from a read that was never
                 // attempted.
-                InternalComponent seIntComp = SolidEdgeUtil.SolidEdgeUtil.GetInternalComponentFromBase64Key(context, refKey);
+                InternalComponent seIntComp = SolidEdgeUtil.GetInternalComponentFromBase64Key(context, refKey);
                 if (seIntComp != null)
                 {
                     return false;
                 }
-                seDocument = SolidEdgeUtil.SolidEdgeUtil.GetDocumentFromBase64Key(context, refKey);
+                seDocument = SolidEdgeUtil.GetDocumentFromBase64Key(context, refKey);
                 if (seDocument == null)
                 {
                     outError = "GetPhysicalProperties: " + ActionStrings.Unknown_Refkey;
@@ -212,7 +212,7 @@ namespace GardeFen.DesignConfigAddin
                 switch (seDocument.Type)
                 {
                     case DocumentTypeConstants.igAssemblyDocument:
-                        AssemblyDocument seAssemDoc = SolidEdgeUtil.SolidEdgeUtil.AsAssemblyDocument(seDocument);
+                        AssemblyDocument seAssemDoc = SolidEdgeUtil.AsAssemblyDocument(seDocument);
                         // Assembly properties are refreshed only when they are stale. If the
                         // update fails, the method returns at once, and the finally block still
                         // restores DelayCompute.
@@ -244,7 +244,7 @@ namespace GardeFen.DesignConfigAddin
                         bResult = true;
                         break;
                     case DocumentTypeConstants.igPartDocument:
-                        PartDocument sePartDoc = SolidEdgeUtil.SolidEdgeUtil.AsPartDocument(seDocument);
+                        PartDocument sePartDoc = SolidEdgeUtil.AsPartDocument(seDocument);
                         sePartDoc.GetGlobalParameter(PartGlobalConstants.sePartGlobalDensity, out vtDensity);
                         dDensity = (double)vtDensity;
                         sePartDoc.GetGlobalParameter(PartGlobalConstants.sePartGlobalAccuracyForDensity, out vtAccuracy);
@@ -306,7 +306,7 @@ namespace GardeFen.DesignConfigAddin
                         }
                         break;
                     case DocumentTypeConstants.igSheetMetalDocument:
-                        SheetMetalDocument seSheetMetalDoc = SolidEdgeUtil.SolidEdgeUtil.AsSheetMetalDocument(seDocument);
+                        SheetMetalDocument seSheetMetalDoc = SolidEdgeUtil.AsSheetMetalDocument(seDocument);
                         seSheetMetalDoc.GetGlobalParameter(SheetMetalGlobalConstants.seSheetMetalGlobalDensity, out vtDensity);
                         dDensity = (double)vtDensity;
                         seSheetMetalDoc.GetGlobalParameter(SheetMetalGlobalConstants.seSheetMetalGlobalAccuracyForDensity, out vtAccuracy);
@@ -360,7 +360,7 @@ namespace GardeFen.DesignConfigAddin
                         }
                         break;
                     case DocumentTypeConstants.igWeldmentDocument:
-                        WeldmentDocument seWeldDoc = SolidEdgeUtil.SolidEdgeUtil.AsWeldmentDocument(seDocument);
+                        WeldmentDocument seWeldDoc = SolidEdgeUtil.AsWeldmentDocument(seDocument);
                         seWeldDoc.GetGlobalParameter(WeldmentGlobalConstants.seWeldmentGlobalDensity, out vtDensity);
                         dDensity = (double)vtDensity;
                         seWeldDoc.GetGlobalParameter(WeldmentGlobalConstants.seWeldmentGlobalAccuracyForDensity, out vtAccuracy);
@@ -448,7 +448,7 @@ namespace GardeFen.DesignConfigAddin
             Occurrence occ = null;
             try
             {
-                seDocument = SolidEdgeUtil.SolidEdgeUtil.GetDocumentAndOccFromBase64Key(context, refKey, out occ);
+                seDocument = SolidEdgeUtil.GetDocumentAndOccFromBase64Key(context, refKey, out occ);
                 if (occ == null)
                 {
                     outError = "GetFaceStyleName: " + ActionStrings.Unknown_Refkey;
@@ -484,7 +484,7 @@ namespace GardeFen.DesignConfigAddin
                 {
                     return true; // attempt to do nothing does nothing on purpose
                 }
-                object moObj = SolidEdgeUtil.SolidEdgeUtil.GetAsmOrOccOrSuboccFromBase64Key(context, refKey);
+                object moObj = SolidEdgeUtil.GetAsmOrOccOrSuboccFromBase64Key(context, refKey);
                 if (moObj == null)
                 {
                     outError = "SetMaterialName: " + ActionStrings.Unknown_Refkey;
@@ -719,14 +719,14 @@ namespace GardeFen.DesignConfigAddin
                     return true;
                 }
                 facestyle = facestyle.Trim();
-                occObj = SolidEdgeUtil.SolidEdgeUtil.GetOccOrSuboccFromBase64Key(context, refKey);
+                occObj = SolidEdgeUtil.GetOccOrSuboccFromBase64Key(context, refKey);
                 if (occObj == null)
                 {
                     outError = "SetFaceStyle: " + ActionStrings.Unknown_Refkey;
                     return false;
                 }
                 bool bApplied = false;
-                if (SolidEdgeUtil.SolidEdgeUtil.IsOccurrence(occObj))
+                if (SolidEdgeUtil.IsOccurrence(occObj))
                 {
                     Occurrence occ = occObj as Occurrence;
                     if (occ.Subassembly)
@@ -745,12 +745,12 @@ namespace GardeFen.DesignConfigAddin
                     // maybe style applies to container assembly --> copy stylesheet in topmost assembly
                     if (!bApplied)
                     {
-                        AssemblyDocument seAssemDoc = SolidEdgeUtil.SolidEdgeUtil.GetParentAssemblyFromOcc(occ);
+                        AssemblyDocument seAssemDoc = SolidEdgeUtil.GetParentAssemblyFromOcc(occ);
                         if (seAssemDoc != null)
                         {
-                            if (SolidEdgeUtil.SolidEdgeUtil.FaceStyleExist((SolidEdgeDocument)seAssemDoc, facestyle))
+                            if (SolidEdgeUtil.FaceStyleExist((SolidEdgeDocument)seAssemDoc, facestyle))
                             {
-                                AssemblyDocument seTopmost = SolidEdgeUtil.SolidEdgeUtil.GetFirstNotInPlaceActivatedAssembly(context.seApp);
+                                AssemblyDocument seTopmost = SolidEdgeUtil.GetFirstNotInPlaceActivatedAssembly(context.seApp);
                                 if (seTopmost != null)
                                 {
                                     CopyFaceStyle((SolidEdgeDocument)seAssemDoc, (SolidEdgeDocument)seTopmost, facestyle);
@@ -771,7 +771,7 @@ namespace GardeFen.DesignConfigAddin
                 }
                 // This check is not in an else branch. The object is tested as both kinds, and
                 // only the branch that matches its kind does any work.
-                if (SolidEdgeUtil.SolidEdgeUtil.IsSubOccurrence(occObj))
+                if (SolidEdgeUtil.IsSubOccurrence(occObj))
                 {
                     SubOccurrence subOcc = occObj as SubOccurrence;
                     if (subOcc.Subassembly)
@@ -788,12 +788,12 @@ namespace GardeFen.DesignConfigAddin
                     // maybe style applies to container assembly --> copy stylesheet in topmost assembly
                     if (!bApplied)
                     {
-                        AssemblyDocument seAssemDoc = SolidEdgeUtil.SolidEdgeUtil.GetParentAssemblyFromOcc(subOcc);
+                        AssemblyDocument seAssemDoc = SolidEdgeUtil.GetParentAssemblyFromOcc(subOcc);
                         if (seAssemDoc != null)
                         {
-                            if (SolidEdgeUtil.SolidEdgeUtil.FaceStyleExist((SolidEdgeDocument)seAssemDoc, facestyle))
+                            if (SolidEdgeUtil.FaceStyleExist((SolidEdgeDocument)seAssemDoc, facestyle))
                             {
-                                AssemblyDocument seTopmost = SolidEdgeUtil.SolidEdgeUtil.GetFirstNotInPlaceActivatedAssembly(context.seApp);
+                                AssemblyDocument seTopmost = SolidEdgeUtil.GetFirstNotInPlaceActivatedAssembly(context.seApp);
                                 if (seTopmost != null)
                                 {
                                     CopyFaceStyle((SolidEdgeDocument)seAssemDoc, (SolidEdgeDocument)seTopmost, facestyle);

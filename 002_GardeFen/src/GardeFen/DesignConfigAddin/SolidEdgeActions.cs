@@ -104,7 +104,7 @@ namespace GardeFen.DesignConfigAddin
 
             SolidEdgeDocument seDoc = null;
             PropertySets propSets = null;
-            Properties propSet = null;
+            SolidEdge.Framework.Interop.Properties propSet = null;
             Property prop = null;
             try
             {
@@ -142,7 +142,7 @@ namespace GardeFen.DesignConfigAddin
                 propSets = (PropertySets)seDoc.Properties;
                 // A name without a class prefix is treated as a custom property.
                 if (string.IsNullOrEmpty(propClass)) propClass = "Custom";
-                propSet = (Properties)propSets.Item(propClass);
+                propSet = (SolidEdge.Framework.Interop.Properties)propSets.Item(propClass);
                 if (propSet == null)
                 {
                     outError = $"GetPropertyValue: "+string.Format(LanguageManager.LNG("actions_unknown_propset", "Unknown propset '{0}' for document '{1}'"), propClass, docName);
@@ -297,7 +297,7 @@ namespace GardeFen.DesignConfigAddin
             outError = "";
 
             PropertySets  propSets = null;
-            Properties    propSet  = null;
+            SolidEdge.Framework.Interop.Properties    propSet  = null;
             Property      prop     = null;
             try
             {
@@ -323,7 +323,7 @@ namespace GardeFen.DesignConfigAddin
                 propSets = (PropertySets)doc.Properties;
                 // As in the getter, a name without a class prefix targets the custom property set.
                 if (string.IsNullOrEmpty(propClass)) propClass = "Custom";
-                propSet = (Properties)propSets.Item(propClass);
+                propSet = (SolidEdge.Framework.Interop.Properties)propSets.Item(propClass);
                 if (propSet == null)
                 {
                     outError = $"SetPropertyValue: "+string.Format(LanguageManager.LNG("actions_unknown_propset", "Unknown propset '{0}' for document '{1}'"), propClass, docName);

@@ -81,15 +81,15 @@ namespace GardeFen.DesignConfigAddin
                 propCheckValue = GetOccurrenceProperty(occObj, propName);
 
                 // string comparison of value string, trimmed and case ignored
-                if (SafeUtil.IsSameString(propCheckValue, propValue, ignoreCase: true))
+                if (SafeUtil.IsSameString(propCheckValue, propValue))
                     return true;
                 // check as variables if premise property name is not found
                 var varValue = GetVariableValue(doc, propName);
-                if (SafeUtil.IsSameString(varValue, propValue, ignoreCase: true))
+                if (SafeUtil.IsSameString(varValue, propValue))
                     return true;
 
                 var propValuev = GetPropertyValue(doc, propName);
-                if (SafeUtil.IsSameString(propValuev, propValue, ignoreCase: true))
+                if (SafeUtil.IsSameString(propValuev, propValue))
                     return true;
             }
 
@@ -166,9 +166,9 @@ namespace GardeFen.DesignConfigAddin
                 }
             }
 
-            // With NoOpen, a document that is not already open yields null and the file is never
+            // With LocateOnly, a document that is not already open yields null and the file is never
             // checked for existence.
-            if (OpenMode != OpenModeEnum.NoOpen)
+            if (OpenMode != OpenModeEnum.LocateOnly)
             {
                 // Existence is checked before touching application state, so a missing file throws
                 // without changing DisplayAlerts.

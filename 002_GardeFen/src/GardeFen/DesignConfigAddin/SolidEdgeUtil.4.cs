@@ -40,7 +40,7 @@ namespace GardeFen.DesignConfigAddin
                         PropertySets propsets = (PropertySets)doc.Properties;
                         if (propsets == null || propsets.Count == 0)
                             return false;
-                        Properties props = propsets.Item("Custom") as Properties;
+                        SolidEdge.Framework.Interop.Properties props = propsets.Item("Custom") as SolidEdge.Framework.Interop.Properties;
                         if (props == null || props.Count == 0)
                             return false;
                         Property prop = null;
@@ -74,7 +74,7 @@ namespace GardeFen.DesignConfigAddin
             // Unlike the occurrence overload, a missing property set or custom set is not checked
             // here; the resulting failure escapes before the try.
             PropertySets propsets = (PropertySets)doc.Properties;
-            Properties props = propsets.Item("Custom") as Properties;
+            SolidEdge.Framework.Interop.Properties props = propsets.Item("Custom") as SolidEdge.Framework.Interop.Properties;
             Property prop = null;
             string propval = string.Empty;
 
@@ -160,7 +160,7 @@ namespace GardeFen.DesignConfigAddin
                 return;
 
             PropertySets propsets = (PropertySets)doc.Properties;
-            Properties props = propsets.Item("Custom") as Properties;
+            SolidEdge.Framework.Interop.Properties props = propsets.Item("Custom") as SolidEdge.Framework.Interop.Properties;
             Property prop = null;
 
             try
@@ -188,7 +188,7 @@ namespace GardeFen.DesignConfigAddin
                 return;
 
             PropertySets propsets = (PropertySets)doc.Properties;
-            Properties props = propsets.Item("Custom") as Properties;
+            SolidEdge.Framework.Interop.Properties props = propsets.Item("Custom") as SolidEdge.Framework.Interop.Properties;
             Property prop = null;
 
             try
@@ -253,7 +253,7 @@ namespace GardeFen.DesignConfigAddin
             (Object DocRef, ref string DocNum, ref string DocRev, ref string DocPrj)
         {
             PropertySets propsets = null;
-            Properties props = null;
+            SolidEdge.Framework.Interop.Properties props = null;
 
             try
             {
@@ -261,7 +261,7 @@ namespace GardeFen.DesignConfigAddin
                 if (doc == null)
                     return false;
                 propsets = (PropertySets)doc.Properties;
-                props  = (Properties)propsets.Item("ProjectInformation");
+                props  = (SolidEdge.Framework.Interop.Properties)propsets.Item("ProjectInformation");
 
                 // Same ID mapping as the file-based reader, but taken from an already open
                 // document; any failure, including a null or unconvertible DocRef, falls through

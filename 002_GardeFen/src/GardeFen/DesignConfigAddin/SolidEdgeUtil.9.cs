@@ -132,7 +132,8 @@ namespace GardeFen.DesignConfigAddin
         {
             All,
             Suppressed,
-            Unsuppressed
+            Unsuppressed,
+            None
         }
 
         public enum E_VarSelectorType
