@@ -618,17 +618,6 @@ namespace SolidEdgeHost
         /// <summary>Occurrences inside this one: the stand-in does not expand sub-assemblies (empty).</summary>
         public dynamic SubOccurrences => new EmptyCollection();
 
-        /// <summary>The assembly's relations that involve this occurrence.</summary>
-        public dynamic Relations3d
-        {
-            get
-            {
-                var relations = new Relations3d();
-                relations.List.AddRange(assembly.RelationList.List.Where(r => r.Occurrence1 == Name || r.Occurrence2 == Name));
-                return relations;
-            }
-        }
-
         /// <summary>An occurrence of the stand-in is never an internal component.</summary>
         public dynamic InternalComponent => null;
 

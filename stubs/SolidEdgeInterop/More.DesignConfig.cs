@@ -211,8 +211,6 @@ namespace SolidEdge.Assembly.Interop
         dynamic TopLevelDocument { get; }
         /// <summary>The occurrences inside a sub-assembly occurrence (late-bound).</summary>
         dynamic SubOccurrences { get; }
-        /// <summary>The relations that position this occurrence (late-bound).</summary>
-        dynamic Relations3d { get; }
         dynamic InternalComponent { get; }
         bool HasSuppressionVariable();
         void AddSuppressionVariable();
