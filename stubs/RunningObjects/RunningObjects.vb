@@ -5,7 +5,7 @@
 Public Module RunningObjects
 
     ''' <summary>
-    ''' GetObject(, "SolidEdge.Application") gives the running host (an error like the real call's
+    ''' GetObject(, "SolidEdge.Application") gives the running host (error 429, as the real call's,
     ''' when none runs); GetObject(file) opens that document in the running host.
     ''' </summary>
     Public Function GetObject(Optional PathName As String = Nothing, Optional [Class] As String = Nothing) As Object
@@ -19,7 +19,13 @@ Public Module RunningObjects
         If Not isHost Then
             Return Interaction.GetObject(PathName, [Class])
         End If
-        Dim app As Object = SolidEdgeHost.Activation.GetActiveObject("SolidEdge.Application")
+        Dim app As Object = Nothing
+        Try
+            app = SolidEdgeHost.Activation.GetActiveObject("SolidEdge.Application")
+        Catch ex As Runtime.InteropServices.COMException
+            ' The VB runtime's GetObject reports a missing running instance as error 429.
+            Err.Raise(429, "GetObject", "ActiveX component can't create object")
+        End Try
         If String.IsNullOrEmpty(PathName) Then
             Return app
         End If

@@ -24,9 +24,12 @@ Public Class RunningObjectsTests
     End Sub
 
     <Fact>
-    Public Sub GetObjectFailsWhenNoHostRuns()
-        Dim ex = Assert.Throws(Of Runtime.InteropServices.COMException)(Function() GetObject(, "SolidEdge.Application"))
-        Assert.Equal(SolidEdgeHost.Activation.MK_E_UNAVAILABLE, ex.ErrorCode)
+    Public Sub GetObjectFailsWithError429WhenNoHostRuns()
+        ' As the callers test it (017: "If Err.Number = 429").
+        On Error Resume Next
+        Dim app As Object = GetObject(, "SolidEdge.Application")
+        Assert.Equal(429, Err.Number)
+        Assert.Null(app)
     End Sub
 
 End Class
