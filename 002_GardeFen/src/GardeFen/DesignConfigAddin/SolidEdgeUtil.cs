@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Windows;
-using System.Windows.Controls;
 using SolidEdge.Assembly.Interop;
 using System.Diagnostics;
 using System.Runtime.InteropServices;
@@ -14,14 +13,13 @@ using Binder = Microsoft.CSharp.RuntimeBinder.Binder;
 #if NEWTONSOFT_JSON
 using Newtonsoft.Json.Linq;
 #else
-using GardeFen.AddInHelper;
 #endif
 
 
 
 namespace GardeFen.DesignConfigAddin
 {
-    public partial class SolidEdgeUtil
+    public static partial class SolidEdgeUtil
     {
 
         // Returns true if any files were saved and possibly modified
@@ -677,7 +675,7 @@ namespace GardeFen.DesignConfigAddin
             return outChildOccs;
         }
 
-        public static object GetAsmOrOccOrSuboccFromBase64Key(SolidEdgeContext context, string key)
+        public static object GetAsmOrOccOrSuboccFromBase64Key(this SolidEdgeContext context, string key)
         {
             if (string.IsNullOrEmpty(key))
                 return null;
@@ -821,7 +819,7 @@ namespace GardeFen.DesignConfigAddin
             return null;
         }
 
-        public static string GetBase64RefKey(Occurrence occ)
+        public static string GetBase64RefKey(this Occurrence occ)
         {
             string outkey = string.Empty;
             if (occ != null)
@@ -835,7 +833,7 @@ namespace GardeFen.DesignConfigAddin
             }
             return outkey;
         }
-        public static string GetBase64RefKey(SubOccurrence subocc)
+        public static string GetBase64RefKey(this SubOccurrence subocc)
         {
             string outkey = string.Empty;
             if (subocc != null)
@@ -865,7 +863,5 @@ namespace GardeFen.DesignConfigAddin
 
             return builddimension_;
         }
-
-        public delegate bool OccurrenceFilterDelegate(OccurrenceInfo parent, Occurrence occurrence);
     }
 }
