@@ -11,7 +11,7 @@ Option Explicit On
     ''' Calculate,Tab2,Create: Tab2 shows the second tab page), two seconds apart, each after the
     ''' last one's work is done; the dialog then stays open
     ''' (closing it ends the program) unless Create closed it. At the end the host's documents and
-    ''' their variables are printed.
+    ''' their variables are printed, and the assembly's occurrences and relations.
     ''' </summary>
     Module SeerCalcExample
 
@@ -64,6 +64,14 @@ Option Explicit On
                     For Each V As Object In Doc.Variables
                         Console.WriteLine("  " & V.Name & " = " & V.Formula)
                     Next
+                    If TypeOf Doc Is SolidEdgeHost.AssemblyDocument Then
+                        For Each O As Object In Doc.Occurrences
+                            Console.WriteLine("  occurrence " & O.Name)
+                        Next
+                        For Each R As Object In Doc.Relations3d
+                            Console.WriteLine("  relation " & R.Kind & " " & R.Occurrence1 & " - " & R.Occurrence2 & ", ratio " & R.RatioValue1 & " : " & R.RatioValue2 & ", offset " & R.Offset & ", " & String.Join(" ", R.AttributeSets.ToArray()))
+                        Next
+                    End If
                 Next
                 Return 0
             Finally

@@ -126,6 +126,8 @@ Public Class SEERReginalSetttingsClass
     Private Function AsLocalText(ByVal Value As Object) As String
         If Value Is Nothing OrElse IsDBNull(Value) Then Return ""
         If TypeOf Value Is String Then Return CStr(Value)
+        ' An enum value is written as its number, as its conversion to a String parameter gives it.
+        If TypeOf Value Is [Enum] Then Return Convert.ToInt64(Value).ToString(CultureInfo.CurrentCulture)
         If TypeOf Value Is IFormattable Then Return DirectCast(Value, IFormattable).ToString(Nothing, CultureInfo.CurrentCulture)
         Return Value.ToString()
     End Function
