@@ -1,0 +1,206 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+
+Public Class DriveTests
+
+    Private Shared ReadOnly Templates As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SEER", "Templates")
+
+    ' Opens a calculator's dialog for a new design (ISO) in a host with a saved assembly, presses
+    ' Calculate once it is shown, hands the dialog to the checks and closes it with Cancel.
+    Private Shared Sub WithDialog(ByVal frm As Form, ByVal checks As Action(Of Form))
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "SEERDrives_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        SEERCommon.SEERIOProperties.StoreFile = Path.Combine(folder, "LastCommands.txt")
+        Dim host As New SolidEdgeHost.Application()
+        Try
+            host.Documents.Add("SolidEdge.AssemblyDocument").SaveAs(Path.Combine(folder, "Assembly1.asm"))
+            AddHandler frm.Shown, Sub()
+                                      Try
+                                          CType(frm.Controls.Find("btnCalculate", True)(0), Button).PerformClick()
+                                          checks(frm)
+                                      Finally
+                                          If Not frm.IsDisposed Then CType(frm.Controls.Find("btnCancel", True)(0), Button).PerformClick()
+                                      End Try
+                                  End Sub
+            Try
+                frm.ShowDialog()
+            Catch ex As ObjectDisposedException
+                ' The dialogs dispose themselves (or their database connection) while they close.
+            End Try
+        Finally
+            host.Quit()
+            Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    Private Shared Function Field(ByVal frm As Object, ByVal name As String) As Object
+        Return frm.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(frm)
+    End Function
+
+    ' Chain, default design (transmission ratio 2): the first sprocket's pitch circle diameter is
+    ' p / sin(180 deg / z1), the second sprocket has twice its teeth.
+    <Fact>
+    Public Sub ChainDefaultDesignGivesThePitchCircleOfEachSprocket()
+        Chain.modIOVariables.StdChoosen = 2
+        Chain.modIOVariables.EditFlag = False
+        Dim pitch, teeth1, teeth2, pcd1, pcd2 As Double
+        WithDialog(New Chain.frmChains(), Sub(frm)
+                                              Dim chains As Object = Field(frm, "Chains")
+                                              pitch = chains.ChainPitchResult
+                                              teeth1 = chains.Item(0).SprocketTeethResult
+                                              teeth2 = chains.Item(1).SprocketTeethResult
+                                              pcd1 = chains.Item(0).SprocketPCDResult
+                                              pcd2 = chains.Item(1).SprocketPCDResult
+                                          End Sub)
+        Assert.True(pitch > 0 AndAlso teeth1 > 0 AndAlso teeth2 > 0)
+        Assert.Equal(pitch / Math.Sin(Math.PI / teeth1), pcd1, 4)
+        Assert.Equal(2 * teeth1, teeth2)
+    End Sub
+
+    ' Timing belt, default design (L belt, 9.525 mm pitch, 10 teeth, ratio 1): both pulleys get
+    ' 10 teeth, pitch diameter z p / pi, outside
+    ' diameter the pitch diameter less the pitch line differential 2a = 0.762 mm of the L series.
+    <Fact>
+    Public Sub SyncBeltDefaultDesignGivesPitchAndOutsideDiameters()
+        SyncBelt.modIOVariables.StdChoosen = 2
+        SyncBelt.modIOVariables.EditFlag = False
+        Dim teeth(1), pd(1), od(1) As Double
+        WithDialog(New SyncBelt.frmSyncBelt(), Sub(frm)
+                                                   Dim belt As Object = Field(frm, "SyncBelt")
+                                                   For i As Integer = 0 To 1
+                                                       teeth(i) = If(i = 0, belt.Item(i).NumberOfTeeth, belt.Item(i).NumberOfTeethResult)
+                                                       pd(i) = belt.Item(i).PitchDiameterResult
+                                                       od(i) = belt.Item(i).OutsideDiameterResult
+                                                   Next
+                                               End Sub)
+        Assert.Equal(teeth(0), teeth(1))
+        For i As Integer = 0 To 1
+            Assert.True(teeth(i) > 0)
+            Assert.Equal(teeth(i) * 9.525 / Math.PI, pd(i) * 1000, 1)
+            Assert.Equal(pd(i) * 1000 - 0.762, od(i) * 1000, 1)
+        Next
+    End Sub
+
+    ' V-belt, default design (section Z, datum diameter 125 mm, ratio 1): the second pulley takes
+    ' the same datum diameter, and the outside diameter is the datum diameter plus twice the height
+    ' b = 2.0 mm of the Z groove above the datum line.
+    <Fact>
+    Public Sub VBeltDefaultDesignGivesDatumAndOutsideDiameters()
+        VBelt.modIOVariables.StdChoosen = 2
+        VBelt.modIOVariables.EditFlag = False
+        Dim pd(1), od(1) As Double
+        WithDialog(New VBelt.frmVBelt(), Sub(frm)
+                                             Dim belt As Object = Field(frm, "VBelt")
+                                             For i As Integer = 0 To 1
+                                                 pd(i) = belt.Item(i).PitchDiameterResult
+                                                 od(i) = belt.Item(i).OutsideDiameter
+                                             Next
+                                         End Sub)
+        Assert.Equal(0.125, pd(1), 6)
+        For i As Integer = 0 To 1
+            Assert.Equal(pd(1) + 2 * 0.002, od(i), 6)
+        Next
+    End Sub
+
+    ' The sprocket builder writes the dimensions into the part made from the template and adds the
+    ' tooth gap, its pattern, the bore and the two tooth sides; the relations it places between two
+    ' sprockets are those the edit routine finds and changes.
+    <Fact>
+    Public Sub ChainModelBuildsTheSprocketAndPlacesRelationsTheEditFinds()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "SEERDrives_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Dim host As New SolidEdgeHost.Application()
+        Try
+            Dim files(1) As String
+            For n As Integer = 0 To 1
+                Dim part As Object = host.Documents.Add("SolidEdge.PartDocument", Path.Combine(Templates, "SEER_ChainSprocket.par"))
+                Dim dims(2) As SEERModel.clsChainsModel.dim_array
+                dims(0).dim_name = "OD" : dims(0).dim_value = 110
+                dims(1).dim_name = "PD" : dims(1).dim_value = 101.34
+                dims(2).dim_name = "GW" : dims(2).dim_value = 7.2
+                Dim names As New SEERModel.clsChainsModel.SystemNames
+                Dim ret As Object = New SEERModel.clsChainsModel().RSE_ChainsModel(dims, 25, 110, 101.34, 7.92, 0.1, 0.02, 120, 7.2, 7.2, 12.7, 0.0004, 1, names, CShort(n + 1))
+                Assert.Equal(0, CInt(ret))
+                Assert.Equal(0.10134, CDbl(part.Variables.Item("PD").Value), 6)
+                Assert.Equal(0.02, CDbl(part.Variables.Item("HD").Value), 6)
+                Assert.Equal(25.0, CDbl(part.Variables.Item("NoOfTeeth").Value), 6)
+                Dim kinds As New List(Of String)
+                For Each f As Object In part.Models.Item(1).List
+                    If f.SystemName = names.ToothFeatureName OrElse f.SystemName = names.ToothPatternName OrElse
+                       f.SystemName = names.HoleFeatureName OrElse f.SystemName = names.CutFeatureName1 OrElse f.SystemName = names.CutFeatureName2 Then kinds.Add(f.Name)
+                Next
+                Assert.Equal({"Tooth", "ToothPattern", "Hole", "ToothSide1", "ToothSide2"}, kinds.ToArray())
+                files(n) = Path.Combine(folder, "Sprocket" & (n + 1) & ".par")
+                part.SaveAs(files(n))
+                part.Close(False)
+            Next
+            Dim asm As Object = host.Documents.Add("SolidEdge.AssemblyDocument")
+            asm.SaveAs(Path.Combine(folder, "Drive.asm"))
+            asm.Occurrences.AddWithTransform(files(0), 0, 0, 0, 0, 0, 0)
+            asm.Occurrences.AddWithTransform(files(1), 0, 0, 0, 0, 0, 0)
+            Dim model As New SEERModel.clsChainsModel()
+            Assert.Equal(0, CInt(model.RSE_PlaceAssemblyRelationships_2Sprockets(files, 20, 40, 0.3)))
+            Assert.Equal(0, CInt(model.RSE_EditAssemblyRelationships_2Sprockets(files, 20, 50, 0.35)))
+            Dim gear As Object = Nothing, axial As Object = Nothing
+            For Each r As Object In asm.Relations3d
+                If r.IsAttributeSetPresent("SEERAsmRel_Gear") Then gear = r
+                If r.IsAttributeSetPresent("SEERAsmRel_Axial") Then axial = r
+            Next
+            Assert.Equal(2.5, CDbl(gear.RatioValue1), 9)
+            Assert.Equal(0.35, CDbl(axial.Offset), 9)
+        Finally
+            host.Quit()
+            Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    ' The timing-belt and V-belt pulley builders write their sizes and add the groove with its
+    ' pattern; the V-belt groove pattern is suppressed for a single belt.
+    <Fact>
+    Public Sub BeltModelsSetThePulleyVariablesAndGrooves()
+        Dim host As New SolidEdgeHost.Application()
+        Try
+            Dim sync As Object = host.Documents.Add("SolidEdge.PartDocument", Path.Combine(Templates, "SEER_SyncBeltsPulley.par"))
+            Dim sdims(4) As SEERModel.clsSyncBeltsModel.dim_array
+            sdims(1).dim_name = "OD" : sdims(1).dim_value = 59.87
+            sdims(4).dim_name = "PD" : sdims(4).dim_value = 60.63
+            Dim snames As New SEERModel.clsSyncBeltsModel.SystemNames
+            Assert.Equal(0, CInt(New SEERModel.clsSyncBeltsModel().RSE_SyncBeltsModel(sdims, 20, 60.63, 59.87, 0.00267, 0.00305, 40, 25.4, snames)))
+            Assert.Equal(0.05987, CDbl(sync.Variables.Item("OD").Value), 6)
+            Assert.Equal(0.00267, CDbl(sync.Variables.Item("GD").Value), 6)
+            Assert.Equal(20.0, CDbl(sync.Variables.Item("NoOfTeeth").Value), 6)
+            Assert.False(String.IsNullOrEmpty(snames.ToothFeatureName))
+
+            Dim vb As Object = host.Documents.Add("SolidEdge.PartDocument", Path.Combine(Templates, "CALROTOR_VBeltsPulley.par"))
+            Dim vdims(4) As SEERModel.clsVBeltsModel.dim_array
+            vdims(4).dim_name = "PD" : vdims(4).dim_value = 125
+            Dim vnames As New SEERModel.clsVBeltsModel.SystemNames
+            Assert.Equal(0, CInt(New SEERModel.clsVBeltsModel().RSE_VBeltsPulleyModel(vdims, 129, 8, 10, 7, 1, 38, 12, 16, 125, vnames)))
+            Assert.Equal(0.125, CDbl(vb.Variables.Item("PD").Value), 6)
+            Assert.Equal(1.0, CDbl(vb.Variables.Item("NoOfGrooves").Value), 6)
+            Dim patternSuppressed As Boolean = False
+            For Each f As Object In vb.Models.Item(1).List
+                If f.SystemName = vnames.GroovePatternName Then patternSuppressed = f.Suppress
+            Next
+            Assert.True(patternSuppressed)
+        Finally
+            host.Quit()
+        End Try
+    End Sub
+
+    ' A pulley that is not placed in the assembly: placing the relations fails (1) and adds none.
+    <Fact>
+    Public Sub PlacingRelationsForWheelsNotInTheAssemblyFails()
+        Dim host As New SolidEdgeHost.Application()
+        Try
+            Dim asm As Object = host.Documents.Add("SolidEdge.AssemblyDocument")
+            Assert.True(New SEERModel.clsVBeltsModel().RSE_PlaceAssemblyRelationships_2Pulleys({"/nowhere/Pulley1.par", "/nowhere/Pulley2.par"}, 100, 200, 0.4))
+            Assert.Equal(1, CInt(New SEERModel.clsSyncBeltsModel().RSE_PlaceAssemblyRelationships_2Pulleys({"/nowhere/P1.par", "/nowhere/P2.par"}, 10, 20, 0.2)))
+            Assert.Equal(0, CInt(asm.Relations3d.Count))
+        Finally
+            host.Quit()
+        End Try
+    End Sub
+
+End Class
