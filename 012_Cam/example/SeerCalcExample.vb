@@ -3,7 +3,7 @@ Option Explicit On
 
     ''' <summary>
     ''' Starts the CAD host stand-in with a new assembly as the active document and opens one SEER
-    ''' calculator for a new design, as the add-in's command N does (3 spur gear, 4 bevel gear,
+    ''' calculator for a new design, as the add-in's command N does (1 shaft, 3 spur gear, 4 bevel gear,
     ''' 5 worm gear, 6 rack gear, 13 column), for a standard (1 ANSI, 2 ISO, 3 DIN, 4 JIS; default 2). The
     ''' assembly is saved first (the calculators need a saved assembly) as Gears.asm in the folder
     ''' given with --dir (default /tmp/seer-calc).
@@ -16,10 +16,11 @@ Option Explicit On
     Module SeerCalcExample
 
         Private Presses As New Queue(Of String)
+        Private Activated As Boolean
 
         Public Function Main(ByVal args() As String) As Integer
             If args.Length < 1 Then
-                Console.WriteLine("usage: SeerCalcExample N [standard] [--press Button,Button...]   (N: 3 spur, 4 bevel, 5 worm, 6 rack gear, 13 column)")
+                Console.WriteLine("usage: SeerCalcExample N [standard] [--press Button,Button...]   (N: 1 shaft, 3 spur, 4 bevel, 5 worm, 6 rack gear, 13 column)")
                 Return 2
             End If
             Dim Command As Integer = CInt(args(0))
@@ -47,6 +48,7 @@ Option Explicit On
                 AddHandler Clock.Tick, AddressOf PressNext
                 Clock.Start()
                 Select Case Command
+                    Case 1 : Call New Shaft.clsShaft().StartShaft(Standard)
                     Case 3 : Call New SpurGear.clsSpurGear().StartSpurGear(Standard)
                     Case 4 : Call New BevelGear.clsBevelGear().StartBevelGear(Standard)
                     Case 5 : Call New WormGear.clsWormGear().StartWormGear(Standard)
@@ -73,6 +75,12 @@ Option Explicit On
         ''' shows its tab page N.
         ''' </summary>
         Private Sub PressNext(ByVal sender As Object, ByVal e As EventArgs)
+            ' Without a window manager (a virtual display) no dialog is ever activated: raise its
+            ' Activated as the first focus would (the shaft dialog builds its lists there).
+            If Application.OpenForms.Count > 0 AndAlso Form.ActiveForm Is Nothing AndAlso Not Activated Then
+                Activated = True
+                GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Application.OpenForms(Application.OpenForms.Count - 1), New Object() {EventArgs.Empty})
+            End If
             If Presses.Count = 0 OrElse Application.OpenForms.Count = 0 Then Exit Sub
             Dim Dialog As Form = Application.OpenForms(Application.OpenForms.Count - 1)
             If Not Dialog.Visible Then Exit Sub

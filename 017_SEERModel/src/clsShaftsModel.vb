@@ -155,7 +155,7 @@ Public Class clsShaftsModel
 
 		RefPlnCnt = objDoc.RefPlanes.Count
 
-		For i = 0 To RefPlnCnt
+		For i = 1 To RefPlnCnt
 			objRefPlane(i) = objDoc.RefPlanes.Item(i)
 			objRefPlane(i).Visible = 0
 		Next i

@@ -137,7 +137,8 @@ Namespace AxSELISTCTRLXLib
         End Function
 
         '***************************************************************************
-        ' Sets a cell: its text (mask 1; a list of strings makes it a drop-down
+        ' Sets a cell: its text (mask 1, or any text given with format flags as the
+        ' mask; a list of strings makes it a drop-down
         ' list showing entry ListIndex), its data (mask 4) and state (mask 8).
         '***************************************************************************
         Public Function SetItem(ByVal hItem As Object, ByVal hColumn As Object, ByVal Mask As Object, Optional ByVal State As Object = Nothing, Optional ByVal StateMask As Object = Nothing, Optional ByVal Text As Object = Nothing, Optional ByVal Image As Object = Nothing, Optional ByVal SelectedImage As Object = Nothing, Optional ByVal ToolTip As Object = Nothing, Optional ByVal TextColor As Object = Nothing, Optional ByVal BackColor As Object = Nothing, Optional ByVal ListFormat As Object = Nothing, Optional ByVal ListIndex As Object = Nothing, Optional ByVal CellData As Object = Nothing) As Boolean
@@ -162,7 +163,7 @@ Namespace AxSELISTCTRLXLib
                     ElseIf lInfo.List.Length > 0 Then
                         lCell.Value = lInfo.List(0)
                     End If
-                ElseIf (lMask And MaskText) <> 0 Then
+                ElseIf (lMask And MaskText) <> 0 OrElse (TypeOf Text Is String AndAlso CStr(Text) <> "") Then
                     If lInfo.List IsNot Nothing Then
                         lInfo.List = Nothing
                         lCell = MakeTextCell(lCell, lInfo)

@@ -1,6 +1,9 @@
 Imports System.IO
 Imports Xunit
 
+' The dialogs are modal WinForms windows: one test at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class ColumnTests
 
     ' Opens the column dialog as command 13 does (a new design, ISO) in a host with a saved

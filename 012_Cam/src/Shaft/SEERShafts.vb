@@ -45,6 +45,24 @@ Friend Class SEERShafts
         End Set
     End Property
 
+    ''' <summary>The section at cindex under the names the form uses (the default property).</summary>
+    Public Property Item(ByVal cindex As Short) As ShaftsSections
+        Get
+            Return mSection1(cindex)
+        End Get
+        Set(ByVal Value As ShaftsSections)
+            mSection1(cindex) = Value
+        End Set
+    End Property
+    Public ReadOnly Property Section(ByVal cindex As Short) As ShaftsSections
+        Get
+            Return mSection1(cindex)
+        End Get
+    End Property
+    Public Function getSection(ByVal cindex As Short) As ShaftsSections
+        Return mSection1(cindex)
+    End Function
+
     ''' <summary>
     ''' Setting Count neither creates nor clears sections, so it must stay within 1 to 25 for the
     ''' add, remove and loop code.

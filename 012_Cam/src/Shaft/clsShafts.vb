@@ -180,6 +180,8 @@ Friend Class ShaftsSections
         shaftKeyway 'selects keyway fillet
         shaftLocknutGroove 'selects locknut thread
         shaftcone 'selects cone geometry
+        lineload 'a line load entry of the features list, not a section
+        otherLoad 'another load entry of the features list, not a section
     End Enum
 
     Private mSectionType As SectionTypes 'selects one of the above choices

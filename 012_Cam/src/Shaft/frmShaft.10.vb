@@ -568,7 +568,7 @@ Partial Friend Class frmShaft
         End If
 
 NextPart:
-        System.Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
+        System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
         Me.Close()
         objActiveDoc = Nothing
         objSolidEdge = Nothing
@@ -609,7 +609,7 @@ NextPart:
         starterDirectory = oRegistry.ReadRegistryKey(SEERRegistryClass.RegistryKeyString.SEERInstallLocation)
         oRegistry = Nothing
         ' The starter part is read from the install folder recorded in the registry.
-        starterfilename = starterDirectory & "\" & ShaftPartName
+        starterfilename = System.IO.Path.Combine(starterDirectory, ShaftPartName)
 
         ' Open a new part file or the active part document
         If EditFlag = False Then

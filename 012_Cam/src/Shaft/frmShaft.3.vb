@@ -52,7 +52,7 @@ Partial Friend Class frmShaft
         loadStatus = 1
         ' Pumps pending messages such as paints. Any re-entrant Activated call will not repeat
         ' setup because flag is already True.
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
     Private Sub frmShaft_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
@@ -540,12 +540,12 @@ EndPath:
 
     Private Sub picShaft_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles picShaft.Paint
         ' All drawing goes into the offscreen bitmap. Paint only copies it, so covered areas are
-        ' restored without redrawing.
-        e.Graphics.DrawImage(objBitmap_ShaftDrawing, 0, 0)
+        ' restored without redrawing. Mono may paint before the first Activated made the bitmap.
+        If objBitmap_ShaftDrawing IsNot Nothing Then e.Graphics.DrawImage(objBitmap_ShaftDrawing, 0, 0)
     End Sub
 
     Private Sub pictCalRes_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pictCalRes.Paint
-        e.Graphics.DrawImage(objBitmap_GraphDrawing, 0, 0)
+        If objBitmap_GraphDrawing IsNot Nothing Then e.Graphics.DrawImage(objBitmap_GraphDrawing, 0, 0)
     End Sub
 
     Private Sub pictCalRes_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles pictCalRes.MouseDown

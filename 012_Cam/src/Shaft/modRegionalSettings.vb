@@ -96,11 +96,23 @@ Module modRegionalSettings
 	''' <summary>
 	''' The first call, with a zero-length buffer, returns the size needed including the terminating
 	''' null. The second call fills the buffer, and the trailing null is dropped. If either call
-	''' returns 0, the result is Nothing.
+	''' returns 0, the result is Nothing. Where kernel32 is missing (Mono), the signs and separators
+	''' come from the current culture.
 	''' </summary>
 	Private Function Get_UserLocaleInfo(ByVal dwLocaleID As Integer, ByVal dwLCType As Integer) As String
 		Dim ReturnStr As String = Nothing : Dim intReturnV As Integer
-		intReturnV = GetLocaleInfo(dwLocaleID, dwLCType, ReturnStr, Len(ReturnStr))
+		Try
+			intReturnV = GetLocaleInfo(dwLocaleID, dwLCType, ReturnStr, Len(ReturnStr))
+		Catch ex As Exception When TypeOf ex Is DllNotFoundException OrElse TypeOf ex Is EntryPointNotFoundException
+			Dim nf As System.Globalization.NumberFormatInfo = System.Globalization.CultureInfo.CurrentCulture.NumberFormat
+			Select Case dwLCType
+				Case LOCALE_SNEGATIVESIGN : Return nf.NegativeSign
+				Case LOCALE_SPOSITIVESIGN : Return nf.PositiveSign
+				Case LOCALE_SDECIMAL : Return nf.NumberDecimalSeparator
+				Case LOCALE_STHOUSAND : Return nf.NumberGroupSeparator
+			End Select
+			Return Nothing
+		End Try
 		If intReturnV > 0 Then
 			ReturnStr = Space(intReturnV)
 			intReturnV = GetLocaleInfo(dwLocaleID, dwLCType, ReturnStr, Len(ReturnStr))

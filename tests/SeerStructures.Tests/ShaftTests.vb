@@ -1,0 +1,82 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+
+Public Class ShaftTests
+
+    ' The shaft model the dialog works on (a shared field of the form).
+    Private Shared Function ShaftModel() As Object
+        Return GetType(Shaft.frmShaft).GetField("mShaft", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+    End Function
+
+    ' Opens the shaft dialog as command 1 does (a new design, ISO) in a host with a saved assembly,
+    ' activates it (the dialog builds its lists on the first activation), runs the steps, closes it.
+    Private Shared Sub WithShaftDialog(ByVal steps As Action(Of Shaft.frmShaft), ByRef asm As Object)
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "SeerStructures_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        SEERCommon.SEERIOProperties.StoreFile = Path.Combine(folder, "LastCommands.txt")
+        Dim host As New SolidEdgeHost.Application()
+        Try
+            asm = host.Documents.Add("SolidEdge.AssemblyDocument")
+            asm.SaveAs(Path.Combine(folder, "Assembly1.asm"))
+            Shaft.StartUpStub.stdChoosen = 2
+            Shaft.modGlobalVariables.EditFlag = False
+            Dim frm As New Shaft.frmShaft
+            AddHandler frm.Shown, Sub()
+                                      Try
+                                          GetType(Form).GetMethod("OnActivated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, New Object() {EventArgs.Empty})
+                                          steps(frm)
+                                      Finally
+                                          If Not frm.IsDisposed Then frm.Close()
+                                      End Try
+                                  End Sub
+            Try
+                frm.ShowDialog()
+            Catch ex As ObjectDisposedException
+                ' The dialog disposes itself when it closes, before ShowDialog returns.
+            End Try
+        Finally
+            host.Quit()
+        End Try
+    End Sub
+
+    ' The default shaft (six sections, supports at both ends, a load of 0 N) carries only its own
+    ' weight: the reactions in the XY plane are those of the section weights by hand, none in XZ.
+    ' Create makes the part from the template with the section sizes in mm.
+    <Fact>
+    Public Sub DefaultShaftReactionsAreItsWeightAndCreateMakesThePart()
+        Dim asm As Object = Nothing
+        Dim r1, r2, r1z As Double
+        WithShaftDialog(Sub(frm)
+                            frm.btnCalculate.PerformClick()
+                            Dim m As Object = ShaftModel()
+                            r1 = m.Supports(1).Reaction_XYPlane
+                            r2 = m.Supports(2).Reaction_XYPlane
+                            r1z = m.Supports(1).Reaction_XZPlane
+                            frm.btnCreate.PerformClick()
+                        End Sub, asm)
+        Dim d() As Double = {22, 28, 34, 40, 30, 25}
+        Dim l() As Double = {34, 20, 8, 6, 40, 12}
+        Dim weight, moment, x As Double
+        For i As Integer = 0 To 5
+            Dim w As Double = Math.PI / 4 * d(i) ^ 2 * l(i) * 0.000000001 * 7850 * 9.81
+            weight += w
+            moment += w * (x + l(i) / 2)
+            x += l(i)
+        Next
+        Assert.Equal(moment / x, r2, 2)
+        Assert.Equal(weight - moment / x, r1, 2)
+        Assert.Equal(0.0, r1z, 6)
+
+        Assert.Equal(1, CInt(asm.Occurrences.Count))
+        Dim host As New SolidEdgeHost.Application()
+        Try
+            Dim part As Object = host.Documents.Open(asm.Occurrences.Item(1).OccurrenceFileName)
+            Assert.Equal(0.034, CDbl(part.Variables.Item("shbase_l_1").Value), 6)
+            Assert.StartsWith("SEERSH", CStr(part.Properties.Item("Custom").Item("SEER_Parameters").Value))
+        Finally
+            host.Quit()
+        End Try
+    End Sub
+
+End Class
