@@ -17,10 +17,13 @@ case "$name" in
   drawingcompare) gui "$out/SEHost.exe" --addin DrawingCompare.dll "$@" ;;
   bridavexprogress) gui "$out/BRIDAVEXProgressExample.exe" "$@" ;;
   expr) mono "$out/ExprDemo.exe" "$@" ;;
+  expr-editor) gui "$out/ExprEditorExample.exe" "$@" ;;
   partcompare-group) mono "$out/PartCompareExample.exe" "$@" ;;
   viewer3d) gui "$out/ViewerControl3dExample.exe" "$@" ;;
   seer-calc) gui "$out/SeerCalcExample.exe" "$@" ;;
   cedmat2semat) mono "$out/CEDmat2SEMat.exe" "$@" ;;
   invmat2semat) gui "$out/INVmat2SEMat.exe" "$@" ;;
+  seholepipefrominv) gui "$out/SEHolePipeFromINV.exe" "$@" ;;
+  seholexml) mono "$out/SEholeXML.exe" "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac
