@@ -4,7 +4,7 @@ Option Explicit On
     ''' <summary>
     ''' Starts the CAD host stand-in with a new assembly as the active document and opens one SEER
     ''' calculator for a new design, as the add-in's command N does (1 shaft, 3 spur gear, 4 bevel gear,
-    ''' 5 worm gear, 6 rack gear, 13 column), for a standard (1 ANSI, 2 ISO, 3 DIN, 4 JIS; default 2). The
+    ''' 5 worm gear, 6 rack gear, 12 beam, 13 column), for a standard (1 ANSI, 2 ISO, 3 DIN, 4 JIS; default 2). The
     ''' assembly is saved first (the calculators need a saved assembly) as Gears.asm in the folder
     ''' given with --dir (default /tmp/seer-calc).
     ''' With --press the named buttons of the dialog are clicked in turn once it shows (e.g.
@@ -20,7 +20,7 @@ Option Explicit On
 
         Public Function Main(ByVal args() As String) As Integer
             If args.Length < 1 Then
-                Console.WriteLine("usage: SeerCalcExample N [standard] [--press Button,Button...]   (N: 1 shaft, 3 spur, 4 bevel, 5 worm, 6 rack gear, 13 column)")
+                Console.WriteLine("usage: SeerCalcExample N [standard] [--press Button,Button...]   (N: 1 shaft, 3 spur, 4 bevel, 5 worm, 6 rack gear, 12 beam, 13 column)")
                 Return 2
             End If
             Dim Command As Integer = CInt(args(0))
@@ -53,6 +53,7 @@ Option Explicit On
                     Case 4 : Call New BevelGear.clsBevelGear().StartBevelGear(Standard)
                     Case 5 : Call New WormGear.clsWormGear().StartWormGear(Standard)
                     Case 6 : Call New RackGear.clsRackGear().StartRackGear(Standard)
+                    Case 12 : Call New Beam.clsBeams().StartBeams(Standard)
                     Case 13 : Call New Column.clsColumns().StartColumns(Standard)
                     Case Else
                         Console.WriteLine("no calculator for command " & Command)

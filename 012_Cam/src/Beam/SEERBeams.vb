@@ -42,6 +42,24 @@ Class SEERBeams
         End Set
     End Property
 
+    ''' <summary>The support at cIndex under the names the form uses (the default property).</summary>
+    Public Property Item(ByVal cIndex As Short) As BeamSupports
+        Get
+            Return mSupports(cIndex)
+        End Get
+        Set(ByVal Value As BeamSupports)
+            mSupports(cIndex) = Value
+        End Set
+    End Property
+    Public Property Items(ByVal cIndex As Short) As BeamSupports
+        Get
+            Return mSupports(cIndex)
+        End Get
+        Set(ByVal Value As BeamSupports)
+            mSupports(cIndex) = Value
+        End Set
+    End Property
+
     Public Property SupportCount() As Short
         Get
             SupportCount = mSupportCount

@@ -43,7 +43,7 @@ Partial Friend Class frmBeams
             CancelButton = btnCancel
             AcceptButton = btnCalculate
 
-            mBeams = New SEERModel.SEERBeams
+            mBeams = New Beam.SEERBeams
 
             regionalObj = New SEERCommon.SEERReginalSetttingsClass("DTSEERV19")
             dbObj = New SEERCommon.SEERDataBaseClass("DTSEERV19")

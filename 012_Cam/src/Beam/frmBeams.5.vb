@@ -257,12 +257,13 @@ Partial Friend Class frmBeams
     ''' draw into bmpBeam.
     ''' </summary>
     Private Sub pictureBeam_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles pictureBeam.Paint
-        e.Graphics.DrawImage(bmpBeam, 0, 0)
+        ' Mono may paint before the first Activated made the bitmap.
+        If bmpBeam IsNot Nothing Then e.Graphics.DrawImage(bmpBeam, 0, 0)
     End Sub
 
     Private Sub pictureGraph_Paint(sender As Object, e As PaintEventArgs) Handles pictureGraph.Paint
         'Paint your graphic here
-        e.Graphics.DrawImage(bmpGraphs, 0, 0)
+        If bmpGraphs IsNot Nothing Then e.Graphics.DrawImage(bmpGraphs, 0, 0)
     End Sub
 
     ''' <summary>

@@ -12,7 +12,7 @@ Namespace Beam
 ''' array is the XY plane and column 2 the XZ plane. Index 0 is never used.
 ''' </summary>
 Friend Module modCalculationsForIndeterminateBeam
-    Private frm As New VB.frmBeams
+    Private frm As New Beam.frmBeams
 
     ''' <summary>
     ''' The Boolean from the chosen routine is not read. Both routines catch their own exceptions,

@@ -10,7 +10,7 @@ Namespace Beam
 ''' planes.
 ''' </summary>
 Friend Module modCalculationsForOneSupport
-    Private frm As New VB.frmBeams
+    Private frm As New Beam.frmBeams
 
     Public Function CalculationsForOneSupport() As Boolean
         Try

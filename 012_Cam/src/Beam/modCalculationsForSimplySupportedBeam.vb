@@ -12,7 +12,7 @@ Namespace Beam
 ''' about support 1.
 ''' </summary>
 Module modCalculationsForSimplySupportedBeam
-    Private frm As New VB.frmBeams
+    Private frm As New Beam.frmBeams
 
     Public Function CalculationsForSimplySupportedBeam() As Boolean
         Try

@@ -90,8 +90,20 @@ Module modRegionalSettings
         Dim buffer As String
         Dim n As Integer
         ' The first call passes an empty buffer of length 0, so GetLocaleInfo only returns the
-        ' size needed, including the terminating null.
-        n = GetLocaleInfo(dwLocaleID, dwLCType, buffer, VB.Len(buffer))
+        ' size needed, including the terminating null. Where kernel32 is missing (Mono), the signs
+        ' and separators come from the current culture.
+        Try
+            n = GetLocaleInfo(dwLocaleID, dwLCType, buffer, VB.Len(buffer))
+        Catch ex As Exception When TypeOf ex Is DllNotFoundException OrElse TypeOf ex Is EntryPointNotFoundException
+            Dim nf As System.Globalization.NumberFormatInfo = System.Globalization.CultureInfo.CurrentCulture.NumberFormat
+            Select Case dwLCType
+                Case LOCALE_SNEGATIVESIGN : Return nf.NegativeSign
+                Case LOCALE_SPOSITIVESIGN : Return nf.PositiveSign
+                Case LOCALE_SDECIMAL : Return nf.NumberDecimalSeparator
+                Case LOCALE_STHOUSAND : Return nf.NumberGroupSeparator
+            End Select
+            Return Nothing
+        End Try
         If n > 0 Then
             buffer = VB.Space(n)
             n = GetLocaleInfo(dwLocaleID, dwLCType, buffer, VB.Len(buffer))
