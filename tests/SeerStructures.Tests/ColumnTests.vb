@@ -78,6 +78,63 @@ Public Class ColumnTests
         End Try
     End Sub
 
+    ' An edit (the Update entry on a selected column occurrence) reopens the dialog with the inputs
+    ' the part keeps, and Create rewrites that part with the new sizes.
+    <Fact>
+    Public Sub EditReopensTheSavedInputsAndUpdatesThePart()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "SeerStructures_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        SEERCommon.SEERIOProperties.StoreFile = Path.Combine(folder, "LastCommands.txt")
+        Dim host As New SolidEdgeHost.Application()
+        Try
+            Dim asm As Object = host.Documents.Add("SolidEdge.AssemblyDocument")
+            asm.SaveAs(Path.Combine(folder, "Assembly1.asm"))
+            Column.modStartUpStub.StdChoosen = 2
+            Column.modIOVariables.EditFlag = False
+            RunDialog(Sub(frm)
+                          Column.frmColumns.ColumnsModel().MaximumAxialForce = 5000
+                          Column.frmColumns.ColumnsModel().Sections.Width = 0.05
+                          frm.btnCalculate.PerformClick()
+                          frm.btnCreate.PerformClick()
+                      End Sub)
+            Dim partFile As String = asm.Occurrences.Item(1).OccurrenceFileName
+
+            asm.SelectSet.Add(asm.Occurrences.Item(1))
+            Column.modIOVariables.EditFlag = True
+            Dim force, width As Double
+            RunDialog(Sub(frm)
+                          force = Column.frmColumns.ColumnsModel().MaximumAxialForce
+                          width = Column.frmColumns.ColumnsModel().Sections.Width
+                          Column.frmColumns.ColumnsModel().Sections.Height = 0.035
+                          frm.btnCalculate.PerformClick()
+                          frm.btnCreate.PerformClick()
+                      End Sub)
+            Assert.Equal(5000.0, force, 6)
+            Assert.Equal(0.05, width, 6)
+            Assert.Equal(1, CInt(asm.Occurrences.Count))
+            Dim part As Object = host.Documents.Open(partFile)
+            Assert.Equal(0.035, CDbl(part.Variables.Item("Height").Value), 6)
+            Assert.Equal(0.05, CDbl(part.Variables.Item("Width").Value), 6)
+        Finally
+            host.Quit()
+        End Try
+    End Sub
+
+    Private Shared Sub RunDialog(ByVal steps As Action(Of Column.frmColumns))
+        Dim frm As New Column.frmColumns
+        AddHandler frm.Shown, Sub()
+                                  Try
+                                      steps(frm)
+                                  Finally
+                                      If Not frm.IsDisposed Then frm.Close()
+                                  End Try
+                              End Sub
+        Try
+            frm.ShowDialog()
+        Catch ex As ObjectDisposedException
+        End Try
+    End Sub
+
     ' A load the section cannot carry fails the check: the reasons are those of a safety factor
     ' below the one asked for, Create is off and the failure-reasons button on.
     <Fact>
