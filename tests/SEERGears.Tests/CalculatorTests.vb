@@ -1,0 +1,86 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+
+' The gear calculators' dialogs opened for a new design in the host stand-in (a saved assembly
+' active), as their Start commands open them: the load maps the captions, builds the lists and
+' calculates the default design, whose results are checked against the formulas by hand.
+Public Class CalculatorTests
+    Implements IDisposable
+
+    Private ReadOnly mHost As New SolidEdgeHost.Application()
+    Private ReadOnly mFolder As String = Path.Combine(Path.GetTempPath(), "SEERGearsTests_" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(mFolder)
+        ' No last inputs: every calculator starts from its default design.
+        SEERCommon.SEERIOProperties.StoreFile = Path.Combine(mFolder, "LastCommands.txt")
+        CType(mHost.Documents.Add("SolidEdge.AssemblyDocument"), Object).SaveAs(Path.Combine(mFolder, "Gears.asm"))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mHost.Quit()
+        Directory.Delete(mFolder, True)
+    End Sub
+
+    Private Shared Function Field(ByVal Owner As Object, ByVal Name As String) As Object
+        Return Owner.GetType().GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Owner)
+    End Function
+
+    ''' <summary>Shows the dialog (its Load runs), hands it to the check, closes it.</summary>
+    Private Shared Sub WithDialog(ByVal Dialog As Form, ByVal Check As Action(Of Form))
+        Try
+            Dialog.Show()
+            Application.DoEvents()
+            Check(Dialog)
+        Finally
+            Dialog.Dispose()
+        End Try
+    End Sub
+
+    ' Default bevel pair: module 3 mm, 30 teeth on both, shaft angle 90 degrees, 1 kW at
+    ' 104.72 rad/s. By hand: d = m z = 90 mm, pitch angle delta = atan(sin 90 / (30/30 + cos 90))
+    ' = 45 degrees, mean pitch diameter dm = d - b sin delta, tangential force Ft = 2 (P / w) / dm.
+    <Fact>
+    Public Sub BevelGearDefaultDesignGivesTheHandCalculation()
+        BevelGear.modIOVariables.stdChoosen = 2
+        BevelGear.modIOVariables.EditFlag = False
+        WithDialog(New BevelGear.frmBevelGear(),
+            Sub(f)
+                Dim g As Object = Field(f, "BevelGear")
+                Assert.Equal(30L, CLng(g.NumberOfTeethP))
+                Assert.Equal(0.003, CDbl(g.TanModuleP), 9)
+                Assert.Equal(0.09, CDbl(g.PitchDiameterP), 6)
+                Assert.Equal(0.09, CDbl(g.PitchDiameterG), 6)
+                Dim dm As Double = 0.09 - CDbl(g.FaceWidthP) * Math.Sin(Math.PI / 4)
+                Dim Ft As Double = 2 * (CDbl(g.PowerP) / CDbl(g.SpeedP)) / dm
+                Assert.InRange(CDbl(g.TangentialForce), Ft * 0.9999, Ft * 1.0001)
+                Assert.True(CBool(g.StrengthCheck))
+                Assert.True(Button(f, "btnCreate").Enabled)
+            End Sub)
+    End Sub
+
+    ' A pinion bore wider than its root cone allows: the calculation reports reason 7, the
+    ' strength check fails and the part cannot be created.
+    <Fact>
+    Public Sub BevelGearWithTooLargeABoreReportsItsReason()
+        BevelGear.modIOVariables.stdChoosen = 2
+        BevelGear.modIOVariables.EditFlag = False
+        WithDialog(New BevelGear.frmBevelGear(),
+            Sub(f)
+                Dim g As Object = Field(f, "BevelGear")
+                g.MountingHoleDiameterP = 0.08
+                Button(f, "btnCalculate").PerformClick()
+                Assert.Contains("##7", BevelGear.modIOVariables.FailureReasonNumbers)
+                Assert.False(CBool(g.StrengthCheck))
+                Assert.False(Button(f, "btnCreate").Enabled)
+                Assert.True(Button(f, "btnDisplayFailuerForm").Enabled)
+            End Sub)
+    End Sub
+
+    Private Shared Function Button(ByVal Dialog As Form, ByVal Name As String) As Button
+        Return CType(Dialog.Controls.Find(Name, True)(0), Button)
+    End Function
+
+End Class
