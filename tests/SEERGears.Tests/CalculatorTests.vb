@@ -6,6 +6,7 @@ Imports Xunit
 ' The gear calculators' dialogs opened for a new design in the host stand-in (a saved assembly
 ' active), as their Start commands open them: the load maps the captions, builds the lists and
 ' calculates the default design, whose results are checked against the formulas by hand.
+<Collection("The running host")>
 Public Class CalculatorTests
     Implements IDisposable
 

@@ -2,8 +2,10 @@ Imports System.IO
 Imports SEERModel
 Imports Xunit
 
+' (One host runs at a time: the test classes that start one share a collection.)
 ' The 017 routines the gear calculators call to build their parts and relations, run against the
 ' host stand-in on the calculators' own templates (out/SEER/Templates).
+<Collection("The running host")>
 Public Class GearModelTests
     Implements IDisposable
 
