@@ -80,6 +80,56 @@ Public Class CalculatorTests
             End Sub)
     End Sub
 
+    ' Spur pair of the default design (straight teeth): d1 = m z1, d2 = m z2 and the centre
+    ' distance m (z1 + z2) / 2.
+    <Fact>
+    Public Sub SpurGearDefaultDesignGivesTheHandCalculation()
+        SpurGear.modIOVariables.stdChoosen = 2
+        SpurGear.modIOVariables.EditFlag = False
+        WithDialog(New SpurGear.frmSpurGear(),
+            Sub(f)
+                Dim g As Object = Field(f, "SpurGear")
+                Dim m As Double = CDbl(g.ModuleResultP)
+                Assert.True(m > 0)
+                Assert.Equal(m * CDbl(g.NumberOfTeethResultP), CDbl(g.PitchDiameterP), 9)
+                Assert.Equal(m * CDbl(g.NumberOfTeethResultG), CDbl(g.PitchDiameterG), 9)
+                Assert.Equal(m * (CDbl(g.NumberOfTeethResultP) + CDbl(g.NumberOfTeethResultG)) / 2, CDbl(g.ProductCenterDistanceP), 9)
+            End Sub)
+    End Sub
+
+    ' Rack and pinion of the default design: pinion d = m z and circular pitch pi m.
+    <Fact>
+    Public Sub RackGearDefaultDesignGivesTheHandCalculation()
+        RackGear.modIOVariables.StdChoosen = 2
+        RackGear.modIOVariables.EditFlag = False
+        WithDialog(New RackGear.frmRackGear(),
+            Sub(f)
+                Dim g As Object = Field(f, "RackGear")
+                Dim m As Double = CDbl(g.ModuleResult)
+                Assert.True(m > 0)
+                Assert.Equal(m * CDbl(g.NoOfTeethPinionResult), CDbl(g.PitchDiameterPinionResult), 9)
+                Assert.Equal(Math.PI * m, CDbl(g.CircularPitchPinionResult), 9)
+            End Sub)
+    End Sub
+
+    ' Worm pair of the first standard row for q = 10, i = 20 (centre distance 50 mm, z1 2, z2 40):
+    ' axial module m = 2 a / (q + z2) = 2 mm, worm pitch diameter m q = 20 mm, wheel 2 a - d1 =
+    ' m z2 = 80 mm, sliding velocity pi d1 n = 1.047 m/s at 1000 rpm.
+    <Fact>
+    Public Sub WormGearDefaultDesignGivesTheHandCalculation()
+        WormGear.modIOVariables.StdChoosen = 2
+        WormGear.modIOVariables.EditFlag = False
+        WithDialog(New WormGear.frmWormGear(),
+            Sub(f)
+                Dim g As Object = Field(f, "WormGear")
+                Assert.Equal(0.05, CDbl(g.CenterDistanceOutput), 9)
+                Assert.Equal(0.002, CDbl(g.AxialModuleOutput), 9)
+                Assert.Equal(0.02, CDbl(g.PitchDiameter_Worm), 9)
+                Assert.Equal(0.08, CDbl(g.PitchDiameter_WormGear), 9)
+                Assert.Equal(Math.PI * 0.02 * 1000 / 60, CDbl(g.SlidingVelocityOutput), 6)
+            End Sub)
+    End Sub
+
     Private Shared Function Button(ByVal Dialog As Form, ByVal Name As String) As Button
         Return CType(Dialog.Controls.Find(Name, True)(0), Button)
     End Function

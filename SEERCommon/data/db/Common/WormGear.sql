@@ -71,3 +71,55 @@ INSERT INTO WormGear_Material (ID, W_ID, WG_ID, C_ID, UTS, E_red, Cont_Stress, B
  (16, 9, 1, '4B', 270, 150622, 520, 100, 15.2, 9.2, 173, 70, 1, 1, 1),
  (17, 9, 2, '4C', 300, 150622, 560, 110, 15.2, 9.2, 190, 80, 1, 1, 1),
  (18, 9, 3, '4G', 250, 98000, 350, 60, 12, 8, 120, 50, 1, 1, 1);
+
+-- The rating curves the worm engine interpolates (019 WormGearInterpolation: a row key column and,
+-- for the two-way tables, columns named by the second key). The printed charts of the rating
+-- standard are not in the sources: these rows are points of smooth curves of the same trend, from
+-- the formulas given with each table; replace them with the chart values where those are at hand.
+-- Speed factor for wear Xc by rubbing speed vs (m/s, rows) and speed n (rpm, columns):
+-- Xc = 1 / ((1 + 0.25 vs^0.9) (1 + n / 40000)).
+CREATE TABLE WormGear_SpeedFactorWear (R_Speed REAL NOT NULL, [1] REAL, [10] REAL, [50] REAL, [100] REAL, [200] REAL, [500] REAL, [1000] REAL, [2000] REAL, [3000] REAL);
+INSERT INTO WormGear_SpeedFactorWear (R_Speed, [1], [10], [50], [100], [200], [500], [1000], [2000], [3000]) VALUES
+ (0, 1.0000, 0.9998, 0.9988, 0.9975, 0.9950, 0.9877, 0.9756, 0.9524, 0.9302),
+ (0.1, 0.9695, 0.9692, 0.9683, 0.9671, 0.9647, 0.9575, 0.9458, 0.9233, 0.9018),
+ (0.25, 0.9330, 0.9328, 0.9319, 0.9307, 0.9284, 0.9215, 0.9103, 0.8886, 0.8679),
+ (0.5, 0.8818, 0.8816, 0.8808, 0.8797, 0.8775, 0.8710, 0.8603, 0.8399, 0.8203),
+ (1, 0.8000, 0.7998, 0.7990, 0.7980, 0.7960, 0.7901, 0.7805, 0.7619, 0.7442),
+ (1.5, 0.7352, 0.7351, 0.7343, 0.7334, 0.7316, 0.7262, 0.7173, 0.7002, 0.6839),
+ (2, 0.6819, 0.6817, 0.6810, 0.6802, 0.6785, 0.6735, 0.6653, 0.6494, 0.6343),
+ (3, 0.5981, 0.5979, 0.5974, 0.5966, 0.5951, 0.5907, 0.5835, 0.5696, 0.5564),
+ (4, 0.5346, 0.5345, 0.5339, 0.5333, 0.5319, 0.5280, 0.5216, 0.5091, 0.4973),
+ (5, 0.4844, 0.4843, 0.4839, 0.4832, 0.4820, 0.4785, 0.4726, 0.4614, 0.4507),
+ (6, 0.4437, 0.4436, 0.4431, 0.4426, 0.4415, 0.4382, 0.4328, 0.4225, 0.4127),
+ (8, 0.3810, 0.3809, 0.3805, 0.3801, 0.3791, 0.3763, 0.3717, 0.3629, 0.3544),
+ (10, 0.3349, 0.3348, 0.3345, 0.3341, 0.3333, 0.3308, 0.3267, 0.3190, 0.3116),
+ (12, 0.2994, 0.2993, 0.2990, 0.2987, 0.2979, 0.2957, 0.2921, 0.2851, 0.2785),
+ (15, 0.2590, 0.2590, 0.2587, 0.2584, 0.2578, 0.2558, 0.2527, 0.2467, 0.2410),
+ (20, 0.2125, 0.2125, 0.2122, 0.2120, 0.2115, 0.2099, 0.2073, 0.2024, 0.1977),
+ (25, 0.1808, 0.1808, 0.1806, 0.1804, 0.1799, 0.1786, 0.1764, 0.1722, 0.1682),
+ (30, 0.1578, 0.1577, 0.1576, 0.1574, 0.1570, 0.1558, 0.1539, 0.1503, 0.1468);
+-- Speed factor for strength Xb by speed n (rpm): Xb = 1 / (1 + n / 1500)^0.35.
+CREATE TABLE WormGear_SpeedFactorStrength (RPM REAL NOT NULL, Speed_Factor REAL NOT NULL);
+INSERT INTO WormGear_SpeedFactorStrength (RPM, Speed_Factor) VALUES
+ (0, 1.0000), (1, 0.9998), (10, 0.9977), (25, 0.9942), (50, 0.9886), (100, 0.9777), (200, 0.9571), (300, 0.9382), (500, 0.9042), (750, 0.8677), (1000, 0.8363), (1500, 0.7846), (2000, 0.7434), (3000, 0.6808), (5000, 0.5986);
+-- Zone factor Z by worm threads z1 (rows) and diametral quotient q (columns): Z = 1 + 0.045 (q - 6) / z1^0.3.
+CREATE TABLE WormGear_ZoneFactor (Z1 REAL NOT NULL, [6] REAL, [7] REAL, [8] REAL, [9] REAL, [10] REAL, [11] REAL, [12] REAL, [13] REAL, [14] REAL, [16] REAL, [17] REAL, [20] REAL);
+INSERT INTO WormGear_ZoneFactor (Z1, [6], [7], [8], [9], [10], [11], [12], [13], [14], [16], [17], [20]) VALUES
+ (1, 1.0000, 1.0450, 1.0900, 1.1350, 1.1800, 1.2250, 1.2700, 1.3150, 1.3600, 1.4500, 1.4950, 1.6300),
+ (2, 1.0000, 1.0366, 1.0731, 1.1097, 1.1462, 1.1828, 1.2193, 1.2559, 1.2924, 1.3655, 1.4021, 1.5117),
+ (3, 1.0000, 1.0324, 1.0647, 1.0971, 1.1295, 1.1618, 1.1942, 1.2266, 1.2589, 1.3237, 1.3560, 1.4531),
+ (4, 1.0000, 1.0297, 1.0594, 1.0891, 1.1188, 1.1484, 1.1781, 1.2078, 1.2375, 1.2969, 1.3266, 1.4156),
+ (5, 1.0000, 1.0278, 1.0555, 1.0833, 1.1111, 1.1388, 1.1666, 1.1944, 1.2221, 1.2777, 1.3054, 1.3887),
+ (6, 1.0000, 1.0263, 1.0526, 1.0789, 1.1052, 1.1314, 1.1577, 1.1840, 1.2103, 1.2629, 1.2892, 1.3680);
+-- Coefficient of friction f by rubbing speed vs (m/s): f = 0.025 + 0.06 / (1 + vs).
+CREATE TABLE WormGear_Factorf (R_Speed REAL NOT NULL, Factor_f REAL NOT NULL);
+INSERT INTO WormGear_Factorf (R_Speed, Factor_f) VALUES
+ (0, 0.0850), (0.1, 0.0795), (0.25, 0.0730), (0.5, 0.0650), (1, 0.0550), (1.5, 0.0490), (2, 0.0450), (3, 0.0400), (4, 0.0370), (5, 0.0350), (6, 0.0336), (8, 0.0317), (10, 0.0305), (12, 0.0296), (15, 0.0288), (20, 0.0279), (25, 0.0273), (30, 0.0269);
+-- Ratio factor K2 of the heat balance by transmission ratio i: K2 = 1 + 0.25 log10(i / 5).
+CREATE TABLE WormGear_FactorK2 (T_Ratio REAL NOT NULL, Factor_K2 REAL NOT NULL);
+INSERT INTO WormGear_FactorK2 (T_Ratio, Factor_K2) VALUES
+ (1, 0.8253), (5, 1.0000), (7.5, 1.0440), (10, 1.0753), (15, 1.1193), (20, 1.1505), (25, 1.1747), (30, 1.1945), (40, 1.2258), (50, 1.2500), (60, 1.2698), (80, 1.3010), (100, 1.3253);
+-- Contact factor Kc by the tangent of the lead angle: Kc = 0.6 + 1.6 tan(lead) (at most 1.2).
+CREATE TABLE WormGear_FactorKc (Tan_Lead REAL NOT NULL, Factor_Kc REAL NOT NULL);
+INSERT INTO WormGear_FactorKc (Tan_Lead, Factor_Kc) VALUES
+ (0, 0.6000), (0.025, 0.6400), (0.05, 0.6800), (0.1, 0.7600), (0.15, 0.8400), (0.2, 0.9200), (0.25, 1.0000), (0.3, 1.0800), (0.35, 1.1600), (0.4, 1.2000), (0.5, 1.2000), (0.6, 1.2000), (0.8, 1.2000), (1, 1.2000);
