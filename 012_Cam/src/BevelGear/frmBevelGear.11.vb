@@ -307,8 +307,6 @@ Partial Friend Class frmBevelGear
 
             oApp = Nothing
 
-            Me.Close()
-
         End If
 
     End Function

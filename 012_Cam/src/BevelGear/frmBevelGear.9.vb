@@ -388,7 +388,7 @@ ErrAddRows:
     Private Sub Let_SEProperties()
 
         On Error Resume Next
-        Dim App As SolidEdge.Framework.Interop.Application = DirectCast(Marshal.GetActiveObject("SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
+        Dim App As SolidEdge.Framework.Interop.Application = DirectCast(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
 
         App.ActiveDocument.Properties.Item(4).Add("SEER_Parameters", concat_Data())
 
