@@ -79,4 +79,24 @@ Public Class ShaftTests
         End Try
     End Sub
 
+    ' Report writes the inputs (sections, supports, loads) and the results of both planes.
+    <Fact>
+    Public Sub ReportHoldsTheInputsAndTheResults()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "SeerStructures_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        SEERCommon.SEERReportClass.ReportFolder = folder
+        SEERCommon.SEERReportClass.OpenReport = False
+        Dim asm As Object = Nothing
+        WithShaftDialog(Sub(frm)
+                            frm.btnCalculate.PerformClick()
+                            frm.btnSaveAs.PerformClick()
+                        End Sub, asm)
+        Dim html As String = File.ReadAllText(Path.Combine(folder, "Shaft_Report.html"))
+        Assert.Contains("<h2>Shaft Parameters</h2>", html)
+        Assert.Contains("6. Section type", html)
+        Assert.Contains("<h2>Supports</h2>", html)
+        Assert.Contains("<h2>XY plane</h2>", html)
+        Assert.Contains("Reaction at support 2", html)
+    End Sub
+
 End Class

@@ -24,7 +24,7 @@ Partial Friend Class frmShaft
         LastSubSectionIndex = UBound(lSubSection)
         With lSubSection(LastSubSectionIndex)
             .SubSectionHeading = ""
-            .SubSectionType = Material
+            .SubSectionType = SubSection.Material
         End With
 
         ' Every section builder fills the last subsection element and then appends a new spare
