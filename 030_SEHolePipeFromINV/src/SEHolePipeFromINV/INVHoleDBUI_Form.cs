@@ -4,6 +4,7 @@ using System.IO;
 using System.Runtime.InteropServices;
 using System.Threading;
 using System.Windows.Forms;
+using vistaBStyleFolderBrw = VistaStyleFolderBrowser;
 
 namespace SEHolePipeFromINV
 {
@@ -200,7 +201,7 @@ namespace SEHolePipeFromINV
         {
             try
             {
-                application = (SolidEdge.Framework.Interop.Application)Activator.CreateInstance(Type.GetTypeFromProgID("SolidEdge.Application"));
+                application = (SolidEdge.Framework.Interop.Application)Activator.CreateInstance(SolidEdgeHost.Activation.GetTypeFromProgID("SolidEdge.Application"));
                 application.Visible = false;
                 application.DisplayAlerts = false;
                 Thread.Sleep(1000);
@@ -281,7 +282,7 @@ namespace SEHolePipeFromINV
                 //get hole file path
                 try
                 {
-                    inventorApp = (Inventor.Application)Marshal.GetActiveObject("Inventor.Application");
+                    inventorApp = (Inventor.Application)SolidEdgeHost.Activation.GetActiveObject("Inventor.Application");
                     if (inventorApp != null)
                     {
                         appAlreadyRunning = true;
@@ -289,7 +290,7 @@ namespace SEHolePipeFromINV
                 }
                 catch (Exception ex)
                 {
-                    inventorApp = (Inventor.Application)Activator.CreateInstance(Type.GetTypeFromProgID("Inventor.Application"));
+                    inventorApp = (Inventor.Application)Activator.CreateInstance(SolidEdgeHost.Activation.GetTypeFromProgID("Inventor.Application"));
                 }
                 inventorApp.Visible = false;
                 Thread.Sleep(1000);
@@ -345,10 +346,9 @@ namespace SEHolePipeFromINV
                 // Directory.GetFiles throws DirectoryNotFoundException when the folder does not
                 // exist. With a literal pattern it returns at most the one exact name.
                 string[] INVInchtempFilePath = Directory.GetFiles(HOLE_DB_MIGRATED_SE, "ANSI Inch.xlsx");
-                // The match below needs the folder to be written exactly as GetFiles writes it. A
-                // trailing backslash gives "C:\H\\ANSI Inch.xlsx", which never equals the returned
-                // "C:\H\ANSI Inch.xlsx".
-                string strInchCheck = HOLE_DB_MIGRATED_SE + "\\" + "ANSI Inch.xlsx";
+                // The match below joins the folder and the name as GetFiles does, with the
+                // separator of the system.
+                string strInchCheck = Path.Combine(HOLE_DB_MIGRATED_SE, "ANSI Inch.xlsx");
                 foreach (string path in INVInchtempFilePath)
                 {
                     if (path == strInchCheck)
@@ -406,7 +406,7 @@ namespace SEHolePipeFromINV
             if (!string.IsNullOrEmpty(HOLE_DB_MIGRATED_SE))
             {
                 string[] INVMetrictempFilePath = Directory.GetFiles(HOLE_DB_MIGRATED_SE, "ANSI Metric.xlsx");
-                string strMetricCheck = HOLE_DB_MIGRATED_SE + "\\" + "ANSI Metric.xlsx";
+                string strMetricCheck = Path.Combine(HOLE_DB_MIGRATED_SE, "ANSI Metric.xlsx");
                 foreach (string path in INVMetrictempFilePath)
                 {
                     if (path == strMetricCheck)
