@@ -194,7 +194,7 @@ namespace BrightIdeasSoftware
     }
 
     /// <summary>The list of model objects.</summary>
-    public class ObjectListView : ListView
+    public class ObjectListView : ListView, System.ComponentModel.ISupportInitialize
     {
         private List<object> objects = new List<object>();
         private readonly ToolTip toolTip = new ToolTip();
@@ -254,6 +254,13 @@ namespace BrightIdeasSoftware
             objects = collection == null ? new List<object>() : collection.Cast<object>().ToList();
             BuildList();
         }
+
+        /// <summary>Designer initialisation: the rows are built once the designer has set the columns.</summary>
+        public void BeginInit()
+        {
+        }
+
+        public void EndInit() => BuildList();
 
         public void AddObject(object modelObject) => AddObjects(new[] { modelObject });
 
