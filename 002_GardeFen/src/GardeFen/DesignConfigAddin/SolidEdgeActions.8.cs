@@ -9,6 +9,7 @@ using SolidEdge.Assembly.Interop;
 using SolidEdge.Draft.Interop;
 using SolidEdge.Framework.Interop;
 using SolidEdge.Part.Interop;
+using SolidEdge.Constants;
 using System.Diagnostics;
 using System.Web;
 using System.Text;
