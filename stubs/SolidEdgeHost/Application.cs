@@ -124,7 +124,8 @@ namespace SolidEdgeHost
         public bool ScreenUpdating { get; set; } = true;
         public bool Interactive { get; set; } = true;
         public string StatusBar { get; set; } = "";
-        public string Version => "1.0";
+        /// <summary>The host release the add-ins are written for (002 enables itself from major 222 on, then checks its licence).</summary>
+        public string Version => "222.0";
         public string Name => "CAD host stand-in";
         public string RegistryPath => @"SOFTWARE\SolidEdgeHost";
 
