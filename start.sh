@@ -20,6 +20,7 @@ case "$name" in
   expr-editor) gui "$out/ExprEditorExample.exe" "$@" ;;
   partcompare-group) mono "$out/PartCompareExample.exe" "$@" ;;
   viewer3d) gui "$out/ViewerControl3dExample.exe" "$@" ;;
+  seer-calc) gui "$out/SeerCalcExample.exe" "$@" ;;
   cedmat2semat) mono "$out/CEDmat2SEMat.exe" "$@" ;;
   invmat2semat) gui "$out/INVmat2SEMat.exe" "$@" ;;
   seholepipefrominv) gui "$out/SEHolePipeFromINV.exe" "$@" ;;
