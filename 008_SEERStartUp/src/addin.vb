@@ -421,7 +421,7 @@ Public Class addin
         If Not pEnvironmentDispatch Is Nothing Then
             ' Released for every environment, including ones that match neither catalog ID,
             ' since nothing here keeps it.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(pEnvironmentDispatch)
+            If System.Runtime.InteropServices.Marshal.IsComObject(pEnvironmentDispatch) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(pEnvironmentDispatch)
         End If
 
     End Sub
@@ -622,8 +622,8 @@ Public Class addin
         Dim vtDocument As Object
         Dim strPath As String
 
-        Dim strSeerType As New FixedLengthString(4)
-        Dim strCommand As New FixedLengthString(2)
+        Dim strSeerType As String
+        Dim strCommand As String
 
         Dim ComponentDocument As Object
         Dim CustPropDoc As Object
@@ -667,15 +667,15 @@ Public Class addin
             Finally
                 ' Release runs in reverse order of acquisition, and only for objects actually
                 ' obtained, so a lookup that failed part-way still frees what it got.
-                If Not SeerDetails Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(SeerDetails)
-                If Not CustPropDoc Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(CustPropDoc)
+                If Not SeerDetails Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(SeerDetails) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(SeerDetails)
+                If Not CustPropDoc Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(CustPropDoc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(CustPropDoc)
             End Try
             CustPropDoc = Nothing
             SeerDetails = Nothing
         Catch ex As Exception
             FailReadDocumentProperty = True
         Finally
-            If Not vtDocument Is Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(vtDocument)
+            If Not vtDocument Is Nothing Then If Runtime.InteropServices.Marshal.IsComObject(vtDocument) Then Runtime.InteropServices.Marshal.ReleaseComObject(vtDocument)
             vtDocument = Nothing
         End Try
 
@@ -693,8 +693,8 @@ Public Class addin
             Catch ex As Exception
 
             Finally
-                If Not SeerDetails Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(SeerDetails)
-                If Not CustPropDoc Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(CustPropDoc)
+                If Not SeerDetails Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(SeerDetails) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(SeerDetails)
+                If Not CustPropDoc Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(CustPropDoc) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(CustPropDoc)
             End Try
             CustPropDoc = Nothing
             SeerDetails = Nothing
@@ -702,23 +702,22 @@ Public Class addin
 
         '***** Find out if this  is a SEER sheets *****
         ' This is just dumb test
-        strSeerType.Value = Mid(strPath, 1, 4)    ' nominal size and type
+        strSeerType = Mid(strPath, 1, 4)    ' nominal size and type
 
-        ' strSeerType is four characters wide, so a short or empty strPath is padded with
-        ' spaces and fails this test. For example, "" becomes "    ", and BuildMenu returns
-        ' without setting MenuStrings or CommandID.
-        If strSeerType.Value = "SEER" Then
+        ' strSeerType holds at most four characters, so a short or empty strPath fails this
+        ' test, and BuildMenu returns without setting MenuStrings or CommandID.
+        If strSeerType = "SEER" Then
             ' Layout of strPath: characters 1 to 4 are "SEER", 5 and 6 are the component code,
             ' and 7 is the standard type. For "SEERSHx..." the code is "SH" and the standard
             ' type is "x".
-            strCommand.Value = Mid(strPath, 5, 2)    ' component type
+            strCommand = Mid(strPath, 5, 2)    ' component type
             strStandardType = Mid(strPath, 7, 1)    '
 
             ' Each code takes the lngAsmCommandID entry at the same index as its
             ' strCommandNames entry. So SH uses index 0 (ID 1) and CO uses index 12 (ID 13),
             ' and a new code needs a matching entry in both arrays. An unknown code leaves
             ' both ByRef arrays as they were passed in.
-            Select Case strCommand.Value
+            Select Case strCommand
 
                 Case "SH"
                     Try
@@ -887,71 +886,71 @@ Public Class addin
     ''' release it here.
     ''' </summary>
     Public Sub AfterActiveDocumentChange(ByVal theDocument As Object) Implements SolidEdge.Framework.Interop.ISEApplicationEvents.AfterActiveDocumentChange
-        If Not theDocument Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
+        If Not theDocument Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(theDocument) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
     End Sub
     Public Sub BeforeDocumentClose(ByVal theDocument As Object) Implements SolidEdge.Framework.Interop.ISEApplicationEvents.BeforeDocumentClose
-        If Not theDocument Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
+        If Not theDocument Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(theDocument) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
     End Sub
     Public Sub AfterEnvironmentActivate(ByVal theEnvironment As Object) Implements SolidEdge.Framework.Interop.ISEApplicationEvents.AfterEnvironmentActivate
-        If Not theEnvironment Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theEnvironment)
+        If Not theEnvironment Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(theEnvironment) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theEnvironment)
     End Sub
     Public Sub AfterWindowActivate(ByVal theWindow As Object) Implements SolidEdge.Framework.Interop.ISEApplicationEvents.AfterWindowActivate
         On Error Resume Next
-        If Not theWindow Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theWindow)
+        If Not theWindow Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(theWindow) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theWindow)
     End Sub
 
     Public Sub BeforeWindowDeactivate(ByVal theWindow As Object) Implements SolidEdge.Framework.Interop.ISEApplicationEvents.BeforeWindowDeactivate
         On Error Resume Next
-        If Not theWindow Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theWindow)
+        If Not theWindow Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(theWindow) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theWindow)
     End Sub
 
     Public Sub BeforeEnvironmentDeactivate(ByVal theEnvironment As Object) Implements SolidEdge.Framework.Interop.ISEApplicationEvents.BeforeEnvironmentDeactivate
         On Error Resume Next
-        If Not theEnvironment Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theEnvironment)
+        If Not theEnvironment Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(theEnvironment) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theEnvironment)
     End Sub
 
     Public Sub AfterNewDocumentOpen(ByVal theDocument As Object) Implements SolidEdge.Framework.Interop.ISEApplicationEvents.AfterNewDocumentOpen
         On Error Resume Next
 
-        If Not theDocument Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
+        If Not theDocument Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(theDocument) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
 
     End Sub
     Public Sub AfterDocumentOpen(ByVal theDocument As Object) Implements SolidEdge.Framework.Interop.ISEApplicationEvents.AfterDocumentOpen
         On Error Resume Next
 
-        If Not theDocument Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
+        If Not theDocument Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(theDocument) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
 
     End Sub
     Public Sub AfterDocumentPrint(ByVal theDocument As Object, ByVal hDC As Integer, ByRef ModelToDC As Double, ByRef Rect As Integer) Implements SolidEdge.Framework.Interop.ISEApplicationEvents.AfterDocumentPrint
         On Error Resume Next
 
-        If Not theDocument Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
+        If Not theDocument Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(theDocument) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
 
     End Sub
     Public Sub AfterDocumentSave(ByVal theDocument As Object) Implements SolidEdge.Framework.Interop.ISEApplicationEvents.AfterDocumentSave
         On Error Resume Next
 
-        If Not theDocument Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
+        If Not theDocument Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(theDocument) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
 
     End Sub
 
     Public Sub BeforeDocumentSave(ByVal theDocument As Object) Implements SolidEdge.Framework.Interop.ISEApplicationEvents.BeforeDocumentSave
         On Error Resume Next
 
-        If Not theDocument Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
+        If Not theDocument Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(theDocument) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
 
     End Sub
     Public Sub AfterNewWindow(ByVal theWindow As Object) Implements SolidEdge.Framework.Interop.ISEApplicationEvents.AfterNewWindow
         On Error Resume Next
 
-        If Not theWindow Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theWindow)
+        If Not theWindow Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(theWindow) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theWindow)
 
     End Sub
     Public Sub BeforeDocumentPrint(ByVal theDocument As Object, ByVal hDC As Integer, ByRef ModelToDC As Double, ByRef Rect As Integer) Implements SolidEdge.Framework.Interop.ISEApplicationEvents.BeforeDocumentPrint
         On Error Resume Next
 
 
-        If Not theDocument Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
+        If Not theDocument Is Nothing Then If System.Runtime.InteropServices.Marshal.IsComObject(theDocument) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
 
     End Sub
 
@@ -992,7 +991,7 @@ Public Class addin
 
         If bolIsPageDisplayable = False Then
             If Not theDocument Is Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
+                If System.Runtime.InteropServices.Marshal.IsComObject(theDocument) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
             End If
         End If
     End Sub
@@ -1001,7 +1000,7 @@ Public Class addin
         RemoveEdgeBarPage(theDocument)
         ' Released after RemoveEdgeBarPage, which still needs it for matching and for
         ' seBar.RemovePage. It is released whether or not a page matched.
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
+        If System.Runtime.InteropServices.Marshal.IsComObject(theDocument) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
     End Sub
 
     ''' <summary>
@@ -1015,7 +1014,7 @@ Public Class addin
         Else
             isDisplayable = False
         End If
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
+        If System.Runtime.InteropServices.Marshal.IsComObject(theDocument) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
     End Sub
 
 #End Region

@@ -67,7 +67,10 @@
         '
         'ImageList1
         '
-        Me.ImageList1.ImageStream = CType(resources.GetObject("ImageList1.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        ' The images are bitmaps embedded under their key names ("SEERStartUp.Shaft.bmp" ...).
+        For Each lKey As String In New String() {"Shaft.bmp", "Cam.bmp", "SpurGear.bmp", "BGear.bmp", "WormGear.bmp", "Rack.bmp", "Sprockets.bmp", "CompSpring.bmp", "ExtensionSpring.bmp", "SyncPulleys.bmp", "Pulleys.bmp", "Beams.bmp", "Columns.bmp"}
+            Me.ImageList1.Images.Add(lKey, New System.Drawing.Bitmap(GetType(frmSEERStartUp).Assembly.GetManifestResourceStream("SEERStartUp." & lKey)))
+        Next
         Me.ImageList1.TransparentColor = System.Drawing.Color.White
         Me.ImageList1.Images.SetKeyName(0, "Shaft.bmp")
         Me.ImageList1.Images.SetKeyName(1, "Cam.bmp")

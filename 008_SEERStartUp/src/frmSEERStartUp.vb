@@ -16,7 +16,19 @@ Friend Class frmSEERStartUp
     ''' RegisterWindowMessage returns the same message number for the same string to every caller in
     ''' the session, so this value is only known at run time and cannot be a Const.
     ''' </summary>
-    Shared ReadOnly WM_SOLIDEDGECOLORTHMECHANGED As Integer = RegisterWindowMessage("JColorThemeChanged")
+    Shared ReadOnly WM_SOLIDEDGECOLORTHMECHANGED As Integer = RegisteredMessage("JColorThemeChanged")
+
+    ''' <summary>
+    ''' Where user32 is not to be had (Mono outside Windows) the number is one of the range of
+    ''' registered messages (&amp;HC000 to &amp;HFFFF) taken from the string, the same for the same string.
+    ''' </summary>
+    Private Shared Function RegisteredMessage(ByVal lpString As String) As Integer
+        Try
+            Return RegisterWindowMessage(lpString)
+        Catch ex As Exception When TypeOf ex Is DllNotFoundException OrElse TypeOf ex Is EntryPointNotFoundException
+            Return &HC000 Or (lpString.GetHashCode() And &H3FFF)
+        End Try
+    End Function
 
     Private Sub ListView1_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles ListView1.DragEnter
 
@@ -68,7 +80,7 @@ Friend Class frmSEERStartUp
         'Initialize method is required for Addin
         ' On Error Resume Next
 
-        If pDocument IsNot Nothing Then
+        If pDocument IsNot Nothing AndAlso Runtime.InteropServices.Marshal.IsComObject(pDocument) Then
             Runtime.InteropServices.Marshal.ReleaseComObject(pDocument)
         End If
 
@@ -264,7 +276,9 @@ Friend Class frmSEERStartUp
         Dim locFont As System.Drawing.Font
         locFont = New System.Drawing.Font(Font_Name, Font_Size, FontStyle.Regular)
 
-        Me.Font = locFont
+        ' Set only when it differs: each new font makes the form scale its controls again (on Mono
+        ' also for an equal font, and Init runs on every resize).
+        If Not locFont.Equals(Me.Font) Then Me.Font = locFont
         Me.ListView1.Font = locFont
         Me.lblInput.Font = locFont
         ListView1.View = View.LargeIcon
