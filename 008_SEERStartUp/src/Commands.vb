@@ -71,9 +71,12 @@ Friend Class Commands
             m_SEapp.GetGlobalParameter(ApplicationGlobalConstants.seApplicationGlobalOpenAsReadOnly3DFile_IndirectFiles, objIndirectFiles)
             is3DIndirectFilesReadonly = Convert.ToBoolean(objIndirectFiles)
             ' Either read-only option, for the file itself or for its indirect files, stops the
-            ' command before any part is started or updated.
+            ' command before any part is started or updated; the start environment is put back
+            ' and the next command starts a new part, as after a command that ran.
             If is3DReadOnly Or is3DIndirectFilesReadonly Then
                 MsgBox(ReadOnlyErrString, vbCritical, Edit_ER)
+                strStandardType = 0
+                m_SEapp.SetGlobalParameter(ApplicationGlobalConstants.seApplicationGlobalStartEnvironmentSyncOrOrdered, objStartEnviron)
                 Return
             End If
 
