@@ -105,22 +105,15 @@ Friend Class frmMaterial
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Try
-            Dim Values(3) As Double
-            For i As Integer = 0 To 3
-                Values(i) = Val(regionalObj.Convert_LocalisedDecimalNumToDecimalNum(txtValues(i).Text))
-                ' A field that is not a positive number keeps the dialog open on it.
-                If Values(i) <= 0 Then
-                    txtValues(i).Focus()
-                    Exit Sub
-                End If
-            Next
             MaterialIndex = cboMaterial.SelectedIndex
             With frmColumns.ColumnsModel()
                 .MaterialSelected = cboMaterial.Text
-                .YieldStrength = Values(0)
-                .ModulusOfElasticity = Values(1)
-                .PoissonRatio = Values(2)
-                .SpecificMass = Values(3)
+                ' As in the beam's material dialog: a field is taken only when Get_ValidLocalValue
+                ' gives a nonzero value; otherwise the column keeps its earlier value.
+                If regionalObj.Get_ValidLocalValue(.YieldStrength, txtValues(0).Text, "") <> 0 Then .YieldStrength = regionalObj.Get_ValidLocalValue(.YieldStrength, txtValues(0).Text, "")
+                If regionalObj.Get_ValidLocalValue(.ModulusOfElasticity, txtValues(1).Text, "") <> 0 Then .ModulusOfElasticity = regionalObj.Get_ValidLocalValue(.ModulusOfElasticity, txtValues(1).Text, "")
+                If regionalObj.Get_ValidLocalValue(.PoissonRatio, txtValues(2).Text, "") <> 0 Then .PoissonRatio = regionalObj.Get_ValidLocalValue(.PoissonRatio, txtValues(2).Text, "")
+                If regionalObj.Get_ValidLocalValue(.SpecificMass, txtValues(3).Text, "") <> 0 Then .SpecificMass = regionalObj.Get_ValidLocalValue(.SpecificMass, txtValues(3).Text, "")
             End With
             Me.DialogResult = DialogResult.OK
             Me.Close()
