@@ -88,13 +88,10 @@ namespace SolidEdgeHost
             return value * factor;
         }
 
-        private (double Factor, string Text) Readout(int unitType, UnitOfMeasure unit)
+        private static (double Factor, string Text) Readout(int unitType, UnitOfMeasure unit)
         {
             if (unit != null && unitType == (int)SEF.UnitTypeConstants.igUnitDistance && Lengths.TryGetValue(unit.Units, out var l)) return l;
             if (unit != null && unitType == (int)SEF.UnitTypeConstants.igUnitAngle && Angles.TryGetValue(unit.Units, out var a)) return a;
-            // Areas in the square of the document's length unit.
-            if (unitType == (int)SEF.UnitTypeConstants.igUnitArea && Of((int)SEF.UnitTypeConstants.igUnitDistance) is UnitOfMeasure length
-                && Lengths.TryGetValue(length.Units, out var side)) return (side.Factor * side.Factor, side.Text + "^2");
             return (1.0, null);
         }
     }
