@@ -436,6 +436,34 @@ Friend Class SEERCam
             mSegment(cindex) = Value
         End Set
     End Property
+
+    ' The callers name the segment also as Section, Item and Segments.
+    Public Property Section(ByVal cindex As Short) As CamSegments
+        Get
+            Return Segment(cindex)
+        End Get
+        Set(ByVal Value As CamSegments)
+            Segment(cindex) = Value
+        End Set
+    End Property
+
+    Public Property Item(ByVal cindex As Short) As CamSegments
+        Get
+            Return Segment(cindex)
+        End Get
+        Set(ByVal Value As CamSegments)
+            Segment(cindex) = Value
+        End Set
+    End Property
+
+    Public Property Segments(ByVal cindex As Short) As CamSegments
+        Get
+            Return Segment(cindex)
+        End Get
+        Set(ByVal Value As CamSegments)
+            Segment(cindex) = Value
+        End Set
+    End Property
 	
 	
 	Public ReadOnly Property UOM() As SEERCommon.SEERUnitOfMeasureClass

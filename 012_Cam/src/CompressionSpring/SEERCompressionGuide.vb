@@ -9,11 +9,15 @@ Friend Class SEERCompressionGuide
         NewDesign
         SpringTesting
         ForceAnalysis
+        ' The names the dialog's other pieces use for the first member.
+        DesignSpecification = NewDesign
+        SpringDimensions = NewDesign
 
     End Enum
     Public Enum SpingLoading
         StaticLoading
         FatigueLoading
+        GroundLoading = StaticLoading
 
     End Enum
 
@@ -24,12 +28,16 @@ Friend Class SEERCompressionGuide
         SpringDiameter
         Deflection
         LockedSpringConstraint
+        DesignLoad = None
+        LoadDeflection = None
 
     End Enum
     Public Enum SpringDimensions
         FindSpringIndex
         FindMeanDiameter
         LockedSpringDimensions
+        DesignDiameter = FindSpringIndex
+        MeanDiameter = FindSpringIndex
     End Enum
     Public Enum DiameterInputs
 
@@ -37,11 +45,17 @@ Friend Class SEERCompressionGuide
         MeanDiameter
         InsideDiameter
         LockedDiameterInputs
+        OutsideDiameter = OuterDiameter
 
     End Enum
     Public Enum BuckleCheck
         BuckleCheckFalse
         BuckleCheckTrue
+    End Enum
+    ''' <summary>The buckle check as the calculation hand-over names it; same values as BuckleCheck.</summary>
+    Public Enum SpringBuckleCheck
+        BuckleCheckNo = BuckleCheck.BuckleCheckFalse
+        BuckleCheckYes = BuckleCheck.BuckleCheckTrue
     End Enum
     ''' <summary>
     ''' Unset fields take each enum's first member: StaticLoading, NewDesign, None, FindSpringIndex,

@@ -53,7 +53,7 @@ Partial Friend Class frmCompressionSpring32
 
         Try
             'If Spring is under Cyclic or static loading
-            If CompressionSpring.Guide.CompressionLoading = SEERModel.SEERCompressionGuide.SpingLoading.StaticLoading Then 'static loading
+            If CompressionSpring.Guide.CompressionLoading = SEERCompressionGuide.SpingLoading.StaticLoading Then 'static loading
                 ' Each group sets at most one flag to True, so the dialog opens with no more than
                 ' one button selected per group.
                 objForm.mSpingLoading_0 = True 'static 
@@ -63,11 +63,11 @@ Partial Friend Class frmCompressionSpring32
                 objForm.mSpingLoading_1 = True 'fatigue
             End If
             'If Spring is to be designed, for testing or for force analysis
-            If CompressionSpring.Guide.CompressionDesignCriteria = SEERModel.SEERCompressionGuide.SpingDesignCriteria.NewDesign Then  'new design 
+            If CompressionSpring.Guide.CompressionDesignCriteria = SEERCompressionGuide.SpingDesignCriteria.NewDesign Then  'new design 
                 objForm.mSpingDesignCriteria_0 = True 'new 
                 objForm.mSpingDesignCriteria_1 = False
                 objForm.mSpingDesignCriteria_2 = False
-            ElseIf CompressionSpring.Guide.CompressionDesignCriteria = SEERModel.SEERCompressionGuide.SpingDesignCriteria.SpringTesting Then 'spring testing 
+            ElseIf CompressionSpring.Guide.CompressionDesignCriteria = SEERCompressionGuide.SpingDesignCriteria.SpringTesting Then 'spring testing 
                 objForm.mSpingDesignCriteria_0 = False
                 objForm.mSpingDesignCriteria_1 = True 'spring testing
                 objForm.mSpingDesignCriteria_2 = False
@@ -78,10 +78,10 @@ Partial Friend Class frmCompressionSpring32
                 objForm.mSpingDesignCriteria_2 = True 'force analysis
             End If
             'If Spring Dimensions are to be done
-            If CompressionSpring.Guide.CompressionSpringDimensions = SEERModel.SEERCompressionGuide.SpringDimensions.FindSpringIndex Then  'find index 
+            If CompressionSpring.Guide.CompressionSpringDimensions = SEERCompressionGuide.SpringDimensions.FindSpringIndex Then  'find index 
                 objForm.mSpringDimensions_0 = True 'find spring Index 
                 objForm.mSpringDimensions_1 = False
-            ElseIf CompressionSpring.Guide.CompressionSpringDimensions = SEERModel.SEERCompressionGuide.SpringDimensions.FindMeanDiameter Then  'find mean diameter
+            ElseIf CompressionSpring.Guide.CompressionSpringDimensions = SEERCompressionGuide.SpringDimensions.FindMeanDiameter Then  'find mean diameter
                 objForm.mSpringDimensions_0 = False
                 objForm.mSpringDimensions_1 = True 'find spring mean diameter
             Else
@@ -92,15 +92,15 @@ Partial Friend Class frmCompressionSpring32
             End If
 
             'If Spring Diameter or Deflection are known then apply the restriction 
-            If CompressionSpring.Guide.CompressionSpringConstraint = SEERModel.SEERCompressionGuide.SpringConstraint.None Then  'None
+            If CompressionSpring.Guide.CompressionSpringConstraint = SEERCompressionGuide.SpringConstraint.None Then  'None
                 objForm.mSpringConstraint_0 = True 'none
                 objForm.mSpringConstraint_1 = False
                 objForm.mSpringConstraint_2 = False
-            ElseIf CompressionSpring.Guide.CompressionSpringConstraint = SEERModel.SEERCompressionGuide.SpringConstraint.SpringDiameter Then  ' spring outer diameter
+            ElseIf CompressionSpring.Guide.CompressionSpringConstraint = SEERCompressionGuide.SpringConstraint.SpringDiameter Then  ' spring outer diameter
                 objForm.mSpringConstraint_0 = False
                 objForm.mSpringConstraint_1 = True 'spring diameter
                 objForm.mSpringConstraint_2 = False
-            ElseIf CompressionSpring.Guide.CompressionSpringConstraint = SEERModel.SEERCompressionGuide.SpringConstraint.Deflection Then  'spring deflection 
+            ElseIf CompressionSpring.Guide.CompressionSpringConstraint = SEERCompressionGuide.SpringConstraint.Deflection Then  'spring deflection 
                 objForm.mSpringConstraint_0 = False
                 objForm.mSpringConstraint_1 = False
                 objForm.mSpringConstraint_2 = True 'spring deflection
@@ -112,15 +112,15 @@ Partial Friend Class frmCompressionSpring32
             End If
 
             'If Spring Diameters are known
-            If CompressionSpring.Guide.CompressionDiameterInputs = SEERModel.SEERCompressionGuide.DiameterInputs.OuterDiameter Then  'outer Diameter
+            If CompressionSpring.Guide.CompressionDiameterInputs = SEERCompressionGuide.DiameterInputs.OuterDiameter Then  'outer Diameter
                 objForm.mDiameterInputs_0 = True 'outer 
                 objForm.mDiameterInputs_1 = False
                 objForm.mDiameterInputs_2 = False
-            ElseIf CompressionSpring.Guide.CompressionDiameterInputs = SEERModel.SEERCompressionGuide.DiameterInputs.MeanDiameter Then 'mean spring diameter
+            ElseIf CompressionSpring.Guide.CompressionDiameterInputs = SEERCompressionGuide.DiameterInputs.MeanDiameter Then 'mean spring diameter
                 objForm.mDiameterInputs_0 = False
                 objForm.mDiameterInputs_1 = True 'mean spring
                 objForm.mDiameterInputs_2 = False
-            ElseIf CompressionSpring.Guide.CompressionDiameterInputs = SEERModel.SEERCompressionGuide.DiameterInputs.InsideDiameter Then 'inner diameter
+            ElseIf CompressionSpring.Guide.CompressionDiameterInputs = SEERCompressionGuide.DiameterInputs.InsideDiameter Then 'inner diameter
                 objForm.mDiameterInputs_0 = False
                 objForm.mDiameterInputs_1 = False
                 objForm.mDiameterInputs_2 = True 'inner
@@ -132,7 +132,7 @@ Partial Friend Class frmCompressionSpring32
             End If
 
             'If buckling Check is to be done
-            If CompressionSpring.Guide.CompressionBuckleCheck = SEERModel.SEERCompressionGuide.BuckleCheck.BuckleCheckTrue Then
+            If CompressionSpring.Guide.CompressionBuckleCheck = SEERCompressionGuide.BuckleCheck.BuckleCheckTrue Then
                 objForm.mBuckleCheck = True
             Else
                 objForm.mBuckleCheck = False
@@ -148,63 +148,63 @@ Partial Friend Class frmCompressionSpring32
                 If objForm.optionLoading_0.Checked = True Then
                     ' If neither loading button is checked, CompressionLoading keeps whatever
                     ' value it had before the dialog.
-                    CompressionSpring.Guide.CompressionLoading = SEERModel.SEERCompressionGuide.SpingLoading.StaticLoading 'static loading
+                    CompressionSpring.Guide.CompressionLoading = SEERCompressionGuide.SpingLoading.StaticLoading 'static loading
                 ElseIf objForm.optionLoading_1.Checked = True Then
-                    CompressionSpring.Guide.CompressionLoading = SEERModel.SEERCompressionGuide.SpingLoading.FatigueLoading 'fatigue loading
+                    CompressionSpring.Guide.CompressionLoading = SEERCompressionGuide.SpingLoading.FatigueLoading 'fatigue loading
                 End If
 
                 'If Spring is to be designed, for testing or for force analysis
                 If objForm.optionDesignCriteria_0.Checked = True Then
                     ' If no criteria button is checked, CompressionDesignCriteria is left
                     ' unchanged.
-                    CompressionSpring.Guide.CompressionDesignCriteria = SEERModel.SEERCompressionGuide.SpingDesignCriteria.NewDesign 'new design
+                    CompressionSpring.Guide.CompressionDesignCriteria = SEERCompressionGuide.SpingDesignCriteria.NewDesign 'new design
                 ElseIf objForm.optionDesignCriteria_1.Checked = True Then
-                    CompressionSpring.Guide.CompressionDesignCriteria = SEERModel.SEERCompressionGuide.SpingDesignCriteria.SpringTesting 'spring testing
+                    CompressionSpring.Guide.CompressionDesignCriteria = SEERCompressionGuide.SpingDesignCriteria.SpringTesting 'spring testing
                 ElseIf objForm.optionDesignCriteria_2.Checked = True Then
-                    CompressionSpring.Guide.CompressionDesignCriteria = SEERModel.SEERCompressionGuide.SpingDesignCriteria.ForceAnalysis 'force analysis
+                    CompressionSpring.Guide.CompressionDesignCriteria = SEERCompressionGuide.SpingDesignCriteria.ForceAnalysis 'force analysis
                 End If
 
                 'If Spring Diameter or Deflection are known then apply the restriction
                 If objForm.optionSpringConstraint_0.Checked = True Then
-                    CompressionSpring.Guide.CompressionSpringConstraint = SEERModel.SEERCompressionGuide.SpringConstraint.None 'none
+                    CompressionSpring.Guide.CompressionSpringConstraint = SEERCompressionGuide.SpringConstraint.None 'none
                 ElseIf objForm.optionSpringConstraint_1.Checked = True Then
-                    CompressionSpring.Guide.CompressionSpringConstraint = SEERModel.SEERCompressionGuide.SpringConstraint.SpringDiameter 'spring diameter
+                    CompressionSpring.Guide.CompressionSpringConstraint = SEERCompressionGuide.SpringConstraint.SpringDiameter 'spring diameter
                 ElseIf objForm.optionSpringConstraint_2.Checked = True Then
-                    CompressionSpring.Guide.CompressionSpringConstraint = SEERModel.SEERCompressionGuide.SpringConstraint.Deflection 'deflection
+                    CompressionSpring.Guide.CompressionSpringConstraint = SEERCompressionGuide.SpringConstraint.Deflection 'deflection
                 Else
                     ' When no constraint button is checked, the constraint becomes Locked. Loading
                     ' and design criteria work differently: with no button checked they keep their
                     ' previous value.
-                    CompressionSpring.Guide.CompressionSpringConstraint = SEERModel.SEERCompressionGuide.SpringConstraint.LockedSpringConstraint 'locked
+                    CompressionSpring.Guide.CompressionSpringConstraint = SEERCompressionGuide.SpringConstraint.LockedSpringConstraint 'locked
                 End If
 
                 'If Spring Dimensions are to be done
                 If objForm.optionSpringDimensions_0.Checked = True Then
-                    CompressionSpring.Guide.CompressionSpringDimensions = SEERModel.SEERCompressionGuide.SpringDimensions.FindSpringIndex 'find spring index
+                    CompressionSpring.Guide.CompressionSpringDimensions = SEERCompressionGuide.SpringDimensions.FindSpringIndex 'find spring index
                 ElseIf objForm.optionSpringDimensions_1.Checked = True Then
-                    CompressionSpring.Guide.CompressionSpringDimensions = SEERModel.SEERCompressionGuide.SpringDimensions.FindMeanDiameter 'find spring mean diameter
+                    CompressionSpring.Guide.CompressionSpringDimensions = SEERCompressionGuide.SpringDimensions.FindMeanDiameter 'find spring mean diameter
                 Else
-                    CompressionSpring.Guide.CompressionSpringDimensions = SEERModel.SEERCompressionGuide.SpringDimensions.LockedSpringDimensions 'none
-                    CompressionSpring.Guide.CompressionDiameterInputs = SEERModel.SEERCompressionGuide.DiameterInputs.LockedDiameterInputs 'none
+                    CompressionSpring.Guide.CompressionSpringDimensions = SEERCompressionGuide.SpringDimensions.LockedSpringDimensions 'none
+                    CompressionSpring.Guide.CompressionDiameterInputs = SEERCompressionGuide.DiameterInputs.LockedDiameterInputs 'none
                 End If
 
                 'If Spring Diameters are known
                 If objForm.optionDiameter_0.Checked = True Then
-                    CompressionSpring.Guide.CompressionDiameterInputs = SEERModel.SEERCompressionGuide.DiameterInputs.OuterDiameter 'outer
+                    CompressionSpring.Guide.CompressionDiameterInputs = SEERCompressionGuide.DiameterInputs.OuterDiameter 'outer
                 ElseIf objForm.optionDiameter_1.Checked = True Then
-                    CompressionSpring.Guide.CompressionDiameterInputs = SEERModel.SEERCompressionGuide.DiameterInputs.MeanDiameter 'mean spring
+                    CompressionSpring.Guide.CompressionDiameterInputs = SEERCompressionGuide.DiameterInputs.MeanDiameter 'mean spring
                 ElseIf objForm.optionDiameter_2.Checked = True Then
-                    CompressionSpring.Guide.CompressionDiameterInputs = SEERModel.SEERCompressionGuide.DiameterInputs.InsideDiameter 'inner
+                    CompressionSpring.Guide.CompressionDiameterInputs = SEERCompressionGuide.DiameterInputs.InsideDiameter 'inner
                 Else
                     ' With no diameter button checked, the diameter input becomes Locked.
-                    CompressionSpring.Guide.CompressionDiameterInputs = SEERModel.SEERCompressionGuide.DiameterInputs.LockedDiameterInputs 'none
+                    CompressionSpring.Guide.CompressionDiameterInputs = SEERCompressionGuide.DiameterInputs.LockedDiameterInputs 'none
                 End If
 
                 'If buckling check is to be done
                 If objForm.chkBuckleCheck.CheckState = CheckState.Checked Then
-                    CompressionSpring.Guide.CompressionBuckleCheck = SEERModel.SEERCompressionGuide.BuckleCheck.BuckleCheckTrue
+                    CompressionSpring.Guide.CompressionBuckleCheck = SEERCompressionGuide.BuckleCheck.BuckleCheckTrue
                 Else
-                    CompressionSpring.Guide.CompressionBuckleCheck = SEERModel.SEERCompressionGuide.BuckleCheck.BuckleCheckFalse
+                    CompressionSpring.Guide.CompressionBuckleCheck = SEERCompressionGuide.BuckleCheck.BuckleCheckFalse
                 End If
 
                 'resolve diameter input setting
@@ -212,17 +212,17 @@ Partial Friend Class frmCompressionSpring32
                     ' These three checks run after all the option reads above, so a disabled group
                     ' ends up Locked even if one of its buttons is still checked. Moving them
                     ' earlier would let a stale choice from a greyed-out group survive.
-                    CompressionSpring.Guide.CompressionDiameterInputs = SEERModel.SEERCompressionGuide.DiameterInputs.LockedDiameterInputs
+                    CompressionSpring.Guide.CompressionDiameterInputs = SEERCompressionGuide.DiameterInputs.LockedDiameterInputs
                 End If
 
                 'resolve spring dimensions setting
                 If objForm.frmSpringDimensions.Enabled = False Then
-                    CompressionSpring.Guide.CompressionSpringDimensions = SEERModel.SEERCompressionGuide.SpringDimensions.LockedSpringDimensions
+                    CompressionSpring.Guide.CompressionSpringDimensions = SEERCompressionGuide.SpringDimensions.LockedSpringDimensions
                 End If
 
                 'resolve spring constraints setting
                 If objForm.frmSpringConstraints.Enabled = False Then
-                    CompressionSpring.Guide.CompressionSpringConstraint = SEERModel.SEERCompressionGuide.SpringConstraint.LockedSpringConstraint
+                    CompressionSpring.Guide.CompressionSpringConstraint = SEERCompressionGuide.SpringConstraint.LockedSpringConstraint
                 End If
 
                 'update controls collection on form and in SELInputs
