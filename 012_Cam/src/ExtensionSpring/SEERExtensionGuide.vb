@@ -16,6 +16,10 @@ Class SEERExtensionGuide
         NewDesign = 0
         SpringTesting = 1
         ForceAnalysis = 2
+        ' The names the dialog's other pieces use for the first member.
+        DesignProduct = NewDesign
+        AssemblyDimensions = NewDesign
+        ShotPeen = NewDesign
     End Enum
 
     Public Enum DiameterInputs
@@ -27,6 +31,7 @@ Class SEERExtensionGuide
         ''' LockedDiameterInputs is the last member and comes after the three diameter choices.
         ''' </summary>
         LockedDiameterInputs = 3
+        OutsideDiameter = OuterDiameter
     End Enum
 
     Public Enum SpringCondition
@@ -36,6 +41,7 @@ Class SEERExtensionGuide
         ''' </summary>
         WithInitialTension = 0
         WithoutInitialTension = 1
+        InitialTension = WithInitialTension
 
     End Enum
 
@@ -44,6 +50,8 @@ Class SEERExtensionGuide
         FindSpringIndex = 0
         FindMeanDiameter = 1
         LockedSpringDimensions = 2
+        UnknownDimensions = FindSpringIndex
+        FindOuterDiameter = FindSpringIndex
     End Enum
 
     Public Enum DesignMethod
@@ -57,6 +65,7 @@ Class SEERExtensionGuide
         ''' LockedDesignMethod is 5, after the five methods numbered 0 to 4.
         ''' </summary>
         LockedDesignMethod = 5
+        UnknownDesign = Method1
     End Enum
 
     Public Enum OutParameters
@@ -65,6 +74,8 @@ Class SEERExtensionGuide
         TotalNoCoils = 1
         HookSize = 2
         LockedOutParameters = 3
+        UnknownOutParameters = FreelengthGuide
+        ActiveCoils = FreelengthGuide
     End Enum
 
     ''' <summary>

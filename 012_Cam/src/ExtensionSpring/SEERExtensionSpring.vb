@@ -100,6 +100,9 @@ Class SEERExtensionSpring
         LengthAppliedLoad
         LengthPreload
         Stroke
+        ' The names the dialog's other pieces use for the first member.
+        LengthAtAppliedLoad = LengthAppliedLoad
+        LenthFree = LengthAppliedLoad
     End Enum
 
     ''' <summary>

@@ -52,7 +52,7 @@ Partial Friend Class frmExtensionSpring
                 lRows(lLastRowIndex).RowText = SELInputDimensions_row1
                 ' Lengths are formatted in the document's distance units with the spring's own
                 ' length precision.
-                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.WireDia, Me.ExtensionSpring.UOM.LengthPrecision)
+                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.WireDia, Me.ExtensionSpring.UOM.LengthPrecision)
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
 
@@ -62,7 +62,7 @@ Partial Friend Class frmExtensionSpring
                 lRows(lLastRowIndex).SubSectionType = lSubSection(lLastSubSecitonIndex).SubSectionType
 
                 lRows(lLastRowIndex).RowText = SELInputDimensions_row2
-                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.Freelength, Me.ExtensionSpring.UOM.LengthPrecision)
+                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.Freelength, Me.ExtensionSpring.UOM.LengthPrecision)
                 lRows(lLastRowIndex).RowUnit = ""
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
@@ -84,7 +84,7 @@ Partial Friend Class frmExtensionSpring
                 lRows(lLastRowIndex).SubSectionType = lSubSection(lLastSubSecitonIndex).SubSectionType
 
                 lRows(lLastRowIndex).RowText = SELInputDimensions_row4
-                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.OutsideDiameter, Me.ExtensionSpring.UOM.LengthPrecision)
+                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.OutsideDiameter, Me.ExtensionSpring.UOM.LengthPrecision)
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
 
@@ -93,7 +93,7 @@ Partial Friend Class frmExtensionSpring
                 lRows(lLastRowIndex).SubSectionType = lSubSection(lLastSubSecitonIndex).SubSectionType
 
                 lRows(lLastRowIndex).RowText = SELInputDimensions_row5
-                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.MeanDiameter, Me.ExtensionSpring.UOM.LengthPrecision)
+                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.MeanDiameter, Me.ExtensionSpring.UOM.LengthPrecision)
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
             If modIOVariables.InsideDiameterFlag = 0 Then
@@ -101,7 +101,7 @@ Partial Friend Class frmExtensionSpring
                 lRows(lLastRowIndex).SubSectionType = lSubSection(lLastSubSecitonIndex).SubSectionType
 
                 lRows(lLastRowIndex).RowText = SELInputDimensions_row6
-                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.InsideDiameter, Me.ExtensionSpring.UOM.LengthPrecision)
+                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.InsideDiameter, Me.ExtensionSpring.UOM.LengthPrecision)
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
 
@@ -110,7 +110,7 @@ Partial Friend Class frmExtensionSpring
                 lRows(lLastRowIndex).SubSectionType = lSubSection(lLastSubSecitonIndex).SubSectionType
 
                 lRows(lLastRowIndex).RowText = SELInputDimensions_row7
-                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.LengthAtAppliedLoad, Me.ExtensionSpring.UOM.LengthPrecision)
+                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.LengthAtAppliedLoad, Me.ExtensionSpring.UOM.LengthPrecision)
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
             If modIOVariables.LengthAtPreloadFlag = 0 Then
@@ -118,7 +118,7 @@ Partial Friend Class frmExtensionSpring
                 lRows(lLastRowIndex).SubSectionType = lSubSection(lLastSubSecitonIndex).SubSectionType
 
                 lRows(lLastRowIndex).RowText = SELInputDimensions_row8
-                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.LengthAtPreload, Me.ExtensionSpring.UOM.LengthPrecision)
+                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.LengthAtPreload, Me.ExtensionSpring.UOM.LengthPrecision)
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
 
@@ -127,7 +127,7 @@ Partial Friend Class frmExtensionSpring
                 lRows(lLastRowIndex).SubSectionType = lSubSection(lLastSubSecitonIndex).SubSectionType
 
                 lRows(lLastRowIndex).RowText = SELInputDimensions_row9
-                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.WorkingDeflection, Me.ExtensionSpring.UOM.LengthPrecision)
+                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.WorkingDeflection, Me.ExtensionSpring.UOM.LengthPrecision)
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
 
@@ -137,7 +137,7 @@ Partial Friend Class frmExtensionSpring
 
                 lRows(lLastRowIndex).RowText = SELInputDimensions_row10
                 ' Forces are formatted with no precision argument, unlike the length rows.
-                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(UnitTypeConstants.igForceUnits, Me.ExtensionSpring.MinimumForce)
+                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igForceUnits, Me.ExtensionSpring.MinimumForce)
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
 
@@ -146,7 +146,7 @@ Partial Friend Class frmExtensionSpring
                 lRows(lLastRowIndex).SubSectionType = lSubSection(lLastSubSecitonIndex).SubSectionType
 
                 lRows(lLastRowIndex).RowText = SELInputDimensions_row11
-                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(UnitTypeConstants.igForceUnits, Me.ExtensionSpring.MaximumForce)
+                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igForceUnits, Me.ExtensionSpring.MaximumForce)
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
 
@@ -171,7 +171,7 @@ Partial Friend Class frmExtensionSpring
 
                 lRows(lLastRowIndex).SubSectionType = lSubSection(lLastSubSecitonIndex).SubSectionType
                 lRows(lLastRowIndex).RowText = SELGeneralParameters_row1
-                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.MinInsideDiameter, Me.ExtensionSpring.UOM.LengthPrecision)
+                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.MinInsideDiameter, Me.ExtensionSpring.UOM.LengthPrecision)
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
 
@@ -180,7 +180,7 @@ Partial Friend Class frmExtensionSpring
 
                 lRows(lLastRowIndex).SubSectionType = lSubSection(lLastSubSecitonIndex).SubSectionType
                 lRows(lLastRowIndex).RowText = SELGeneralParameters_row2
-                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.MaxOutsideDiameter, Me.ExtensionSpring.UOM.LengthPrecision)
+                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.MaxOutsideDiameter, Me.ExtensionSpring.UOM.LengthPrecision)
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
 
@@ -200,7 +200,7 @@ Partial Friend Class frmExtensionSpring
 
                 lRows(lLastRowIndex).SubSectionType = lSubSection(lLastSubSecitonIndex).SubSectionType
                 lRows(lLastRowIndex).RowText = SELGeneralParameters_row4
-                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.MinimumDeflection, Me.ExtensionSpring.UOM.LengthPrecision)
+                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.MinimumDeflection, Me.ExtensionSpring.UOM.LengthPrecision)
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
             If modIOVariables.MaximumDeflectionFlag = 0 Then
@@ -208,7 +208,7 @@ Partial Friend Class frmExtensionSpring
 
                 lRows(lLastRowIndex).SubSectionType = lSubSection(lLastSubSecitonIndex).SubSectionType
                 lRows(lLastRowIndex).RowText = SELGeneralParameters_row5
-                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.MaximumDeflection, Me.ExtensionSpring.UOM.LengthPrecision)
+                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.MaximumDeflection, Me.ExtensionSpring.UOM.LengthPrecision)
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
             ' Safety factor, coil direction and coiling process have no flag, so these three rows
@@ -253,7 +253,7 @@ Partial Friend Class frmExtensionSpring
 
                 lRows(lLastRowIndex).SubSectionType = lSubSection(lLastSubSecitonIndex).SubSectionType
                 lRows(lLastRowIndex).RowText = SELGeneralParameters_row11
-                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.HookHeight, Me.ExtensionSpring.UOM.LengthPrecision)
+                lRows(lLastRowIndex).RowValue = doc.UnitsOfMeasure.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igDistanceUnits, Me.ExtensionSpring.HookHeight, Me.ExtensionSpring.UOM.LengthPrecision)
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
             ' The caller uses this as the index of the last row written. It is set only when every
