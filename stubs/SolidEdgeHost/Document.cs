@@ -93,6 +93,12 @@ namespace SolidEdgeHost
 
         public void Save()
         {
+            if (string.IsNullOrEmpty(fullName) && application != null && application.DisplayAlerts)
+            {
+                // The host asks for a file name here; the stand-in takes the name it proposes.
+                SaveAs(ProposedFileName());
+                return;
+            }
             if (string.IsNullOrEmpty(fullName)) throw new InvalidOperationException("The document " + name + " has no file yet; use SaveAs.");
             if (ReadOnly) throw new UnauthorizedAccessException("The document " + name + " is open read-only.");
             application?.ConnectionPoints.Raise<SEF.ISEApplicationEvents>(s => s.BeforeDocumentSave(this));

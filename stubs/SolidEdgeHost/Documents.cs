@@ -116,6 +116,8 @@ namespace SolidEdgeHost
         private string ResolveTemplate(string template)
         {
             if (File.Exists(template)) return template;
+            template = template.Replace('\\', System.IO.Path.DirectorySeparatorChar);
+            if (File.Exists(template)) return template;
             string beside = System.IO.Path.Combine(application.InstallFolder, System.IO.Path.GetFileName(template));
             if (File.Exists(beside)) return beside;
             beside = System.IO.Path.Combine(application.InstallFolder, "Templates", System.IO.Path.GetFileName(template));
