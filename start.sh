@@ -21,5 +21,6 @@ case "$name" in
   viewer3d) gui "$out/ViewerControl3dExample.exe" "$@" ;;
   cedmat2semat) mono "$out/CEDmat2SEMat.exe" "$@" ;;
   invmat2semat) gui "$out/INVmat2SEMat.exe" "$@" ;;
+  seer-calc) gui "$out/SeerCalcExample.exe" "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac

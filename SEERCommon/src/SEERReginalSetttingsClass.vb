@@ -126,6 +126,8 @@ Public Class SEERReginalSetttingsClass
     Private Function AsLocalText(ByVal Value As Object) As String
         If Value Is Nothing OrElse IsDBNull(Value) Then Return ""
         If TypeOf Value Is String Then Return CStr(Value)
+        ' An enumeration value is its number, as CStr gives it.
+        If TypeOf Value Is [Enum] Then Value = Convert.ToInt64(Value)
         If TypeOf Value Is IFormattable Then Return DirectCast(Value, IFormattable).ToString(Nothing, CultureInfo.CurrentCulture)
         Return Value.ToString()
     End Function

@@ -128,7 +128,7 @@ namespace SolidEdgeHost
         /// <summary>An empty document of the kind a ProgId or a saved kind name names.</summary>
         internal static Document Create(Application application, string kind)
         {
-            switch (kind.Replace("SolidEdge.", "").ToLowerInvariant())
+            switch (kind.ToLowerInvariant().Replace("solidedge.", ""))
             {
                 case "partdocument":
                 case "part":
