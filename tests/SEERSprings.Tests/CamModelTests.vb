@@ -29,23 +29,6 @@ Public Class CamModelTests
     End Function
 
     <Fact>
-    Public Sub TheCamProfileSetsTheShaftAndWidthAndAddsTheCamBody()
-        Dim lDoc As Object = CamPart()
-        Dim lDims(2) As clsCamsModel.dim_array
-        lDims(1).dim_name = "SD" : lDims(1).dim_value = 30
-        lDims(2).dim_name = "SL" : lDims(2).dim_value = 45
-        Dim lNames As clsCamsModel.SystemNames
-
-        Assert.Equal(0S, New clsCamsModel().RSE_Camprofile(Circle(361, 0.08), 0.08, 0, 3, 361, 12, lDims, lNames))
-
-        Assert.Equal(0.03, CDbl(lDoc.Variables.Item("SD").Value), 9)
-        Assert.Equal(0.045, CDbl(lDoc.Variables.Item("SL").Value), 9)
-        Assert.Equal(0.012, CDbl(lDoc.Variables.Item("CamWidth").Value), 9)
-        Dim lBody As Object = lDoc.Models.Item(1).ExtrudedProtrusions.Item(lNames.CamProfileName)
-        Assert.Equal("CamProfile", lBody.Name)
-    End Sub
-
-    <Fact>
     Public Sub ACamProfileWithTooFewPointsIsNotBuilt()
         Dim lDoc As Object = CamPart()
         Dim lDims(2) As clsCamsModel.dim_array

@@ -1,0 +1,143 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+
+' (One host runs at a time: the test classes that start one share a collection.)
+' The cam, compression spring and extension spring dialogs as their Start routines open them (new
+' design, ANSI standard) in a host stand-in whose active document is a saved assembly, with the
+' last inputs kept in a file of the test: Calculate on the default design, then the model routine
+' of Create on the calculator's template part.
+<Collection("The running host")>
+Public Class CalculatorTests
+    Implements IDisposable
+
+    Private ReadOnly mHost As New SolidEdgeHost.Application()
+    Private ReadOnly mFolder As String = Path.Combine(Path.GetTempPath(), "SEERSprings.Tests." & Guid.NewGuid().ToString("N"))
+    Private ReadOnly mLastCommands As String = SEERCommon.SEERIOProperties.StoreFile
+
+    Public Sub New()
+        Directory.CreateDirectory(mFolder)
+        SEERCommon.SEERIOProperties.StoreFile = Path.Combine(mFolder, "LastCommands.txt")
+        mHost.Documents.Add("SolidEdge.AssemblyDocument").SaveAs(Path.Combine(mFolder, "Springs.asm"))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each lForm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            lForm.Dispose()
+        Next
+        mHost.Quit()
+        SEERCommon.SEERIOProperties.StoreFile = mLastCommands
+        Directory.Delete(mFolder, True)
+    End Sub
+
+    Private Shared Function Field(ByVal Owner As Object, ByVal Name As String) As Object
+        Return Owner.GetType().GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Owner)
+    End Function
+
+    Private Shared Sub Press(ByVal Dialog As Form, ByVal ButtonName As String)
+        CType(Dialog.Controls.Find(ButtonName, True)(0), Button).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Opens the template part as the active document, as CreatePart does.</summary>
+    Private Function Template(ByVal Name As String) As Object
+        Return mHost.Documents.Add("SolidEdge.PartDocument", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SEER", "Templates", Name))
+    End Function
+
+    Private Shared Function Millimetres(ByVal Doc As Object, ByVal Name As String) As Double
+        Return CDbl(Doc.Variables.Item(Name).Value) * 1000
+    End Function
+
+    <Fact>
+    Public Sub TheDefaultCamRisesWithTheSimpleHarmonicVelocityAndIsBuiltOnItsTemplate()
+        Cam.modIOVariables.StdChoosen = 1
+        Cam.modIOVariables.EditFlag = False
+        Dim lDialog As New Cam.frmCams32()
+        lDialog.Show()
+        Application.DoEvents()
+        Press(lDialog, "btnCalculate")
+
+        ' Segment 2 rises from 10 to 25 mm over 120 degrees at 157.08 rad/s: v = pi h w / (2 b).
+        Dim lBeta As Double = 2 * Math.PI / 3
+        Assert.Equal(Math.PI * 0.015 * 157.08 / (2 * lBeta), lDialog.Cam(2).MaxVelocity, 3)
+        Assert.Equal(Math.PI * 0.01 * 157.08 / (2 * lBeta), lDialog.Cam(1).MaxVelocity, 3)
+
+        Dim lPart As Object = Template("SEER_Cam.par")
+        Assert.Equal(0S, lDialog.ModelABlock())
+        Assert.Equal(25.0, Millimetres(lPart, "SD"), 6)
+        Assert.Equal(40.0, Millimetres(lPart, "SL"), 6)
+        Assert.Equal(12.0, Millimetres(lPart, "CamWidth"), 6)
+        Assert.False(CBool(lPart.Models.Item(1).ExtrudedProtrusions.Item("CamProfile").Suppress))
+    End Sub
+
+    <Fact>
+    Public Sub TheDefaultCompressionSpringHasTheRateAndStressFactorOfItsDimensionsAndIsBuiltOnItsTemplate()
+        CompressionSpring.modIOVariables.stdChoosen = 1
+        CompressionSpring.modIOVariables.EditFlag = False
+        Dim lDialog As New CompressionSpring.frmCompressionSpring32()
+        lDialog.Show()
+        Application.DoEvents()
+        Press(lDialog, "btnCalculate")
+        Dim lSpring As Object = Field(lDialog, "CompressionSpring")
+
+        ' Music wire, d 6 mm, D = OD - d = 31.5 mm, 6 active coils, G 81370 MPa.
+        Dim d As Double = lSpring.WireDiaResult * 1000
+        Dim D_ As Double = lSpring.MeanDiameterResult * 1000
+        Assert.Equal(6.0, d, 6)
+        Assert.Equal(37.5 - 6.0, D_, 6)
+        Dim C As Double = D_ / d
+        Assert.Equal(81370 * d ^ 4 / (8 * D_ ^ 3 * 6), CDbl(lSpring.SpringConstant), 2)
+        Assert.Equal((4 * C - 1) / (4 * C - 4) + 0.615 / C, CDbl(lSpring.WahlsStressFactor), 3)
+        Assert.Equal("##0##", CStr(Field(lDialog, "FailureReasonNumbers")))
+
+        Dim lPart As Object = Template("SEER_CSpringLeft.par")
+        Assert.Equal(0S, lDialog.ModelABlock(CStr(lPart.FullName)))
+        Assert.Equal(6.0, Millimetres(lPart, "d"), 6)
+        Assert.Equal(37.5, Millimetres(lPart, "D1"), 6)
+        Assert.Equal(lSpring.LengthAtPreloadResult * 1000, Millimetres(lPart, "L1"), 6)
+        Assert.Equal(6.0, CDbl(lPart.Variables.Item("n").Value), 9)
+        Assert.Equal(8.0, CDbl(lPart.Variables.Item("nt").Value), 9)
+    End Sub
+
+    <Fact>
+    Public Sub ACompressionSpringWhosePreloadExceedsItsLoadFailsForThatReason()
+        CompressionSpring.modIOVariables.stdChoosen = 1
+        CompressionSpring.modIOVariables.EditFlag = False
+        Dim lDialog As New CompressionSpring.frmCompressionSpring32()
+        lDialog.Show()
+        Application.DoEvents()
+        Dim lSpring As Object = Field(lDialog, "CompressionSpring")
+        lSpring.Preload = 1000.0
+
+        Press(lDialog, "btnCalculate")
+
+        Assert.Contains("15", CStr(Field(lDialog, "FailureReasonNumbers")).Split({"##"}, StringSplitOptions.RemoveEmptyEntries))
+        Assert.True(CType(lDialog.Controls.Find("btnDisplayFailuerForm", True)(0), Button).Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub TheDefaultExtensionSpringHasTheStressFactorOfItsDimensionsAndIsBuiltOnItsTemplate()
+        ExtensionSpring.modIOVariables.stdChoosen = 1
+        ExtensionSpring.modIOVariables.EditFlag = False
+        Dim lDialog As New ExtensionSpring.frmExtensionSpring()
+        lDialog.Show()
+        Application.DoEvents()
+        Press(lDialog, "btnCalculate")
+        Dim lSpring As Object = lDialog.ExtensionSpring
+
+        ' Outside diameter 30 mm: D = OD - d, ID = OD - 2 d.
+        Dim d As Double = lSpring.WireDiaResult * 1000
+        Dim D_ As Double = lSpring.MeanDiameterResult * 1000
+        Assert.Equal(30.0 - d, D_, 6)
+        Assert.Equal(30.0 - 2 * d, lSpring.InsideDiameterResult * 1000, 6)
+        Dim C As Double = D_ / d
+        Assert.Equal((4 * C - 1) / (4 * C - 4) + 0.615 / C, CDbl(lSpring.WahlCorrectionFactor), 3)
+
+        Dim lPart As Object = Template("SEER_ESpring_AB_R.par")
+        Assert.Equal(0S, lDialog.ModelABlock(CStr(lPart.FullName)))
+        Assert.Equal(d, Millimetres(lPart, "d"), 6)
+        Assert.Equal(D_ + d, Millimetres(lPart, "D1"), 6)
+        Assert.Equal(lSpring.TotalCoilsResult - 1, CDbl(lPart.Variables.Item("n").Value), 9)
+    End Sub
+End Class
