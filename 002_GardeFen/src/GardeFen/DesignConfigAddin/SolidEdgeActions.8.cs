@@ -4,8 +4,6 @@ using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using GardeFen.DesignConfigAddin.Models;
-using GardeFen.DesignConfigAddin.ExcelHelper;
-using GardeFen.ExpressEngine;
 using GardeFen.Managers;
 using SolidEdge.Assembly.Interop;
 using SolidEdge.Draft.Interop;
@@ -16,7 +14,7 @@ using System.Diagnostics;
 using System.Web;
 using System.Text;
 using System.Windows;
-using GardeFen.DesignConfigResources;
+using DesignConfigResources;
 
 namespace GardeFen.DesignConfigAddin
 {

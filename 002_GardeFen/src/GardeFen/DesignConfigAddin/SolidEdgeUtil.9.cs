@@ -2,18 +2,10 @@ using System;
 using System.Linq;
 using System.Windows.Forms;
 using SolidEdge.Framework.Interop;
-using SolidEdge.Utility.FeatureUtil;
-using SolidEdge.Utility.Extensions;
-using static SolidEdge.Assembly.Interop.AssemblyConstants;
-using SolidEdge.FileProperties.Interop;
 using System.Reflection;
 using System.Numerics;
 using Newtonsoft.Json;
 using SolidEdge.Assembly.Interop;
-using SolidEdge.Utility.FeatureUtil.Interfaces;
-using static SolidEdge.Utility.Extensions.FeatureExtensions;
-using GardeFen.DesignConfigControls;
-using CommandManager = GardeFen.BaseAddIn.Commands.CommandManager;
 
 
 namespace GardeFen.DesignConfigAddin
@@ -140,7 +132,8 @@ namespace GardeFen.DesignConfigAddin
         {
             All,
             Suppressed,
-            Unsuppressed
+            Unsuppressed,
+            None
         }
 
         public enum E_VarSelectorType
@@ -173,20 +166,6 @@ namespace GardeFen.DesignConfigAddin
             LoadUnactivatedIfMissing
         };
 
-        /// <summary>
-        /// Flags describing one occurrence: assembly, alternate, pattern, family, internal, copy,
-        /// and a missing file.
-        /// </summary>
-        public struct OccData
-        {
-            public Boolean isAsm;
-            public Boolean isAlt;
-            public Boolean isPat;
-            public Boolean isFam;
-            public Boolean isInt;
-            public Boolean isCpy;
-            public Boolean isFileMissing;
-        }
 
 
     }
