@@ -140,4 +140,54 @@ Public Class CalculatorTests
         Assert.Equal(D_ + d, Millimetres(lPart, "D1"), 6)
         Assert.Equal(lSpring.TotalCoilsResult - 1, CDbl(lPart.Variables.Item("n").Value), 9)
     End Sub
+    ''' <summary>Shows the dialog modally and runs the steps once it is shown, then closes it.</summary>
+    Private Shared Sub RunDialog(ByVal Dialog As Form, ByVal Steps As Action)
+        AddHandler Dialog.Shown, Sub()
+                                     Try
+                                         Steps()
+                                     Finally
+                                         If Not Dialog.IsDisposed Then Dialog.Close()
+                                     End Try
+                                 End Sub
+        Try
+            Dialog.ShowDialog()
+        Catch ex As ObjectDisposedException
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnEditedCompressionSpringReopensWithItsSavedInputsAndUpdatesItsPart()
+        Dim lAsm As Object = mHost.ActiveDocument
+        CompressionSpring.modIOVariables.stdChoosen = 1
+        CompressionSpring.modIOVariables.EditFlag = False
+        Dim lNew As New CompressionSpring.frmCompressionSpring32()
+        Dim lFile As String = ""
+        RunDialog(lNew, Sub()
+                            Field(lNew, "CompressionSpring").ActiveCoils = 7.0
+                            Press(lNew, "btnCalculate")
+                            lFile = lNew.CreatePart()
+                        End Sub)
+        Assert.True(File.Exists(lFile))
+        lAsm.Occurrences.AddWithTransform(lFile, 0, 0, 0, 0, 0, 0)
+
+        lAsm.SelectSet.Add(lAsm.Occurrences.Item(1))
+        CompressionSpring.modIOVariables.EditFlag = True
+        Dim lEdit As New CompressionSpring.frmCompressionSpring32()
+        Dim lCoils As Double
+        Dim lEdited As String = ""
+        RunDialog(lEdit, Sub()
+                             Dim lSpring As Object = Field(lEdit, "CompressionSpring")
+                             lCoils = lSpring.ActiveCoils
+                             lSpring.ActiveCoils = 9.0
+                             Press(lEdit, "btnCalculate")
+                             lEdited = lEdit.CreatePart()
+                         End Sub)
+
+        Assert.Equal(7.0, lCoils, 9)
+        Assert.Equal(lFile, lEdited)
+        Assert.Equal(1, CInt(lAsm.Occurrences.Count))
+        Dim lPart As Object = mHost.Documents.Open(lFile)
+        Assert.Equal(9.0, CDbl(lPart.Variables.Item("n").Value), 9)
+        Assert.StartsWith("SEERCS1#ER#", CStr(lPart.Properties.Item("Custom").Item("SEER_Parameters").Value))
+    End Sub
 End Class
