@@ -3,8 +3,9 @@ Option Explicit On
 
     ''' <summary>
     ''' Starts the CAD host stand-in with a new assembly as the active document and opens one SEER
-    ''' calculator for a new design, as the add-in's command N does (3 spur gear, 4 bevel gear,
-    ''' 5 worm gear, 6 rack gear, 7 chain, 10 timing belt, 11 V-belt, 13 column), for a standard (1 ANSI, 2 ISO, 3 DIN, 4 JIS; default 2). The
+    ''' calculator for a new design, as the add-in's command N does (1 shaft, 2 cam, 3 spur gear,
+    ''' 4 bevel gear, 5 worm gear, 6 rack gear, 7 chain, 8 compression spring, 9 extension spring,
+    ''' 10 timing belt, 11 V-belt, 12 beam, 13 column), for a standard (1 ANSI, 2 ISO, 3 DIN, 4 JIS; default 2). The
     ''' assembly is saved first (the calculators need a saved assembly) as Gears.asm in the folder
     ''' given with --dir (default /tmp/seer-calc).
     ''' With --press the named buttons of the dialog are clicked in turn once it shows (e.g.
@@ -16,10 +17,11 @@ Option Explicit On
     Module SeerCalcExample
 
         Private Presses As New Queue(Of String)
+        Private Activated As Boolean
 
         Public Function Main(ByVal args() As String) As Integer
             If args.Length < 1 Then
-                Console.WriteLine("usage: SeerCalcExample N [standard] [--press Button,Button...]   (N: 3 spur, 4 bevel, 5 worm, 6 rack gear, 7 chain, 10 timing belt, 11 V-belt, 13 column)")
+                Console.WriteLine("usage: SeerCalcExample N [standard] [--press Button,Button...]   (N: 1 shaft, 2 cam, 3 spur, 4 bevel, 5 worm, 6 rack gear, 8 compression, 9 extension spring, 7 chain, 10 timing belt, 11 V-belt, 12 beam, 13 column)")
                 Return 2
             End If
             Dim Command As Integer = CInt(args(0))
@@ -47,10 +49,15 @@ Option Explicit On
                 AddHandler Clock.Tick, AddressOf PressNext
                 Clock.Start()
                 Select Case Command
+                    Case 1 : Call New Shaft.clsShaft().StartShaft(Standard)
                     Case 3 : Call New SpurGear.clsSpurGear().StartSpurGear(Standard)
                     Case 4 : Call New BevelGear.clsBevelGear().StartBevelGear(Standard)
                     Case 5 : Call New WormGear.clsWormGear().StartWormGear(Standard)
                     Case 6 : Call New RackGear.clsRackGear().StartRackGear(Standard)
+                    Case 2 : Call New Cam.clsCams().StartCams(Standard)
+                    Case 8 : Call New CompressionSpring.clsCompressionSpring32().StartCompressionSpring(Standard)
+                    Case 9 : Call New ExtensionSpring.ClsExtensionSpring().StartExtensionSpring(Standard)
+                    Case 12 : Call New Beam.clsBeams().StartBeams(Standard)
                     Case 7 : Call New Chain.clsChains().StartChains(Standard)
                     Case 10 : Call New SyncBelt.clsSyncBelt().StartSyncBelt(Standard)
                     Case 11 : Call New VBelt.clsVBelt().StartVBelt(Standard)
@@ -66,7 +73,7 @@ Option Explicit On
                     Next
                     If TypeOf Doc Is SolidEdgeHost.AssemblyDocument Then
                         For Each O As Object In Doc.Occurrences
-                            Console.WriteLine("  occurrence " & O.Name)
+                            Console.WriteLine("  occurrence " & O.Name & "  " & O.OccurrenceFileName)
                         Next
                         For Each R As Object In Doc.Relations3d
                             Console.WriteLine("  relation " & R.Kind & " " & R.Occurrence1 & " - " & R.Occurrence2 & ", ratio " & R.RatioValue1 & " : " & R.RatioValue2 & ", offset " & R.Offset & ", " & String.Join(" ", R.AttributeSets.ToArray()))
@@ -84,6 +91,12 @@ Option Explicit On
         ''' shows its tab page N.
         ''' </summary>
         Private Sub PressNext(ByVal sender As Object, ByVal e As EventArgs)
+            ' Without a window manager (a virtual display) no dialog is ever activated: raise its
+            ' Activated as the first focus would (the shaft dialog builds its lists there).
+            If Application.OpenForms.Count > 0 AndAlso Form.ActiveForm Is Nothing AndAlso Not Activated Then
+                Activated = True
+                GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Application.OpenForms(Application.OpenForms.Count - 1), New Object() {EventArgs.Empty})
+            End If
             If Presses.Count = 0 OrElse Application.OpenForms.Count = 0 Then Exit Sub
             Dim Dialog As Form = Application.OpenForms(Application.OpenForms.Count - 1)
             If Not Dialog.Visible Then Exit Sub
@@ -98,7 +111,7 @@ Option Explicit On
                 Console.WriteLine("no button " & Name & " on " & Dialog.Text)
             Else
                 Console.WriteLine("press " & Name)
-                CType(Found(0), Button).PerformClick()
+                Dialog.BeginInvoke(New MethodInvoker(AddressOf CType(Found(0), Button).PerformClick))
             End If
         End Sub
 
