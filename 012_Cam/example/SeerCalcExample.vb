@@ -21,7 +21,7 @@ Option Explicit On
 
         Public Function Main(ByVal args() As String) As Integer
             If args.Length < 1 Then
-                Console.WriteLine("usage: SeerCalcExample N [standard] [--press Button,Button...]   (N: 1 shaft, 2 cam, 3 spur, 4 bevel, 5 worm, 6 rack gear, 8 compression, 9 extension spring, 7 chain, 10 timing belt, 11 V-belt, 12 beam, 13 column)")
+                Console.WriteLine("usage: SeerCalcExample N [standard] [--press Button,Button...]   (N: 1 shaft, 2 cam, 3 spur, 4 bevel, 5 worm, 6 rack gear, 7 chain, 8 compression, 9 extension spring, 10 timing belt, 11 V-belt, 12 beam, 13 column)")
                 Return 2
             End If
             Dim Command As Integer = CInt(args(0))
