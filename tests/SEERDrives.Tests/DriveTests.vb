@@ -103,6 +103,23 @@ Public Class DriveTests
         Next
     End Sub
 
+    ' Chain, default design: the centre distance is below the least one of the two sprockets, so
+    ' the check fails with the engine's reason 1, whose text the dialog reads from its string table.
+    <Fact>
+    Public Sub ChainDefaultDesignFailsForTheCentreDistanceWithItsReason()
+        Chain.modIOVariables.StdChoosen = 2
+        Chain.modIOVariables.EditFlag = False
+        Dim numbers, reason, check As String
+        WithDialog(New Chain.frmChains(), Sub(frm)
+                                              numbers = CStr(Field(frm, "FailureReasonNumbers"))
+                                              reason = CType(Field(frm, "ArrayFailReasons"), String())(1)
+                                              check = frm.Controls.Find("txtStrengthCheck", True)(0).Text
+                                          End Sub)
+        Assert.Equal("1##", numbers)
+        Assert.Equal("Failed", check)
+        Assert.Equal("The center distance is smaller than the least center distance of the sprockets.", reason)
+    End Sub
+
     ' The sprocket builder writes the dimensions into the part made from the template and adds the
     ' tooth gap, its pattern, the bore and the two tooth sides; the relations it places between two
     ' sprockets are those the edit routine finds and changes.
