@@ -124,7 +124,8 @@ namespace SolidEdgeHost
         public bool ScreenUpdating { get; set; } = true;
         public bool Interactive { get; set; } = true;
         public string StatusBar { get; set; } = "";
-        public string Version => "1.0";
+        /// <summary>The host release the add-ins are written for (002 enables itself from major 222 on, then checks its licence).</summary>
+        public string Version => "222.0";
         public string Name => "CAD host stand-in";
         public string RegistryPath => @"SOFTWARE\SolidEdgeHost";
 
@@ -162,26 +163,6 @@ namespace SolidEdgeHost
         public SEF.MatTable GetMaterialTable()
         {
             return matTable ?? (matTable = new MatTable(this));
-        }
-
-        /// <summary>A file-open dialog with the given filter (host filters use "|" between text and pattern).</summary>
-        public object GetOpenFileNameWithOptions(uint Options, out SEF.LinksUpdateOption LinksUpdate, out string FileName, out SEF.DocumentAccess Access, out SEF.NotifyOption Notify, out object Reserved, string Filter, object InitialFolder = null, object Title = null, object DefaultExtension = null)
-        {
-            LinksUpdate = SEF.LinksUpdateOption.seLinksUpdate;
-            Access = SEF.DocumentAccess.seReadWrite;
-            Notify = SEF.NotifyOption.seNotify;
-            Reserved = null;
-            FileName = null;
-            using (var dialog = new System.Windows.Forms.OpenFileDialog())
-            {
-                try { dialog.Filter = Filter ?? ""; }
-                catch (ArgumentException) { dialog.Filter = ""; }
-                if (InitialFolder is string folder && folder.Length > 0) dialog.InitialDirectory = folder;
-                if (Title is string title && title.Length > 0) dialog.Title = title;
-                if (dialog.ShowDialog() != System.Windows.Forms.DialogResult.OK) return null;
-                FileName = dialog.FileName;
-                return FileName;
-            }
         }
 
         public void FindConnectionPoint(ref Guid riid, out IConnectionPoint ppCP) => ConnectionPoints.FindConnectionPoint(ref riid, out ppCP);

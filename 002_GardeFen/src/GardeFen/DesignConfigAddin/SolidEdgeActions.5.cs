@@ -5,7 +5,6 @@ using System.Linq;
 using System.Threading;
 using System.Threading.Tasks;
 using System.Windows;
-using GardeFen.DesignConfigApi;
 using GardeFen.VisualBasic.Utility;
 using SolidEdge.Framework.Interop; // refs to SEAPI interfaces and constants
 
@@ -725,7 +724,7 @@ namespace GardeFen.DesignConfigAddin
                 intoDoc.PopulateQuicksheetTemplate(modelFile);
 
                 var uoption = DraftUpdateOptions.Default;
-                uoption.ViewMode = options.AutoscaleViews ? DraftUpdateOptions.E_ViewMode.AutoScale : DraftUpdateOptions.E_ViewMode.UpdateOriginalScale;
+                uoption.ViewMode = options.AutoscaleViews ? DraftUpdateOptions.E_ViewMode.AutoScale : DraftUpdateOptions.E_ViewMode.Default;
 
                 // ---- Draft View ---------------------------v
                 if (!DraftUpdateByDoc(seApp, intoDoc, uoption, out outError))

@@ -2,14 +2,12 @@ using System;
 using System.Linq;
 using System.Runtime.InteropServices;
 using GardeFen.DesignConfigAddin.Models;
-using GardeFen.Registration;
 using GardeFen.VisualBasic.Utility;
 using SolidEdge.Assembly.Interop;
 using SolidEdge.Framework.Interop;
 using SolidEdge.PropAuto.Interop;
 using GardeFen.Managers;
 using GardeFen.BaseAddIn;
-using GardeFen.BaseAddIn.Utility;
 
 namespace GardeFen.DesignConfigAddin
 {
@@ -106,7 +104,7 @@ namespace GardeFen.DesignConfigAddin
 
             SolidEdgeDocument seDoc = null;
             PropertySets propSets = null;
-            Properties propSet = null;
+            SolidEdge.Framework.Interop.Properties propSet = null;
             Property prop = null;
             try
             {
@@ -144,7 +142,7 @@ namespace GardeFen.DesignConfigAddin
                 propSets = (PropertySets)seDoc.Properties;
                 // A name without a class prefix is treated as a custom property.
                 if (string.IsNullOrEmpty(propClass)) propClass = "Custom";
-                propSet = (Properties)propSets.Item(propClass);
+                propSet = (SolidEdge.Framework.Interop.Properties)propSets.Item(propClass);
                 if (propSet == null)
                 {
                     outError = $"GetPropertyValue: "+string.Format(LanguageManager.LNG("actions_unknown_propset", "Unknown propset '{0}' for document '{1}'"), propClass, docName);
@@ -299,7 +297,7 @@ namespace GardeFen.DesignConfigAddin
             outError = "";
 
             PropertySets  propSets = null;
-            Properties    propSet  = null;
+            SolidEdge.Framework.Interop.Properties    propSet  = null;
             Property      prop     = null;
             try
             {
@@ -325,7 +323,7 @@ namespace GardeFen.DesignConfigAddin
                 propSets = (PropertySets)doc.Properties;
                 // As in the getter, a name without a class prefix targets the custom property set.
                 if (string.IsNullOrEmpty(propClass)) propClass = "Custom";
-                propSet = (Properties)propSets.Item(propClass);
+                propSet = (SolidEdge.Framework.Interop.Properties)propSets.Item(propClass);
                 if (propSet == null)
                 {
                     outError = $"SetPropertyValue: "+string.Format(LanguageManager.LNG("actions_unknown_propset", "Unknown propset '{0}' for document '{1}'"), propClass, docName);

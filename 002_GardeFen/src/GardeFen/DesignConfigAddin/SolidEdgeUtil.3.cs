@@ -1,4 +1,3 @@
-using DesignConfigControls;
 using SolidEdge.Assembly.Interop;
 using SolidEdge.Framework.Interop;
 using System;
@@ -9,25 +8,19 @@ using System.Reflection;
 using System.Threading;
 using System.Windows;
 using System.Windows.Forms;
-using SEC_Property = SolidEdge.Community.Property;
 using SE_Property = SolidEdge.Framework.Interop.Property;
-using SEC_Properties = SolidEdge.Community.Properties;
 using SE_Properties = SolidEdge.Framework.Interop.Properties;
 using ASO_Property = SolidEdge.Assembly.Interop.AssemblyProperty;
 using ASO_Properties = SolidEdge.Assembly.Interop.AssemblyProperties;
 using VB = Microsoft.VisualBasic;
 using System.Runtime.InteropServices;
-using SolidEdge.Application.Interop;
 using SolidEdge.PropAuto.Interop;
 using SE_Windows = SolidEdge.Framework.Interop.Windows;
 using System.IO;
 using SysWin = System.Windows;
 using SEDraft = SolidEdge.Draft.Interop;
 using RDVB = GardeFen.VisualBasic.Utility;
-using GardeFen.DesignConfigApi;
 using System.Runtime.InteropServices.ComTypes;
-using GardeFenAddin;
-using GardeFen.DesignConfigApi.GenController;
 
 namespace GardeFen.DesignConfigAddin
 {
@@ -88,15 +81,15 @@ namespace GardeFen.DesignConfigAddin
                 propCheckValue = GetOccurrenceProperty(occObj, propName);
 
                 // string comparison of value string, trimmed and case ignored
-                if (SafeUtil.IsSameString(propCheckValue, propValue, ignoreCase: true))
+                if (SafeUtil.IsSameString(propCheckValue, propValue))
                     return true;
                 // check as variables if premise property name is not found
                 var varValue = GetVariableValue(doc, propName);
-                if (SafeUtil.IsSameString(varValue, propValue, ignoreCase: true))
+                if (SafeUtil.IsSameString(varValue, propValue))
                     return true;
 
                 var propValuev = GetPropertyValue(doc, propName);
-                if (SafeUtil.IsSameString(propValuev, propValue, ignoreCase: true))
+                if (SafeUtil.IsSameString(propValuev, propValue))
                     return true;
             }
 
@@ -157,7 +150,7 @@ namespace GardeFen.DesignConfigAddin
             return (SolidEdge.Draft.Interop.DraftDocument)doc;
         }
 
-        public static SolidEdge.Framework.Interop.SolidEdgeDocument GetDocumentFromFile(SolidEdge.Framework.Interop.Application seApp, string file, OpenModeEnum OpenMode, out bool HasBeenOpened)
+        public static SolidEdge.Framework.Interop.SolidEdgeDocument GetDocumentFromFile(this SolidEdge.Framework.Interop.Application seApp, string file, OpenModeEnum OpenMode, out bool HasBeenOpened)
         {
             HasBeenOpened = false;
             var filename = System.IO.Path.GetFileName(file);
@@ -173,9 +166,9 @@ namespace GardeFen.DesignConfigAddin
                 }
             }
 
-            // With NoOpen, a document that is not already open yields null and the file is never
+            // With LocateOnly, a document that is not already open yields null and the file is never
             // checked for existence.
-            if (OpenMode != OpenModeEnum.NoOpen)
+            if (OpenMode != OpenModeEnum.LocateOnly)
             {
                 // Existence is checked before touching application state, so a missing file throws
                 // without changing DisplayAlerts.
