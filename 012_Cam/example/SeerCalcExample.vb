@@ -10,12 +10,15 @@ Option Explicit On
     ''' With --press the named buttons of the dialog are clicked in turn once it shows (e.g.
     ''' Calculate,Tab2,Create: Tab2 shows the second tab page), two seconds apart, each after the
     ''' last one's work is done; the dialog then stays open
-    ''' (closing it ends the program) unless Create closed it. At the end the host's documents and
-    ''' their variables are printed.
+    ''' (closing it ends the program) unless Create closed it. With --edit the first part placed in
+    ''' the assembly is then selected and the calculator opened again to edit it (as the add-in's
+    ''' right-click Edit does), pressing the buttons given after --edit. At the end the host's
+    ''' documents with their variables, occurrences and relations are printed.
     ''' </summary>
     Module SeerCalcExample
 
         Private Presses As New Queue(Of String)
+        Private EditPresses As New List(Of String)
         Private Activated As Boolean
 
         Public Function Main(ByVal args() As String) As Integer
@@ -31,6 +34,9 @@ Option Explicit On
                     For Each b As String In args(i + 1).Split(","c)
                         Presses.Enqueue(b.Trim())
                     Next
+                    i += 1
+                ElseIf args(i) = "--edit" AndAlso i + 1 < args.Length Then
+                    EditPresses.AddRange(args(i + 1).Split(","c))
                     i += 1
                 ElseIf args(i) = "--dir" AndAlso i + 1 < args.Length Then
                     Folder = args(i + 1)
@@ -59,11 +65,36 @@ Option Explicit On
                         Console.WriteLine("no calculator for command " & Command)
                         Return 2
                 End Select
+                If EditPresses.Count > 0 Then
+                    Dim Assembly As Object = Host.ActiveDocument
+                    If Assembly.Occurrences.Count = 0 Then
+                        Console.WriteLine("nothing was placed to edit")
+                        Return 1
+                    End If
+                    Assembly.SelectSet.Add(Assembly.Occurrences.Item(1))
+                    For Each b As String In EditPresses
+                        Presses.Enqueue(b.Trim())
+                    Next
+                    Select Case Command
+                        Case 3 : Call New SpurGear.clsSpurGear().UpdateSpurGear(Standard)
+                        Case 4 : Call New BevelGear.clsBevelGear().UpdateBevelGear(Standard)
+                        Case 5 : Call New WormGear.clsWormGear().UpdateWormGear(Standard)
+                        Case 6 : Call New RackGear.clsRackGear().UpdateRackGear(Standard)
+                    End Select
+                End If
                 For Each Doc As Object In Host.Documents
                     Console.WriteLine(Doc.Name & "  " & Doc.FullName)
                     For Each V As Object In Doc.Variables
                         Console.WriteLine("  " & V.Name & " = " & V.Formula)
                     Next
+                    If TypeOf Doc Is SolidEdgeHost.AssemblyDocument Then
+                        For Each O As Object In Doc.Occurrences
+                            Console.WriteLine("  occurrence " & O.Name & "  " & O.OccurrenceFileName)
+                        Next
+                        For Each R As Object In Doc.Relations3d
+                            Console.WriteLine("  relation " & R.Name & " " & R.Occurrence1 & " - " & R.Occurrence2 & "  ratio " & R.RatioValue1 & ":" & R.RatioValue2 & "  offset " & R.Offset & "  " & String.Join(",", CType(R.AttributeSets, IEnumerable(Of String))))
+                        Next
+                    End If
                 Next
                 Return 0
             Finally
