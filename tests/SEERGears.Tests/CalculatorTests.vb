@@ -97,6 +97,39 @@ Public Class CalculatorTests
             End Sub)
     End Sub
 
+    ' With the advanced calculation chosen, the engine (019) asks for the final values in its own
+    ' dialog during the calculation; the dialog shows the calculator's caption and its Apply takes
+    ' the values it offers.
+    <Fact>
+    Public Sub SpurGearAdvancedCalculationAsksForTheFinalValues()
+        SpurGear.modIOVariables.stdChoosen = 2
+        SpurGear.modIOVariables.EditFlag = False
+        Dim Seen As New List(Of String)
+        Dim Clock As New Timer() With {.Interval = 200}
+        AddHandler Clock.Tick,
+            Sub()
+                For Each Open As Form In Application.OpenForms
+                    If Open.GetType().Name = "frmFinalizeResult" OrElse Open.GetType().Name = "frmCorrectionMethods" Then
+                        If Not Seen.Contains(Open.Text) Then Seen.Add(Open.Text)
+                        Dim Apply() As Control = Open.Controls.Find("btn_Apply", True)
+                        If Apply.Length > 0 Then CType(Apply(0), Button).PerformClick() Else Open.Close()
+                        Exit For
+                    End If
+                Next
+            End Sub
+        WithDialog(New SpurGear.frmSpurGear(),
+            Sub(f)
+                Dim g As Object = Field(f, "SpurGear")
+                g.Guide.AdvancedCalculations = SpurGear.SEERSpurGuide.SpurAdvancedCalculations.Yes
+                g.LastCommandLoad = False
+                Clock.Start()
+                Button(f, "btnCalculate").PerformClick()
+                Clock.Stop()
+                Assert.Contains("Finalize output results", Seen)
+                Assert.True(CDbl(g.PitchDiameterP) > 0)
+            End Sub)
+    End Sub
+
     ' Rack and pinion of the default design: pinion d = m z and circular pitch pi m.
     <Fact>
     Public Sub RackGearDefaultDesignGivesTheHandCalculation()
