@@ -163,6 +163,40 @@ Public Class CalculatorTests
             End Sub)
     End Sub
 
+    ' A tangential force of 200 kN on the default rack: the strength validation fails with its
+    ' reasons and the failure list can be shown.
+    <Fact>
+    Public Sub RackGearOverloadReportsItsReasons()
+        RackGear.modIOVariables.StdChoosen = 2
+        RackGear.modIOVariables.EditFlag = False
+        WithDialog(New RackGear.frmRackGear(),
+            Sub(f)
+                Dim g As Object = Field(f, "RackGear")
+                g.TangentialForceRackInp = 200000
+                Button(f, "btnCalculate").PerformClick()
+                Assert.Matches("[1-9]", CStr(Field(f, "FailureReasonNumbers")))
+                Assert.True(Button(f, "btnDisplayFailuerForm").Enabled)
+                Assert.Equal("Failed", f.Controls.Find("txtStrengthValidation", True)(0).Text)
+            End Sub)
+    End Sub
+
+    ' A torque of 5 kN m on the default worm: the worm gear fails in bending (reason 1).
+    <Fact>
+    Public Sub WormGearOverloadReportsItsReasons()
+        WormGear.modIOVariables.StdChoosen = 2
+        WormGear.modIOVariables.EditFlag = False
+        WithDialog(New WormGear.frmWormGear(),
+            Sub(f)
+                Dim g As Object = Field(f, "WormGear")
+                g.TorqueInput = 5000
+                g.PowerInput = 5000 * CDbl(g.SpeedInput)
+                Button(f, "btnCalculate").PerformClick()
+                Assert.Contains("1##", CStr(Field(f, "FailureReasonNumbers")))
+                Assert.True(Button(f, "btnDisplayFailuerForm").Enabled)
+                Assert.Equal("Failed", f.Controls.Find("txtStrengthCheck", True)(0).Text)
+            End Sub)
+    End Sub
+
     Private Shared Function Button(ByVal Dialog As Form, ByVal Name As String) As Button
         Return CType(Dialog.Controls.Find(Name, True)(0), Button)
     End Function
