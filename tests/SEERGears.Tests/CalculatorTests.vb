@@ -97,6 +97,39 @@ Public Class CalculatorTests
             End Sub)
     End Sub
 
+    ' With the advanced calculation chosen, the engine (019) asks for the final values in its own
+    ' dialog during the calculation; the dialog shows the calculator's caption and its Apply takes
+    ' the values it offers.
+    <Fact>
+    Public Sub SpurGearAdvancedCalculationAsksForTheFinalValues()
+        SpurGear.modIOVariables.stdChoosen = 2
+        SpurGear.modIOVariables.EditFlag = False
+        Dim Seen As New List(Of String)
+        Dim Clock As New Timer() With {.Interval = 200}
+        AddHandler Clock.Tick,
+            Sub()
+                For Each Open As Form In Application.OpenForms
+                    If Open.GetType().Name = "frmFinalizeResult" OrElse Open.GetType().Name = "frmCorrectionMethods" Then
+                        If Not Seen.Contains(Open.Text) Then Seen.Add(Open.Text)
+                        Dim Apply() As Control = Open.Controls.Find("btn_Apply", True)
+                        If Apply.Length > 0 Then CType(Apply(0), Button).PerformClick() Else Open.Close()
+                        Exit For
+                    End If
+                Next
+            End Sub
+        WithDialog(New SpurGear.frmSpurGear(),
+            Sub(f)
+                Dim g As Object = Field(f, "SpurGear")
+                g.Guide.AdvancedCalculations = SpurGear.SEERSpurGuide.SpurAdvancedCalculations.Yes
+                g.LastCommandLoad = False
+                Clock.Start()
+                Button(f, "btnCalculate").PerformClick()
+                Clock.Stop()
+                Assert.Contains("Finalize output results", Seen)
+                Assert.True(CDbl(g.PitchDiameterP) > 0)
+            End Sub)
+    End Sub
+
     ' Rack and pinion of the default design: pinion d = m z and circular pitch pi m.
     <Fact>
     Public Sub RackGearDefaultDesignGivesTheHandCalculation()
@@ -127,6 +160,40 @@ Public Class CalculatorTests
                 Assert.Equal(0.02, CDbl(g.PitchDiameter_Worm), 9)
                 Assert.Equal(0.08, CDbl(g.PitchDiameter_WormGear), 9)
                 Assert.Equal(Math.PI * 0.02 * 1000 / 60, CDbl(g.SlidingVelocityOutput), 6)
+            End Sub)
+    End Sub
+
+    ' A tangential force of 200 kN on the default rack: the strength validation fails with its
+    ' reasons and the failure list can be shown.
+    <Fact>
+    Public Sub RackGearOverloadReportsItsReasons()
+        RackGear.modIOVariables.StdChoosen = 2
+        RackGear.modIOVariables.EditFlag = False
+        WithDialog(New RackGear.frmRackGear(),
+            Sub(f)
+                Dim g As Object = Field(f, "RackGear")
+                g.TangentialForceRackInp = 200000
+                Button(f, "btnCalculate").PerformClick()
+                Assert.Matches("[1-9]", CStr(Field(f, "FailureReasonNumbers")))
+                Assert.True(Button(f, "btnDisplayFailuerForm").Enabled)
+                Assert.Equal("Failed", f.Controls.Find("txtStrengthValidation", True)(0).Text)
+            End Sub)
+    End Sub
+
+    ' A torque of 5 kN m on the default worm: the worm gear fails in bending (reason 1).
+    <Fact>
+    Public Sub WormGearOverloadReportsItsReasons()
+        WormGear.modIOVariables.StdChoosen = 2
+        WormGear.modIOVariables.EditFlag = False
+        WithDialog(New WormGear.frmWormGear(),
+            Sub(f)
+                Dim g As Object = Field(f, "WormGear")
+                g.TorqueInput = 5000
+                g.PowerInput = 5000 * CDbl(g.SpeedInput)
+                Button(f, "btnCalculate").PerformClick()
+                Assert.Contains("1##", CStr(Field(f, "FailureReasonNumbers")))
+                Assert.True(Button(f, "btnDisplayFailuerForm").Enabled)
+                Assert.Equal("Failed", f.Controls.Find("txtStrengthCheck", True)(0).Text)
             End Sub)
     End Sub
 
