@@ -288,7 +288,8 @@ oops:
     ''' table (OD, PD, GW in mm) and the sprocket's other sizes into the part's variables (mm and
     ''' degrees: HD mounting hole, CP chain pitch, RD roller diameter, TW tooth width, WT width over
     ''' teeth, RC radial clearance, SA roller seating angle, NS strands), then adds the tooth gap with
-    ''' its pattern of NoOfTeeth, the bore, the two tooth-side chamfers and the simplified body, and
+    ''' its pattern of NoOfTeeth, the bore, the cut between the strands of a multi-strand sprocket (one
+    ''' for two strands, two for three; the edit deletes them by these names) and the simplified body, and
     ''' gives their system names back in ModelResult. Returns 0, or 1 when there is no host, no active
     ''' part or no design model.
     ''' </summary>
@@ -314,8 +315,12 @@ oops:
                                   ModelResult.SimplyProtFeatureName, ModelResult.SimplyCutFeatureName) <> 0 Then Return 1
             Dim objDesign As Object = objPart.Models.Item(1)
             ModelResult.HoleFeatureName = AddFeature(objPart, objDesign, "ExtrudedCutout", "Hole").SystemName
-            ModelResult.CutFeatureName1 = AddFeature(objPart, objDesign, "RevolvedCutout", "ToothSide1").SystemName
-            ModelResult.CutFeatureName2 = AddFeature(objPart, objDesign, "RevolvedCutout", "ToothSide2").SystemName
+            ModelResult.CutFeatureName1 = ""
+            ModelResult.CutFeatureName2 = ""
+            If cChainStrands > 1 Then
+                ModelResult.CutFeatureName1 = AddFeature(objPart, objDesign, "RevolvedCutout", "StrandGap1").SystemName
+                If cChainStrands > 2 Then ModelResult.CutFeatureName2 = AddFeature(objPart, objDesign, "RevolvedCutout", "StrandGap2").SystemName
+            End If
             Return 0
         Catch ex As Exception
             Return 1

@@ -121,7 +121,7 @@ Public Class DriveTests
     End Sub
 
     ' The sprocket builder writes the dimensions into the part made from the template and adds the
-    ' tooth gap, its pattern, the bore and the two tooth sides; the relations it places between two
+    ' tooth gap, its pattern and the bore (no strand cut for one strand); the relations it places between two
     ' sprockets are those the edit routine finds and changes.
     <Fact>
     Public Sub ChainModelBuildsTheSprocketAndPlacesRelationsTheEditFinds()
@@ -147,7 +147,7 @@ Public Class DriveTests
                     If f.SystemName = names.ToothFeatureName OrElse f.SystemName = names.ToothPatternName OrElse
                        f.SystemName = names.HoleFeatureName OrElse f.SystemName = names.CutFeatureName1 OrElse f.SystemName = names.CutFeatureName2 Then kinds.Add(f.Name)
                 Next
-                Assert.Equal({"Tooth", "ToothPattern", "Hole", "ToothSide1", "ToothSide2"}, kinds.ToArray())
+                Assert.Equal({"Tooth", "ToothPattern", "Hole"}, kinds.ToArray())
                 files(n) = Path.Combine(folder, "Sprocket" & (n + 1) & ".par")
                 part.SaveAs(files(n))
                 part.Close(False)
