@@ -189,7 +189,7 @@ Partial Friend Class frmExtensionSpring
                 objselectset = Nothing
                 NewDocument = Nothing
                 MyApplication = Nothing
-                Me.Close()
+                ' The caller places the part and closes the dialog (btnCreate_Click).
             End If
         End If
     End Function
