@@ -204,8 +204,8 @@ Partial Friend Class frmRackGear
                 MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
             End If
         Finally
-            Me.Close()
             System.Windows.Forms.Application.DoEvents()
+            Me.Close()
             ' Release reference to SE Application.
             app = Nothing
         End Try
