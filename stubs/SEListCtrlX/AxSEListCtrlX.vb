@@ -183,7 +183,8 @@ Namespace AxSELISTCTRLXLib
         End Function
 
         '***************************************************************************
-        ' Reads a cell: State (3), Text (5), the row's data (7), the tool tip (9),
+        ' Reads a cell: State (3), Text (5), its data (7: what SetItem stored as CellData,
+        ' else the row's data given to InsertItem), the tool tip (9),
         ' the list format and index (11, 12) and the cell's data (13).
         '***************************************************************************
         Public Function GetItem(ByVal hItem As Object, ByVal hColumn As Object, ByVal Mask As Object, Optional ByRef State As Object = Nothing, Optional ByRef StateMask As Object = Nothing, Optional ByRef Text As Object = Nothing, Optional ByRef Image As Object = Nothing, Optional ByRef RowData As Object = Nothing, Optional ByRef ToolTip As Object = Nothing, Optional ByRef TextColor As Object = Nothing, Optional ByRef BackColor As Object = Nothing, Optional ByRef ListFormat As Object = Nothing, Optional ByRef ListIndex As Object = Nothing, Optional ByRef CellData As Object = Nothing) As Boolean
@@ -192,7 +193,7 @@ Namespace AxSELISTCTRLXLib
             Dim lInfo As CellInfo = InfoOf(lCell)
             State = lInfo.State
             Text = ToText(lCell.Value)
-            RowData = mRowData(CInt(Val(hItem)))
+            RowData = lInfo.Data
             ToolTip = lInfo.ToolTip
             ListFormat = lInfo.ListFormat
             If lInfo.List IsNot Nothing Then
