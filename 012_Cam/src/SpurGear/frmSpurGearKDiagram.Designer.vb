@@ -248,7 +248,8 @@ Partial Class frmSpurGearKDiagram
         '
         'ImageList1
         '
-        Me.ImageList1.ImageStream = CType(resources.GetObject("ImageList1.ImageStream"), System.Windows.Forms.ImageListStreamer)
+        ' Mono reads no ImageList stream from a .resx: the five figures are resource entries of their own.
+        Me.ImageList1.Images.AddRange(New System.Drawing.Image() {resources.GetObject("fig_e.bmp"), resources.GetObject("fig_d.bmp"), resources.GetObject("fig_c.bmp"), resources.GetObject("fig_b.bmp"), resources.GetObject("fig_a.bmp")})
         Me.ImageList1.TransparentColor = System.Drawing.Color.Transparent
         Me.ImageList1.Images.SetKeyName(0, "fig_e.bmp")
         Me.ImageList1.Images.SetKeyName(1, "fig_d.bmp")
