@@ -143,10 +143,9 @@ Namespace SyncBelt
                     MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
                 End If
             Finally
-                Close()
-                ' Lets pending window messages run after the close before the reference is
-                ' dropped.
+                ' Lets pending window messages run before the close (which disposes the form).
                 Application.DoEvents()
+                Close()
                 app = Nothing
             End Try
         End Sub

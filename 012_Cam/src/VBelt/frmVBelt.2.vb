@@ -349,9 +349,9 @@ Partial Friend Class frmVBelt
                 MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
             End If
         Finally
-            Me.Close()
-            ' Lets the close finish before the reference is released.
+            ' Lets pending window messages run before the close (which disposes the form).
             System.Windows.Forms.Application.DoEvents()
+            Me.Close()
             _seApp = Nothing
         End Try
 
