@@ -465,14 +465,15 @@ Partial Friend Class frmChains
                 VB.MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
             End If
         Finally
+            ' Pending window messages run before the close (which disposes the form).
+            System.Windows.Forms.Application.DoEvents()
+
             Try
                 ' The close is wrapped so that an error while closing cannot hide an earlier
                 ' outcome.
                 Call Me.Close()
             Catch closeEx As Exception
             End Try
-
-            System.Windows.Forms.Application.DoEvents()
 
             SEAppObject = Nothing
         End Try
