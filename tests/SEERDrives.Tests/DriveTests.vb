@@ -220,4 +220,49 @@ Public Class DriveTests
         End Try
     End Sub
 
+    ' The timing belt and the V-belt as the add-in starts them (StartX, ISO): Calculate, then Create
+    ' in the dialog. Create closes the dialog, which disposes itself while closing; Start returns
+    ' (a dialog whose modal loop does not end keeps it from returning) and the assembly holds both
+    ' pulleys with their gear and axial relations.
+    <Fact>
+    Public Sub BeltCreateReturnsWithBothPulleysAndTheirRelationsPlaced()
+        For Each start As Action In New Action() {Sub() Call New SyncBelt.clsSyncBelt().StartSyncBelt(2S),
+                                                  Sub() Call New VBelt.clsVBelt().StartVBelt(2S)}
+            Dim folder As String = Path.Combine(Path.GetTempPath(), "SEERDrives_" & Guid.NewGuid().ToString("N"))
+            Directory.CreateDirectory(folder)
+            SEERCommon.SEERIOProperties.StoreFile = Path.Combine(folder, "LastCommands.txt")
+            Dim host As New SolidEdgeHost.Application()
+            Dim timer As New Timer() With {.Interval = 300}
+            Try
+                Dim asm As Object = host.Documents.Add("SolidEdge.AssemblyDocument")
+                asm.SaveAs(Path.Combine(folder, "Drive.asm"))
+                Dim tick As Integer = 0
+                AddHandler timer.Tick, Sub()
+                                           Dim open As List(Of Form) = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList()
+                                           If open.Count = 0 Then Exit Sub
+                                           Dim dialog As Form = open(open.Count - 1)
+                                           tick += 1
+                                           If tick = 2 Then CType(dialog.Controls.Find("btnCalculate", True)(0), Button).PerformClick()
+                                           If tick = 3 Then dialog.BeginInvoke(New MethodInvoker(AddressOf CType(dialog.Controls.Find("btnCreate", True)(0), Button).PerformClick))
+                                       End Sub
+                timer.Start()
+                ' Messages left by the dialogs of the tests before (closed with Cancel) run first, or
+                ' they end this dialog's modal loop at once.
+                Application.DoEvents()
+                start()
+                Assert.Equal(2, CInt(asm.Occurrences.Count))
+                Dim kinds As New List(Of String)
+                For Each r As Object In asm.Relations3d
+                    If r.IsAttributeSetPresent("SEERAsmRel_Gear") Then kinds.Add("Gear")
+                    If r.IsAttributeSetPresent("SEERAsmRel_Axial") Then kinds.Add("Axial")
+                Next
+                Assert.Equal({"Gear", "Axial"}, kinds.ToArray())
+            Finally
+                timer.Dispose()
+                host.Quit()
+                Directory.Delete(folder, True)
+            End Try
+        Next
+    End Sub
+
 End Class
