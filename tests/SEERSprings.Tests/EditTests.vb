@@ -111,4 +111,29 @@ Public Class EditTests
         lPart = PartOfTheOccurrence()
         Assert.Equal(0.035, CDbl(lPart.Variables.Item("SD").Value), 9)
     End Sub
+    <Fact>
+    Public Sub TheHookDialogShowsTheSixHooksWithTheCurrentOneSelectedAndGivesTheChosenOne()
+        ' The dialog the extension spring opens on its hook type row, with the captions it loaded.
+        ExtensionSpring.modIOVariables.stdChoosen = 1
+        ExtensionSpring.modIOVariables.EditFlag = False
+        Dim lSpring As New ExtensionSpring.frmExtensionSpring()
+        lSpring.Show()
+        Application.DoEvents()
+        Dim lHooks As New ExtensionSpring.frmExtensionSelectHookForm()
+        lHooks.SelectedHookType = 3
+        Dim lPreselected As Integer = -1
+        AddHandler lHooks.Shown, Sub()
+                                     ' A click on hook 4 selects it alone.
+                                     lPreselected = lHooks.ListView1.SelectedIndices(0)
+                                     lHooks.ListView1.SelectedItems.Clear()
+                                     lHooks.ListView1.Items(4).Selected = True
+                                     CType(lHooks.Controls.Find("btnOk", True)(0), Button).PerformClick()
+                                 End Sub
+
+        Assert.Equal(DialogResult.OK, lHooks.ShowDialog())
+        Assert.Equal(3, lPreselected)
+        Assert.Equal(6, lHooks.ListView1.LargeImageList.Images.Count)
+        Assert.Equal(4, lHooks.ListView1.SelectedIndices(0))
+        lSpring.Dispose()
+    End Sub
 End Class
