@@ -190,4 +190,33 @@ Public Class CalculatorTests
         Assert.Equal(9.0, CDbl(lPart.Variables.Item("n").Value), 9)
         Assert.StartsWith("SEERCS1#ER#", CStr(lPart.Properties.Item("Custom").Item("SEER_Parameters").Value))
     End Sub
+
+    <Fact>
+    Public Sub TheSpringDialogsLoadTheirFirstMaterialAndCalculateInTheDinAndJisStandards()
+        CompressionSpring.modIOVariables.stdChoosen = 3
+        CompressionSpring.modIOVariables.EditFlag = False
+        Dim lCompression As New CompressionSpring.frmCompressionSpring32()
+        lCompression.Show()
+        Application.DoEvents()
+        ' EN 10270-1 SL: G 81500 MPa, wires from 1 mm.
+        Assert.False(lCompression.IsDisposed)
+        Assert.Equal(81500.0, CompressionSpring.modFillCombo.ModulusOfRigidity)
+        Assert.Equal(0.001, CDbl(CompressionSpring.modFillCombo.ArrayWireDia(0)), 9)
+        Press(lCompression, "btnCalculate")
+        Assert.Equal("##0##", CStr(Field(lCompression, "FailureReasonNumbers")))
+        lCompression.Dispose()
+
+        ExtensionSpring.modIOVariables.stdChoosen = 4
+        ExtensionSpring.modIOVariables.EditFlag = False
+        Dim lExtension As New ExtensionSpring.frmExtensionSpring()
+        lExtension.Show()
+        Application.DoEvents()
+        ' JIS G3521 SW-A: G 78500 MPa, initial stress share 30 %.
+        Assert.False(lExtension.IsDisposed)
+        Assert.Equal(78500.0, ExtensionSpring.modFillCombo.ModulusOfRigidity)
+        Assert.Equal(30.0, ExtensionSpring.modFillCombo.ReduceInitialTension)
+        Press(lExtension, "btnCalculate")
+        Assert.True(lExtension.ExtensionSpring.WireDiaResult > 0)
+        Assert.True(CType(lExtension.Controls.Find("btnCreate", True)(0), Button).Enabled)
+    End Sub
 End Class
