@@ -197,6 +197,27 @@ Public Class CalculatorTests
             End Sub)
     End Sub
 
+    ' A module typed into the rack's gearing list (as a user edits the cell) reaches the design:
+    ' the list hands the row's parameter id to the calculator, which parses the length, writes it
+    ' back in document units and disables Create until the next calculation.
+    <Fact>
+    Public Sub RackGearTypedModuleReachesTheCalculation()
+        RackGear.modIOVariables.StdChoosen = 2
+        RackGear.modIOVariables.EditFlag = False
+        WithDialog(New RackGear.frmRackGear(),
+            Sub(f)
+                Dim Grid As DataGridView = CType(f.Controls.Find("SELGearingParameters", True)(0).Controls(0), DataGridView)
+                Dim Row As DataGridViewRow = Grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(1).Value).StartsWith("2.00 mm"))
+                Row.Cells(1).Value = "3"
+                Assert.Equal("3.00 mm", CStr(Row.Cells(1).Value))
+                Assert.False(Button(f, "btnCreate").Enabled)
+                Button(f, "btnCalculate").PerformClick()
+                Dim g As Object = Field(f, "RackGear")
+                Assert.Equal(0.003, CDbl(g.ModuleResult), 9)
+                Assert.Equal(0.003 * CDbl(g.NoOfTeethPinionResult), CDbl(g.PitchDiameterPinionResult), 9)
+            End Sub)
+    End Sub
+
     Private Shared Function Button(ByVal Dialog As Form, ByVal Name As String) As Button
         Return CType(Dialog.Controls.Find(Name, True)(0), Button)
     End Function
