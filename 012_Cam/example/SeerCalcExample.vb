@@ -4,8 +4,8 @@ Option Explicit On
     ''' <summary>
     ''' Starts the CAD host stand-in with a new assembly as the active document and opens one SEER
     ''' calculator for a new design, as the add-in's command N does (1 shaft, 2 cam, 3 spur gear,
-    ''' 4 bevel gear, 5 worm gear, 6 rack gear, 8 compression spring, 9 extension spring, 12 beam,
-    ''' 13 column), for a standard (1 ANSI, 2 ISO, 3 DIN, 4 JIS; default 2). The
+    ''' 4 bevel gear, 5 worm gear, 6 rack gear, 7 chain, 8 compression spring, 9 extension spring,
+    ''' 10 timing belt, 11 V-belt, 12 beam, 13 column), for a standard (1 ANSI, 2 ISO, 3 DIN, 4 JIS; default 2). The
     ''' assembly is saved first (the calculators need a saved assembly) as Gears.asm in the folder
     ''' given with --dir (default /tmp/seer-calc).
     ''' With --press the named buttons of the dialog are clicked in turn once it shows (e.g.
@@ -24,7 +24,7 @@ Option Explicit On
 
         Public Function Main(ByVal args() As String) As Integer
             If args.Length < 1 Then
-                Console.WriteLine("usage: SeerCalcExample N [standard] [--press Button,Button...]   (N: 1 shaft, 2 cam, 3 spur, 4 bevel, 5 worm, 6 rack gear, 8 compression, 9 extension spring, 12 beam, 13 column)")
+                Console.WriteLine("usage: SeerCalcExample N [standard] [--press Button,Button...]   (N: 1 shaft, 2 cam, 3 spur, 4 bevel, 5 worm, 6 rack gear, 7 chain, 8 compression, 9 extension spring, 10 timing belt, 11 V-belt, 12 beam, 13 column)")
                 Return 2
             End If
             Dim Command As Integer = CInt(args(0))
@@ -64,6 +64,9 @@ Option Explicit On
                     Case 8 : Call New CompressionSpring.clsCompressionSpring32().StartCompressionSpring(Standard)
                     Case 9 : Call New ExtensionSpring.ClsExtensionSpring().StartExtensionSpring(Standard)
                     Case 12 : Call New Beam.clsBeams().StartBeams(Standard)
+                    Case 7 : Call New Chain.clsChains().StartChains(Standard)
+                    Case 10 : Call New SyncBelt.clsSyncBelt().StartSyncBelt(Standard)
+                    Case 11 : Call New VBelt.clsVBelt().StartVBelt(Standard)
                     Case 13 : Call New Column.clsColumns().StartColumns(Standard)
                     Case Else
                         Console.WriteLine("no calculator for command " & Command)
@@ -84,6 +87,9 @@ Option Explicit On
                         Case 4 : Call New BevelGear.clsBevelGear().UpdateBevelGear(Standard)
                         Case 5 : Call New WormGear.clsWormGear().UpdateWormGear(Standard)
                         Case 6 : Call New RackGear.clsRackGear().UpdateRackGear(Standard)
+                        Case 7 : Call New Chain.clsChains().UpdateChains(Standard)
+                        Case 10 : Call New SyncBelt.clsSyncBelt().UpdateSyncBelt(Standard)
+                        Case 11 : Call New VBelt.clsVBelt().UpdateVBelt(Standard)
                     End Select
                 End If
                 For Each Doc As Object In Host.Documents
