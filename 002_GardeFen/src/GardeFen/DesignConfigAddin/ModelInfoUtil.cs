@@ -1,5 +1,4 @@
 using SolidEdge.Assembly.Interop;
-using GardeFen.DesignConfigControls;
 using System;
 using System.Linq;
 using System.Collections.Generic;

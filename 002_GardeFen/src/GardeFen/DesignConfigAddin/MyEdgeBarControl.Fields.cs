@@ -25,6 +25,17 @@ namespace GardeFen.DesignConfigAddin
         private Occurrence _asmOcc;
         private DataModel _data;
         private ExpressRunner _currentRunner;
+        private ExpressCompiler _compiler;
+        /// <summary>Folder and file name of the assembly, read from the document on first use.</summary>
+        private string _AsmPath;
+        private string _AsmFile;
+        /// <summary>The folder relative references are resolved against (the master assembly's when a worker).</summary>
+        private string MasterBasePath;
+        /// <summary>Set while the pages are filled from the data model, so their change events are ignored.</summary>
+        private bool IsUserInterfaceRendering;
+        /// <summary>The last failed compile and the page it was started from.</summary>
+        private CompilerResult LastCompilerResult;
+        private string LastOffendingPage;
         private ModelRunContext _runnerContext;
         private SystemIconsImageList _sysIcons;
         /// <summary>The host's highlight set of the picked models, and its items saved while something else is shown.</summary>

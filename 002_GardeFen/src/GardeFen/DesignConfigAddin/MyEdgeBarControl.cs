@@ -17,7 +17,6 @@ using GardeFen.BaseAddin;
 using GardeFen.DesignConfigAddin.Engine;
 using GardeFen.DesignConfigAddin.Forms;
 using GardeFen.DesignConfigAddin.Models;
-using GardeFen.DesignConfigAddin.WizardPages;
 using GardeFen.Managers;
 using GardeFen.VisualBasic.Utility;
 using SolidEdge.Assembly.Interop;

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using SolidEdge.Framework.Interop;
+using SolidEdge.Constants;
 using SolidEdge.Assembly.Interop;
 using SolidEdge.Part.Interop;
 using SolidEdge.Draft.Interop;

@@ -1,6 +1,6 @@
 using GardeFen.DesignConfigAddin;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
-using GardeFen.DesignConfigAddin.ModelAction;
+using static GardeFen.DesignConfigAddin.ModelAction;
 using GardeFen.DesignConfigAddin.Forms;
 using SolidEdge.Assembly.Interop;
 using System;

@@ -13,7 +13,6 @@ using System.Windows.Forms;
 using SolidEdge.Framework.Interop;
 using SolidEdge.Assembly.Interop;
 using GardeFen.DesignConfigAddin;
-using ModelAction = GardeFen.DesignConfigAddin.Actions.ModelAction;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
 
 namespace GardeFen.DesignConfigAddin.Actions

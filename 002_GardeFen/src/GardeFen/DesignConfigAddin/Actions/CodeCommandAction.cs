@@ -4,7 +4,6 @@ using System.Linq;
 using System.Windows.Forms;
 using GardeFen.DesignConfigAddin.Engine;
 using static GardeFen.DesignConfigAddin.ModelAction;
-using GardeFen.DesignConfigAddin.Controls.OLVExtentions;
 using GardeFen.VisualBasic.Utility;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
 using GardeFen.DesignConfigAddin.Actions;

@@ -4,7 +4,6 @@ using System.Linq;
 using System.Windows.Forms;
 using GardeFen.DesignConfigAddin.Engine;
 using static GardeFen.DesignConfigAddin.ModelAction;
-using GardeFen.DesignConfigAddin.Controls.OLVExtentions;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
 using GardeFen.Managers;
 

@@ -3,7 +3,6 @@ using GardeFen.DesignConfigAddin.Actions.Interfaces;
 using GardeFen.DesignConfigAddin.Controls;
 using GardeFen.DesignConfigAddin.Engine;
 using GardeFen.DesignConfigAddin.Forms;
-using GardeFen.DesignConfigAddin.Forms.DDC;
 using GardeFen.Managers;
 using System;
 using System.Collections.Generic;

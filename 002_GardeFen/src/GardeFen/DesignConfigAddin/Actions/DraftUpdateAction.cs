@@ -1,8 +1,6 @@
-using GardeFen.Addin;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
 using GardeFen.DesignConfigAddin.Engine;
 using GardeFen.DesignConfigAddin.Forms;
-using GardeFen.DesignConfigAddin.Helfe;
 using GardeFen.Managers;
 using System;
 using System.Collections.Generic;

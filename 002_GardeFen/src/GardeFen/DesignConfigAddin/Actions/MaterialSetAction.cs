@@ -1,5 +1,4 @@
 using GardeFen.Configurator.RDFoundationModel;
-using GardeFen.Configurator.RDFoundationModel.FieldTypes;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
 using GardeFen.DesignConfigAddin.Engine;
 using GardeFen.Managers;

@@ -9,7 +9,6 @@ using GardeFen.DesignConfigAddin.Engine;
 using GardeFen.DesignConfigAddin.Controls;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
 using GardeFen.DesignConfigAddin.Forms;
-using GardeFen.DesignConfigAddin.Dialogs;
 using GardeFen.Managers;
 
 namespace GardeFen.DesignConfigAddin.Actions

@@ -13,8 +13,6 @@ using SolidEdge.Assembly.Interop;
 
 using static GardeFen.Managers.LanguageManager;
 
-using DesignConfigApi;
-using DesignConfigApi.Ext;
 
 namespace GardeFen.DesignConfigAddin.Actions
 {

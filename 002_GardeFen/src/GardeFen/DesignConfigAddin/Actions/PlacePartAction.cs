@@ -8,8 +8,7 @@ using GardeFen.DesignConfigAddin.Controls;
 using GardeFen.DesignConfigAddin.Engine;
 using GardeFen.DesignConfigAddin.Forms;
 using GardeFen.Managers;
-using GardeFen.VB.Utility;
-using static GardeFen.DesignConfigAddin.Actions.ActionInfoUtil;
+using static GardeFen.DesignConfigAddin.ActionInfoUtil;
 
 namespace GardeFen.DesignConfigAddin.Actions
 {

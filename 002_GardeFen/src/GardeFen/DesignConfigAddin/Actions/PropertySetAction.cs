@@ -4,14 +4,12 @@ using System.Windows.Forms;
 using System.Linq;
 using System.IO;
 using SolidEdge.Geometry;
-using SolidEdge.DraftDocumentPrototype.Interop;
 using SolidEdge.Assembly.Interop;
 using SolidEdge.Framework.Interop;
 using GardeFen.DesignConfigAddin.Engine;
 using GardeFen.DesignConfigAddin.Controls;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
 using GardeFen.DesignConfigAddin.Forms;
-using GardeFen.DesignConfigAddin.Dialogs;
 using GardeFen.Managers;
 
 namespace GardeFen.DesignConfigAddin.Actions

@@ -155,6 +155,11 @@ namespace GardeFen.DesignConfigAddin.Engine
         /// <summary>
         /// Returns new CompilerResult, failed=true, with given error registered.
         /// </summary>
+        public static CompilerResult Fail(string source, string message)
+        {
+            return Fail(source, message, "");
+        }
+
         public static CompilerResult Fail(string source, string message, string linkid)
         {
             var res = new CompilerResult() { Failed = true };

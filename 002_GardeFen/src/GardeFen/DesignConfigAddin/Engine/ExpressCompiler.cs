@@ -5,13 +5,10 @@ using System.IO;
 using System.Linq;
 using System.Text;
 using System.Windows.Forms;
-using GardeFen.Addin.SolidEdge;
-using GardeFen.Configurator.RDActions;
 using GardeFen.Configurator.RDAppContext;
 using GardeFen.Configurator.RDFoundationModel;
 using GardeFen.DesignConfigAddin.Actions;
 using GardeFen.DesignConfigAddin.Forms;
-using GardeFen.DesignConfigAddin.Tags;
 using GardeFen.ExpressEngine;
 using GardeFen.Managers;
 using GardeFen.VisualBasic.Utility;
@@ -20,6 +17,7 @@ namespace GardeFen.DesignConfigAddin.Engine
 {
     public partial class ExpressCompiler : IDisposable
     {
+        private MyEdgeBarControl Main;
         private XRuntime _XR;
         public Dictionary<string, string> LastCommittedValues;
 

@@ -1,18 +1,11 @@
 using Newtonsoft.Json;
 using GardeFen.BaseAddin;
 using GardeFen.Configurator.RDFoundationModel;
-using GardeFen.DataModel;
 using GardeFen.DesignConfigAddin.Actions;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
-using GardeFen.DesignConfigAddin.Errors;
 using GardeFen.DesignConfigAddin.Utils;
 using GardeFen.DesignConfigAddin.Web;
-using GardeFen.DesignConfigAddin.Web.Data;
-using GardeFen.DesignConfigResources;
 using GardeFen.Managers;
-using GardeFen.Util;
-using GardeFen.Utils;
-using GardeFen.ViewsCommon;
 using SolidEdge.Assembly.Interop;
 using SolidEdge.Framework.Interop;
 using System;
@@ -30,6 +23,7 @@ namespace GardeFen.DesignConfigAddin.Engine
 {
     public partial class ExpressRunner : IDisposable
     {
+        private MyEdgeBarControl _main;
         #region Public
 
         [DllImport("USER32.DLL", EntryPoint = "SetForegroundWindow")]

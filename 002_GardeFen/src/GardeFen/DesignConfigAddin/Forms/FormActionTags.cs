@@ -6,7 +6,6 @@ using System.ComponentModel;
 
 using GardeFen.DesignConfigAddin.Controls;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
-using GardeFen.DesignConfigAddin.ModelActions;
 using GardeFen.DesignConfigAddin.Models;
 using GardeFen.Managers;
 
@@ -14,6 +13,7 @@ namespace GardeFen.DesignConfigAddin.Forms
 {
 	public partial class FormActionTags : Form
 	{
+        private MyEdgeBarControl _main;
 		#region Fields
 		/// <summary>
 		/// This is the default caption for the expression editor. Translate replaces it with the

@@ -2,7 +2,6 @@ using System;
 using System.Windows.Forms;
 
 using GardeFen.Managers;
-using GardeFen.Common;
 using GardeFen.DesignConfigAddin.Controls;
 using GardeFen.DesignConfigAddin.Actions;
 using GardeFen.DesignConfigAddin.Attributes;
@@ -20,6 +19,7 @@ namespace GardeFen.DesignConfigAddin.Forms
 {
     public partial class FormCodeLoop : Form
     {
+        private MyEdgeBarControl _main;
         #region //Members
 
         ModelInfo _model;

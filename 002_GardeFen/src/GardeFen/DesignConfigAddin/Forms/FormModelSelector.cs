@@ -13,6 +13,7 @@ namespace GardeFen.DesignConfigAddin.Forms
 {
     public partial class FormModelSelector : Form
     {
+        private MyEdgeBarControl _main;
         private string _fileName;
         private bool _altAllowed;
         private bool _embAllowed;

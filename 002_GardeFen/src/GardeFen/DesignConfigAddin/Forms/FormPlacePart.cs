@@ -11,6 +11,7 @@ using static GardeFen.DesignConfigAddin.Actions.PlacePartAction;
 
 namespace GardeFen.DesignConfigAddin.Forms {
     public partial class FormPlacePart : Form {
+        private MyEdgeBarControl _main;
         private ModelInfo _model;
         private ModelAction _action;
         private PlacePartAction _placepart;

@@ -2,17 +2,15 @@ using System;
 using System.ComponentModel;
 using System.Drawing.Drawing2D;
 using System.Windows.Forms;
-using DesignConfigAddIn_Kit.Comm;
 using GardeFen.DesignConfigAddin.Actions;
 using GardeFen.DesignConfigAddin.Controls;
-using GardeFen.DesignConfigAddin.FeatureModels;
 using GardeFen.DesignConfigAddin.Models;
 using GardeFen.DesignConfigAddin.Properties;
 using GardeFen.Managers;
-using GardeFen.ConfiguratorUtil;
 
 namespace GardeFen.DesignConfigAddin.Forms {
     public partial class FormViewConfig : Form {
+        private MyEdgeBarControl _main;
         public FormViewConfig() {
             InitializeComponent();
 

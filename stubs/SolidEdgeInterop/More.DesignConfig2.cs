@@ -1,0 +1,34 @@
+// Stand-in declarations (CAD host) for 002_GardeFen's rules engine and add-in class: the host
+// members its actions and host helpers call beside those of More.DesignConfig.cs.
+namespace SolidEdge.Framework.Interop
+{
+    /// <summary>The mode the host's component-placement dialog opens in (the add-in's handler takes it and ignores it).</summary>
+    public enum eCPDMode
+    {
+    }
+}
+
+namespace SolidEdge.Framework.Interop
+{
+    /// <summary>The host states the application indexer (Application[n]) answers; the add-in waits for "idle".</summary>
+    public enum SeAppIdleConstants
+    {
+        seAppIdleConstantsWaitingIdle = 1,
+    }
+}
+
+namespace SolidEdge.Constants
+{
+    /// <summary>Host commands the add-in starts with Application.StartCommand (views, fit, redraw, pack and go, show all).
+    /// The numbers are the stand-in's own, above the range of add-in command ids.</summary>
+    public enum SolidEdgeCommandConstants
+    {
+        SeViewIso = 0x10001,
+        SeViewZoomToFit,
+        SeToolsVisibilityDeleteAll,
+        seCmdViewIsoRight,
+        seCmdFitView,
+        seCmdViewRedraw,
+        seCmdPackAndGo,
+    }
+}
