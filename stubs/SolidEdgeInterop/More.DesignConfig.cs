@@ -102,7 +102,7 @@ namespace SolidEdge.Framework.Interop
     public partial interface InterDocumentUpdate
     {
         void Update(InterDocumentUpdateMode Mode);
-        void GetFilesToUpdate(out System.Array FileList, object Reserved);
+        void GetFilesToUpdate(out System.Array FileList, object Reserved = null);
     }
 
     public partial interface variable

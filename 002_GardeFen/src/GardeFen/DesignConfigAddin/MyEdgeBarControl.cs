@@ -1508,7 +1508,7 @@ namespace GardeFen.DesignConfigAddin
                 }
 
                 /* CHECK TIME TAMPERING */
-                key = Registry.CurrentUser.OpenSubKey("SOFTWARE\\GardeFen\\Products\\DesignConfig", false);
+                key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\\GardeFen\\Products\\DesignConfig", false);
                 if (key != null)
                 {
                     object o = key.GetValue("InstallDate", null);
@@ -1576,7 +1576,7 @@ namespace GardeFen.DesignConfigAddin
                             break;
                         }
                     }
-                    string vOpt = Environment.GetEnvironmentVariable("RD_DESIGNCONFIG_OPT");
+                    string vOpt = System.Environment.GetEnvironmentVariable("RD_DESIGNCONFIG_OPT");
                     // When RD_DESIGNCONFIG_OPT contains SEUNLOCK, the year check is cleared no
                     // matter what the loop found.
                     if (!string.IsNullOrEmpty(vOpt) && vOpt.Contains("SEUNLOCK")) yearMismatch = false;

@@ -200,7 +200,7 @@ namespace GardeFen.DesignConfigAddin
 			return datauri;
 		}
 		
-		public static void FitToView(Application seApp, bool isoView)
+		public static void FitToView(Application seApp, bool isoView = false)
 		{
 			try
 			{

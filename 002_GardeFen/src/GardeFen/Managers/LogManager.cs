@@ -102,7 +102,7 @@ namespace GardeFen.Managers
             LogEntries.Add(new LogItem() { model = _CurrModel, ruleref = _CurrRuleref, entry = entry, indent = _CurrIndent, ts = CurrentTS() });
         }
 
-        public void Add(string model, string actionverb, string reference, string value, bool rightArrow)
+        public void Add(string model, string actionverb, string reference, string value, bool rightArrow = true)
         {
             string arrow = rightArrow ? "-->" : "<--";
 

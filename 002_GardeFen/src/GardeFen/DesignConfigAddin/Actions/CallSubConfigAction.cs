@@ -494,7 +494,7 @@ namespace GardeFen.DesignConfigAddin.Actions
 					// Pumps the Windows message queue so the UI stays responsive and a stop
 					// request can be registered while this loop blocks the calling thread; without
 					// it StopRequestPending could never change during the wait.
-					Application.DoEvents();
+					System.Windows.Forms.Application.DoEvents();
 					if (runContext.StopRequestPending)
 					{   //Order a stop on subconfig engine
 						// A stop request is forwarded as a command to the sub-runner; the loop

@@ -509,9 +509,9 @@ namespace GardeFen.DesignConfigAddin.Actions
 						// The matrix is written in user units; only the translation row (row 3,
 						// columns 0 to 2) is converted to database length units, and the rotation
 						// part is left as given.
-						double mx = VB.Utility.UOMUtil.Value_Unit_To_Database(m[3][0], SolidEdgeUtil.E_UType.Length, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
-						double my = VB.Utility.UOMUtil.Value_Unit_To_Database(m[3][1], SolidEdgeUtil.E_UType.Length, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
-						double mz = VB.Utility.UOMUtil.Value_Unit_To_Database(m[3][2], SolidEdgeUtil.E_UType.Length, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
+						double mx = UOMUtil.Value_Unit_To_Database(m[3][0], SolidEdgeUtil.E_UType.Length, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
+						double my = UOMUtil.Value_Unit_To_Database(m[3][1], SolidEdgeUtil.E_UType.Length, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
+						double mz = UOMUtil.Value_Unit_To_Database(m[3][2], SolidEdgeUtil.E_UType.Length, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
 
 						m[3][0] = mx;
 						m[3][1] = my;
@@ -573,15 +573,15 @@ namespace GardeFen.DesignConfigAddin.Actions
 
 						// Angles and offsets are converted to database units before use, so
 						// RotoMatrix gets angles in database angle units rather than user units.
-						ax = VB.Utility.UOMUtil.Value_Unit_To_Database(ax, SolidEdgeUtil.E_UType.Angle, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
-						ay = VB.Utility.UOMUtil.Value_Unit_To_Database(ay, SolidEdgeUtil.E_UType.Angle, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
-						az = VB.Utility.UOMUtil.Value_Unit_To_Database(az, SolidEdgeUtil.E_UType.Angle, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
+						ax = UOMUtil.Value_Unit_To_Database(ax, SolidEdgeUtil.E_UType.Angle, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
+						ay = UOMUtil.Value_Unit_To_Database(ay, SolidEdgeUtil.E_UType.Angle, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
+						az = UOMUtil.Value_Unit_To_Database(az, SolidEdgeUtil.E_UType.Angle, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
 
 						m = MathUtil.RotoMatrix(ax, ay, az);
 
-						ox = VB.Utility.UOMUtil.Value_Unit_To_Database(ox, SolidEdgeUtil.E_UType.Length, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
-						oy = VB.Utility.UOMUtil.Value_Unit_To_Database(oy, SolidEdgeUtil.E_UType.Length, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
-						oz = VB.Utility.UOMUtil.Value_Unit_To_Database(oz, SolidEdgeUtil.E_UType.Length, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
+						ox = UOMUtil.Value_Unit_To_Database(ox, SolidEdgeUtil.E_UType.Length, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
+						oy = UOMUtil.Value_Unit_To_Database(oy, SolidEdgeUtil.E_UType.Length, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
+						oz = UOMUtil.Value_Unit_To_Database(oz, SolidEdgeUtil.E_UType.Length, SolidEdgeActions.lUnitDef, SolidEdgeActions.aUnitDef);
 
 						// The translation goes into row 3, the same layout the matrix mode uses.
 						m[3][0] = ox;

@@ -86,7 +86,7 @@ namespace GardeFen.DesignConfigAddin.Engine
         /// <summary>
         /// Imports/joins another result's errors into this one.
         /// </summary>
-        public void ImportErrors(CompilerResult subresult, string source_ovr, string linkid_ovr)
+        public void ImportErrors(CompilerResult subresult, string source_ovr, string linkid_ovr = null)
         {
             if (subresult.Failed)
             {
@@ -155,12 +155,7 @@ namespace GardeFen.DesignConfigAddin.Engine
         /// <summary>
         /// Returns new CompilerResult, failed=true, with given error registered.
         /// </summary>
-        public static CompilerResult Fail(string source, string message)
-        {
-            return Fail(source, message, "");
-        }
-
-        public static CompilerResult Fail(string source, string message, string linkid)
+        public static CompilerResult Fail(string source, string message, string linkid = "")
         {
             var res = new CompilerResult() { Failed = true };
             res.AddError(source, message, linkid);
@@ -180,7 +175,7 @@ namespace GardeFen.DesignConfigAddin.Engine
         /// <summary>
         /// Returns new CompilerResult, failed=true, with exception messages registered.
         /// </summary>
-        public static CompilerResult Fail(string source, Exception ex, string linkid)
+        public static CompilerResult Fail(string source, Exception ex, string linkid = "")
         {
             var res = new CompilerResult() { Failed = true };
             // Walks the InnerException chain, adding one error per level with the same source and

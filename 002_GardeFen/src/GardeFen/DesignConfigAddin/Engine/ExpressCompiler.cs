@@ -6,6 +6,7 @@ using System.Linq;
 using System.Text;
 using System.Windows.Forms;
 using GardeFen.Configurator.RDAppContext;
+using GlobalsRD = GardeFen.Configurator.RDAppContext.GlobalsRD;
 using GardeFen.Configurator.RDFoundationModel;
 using GardeFen.DesignConfigAddin.Actions;
 using GardeFen.DesignConfigAddin.Forms;
@@ -1371,7 +1372,7 @@ namespace GardeFen.DesignConfigAddin.Engine
         {
             switch (input.ExternalSource)
             {
-                case GardeFen.DesignConfigAddin.Engine.InputField.EExternalSourceType.database:
+                case InputField.EExternalSourceType.database:
                     {
                         // The connection string may be stored encrypted. It is decrypted only for
                         // this call.
@@ -1384,7 +1385,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                         input.ValuesImportFromTable(content, false);
                         return CompilerResult.Ok();
                     }
-                case GardeFen.DesignConfigAddin.Engine.InputField.EExternalSourceType.excel:
+                case InputField.EExternalSourceType.excel:
                     {
                         // Excel and data files are resolved through Main.ResolveFile. An
                         // unresolved name fails the refresh for this field only.
@@ -1400,7 +1401,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                         input.ValuesImportFromTable(content, img);
                         return CompilerResult.Ok();
                     }
-                case GardeFen.DesignConfigAddin.Engine.InputField.EExternalSourceType.datafile:
+                case InputField.EExternalSourceType.datafile:
                     {
                         string Dat = Main.ResolveFile(input.ExternalDataFile);
                         if (Dat == null)
@@ -1447,7 +1448,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                     if (structValue.Structure.get_Contains(fieldName))
                     {
                         ResultItem RI = ResultItem.Ok();
-                        structValue.Structure.get_FieldValue(fieldName).CopyFrom(FMValue.FromDotNetObject(fieldValue), _XR.SemEnv, ref RI);
+                        structValue.Structure[fieldName].CopyFrom(FMValue.FromDotNetObject(fieldValue), _XR.SemEnv, ref RI);
                     }
                     else
                     {
@@ -1480,7 +1481,7 @@ namespace GardeFen.DesignConfigAddin.Engine
             if (structValue.Structure.get_Contains(field))
             {
                 ResultItem RI = ResultItem.Ok();
-                structValue.Structure.get_FieldValue(field).CopyFrom(FMValue.FromDotNetObject(valObj), _XR.SemEnv, ref RI);
+                structValue.Structure[field].CopyFrom(FMValue.FromDotNetObject(valObj), _XR.SemEnv, ref RI);
             }
             else
             {
@@ -1634,7 +1635,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                         // structure with a Key field. The other functions go through
                         // GetModelRefKey, which yields an empty key for anything not recognised as
                         // a model.
-                        string refkey = mdl.Structure.get_FieldValue(Model_Field_Key).ToString();
+                        string refkey = mdl.Structure[Model_Field_Key].ToString();
                         string outErrors;
                         double val = SolidEdgeActions.GetVariableValue(Main.KeyContext, refkey, varName, out outErrors);
                         // GETVAR and GETPROP turn a reported error into an exception for the
@@ -2443,7 +2444,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                 {
                     string newval = currentValues[field.VariabilizedName()];
                     ResultItem RI = ResultItem.Ok();
-                    me.Structure.get_FieldValue(field.VariabilizedName()).CopyFrom(FMValue.NewString(newval), _XR.SemEnv, ref RI);
+                    me.Structure[field.VariabilizedName()].CopyFrom(FMValue.NewString(newval), _XR.SemEnv, ref RI);
                 }
             }
             return ret;

@@ -524,7 +524,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                                     default:
                                     {
                                         outMdlErrors.AddError(exrMsg, ex.Message + "<br>" + lng_log_see_details, exrLink);
-                                        _log.AddError(exrMsg + ": " + ex.Message + Environment.NewLine + ex.StackTrace);
+                                        _log.AddError(exrMsg + ": " + ex.Message + System.Environment.NewLine + ex.StackTrace);
                                         break;
                                     }
                                 }
@@ -616,7 +616,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                                 catch (Exception ex)
                                 {
                                     outMdlErrors.AddError(exrMsg, ex.Message + "<br>" + lng_log_see_details, exrLink);
-                                    _log.AddError(exrMsg + ": " + ex.Message + Environment.NewLine + ex.StackTrace);
+                                    _log.AddError(exrMsg + ": " + ex.Message + System.Environment.NewLine + ex.StackTrace);
                                 }
 
                                 if (outMdlErrors.Failed)
@@ -1057,7 +1057,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                         continue;
                     }
 
-                    mdlActionDesc = GardeFen.ViewsCommon.ActionInfoUtil.
+                    mdlActionDesc = ActionInfoUtil.
                         GetShortDescription(_main.Actions, mdlAction, "", "<" + SafeUtil.TrimWithEllipsis(mdlAction.Expression, 12) + ">");
 
                     var mdlActionLinkID = mdlAction.LinkID(model);

@@ -326,7 +326,7 @@ namespace GardeFen.DesignConfigAddin.Forms {
                 var ok = _main.EditExpression((Control)sender, _model, "ModelType", lng_compiler_selected_model, false);
                 if (!ok) return;
             } catch (Exception ex) {
-                GardeFen.VisualBasic.Utility.UIUtil.ShowExceptionDialog(this, ex);
+                UIUtil.ShowExceptionDialog(this, ex);
             }
         }
 

@@ -14,6 +14,7 @@ namespace GardeFen.DesignConfigAddin.Panels.Values
 {
     public partial class pnlExternalValues : UserControl
     {
+        private MyEdgeBarControl Main;
         private InputField Field;
         private bool CheckboxValueMode;
 
