@@ -6,7 +6,6 @@ using System.ComponentModel;
 
 using GardeFen.DesignConfigAddin.Controls;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
-using GardeFen.DesignConfigAddin.ModelActions;
 using GardeFen.DesignConfigAddin.Models;
 using GardeFen.Managers;
 
@@ -21,6 +20,7 @@ namespace GardeFen.DesignConfigAddin.Forms
 		/// </summary>
 		private string lng_compiler_selected_model = "Selected model for rule action";
 
+		private MyEdgeBarControl _main;
 		private ModelInfo _model;
 		private ModelAction _action;
 		private IRuleAction _ruleaction;

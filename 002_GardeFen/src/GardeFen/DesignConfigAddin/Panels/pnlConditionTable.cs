@@ -70,7 +70,7 @@ namespace GardeFen.DesignConfigAddin.Panels {
         }
 
 
-        public void OnInit(Controls.MyEdgeBarControl state) {
+        public void OnInit(MyEdgeBarControl state) {
             Main = state;
             Translate();
             this.listViewConditions.DragSource = new SimpleDragSource();
@@ -111,7 +111,7 @@ namespace GardeFen.DesignConfigAddin.Panels {
         }
         public void OnNotifyPage(string eventName, object eventArg) {
         }
-        public void OnPageInfo(ref Managers.PageInfo info) {
+        public void OnPageInfo(ref GardeFen.Managers.PageInfo info) {
             info.CanActivate = true;
             info.CanSave = true;
             info.CanSearch = false;

@@ -1,17 +1,9 @@
 using GardeFen.DesignConfigAddin.Properties;
-using DesignConfig.ModuleContext;
 using GardeFen.DesignConfigAddin.Controls;
 using GardeFen.DesignConfigAddin.Forms;
-using GardeFen.DesignConfigAddin.WizardPages.ucPageRules;
+using static GardeFen.DesignConfigAddin.WizardPages.ucPageRules;
 using GardeFen.DesignConfigAddin.Panels.Interfaces;
-using DesignConfigUIControls;
 using GardeFen.Managers;
-using GarteRen.FloatLicenseManager;
-using GarteRen.Functions;
-using GarteRen.Functions.DataTypes;
-using GarteRen.Resources;
-using SolidEdgeCommunity.Extensions;
-using DotNetUtils;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;

@@ -4,7 +4,7 @@ using GardeFen.DesignConfigAddin.Forms;
 using GardeFen.DesignConfigAddin.Panels.Interfaces;
 using GardeFen.DesignConfigAddin.Properties;
 using GardeFen.DesignConfigAddin.WizardPages;
-using GardeFen.DesignConfigAddin.WizardPages.ucPageRules;
+using static GardeFen.DesignConfigAddin.WizardPages.ucPageRules;
 using GardeFen.Managers;
 using GardeFen.VisualBasic.Utility;
 using System;
@@ -312,7 +312,7 @@ namespace GardeFen.DesignConfigAddin.Panels
             // compare against this name.
             _ruleBackup = (RuleItem)thisRule.Clone();
 
-            Main.SignalToRulesPage("REFRESH");
+            Main.SignalToRulesPage("REFRESH", "");
         }
 
         private void SetRuleName(string ruleName)
@@ -647,7 +647,7 @@ namespace GardeFen.DesignConfigAddin.Panels
                     allowGetValue: false,
                     lstItems,
                     lstFilterSelectedItemsNames: selProp,
-                    out outLstItems);
+                    ref outLstItems);
                 if (result == DialogResult.OK && outLstItems.Any())
                 {
                     // Only the first selected property is used.
@@ -692,7 +692,7 @@ namespace GardeFen.DesignConfigAddin.Panels
                     lstItems,
                     selVar,
                     null,
-                    out outLstItems);
+                    ref outLstItems);
                 if (result == DialogResult.OK && outLstItems.Any())
                 {
                     var varItem = outLstItems.FirstOrDefault();

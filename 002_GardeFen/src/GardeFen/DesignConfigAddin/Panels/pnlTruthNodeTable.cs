@@ -1,9 +1,9 @@
 namespace GardeFen.DesignConfigAddin.Panels
 {
-  using InputField;
+  using static GardeFen.DesignConfigAddin.InputField;
 
   using GardeFen.DesignConfigAddin.Panels.Interfaces;
-  using GardeFen.DesignConfigAddin.WizardPages.ucPageRules;
+  using static GardeFen.DesignConfigAddin.WizardPages.ucPageRules;
   using GardeFen.Managers;
 
   using System;

@@ -5,7 +5,7 @@ using System.Linq;
 using System.Windows.Forms;
 using GardeFen.DesignConfigAddin.Panels.Interfaces;
 using GardeFen.Managers;
-using GardeFen.DesignConfigAddin.WizardPages.ucPageRules;
+using static GardeFen.DesignConfigAddin.WizardPages.ucPageRules;
 using GardeFen.DesignConfigAddin.Forms;
 
 namespace GardeFen.DesignConfigAddin.Panels

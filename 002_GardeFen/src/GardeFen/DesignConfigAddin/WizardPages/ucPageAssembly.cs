@@ -11,7 +11,6 @@ using System.Windows.Forms;
 
 using SolidEdge.Assembly.Interop;
 
-using GardeFen.Configurator.Common;
 using GardeFen.Configurator.RDAppContext;
 using GardeFen.Configurator.RDFoundationModel;
 using GardeFen.Managers;
@@ -22,7 +21,7 @@ namespace GardeFen.DesignConfigAddin.WizardPages
     using GardeFen.DesignConfigAddin.Controls;
     using GardeFen.DesignConfigAddin.Models;
 
-    public partial class ucPageAssembly : UserControl
+    public partial class ucPageAssembly : UserControl, IWizardPage<MyEdgeBarControl>
     {
         private MyEdgeBarControl Main;
         private bool resPanelOpen;

@@ -11,24 +11,19 @@ using System.Windows.Forms;
 using System.Threading.Tasks;
 using System.Threading;
 
-using SolidEdgeFramework;
-using SolidEdgeFrameworkSupport;
 using SolidEdgeConstants;
 
-using GardeFen.FloatLicenseManager;
 using GardeFen.Managers;
-using GardeFen.UIControls;
 
 using GardeFen.VisualBasic.Utility;
 
-using GardeFen.DesignConfigAddin.Share;
 using GardeFen.DesignConfigAddin.Managers;
 using GardeFen.DesignConfigAddin.Web;
 using GardeFen.DesignConfigAddin.Engine;
 
 namespace GardeFen.DesignConfigAddin.WizardPages
 {
-    public partial class ucPagePlayer : UserControl
+    public partial class ucPagePlayer : UserControl, IWizardPage<MyEdgeBarControl>
     {
         public ucPagePlayer()
         {

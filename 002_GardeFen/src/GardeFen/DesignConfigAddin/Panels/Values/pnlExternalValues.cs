@@ -1,10 +1,6 @@
 using Newtonsoft.Json;
-using GardeFen.DesignConfigAddin.Common.EF;
-using GardeFen.DesignConfigAddin.Common.EF.Compiler;
-using GardeFen.DesignConfigAddin.Common.EF.Database;
 using GardeFen.DesignConfigAddin.Forms;
 using GardeFen.DesignConfigAddin.Properties;
-using GardeFen.DesignConfigControls;
 using GardeFen.Managers;
 using GardeFen.VisualBasic.Utility;
 using System;
