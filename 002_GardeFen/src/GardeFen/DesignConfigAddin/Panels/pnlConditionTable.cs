@@ -12,12 +12,12 @@ namespace GardeFen.DesignConfigAddin.Panels {
 
         void Translate() {
             toolTip1.SetToolTip(btnHelp, CommonStrings.Help);
-            lblCondRule.Text       = Managers.LanguageManager.LNG("pnlConditionTable_lblCondRule", "Conditional Table Rule");
+            lblCondRule.Text       = GardeFen.Managers.LanguageManager.LNG("pnlConditionTable_lblCondRule", "Conditional Table Rule");
 
-            tsbAddRow.Text         = Managers.LanguageManager.LNG("pnlConditionTable_tsbAddRow", "Add Condition");
+            tsbAddRow.Text         = GardeFen.Managers.LanguageManager.LNG("pnlConditionTable_tsbAddRow", "Add Condition");
             tsbAddRow.ToolTipText  = tsbAddRow.Text;
-            olvCondExp.Text        = Managers.LanguageManager.LNG("pnlConditionTable_olvCondExp", "Condition");
-            olvCondOper.Text       = Managers.LanguageManager.LNG("pnlConditionTable_olvCondOper", "Operator");
+            olvCondExp.Text        = GardeFen.Managers.LanguageManager.LNG("pnlConditionTable_olvCondExp", "Condition");
+            olvCondOper.Text       = GardeFen.Managers.LanguageManager.LNG("pnlConditionTable_olvCondOper", "Operator");
         }
 
 
@@ -58,7 +58,7 @@ namespace GardeFen.DesignConfigAddin.Panels {
             // Cells whose text is blank or starts with "<" are drawn by the red renderer.
             olvCondExp.Renderer = new UIUtil.MyRedBaseRender((string txt) => string.IsNullOrWhiteSpace(txt) || txt.StartsWith("<"));
 
-            UIUtil.AddCustomControlEditHandler(listViewConditions, olvCondExp.Index, this._ConditionEditor);
+            UIUtil.AddCustomControlEditHandler(listViewConditions, olvCondExp.Index, this._ConditionEditor, null);
 
 
             olvCondOper.AspectName = "Operator";

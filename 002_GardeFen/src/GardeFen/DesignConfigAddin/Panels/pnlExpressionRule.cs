@@ -165,7 +165,7 @@ namespace GardeFen.DesignConfigAddin.Panels
                     UIUtil.SelectInTextBox(tbRuleName, ref _lastTextBoxFound, textSearch);
                     break;
                 case ucPageRules.RuleSearchItemFound.E_RuleSearchTarget.SimpleExp:
-                    UIUtil.SelectInTextBox(tbSimpleRuleExp, ref _lastTextBoxFound, textSearch);
+                    UIUtil.SelectInTextBox(tbSimpleRuleExp.TextBox, ref _lastTextBoxFound, textSearch);
                     break;
             }
         }
@@ -197,7 +197,7 @@ namespace GardeFen.DesignConfigAddin.Panels
             string newName = tbRuleName.Text;
             // The old name comes from the backup, the state at the last save, so a rename is
             // detected once per save and not on every keystroke.
-            if (oldName.IsStringRenamed(newName))
+            if (SafeUtil.IsStringRenamed(oldName, newName))
             {
                 // References are only rewritten when the old name is actually used somewhere. They
                 // must be replaced before the rule takes the new name.

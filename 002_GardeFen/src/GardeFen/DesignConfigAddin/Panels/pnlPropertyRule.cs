@@ -175,10 +175,10 @@ namespace GardeFen.DesignConfigAddin.Panels
                     UIUtil.SelectInTextBox(tbRuleName, ref _lastTextBoxFound, textSearch);
                     break;
                 case RuleSearchItemFound.E_RuleSearchTarget.PropName:
-                    UIUtil.SelectInTextBox(tbPropName, ref _lastTextBoxFound, textSearch);
+                    UIUtil.SelectInTextBox(tbPropName.TextBox, ref _lastTextBoxFound, textSearch);
                     break;
                 case RuleSearchItemFound.E_RuleSearchTarget.SimpleExp:
-                    UIUtil.SelectInTextBox(tbPropRuleExp, ref _lastTextBoxFound, textSearch);
+                    UIUtil.SelectInTextBox(tbPropRuleExp.TextBox, ref _lastTextBoxFound, textSearch);
                     break;
             }
         }

@@ -89,7 +89,7 @@ namespace GardeFen.DesignConfigAddin.Panels
                 // Changing the segment type also changes which editor _SegmentEditor builds for
                 // the expression cell.
                 UpdatePageUI();
-            }, typeof(ConditionRow.ESegmentType), forceWritable: false, waitEditorToBuildList: false, alignCellBounds: true);
+            }, typeof(ConditionRow.ESegmentType), false, false, false);
             olvColSegment.AspectGetter = row =>
             {
                 string name = null;
@@ -138,7 +138,7 @@ namespace GardeFen.DesignConfigAddin.Panels
             // Blank text, or text starting with "<", is drawn by the red renderer.
             olvColExpression.Renderer = new UIUtil.MyRedBaseRender(
                 (txt) => string.IsNullOrWhiteSpace(txt) || txt.StartsWith("<"));
-            UIUtil.AddCustomControlEditHandler(listViewSegments, olvColExpression.Index, (arg) => _SegmentEditor(arg));
+            UIUtil.AddCustomControlEditHandler(listViewSegments, olvColExpression.Index, (arg) => _SegmentEditor(arg), null);
         }
 
         public void OnInit(MyEdgeBarControl state)
@@ -288,7 +288,7 @@ namespace GardeFen.DesignConfigAddin.Panels
             // is refreshed below, or the old name is lost.
             var previousName = _ruleBackup?.Name;
             var newName = tbRuleName.Text;
-            if (previousName.IsStringRenamed(newName))
+            if (SafeUtil.IsStringRenamed(previousName, newName))
             {
                 List<string> lstRulesUsingVar;
                 if (Main.Data.IsVariableInUse(previousName, out lstRulesUsingVar))
@@ -375,7 +375,7 @@ namespace GardeFen.DesignConfigAddin.Panels
                     _CurrModelItem = selected.DocNum;
                 }
                 // Highlight is also called when selected is null.
-                Main.Highlight(selected, keepOtherModels: true);
+                Main.Highlight(selected, false);
             }
             catch (Exception)
             {
@@ -475,7 +475,7 @@ namespace GardeFen.DesignConfigAddin.Panels
                     var ed = new TextBoxWithButton
                     {
                         ButtonEnabled = true,
-                        ButtonImage = DesignConfigAddin.Properties.Resources.formula_16,
+                        ButtonImage = GardeFen.DesignConfigAddin.Properties.Resources.formula_16,
                         ButtonTooltip = "Expression",
                         ButtonVisible = true,
                         UseImageTooltip = false
@@ -488,7 +488,7 @@ namespace GardeFen.DesignConfigAddin.Panels
                     var ed = new TextBoxWithButton
                     {
                         ButtonEnabled = true,
-                        ButtonImage = DesignConfigAddin.Properties.Resources.Properties_16,
+                        ButtonImage = GardeFen.DesignConfigAddin.Properties.Resources.Properties_16,
                         ButtonTooltip = "Use placeholders {propname} for join multiple properties",
                         ButtonVisible = true,
                         UseImageTooltip = false
@@ -501,7 +501,7 @@ namespace GardeFen.DesignConfigAddin.Panels
                     var ed = new TextBoxWithButton
                     {
                         ButtonEnabled = true,
-                        ButtonImage = DesignConfigAddin.Properties.Resources.Var_Table_16,
+                        ButtonImage = GardeFen.DesignConfigAddin.Properties.Resources.Var_Table_16,
                         ButtonTooltip = "Use placeholders {varname} for join multiple variables",
                         ButtonVisible = true,
                         UseImageTooltip = false
@@ -527,7 +527,7 @@ namespace GardeFen.DesignConfigAddin.Panels
             var model = GetSelectedModel();
             if (!Main.EditExpression((Control)sender, model,
                 "ModelType",
-                lng_compiler_selected_model, forceVariableValidation: false))
+                lng_compiler_selected_model))
             {
             }
         }
@@ -545,7 +545,7 @@ namespace GardeFen.DesignConfigAddin.Panels
 
             var text = ((Control)sender).Text;
             // Only the text between GetVar(Me," and ") is taken as the current variable name.
-            var currentVarName = text.ExtractStrBetweenChars("GetVar(Me,\"", "\")");
+            var currentVarName = VBNetUtility.ExtractStrBetweenChars(text, "GetVar(Me,\"", "\")");
             //extract with quotes var name, wherever it is in the text, and replace it with new selected one
             var newExpression = text;
             var newVarName = SelectVar(model, currentVarName);
@@ -580,7 +580,7 @@ namespace GardeFen.DesignConfigAddin.Panels
             }
 
             var text = ((Control)sender).Text;
-            var currentPropName = text.ExtractStrBetweenChars("GetProp(Me,\"", "\")");
+            var currentPropName = VBNetUtility.ExtractStrBetweenChars(text, "GetProp(Me,\"", "\")");
             //extract with quotes prop name, wherever it is in the text, and replace it with new selected one
             var newExpression = text;
             // ReadIntent true applies the read exclusion list, not the write one.

@@ -5,6 +5,7 @@ namespace GardeFen.DesignConfigAddin.Panels
   using GardeFen.DesignConfigAddin.Panels.Interfaces;
   using static GardeFen.DesignConfigAddin.WizardPages.ucPageRules;
   using GardeFen.Managers;
+  using GardeFen.VisualBasic.Utility;
 
   using System;
   using System.Collections.Generic;
@@ -124,7 +125,7 @@ namespace GardeFen.DesignConfigAddin.Panels
             var defCtl = e.Control;
             defCtl.DoubleClick += (a, c) =>
             {
-              bool res = Main.EditExpression(defCtl);
+              bool res = Main.EditExpression(defCtl, null, null, null);
               if (res)
               {
                 // A value set through the expression editor gets the F$ prefix, added only once.
@@ -269,7 +270,7 @@ namespace GardeFen.DesignConfigAddin.Panels
 
     private void ConditionEditor_ButtonClick(object sender, EventArgs e)
     {
-      _ = this.Main.EditExpression((Control)sender);
+      _ = this.Main.EditExpression((Control)sender, null, null, null);
     }
 
     private void _ExpressionCommit(BrightIdeasSoftware.CellEditEventArgs arg)
@@ -556,7 +557,7 @@ namespace GardeFen.DesignConfigAddin.Panels
                 RowType = ConditionRow.ECondRowType.inrow,
               };
               condIn.Name = item[1].RemoveQuote();
-              condIn.Expression = item[2].RemoveQuoteEx();
+              condIn.Expression = SafeUtil.RemoveQuoteEx(item[2]);
               condIn.Columns = new List<string>(cols);
               for (int i = 3; i < item.Length && i < maxlen; i++)
               {

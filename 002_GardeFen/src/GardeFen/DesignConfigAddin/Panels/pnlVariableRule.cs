@@ -22,7 +22,7 @@ namespace GardeFen.DesignConfigAddin.Panels
     RuleItem thisRule;
     RuleItem _ruleBackup;
     bool lockEvents;
-    int _lastTextBoxFound;
+    TextBox _lastTextBoxFound;
 
     string lng_noDrivedVariables = "No drived variable(s) defined for model [{0}].";
     string lng_selVar = "Select variable from: [{0}]";
@@ -199,7 +199,7 @@ namespace GardeFen.DesignConfigAddin.Panels
       }
       thisRule.Name = tbRuleName.Text;
 
-      ModelInfo m = cbSourceModel.GetComboSelectedValue<ModelInfo>();
+      ModelInfo m = UIUtil.GetComboSelectedValue<ModelInfo>(cbSourceModel);
       // With no model selected the rule keeps no model reference.
       thisRule.ModelRef = m != null ? m.Refkey : null;
       thisRule.VarRef = tbDrivenVar.Text;
@@ -229,7 +229,7 @@ namespace GardeFen.DesignConfigAddin.Panels
       try
       {
         ModelInfo mi = Main.Data.GetModelByKey(thisRule.ModelRef);
-        cbSourceModel.SelectComboValue(mi);
+        UIUtil.SelectComboValue(cbSourceModel, mi);
       }
       finally { }
     }
@@ -238,7 +238,7 @@ namespace GardeFen.DesignConfigAddin.Panels
     {
       try
       {
-        ModelInfo m = cbSourceModel.GetComboSelectedValue<ModelInfo>();
+        ModelInfo m = UIUtil.GetComboSelectedValue<ModelInfo>(cbSourceModel);
         Main.Highlight(m, true);
       }
       catch (Exception) { }
@@ -263,7 +263,7 @@ namespace GardeFen.DesignConfigAddin.Panels
     {
       try
       {
-        ModelInfo m = cbSourceModel.GetComboSelectedValue<ModelInfo>();
+        ModelInfo m = UIUtil.GetComboSelectedValue<ModelInfo>(cbSourceModel);
         if (m == null)
         {
           UIUtil.ShowWarningDialog(this, CommonStrings.SelectModel);
@@ -311,7 +311,7 @@ namespace GardeFen.DesignConfigAddin.Panels
       try
       {
         object draggableObj = null;
-        ModelInfo m = cbSourceModel.GetComboSelectedValue<ModelInfo>();
+        ModelInfo m = UIUtil.GetComboSelectedValue<ModelInfo>(cbSourceModel);
         // With no current variable, the model is highlighted without a specific object.
         if (currentVar != null)
         {
