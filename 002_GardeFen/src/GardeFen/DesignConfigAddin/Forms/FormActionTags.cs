@@ -13,6 +13,7 @@ namespace GardeFen.DesignConfigAddin.Forms
 {
 	public partial class FormActionTags : Form
 	{
+        private MyEdgeBarControl _main;
 		#region Fields
 		/// <summary>
 		/// This is the default caption for the expression editor. Translate replaces it with the
