@@ -21,7 +21,6 @@ namespace GardeFen.DesignConfigAddin.Forms
 		/// </summary>
 		private string lng_compiler_selected_model = "Selected model for rule action";
 
-		private MyEdgeBarControl _main;
 		private ModelInfo _model;
 		private ModelAction _action;
 		private IRuleAction _ruleaction;
