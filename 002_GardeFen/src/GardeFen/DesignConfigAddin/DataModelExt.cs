@@ -1585,7 +1585,7 @@ namespace GardeFen.DesignConfigAddin
 			return resultatJson;
 		}
 
-		public static List<FieldType> DeserializeStructureFields(string structFields)
+		public static List<FieldType> DeserializeStructureFields(this string structFields)
 		{
 			if (String.IsNullOrEmpty(structFields)) return new List<FieldType>();
 			List<FieldType> listeRecuperee = JsonConvert.DeserializeObject<List<FieldType>>(structFields);

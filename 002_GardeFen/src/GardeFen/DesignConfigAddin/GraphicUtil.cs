@@ -47,7 +47,7 @@ namespace GardeFen.DesignConfigAddin
 		/// </summary>
 		/// <param name="control"></param>
 		/// <returns></returns>
-		public static float GetDPI(Control control)
+		public static float GetDPI(this Control control)
 		{
 			// Needs a control whose handle can be created; the Graphics is disposed after reading.
 			var gfx = control.CreateGraphics();
@@ -60,7 +60,7 @@ namespace GardeFen.DesignConfigAddin
 				gfx.Dispose();
 			}
 		}
-		public static SizeF GetDPISize(Control control)
+		public static SizeF GetDPISize(this Control control)
 		{
 			var gfx = control.CreateGraphics();
 			try

@@ -57,6 +57,16 @@ namespace GardeFen.DesignConfigAddin
         /// <summary>The licence tier the control works with.</summary>
         public ELicenseType AddinLicense { get; set; } = ELicenseType.unlicensed;
 
+        /// <summary>Unit suffixes of the settings' length and angle units ("mm", "°"…), shown beside input fields.</summary>
+        public string UOML => Settings.UOMLength.GetDescriptionFromEnum();
+        public string UOMA => Settings.UOMAngle.GetDescriptionFromEnum();
+
+        /// <summary>The control's DPI, read when it is laid out.</summary>
+        public float CurrentDPI { get; private set; }
+
+        /// <summary>Set by the player page while the web form is being rendered.</summary>
+        public bool IsWebPageRendering { get; set; }
+
         /// <summary>Set by the add-in when the host removes the page.</summary>
         public bool EdgeBarPageUnloading { get; set; }
     }

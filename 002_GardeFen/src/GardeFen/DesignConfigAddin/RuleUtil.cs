@@ -15,7 +15,7 @@ namespace GardeFen.DesignConfigAddin
         /// </summary>
         /// <param name="varRef"></param>
         /// <returns></returns>
-        public static string Variabilize(string varRef)
+        public static string Variabilize(this string varRef)
         {
             // Null and empty input both give an empty string, which also guards the
             // first-character index below.

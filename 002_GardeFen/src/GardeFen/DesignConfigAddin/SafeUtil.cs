@@ -192,7 +192,7 @@ namespace GardeFen.DesignConfigAddin
         /// <param name="s"></param>
         /// <param name="defvalue"></param>
         /// <returns></returns>
-        public static T ParseEnum<T>(string s, T defvalue)
+        public static T ParseEnum<T>(this string s, T defvalue)
             where T : struct, Enum
         {
             T value = defvalue;

@@ -399,7 +399,7 @@ namespace GardeFen.DesignConfigAddin
             return txt;
         }
 
-        public static void MakeToolTipOwnerDraw(ToolStrip toolStrip)
+        public static void MakeToolTipOwnerDraw(this ToolStrip toolStrip)
         {
             // ToolStrip does not expose its tooltip publicly, so it is read through the non-public
             // "ToolTip" instance property.
@@ -407,7 +407,7 @@ namespace GardeFen.DesignConfigAddin
             MakeToolTipOwnerDraw(toolTip);
         }
 
-        public static void MakeToolTipOwnerDraw(ToolTip toolTip)
+        public static void MakeToolTipOwnerDraw(this ToolTip toolTip)
         {
             toolTip.OwnerDraw = true;
             toolTip.Draw += ToolTip_OwnerDraw;
@@ -1696,7 +1696,7 @@ namespace GardeFen.DesignConfigAddin
             }
         }
 
-        public static void ResizeImageList(ImageList imageList, int newSize)
+        public static void ResizeImageList(this ImageList imageList, int newSize)
         {
             // Changing ImageSize empties the list, so the images are copied out first and added
             // back afterwards at the new size.
@@ -1798,7 +1798,7 @@ namespace GardeFen.DesignConfigAddin
                 ctrl.Image = ImageCache[key];
             }
         }
-        public static void AdjustImageByTheme(ToolStripButton ctrl, bool DarkTheme, float brightness)
+        public static void AdjustImageByTheme(this ToolStripButton ctrl, bool DarkTheme, float brightness)
         {
             if (ctrl == null) return;
             // The cache is keyed by item name, so items need distinct names. ClearImageCache
@@ -1818,7 +1818,7 @@ namespace GardeFen.DesignConfigAddin
                 ctrl.Image = ImageCache[ctrl.Name];
             }
         }
-        public static void AdjustImageByTheme(ToolStripDropDownButton ctrl, bool DarkTheme, float brightness)
+        public static void AdjustImageByTheme(this ToolStripDropDownButton ctrl, bool DarkTheme, float brightness)
         {
             if (ctrl == null) return;
             // This works like the ToolStripButton overload: one original and one brightened image

@@ -14,7 +14,6 @@ namespace GardeFen.DesignConfigAddin.Panels.Values
 {
     public partial class pnlExternalValues : UserControl
     {
-        private MyEdgeBarControl Main;
         private InputField Field;
         private bool CheckboxValueMode;
 
