@@ -354,7 +354,7 @@ namespace GardeFen.DesignConfigAddin
             if (pathList == null || pathList.Length == 0) return null;
             return pathList.GetValue(pathList.Length - 1);
         }
-        public static List<string> GetSubModels(SolidEdgeDocument doc)
+        public static List<string> GetSubModels(this SolidEdgeDocument doc)
         {
             List<string> submodels = new List<string>();
             // A null document gives null, not an empty list. A non-assembly document gives an
@@ -387,7 +387,7 @@ namespace GardeFen.DesignConfigAddin
             }
             return submodels;
         }
-        public static List<string> GetSubModels(Occurrence occ)
+        public static List<string> GetSubModels(this Occurrence occ)
         {
             List<string> submodels = new List<string>();
             // A null occurrence or a part gives an empty list, never null.
@@ -579,7 +579,7 @@ namespace GardeFen.DesignConfigAddin
             }
             return outList;
         }
-        public static List<OccurrenceInfo> GetSubAssemblies(AssemblyDocument asmDoc, string mustHaveProp)
+        public static List<OccurrenceInfo> GetSubAssemblies(this AssemblyDocument asmDoc, string mustHaveProp)
         {
             //when mustHaveProp  is empty, or specifed and the doc has it  ....
             //return a list of subassembly names only (same logic as list they are above here)
@@ -604,7 +604,7 @@ namespace GardeFen.DesignConfigAddin
             }
             return subAssemblies;
         }
-        public static List<OccurrenceInfo> GetSubAssemblies(Occurrence occ, string mustHaveProp)
+        public static List<OccurrenceInfo> GetSubAssemblies(this Occurrence occ, string mustHaveProp)
         {
             //when mustHaveProp  is empty, or specifed and the doc has it  ....
             //return a list of subassembly names only (same logic as list they are above here)

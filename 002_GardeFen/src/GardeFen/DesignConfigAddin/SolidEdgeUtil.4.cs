@@ -15,7 +15,7 @@ namespace GardeFen.DesignConfigAddin
     public partial class SolidEdgeUtil
     {
         //Overload Propname retrieval function
-        public static bool HasCustomProperty(Occurrence occ, String propname)
+        public static bool HasCustomProperty(this Occurrence occ, String propname)
         {
             if (occ == null)
                 return false;
@@ -66,7 +66,7 @@ namespace GardeFen.DesignConfigAddin
         }
 
         [DebuggerHidden]
-        public static bool HasCustomProperty(SolidEdgeDocument doc, String propname)
+        public static bool HasCustomProperty(this SolidEdgeDocument doc, String propname)
         {
             if (doc == null)
                 return false;
@@ -154,7 +154,7 @@ namespace GardeFen.DesignConfigAddin
 
         #region Setting Document Custom Property Values
 
-        public static void SetCustomProperty(SolidEdgeDocument doc, string propname, string propvalue)
+        public static void SetCustomProperty(this SolidEdgeDocument doc, string propname, string propvalue)
         {
             if (doc == null)
                 return;
@@ -182,7 +182,7 @@ namespace GardeFen.DesignConfigAddin
         }
 
 
-        public static void DelCustomProperty(SolidEdgeDocument doc, string propname)
+        public static void DelCustomProperty(this SolidEdgeDocument doc, string propname)
         {
             if (doc == null)
                 return;

@@ -882,7 +882,7 @@ namespace GardeFen.DesignConfigAddin
         /// <param name="genericDoc"></param>
         /// <param name="facestyle"></param>
         /// <returns></returns>
-        public static bool FaceStyleExist(SolidEdgeDocument genericDoc, string facestyle)
+        public static bool FaceStyleExist(this SolidEdgeDocument genericDoc, string facestyle)
         {
             var list = GetFaceStyles(genericDoc);
             // The face style name is compared case-insensitively against all face style libraries.

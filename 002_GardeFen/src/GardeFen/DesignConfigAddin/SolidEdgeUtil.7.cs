@@ -55,7 +55,7 @@ namespace GardeFen.DesignConfigAddin
             return null;
         }
 
-        public static List<string> GetFaceStyles(SolidEdgeDocument doc)
+        public static List<string> GetFaceStyles(this SolidEdgeDocument doc)
         {
             List<string> styleNames = new List<string>();
             // A null document gives null here, while an unsupported document type gives an empty
@@ -667,7 +667,7 @@ namespace GardeFen.DesignConfigAddin
         #endregion
 
         #region Functions dealing with Occurrence
-        public static List<OccurrenceInfo> GetSelectedModels(SolidEdgeContext context)
+        public static List<OccurrenceInfo> GetSelectedModels(this SolidEdgeContext context)
         {
             List<OccurrenceInfo> infoModels = new List<OccurrenceInfo>();
 

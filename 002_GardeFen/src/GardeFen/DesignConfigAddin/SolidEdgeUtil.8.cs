@@ -219,7 +219,7 @@ namespace GardeFen.DesignConfigAddin
 			}
 		}
 		
-		public static ThemeDisablerClass ThemeDisabled(Application seApp)
+		public static ThemeDisablerClass ThemeDisabled(this Application seApp)
 		{
 			return new ThemeDisablerClass(seApp);
 		}
@@ -309,7 +309,7 @@ namespace GardeFen.DesignConfigAddin
 			return doc as SheetMetalDocument;
 		}
 		
-		public static AssemblyDocument AsAssemblyDocument(SolidEdgeDocument doc)
+		public static AssemblyDocument AsAssemblyDocument(this SolidEdgeDocument doc)
 		{
 			if (doc==null) return null;
 			return doc as AssemblyDocument;
@@ -437,7 +437,7 @@ namespace GardeFen.DesignConfigAddin
 		/// </summary>
 		static int? _seMajorVerInt = null;
 
-		public static int SEYearVersion(Application seApp)
+		public static int SEYearVersion(this Application seApp)
 		{
 			int MajorVer = SEMajorVersion(seApp);
 			if (MajorVer>0)
@@ -469,31 +469,31 @@ namespace GardeFen.DesignConfigAddin
 			return _seMajorVerInt.Value;
 		}
 		
-		public static void DisableUpdate(Application seApp)
+		public static void DisableUpdate(this Application seApp)
 		{
 			seApp.ScreenUpdating = false;
 		}
 
-		public static void EnableUpdate(Application seApp)
+		public static void EnableUpdate(this Application seApp)
 		{
 			if (seApp == null) return;
 			seApp.ScreenUpdating = true;
 			seApp.DelayCompute = false;
 		}
 		
-		public static bool IsDelayCompute(Application seApp)
+		public static bool IsDelayCompute(this Application seApp)
 		{
 			if (seApp == null) return false;
 			return seApp.DelayCompute;
 		}
 		
-		public static void DisableUserInteraction(Application seApp)
+		public static void DisableUserInteraction(this Application seApp)
 		{
 			if (seApp == null) return;
 			seApp.Interactive = false;
 		}
 
-		public static void EnableUserInteraction(Application seApp)
+		public static void EnableUserInteraction(this Application seApp)
 		{
 			if (seApp == null) return;
 			seApp.Interactive = true;
@@ -505,7 +505,7 @@ namespace GardeFen.DesignConfigAddin
 			return !seApp.Interactive;
 		}
 
-		public static bool IsReadOnly(AssemblyDocument asmDoc)
+		public static bool IsReadOnly(this AssemblyDocument asmDoc)
 		{
 			if (asmDoc == null) return false;
 			return asmDoc.ReadOnly;

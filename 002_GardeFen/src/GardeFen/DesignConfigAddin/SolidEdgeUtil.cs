@@ -23,7 +23,7 @@ namespace GardeFen.DesignConfigAddin
     {
 
         // Returns true if any files were saved and possibly modified
-        public static bool AssemblySaveAs(AssemblyDocument asm, string newPath, string newAsmFileName, bool removeRules)
+        public static bool AssemblySaveAs(this AssemblyDocument asm, string newPath, string newAsmFileName, bool removeRules)
         {
             Occurrences occs = null;
             try
@@ -419,7 +419,7 @@ namespace GardeFen.DesignConfigAddin
             }
             return nameList;
         }
-        public static object GetObjectFromBase64Key(SolidEdgeContext context, string key, string occname = "")
+        public static object GetObjectFromBase64Key(this SolidEdgeContext context, string key, string occname = "")
         {
             try
             {
@@ -453,7 +453,7 @@ namespace GardeFen.DesignConfigAddin
             return null;
         }
 
-        public static object GetMainDocOrOccurrenceFromBase64Key(SolidEdgeContext context, string key, string occname = "")
+        public static object GetMainDocOrOccurrenceFromBase64Key(this SolidEdgeContext context, string key, string occname = "")
         {
             try
             {
@@ -701,7 +701,7 @@ namespace GardeFen.DesignConfigAddin
             return null;
 
         }
-        public static Occurrence GetOccurrenceFromBase64Key(SolidEdgeContext context, string key)
+        public static Occurrence GetOccurrenceFromBase64Key(this SolidEdgeContext context, string key)
         {
             if (string.IsNullOrEmpty(key))
                 return null;
@@ -745,7 +745,7 @@ namespace GardeFen.DesignConfigAddin
         }
 
         [DebuggerHidden]
-        public static void GetOccurrenceFromBase64Key(SolidEdgeContext context, string key, out Occurrence occ, out SubOccurrence subocc)
+        public static void GetOccurrenceFromBase64Key(this SolidEdgeContext context, string key, out Occurrence occ, out SubOccurrence subocc)
         {
             occ = null; subocc = null;
 

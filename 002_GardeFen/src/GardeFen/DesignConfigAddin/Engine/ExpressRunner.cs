@@ -1041,7 +1041,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                 mdlCtx.ModelActions = orderedActions;
                 mdlCtx.CurrentActionIndex = 0;
 
-                native_Doc = _main.SEApp.GetActiveDocument(true);
+                native_Doc = SolidEdgeActions.GetActiveDocument(_main.SEApp, true);
 
                 for (int i = 0; i < orderedActions.Count; i++)
                 {
@@ -1311,7 +1311,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                 {
                     if (model.IsDrawingModel())
                     {
-                        native_Doc.SwitchToDoc();
+                        SolidEdgeActions.SwitchToDoc(native_Doc);
                     }
                 }
             }
