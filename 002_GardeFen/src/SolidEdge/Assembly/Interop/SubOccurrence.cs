@@ -48,7 +48,7 @@ namespace SolidEdge.Assembly.Interop
         /// after checking Subassembly.
         /// </summary>
         [DispId(6)]
-        object SubOccurrenceDocument
+        dynamic SubOccurrenceDocument
         {
             [DispId(6)]
             [return: MarshalAs(UnmanagedType.IDispatch)]

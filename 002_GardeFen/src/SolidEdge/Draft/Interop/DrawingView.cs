@@ -29,7 +29,7 @@ namespace SolidEdge.Draft.Interop
         /// ModelLink before calling UpdateViews or ChangeSource.
         /// </summary>
         [DispId(27)]
-        object ModelLink { [DispId(27), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.IDispatch)] get; }
+        dynamic ModelLink { [DispId(27), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.IDispatch)] get; }
         /// <summary>
         /// Read-only; pair a false value with ForceUpdate or ModelLink.UpdateViews to bring the
         /// view back in line with its model.
@@ -45,7 +45,7 @@ namespace SolidEdge.Draft.Interop
         [IndexerName("Name"), DispId(24679)]
         string this[[In, Optional, MarshalAs(UnmanagedType.Struct)] object Recurse] { [DispId(24679), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.BStr)] get; }
         [DispId(24680)]
-        object Parent { [DispId(24680), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.IDispatch)] get; }
+        dynamic Parent { [DispId(24680), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.IDispatch)] get; }
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(1610702860)]
         void Delete();
         [DispId(1610702865), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]

@@ -27,7 +27,7 @@ namespace SolidEdge.RevisionManager.Interop
     /// </summary>
     [IndexerName("LinkedDocuments")]
     [DispId(9)]
-    object this[[In, Optional, MarshalAs(UnmanagedType.Struct)] object LinkTypeOption] { [DispId(9), MethodImplAttribute(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.IDispatch)] get; }
+    dynamic this[[In, Optional, MarshalAs(UnmanagedType.Struct)] object LinkTypeOption] { [DispId(9), MethodImplAttribute(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)] [return: MarshalAs(UnmanagedType.IDispatch)] get; }
 
     /// <summary>
     /// PreserveSig returns the server status code as an int; a failure is not thrown and must be
