@@ -32,3 +32,12 @@ namespace SolidEdge.Constants
         seCmdPackAndGo,
     }
 }
+
+namespace SolidEdge.Framework.Interop
+{
+    public partial interface Properties
+    {
+        /// <summary>The property of this set with the given numeric id (PropertyIDs: title 2, subject 3, author 4…, per set); null when the set has none.</summary>
+        Property PropertyByID(object PropertyID);
+    }
+}

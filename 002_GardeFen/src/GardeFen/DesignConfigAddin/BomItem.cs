@@ -190,7 +190,7 @@ namespace GardeFen.DesignConfigAddin
                 return;
             }
             PropertySets propertySets = (PropertySets)doc.Properties;
-            SolidEdge.Framework.Interop.Properties customProps = propertySets.Item("Custom");
+            SolidEdge.Framework.Interop.Properties customProps = (SolidEdge.Framework.Interop.Properties)propertySets.Item("Custom");
             foreach (string propName in Options.PropertyNames)
             {
                 // Starts as string.Empty so an unfound property is stored as an empty string
@@ -225,7 +225,7 @@ namespace GardeFen.DesignConfigAddin
                         // the whole BOM.
                         try
                         {
-                            prop = customProps.Item(propName);
+                            prop = (Property)customProps.Item(propName);
                         }
                         catch { }
                         if (prop != null)

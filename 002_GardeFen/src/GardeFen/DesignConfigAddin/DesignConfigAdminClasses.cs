@@ -116,13 +116,13 @@ namespace GardeFen.DesignConfigAddin
                         // branch is recursive.
                         if (((AssemblyDocument)mdlOcc.occ.OccurrenceDocument).LocateOccurrence(mdlOcc.DocName, false, out mdlOcc.occ, out mdlOcc.subocc))
                         {
-                            mdlOcc.sedoc = mdlOcc.occ.OccurrenceDocument;
+                            mdlOcc.sedoc = (SolidEdge.Framework.Interop.SolidEdgeDocument)mdlOcc.occ.OccurrenceDocument;
                             mdlOcc.SrcFile = mdlOcc.sedoc?.FullName ?? mdlOcc.SrcFile;
                             return mdlOcc; // LocatedDocument
                         }
                     }
                 }
-                mdlOcc.sedoc = mdlOcc.occ.OccurrenceDocument;
+                mdlOcc.sedoc = (SolidEdge.Framework.Interop.SolidEdgeDocument)mdlOcc.occ.OccurrenceDocument;
                 mdlOcc.SrcFile = mdlOcc.occ.OccurrenceFileName;
                 return mdlOcc; // OccurrenceDocument
             }

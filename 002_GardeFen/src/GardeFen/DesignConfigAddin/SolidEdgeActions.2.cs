@@ -56,31 +56,31 @@ namespace GardeFen.DesignConfigAddin
                             {
                                 case "author":
                                     {
-                                        prop.PropertyByID[4].Value = propValue;
+                                        prop.get_PropertyByID(4).Value = propValue;
                                         prop.Save();
                                         return true;
                                     }
                                 case "title":
                                     {
-                                        prop.PropertyByID[2].Value = propValue;
+                                        prop.get_PropertyByID(2).Value = propValue;
                                         prop.Save();
                                         return true;
                                     }
                                 case "subject":
                                     {
-                                        prop.PropertyByID[3].Value = propValue;
+                                        prop.get_PropertyByID(3).Value = propValue;
                                         prop.Save();
                                         return true;
                                     }
                                 case "comments":
                                     {
-                                        prop.PropertyByID[6].Value = propValue;
+                                        prop.get_PropertyByID(6).Value = propValue;
                                         prop.Save();
                                         return true;
                                     }
                                 case "keywords":
                                     {
-                                        prop.PropertyByID[5].Value = propValue;
+                                        prop.get_PropertyByID(5).Value = propValue;
                                         prop.Save();
                                         return true;
                                     }
@@ -92,13 +92,13 @@ namespace GardeFen.DesignConfigAddin
                             {
                                 case "category":
                                     {
-                                        prop.PropertyByID[2].Value = propValue;
+                                        prop.get_PropertyByID(2).Value = propValue;
                                         prop.Save();
                                         return true;
                                     }
                                 case "company":
                                     {
-                                        prop.PropertyByID[15].Value = propValue;
+                                        prop.get_PropertyByID(15).Value = propValue;
                                         prop.Save();
                                         return true;
                                     }
@@ -110,7 +110,7 @@ namespace GardeFen.DesignConfigAddin
                             {
                                 case "username":
                                     {
-                                        prop.PropertyByID[8].Value = propValue;
+                                        prop.get_PropertyByID(8).Value = propValue;
                                         prop.Save();
                                         return true;
                                     }
@@ -119,7 +119,7 @@ namespace GardeFen.DesignConfigAddin
                                         // Status is stored as an integer. Text that isn't a whole
                                         // number makes int.Parse throw, and the catch below
                                         // returns that exception's message.
-                                        prop.PropertyByID[7].Value = int.Parse(propValue);
+                                        prop.get_PropertyByID(7).Value = int.Parse(propValue);
                                         prop.Save();
                                         return true;
                                     }
@@ -131,19 +131,19 @@ namespace GardeFen.DesignConfigAddin
                             {
                                 case "documentnumber":
                                     {
-                                        prop.PropertyByID[2].Value = propValue;
+                                        prop.get_PropertyByID(2).Value = propValue;
                                         prop.Save();
                                         return true;
                                     }
                                 case "revision":
                                     {
-                                        prop.PropertyByID[3].Value = propValue;
+                                        prop.get_PropertyByID(3).Value = propValue;
                                         prop.Save();
                                         return true;
                                     }
                                 case "projectname":
                                     {
-                                        prop.PropertyByID[4].Value = propValue;
+                                        prop.get_PropertyByID(4).Value = propValue;
                                         prop.Save();
                                         return true;
                                     }
@@ -155,7 +155,7 @@ namespace GardeFen.DesignConfigAddin
                             {
                                 case "material":
                                     {
-                                        prop.PropertyByID[3].Value = propValue;
+                                        prop.get_PropertyByID(3).Value = propValue;
                                         prop.Save();
                                         return true;
                                     }
@@ -171,7 +171,7 @@ namespace GardeFen.DesignConfigAddin
                                     // The indexer throws when the name is absent. Swallowing that
                                     // leaves propg null, which means the property is added as new
                                     // text below.
-                                    propg = prop[propName];
+                                    propg = (SolidEdge.PropAuto.Interop.IJProperty)prop[propName];
                                 }
                                 catch
                                 {

@@ -440,7 +440,7 @@ namespace GardeFen.DesignConfigAddin
 
         public static SolidEdgeDocument GetActiveDocument(SolidEdge.Framework.Interop.Application seApp, bool OnlyIfAssembly)
         {
-            SolidEdgeDocument doc = seApp.ActiveDocument;
+            SolidEdgeDocument doc = (SolidEdgeDocument)seApp.ActiveDocument;
             // Returns null for a non-assembly document when OnlyIfAssembly is set, so callers must
             // null-check.
             if (OnlyIfAssembly && !SolidEdgeUtil.IsAssembly(doc)) return null;

@@ -382,7 +382,7 @@ namespace GardeFen.DesignConfigAddin
                 // Default handling
                 try
                 {
-                    prop = propSet.Item(propName);
+                    prop = (Property)propSet.Item(propName);
                 }
                 catch(Exception) 
                 {

@@ -301,7 +301,7 @@ namespace GardeFen.DesignConfigAddin
                     try
                     {
                         // open as unactivated
-                        SolidEdgeDocument soccDoc = oApp.Documents.Open(occFile, 8);
+                        SolidEdgeDocument soccDoc = (SolidEdgeDocument)oApp.Documents.Open(occFile, 8);
                         if (soccDoc != null)
                         {
                             // The result is true if at least one file could be opened, not if
@@ -335,7 +335,7 @@ namespace GardeFen.DesignConfigAddin
             if (occ.IsInternalComponent)
                 return new List<PropertyItem>();
 
-            SolidEdge.Framework.Interop.SolidEdgeDocument doc = occ.OccurrenceDocument;
+            SolidEdge.Framework.Interop.SolidEdgeDocument doc = (SolidEdge.Framework.Interop.SolidEdgeDocument)occ.OccurrenceDocument;
             return GetProperties(doc, excludedCategories, excludedProps, stringOnly, enumOnly);
         }
 
@@ -492,7 +492,7 @@ namespace GardeFen.DesignConfigAddin
             try
             {
                 propss = doc.Properties;
-                propset = propss.Item("Custom");
+                propset = (SolidEdge.Framework.Interop.Properties)propss.Item("Custom");
                 // Custom properties take priority. A custom property with one of the alias names
                 // below hides the project information value.
                 foreach (SolidEdge.Framework.Interop.Property prop in propset)
@@ -511,13 +511,13 @@ namespace GardeFen.DesignConfigAddin
                     case "partnum":
                     case "docnum":
                     case "item":
-                        propset = propss.Item("ProjectInformation");
+                        propset = (SolidEdge.Framework.Interop.Properties)propss.Item("ProjectInformation");
                         return GetPropValue(propset.PropertyByID((int)PropertyIDs.igSumInfoTitle)); // Document Number
                     case "rev":
-                        propset = propss.Item("ProjectInformation");
+                        propset = (SolidEdge.Framework.Interop.Properties)propss.Item("ProjectInformation");
                         return GetPropValue(propset.PropertyByID((int)PropertyIDs.igSumInfoSubject)); // Revision
                     case "prj":
-                        propset = propss.Item("ProjectInformation");
+                        propset = (SolidEdge.Framework.Interop.Properties)propss.Item("ProjectInformation");
                         return GetPropValue(propset.PropertyByID((int)PropertyIDs.igSumInfoAuthor)); // Project Name
                 }
 
@@ -583,7 +583,7 @@ namespace GardeFen.DesignConfigAddin
                 {
                     try
                     {
-                        prop.Value = occProp.GetItemValue(occProp.Name);
+                        prop.Value = Convert.ToString(occProp.GetItemValue(occProp.Name));
                     }
                     catch { }
                 }

@@ -166,7 +166,7 @@ namespace GardeFen.DesignConfigAddin
             try
             {
                 // A missing name throws, which leaves prop null and selects the Add branch below.
-                try { prop = props.Item(propname); }
+                try { prop = (Property)props.Item(propname); }
                 catch { }
 
                 if (prop == null)
@@ -193,7 +193,7 @@ namespace GardeFen.DesignConfigAddin
 
             try
             {
-                try { prop = props.Item(propname); }
+                try { prop = (Property)props.Item(propname); }
                 catch { }
 
                 // Deleting a name that does not exist does nothing and skips the save.

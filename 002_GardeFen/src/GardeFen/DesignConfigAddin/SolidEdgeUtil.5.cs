@@ -170,7 +170,7 @@ namespace GardeFen.DesignConfigAddin
                         // A NaN value leaves Value unset. If formatting fails, Value is also left
                         // unset and the item is still added.
                         if (!double.IsNaN(var.UValue))
-                            var.Value = UOM.FormatUnit(seVariable.UnitsType, var.UValue, Type.Missing);
+                            var.Value = (string)UOM.FormatUnit(seVariable.UnitsType, var.UValue, Type.Missing);
                     }
                     catch (Exception)
                     {
@@ -255,7 +255,7 @@ namespace GardeFen.DesignConfigAddin
                         {
                             // An exception in this formatting is not caught here, so it leaves the
                             // whole document query.
-                            val = UOM.FormatUnit(GetSolidEdgeUnitType(uType), uval, Type.Missing);
+                            val = (string)UOM.FormatUnit(GetSolidEdgeUnitType(uType), uval, Type.Missing);
                         }
 
                         var = new VariableItem
@@ -348,14 +348,14 @@ namespace GardeFen.DesignConfigAddin
                 variable = VarOrDimObject as variable;
                 if (variable != null)
                 {
-                    return doc.UnitsOfMeasure.FormatUnit(variable.UnitsType, variable.Value, Type.Missing);
+                    return (string)doc.UnitsOfMeasure.FormatUnit(variable.UnitsType, variable.Value, Type.Missing);
                 }
                 else
                 {
                     dimension = VarOrDimObject as Dimension;
                     if (dimension != null)
                     {
-                        return doc.UnitsOfMeasure.FormatUnit(dimension.UnitsType, dimension.Value, Type.Missing);
+                        return (string)doc.UnitsOfMeasure.FormatUnit(dimension.UnitsType, dimension.Value, Type.Missing);
                     }
                 }
             }

@@ -767,7 +767,7 @@ namespace GardeFen.DesignConfigAddin
 		{
 			if (File.Exists(tplFile)) return tplFile;
 			
-			SolidEdgeDocument doc = seApp.ActiveDocument;
+			SolidEdgeDocument doc = (SolidEdgeDocument)seApp.ActiveDocument;
 			if (doc!=null) {
 				
 				string docPath = Path.GetDirectoryName(doc.Path);
@@ -793,7 +793,7 @@ namespace GardeFen.DesignConfigAddin
 			string qsSubdir = Path.Combine(tplPath,"Quicksheet");
 			
 			// current active realm paths
-			SolidEdgeDocument doc = seApp.ActiveDocument;
+			SolidEdgeDocument doc = (SolidEdgeDocument)seApp.ActiveDocument;
 			if (doc!=null) {
 
 				string docPath = Path.GetDirectoryName(doc.Path);

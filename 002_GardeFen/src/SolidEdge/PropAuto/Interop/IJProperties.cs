@@ -46,7 +46,7 @@ namespace SolidEdge.PropAuto.Interop
     [DispId(6)]
     [MethodImplAttribute(MethodImplOptions.InternalCall, MethodCodeType = MethodCodeType.Runtime)]
     [return: MarshalAs(UnmanagedType.IDispatch)]
-    object get_PropertyByID(int PropID);
+    dynamic get_PropertyByID(int PropID);
 
     /// <summary>
     /// The custom marshaler wraps the COM enumerator so the set can be walked with foreach.
