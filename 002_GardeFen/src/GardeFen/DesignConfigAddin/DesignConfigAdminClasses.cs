@@ -459,13 +459,13 @@ namespace GardeFen.DesignConfigAddin
                                     string p = PAction.GetParamValue(mdlAction, PlacePartAction.Param_OrigCSys);
                                     if (!string.IsNullOrEmpty(p))
                                     {
-                                        p = AddQuote(p);
+                                        p = SafeUtil.AddQuote(p);
                                         PAction.SetParamValue(mdlAction, PlacePartAction.Param_OrigCSys, p);
                                     }
                                     p = PAction.GetParamValue(mdlAction, PlacePartAction.Param_MateCSys);
                                     if (!string.IsNullOrEmpty(p))
                                     {
-                                        p = AddQuote(p);
+                                        p = SafeUtil.AddQuote(p);
                                         PAction.SetParamValue(mdlAction, PlacePartAction.Param_MateCSys, p);
                                     }
                                 }

@@ -30,7 +30,7 @@ namespace GardeFen.DesignConfigAddin
         private string _AsmPath;
         private string _AsmFile;
         /// <summary>The folder relative references are resolved against (the master assembly's when a worker).</summary>
-        private string MasterBasePath;
+        internal string MasterBasePath;
         /// <summary>Set while the pages are filled from the data model, so their change events are ignored.</summary>
         private bool IsUserInterfaceRendering;
         /// <summary>The last failed compile and the page it was started from.</summary>

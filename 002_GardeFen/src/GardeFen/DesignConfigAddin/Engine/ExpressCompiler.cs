@@ -1408,7 +1408,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                         {
                             return CompilerResult.Fail("UpdateInputValue", "External Datafile not found: " + input.ExternalDataFile, input.LinkID());
                         }
-                        var sepChar = input.GetDatafileSeparator(input.ExternalDataFileSep);
+                        var sepChar = DataModelExt.GetDatafileSeparator(input.ExternalDataFileSep);
                         var img = input.ExternalDataFileHasHeader;
                         var content = Main.Compiler.Runtime.GetDatafileTable(Dat, sepChar);
 
@@ -2485,7 +2485,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                             cRes.AddError(err, outErrors, field.LinkID());
                         }
                     }
-                    fState.NewVisibile = bIsVisible;
+                    fState.FieldWillBeVisible = bIsVisible;
 
                     // Value-level visibility is computed only for fields that will be shown.
                     // Hidden fields keep their previous value flags.

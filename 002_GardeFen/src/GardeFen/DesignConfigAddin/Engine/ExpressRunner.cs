@@ -406,7 +406,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                     int deferredCount = DeferredOperationModelsCount(sortedModels);
                     topMessageMax += deferredCount;
 
-                    PBar = new ProgressManager(0, 100, topMessageMax, maxTickTable: 10, topMessagePrefix: "", bottomMessagePrefix: "");
+                    PBar = new ProgressManager(0, 100, topMessageMax, nTicksPerSlot: 10, initTopMessage: "", initBottomMessage: "");
                     PBar.ProgressBarChange += PBar_ProgressBarChange;
 
                     _log.ResetTimer();
