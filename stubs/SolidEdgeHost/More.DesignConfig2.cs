@@ -25,4 +25,37 @@ namespace SolidEdgeHost
             return Find(name);
         }
     }
+
+    public partial class View
+    {
+        /// <summary>The stand-in draws no model: the image is a blank white picture of the asked size
+        /// (640 x 480 pixels when none is given), in the format the file extension names.</summary>
+        public void SaveAsImage(string FileName, object Width = null, object Height = null, object AltViewStyle = null, object Resolution = null, object ColorDepth = null, SEF.SeImageQualityType ImageQuality = SEF.SeImageQualityType.seImageQualityLow, bool Invert = false)
+        {
+            int width = Pixels(Width, 640), height = Pixels(Height, 480);
+            using (var bitmap = new System.Drawing.Bitmap(width, height))
+            {
+                using (var g = System.Drawing.Graphics.FromImage(bitmap)) g.Clear(System.Drawing.Color.White);
+                string ext = System.IO.Path.GetExtension(FileName).ToLowerInvariant();
+                var format = ext == ".jpg" || ext == ".jpeg" ? System.Drawing.Imaging.ImageFormat.Jpeg
+                    : ext == ".bmp" ? System.Drawing.Imaging.ImageFormat.Bmp
+                    : ext == ".tif" || ext == ".tiff" ? System.Drawing.Imaging.ImageFormat.Tiff
+                    : System.Drawing.Imaging.ImageFormat.Png;
+                bitmap.Save(FileName, format);
+            }
+        }
+
+        private static int Pixels(object value, int fallback)
+        {
+            if (value == null || value is System.Reflection.Missing) return fallback;
+            try { int n = Convert.ToInt32(value); return n > 0 ? n : fallback; } catch (FormatException) { return fallback; } catch (InvalidCastException) { return fallback; }
+        }
+    }
+
+    public partial class Application
+    {
+        /// <summary>The stand-in runs no work of its own in the background, so it is always idle.</summary>
+        [System.Runtime.CompilerServices.IndexerName("Default")]
+        public bool this[int State] => State == (int)SEF.SeAppIdleConstants.seAppIdleConstantsWaitingIdle;
+    }
 }

@@ -41,3 +41,21 @@ namespace SolidEdge.Framework.Interop
         Property PropertyByID(object PropertyID);
     }
 }
+
+namespace SolidEdge.Framework.Interop
+{
+    public partial interface View
+    {
+        /// <summary>Writes the view as an image file of the given size in pixels.</summary>
+        void SaveAsImage(string FileName, object Width = null, object Height = null, object AltViewStyle = null, object Resolution = null, object ColorDepth = null, SeImageQualityType ImageQuality = SeImageQualityType.seImageQualityLow, bool Invert = false);
+    }
+}
+
+namespace SolidEdge.Framework.Interop
+{
+    public partial interface Application
+    {
+        /// <summary>Whether the application is in the given state (SeAppIdleConstants).</summary>
+        [System.Runtime.CompilerServices.IndexerName("Default")] bool this[int State] { get; }
+    }
+}

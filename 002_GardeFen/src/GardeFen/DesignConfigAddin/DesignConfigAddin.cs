@@ -203,7 +203,7 @@ namespace GardeFen.DesignConfigAddin
                     // Only host major versions of 222 and above can enable the add-in. Below that,
                     // no license is checked.
                     if (seVersion != null && seVersion.Major >= 222)
-                        _isAddinAvailable = Managers.AILicenseManager.IsBasicLicenseAvailable();
+                        _isAddinAvailable = GardeFen.Managers.AILicenseManager.IsBasicLicenseAvailable();
                 }
             }
             catch (Exception ex)
@@ -708,7 +708,7 @@ namespace GardeFen.DesignConfigAddin
         {
             // Events are ignored while the license was changed locally, so that the add-in's own
             // check-in or check-out does not echo back.
-            if (Managers.AILicenseManager.LicenseLocallyChanged)
+            if (GardeFen.Managers.AILicenseManager.LicenseLocallyChanged)
                 return;
 
             SolidEdgeAddIn.LogDebug($"*** OnApplicationLicense: {FeatureName}", 2);

@@ -25,6 +25,7 @@ using SolidEdge.Framework.Interop;
 using SolidEdge.FrameworkSupport.Interop;
 using System.Collections.Generic;
 using System.Drawing;
+using GardeFen.DesignConfigAddin.WizardPages;
 using static GardeFen.BaseAddin.SolidEdgeAddIn;
 using ELicenseType = GardeFen.Managers.AILicenseManager.ELicenseType;
 
@@ -798,9 +799,9 @@ namespace GardeFen.DesignConfigAddin
             {
                 // The length unit is item 1 and the angle unit item 2. If the read fails,
                 // millimeters and degrees remain.
-                var objLen = _asmDoc.UnitsOfMeasure.Item(1);
+                var objLen = (SolidEdge.Framework.Interop.UnitOfMeasure)_asmDoc.UnitsOfMeasure.Item(1);
                 curLen = (UnitOfMeasureLengthReadoutConstants)objLen.Units;
-                var objAngle = _asmDoc.UnitsOfMeasure.Item(2);
+                var objAngle = (SolidEdge.Framework.Interop.UnitOfMeasure)_asmDoc.UnitsOfMeasure.Item(2);
                 curAngle = (UnitOfMeasureAngleReadoutConstants)objAngle.Units;
             }
             catch (Exception) {}

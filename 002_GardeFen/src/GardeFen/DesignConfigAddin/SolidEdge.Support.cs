@@ -3,6 +3,7 @@ using GardeFen.Managers;
 using GardeFen.VisualBasic.Utility;
 using SolidEdge.Assembly.Interop;
 using SolidEdge.Framework.Interop;
+using SolidEdge.Constants;
 using SolidEdge.Part.Interop;
 using System;
 using System.Collections.Generic;

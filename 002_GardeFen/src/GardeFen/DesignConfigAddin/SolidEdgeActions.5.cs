@@ -6,7 +6,8 @@ using System.Threading;
 using System.Threading.Tasks;
 using System.Windows;
 using GardeFen.VisualBasic.Utility;
-using SolidEdge.Framework.Interop; // refs to SEAPI interfaces and constants
+using SolidEdge.Framework.Interop;
+using SolidEdge.Constants; // refs to SEAPI interfaces and constants
 
 namespace GardeFen.DesignConfigAddin
 {

@@ -403,10 +403,10 @@ namespace GardeFen.DesignConfigAddin
                                     // whole model fills the image. The short sleeps give the view
                                     // time to redraw.
                                     window.WindowState = 2;
-                                    window.View.RenderModeType = SeRenderModeType.seRenderModeSmoothVHL;
-                                    window.View.Fit();
+                                    ((SolidEdge.Framework.Interop.View)window.View).RenderModeType = SeRenderModeType.seRenderModeSmoothVHL;
+                                    ((SolidEdge.Framework.Interop.View)window.View).Fit();
                                     Thread.Sleep(100);
-                                    window.View.SaveAsImage(newFileName, Missing.Value, Missing.Value,
+                                    ((SolidEdge.Framework.Interop.View)window.View).SaveAsImage(newFileName, Missing.Value, Missing.Value,
                                         Missing.Value, Missing.Value, Missing.Value,
                                         default(SeImageQualityType), false);
                                     // Alerts are turned off here even when SuppressWarnings is

@@ -5,6 +5,7 @@ using GardeFen.DesignConfigAddin.Models;
 using GardeFen.VisualBasic.Utility;
 using SolidEdge.Assembly.Interop;
 using SolidEdge.Framework.Interop;
+using SolidEdge.Constants;
 using SolidEdge.PropAuto.Interop;
 using GardeFen.Managers;
 using GardeFen.BaseAddIn;

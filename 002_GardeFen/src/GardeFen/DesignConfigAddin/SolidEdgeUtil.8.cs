@@ -163,8 +163,8 @@ namespace GardeFen.DesignConfigAddin
 				if (File.Exists(tempPngPath))
 					File.Delete(tempPngPath);
 				
-				wnd.View.Update();
-				wnd.View.SaveAsImage(tempPngPath, 640, 320, null, null, null, SeImageQualityType.seImageQualityLow, false);
+				((SolidEdge.Framework.Interop.View)wnd.View).Update();
+				((SolidEdge.Framework.Interop.View)wnd.View).SaveAsImage(tempPngPath, 640, 320, null, null, null, SeImageQualityType.seImageQualityLow, false);
 				
 				if (!File.Exists(tempPngPath)) return null;
 				

@@ -414,7 +414,7 @@ namespace GardeFen.DesignConfigAddin.Engine
         /// </summary>
         public void ShowVarWatcher(IWin32Window owner)
         {
-            if (Main.LicenseGreaterOrEqualTo(Managers.AILicenseManager.ELicenseType.standard))
+            if (Main.LicenseGreaterOrEqualTo(GardeFen.Managers.AILicenseManager.ELicenseType.standard))
             {
                 SystemUtil.InvokeIfRequired(Main, () => _XR.ShowVarWatcher(owner) );
             }
