@@ -48,7 +48,7 @@ namespace GardeFen.DesignConfigAddin
             context.seApp.DelayCompute = false;
             try{
                 if (string.IsNullOrEmpty(newFileName)) {
-                    outError = "SaveAs: " + Managers.LanguageManager.LNG("actions_missing_filename", "Missing file name.");
+                    outError = "SaveAs: " + GardeFen.Managers.LanguageManager.LNG("actions_missing_filename", "Missing file name.");
                     return false;
                 }
                 string targetDir = Path.GetDirectoryName(newFileName);
@@ -76,12 +76,12 @@ namespace GardeFen.DesignConfigAddin
                     // Pack and Go must write to a new assembly name. The return value reports only
                     // whether the target file exists afterwards.
                     if (PathUtil.IsSameFileFullPath(srcDoc.FullName, newFileName)) {
-                        outError = Managers.LanguageManager.LNG("formPackAndGo_export_samefile", "Cannot Pack&Go on the same assembly filename.");
+                        outError = GardeFen.Managers.LanguageManager.LNG("formPackAndGo_export_samefile", "Cannot Pack&Go on the same assembly filename.");
                         return false;
                     }
                     SolidEdgeUtil.AssemblySaveAs(SolidEdgeUtil.AsAssemblyDocument(srcDoc), targetDir, newName, true);
                     if (!File.Exists(newFileName)) {
-                        outError = "Pack&Go: " + Managers.LanguageManager.LNG("formPackAndGo_export_fail", "Assembly export to target folder failed!");
+                        outError = "Pack&Go: " + GardeFen.Managers.LanguageManager.LNG("formPackAndGo_export_fail", "Assembly export to target folder failed!");
                         return false;
                     }
                     return true;
@@ -135,7 +135,7 @@ namespace GardeFen.DesignConfigAddin
             context.seApp.DelayCompute = false;
             try{
                 if (string.IsNullOrEmpty(newFileName)) {
-                    outError = "SaveAs: " + Managers.LanguageManager.LNG("actions_missing_filename", "Missing file name.");
+                    outError = "SaveAs: " + GardeFen.Managers.LanguageManager.LNG("actions_missing_filename", "Missing file name.");
                     return false;
                 }
                 string targetDir = Path.GetDirectoryName(newFileName);
@@ -186,12 +186,12 @@ namespace GardeFen.DesignConfigAddin
                         return false;
                     }
                     if (PathUtil.IsSameFileFullPath(srcDoc.FullName, newFileName)) {
-                        outError = Managers.LanguageManager.LNG("formPackAndGo_export_samefile", "Cannot Pack&Go on the same assembly filename.");
+                        outError = GardeFen.Managers.LanguageManager.LNG("formPackAndGo_export_samefile", "Cannot Pack&Go on the same assembly filename.");
                         return false;
                     }
                     SolidEdgeUtil.AssemblySaveAs(SolidEdgeUtil.AsAssemblyDocument(srcDoc), targetDir, newName, true);
                     if (!File.Exists(newFileName)) {
-                        outError = "Pack&Go: " + Managers.LanguageManager.LNG("formPackAndGo_export_fail", "Assembly export to target folder failed!");
+                        outError = "Pack&Go: " + GardeFen.Managers.LanguageManager.LNG("formPackAndGo_export_fail", "Assembly export to target folder failed!");
                         return false;
                     }
                     return true;
@@ -300,7 +300,7 @@ namespace GardeFen.DesignConfigAddin
                     }
                     return true;
                 } else if (!AllowExportFormats) {
-                    errors = "SaveAs: " + Managers.LanguageManager.LNG("actions_extfmt_disabled", "Extra formats disabled for SaveAs operation");
+                    errors = "SaveAs: " + GardeFen.Managers.LanguageManager.LNG("actions_extfmt_disabled", "Extra formats disabled for SaveAs operation");
                     return false;
                 } else {
                     // The AutoCAD settings file is swapped only when the given path exists. The
@@ -481,7 +481,7 @@ namespace GardeFen.DesignConfigAddin
             string sourceDraftFile = Path.Combine(sourceDir, Path.GetFileNameWithoutExtension(sourceFile) + ".dft");
             string targetDraftFile = Path.Combine(targetDir, Path.GetFileNameWithoutExtension(targetFile) + ".dft");
             if (!File.Exists(sourceDraftFile)) {
-                warnings = Managers.LanguageManager.LNG("actions_draft_not_found", "No associated draft files found for rename/relink.");
+                warnings = GardeFen.Managers.LanguageManager.LNG("actions_draft_not_found", "No associated draft files found for rename/relink.");
                 return false;
             }
             // An existing target drawing is kept and only relinked, never overwritten by the
@@ -594,7 +594,7 @@ namespace GardeFen.DesignConfigAddin
                 }
                 flatPatternModels = shm.FlatPatternModels;
                 if (flatPatternModels == null || flatPatternModels.Count == 0) {
-                    errors = "SaveFlatPattern: " + Managers.LanguageManager.LNG("actions_no_flat_pattern", "No flat pattern");
+                    errors = "SaveFlatPattern: " + GardeFen.Managers.LanguageManager.LNG("actions_no_flat_pattern", "No flat pattern");
                     return false;
                 }
                 try {
@@ -652,7 +652,7 @@ namespace GardeFen.DesignConfigAddin
             outError = "";
             object refOccr = SolidEdgeUtil.GetMainDocOrOccurrenceFromBase64Key(context, refKey, refName);
             if (refOccr == null) {
-                outError = "RenameOccurrence: " + Managers.LanguageManager.LNG("actions_unknown_refkey", "Unknown reference key");
+                outError = "RenameOccurrence: " + GardeFen.Managers.LanguageManager.LNG("actions_unknown_refkey", "Unknown reference key");
                 return false;
             }
             Occurrence occur = refOccr as Occurrence;
