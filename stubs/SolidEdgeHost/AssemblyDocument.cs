@@ -100,7 +100,7 @@ namespace SolidEdgeHost
             OccurrenceFileName = fileName;
         }
 
-        public string Name { get; internal set; }
+        public string Name { get; set; }
 
         public string OccurrenceFileName { get; }
 

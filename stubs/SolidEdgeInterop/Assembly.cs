@@ -28,7 +28,7 @@ namespace SolidEdge.Assembly.Interop
     /// <summary>One placed document (part or sub-assembly) of an assembly.</summary>
     public partial interface Occurrence
     {
-        string Name { get; }
+        string Name { get; set; }
         string OccurrenceFileName { get; }
         object OccurrenceDocument { get; }
         bool Subassembly { get; }

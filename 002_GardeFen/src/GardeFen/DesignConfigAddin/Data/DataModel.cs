@@ -40,13 +40,15 @@ namespace GardeFen.DesignConfigAddin
         public string File { get; set; }
         /// <summary>The file relative to the assembly's folder.</summary>
         public string RelPath { get; set; }
-        /// <summary>The host's reference key of the occurrence (or the main assembly's key).</summary>
-        public string Refkey { get; set; }
+        /// <summary>The host's reference key of the occurrence (or the main assembly's key); a field, since the replace action passes it by reference for the new key.</summary>
+        public string Refkey;
         public string FieldRef { get; set; }
         [JsonConverter(typeof(StringEnumConverter))]
         public EModelType Type { get; set; }
         public int Position { get; set; }
         public bool Selected { get; set; }
+        /// <summary>A model the runner skips.</summary>
+        public bool Suppressed { get; set; }
         /// <summary>A second model on the same reference key.</summary>
         public bool Duplicated { get; set; }
         public string Notes { get; set; }
