@@ -894,9 +894,9 @@ namespace GardeFen.DesignConfigAddin
             if (edgeBarControl == null)
                 throw new ApplicationException("Cannot retrieve EdgeBarControl for active document.");
 
-            // Waits up to 5000 ms for the panel's web page to settle. The returned wait time is
-            // not used, and the run goes ahead even if the page is still busy.
-            var waitTimeMsec = edgeBarControl.WaitForWebPageIdle(5000);
+            // Waits up to 5000 ms for the panel's web page to settle; the run goes ahead even if
+            // the page is still busy.
+            edgeBarControl.WaitForWebPageIdle(5000);
 
             // Each start replaces the previous runner state without disposing it, and the state is
             // created before any check. A failed check therefore still leaves a fresh state whose
@@ -1051,7 +1051,7 @@ namespace GardeFen.DesignConfigAddin
        /// </summary>
        public static bool StartExecuteRulesEx(MyEdgeBarControl edgeBarControl, RunnerState runnerState, Hashtable Inputs, string Options)
         {
-            var waitTimeMsec = edgeBarControl.WaitForWebPageIdle(5000);
+            edgeBarControl.WaitForWebPageIdle(5000);
 
 
             if (!edgeBarControl.HasDesignConfigData)
