@@ -49,6 +49,9 @@ namespace GardeFen.DesignConfigAddin
         public bool Selected { get; set; }
         /// <summary>A second model on the same reference key.</summary>
         public bool Duplicated { get; set; }
+        /// <summary>The assembly page marks models to check ("CHECK") while it rebuilds its tree.</summary>
+        [JsonIgnore]
+        public string Tag { get; set; }
         public string Notes { get; set; }
         // Fields, since the host look-ups fill them by reference.
         public string DocNum;

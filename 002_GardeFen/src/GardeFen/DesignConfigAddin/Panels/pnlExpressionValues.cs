@@ -104,7 +104,7 @@ namespace GardeFen.DesignConfigAddin.Panels
 
         public TextBox GetExpressionControl()
         {
-            return tbExpression;
+            return tbExpression.TextBox;
         }
 
 

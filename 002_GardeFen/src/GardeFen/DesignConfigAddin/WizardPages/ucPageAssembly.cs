@@ -73,7 +73,7 @@ namespace GardeFen.DesignConfigAddin.WizardPages
 
             toolTip1.SetToolTip(btnResPanel, LanguageManager.LNG("ucPageAssembly_tipShowHideRes", "Show/Hide file resources"));
             toolTip1.SetToolTip(btnReloadAsm, LanguageManager.LNG("ucPageAssembly_tipReload", "Reload"));
-            toolTip1.SetToolTip(btnHelp, GardeFen.Configurator.Common.CommonStrings.Help);
+            toolTip1.SetToolTip(btnHelp, CommonStrings.Help);
             toolTip1.SetToolTip(btnAddResource, LanguageManager.LNG("ucPageAssembly_tipAddRes", "Add Resource"));
 
             tsbSelectAll.ToolTipText = LanguageManager.LNG("ucPageAssembly_tsbSelectAll", "Select Children");
@@ -590,7 +590,7 @@ namespace GardeFen.DesignConfigAddin.WizardPages
             {
                 tn.EnsureVisible(); // Trying to find missing items
                 tn.BackColor = Color.OrangeRed;
-                tn.ToolTipText = GardeFen.Configurator.Common.CommonStrings.Missing_File; //  "Missing or unresolvable file"
+                tn.ToolTipText = CommonStrings.Missing_File; //  "Missing or unresolvable file"
                 // Missing or sick occurrences can come back with an empty name, so the bare file
                 // name is used as the label.
                 if (string.IsNullOrWhiteSpace(tn.Text) && occInfo.FileName != null)
@@ -1255,7 +1255,7 @@ namespace GardeFen.DesignConfigAddin.WizardPages
 
             System.Windows.Forms.DialogResult rst = UIUtil.ShowYesNoConfirmDialog(this,
                 string.Format(lng_delModelConfirm, model.Name),
-                GardeFen.Configurator.Common.CommonStrings.Warning); //"Warning"
+                CommonStrings.Warning); //"Warning"
             if (rst == System.Windows.Forms.DialogResult.Yes)
             {
                 return true;
@@ -1605,7 +1605,7 @@ namespace GardeFen.DesignConfigAddin.WizardPages
                     {
                         string moniker = DataModelExt.FileMoniker(res);
                         string usedBy = usedResources[res];
-                        string line = string.Format(GardeFen.Configurator.Common.CommonStrings.ResourceIsUsedBy, moniker, usedBy);
+                        string line = string.Format(CommonStrings.ResourceIsUsedBy, moniker, usedBy);
                         sb.AppendLine(line);
                     }
                     UIUtil.ShowWarningDialog(this, sb.ToString());
@@ -1646,7 +1646,7 @@ namespace GardeFen.DesignConfigAddin.WizardPages
                     }
                     else if (Directory.Exists(handle))
                     {
-                        UIUtil.ShowWarningDialog(this, GardeFen.Configurator.Common.CommonStrings.Dirs_NotAllowed);
+                        UIUtil.ShowWarningDialog(this, CommonStrings.Dirs_NotAllowed);
                     }
                 }
 
@@ -1663,7 +1663,7 @@ namespace GardeFen.DesignConfigAddin.WizardPages
                     string maxSize = UIUtil.FormatSize(MaxResourceFileSize);
                     foreach (string fileName in oversizedFiles)
                     {
-                        string line = string.Format(GardeFen.Configurator.Common.CommonStrings.FileExceedMaxSize, fileName, maxSize);
+                        string line = string.Format(CommonStrings.FileExceedMaxSize, fileName, maxSize);
                         sb.AppendLine(line);
                     }
                     UIUtil.ShowWarningDialog(this, sb.ToString());
@@ -2523,10 +2523,10 @@ namespace GardeFen.DesignConfigAddin.WizardPages
                 if (!PathUtil.IsSameFileFullPath(srcFile, tarDft))
                     File.Copy(srcFile, tarDft, true);
 
-                bool rst = SolidEdgeActions.DraftRelink(tarDft, "", path, out string msg, out string title);
+                bool rst = SolidEdgeActions.DraftRelink(tarDft, "", path, out string msg, out string relinkTitle);
                 // A non-empty title marks an I/O error notice. Either way, the message is what is
                 // shown.
-                if (!string.IsNullOrEmpty(title)) UIUtil.ShowInfoDialog(Main, msg); // Priority: Required I/O Error Notice
+                if (!string.IsNullOrEmpty(relinkTitle)) UIUtil.ShowInfoDialog(Main, msg); // Priority: Required I/O Error Notice
                 else if (!string.IsNullOrEmpty(msg)) UIUtil.ShowInfoDialog(Main, msg);
 
                 // dft is relinked to main model
@@ -3562,7 +3562,7 @@ namespace GardeFen.DesignConfigAddin.WizardPages
 
             List<ModelInfo> selModels = Forms.FormValuePicker.ShowValuePickerMulti(Main, info, caption, Main.ImageList, 
                 AvailableModels, PreselectedModels, 
-                GardeFen.Configurator.Common.CommonStrings.Name,
+                CommonStrings.Name,
                 name, ModelIconKey, null, null, onSelected, String.Empty, false, out bool toApplyAll);
             info.UpdateSizeAndLocation(ref Main.Settings.UserSettings.FormModelPicker_Size, ref Main.Settings.UserSettings.FormModelPicker_Location);
 
