@@ -66,10 +66,3 @@ namespace GardeFen.DesignConfigAddin.Panels
     }
 }
 
-namespace GardeFen.DesignConfigAddin.Panels.Values
-{
-    public partial class pnlExternalValues
-    {
-        private MyEdgeBarControl Main;
-    }
-}
