@@ -187,7 +187,8 @@ namespace GardeFen.DesignConfigAddin.Panels
       // 
       // imageList1
       // 
-      this.imageList1.ImageStream = ((System.Windows.Forms.ImageListStreamer)(resources.GetObject("imageList1.ImageStream")));
+      this.imageList1.Images.Add((System.Drawing.Image)(resources.GetObject("imageList1.IN")));
+      this.imageList1.Images.Add((System.Drawing.Image)(resources.GetObject("imageList1.OUT")));
       this.imageList1.TransparentColor = System.Drawing.Color.Transparent;
       this.imageList1.Images.SetKeyName(0, "IN");
       this.imageList1.Images.SetKeyName(1, "OUT");

@@ -434,7 +434,9 @@ namespace GardeFen.DesignConfigAddin.Panels.Values
             // 
             // imageList1
             // 
-            this.imageList1.ImageStream = ((System.Windows.Forms.ImageListStreamer)(resources.GetObject("imageList1.ImageStream")));
+            this.imageList1.Images.Add((System.Drawing.Image)(resources.GetObject("imageList1.DATABASE")));
+            this.imageList1.Images.Add((System.Drawing.Image)(resources.GetObject("imageList1.EXCEL")));
+            this.imageList1.Images.Add((System.Drawing.Image)(resources.GetObject("imageList1.TEXTFILE")));
             this.imageList1.TransparentColor = System.Drawing.Color.Transparent;
             this.imageList1.Images.SetKeyName(0, "DATABASE");
             this.imageList1.Images.SetKeyName(1, "EXCEL");
