@@ -3,8 +3,9 @@ Option Explicit On
 
     ''' <summary>
     ''' Starts the CAD host stand-in with a new assembly as the active document and opens one SEER
-    ''' calculator for a new design, as the add-in's command N does (1 shaft, 3 spur gear, 4 bevel gear,
-    ''' 5 worm gear, 6 rack gear, 12 beam, 13 column), for a standard (1 ANSI, 2 ISO, 3 DIN, 4 JIS; default 2). The
+    ''' calculator for a new design, as the add-in's command N does (1 shaft, 2 cam, 3 spur gear,
+    ''' 4 bevel gear, 5 worm gear, 6 rack gear, 8 compression spring, 9 extension spring, 12 beam,
+    ''' 13 column), for a standard (1 ANSI, 2 ISO, 3 DIN, 4 JIS; default 2). The
     ''' assembly is saved first (the calculators need a saved assembly) as Gears.asm in the folder
     ''' given with --dir (default /tmp/seer-calc).
     ''' With --press the named buttons of the dialog are clicked in turn once it shows (e.g.
@@ -20,7 +21,7 @@ Option Explicit On
 
         Public Function Main(ByVal args() As String) As Integer
             If args.Length < 1 Then
-                Console.WriteLine("usage: SeerCalcExample N [standard] [--press Button,Button...]   (N: 1 shaft, 3 spur, 4 bevel, 5 worm, 6 rack gear, 12 beam, 13 column)")
+                Console.WriteLine("usage: SeerCalcExample N [standard] [--press Button,Button...]   (N: 1 shaft, 2 cam, 3 spur, 4 bevel, 5 worm, 6 rack gear, 8 compression, 9 extension spring, 12 beam, 13 column)")
                 Return 2
             End If
             Dim Command As Integer = CInt(args(0))
@@ -53,6 +54,9 @@ Option Explicit On
                     Case 4 : Call New BevelGear.clsBevelGear().StartBevelGear(Standard)
                     Case 5 : Call New WormGear.clsWormGear().StartWormGear(Standard)
                     Case 6 : Call New RackGear.clsRackGear().StartRackGear(Standard)
+                    Case 2 : Call New Cam.clsCams().StartCams(Standard)
+                    Case 8 : Call New CompressionSpring.clsCompressionSpring32().StartCompressionSpring(Standard)
+                    Case 9 : Call New ExtensionSpring.ClsExtensionSpring().StartExtensionSpring(Standard)
                     Case 12 : Call New Beam.clsBeams().StartBeams(Standard)
                     Case 13 : Call New Column.clsColumns().StartColumns(Standard)
                     Case Else
@@ -64,6 +68,11 @@ Option Explicit On
                     For Each V As Object In Doc.Variables
                         Console.WriteLine("  " & V.Name & " = " & V.Formula)
                     Next
+                    If TypeOf Doc Is SolidEdgeHost.AssemblyDocument Then
+                        For Each O As Object In Doc.Occurrences
+                            Console.WriteLine("  occurrence " & O.Name & "  " & O.OccurrenceFileName)
+                        Next
+                    End If
                 Next
                 Return 0
             Finally
@@ -96,7 +105,7 @@ Option Explicit On
                 Console.WriteLine("no button " & Name & " on " & Dialog.Text)
             Else
                 Console.WriteLine("press " & Name)
-                CType(Found(0), Button).PerformClick()
+                Dialog.BeginInvoke(New MethodInvoker(AddressOf CType(Found(0), Button).PerformClick))
             End If
         End Sub
 
