@@ -66,3 +66,11 @@ namespace GardeFen.DesignConfigAddin.Panels
     }
 }
 
+
+namespace GardeFen.DesignConfigAddin.Panels.Values
+{
+    public partial class pnlExternalValues
+    {
+        private MyEdgeBarControl Main;
+    }
+}
