@@ -1275,8 +1275,8 @@ namespace GardeFen.DesignConfigAddin
                 {
                     // A translated label falls back to the enum name when the language manager has
                     // no text for the key.
-                    var lngkey = Managers.LanguageManager.GetLanguageKeyFromEnum(val);
-                    var label = Managers.LanguageManager.LNG(lngkey, val.ToString());
+                    var lngkey = GardeFen.Managers.LanguageManager.GetLanguageKeyFromEnum(val);
+                    var label = GardeFen.Managers.LanguageManager.LNG(lngkey, val.ToString());
                     // val is typed Enum here, so the item becomes a ComboItem<Enum>, which is what
                     // GetComboSelectedEnum expects.
                     AddToCombo(cmb, label, val);
@@ -1300,8 +1300,8 @@ namespace GardeFen.DesignConfigAddin
                 var val = (Enum)enumVal;
                 if (translate)
                 {
-                    var lngkey = Managers.LanguageManager.GetLanguageKeyFromEnum(val);
-                    var label = Managers.LanguageManager.LNG(lngkey, val.ToString());
+                    var lngkey = GardeFen.Managers.LanguageManager.GetLanguageKeyFromEnum(val);
+                    var label = GardeFen.Managers.LanguageManager.LNG(lngkey, val.ToString());
                     AddToCombo(cmb, label, val);
                 }
                 else

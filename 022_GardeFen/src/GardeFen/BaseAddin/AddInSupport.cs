@@ -36,6 +36,22 @@ namespace GardeFen.BaseAddin
             _advised.Add(new KeyValuePair<IConnectionPoint, int>(point, cookie));
         }
 
+        /// <summary>Unadvises the sink from the connection point of <typeparamref name="T"/> of a host object.</summary>
+        public void UnadviseSink<T>(object container) where T : class
+        {
+            var points = container as IConnectionPointContainer;
+            if (points == null)
+                return;
+            var iid = typeof(T).GUID;
+            IConnectionPoint point;
+            points.FindConnectionPoint(ref iid, out point);
+            foreach (var advised in _advised.FindAll(a => a.Key == point))
+            {
+                point.Unadvise(advised.Value);
+                _advised.Remove(advised);
+            }
+        }
+
         public void UnadviseAllSinks()
         {
             foreach (var advised in _advised)
