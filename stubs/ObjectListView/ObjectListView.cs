@@ -17,9 +17,9 @@ namespace BrightIdeasSoftware
     public delegate object AspectGetterDelegate(object rowObject);
     public delegate void AspectPutterDelegate(object rowObject, object newValue);
     public delegate object ImageGetterDelegate(object rowObject);
+    public delegate string AspectToStringConverterDelegate(object value);
     public delegate void CellEditEventHandler(object sender, CellEditEventArgs e);
 
-    public enum CellEditActivateMode { None, SingleClick, DoubleClick, F2Only, SingleClickAlways }
 
     public enum DropTargetLocation { None, Background, Item, AboveItem, BelowItem, LeftOfItem, RightOfItem, SubItem }
 
@@ -40,6 +40,10 @@ namespace BrightIdeasSoftware
         public AspectGetterDelegate AspectGetter { get; set; }
         public AspectPutterDelegate AspectPutter { get; set; }
         public ImageGetterDelegate ImageGetter { get; set; }
+        /// <summary>Turns a cell's value into its text (when unset, the value's own text).</summary>
+        public AspectToStringConverterDelegate AspectToStringConverter { get; set; }
+        public bool CellEditUseWholeCell { get; set; }
+        public bool UseFiltering { get; set; } = true;
         public bool IsEditable { get; set; } = true;
         public bool FillsFreeSpace { get; set; }
         public bool Groupable { get; set; } = true;
@@ -76,7 +80,9 @@ namespace BrightIdeasSoftware
             return value;
         }
 
-        public string GetStringValue(object rowObject) => System.Convert.ToString(GetValue(rowObject)) ?? "";
+        public string GetStringValue(object rowObject) => ValueToString(GetValue(rowObject));
+
+        public string ValueToString(object value) => AspectToStringConverter != null ? AspectToStringConverter(value) ?? "" : System.Convert.ToString(value) ?? "";
 
         public void PutValue(object rowObject, object newValue)
         {
@@ -191,11 +197,14 @@ namespace BrightIdeasSoftware
         public OLVColumn Column { get; internal set; }
         public object Model { get; internal set; }
         public int ColumnIndex { get; internal set; }
+        public int RowIndex { get; internal set; }
     }
 
     /// <summary>The list of model objects.</summary>
     public class ObjectListView : ListView, System.ComponentModel.ISupportInitialize
     {
+        public enum CellEditActivateMode { None, SingleClick, DoubleClick, F2Only, SingleClickAlways }
+
         private List<object> objects = new List<object>();
         private readonly ToolTip toolTip = new ToolTip();
 
@@ -322,6 +331,20 @@ namespace BrightIdeasSoftware
 
         public OLVColumn GetColumn(int index) => (OLVColumn)Columns[index];
 
+        /// <summary>The first selected row; setting it selects that row alone.</summary>
+        public OLVListItem SelectedItem
+        {
+            get => SelectedItems.Count == 0 ? null : (OLVListItem)SelectedItems[0];
+            set
+            {
+                foreach (OLVListItem item in Items) item.Selected = item == value;
+                value?.EnsureVisible();
+            }
+        }
+
+        /// <summary>Builds the rows again after columns were added or removed.</summary>
+        public void RebuildColumns() => BuildList();
+
         public object SelectedObject
         {
             get => SelectedItems.Count == 0 ? null : ((OLVListItem)SelectedItems[0]).RowObject;
@@ -384,7 +407,7 @@ namespace BrightIdeasSoftware
             {
                 var column = columns[i];
                 var value = column.GetValue(model);
-                var sub = new OLVListSubItem { Text = Convert.ToString(value) ?? "", ModelValue = value };
+                var sub = new OLVListSubItem { Text = column.ValueToString(value), ModelValue = value };
                 if (i == 0) item.Text = sub.Text; else item.SubItems.Add(sub);
                 if (i == 0)
                 {
@@ -393,7 +416,7 @@ namespace BrightIdeasSoftware
                     else if (image is string key) item.ImageKey = key;
                 }
                 if (UseCellFormatEvents && FormatCell != null)
-                    FormatCell(this, new FormatCellEventArgs { ListView = this, Item = item, SubItem = i == 0 ? null : sub, Column = column, Model = model, ColumnIndex = i });
+                    FormatCell(this, new FormatCellEventArgs { ListView = this, Item = item, SubItem = i == 0 ? null : sub, Column = column, Model = model, ColumnIndex = i, RowIndex = item.Index >= 0 ? item.Index : objects.IndexOf(model) });
             }
         }
 
