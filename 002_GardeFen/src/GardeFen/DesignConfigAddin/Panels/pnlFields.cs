@@ -66,6 +66,7 @@ namespace GardeFen.DesignConfigAddin.Panels
     }
 }
 
+
 namespace GardeFen.DesignConfigAddin.Panels.Values
 {
     public partial class pnlExternalValues
