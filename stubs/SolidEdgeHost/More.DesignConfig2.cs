@@ -58,4 +58,26 @@ namespace SolidEdgeHost
         [System.Runtime.CompilerServices.IndexerName("Default")]
         public bool this[int State] => State == (int)SEF.SeAppIdleConstants.seAppIdleConstantsWaitingIdle;
     }
+
+    public partial class Reference
+    {
+        /// <summary>The stand-in's references are made on an occurrence's entity, so the occurrence is its parent.</summary>
+        public object ImmediateParent => Parent;
+    }
+
+    public partial class Variable
+    {
+        /// <summary>A suppressed variable keeps its value; the stand-in has no features for it to switch off.</summary>
+        public bool Suppress { get; set; }
+    }
+
+    public partial class Occurrence
+    {
+        public SEF.Application Application => assembly.Application;
+    }
+
+    public partial class Occurrences
+    {
+        public object Parent => assembly;
+    }
 }

@@ -59,3 +59,57 @@ namespace SolidEdge.Framework.Interop
         [System.Runtime.CompilerServices.IndexerName("Default")] bool this[int State] { get; }
     }
 }
+
+namespace SolidEdge.Framework.Interop
+{
+    public partial interface Layer
+    {
+        void ShowEverywhere();
+        void HideEverywhere();
+    }
+
+    public partial interface Reference
+    {
+        /// <summary>The occurrence (or sub-occurrence) that holds the referenced entity.</summary>
+        object ImmediateParent { get; }
+    }
+
+    public partial interface variable
+    {
+        bool Suppress { get; set; }
+    }
+}
+
+namespace SolidEdge.Assembly.Interop
+{
+    public partial interface Occurrence
+    {
+        SolidEdge.Framework.Interop.Application Application { get; }
+    }
+
+    public partial interface Occurrences
+    {
+        /// <summary>The assembly document the occurrences belong to.</summary>
+        object Parent { get; }
+    }
+
+    public partial interface AssemblyFamilyMember
+    {
+        string MemberName { get; }
+        void SetVariableValue(string VariableName, double Value);
+    }
+}
+
+namespace SolidEdge.Part.Interop
+{
+    public partial interface AdjustableDefinition
+    {
+        void GetAdjustables(out int NumberOfAdjustables, ref System.Array Variables, ref System.Array Relations);
+    }
+
+    public partial interface WeldmentModel
+    {
+        void GetPhysicalProperties(out int Status, out double Volume, out double Area, out double Mass, System.Array CenterOfGravity, System.Array CenterOfVolume, System.Array GlobalMomentsOfInteria, System.Array PrincipalMomentsOfInteria, System.Array PrincipalAxes, System.Array RadiiOfGyration, out double RelativeAccuracyAchieved);
+        void ComputePhysicalProperties(double Density, double Accuracy, double WeldmentGap, out double Volume, out double Area, out double Mass, System.Array CenterOfGravity, System.Array CenterOfVolume, System.Array GlobalMomentsOfInteria, System.Array PrincipalMomentsOfInteria, System.Array PrincipalAxes, System.Array RadiiOfGyration, out double RelativeAccuracyAchieved, out int Status);
+    }
+}

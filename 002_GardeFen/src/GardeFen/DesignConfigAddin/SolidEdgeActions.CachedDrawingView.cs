@@ -12,7 +12,7 @@ namespace GardeFen.DesignConfigAddin {
             /// origin and range are refreshed later through the Update methods.
             /// </summary>
             public CachedDrawingView(DrawingView view) {
-                Name = view.Name;
+                Name = view[Type.Missing];
                 ModelLink = view.ModelLink?.FileName;
                 this.view = view;
 

@@ -429,7 +429,7 @@ namespace GardeFen.DesignConfigAddin
             foreach (DrawingView view in sheet.DrawingViews)
             {
                 ViewInfo viewInfo = new ViewInfo();
-                viewInfo.Name = view.get_Name();
+                viewInfo.Name = view[Type.Missing];
                 viewInfo.UIName = view.Description;
 
                 double cX, cY;
