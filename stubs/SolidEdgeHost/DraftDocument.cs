@@ -19,6 +19,7 @@ namespace SolidEdgeHost
         {
             SheetGroupList = new SheetGroups();
             SheetGroupList.List.Add(new SheetGroup("Working"));
+            WorkingSheets.Owner = this;
             WorkingSheets.AddSheet("Sheet1");
             ((SheetWindow)Window).ActiveSheet = WorkingSheets.List[0];
         }
@@ -42,7 +43,7 @@ namespace SolidEdgeHost
         /// <summary>Version of the host that saved the file last.</summary>
         public string LastSavedVersion { get; internal set; } = "";
 
-        public SED.Sections Sections { get; } = new EmptyList();
+        public SED.Sections Sections => new DraftSections(this);
         public SED.PartsLists PartsLists { get; } = new EmptyList();
         public SED.Tables Tables { get; } = new EmptyList();
         public int QuicksheetTemplateCount => 0;
@@ -135,7 +136,7 @@ namespace SolidEdgeHost
         {
             string name = Name as string;
             if (string.IsNullOrEmpty(name)) name = "Sheet" + (List.Count + 1);
-            var sheet = new Sheet { Name = name };
+            var sheet = new Sheet { Name = name, Owner = Owner };
             List.Add(sheet);
             return sheet;
         }

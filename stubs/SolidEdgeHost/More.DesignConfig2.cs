@@ -4,7 +4,11 @@ namespace SolidEdgeHost
 {
     using System;
     using System.Collections.Generic;
+    using System.Collections;
+    using System.Globalization;
+    using System.Linq;
     using SEF = SolidEdge.Framework.Interop;
+    using SED = SolidEdge.Draft.Interop;
 
     public partial class Properties
     {
@@ -79,5 +83,119 @@ namespace SolidEdgeHost
     public partial class Occurrences
     {
         public object Parent => assembly;
+    }
+
+    public partial class Sheets
+    {
+        /// <summary>The draft document the sheets belong to (the background sheets have none of their own).</summary>
+        internal DraftDocument Owner { get; set; }
+    }
+
+    /// <summary>The sheet's drawing content beside its lines and texts: line strings and circles are
+    /// kept as "line x1 y1 x2 y2" and "circle x y r" entries of Content; the stand-in has no drawing
+    /// views and no layers.</summary>
+    public partial class Sheet : SED.LineStrings2d, SED.Circles2d
+    {
+        internal DraftDocument Owner { get; set; }
+
+        public SEF.Application Application => Owner?.Application;
+
+        public object Parent => Owner;
+
+        public SED.DrawingViews DrawingViews { get; } = new NoDrawingViews();
+
+        public SED.LineStrings2d LineStrings2d => this;
+
+        public SED.Circles2d Circles2d => this;
+
+        public SEF.Layers Layers { get; } = new NoLayers();
+
+        public SED.Sheet Background { get; set; }
+
+        public bool BackgroundVisible { get; set; }
+
+        public void ArrangeDimensionsInSelectSet(double Spacing, bool Stack)
+        {
+        }
+
+        object SED.LineStrings2d.AddByPoints(int NumPoints, ref Array Points)
+        {
+            var xy = Points.Cast<object>().Select(Convert.ToDouble).ToArray();
+            for (int i = 1; i < NumPoints && 2 * i + 1 < xy.Length; i++)
+            {
+                Content.Add(string.Format(CultureInfo.InvariantCulture, "line {0} {1} {2} {3}", xy[2 * i - 2], xy[2 * i - 1], xy[2 * i], xy[2 * i + 1]));
+            }
+            return null;
+        }
+
+        object SED.Circles2d.AddByCenterRadius(double x, double y, double Radius)
+        {
+            Content.Add(string.Format(CultureInfo.InvariantCulture, "circle {0} {1} {2}", x, y, Radius));
+            return null;
+        }
+    }
+
+    public partial class SheetSetup
+    {
+        public SED.PaperSizeConstants SheetSizeOption { get; set; } = SED.PaperSizeConstants.igCustomSheetSize;
+    }
+
+    [System.Reflection.DefaultMember("Item")]
+    public class NoDrawingViews : SED.DrawingViews
+    {
+        public int Count => 0;
+
+        public IEnumerator GetEnumerator() => Enumerable.Empty<object>().GetEnumerator();
+
+        public SED.DrawingView Item(object Index) => throw new ArgumentOutOfRangeException(nameof(Index), "The stand-in places no drawing views.");
+    }
+
+    public class NoLayers : SEF.Layers
+    {
+        public int Count => 0;
+
+        public IEnumerator GetEnumerator() => Enumerable.Empty<object>().GetEnumerator();
+    }
+
+    /// <summary>The sections of a draft: the working section holds its sheets; the stand-in has no background sheets.</summary>
+    public class DraftSections : SED.Sections
+    {
+        private readonly DraftDocument document;
+
+        internal DraftSections(DraftDocument document)
+        {
+            this.document = document;
+        }
+
+        public int Count => 2;
+
+        public IEnumerator GetEnumerator() => new[] { WorkingSection, BackgroundSection }.GetEnumerator();
+
+        public SED.Section WorkingSection => new Section(document.WorkingSheets.List);
+
+        public SED.Section BackgroundSection => new Section(new List<Sheet>());
+    }
+
+    public class Section : SED.Section, SED.SectionSheets
+    {
+        private readonly List<Sheet> sheets;
+
+        internal Section(List<Sheet> sheets)
+        {
+            this.sheets = sheets;
+        }
+
+        public SED.SectionSheets Sheets => this;
+
+        public int Count => sheets.Count;
+
+        public IEnumerator GetEnumerator() => sheets.GetEnumerator();
+    }
+
+    public partial class EmptyList
+    {
+        SED.Section SED.Sections.WorkingSection => new Section(new List<Sheet>());
+
+        SED.Section SED.Sections.BackgroundSection => new Section(new List<Sheet>());
     }
 }

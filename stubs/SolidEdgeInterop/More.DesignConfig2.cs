@@ -113,3 +113,51 @@ namespace SolidEdge.Part.Interop
         void ComputePhysicalProperties(double Density, double Accuracy, double WeldmentGap, out double Volume, out double Area, out double Mass, System.Array CenterOfGravity, System.Array CenterOfVolume, System.Array GlobalMomentsOfInteria, System.Array PrincipalMomentsOfInteria, System.Array PrincipalAxes, System.Array RadiiOfGyration, out double RelativeAccuracyAchieved, out int Status);
     }
 }
+
+namespace SolidEdge.Framework.Interop
+{
+    public partial interface Layers : System.Collections.IEnumerable
+    {
+        int Count { get; }
+    }
+}
+
+namespace SolidEdge.Draft.Interop
+{
+    public partial interface Sheet
+    {
+        SolidEdge.Framework.Interop.Application Application { get; }
+        /// <summary>The draft document the sheet belongs to.</summary>
+        object Parent { get; }
+        DrawingViews DrawingViews { get; }
+        LineStrings2d LineStrings2d { get; }
+        Circles2d Circles2d { get; }
+        SolidEdge.Framework.Interop.Layers Layers { get; }
+        /// <summary>The background sheet shown behind this one.</summary>
+        Sheet Background { get; set; }
+        bool BackgroundVisible { get; set; }
+        void ArrangeDimensionsInSelectSet(double Spacing, bool Stack);
+    }
+
+    public partial interface SheetSetup
+    {
+        PaperSizeConstants SheetSizeOption { get; set; }
+    }
+
+    public partial interface Sections
+    {
+        Section WorkingSection { get; }
+        Section BackgroundSection { get; }
+    }
+
+    public partial interface LineStrings2d
+    {
+        /// <summary>A line string through NumPoints points given as x, y pairs (metres).</summary>
+        object AddByPoints(int NumPoints, ref System.Array Points);
+    }
+
+    public partial interface Circles2d
+    {
+        object AddByCenterRadius(double x, double y, double Radius);
+    }
+}
