@@ -78,6 +78,16 @@ namespace SolidEdgeHost
     public partial class Occurrence
     {
         public SEF.Application Application => assembly.Application;
+
+        private readonly Dictionary<string, string> customProperties = new Dictionary<string, string>(StringComparer.OrdinalIgnoreCase);
+
+        /// <summary>The occurrence's custom properties; reading one it does not have fails, as the host does.</summary>
+        [System.Runtime.CompilerServices.IndexerName("CustomPropertyValue")]
+        public string this[string CustomPropertyName]
+        {
+            get => customProperties.TryGetValue(CustomPropertyName, out var value) ? value : throw new ArgumentException("No custom property " + CustomPropertyName + " on occurrence " + Name + ".");
+            set => customProperties[CustomPropertyName] = value;
+        }
     }
 
     public partial class Occurrences
@@ -197,5 +207,31 @@ namespace SolidEdgeHost
         SED.Section SED.Sections.WorkingSection => new Section(new List<Sheet>());
 
         SED.Section SED.Sections.BackgroundSection => new Section(new List<Sheet>());
+    }
+
+    /// <summary>The stand-in's bodies have no geometry: their computed volume, area and mass are zero.</summary>
+    public partial class Model
+    {
+        private bool computed;
+        private double density, accuracy;
+
+        public void GetPhysicalProperties(out int Status, out double Density, out double Accuracy, out double Volume, out double Area, out double Mass, Array CenterOfGravity, Array CenterOfVolume, Array GlobalMomentsOfInteria, Array PrincipalMomentsOfInteria, Array PrincipalAxes, Array RadiiOfGyration, out double RelativeAccuracyAchieved)
+        {
+            Status = computed ? 1 : 0;
+            Density = density;
+            Accuracy = accuracy;
+            Volume = Area = Mass = 0;
+            RelativeAccuracyAchieved = accuracy;
+        }
+
+        public void ComputePhysicalProperties(double Density, double Accuracy, out double Volume, out double Area, out double Mass, Array CenterOfGravity, Array CenterOfVolume, Array GlobalMomentsOfInteria, Array PrincipalMomentsOfInteria, Array PrincipalAxes, Array RadiiOfGyration, out double RelativeAccuracyAchieved, out int Status)
+        {
+            density = Density;
+            accuracy = Accuracy;
+            computed = true;
+            Volume = Area = Mass = 0;
+            RelativeAccuracyAchieved = Accuracy;
+            Status = 1;
+        }
     }
 }

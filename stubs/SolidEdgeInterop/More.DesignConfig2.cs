@@ -161,3 +161,23 @@ namespace SolidEdge.Draft.Interop
         object AddByCenterRadius(double x, double y, double Radius);
     }
 }
+
+namespace SolidEdge.Assembly.Interop
+{
+    public partial interface Occurrence
+    {
+        /// <summary>The occurrence's custom property of that name (the text it holds).</summary>
+        [System.Runtime.CompilerServices.IndexerName("CustomPropertyValue")]
+        string this[string CustomPropertyName] { get; set; }
+    }
+}
+
+namespace SolidEdge.Part.Interop
+{
+    public partial interface Model
+    {
+        /// <summary>The physical properties last computed for the body (Status 0: none computed yet).</summary>
+        void GetPhysicalProperties(out int Status, out double Density, out double Accuracy, out double Volume, out double Area, out double Mass, System.Array CenterOfGravity, System.Array CenterOfVolume, System.Array GlobalMomentsOfInteria, System.Array PrincipalMomentsOfInteria, System.Array PrincipalAxes, System.Array RadiiOfGyration, out double RelativeAccuracyAchieved);
+        void ComputePhysicalProperties(double Density, double Accuracy, out double Volume, out double Area, out double Mass, System.Array CenterOfGravity, System.Array CenterOfVolume, System.Array GlobalMomentsOfInteria, System.Array PrincipalMomentsOfInteria, System.Array PrincipalAxes, System.Array RadiiOfGyration, out double RelativeAccuracyAchieved, out int Status);
+    }
+}
