@@ -234,4 +234,29 @@ namespace SolidEdgeHost
             Status = 1;
         }
     }
+
+    /// <summary>The stand-in's material table has no sheet-metal gauge tables: a document uses none,
+    /// there is no default gauge file, no gauge validates and none can be applied; it has no
+    /// internal components either.</summary>
+    public partial class MatTable
+    {
+        public void GetPSMGaugeInfoForDoc(object pDocument, out string GaugeName, out string GaugeFilePath, out int MTLUsingExcel, out string MTLGaugeTableName, out int DOCUsingExcel, out string DOCGaugeTableName, out int CountBendRadiusValues, out int CountBendAngleValues, out int CountNFValues)
+        {
+            GaugeName = GaugeFilePath = MTLGaugeTableName = DOCGaugeTableName = "";
+            MTLUsingExcel = DOCUsingExcel = CountBendRadiusValues = CountBendAngleValues = CountNFValues = 0;
+        }
+
+        public void GetDefaultGageFileName(out string GageFileName) => GageFileName = "";
+
+        public bool PerformGageDataValidation(string GageFileName, string GageTableName, string GageName) => false;
+
+        public void ApplyGageFromGageTableToDoc(object pDocument, string GageName, string GageTableName) =>
+            throw new NotSupportedException("The host stand-in has no gauge tables.");
+
+        public void ApplyGageFromGageTableToInternalComponents(object pAssemblyDocument, int NumComponents, ref Array Components, string GageName, string GageTableName) =>
+            throw new NotSupportedException("The host stand-in has no gauge tables.");
+
+        public void ApplyMaterialToInternalComponents(object pAssemblyDocument, int NumComponents, ref Array Components, string MaterialName, string LibraryName) =>
+            throw new NotSupportedException("The host stand-in has no internal components.");
+    }
 }

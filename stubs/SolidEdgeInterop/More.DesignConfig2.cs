@@ -181,3 +181,16 @@ namespace SolidEdge.Part.Interop
         void ComputePhysicalProperties(double Density, double Accuracy, out double Volume, out double Area, out double Mass, System.Array CenterOfGravity, System.Array CenterOfVolume, System.Array GlobalMomentsOfInteria, System.Array PrincipalMomentsOfInteria, System.Array PrincipalAxes, System.Array RadiiOfGyration, out double RelativeAccuracyAchieved, out int Status);
     }
 }
+
+namespace SolidEdge.Framework.Interop
+{
+    public partial interface MatTable
+    {
+        void GetPSMGaugeInfoForDoc(object pDocument, out string GaugeName, out string GaugeFilePath, out int MTLUsingExcel, out string MTLGaugeTableName, out int DOCUsingExcel, out string DOCGaugeTableName, out int CountBendRadiusValues, out int CountBendAngleValues, out int CountNFValues);
+        void GetDefaultGageFileName(out string GageFileName);
+        bool PerformGageDataValidation(string GageFileName, string GageTableName, string GageName);
+        void ApplyGageFromGageTableToDoc(object pDocument, string GageName, string GageTableName);
+        void ApplyGageFromGageTableToInternalComponents(object pAssemblyDocument, int NumComponents, ref System.Array Components, string GageName, string GageTableName);
+        void ApplyMaterialToInternalComponents(object pAssemblyDocument, int NumComponents, ref System.Array Components, string MaterialName, string LibraryName);
+    }
+}
