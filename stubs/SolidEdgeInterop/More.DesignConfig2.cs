@@ -96,7 +96,8 @@ namespace SolidEdge.Assembly.Interop
     public partial interface AssemblyFamilyMember
     {
         string MemberName { get; }
-        void SetVariableValue(string VariableName, double Value);
+        /// <summary>Sets the member's value of a variable (the variable object of the family).</summary>
+        void SetVariableValue(object Variable, double Value);
     }
 }
 
