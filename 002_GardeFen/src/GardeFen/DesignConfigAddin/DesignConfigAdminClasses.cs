@@ -116,13 +116,13 @@ namespace GardeFen.DesignConfigAddin
                         // branch is recursive.
                         if (((AssemblyDocument)mdlOcc.occ.OccurrenceDocument).LocateOccurrence(mdlOcc.DocName, false, out mdlOcc.occ, out mdlOcc.subocc))
                         {
-                            mdlOcc.sedoc = mdlOcc.occ.OccurrenceDocument;
+                            mdlOcc.sedoc = (SolidEdge.Framework.Interop.SolidEdgeDocument)mdlOcc.occ.OccurrenceDocument;
                             mdlOcc.SrcFile = mdlOcc.sedoc?.FullName ?? mdlOcc.SrcFile;
                             return mdlOcc; // LocatedDocument
                         }
                     }
                 }
-                mdlOcc.sedoc = mdlOcc.occ.OccurrenceDocument;
+                mdlOcc.sedoc = (SolidEdge.Framework.Interop.SolidEdgeDocument)mdlOcc.occ.OccurrenceDocument;
                 mdlOcc.SrcFile = mdlOcc.occ.OccurrenceFileName;
                 return mdlOcc; // OccurrenceDocument
             }
@@ -459,13 +459,13 @@ namespace GardeFen.DesignConfigAddin
                                     string p = PAction.GetParamValue(mdlAction, PlacePartAction.Param_OrigCSys);
                                     if (!string.IsNullOrEmpty(p))
                                     {
-                                        p = AddQuote(p);
+                                        p = SafeUtil.AddQuote(p);
                                         PAction.SetParamValue(mdlAction, PlacePartAction.Param_OrigCSys, p);
                                     }
                                     p = PAction.GetParamValue(mdlAction, PlacePartAction.Param_MateCSys);
                                     if (!string.IsNullOrEmpty(p))
                                     {
-                                        p = AddQuote(p);
+                                        p = SafeUtil.AddQuote(p);
                                         PAction.SetParamValue(mdlAction, PlacePartAction.Param_MateCSys, p);
                                     }
                                 }

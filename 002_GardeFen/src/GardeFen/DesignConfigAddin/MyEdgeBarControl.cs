@@ -17,7 +17,6 @@ using GardeFen.BaseAddin;
 using GardeFen.DesignConfigAddin.Engine;
 using GardeFen.DesignConfigAddin.Forms;
 using GardeFen.DesignConfigAddin.Models;
-using GardeFen.DesignConfigAddin.WizardPages;
 using GardeFen.Managers;
 using GardeFen.VisualBasic.Utility;
 using SolidEdge.Assembly.Interop;
@@ -26,6 +25,7 @@ using SolidEdge.Framework.Interop;
 using SolidEdge.FrameworkSupport.Interop;
 using System.Collections.Generic;
 using System.Drawing;
+using GardeFen.DesignConfigAddin.WizardPages;
 using static GardeFen.BaseAddin.SolidEdgeAddIn;
 using ELicenseType = GardeFen.Managers.AILicenseManager.ELicenseType;
 
@@ -799,9 +799,9 @@ namespace GardeFen.DesignConfigAddin
             {
                 // The length unit is item 1 and the angle unit item 2. If the read fails,
                 // millimeters and degrees remain.
-                var objLen = _asmDoc.UnitsOfMeasure.Item(1);
+                var objLen = (SolidEdge.Framework.Interop.UnitOfMeasure)_asmDoc.UnitsOfMeasure.Item(1);
                 curLen = (UnitOfMeasureLengthReadoutConstants)objLen.Units;
-                var objAngle = _asmDoc.UnitsOfMeasure.Item(2);
+                var objAngle = (SolidEdge.Framework.Interop.UnitOfMeasure)_asmDoc.UnitsOfMeasure.Item(2);
                 curAngle = (UnitOfMeasureAngleReadoutConstants)objAngle.Units;
             }
             catch (Exception) {}
@@ -1509,7 +1509,7 @@ namespace GardeFen.DesignConfigAddin
                 }
 
                 /* CHECK TIME TAMPERING */
-                key = Registry.CurrentUser.OpenSubKey("SOFTWARE\\GardeFen\\Products\\DesignConfig", false);
+                key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\\GardeFen\\Products\\DesignConfig", false);
                 if (key != null)
                 {
                     object o = key.GetValue("InstallDate", null);
@@ -1577,7 +1577,7 @@ namespace GardeFen.DesignConfigAddin
                             break;
                         }
                     }
-                    string vOpt = Environment.GetEnvironmentVariable("RD_DESIGNCONFIG_OPT");
+                    string vOpt = System.Environment.GetEnvironmentVariable("RD_DESIGNCONFIG_OPT");
                     // When RD_DESIGNCONFIG_OPT contains SEUNLOCK, the year check is cleared no
                     // matter what the loop found.
                     if (!string.IsNullOrEmpty(vOpt) && vOpt.Contains("SEUNLOCK")) yearMismatch = false;

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using SolidEdge.Framework.Interop;
+using SolidEdge.Constants;
 using SolidEdge.Assembly.Interop;
 using SolidEdge.Part.Interop;
 using SolidEdge.Draft.Interop;
@@ -162,8 +163,8 @@ namespace GardeFen.DesignConfigAddin
 				if (File.Exists(tempPngPath))
 					File.Delete(tempPngPath);
 				
-				wnd.View.Update();
-				wnd.View.SaveAsImage(tempPngPath, 640, 320, null, null, null, SeImageQualityType.seImageQualityLow, false);
+				((SolidEdge.Framework.Interop.View)wnd.View).Update();
+				((SolidEdge.Framework.Interop.View)wnd.View).SaveAsImage(tempPngPath, 640, 320, null, null, null, SeImageQualityType.seImageQualityLow, false);
 				
 				if (!File.Exists(tempPngPath)) return null;
 				
@@ -199,7 +200,7 @@ namespace GardeFen.DesignConfigAddin
 			return datauri;
 		}
 		
-		public static void FitToView(Application seApp, bool isoView)
+		public static void FitToView(Application seApp, bool isoView = false)
 		{
 			try
 			{
@@ -218,7 +219,7 @@ namespace GardeFen.DesignConfigAddin
 			}
 		}
 		
-		public static ThemeDisablerClass ThemeDisabled(Application seApp)
+		public static ThemeDisablerClass ThemeDisabled(this Application seApp)
 		{
 			return new ThemeDisablerClass(seApp);
 		}
@@ -308,7 +309,7 @@ namespace GardeFen.DesignConfigAddin
 			return doc as SheetMetalDocument;
 		}
 		
-		public static AssemblyDocument AsAssemblyDocument(SolidEdgeDocument doc)
+		public static AssemblyDocument AsAssemblyDocument(this SolidEdgeDocument doc)
 		{
 			if (doc==null) return null;
 			return doc as AssemblyDocument;
@@ -436,7 +437,7 @@ namespace GardeFen.DesignConfigAddin
 		/// </summary>
 		static int? _seMajorVerInt = null;
 
-		public static int SEYearVersion(Application seApp)
+		public static int SEYearVersion(this Application seApp)
 		{
 			int MajorVer = SEMajorVersion(seApp);
 			if (MajorVer>0)
@@ -468,31 +469,31 @@ namespace GardeFen.DesignConfigAddin
 			return _seMajorVerInt.Value;
 		}
 		
-		public static void DisableUpdate(Application seApp)
+		public static void DisableUpdate(this Application seApp)
 		{
 			seApp.ScreenUpdating = false;
 		}
 
-		public static void EnableUpdate(Application seApp)
+		public static void EnableUpdate(this Application seApp)
 		{
 			if (seApp == null) return;
 			seApp.ScreenUpdating = true;
 			seApp.DelayCompute = false;
 		}
 		
-		public static bool IsDelayCompute(Application seApp)
+		public static bool IsDelayCompute(this Application seApp)
 		{
 			if (seApp == null) return false;
 			return seApp.DelayCompute;
 		}
 		
-		public static void DisableUserInteraction(Application seApp)
+		public static void DisableUserInteraction(this Application seApp)
 		{
 			if (seApp == null) return;
 			seApp.Interactive = false;
 		}
 
-		public static void EnableUserInteraction(Application seApp)
+		public static void EnableUserInteraction(this Application seApp)
 		{
 			if (seApp == null) return;
 			seApp.Interactive = true;
@@ -504,7 +505,7 @@ namespace GardeFen.DesignConfigAddin
 			return !seApp.Interactive;
 		}
 
-		public static bool IsReadOnly(AssemblyDocument asmDoc)
+		public static bool IsReadOnly(this AssemblyDocument asmDoc)
 		{
 			if (asmDoc == null) return false;
 			return asmDoc.ReadOnly;
@@ -766,7 +767,7 @@ namespace GardeFen.DesignConfigAddin
 		{
 			if (File.Exists(tplFile)) return tplFile;
 			
-			SolidEdgeDocument doc = seApp.ActiveDocument;
+			SolidEdgeDocument doc = (SolidEdgeDocument)seApp.ActiveDocument;
 			if (doc!=null) {
 				
 				string docPath = Path.GetDirectoryName(doc.Path);
@@ -792,7 +793,7 @@ namespace GardeFen.DesignConfigAddin
 			string qsSubdir = Path.Combine(tplPath,"Quicksheet");
 			
 			// current active realm paths
-			SolidEdgeDocument doc = seApp.ActiveDocument;
+			SolidEdgeDocument doc = (SolidEdgeDocument)seApp.ActiveDocument;
 			if (doc!=null) {
 
 				string docPath = Path.GetDirectoryName(doc.Path);

@@ -1,18 +1,11 @@
 using Newtonsoft.Json;
 using GardeFen.BaseAddin;
 using GardeFen.Configurator.RDFoundationModel;
-using GardeFen.DataModel;
 using GardeFen.DesignConfigAddin.Actions;
 using GardeFen.DesignConfigAddin.Actions.Interfaces;
-using GardeFen.DesignConfigAddin.Errors;
 using GardeFen.DesignConfigAddin.Utils;
 using GardeFen.DesignConfigAddin.Web;
-using GardeFen.DesignConfigAddin.Web.Data;
-using GardeFen.DesignConfigResources;
 using GardeFen.Managers;
-using GardeFen.Util;
-using GardeFen.Utils;
-using GardeFen.ViewsCommon;
 using SolidEdge.Assembly.Interop;
 using SolidEdge.Framework.Interop;
 using System;
@@ -30,6 +23,7 @@ namespace GardeFen.DesignConfigAddin.Engine
 {
     public partial class ExpressRunner : IDisposable
     {
+        private MyEdgeBarControl _main;
         #region Public
 
         [DllImport("USER32.DLL", EntryPoint = "SetForegroundWindow")]
@@ -412,7 +406,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                     int deferredCount = DeferredOperationModelsCount(sortedModels);
                     topMessageMax += deferredCount;
 
-                    PBar = new ProgressManager(0, 100, topMessageMax, maxTickTable: 10, topMessagePrefix: "", bottomMessagePrefix: "");
+                    PBar = new ProgressManager(0, 100, topMessageMax, nTicksPerSlot: 10, initTopMessage: "", initBottomMessage: "");
                     PBar.ProgressBarChange += PBar_ProgressBarChange;
 
                     _log.ResetTimer();
@@ -530,7 +524,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                                     default:
                                     {
                                         outMdlErrors.AddError(exrMsg, ex.Message + "<br>" + lng_log_see_details, exrLink);
-                                        _log.AddError(exrMsg + ": " + ex.Message + Environment.NewLine + ex.StackTrace);
+                                        _log.AddError(exrMsg + ": " + ex.Message + System.Environment.NewLine + ex.StackTrace);
                                         break;
                                     }
                                 }
@@ -622,7 +616,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                                 catch (Exception ex)
                                 {
                                     outMdlErrors.AddError(exrMsg, ex.Message + "<br>" + lng_log_see_details, exrLink);
-                                    _log.AddError(exrMsg + ": " + ex.Message + Environment.NewLine + ex.StackTrace);
+                                    _log.AddError(exrMsg + ": " + ex.Message + System.Environment.NewLine + ex.StackTrace);
                                 }
 
                                 if (outMdlErrors.Failed)
@@ -1047,7 +1041,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                 mdlCtx.ModelActions = orderedActions;
                 mdlCtx.CurrentActionIndex = 0;
 
-                native_Doc = _main.SEApp.GetActiveDocument(true);
+                native_Doc = SolidEdgeActions.GetActiveDocument(_main.SEApp, true);
 
                 for (int i = 0; i < orderedActions.Count; i++)
                 {
@@ -1063,7 +1057,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                         continue;
                     }
 
-                    mdlActionDesc = GardeFen.ViewsCommon.ActionInfoUtil.
+                    mdlActionDesc = ActionInfoUtil.
                         GetShortDescription(_main.Actions, mdlAction, "", "<" + SafeUtil.TrimWithEllipsis(mdlAction.Expression, 12) + ">");
 
                     var mdlActionLinkID = mdlAction.LinkID(model);
@@ -1317,7 +1311,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                 {
                     if (model.IsDrawingModel())
                     {
-                        native_Doc.SwitchToDoc();
+                        SolidEdgeActions.SwitchToDoc(native_Doc);
                     }
                 }
             }
