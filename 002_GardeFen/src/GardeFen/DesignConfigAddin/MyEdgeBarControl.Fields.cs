@@ -25,6 +25,17 @@ namespace GardeFen.DesignConfigAddin
         private Occurrence _asmOcc;
         private DataModel _data;
         private ExpressRunner _currentRunner;
+        private ExpressCompiler _compiler;
+        /// <summary>Folder and file name of the assembly, read from the document on first use.</summary>
+        private string _AsmPath;
+        private string _AsmFile;
+        /// <summary>The folder relative references are resolved against (the master assembly's when a worker).</summary>
+        internal string MasterBasePath;
+        /// <summary>Set while the pages are filled from the data model, so their change events are ignored.</summary>
+        private bool IsUserInterfaceRendering;
+        /// <summary>The last failed compile and the page it was started from.</summary>
+        private CompilerResult LastCompilerResult;
+        private string LastOffendingPage;
         private ModelRunContext _runnerContext;
         private SystemIconsImageList _sysIcons;
         /// <summary>The host's highlight set of the picked models, and its items saved while something else is shown.</summary>
@@ -45,6 +56,16 @@ namespace GardeFen.DesignConfigAddin
 
         /// <summary>The licence tier the control works with.</summary>
         public ELicenseType AddinLicense { get; set; } = ELicenseType.unlicensed;
+
+        /// <summary>Unit suffixes of the settings' length and angle units ("mm", "°"…), shown beside input fields.</summary>
+        public string UOML => Settings.UOMLength.GetDescriptionFromEnum();
+        public string UOMA => Settings.UOMAngle.GetDescriptionFromEnum();
+
+        /// <summary>The control's DPI, read when it is laid out.</summary>
+        public float CurrentDPI { get; private set; }
+
+        /// <summary>Set by the player page while the web form is being rendered.</summary>
+        public bool IsWebPageRendering { get; set; }
 
         /// <summary>Set by the add-in when the host removes the page.</summary>
         public bool EdgeBarPageUnloading { get; set; }

@@ -11,6 +11,7 @@ using static GardeFen.DesignConfigAddin.Actions.PlacePartAction;
 
 namespace GardeFen.DesignConfigAddin.Forms {
     public partial class FormPlacePart : Form {
+        private MyEdgeBarControl _main;
         private ModelInfo _model;
         private ModelAction _action;
         private PlacePartAction _placepart;
@@ -325,7 +326,7 @@ namespace GardeFen.DesignConfigAddin.Forms {
                 var ok = _main.EditExpression((Control)sender, _model, "ModelType", lng_compiler_selected_model, false);
                 if (!ok) return;
             } catch (Exception ex) {
-                GardeFen.VisualBasic.Utility.UIUtil.ShowExceptionDialog(this, ex);
+                UIUtil.ShowExceptionDialog(this, ex);
             }
         }
 

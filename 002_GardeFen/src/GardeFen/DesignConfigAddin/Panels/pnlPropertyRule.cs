@@ -1,17 +1,9 @@
 using GardeFen.DesignConfigAddin.Properties;
-using DesignConfig.ModuleContext;
 using GardeFen.DesignConfigAddin.Controls;
 using GardeFen.DesignConfigAddin.Forms;
-using GardeFen.DesignConfigAddin.WizardPages.ucPageRules;
+using static GardeFen.DesignConfigAddin.WizardPages.ucPageRules;
 using GardeFen.DesignConfigAddin.Panels.Interfaces;
-using DesignConfigUIControls;
 using GardeFen.Managers;
-using GarteRen.FloatLicenseManager;
-using GarteRen.Functions;
-using GarteRen.Functions.DataTypes;
-using GarteRen.Resources;
-using SolidEdgeCommunity.Extensions;
-using DotNetUtils;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -183,10 +175,10 @@ namespace GardeFen.DesignConfigAddin.Panels
                     UIUtil.SelectInTextBox(tbRuleName, ref _lastTextBoxFound, textSearch);
                     break;
                 case RuleSearchItemFound.E_RuleSearchTarget.PropName:
-                    UIUtil.SelectInTextBox(tbPropName, ref _lastTextBoxFound, textSearch);
+                    UIUtil.SelectInTextBox(tbPropName.TextBox, ref _lastTextBoxFound, textSearch);
                     break;
                 case RuleSearchItemFound.E_RuleSearchTarget.SimpleExp:
-                    UIUtil.SelectInTextBox(tbPropRuleExp, ref _lastTextBoxFound, textSearch);
+                    UIUtil.SelectInTextBox(tbPropRuleExp.TextBox, ref _lastTextBoxFound, textSearch);
                     break;
             }
         }
