@@ -44,7 +44,11 @@ Public Class SEERDataBaseClass
     Public Sub CloseConnection1()
         If mConnection IsNot Nothing Then
             ' Closed, not disposed: the callers may still ask their connection for its State.
-            If mConnection.State <> ConnectionState.Closed Then mConnection.Close()
+            ' A caller that disposed its connection already (the chain's FormClosed) left it closed.
+            Try
+                If mConnection.State <> ConnectionState.Closed Then mConnection.Close()
+            Catch ex As ObjectDisposedException
+            End Try
             mConnection = Nothing
         End If
     End Sub
