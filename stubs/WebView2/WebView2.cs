@@ -2,8 +2,9 @@
 // runtime does not run here: the members 002's player page and its browser proxy call. There is
 // no HTML engine: the control keeps the page it is given (NavigateToString, or the file a Source
 // URI names, with http://localhost/ mapped to the folder SetVirtualHostNameToFolderMapping names),
-// shows its text (no scripts or styles, one line per block), reports each navigation as completed, and answers the one script its callers
-// read back, document.documentElement.outerHTML, with that page (JSON-encoded, as WebView2 does);
+// shows its text (no scripts or styles, one line per block), reports each navigation as completed, answers
+// document.documentElement.outerHTML, with that page (JSON-encoded, as WebView2 does),
+// and the player page's setWebControls(json) by putting the controls into its #webcontrols element;
 // other scripts run nowhere and return "null". The objects a page's script would call
 // (AddHostObjectToScript) are kept in CoreWebView2.HostObjects, so a test calls them as the page's
 // script would.
@@ -154,12 +155,55 @@ namespace Microsoft.Web.WebView2.WinForms
                 NavigationCompleted?.Invoke(this, new CoreWebView2NavigationCompletedEventArgs(true));
         }
 
-        /// <summary>The page's HTML for document.documentElement.outerHTML (JSON-encoded); "null" for any other script.</summary>
+        /// <summary>
+        /// The page's HTML for document.documentElement.outerHTML (JSON-encoded). The player page's
+        /// setWebControls(json) puts the controls (the JSON text of a JSON string) into the page's
+        /// element #webcontrols, as the page's own function does. Any other script: "null".
+        /// </summary>
         public Task<string> ExecuteScriptAsync(string javaScript)
         {
-            if ((javaScript ?? string.Empty).Trim().TrimEnd(';') == "document.documentElement.outerHTML")
+            string script = (javaScript ?? string.Empty).Trim().TrimEnd(';').Trim();
+            if (script == "document.documentElement.outerHTML")
                 return Task.FromResult(JsonString(DocumentHtml));
+            var call = Regex.Match(script, @"^setWebControls\((.*)\)$", RegexOptions.Singleline);
+            if (call.Success)
+            {
+                string json = JsonUnquote(call.Groups[1].Value.Trim());
+                string html = json != null ? JsonUnquote(json.Trim()) : null;
+                var target = new Regex(@"(<div id=""webcontrols""[^>]*>)(.*?)(</div>)", RegexOptions.Singleline | RegexOptions.IgnoreCase);
+                if (html != null && target.IsMatch(DocumentHtml))
+                    Show(target.Replace(DocumentHtml, m => m.Groups[1].Value + html + m.Groups[3].Value, 1));
+            }
             return Task.FromResult("null");
+        }
+
+        /// <summary>The text of a JSON string literal; null when <paramref name="s"/> is not one.</summary>
+        private static string JsonUnquote(string s)
+        {
+            if (s == null || s.Length < 2 || s[0] != '"' || s[s.Length - 1] != '"')
+                return null;
+            var sb = new StringBuilder();
+            for (int i = 1; i < s.Length - 1; i++)
+            {
+                char c = s[i];
+                if (c != '\\') { sb.Append(c); continue; }
+                if (++i >= s.Length - 1) return null;
+                switch (s[i])
+                {
+                    case 'n': sb.Append('\n'); break;
+                    case 'r': sb.Append('\r'); break;
+                    case 't': sb.Append('\t'); break;
+                    case 'b': sb.Append('\b'); break;
+                    case 'f': sb.Append('\f'); break;
+                    case 'u':
+                        if (i + 4 >= s.Length) return null;
+                        sb.Append((char)Convert.ToInt32(s.Substring(i + 1, 4), 16));
+                        i += 4;
+                        break;
+                    default: sb.Append(s[i]); break;
+                }
+            }
+            return sb.ToString();
         }
 
         private void Show(string html)
