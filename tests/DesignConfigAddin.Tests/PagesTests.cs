@@ -29,7 +29,7 @@ namespace DesignConfigAddinTests
             host.Controls.Add(ctl);
             host.Show();
             ctl.InitByDoc(asm);
-            Application.DoEvents();
+            System.Windows.Forms.Application.DoEvents();
         }
 
         public void Dispose()
@@ -41,7 +41,7 @@ namespace DesignConfigAddinTests
         private T Page<T>(string key) where T : class
         {
             ctl.MoveToPage(key);
-            Application.DoEvents();
+            System.Windows.Forms.Application.DoEvents();
             Assert.Equal(key, ctl.CurrentPageKey);
             return (T)(object)ctl.CurrentPage;
         }
@@ -86,7 +86,7 @@ namespace DesignConfigAddinTests
             for (int i = keys.Length; i >= 1; i--)
             {
                 Field<ToolStripButton>(ctl, "tsbStep" + i).Checked = true;
-                Application.DoEvents();
+                System.Windows.Forms.Application.DoEvents();
                 Assert.Equal(keys[i - 1], ctl.CurrentPageKey);
             }
         }
@@ -100,12 +100,12 @@ namespace DesignConfigAddinTests
 
             var page = Page<ucPagePlayer>("PAGE_PLAYER");
             var browser = Field<Microsoft.Web.WebView2.WinForms.WebView2>(page, "_browser");
-            for (int i = 0; i < 50 && browser.CoreWebView2 == null; i++) { Application.DoEvents(); Thread.Sleep(100); }
+            for (int i = 0; i < 50 && browser.CoreWebView2 == null; i++) { System.Windows.Forms.Application.DoEvents(); Thread.Sleep(100); }
             dynamic form = browser.CoreWebView2.HostObjects["addin"];
             form.addvalue("Width", "60");
             form.submit("CONFIG");
             var length = ((SolidEdgeHost.Variables)asm.Variables).Find("Length");
-            for (int i = 0; i < 100 && length.Value != 120; i++) { Application.DoEvents(); Thread.Sleep(100); }
+            for (int i = 0; i < 100 && length.Value != 120; i++) { System.Windows.Forms.Application.DoEvents(); Thread.Sleep(100); }
 
             Assert.Equal(120, length.Value, 6);
         }
