@@ -34,8 +34,8 @@ namespace GardeFen.DesignConfigAddin
         /// <summary>Set while the pages are filled from the data model, so their change events are ignored.</summary>
         private bool IsUserInterfaceRendering;
         /// <summary>The last failed compile and the page it was started from.</summary>
-        private CompilerResult LastCompilerResult;
-        private string LastOffendingPage;
+        internal CompilerResult LastCompilerResult;
+        internal string LastOffendingPage;
         private ModelRunContext _runnerContext;
         private SystemIconsImageList _sysIcons;
         /// <summary>The host's highlight set of the picked models, and its items saved while something else is shown.</summary>
