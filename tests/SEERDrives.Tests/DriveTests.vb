@@ -206,6 +206,50 @@ Public Class DriveTests
         End Try
     End Sub
 
+    ' Three sprockets: the relations placed between them (gear 1-2 and 1-3, axial 1-2, 1-3 and 2-3)
+    ' are those the three-sprocket edit routine finds and changes.
+    <Fact>
+    Public Sub ChainThreeSprocketRelationsAreThoseTheEditFinds()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "SEERDrives_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Dim host As New SolidEdgeHost.Application()
+        Try
+            Dim files(2) As String
+            For n As Integer = 0 To 2
+                Dim part As Object = host.Documents.Add("SolidEdge.PartDocument", Path.Combine(Templates, "SEER_ChainSprocket.par"))
+                files(n) = Path.Combine(folder, "Sprocket" & (n + 1) & ".par")
+                part.SaveAs(files(n))
+                part.Close(False)
+            Next
+            Dim asm As Object = host.Documents.Add("SolidEdge.AssemblyDocument")
+            asm.SaveAs(Path.Combine(folder, "Drive.asm"))
+            For n As Integer = 0 To 2
+                asm.Occurrences.AddWithTransform(files(n), 0, 0, 0, 0, 0, 0)
+            Next
+            Dim model As New SEERModel.clsChainsModel()
+            Assert.Equal(0, CInt(model.RSE_PlaceAssemblyRelationships_3Sprockets(files, 20, 40, 30, 0.3, 0.25, 0.2)))
+            Assert.Equal(0, CInt(model.RSE_EditAssemblyRelationships_3Sprockets(files, 20, 50, 60, 0.35, 0.4, 0.45)))
+            Dim found As New Dictionary(Of String, Double)
+            For Each r As Object In asm.Relations3d
+                For Each tag As String In {"SEERAsmRel_Gear12", "SEERAsmRel_Gear13"}
+                    If r.IsAttributeSetPresent(tag) Then found(tag) = CDbl(r.RatioValue2) / CDbl(r.RatioValue1)
+                Next
+                For Each tag As String In {"SEERAsmRel_Axial12", "SEERAsmRel_Axial13", "SEERAsmRel_Axial23"}
+                    If r.IsAttributeSetPresent(tag) Then found(tag) = CDbl(r.Offset)
+                Next
+            Next
+            Assert.Equal(5, found.Count)
+            Assert.Equal(2.5, found("SEERAsmRel_Gear12"), 9)
+            Assert.Equal(3.0, found("SEERAsmRel_Gear13"), 9)
+            Assert.Equal(0.35, found("SEERAsmRel_Axial12"), 9)
+            Assert.Equal(0.4, found("SEERAsmRel_Axial13"), 9)
+            Assert.Equal(0.45, found("SEERAsmRel_Axial23"), 9)
+        Finally
+            host.Quit()
+            Directory.Delete(folder, True)
+        End Try
+    End Sub
+
     ' A pulley that is not placed in the assembly: placing the relations fails (1) and adds none.
     <Fact>
     Public Sub PlacingRelationsForWheelsNotInTheAssemblyFails()
