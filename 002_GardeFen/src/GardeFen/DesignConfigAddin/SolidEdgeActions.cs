@@ -7,6 +7,7 @@ using SolidEdge.Assembly.Interop;
 using SolidEdge.Framework.Interop;
 using SolidEdge.Constants;
 using SolidEdge.PropAuto.Interop;
+using PropertySets = SolidEdge.Framework.Interop.PropertySets;
 using GardeFen.Managers;
 using GardeFen.BaseAddIn;
 

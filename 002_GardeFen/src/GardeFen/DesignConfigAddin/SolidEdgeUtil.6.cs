@@ -3,6 +3,7 @@ using SolidEdge.Assembly.Interop;
 using SolidEdge.Framework.Interop;
 using SolidEdge.Part.Interop;
 using SolidEdge.PropAuto.Interop;
+using PropertySets = SolidEdge.PropAuto.Interop.PropertySets;
 using System;
 using System.Collections.Generic;
 using System.Linq;

@@ -6,6 +6,7 @@ using System.Linq;
 using System.Runtime.InteropServices;
 using SolidEdge.Framework.Interop;
 using SolidEdge.PropAuto.Interop;
+using PropertySets = SolidEdge.PropAuto.Interop.PropertySets;
 
 namespace GardeFen.DesignConfigAddin
 {

@@ -102,7 +102,7 @@ namespace GardeFen.Managers
             LogEntries.Add(new LogItem() { model = _CurrModel, ruleref = _CurrRuleref, entry = entry, indent = _CurrIndent, ts = CurrentTS() });
         }
 
-        public void Add(string model, string actionverb, string reference, string value, bool rightArrow = true)
+        public void Add(string model, string actionverb, string reference, string value, bool rightArrow = true, bool recalc = false)
         {
             string arrow = rightArrow ? "-->" : "<--";
 
@@ -110,6 +110,8 @@ namespace GardeFen.Managers
             string entry = "Model [" + model + "] - " + actionverb + " - [" + reference + "] " + arrow + " [" + value + "]";
 
             Add(entry);
+            // recalc: the action asks for the model to be recomputed; the entry says so.
+            if (recalc) LogEntries[LogEntries.Count - 1].recalc = true;
         }
 
         /// <summary>
@@ -159,6 +161,8 @@ namespace GardeFen.Managers
         public string entry;
         public int indent;
         public TimeSpan ts;
+        /// <summary>The logged action asked for a recompute of the model.</summary>
+        public bool recalc;
 
         public override string ToString()
         {

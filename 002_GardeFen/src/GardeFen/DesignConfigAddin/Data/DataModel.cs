@@ -5,6 +5,7 @@ namespace GardeFen.DesignConfigAddin
 {
     using System;
     using System.Collections.Generic;
+    using System.Linq;
     using Newtonsoft.Json;
     using Newtonsoft.Json.Converters;
 
@@ -242,6 +243,9 @@ namespace GardeFen.DesignConfigAddin
         public string Value { get; set; }
         public EPropertyDataType Type { get; set; }
 
+        /// <summary>The expression type a value of this property checks against.</summary>
+        public string GetRDType => Type == EPropertyDataType.numeric ? "double" : Type == EPropertyDataType.boolean ? "boolean" : "string";
+
         /// <summary>"category/name", as rules and actions refer to a property.</summary>
         public string FullyQualifiedPropName()
         {
@@ -266,6 +270,59 @@ namespace GardeFen.DesignConfigAddin
         /// <summary>Visibility of each listed value, by value.</summary>
         public Dictionary<string, bool> ValueVisibile { get; set; } = new Dictionary<string, bool>();
         public Dictionary<string, bool> NewValueVisibile { get; set; } = new Dictionary<string, bool>();
+
+        /// <summary>Separator of the values of a multi-value (check box list) field, as the player page joins them.</summary>
+        public const char MultiValueSeparator = '|';
+
+        /// <summary>Records the visibility a value of the field gets on this pass.</summary>
+        public void SetNewValueVisible(string value, bool visible)
+        {
+            NewValueVisibile[value ?? ""] = visible;
+        }
+
+        /// <summary>True when the current value is this value or, for a multi-value field, holds it.</summary>
+        public bool CurrentFieldContainsThisValue(string value)
+        {
+            return CurrentValues().Contains(value ?? "");
+        }
+
+        /// <summary>
+        /// Sets the value (addToValues: adds it to the values of a multi-value field) or, with remove,
+        /// takes it out of the current value. True when the current value changed; it is then marked updated.
+        /// </summary>
+        public bool SetNewValueUpdated(string value, bool addToValues, bool remove)
+        {
+            value = value ?? "";
+            string newValue;
+            if (remove)
+            {
+                var values = CurrentValues();
+                if (!values.Remove(value)) return false;
+                newValue = string.Join(MultiValueSeparator.ToString(), values);
+            }
+            else if (addToValues && field != null && field.IsMultivalueField)
+            {
+                var values = CurrentValues();
+                if (values.Contains(value)) return false;
+                values.Add(value);
+                newValue = string.Join(MultiValueSeparator.ToString(), values);
+            }
+            else
+            {
+                newValue = value;
+            }
+            if (newValue == (CurrentValue ?? "")) return false;
+            CurrentValue = newValue;
+            ValueUpdated = true;
+            return true;
+        }
+
+        private List<string> CurrentValues()
+        {
+            if (string.IsNullOrEmpty(CurrentValue)) return new List<string>();
+            if (field == null || !field.IsMultivalueField) return new List<string> { CurrentValue };
+            return CurrentValue.Split(MultiValueSeparator).Where(v => v != "").ToList();
+        }
     }
 
     /// <summary>A field of a structure value (a loop's item fields, a sub-configuration's inputs).</summary>
