@@ -49,6 +49,15 @@ Public Class CalculatorTests
         Return CDbl(Doc.Variables.Item(Name).Value) * 1000
     End Function
 
+    ''' <summary>Types the text into the value cell of the grid's row with the caption, as a user does.</summary>
+    Private Shared Function Typed(ByVal Dialog As Form, ByVal GridName As String, ByVal Caption As String, ByVal Text As String) As String
+        Dim lGrid As DataGridView = CType(Dialog.Controls.Find(GridName, True)(0).Controls(0), DataGridView)
+        Dim lRow As DataGridViewRow = lGrid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = Caption)
+        lRow.Cells(1).Value = Text
+        Application.DoEvents()
+        Return CStr(lRow.Cells(1).Value)
+    End Function
+
     <Fact>
     Public Sub TheDefaultCamRisesWithTheSimpleHarmonicVelocityAndIsBuiltOnItsTemplate()
         Cam.modIOVariables.StdChoosen = 1
@@ -218,5 +227,48 @@ Public Class CalculatorTests
         Press(lExtension, "btnCalculate")
         Assert.True(lExtension.ExtensionSpring.WireDiaResult > 0)
         Assert.True(CType(lExtension.Controls.Find("btnCreate", True)(0), Button).Enabled)
+    End Sub
+    ' A negative or empty entry is refused by the calculator's property: the cell shows the kept
+    ' value again and Calculate works on it.
+    <Fact>
+    Public Sub ACamRefusesANegativeOrEmptyPitchRadiusAndKeepsItsValue()
+        Cam.modIOVariables.StdChoosen = 1
+        Cam.modIOVariables.EditFlag = False
+        Dim lDialog As New Cam.frmCams32()
+        lDialog.Show()
+        Application.DoEvents()
+        Assert.Equal("80.00 mm", Typed(lDialog, "SELCamParameters", "Pitch radius", "80"))
+        Assert.Equal("80.00 mm", Typed(lDialog, "SELCamParameters", "Pitch radius", "-5"))
+        Assert.Equal("80.00 mm", Typed(lDialog, "SELCamParameters", "Pitch radius", ""))
+        Press(lDialog, "btnCalculate")
+        Assert.Equal(0.08, lDialog.Cam.PitchRadius, 9)
+    End Sub
+
+    <Fact>
+    Public Sub ACompressionSpringRefusesANegativeOrEmptyCoilCountAndKeepsItsValue()
+        CompressionSpring.modIOVariables.stdChoosen = 1
+        CompressionSpring.modIOVariables.EditFlag = False
+        Dim lDialog As New CompressionSpring.frmCompressionSpring32()
+        lDialog.Show()
+        Application.DoEvents()
+        Assert.Equal("7", Typed(lDialog, "SELInputs", "Active coils", "7"))
+        Assert.Equal("7", Typed(lDialog, "SELInputs", "Active coils", "-5"))
+        Assert.Equal("7", Typed(lDialog, "SELInputs", "Active coils", ""))
+        Press(lDialog, "btnCalculate")
+        Assert.Equal(7.0, CDbl(Field(lDialog, "CompressionSpring").ActiveCoils), 9)
+    End Sub
+
+    <Fact>
+    Public Sub AnExtensionSpringRefusesANegativeOrEmptyOutsideDiameterAndKeepsItsValue()
+        ExtensionSpring.modIOVariables.stdChoosen = 1
+        ExtensionSpring.modIOVariables.EditFlag = False
+        Dim lDialog As New ExtensionSpring.frmExtensionSpring()
+        lDialog.Show()
+        Application.DoEvents()
+        Assert.Equal("32.00 mm", Typed(lDialog, "SELInputDimensions", "Outside diameter", "32"))
+        Assert.Equal("32.00 mm", Typed(lDialog, "SELInputDimensions", "Outside diameter", "-5"))
+        Assert.Equal("32.00 mm", Typed(lDialog, "SELInputDimensions", "Outside diameter", ""))
+        Press(lDialog, "btnCalculate")
+        Assert.Equal(0.032, CDbl(lDialog.ExtensionSpring.OutsideDiameter), 9)
     End Sub
 End Class

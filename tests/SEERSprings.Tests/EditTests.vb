@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
 
@@ -112,28 +113,38 @@ Public Class EditTests
         Assert.Equal(0.035, CDbl(lPart.Variables.Item("SD").Value), 9)
     End Sub
     <Fact>
-    Public Sub TheHookDialogShowsTheSixHooksWithTheCurrentOneSelectedAndGivesTheChosenOne()
-        ' The dialog the extension spring opens on its hook type row, with the captions it loaded.
+    Public Sub TheHookTypeRowOpensTheHookDialogWithTheCurrentHookAndTakesTheChosenOne()
+        ' A click on the value of the hook type row opens the dialog with the captions it loaded.
         ExtensionSpring.modIOVariables.stdChoosen = 1
         ExtensionSpring.modIOVariables.EditFlag = False
         Dim lSpring As New ExtensionSpring.frmExtensionSpring()
         lSpring.Show()
         Application.DoEvents()
-        Dim lHooks As New ExtensionSpring.frmExtensionSelectHookForm()
-        lHooks.SelectedHookType = 3
+        lSpring.ExtensionSpring.HookType = 3
         Dim lPreselected As Integer = -1
-        AddHandler lHooks.Shown, Sub()
-                                     ' A click on hook 4 selects it alone.
-                                     lPreselected = lHooks.ListView1.SelectedIndices(0)
-                                     lHooks.ListView1.SelectedItems.Clear()
-                                     lHooks.ListView1.Items(4).Selected = True
-                                     CType(lHooks.Controls.Find("btnOk", True)(0), Button).PerformClick()
-                                 End Sub
+        Dim lImages As Integer = 0
+        Dim lTimer As New Timer() With {.Interval = 50}
+        AddHandler lTimer.Tick, Sub()
+                                    For Each lHooks As ExtensionSpring.frmExtensionSelectHookForm In Application.OpenForms.OfType(Of ExtensionSpring.frmExtensionSelectHookForm)().ToList()
+                                        lTimer.Stop()
+                                        ' A click on hook 4 selects it alone.
+                                        lPreselected = lHooks.ListView1.SelectedIndices(0)
+                                        lImages = lHooks.ListView1.LargeImageList.Images.Count
+                                        lHooks.ListView1.SelectedItems.Clear()
+                                        lHooks.ListView1.Items(4).Selected = True
+                                        CType(lHooks.Controls.Find("btnOk", True)(0), Button).PerformClick()
+                                    Next
+                                End Sub
+        lTimer.Start()
+        Dim lGrid As DataGridView = CType(lSpring.Controls.Find("SELGeneralParameters", True)(0).Controls(0), DataGridView)
+        Dim lRow As DataGridViewRow = lGrid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "Hook type")
+        lGrid.GetType().GetMethod("OnCellClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lGrid, {New DataGridViewCellEventArgs(1, lRow.Index)})
+        lTimer.Dispose()
 
-        Assert.Equal(DialogResult.OK, lHooks.ShowDialog())
         Assert.Equal(3, lPreselected)
-        Assert.Equal(6, lHooks.ListView1.LargeImageList.Images.Count)
-        Assert.Equal(4, lHooks.ListView1.SelectedIndices(0))
+        Assert.Equal(6, lImages)
+        Assert.Equal(4, CInt(lSpring.ExtensionSpring.HookType))
+        Assert.Equal(CStr(ExtensionSpring.modFillCombo.ArrayHookType(4)), CStr(lRow.Cells(1).Value))
         lSpring.Dispose()
     End Sub
 End Class
