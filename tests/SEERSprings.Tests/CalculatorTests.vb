@@ -271,4 +271,21 @@ Public Class CalculatorTests
         Press(lDialog, "btnCalculate")
         Assert.Equal(0.032, CDbl(lDialog.ExtensionSpring.OutsideDiameter), 9)
     End Sub
+    ' A minimum force above the maximum one leaves a negative deflection at the minimum force:
+    ' reason 3, the failure list is offered and Create stays off.
+    <Fact>
+    Public Sub AnExtensionSpringWhoseMinimumForceExceedsItsMaximumFailsAndCannotBeCreated()
+        ExtensionSpring.modIOVariables.stdChoosen = 1
+        ExtensionSpring.modIOVariables.EditFlag = False
+        Dim lDialog As New ExtensionSpring.frmExtensionSpring()
+        lDialog.Show()
+        Application.DoEvents()
+        lDialog.ExtensionSpring.MinimumForce = 2000.0
+
+        Press(lDialog, "btnCalculate")
+
+        Assert.Contains("3", CStr(Field(lDialog, "FailureReasonNumbers")).Split({"##"}, StringSplitOptions.RemoveEmptyEntries))
+        Assert.True(CType(lDialog.Controls.Find("btnDisplayFailuerForm", True)(0), Button).Enabled)
+        Assert.False(CType(lDialog.Controls.Find("btnCreate", True)(0), Button).Enabled)
+    End Sub
 End Class
