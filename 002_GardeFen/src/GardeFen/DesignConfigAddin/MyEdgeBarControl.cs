@@ -3236,7 +3236,7 @@ namespace GardeFen.DesignConfigAddin
             // 
             // MainImageList
             // 
-            this.MainImageList.ImageStream = ((System.Windows.Forms.ImageListStreamer)(resources.GetObject("MainImageList.ImageStream")));
+            for (int i = 0; i < 63; i++) this.MainImageList.Images.Add((System.Drawing.Image)resources.GetObject("MainImageList.Placeholder"));
             this.MainImageList.TransparentColor = System.Drawing.Color.Transparent;
             this.MainImageList.Images.SetKeyName(0, "ASM");
             this.MainImageList.Images.SetKeyName(1, "ASMALT");
@@ -3315,7 +3315,7 @@ namespace GardeFen.DesignConfigAddin
             this.HeaderPanel.TabIndex = 4;
 
             // Switch buttons: WHITE THEME of SEDC panels in V226
-            this.imageListSteps.ImageStream = ((System.Windows.Forms.ImageListStreamer)(resources.GetObject("imageListSteps.ImageStream")));
+            for (int i = 0; i < 16; i++) this.imageListSteps.Images.Add((System.Drawing.Image)resources.GetObject("imageListSteps.Placeholder"));
             this.imageListSteps.TransparentColor = System.Drawing.Color.Transparent;
             this.imageListSteps.Images.SetKeyName(0, "Step1Icon-INACTIVE");
             this.imageListSteps.Images.SetKeyName(1, "Step1Icon-CURRENT");

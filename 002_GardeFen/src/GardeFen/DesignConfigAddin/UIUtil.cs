@@ -402,9 +402,9 @@ namespace GardeFen.DesignConfigAddin
         public static void MakeToolTipOwnerDraw(this ToolStrip toolStrip)
         {
             // ToolStrip does not expose its tooltip publicly, so it is read through the non-public
-            // "ToolTip" instance property.
-            var toolTip = toolStrip.GetType().GetProperty("ToolTip", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(toolStrip) as ToolTip;
-            MakeToolTipOwnerDraw(toolTip);
+            // "ToolTip" instance property (Mono's ToolStrip has none: its tooltips stay plainly drawn).
+            var toolTip = toolStrip.GetType().GetProperty("ToolTip", BindingFlags.NonPublic | BindingFlags.Instance)?.GetValue(toolStrip) as ToolTip;
+            if (toolTip != null) MakeToolTipOwnerDraw(toolTip);
         }
 
         public static void MakeToolTipOwnerDraw(this ToolTip toolTip)
