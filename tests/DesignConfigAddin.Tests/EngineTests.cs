@@ -1,0 +1,136 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using AddInStorage;
+using GardeFen.DesignConfigAddin;
+using GardeFen.DesignConfigAddin.Engine;
+using GardeFen.Managers;
+using SolidEdge.Assembly.Interop;
+using SolidEdge.Framework.Interop;
+using Xunit;
+
+namespace DesignConfigAddinTests
+{
+    /// <summary>The rules engine on an assembly of the host stand-in: compile the data model, run its actions through ExpressRunner.GoConfigure.</summary>
+    public class EngineTests : IDisposable
+    {
+        private readonly SolidEdgeHost.Application app = new SolidEdgeHost.Application();
+        private readonly string dir = Path.Combine(Path.GetTempPath(), "dc-engine-" + Guid.NewGuid().ToString("N"));
+
+        public EngineTests() => Directory.CreateDirectory(dir);
+
+        public void Dispose()
+        {
+            app.Quit();
+            Directory.Delete(dir, true);
+        }
+
+        /// <summary>Frame.asm holding Plate.par, whose variable Length is 0 (a driving variable: no formula).</summary>
+        private AssemblyDocument NewAssembly(out string plateKey)
+        {
+            var part = (SolidEdgeDocument)app.Documents.Add("SolidEdge.PartDocument");
+            ((SolidEdgeHost.Variables)part.Variables).SetSystemValue("Length", 0, (int)UnitTypeConstants.igUnitScalar);
+            var partFile = Path.Combine(dir, "Plate.par");
+            part.SaveAs(partFile);
+            part.Close(false);
+            var asm = (AssemblyDocument)app.Documents.Add("SolidEdge.AssemblyDocument");
+            plateKey = asm.Occurrences.AddByFilename(partFile).GetBase64RefKey();
+            ((SolidEdgeDocument)asm).SaveAs(Path.Combine(dir, "Frame.asm"));
+            return asm;
+        }
+
+        internal static DataModel TwoInputModel(string plateKey, params ModelAction[] actions)
+        {
+            var data = new DataModel { Activated = true };
+            data.Inputs.Add(new InputField { Name = "Width", Label = "Width", Position = 1, DataType = InputField.EFieldDataType.@double, Required = true });
+            data.Inputs.Add(new InputField { Name = "Height", Label = "Height", Position = 2, DataType = InputField.EFieldDataType.@double, Required = true });
+            data.Rules.Add(new RuleItem { Name = "Area", RuleType = RuleItem.ERuleType.expression, DataType = InputField.EFieldDataType.@double, SimpleExp = "Input.Width * Input.Height" });
+            var plate = new ModelInfo { ID = "M1", Name = "Plate.par:1", File = "Plate.par", Refkey = plateKey, Type = ModelInfo.EModelType.part, Selected = true, Position = 1 };
+            int pos = 0;
+            foreach (var action in actions)
+            {
+                action.ID = "A" + (++pos);
+                action.Position = pos;
+                plate.ModelActions.Add(action);
+            }
+            data.Models.Add(plate.Refkey, plate);
+            return data;
+        }
+
+        private MyEdgeBarControl Open(AssemblyDocument asm, DataModel data)
+        {
+            StorageManager<DataModel>.SetDataModelToStorage("DesignConfig", (SolidEdgeDocument)asm, data);
+            var control = new MyEdgeBarControl();
+            control.InitByDoc((SolidEdgeDocument)asm);
+            return control;
+        }
+
+        private static ExpressRunner Run(MyEdgeBarControl control, LogManager log, params (string, object)[] inputs)
+        {
+            var result = control.Compiler.CompileDataModelForInput();
+            Assert.False(result.Failed, result.ToString());
+            var values = new System.Collections.Hashtable();
+            foreach (var (name, value) in inputs) values[name] = value;
+            result = control.Compiler.SetInputValuesAndValidate(values, out bool invalid);
+            Assert.False(result.Failed || invalid, result.ToString());
+            var runner = new ExpressRunner(control, log, new GardeFen.DesignConfigAddin.Web.WebBrowserProxyDummy(p => { }));
+            runner.GoConfigure(false, true);
+            Assert.True(runner.RunnerThread.Join(60000));
+            Assert.Null(runner.LastException);
+            Assert.False(runner.IsAbortOrFail, log.ToStringWithTimestamps());
+            return runner;
+        }
+
+        private static double Length(AssemblyDocument asm)
+        {
+            var doc = (SolidEdgeDocument)asm.Occurrences.Item(1).OccurrenceDocument;
+            return ((variable)((Variables)doc.Variables).Item("Length")).Value;
+        }
+
+        [Fact]
+        public void GoConfigureSetsThePartVariableToTheRuleValue()
+        {
+            var asm = NewAssembly(out string key);
+            var control = Open(asm, TwoInputModel(key, new ModelAction { Type = ModelAction.EActionType.variableset, RefEntity = "Length", Expression = "Area + 1" }));
+            var log = new LogManager();
+
+            Run(control, log, ("Width", 2.0), ("Height", 3.5));
+
+            Assert.Equal(8.0, Length(asm), 6);
+        }
+
+        [Fact]
+        public void FaultyRuleIsReportedByCheckExpressionWithItsMessage()
+        {
+            var asm = NewAssembly(out string key);
+            var data = TwoInputModel(key);
+            data.Rules.Add(new RuleItem { Name = "Perimeter", RuleType = RuleItem.ERuleType.expression, DataType = InputField.EFieldDataType.@double, SimpleExp = "2 * (Input.Width + Input.Depth)" });
+            var control = Open(asm, data);
+            Assert.False(control.Compiler.CompileDataModelForInput().Failed);
+
+            Assert.False(control.Compiler.CheckExpression(data.Rules[0].SimpleExp, "double").Failed);
+            var result = control.Compiler.CheckExpression(data.Rules[1].SimpleExp, "double");
+            Assert.True(result.Failed);
+            Assert.Contains("Depth", result.ToString());
+        }
+
+        [Fact]
+        public void CodeLoopRepeatsItsBodyOverAList()
+        {
+            var asm = NewAssembly(out string key);
+            var control = Open(asm, TwoInputModel(key,
+                new ModelAction { Type = ModelAction.EActionType.codeloop, RefEntity = "Step", Expression = "IntegerRange(1,3)" },
+                new ModelAction { Type = ModelAction.EActionType.variableset, RefEntity = "Length", Expression = "Area * Step", Indent = 1 },
+                new ModelAction { Type = ModelAction.EActionType.codeloopnext, RefEntity = "Step" }));
+            var log = new LogManager();
+
+            Run(control, log, ("Width", 2.0), ("Height", 0.5));
+
+            var sets = log.ToStringWithTimestamps().Split('\n').Where(l => l.Contains("Length")).ToList();
+            Assert.Equal(3, sets.Count);
+            Assert.Contains("3", sets[2]);
+            Assert.Equal(3.0, Length(asm), 6);
+        }
+    }
+}
