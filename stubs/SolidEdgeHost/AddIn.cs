@@ -29,7 +29,8 @@ namespace SolidEdgeHost
 
         public int Count => List.Count;
 
-        public SEF.AddIn Item(object Index) => Collection.Get(List, Index, a => a.ProgID);
+        /// <summary>By 1-based index, ProgID, or class GUID in braces.</summary>
+        public SEF.AddIn Item(object Index) => Index is string s && s.StartsWith("{") ? Collection.Get(List, Index, a => a.GUID) : Collection.Get(List, Index, a => a.ProgID);
 
 
         [System.Runtime.CompilerServices.IndexerName("Default")]

@@ -78,8 +78,12 @@ namespace DesignConfigAddinTests
             runner.GoConfigure(false, true);
             Assert.True(runner.RunnerThread.Join(60000));
             Assert.Null(runner.LastException);
-            Assert.False(runner.IsAbortOrFail, log.ToStringWithTimestamps());
             return runner;
+        }
+
+        private static void RunOk(MyEdgeBarControl control, LogManager log, params (string, object)[] inputs)
+        {
+            Assert.False(Run(control, log, inputs).IsAbortOrFail, log.ToStringWithTimestamps());
         }
 
         private static double Length(AssemblyDocument asm)
@@ -95,7 +99,7 @@ namespace DesignConfigAddinTests
             var control = Open(asm, TwoInputModel(key, new ModelAction { Type = ModelAction.EActionType.variableset, RefEntity = "Length", Expression = "Area + 1" }));
             var log = new LogManager();
 
-            Run(control, log, ("Width", 2.0), ("Height", 3.5));
+            RunOk(control, log, ("Width", 2.0), ("Height", 3.5));
 
             Assert.Equal(8.0, Length(asm), 6);
         }
@@ -125,12 +129,48 @@ namespace DesignConfigAddinTests
                 new ModelAction { Type = ModelAction.EActionType.codeloopnext, RefEntity = "Step" }));
             var log = new LogManager();
 
-            Run(control, log, ("Width", 2.0), ("Height", 0.5));
+            RunOk(control, log, ("Width", 2.0), ("Height", 0.5));
 
             var sets = log.ToStringWithTimestamps().Split('\n').Where(l => l.Contains("Length")).ToList();
             Assert.Equal(3, sets.Count);
             Assert.Contains("3", sets[2]);
             Assert.Equal(3.0, Length(asm), 6);
+        }
+
+        [Fact]
+        public void ApiClientReadsTheDataModelAndRunsTheRulesInTheHost()
+        {
+            var asm = NewAssembly(out string key);
+            StorageManager<DataModel>.SetDataModelToStorage("DesignConfig", (SolidEdgeDocument)asm,
+                TwoInputModel(key, new ModelAction { Type = ModelAction.EActionType.variableset, RefEntity = "Length", Expression = "Area" }));
+            ((SolidEdgeHost.AddIns)app.AddIns).Connect(new GardeFen.DesignConfigAddin.DesignConfigAddin());
+            var api = new GardeFen.DesignConfigApi();
+            api.InitBySolidEdgeInstance(app);
+
+            Assert.Contains("\"SimpleExp\": \"Input.Width * Input.Height\"", api.GetActiveDataModelJson());
+            Assert.Equal(new[] { "Width", "Height" }, api.GetInputFields(false));
+            Assert.True(api.StartExecuteRulesJson("{\"Width\": 2, \"Height\": 3.5}", ""), api.GetLastErrorMessage());
+            for (int i = 0; i < 600 && api.IsExecuteRulesRunning(); i++) System.Threading.Thread.Sleep(100);
+
+            Assert.False(api.IsLastExecutionFailed(), api.GetLastLogResult());
+            Assert.True(api.DesignConfigDataExists());
+            Assert.Equal(7.0, Length(asm), 6);
+        }
+
+        [Fact]
+        public void WithoutALicenceARunWithAnActionOfAHigherTierIsRefusedBeforeAnyModelChanges()
+        {
+            var asm = NewAssembly(out string key);
+            var control = Open(asm, TwoInputModel(key,
+                new ModelAction { Type = ModelAction.EActionType.variableset, RefEntity = "Length", Expression = "Area" },
+                new ModelAction { Type = ModelAction.EActionType.materialset, Expression = "\"Steel\"" }));
+            var log = new LogManager();
+            Assert.Equal(AILicenseManager.ELicenseType.unlicensed, control.AddinLicense);
+
+            Assert.True(Run(control, log, ("Width", 2.0), ("Height", 3.5)).IsAbortOrFail);
+
+            Assert.Contains("unavailable for this license", log.ToStringWithTimestamps());
+            Assert.Equal(0.0, Length(asm), 6);
         }
     }
 }

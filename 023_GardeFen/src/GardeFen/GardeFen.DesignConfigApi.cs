@@ -283,8 +283,7 @@ namespace GardeFen
         {
             object configApi = _DesignConfigApi;
             if (_DesignConfigApi == null) return false;
-            // The add-in method name lacks the trailing s used by this wrapper.
-            return LateBindingUtil.Invoke<bool>(configApi, "DesignConfigDataExist");
+            return LateBindingUtil.Invoke<bool>(configApi, "DesignConfigDataExists");
         }
 
         public string GetLastErrorMessage()

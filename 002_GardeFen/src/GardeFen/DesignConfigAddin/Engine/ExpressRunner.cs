@@ -420,10 +420,10 @@ namespace GardeFen.DesignConfigAddin.Engine
                         goto ending;
                     }
 
-                    // At tier 0, every action of every model is checked against the license before
-                    // anything runs. One unlicensed action fails the whole run before any model is
-                    // touched.
-                    if (_main.TierLevel0Based == 0)
+                    // At tier 0, and without a license (tier -1), every action of every model is
+                    // checked against the license before anything runs. One unlicensed action fails
+                    // the whole run before any model is touched.
+                    if (_main.TierLevel0Based <= 0)
                     {
                         outMdlErrors = CheckForPriviledgedActions();
                         if (outMdlErrors.Failed)
