@@ -25,6 +25,7 @@ case "$name" in
   invmat2semat) gui "$out/INVmat2SEMat.exe" "$@" ;;
   seholepipefrominv) gui "$out/SEHolePipeFromINV.exe" "$@" ;;
   seholexml) mono "$out/SEholeXML.exe" "$@" ;;
+  designconfig-api) gui "$out/DesignConfigApiExample.exe" "$@" ;;
   seer) gui "$out/SEHost.exe" --addin SEERStartUp.dll "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac

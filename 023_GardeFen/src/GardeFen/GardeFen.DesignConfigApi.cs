@@ -47,7 +47,7 @@ namespace GardeFen
             {
                 // Any COM failure is swallowed here and turned into the ApplicationException
                 // below.
-                _SEApp = Marshal.GetActiveObject("SolidEdge.Application");
+                _SEApp = SolidEdgeHost.Activation.GetActiveObject("SolidEdge.Application");
             }
             catch (Exception)
             {

@@ -27,7 +27,8 @@ namespace GardeFen.BaseAddin
                 return;
             var line = string.IsNullOrEmpty(DebugPrefix) ? message : DebugPrefix + ": " + message;
             Trace.WriteLine(line);
-            Console.Error.WriteLine(line);
+            // A finalizer logging while the process ends (Mono has closed the console by then) writes nowhere.
+            try { Console.Error.WriteLine(line); } catch (NotSupportedException) { } catch (ObjectDisposedException) { }
         }
 
         public static void LogDebug(Exception ex, int level = 1)
