@@ -97,12 +97,15 @@ namespace SolidEdgeHost
         {
             this.assembly = assembly;
             Name = name;
-            OccurrenceFileName = fileName;
+            this.fileName = fileName;
         }
 
         public string Name { get; set; }
 
-        public string OccurrenceFileName { get; }
+        private readonly string fileName;
+
+        /// <summary>The placed file; once its document is loaded, that document's file (a Save As of the document moves the occurrence along).</summary>
+        public string OccurrenceFileName => string.IsNullOrEmpty(document?.FullName) ? fileName : document.FullName;
 
         /// <summary>Origin x, y, z (metres) and angles about x, y, z (radians).</summary>
         public double[] Transform { get; internal set; } = new double[6];

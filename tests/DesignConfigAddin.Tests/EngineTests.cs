@@ -172,5 +172,23 @@ namespace DesignConfigAddinTests
             Assert.Contains("unavailable for this license", log.ToStringWithTimestamps());
             Assert.Equal(0.0, Length(asm), 6);
         }
+
+        [Fact]
+        public void PackAndGoCopiesTheAssemblyAndItsPartsToAFolderAndLinksTheCopies()
+        {
+            var asm = NewAssembly(out string key);
+            StorageManager<DataModel>.SetDataModelToStorage("DesignConfig", (SolidEdgeDocument)asm, TwoInputModel(key));
+            ((SolidEdgeHost.AddIns)app.AddIns).Connect(new GardeFen.DesignConfigAddin.DesignConfigAddin());
+            var api = new GardeFen.DesignConfigApi();
+            api.InitBySolidEdgeInstance(app);
+            var target = Path.Combine(dir, "packed");
+
+            Assert.True(api.PackAndGo(target, ""));
+
+            var copy = (AssemblyDocument)SolidEdgeHost.DocumentFile.Load(app, Path.Combine(target, "Frame.asm"));
+            Assert.Equal(Path.Combine(target, "Plate.par"), copy.Occurrences.Item(1).OccurrenceFileName);
+            Assert.True(File.Exists(Path.Combine(target, "Plate.par")));
+            Assert.True(StorageManager<DataModel>.HasDataModelFromStorage("DesignConfig", (SolidEdgeDocument)copy));
+        }
     }
 }
