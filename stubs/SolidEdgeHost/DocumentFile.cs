@@ -60,7 +60,7 @@ namespace SolidEdgeHost
             if (doc is AssemblyDocument asm)
             {
                 foreach (var o in asm.OccurrenceList.List)
-                    Add("occurrence", o.Name, Relative(folder, o.OccurrenceFileName), string.Join(" ", o.Transform.Select(t => t.ToString("R", Inv))), o.Visible);
+                    Add("occurrence", o.Name, Relative(folder, o.OccurrenceFileName), string.Join(" ", o.Transform.Select(t => t.ToString("R", Inv))), o.Visible, o.Key);
                 foreach (var r in asm.RelationList.List)
                     Add("relation", r.Name, r.Kind, r.Occurrence1, r.Occurrence2, r.RatioValue1, r.RatioValue2, r.Offset, r.Suppress, string.Join(",", r.AttributeSets));
             }
@@ -150,6 +150,7 @@ namespace SolidEdgeHost
                         var o = asm.OccurrenceList.Add(F(1), Path.GetFullPath(Path.Combine(folder, F(2))));
                         o.Transform = F(3).Split(' ').Select(t => double.Parse(t, Inv)).ToArray();
                         o.Visible = B(4);
+                        if (F(5).Length > 0) o.Key = F(5);
                         break;
                     case "relation" when asm != null:
                         var rel = asm.RelationList.Add(F(2), F(3), F(4));

@@ -321,11 +321,11 @@ namespace SolidEdgeHost
         public dynamic PhysicalProperties => extras.PhysicalProperties;
         public dynamic StructuralFrames => extras.StructuralFrames;
 
-        /// <summary>The object of a reference key (an occurrence's key is its name in UTF-8, see Occurrence.GetReferenceKey).</summary>
+        /// <summary>The object of a reference key (an occurrence's key is its Key in UTF-8, see Occurrence.GetReferenceKey).</summary>
         public void BindKeyToObject(ref Array ReferenceKey, out object Object)
         {
             var name = System.Text.Encoding.UTF8.GetString(ReferenceKey.Cast<byte>().ToArray());
-            Object = OccurrenceList.List.FirstOrDefault(o => o.Name == name) ?? throw new System.Runtime.InteropServices.COMException("No object has the reference key " + name + ".");
+            Object = OccurrenceList.List.FirstOrDefault(o => o.Key == name) ?? throw new System.Runtime.InteropServices.COMException("No object has the reference key " + name + ".");
         }
 
         public object CreateReference(object Occurrence, object Entity) => new Reference(Occurrence, Entity);
@@ -685,10 +685,10 @@ namespace SolidEdgeHost
             x1 = x2 = Transform[0]; y1 = y2 = Transform[1]; z1 = z2 = Transform[2];
         }
 
-        /// <summary>The occurrence's reference key: its name in UTF-8 (KeySize is the byte count).</summary>
+        /// <summary>The occurrence's reference key: its Key (the name it had when first asked) in UTF-8 (KeySize is the byte count).</summary>
         public void GetReferenceKey(ref Array ReferenceKey, out object KeySize)
         {
-            var bytes = System.Text.Encoding.UTF8.GetBytes(Name);
+            var bytes = System.Text.Encoding.UTF8.GetBytes(Key);
             ReferenceKey = bytes;
             KeySize = bytes.Length;
         }
@@ -700,7 +700,7 @@ namespace SolidEdgeHost
             var targets = ReplaceAll ? assembly.OccurrenceList.List.Where(o => string.Equals(o.OccurrenceFileName, OccurrenceFileName, StringComparison.OrdinalIgnoreCase)).ToList() : new System.Collections.Generic.List<Occurrence> { this };
             foreach (var o in targets)
             {
-                var replacement = new Occurrence(assembly, o.Name, path) { Transform = o.Transform, Visible = o.Visible };
+                var replacement = new Occurrence(assembly, o.Name, path) { Transform = o.Transform, Visible = o.Visible, Key = o.Key };
                 assembly.OccurrenceList.List[assembly.OccurrenceList.List.IndexOf(o)] = replacement;
             }
         }

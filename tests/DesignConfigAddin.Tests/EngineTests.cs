@@ -190,5 +190,23 @@ namespace DesignConfigAddinTests
             Assert.True(File.Exists(Path.Combine(target, "Plate.par")));
             Assert.True(StorageManager<DataModel>.HasDataModelFromStorage("DesignConfig", (SolidEdgeDocument)copy));
         }
+
+        [Fact]
+        public void ASaveAsAfterARenameStillReachesTheRenamedModel()
+        {
+            var asm = NewAssembly(out string key);
+            var data = TwoInputModel(key,
+                new ModelAction { Type = ModelAction.EActionType.modelrename, Expression = "\"Plate_B\"" },
+                new ModelAction { Type = ModelAction.EActionType.modelsaveas, Expression = "\"PlateCopy.par\"" });
+            data.Models[key].File = Path.Combine(dir, "Plate.par");
+            var control = Open(asm, data);
+            control.AddinLicense = AILicenseManager.ELicenseType.standard; // behind the licence check: rename and save-as need the standard tier
+            var log = new LogManager();
+
+            RunOk(control, log, ("Width", 2.0), ("Height", 3.5));
+
+            Assert.Contains("Plate_B.par", log.ToStringWithTimestamps());
+            Assert.True(File.Exists(Path.Combine(dir, "PlateCopy.par")));
+        }
     }
 }
