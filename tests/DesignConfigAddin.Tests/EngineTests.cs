@@ -26,11 +26,12 @@ namespace DesignConfigAddinTests
             Directory.Delete(dir, true);
         }
 
-        /// <summary>Frame.asm holding Plate.par, whose variable Length is 0 (a driving variable: no formula).</summary>
+        /// <summary>Frame.asm holding Plate.par, whose variable Length is 0 (a driving variable: no formula) and whose body has the cutout Hole1.</summary>
         private AssemblyDocument NewAssembly(out string plateKey)
         {
             var part = (SolidEdgeDocument)app.Documents.Add("SolidEdge.PartDocument");
             ((SolidEdgeHost.Variables)part.Variables).SetSystemValue("Length", 0, (int)UnitTypeConstants.igUnitScalar);
+            ((SolidEdgeHost.PartBase)part).ModelList.First.AddFeature("ExtrudedCutout", "Hole1", "Hole1");
             var partFile = Path.Combine(dir, "Plate.par");
             part.SaveAs(partFile);
             part.Close(false);
@@ -207,6 +208,18 @@ namespace DesignConfigAddinTests
 
             Assert.Contains("Plate_B.par", log.ToStringWithTimestamps());
             Assert.True(File.Exists(Path.Combine(dir, "PlateCopy.par")));
+        }
+
+        [Fact]
+        public void FeatureSuppressSuppressesTheNamedFeatureWhenItsExpressionHolds()
+        {
+            var asm = NewAssembly(out string key);
+            var control = Open(asm, TwoInputModel(key, new ModelAction { Type = ModelAction.EActionType.featuresuppress, RefEntity = "Hole1", Expression = "Input.Width > 1" }));
+
+            RunOk(control, new LogManager(), ("Width", 2.0), ("Height", 3.5));
+
+            var plate = (SolidEdgeHost.PartBase)asm.Occurrences.Item(1).OccurrenceDocument;
+            Assert.True(plate.ModelList.First.List.Single(f => f.Name == "Hole1").Suppress);
         }
     }
 }

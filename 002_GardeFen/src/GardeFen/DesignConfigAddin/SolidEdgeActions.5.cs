@@ -73,7 +73,7 @@ namespace GardeFen.DesignConfigAddin
                     if (GetMustSwitchBackForOpenStrategy(options.OpenStrategy))
                         SwitchToDoc(fromDoc);
                 if (thisDoc != null)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(thisDoc);
+                    Marshal.ReleaseComObject(thisDoc);
             }
         }
         //------------------------------------------------------------
@@ -169,7 +169,7 @@ namespace GardeFen.DesignConfigAddin
             finally
             {
                 if (dftDoc != null)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(dftDoc);
+                    Marshal.ReleaseComObject(dftDoc);
             }
 
         }
@@ -211,7 +211,7 @@ namespace GardeFen.DesignConfigAddin
                     if (GetMustSwitchBackForOpenStrategy(options.OpenStrategy))
                         SwitchToDoc(fromDoc);
                 if (dftDoc != null)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(dftDoc);
+                    Marshal.ReleaseComObject(dftDoc);
             }
         }
         //------------------------------------------------------------
@@ -790,7 +790,7 @@ namespace GardeFen.DesignConfigAddin
                 if (fromDoc != null)
                     SwitchToDoc(fromDoc);
                 if (intoDoc != null)
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(intoDoc);
+                    Marshal.ReleaseComObject(intoDoc);
             }
         }
 

@@ -245,8 +245,8 @@ namespace GardeFen.DesignConfigAddin
             }
             catch { return false; }
             finally { 
-                if (props!=null) System.Runtime.InteropServices.Marshal.ReleaseComObject(props);
-                if (propsets!=null) System.Runtime.InteropServices.Marshal.ReleaseComObject(propsets);
+                if (props!=null) Marshal.ReleaseComObject(props);
+                if (propsets!=null) Marshal.ReleaseComObject(propsets);
             }
         }
         public static bool GetDocNumRevPrjFromSEDocRef
@@ -275,8 +275,8 @@ namespace GardeFen.DesignConfigAddin
             catch { }
             finally
             {
-                if (props != null) System.Runtime.InteropServices.Marshal.ReleaseComObject(props);
-                if (propsets != null) System.Runtime.InteropServices.Marshal.ReleaseComObject(propsets);
+                if (props != null) Marshal.ReleaseComObject(props);
+                if (propsets != null) Marshal.ReleaseComObject(propsets);
             }
             return false;
         }

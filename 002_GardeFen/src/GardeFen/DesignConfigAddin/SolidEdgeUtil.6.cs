@@ -111,9 +111,9 @@ namespace GardeFen.DesignConfigAddin
                 list.Add(member.MemberName);
                 // Each member and then the collection are released right after use so the COM
                 // references are not held until garbage collection.
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(member);
+                Marshal.ReleaseComObject(member);
             }
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(familyMembers);
+            Marshal.ReleaseComObject(familyMembers);
 
             // Get FOA members not loaded
             if (list.Count == 0)
@@ -380,8 +380,8 @@ namespace GardeFen.DesignConfigAddin
             finally
             {
                 // The edgebar collections are released even when reading them throws.
-                if (eb1 != null) System.Runtime.InteropServices.Marshal.ReleaseComObject(eb1);
-                if (eb2 != null) System.Runtime.InteropServices.Marshal.ReleaseComObject(eb2);
+                if (eb1 != null) Marshal.ReleaseComObject(eb1);
+                if (eb2 != null) Marshal.ReleaseComObject(eb2);
             }
         }
 
@@ -533,15 +533,15 @@ namespace GardeFen.DesignConfigAddin
             {
                 // Every collection that was obtained is released here, whether or not the
                 // collection loop completed.
-                if (cutouts != null) System.Runtime.InteropServices.Marshal.ReleaseComObject(cutouts);
-                if (protusions != null) System.Runtime.InteropServices.Marshal.ReleaseComObject(protusions);
-                if (holes != null) System.Runtime.InteropServices.Marshal.ReleaseComObject(holes);
-                if (mirrors != null) System.Runtime.InteropServices.Marshal.ReleaseComObject(mirrors);
-                if (patterns != null) System.Runtime.InteropServices.Marshal.ReleaseComObject(patterns);
-                if (rcutouts != null) System.Runtime.InteropServices.Marshal.ReleaseComObject(rcutouts);
-                if (rprotrusions != null) System.Runtime.InteropServices.Marshal.ReleaseComObject(rprotrusions);
-                if (sprotrusions != null) System.Runtime.InteropServices.Marshal.ReleaseComObject(sprotrusions);
-                if (asmFeatures != null) System.Runtime.InteropServices.Marshal.ReleaseComObject(asmFeatures);
+                if (cutouts != null) Marshal.ReleaseComObject(cutouts);
+                if (protusions != null) Marshal.ReleaseComObject(protusions);
+                if (holes != null) Marshal.ReleaseComObject(holes);
+                if (mirrors != null) Marshal.ReleaseComObject(mirrors);
+                if (patterns != null) Marshal.ReleaseComObject(patterns);
+                if (rcutouts != null) Marshal.ReleaseComObject(rcutouts);
+                if (rprotrusions != null) Marshal.ReleaseComObject(rprotrusions);
+                if (sprotrusions != null) Marshal.ReleaseComObject(sprotrusions);
+                if (asmFeatures != null) Marshal.ReleaseComObject(asmFeatures);
             }
         }
 

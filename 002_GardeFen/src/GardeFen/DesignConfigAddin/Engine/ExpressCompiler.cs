@@ -2821,7 +2821,7 @@ namespace GardeFen.DesignConfigAddin.Engine
             }
             finally
             {
-                if (UOM != null) System.Runtime.InteropServices.Marshal.ReleaseComObject(UOM);
+                if (UOM != null) Marshal.ReleaseComObject(UOM);
             }
             return typedValue;
         }
