@@ -11,7 +11,5 @@ namespace GardeFen.DesignConfigAddin
 
         public static int FinalReleaseComObject(object o) =>
             System.Runtime.InteropServices.Marshal.IsComObject(o) ? System.Runtime.InteropServices.Marshal.FinalReleaseComObject(o) : 0;
-
-        public static System.Type GetTypeFromCLSID(System.Guid clsid) => System.Runtime.InteropServices.Marshal.GetTypeFromCLSID(clsid);
     }
 }

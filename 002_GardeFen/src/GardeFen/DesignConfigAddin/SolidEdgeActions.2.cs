@@ -38,7 +38,7 @@ namespace GardeFen.DesignConfigAddin
             // class and name only when the reference contains a class separator.
             propClass = "Custom";
             SplitPropClass(propName, ref propClass, ref propName);
-            propSets = (SolidEdge.PropAuto.Interop.PropertySets)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid("AED8FE60-3129-11D1-BC83-0800360E1E02")));
+            propSets = (SolidEdge.PropAuto.Interop.PropertySets)SolidEdgeHost.Activation.CreateInstance(new Guid("AED8FE60-3129-11D1-BC83-0800360E1E02"));
             try
             {
                 ((SolidEdge.PropAuto.Interop.IJPropertySets)propSets).Open(seFile, false);
