@@ -17,7 +17,17 @@ Public Module WinUtility
 
     Private Declare Function GetKeyState Lib "user32" (ByVal nVirtKey As Integer) As Short
 
-    Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Integer) As Short
+    Private Declare Function GetAsyncKeyStateUser32 Lib "user32" Alias "GetAsyncKeyState" (ByVal vKey As Integer) As Short
+
+    ' Where user32 is missing (Mono) a key counts as down while WinForms reports its modifier down (either side).
+    Private Function GetAsyncKeyState(ByVal vKey As Integer) As Short
+        Try
+            Return GetAsyncKeyStateUser32(vKey)
+        Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+            Dim m As System.Windows.Forms.Keys = If(vKey = VK_LSHIFT, System.Windows.Forms.Keys.Shift, If(vKey = VK_LCTRL, System.Windows.Forms.Keys.Control, System.Windows.Forms.Keys.Alt))
+            Return If((System.Windows.Forms.Control.ModifierKeys And m) = m, Short.MinValue, 0S)
+        End Try
+    End Function
 
     Public Function IsShiftPressed() As Boolean
         Dim v As Short

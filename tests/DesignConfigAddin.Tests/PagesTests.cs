@@ -1,4 +1,5 @@
 using System;
+using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Threading;
@@ -20,15 +21,24 @@ namespace DesignConfigAddinTests
         private readonly Form host = new Form { Width = 420, Height = 700, ShowInTaskbar = false };
         private readonly MyEdgeBarControl ctl;
         private readonly SolidEdgeDocument asm;
+        private readonly string dir = Path.Combine(Path.GetTempPath(), "dc-pages-" + Guid.NewGuid().ToString("N"));
 
         public PagesTests()
         {
             asm = (SolidEdgeDocument)app.Documents.Add("SolidEdge.AssemblyDocument");
             ((SolidEdgeHost.Variables)asm.Variables).Add("Length", "100");
+            // The control works on a saved assembly: its folder is the base of the model keys.
+            Directory.CreateDirectory(dir);
+            asm.SaveAs(Path.Combine(dir, "Frame.asm"));
             ctl = new MyEdgeBarControl { Dock = DockStyle.Fill };
             host.Controls.Add(ctl);
             host.Show();
+            // The environment as the worker path builds it; its licence check refuses here, so the
+            // test begins behind it: the basic tier, then the pages as a first page selection builds them.
             ctl.InitByDoc(asm);
+            ctl.AddinLicense = GardeFen.Managers.AILicenseManager.ELicenseType.basic;
+            Call(ctl, "LoadPages");
+            Call(ctl, "EnableDisableAddin", true, "");
             System.Windows.Forms.Application.DoEvents();
         }
 
@@ -36,6 +46,7 @@ namespace DesignConfigAddinTests
         {
             host.Dispose();
             app.Quit();
+            Directory.Delete(dir, true);
         }
 
         private T Page<T>(string key) where T : class
@@ -45,6 +56,9 @@ namespace DesignConfigAddinTests
             Assert.Equal(key, ctl.CurrentPageKey);
             return (T)(object)ctl.CurrentPage;
         }
+
+        private static void Call(object owner, string name, params object[] args) =>
+            owner.GetType().GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(owner, args);
 
         private static T Field<T>(object owner, string name) =>
             (T)owner.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(owner);
@@ -70,7 +84,7 @@ namespace DesignConfigAddinTests
         {
             var page = Page<ucPageRules>("PAGE_RULES");
             RuleItem rule = page.AddRule(RuleItem.ERuleType.expression);
-            rule.SimpleExp = "Input_1 * 2";
+            Field<Control>(page.GetRulePanel(RuleItem.ERuleType.expression), "tbSimpleRuleExp").Text = "Input_1 * 2";
             page.OnBeforeSave();
 
             Assert.Same(rule, ctl.Data.Rules.Single());
@@ -95,8 +109,13 @@ namespace DesignConfigAddinTests
         public void ThePlayersSubmitRunsTheRulesAndChangesTheModel()
         {
             ctl.Data.Inputs.Add(new InputField { Name = "Width", Label = "Width", DataType = InputField.EFieldDataType.@double, InitialValue = "10", Position = 1 });
-            ModelInfo model = ctl.Data.Models.Values.First();
-            model.ModelActions.Add(new ModelAction { ID = "A1", Type = ModelAction.EActionType.variableset, Position = 1, RefEntity = "Length", Expression = "Width * 2" });
+            // The main assembly is checked in the assembly page's tree (tree mode), as the user does.
+            var asmPage = Page<ucPageAssembly>("PAGE_ASM");
+            Field<ToolStripButton>(asmPage, "tsbMode").PerformClick();
+            var tree = Field<TreeView>(asmPage, "treeViewAsm");
+            tree.Nodes.Cast<TreeNode>().Single(n => (string)n.Tag == "$MAINASMKEY$").Checked = true;
+            ModelInfo model = ctl.Data.Models.Values.Single();
+            model.ModelActions.Add(new ModelAction { ID = "A1", Type = ModelAction.EActionType.variableset, Position = 1, RefEntity = "Length", Expression = "Input.Width * 2" });
 
             var page = Page<ucPagePlayer>("PAGE_PLAYER");
             var browser = Field<Microsoft.Web.WebView2.WinForms.WebView2>(page, "_browser");
@@ -105,7 +124,7 @@ namespace DesignConfigAddinTests
             form.addvalue("Width", "60");
             form.submit("CONFIG");
             var length = ((SolidEdgeHost.Variables)asm.Variables).Find("Length");
-            for (int i = 0; i < 100 && length.Value != 120; i++) { System.Windows.Forms.Application.DoEvents(); Thread.Sleep(100); }
+            for (int i = 0; i < 100 && (length.Value != 120 || ctl.CurrentRunner != null); i++) { System.Windows.Forms.Application.DoEvents(); Thread.Sleep(100); }
 
             Assert.Equal(120, length.Value, 6);
         }

@@ -274,12 +274,12 @@ namespace GardeFen.DesignConfigAddin
                 foreach (Occurrence occ in occs)
                 {
                     TraverseOccurrence(occInfo, occ, FilterCallback);
-                    Marshal.ReleaseComObject(occ);
+                    if (Marshal.IsComObject(occ)) Marshal.ReleaseComObject(occ);
                 }
             }
             finally
             {
-                if (occs != null)
+                if (occs != null && Marshal.IsComObject(occs))
                     Marshal.ReleaseComObject(occs);
             }
             return occInfo;
