@@ -36,6 +36,8 @@ namespace GardeFen.DesignConfigAddin
     /// </summary>
     public partial class MyEdgeBarControl : EdgeBarControl
     {
+        private const int EditInPlaceCommandId = 57872;
+
         #region Names & Accessors
 
         /// <summary>
@@ -2540,7 +2542,7 @@ namespace GardeFen.DesignConfigAddin
                     // The occurrence must be the only selection before the in-place edit command
                     // starts, because the command works on the active selection.
                     AddToSelectSet(occ, true);
-                    _seApp.StartCommand((SolidEdgeCommandConstants)57872);
+                    _seApp.StartCommand((SolidEdgeCommandConstants)EditInPlaceCommandId);
                 }
                 catch (Exception ex) { UIUtil.ShowExceptionDialog(Window, ex); }
             });

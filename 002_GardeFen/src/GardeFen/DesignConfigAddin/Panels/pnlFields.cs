@@ -21,7 +21,6 @@ namespace GardeFen.DesignConfigAddin.Panels
         private RuleItem _ruleBackup;
         private bool lockEvents;
         private TextBox _lastTextBoxFound;
-        private string lng_noProperties;
     }
 
     public partial class pnlConditionTable

@@ -28,6 +28,8 @@ namespace GardeFen.DesignConfigAddin.Panels
             lng_noProperties = LanguageManager.LNG("pnlPropertyRule_noProperties", "No properties defined for model [{0}].");
         }
 
+        string lng_noProperties = "No properties defined for model [{0}].";
+
         public pnlPropertyRule()
         {
             // Default message used until Translate runs in OnInit; {0} is replaced with the model

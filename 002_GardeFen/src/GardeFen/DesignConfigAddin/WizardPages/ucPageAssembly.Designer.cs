@@ -540,6 +540,7 @@ namespace GardeFen.DesignConfigAddin.WizardPages
             this.Margin = new System.Windows.Forms.Padding(0);
             this.Name = "ucPageAssembly";
             this.Size = new System.Drawing.Size(316, 510);
+            this.EnabledChanged += new System.EventHandler(this.ucPageAssembly_EnabledChanged);
             this.splitContainer1.Panel1.ResumeLayout(false);
             this.splitContainer1.Panel1.PerformLayout();
             this.splitContainer1.Panel2.ResumeLayout(false);

@@ -2236,6 +2236,11 @@ namespace GardeFen.DesignConfigAddin.WizardPages
             tn.Checked = true;
         }
 
+        private void ucPageAssembly_EnabledChanged(object sender, EventArgs e)
+        {
+
+        }
+
         private void LocateFileToolStripMenuItem_Click(object sender, EventArgs e)
         {
             string name = treeViewAsm.SelectedNode.Text;

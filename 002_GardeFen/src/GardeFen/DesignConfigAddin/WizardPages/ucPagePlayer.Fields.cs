@@ -23,7 +23,6 @@ namespace GardeFen.DesignConfigAddin.WizardPages
         private Task _webRenderer;
         private MousePickerManager _picker;
         private List<object> PickedObjects;
-        private bool _VarWatcherShowArmed;
 
         private string lng_pageDesc;
         private string lng_config_rule_errors;

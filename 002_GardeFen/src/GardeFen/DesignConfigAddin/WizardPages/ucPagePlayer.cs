@@ -1858,6 +1858,7 @@ namespace GardeFen.DesignConfigAddin.WizardPages
             this.ResumeLayout(false);
 
         }
+        private Boolean _VarWatcherShowArmed;
 
         private void DisableHeaderButtons()
         {
