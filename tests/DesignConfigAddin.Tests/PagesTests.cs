@@ -1,7 +1,6 @@
 using System;
 using System.IO;
 using System.Linq;
-using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
 using GardeFen.DesignConfigAddin;
@@ -30,16 +29,7 @@ namespace DesignConfigAddinTests
             // The control works on a saved assembly: its folder is the base of the model keys.
             Directory.CreateDirectory(dir);
             asm.SaveAs(Path.Combine(dir, "Frame.asm"));
-            ctl = new MyEdgeBarControl { Dock = DockStyle.Fill };
-            host.Controls.Add(ctl);
-            host.Show();
-            // The environment as the worker path builds it; its licence check refuses here, so the
-            // test begins behind it: the basic tier, then the pages as a first page selection builds them.
-            ctl.InitByDoc(asm);
-            ctl.AddinLicense = GardeFen.Managers.AILicenseManager.ELicenseType.basic;
-            Call(ctl, "LoadPages");
-            Call(ctl, "EnableDisableAddin", true, "");
-            System.Windows.Forms.Application.DoEvents();
+            ctl = PagesSample.Open(host, asm);
         }
 
         public void Dispose()
@@ -51,17 +41,12 @@ namespace DesignConfigAddinTests
 
         private T Page<T>(string key) where T : class
         {
-            ctl.MoveToPage(key);
-            System.Windows.Forms.Application.DoEvents();
+            T page = PagesSample.Page<T>(ctl, key);
             Assert.Equal(key, ctl.CurrentPageKey);
-            return (T)(object)ctl.CurrentPage;
+            return page;
         }
 
-        private static void Call(object owner, string name, params object[] args) =>
-            owner.GetType().GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(owner, args);
-
-        private static T Field<T>(object owner, string name) =>
-            (T)owner.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(owner);
+        private static T Field<T>(object owner, string name) => PagesSample.Field<T>(owner, name);
 
         [Fact]
         public void AnInputAddedOnTheInputsPageLandsInTheDataModel()

@@ -275,8 +275,8 @@ namespace GardeFen.DesignConfigAddin
             catch { }
             finally
             {
-                if (props != null) System.Runtime.InteropServices.Marshal.ReleaseComObject(props);
-                if (propsets != null) System.Runtime.InteropServices.Marshal.ReleaseComObject(propsets);
+                if (props != null && System.Runtime.InteropServices.Marshal.IsComObject(props)) System.Runtime.InteropServices.Marshal.ReleaseComObject(props);
+                if (propsets != null && System.Runtime.InteropServices.Marshal.IsComObject(propsets)) System.Runtime.InteropServices.Marshal.ReleaseComObject(propsets);
             }
             return false;
         }
