@@ -26,5 +26,6 @@ case "$name" in
   seholepipefrominv) gui "$out/SEHolePipeFromINV.exe" "$@" ;;
   seholexml) mono "$out/SEholeXML.exe" "$@" ;;
   seer) gui "$out/SEHost.exe" --addin SEERStartUp.dll "$@" ;;
+  designconfig) gui "$out/SEHost.exe" --addin DesignConfigAddin.dll "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac

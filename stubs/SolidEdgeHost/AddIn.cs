@@ -206,6 +206,16 @@ namespace SolidEdgeHost
             application.ConnectionPoints.Raise<SEF.ISEApplicationEvents>(s => s.AfterCommandRun(commandId));
         }
 
+        /// <summary>Asks the sinks advised on this add-in for a command's state (OnCommandUpdateUI): enabled unless a sink clears seCmdActive_Enabled (1).</summary>
+        public bool IsCommandEnabled(int commandId)
+        {
+            int flags = 1, bitmap = 0;
+            var doc = application.ActiveDocument;
+            foreach (var sink in ConnectionPoints.Sinks<SEF.ISEAddInEvents>()) Call(() => sink.OnCommandUpdateUI(commandId, ref flags, out _, ref bitmap));
+            foreach (var sink in ConnectionPoints.Sinks<SEF.ISEAddInEventsEx2>()) Call(() => sink.OnCommandUpdateUI(commandId, SEF.ShortCutMenuContextConstants.seShortCutForView, application.ActiveDocumentType, doc, application.ActiveWindow, application.ActiveSelectSet, ref flags, out _, ref bitmap));
+            return (flags & 1) != 0;
+        }
+
         internal void ConnectToEnvironment(string catId)
         {
             bool first = environments.Add(catId);

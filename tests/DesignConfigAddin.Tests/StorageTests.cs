@@ -19,10 +19,10 @@ namespace DesignConfigAddinTests
 
         private SolidEdgeDocument NewAssembly() => (SolidEdgeDocument)app.Documents.Add("SolidEdge.AssemblyDocument");
 
-        private static DataModel SampleModel()
+        internal static DataModel SampleModel()
         {
             var data = new DataModel { Version = "2025.0", Activated = true };
-            var asm = new ModelInfo { ID = "A1", Name = "Frame.asm", File = "Frame.asm", Refkey = DataModelExt_MainAsmKey, Type = ModelInfo.EModelType.assembly, Selected = true, DocNum = "N-1" };
+            var asm = new ModelInfo { ID = "A1", Name = "Frame.asm", File = "Frame.asm", Refkey = DataModelExt.MainAsmKey, Type = ModelInfo.EModelType.assembly, Selected = true, DocNum = "N-1" };
             asm.ModelActions.Add(new ModelAction
             {
                 ID = "X1",
@@ -56,9 +56,6 @@ namespace DesignConfigAddinTests
             data.Resources.Add(new FileResourceItem { Name = "logo.png", Size = 3, Content = Convert.ToBase64String(new byte[] { 1, 2, 3 }) });
             return data;
         }
-
-        // The key the add-in gives the main assembly (DataModelExt.MainAsmKey, not yet in the build).
-        private const string DataModelExt_MainAsmKey = "$MAINASMKEY$";
 
         [Fact]
         public void DataModelRoundTripsThroughTheDocumentStorageAndItsFile()

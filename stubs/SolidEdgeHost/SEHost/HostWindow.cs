@@ -76,6 +76,12 @@ namespace SolidEdgeHost
         /// <summary>Runs an add-in command (as a click on its menu item does), then shows the document again.</summary>
         public void Run(int commandId)
         {
+            var owner = ((AddIns)app.AddIns).List.FirstOrDefault(a => a.Commands.Any(c => c.Id == commandId));
+            if (owner != null && !owner.IsCommandEnabled(commandId))
+            {
+                statusText.Text = "Command " + commandId + " is disabled.";
+                return;
+            }
             Guard(() => ((AddIns)app.AddIns).RunCommand(commandId));
             RefreshAll();
         }
@@ -142,7 +148,7 @@ namespace SolidEdgeHost
                 {
                     var id = command.Id;
                     var owner = addIn;
-                    item.DropDownItems.Add(new ToolStripMenuItem(command.Caption, null, (s, e) => { Guard(() => owner.RaiseCommand(id)); RefreshAll(); }) { ToolTipText = command.Tooltip });
+                    item.DropDownItems.Add(new ToolStripMenuItem(command.Caption, null, (s, e) => { Guard(() => owner.RaiseCommand(id)); RefreshAll(); }) { ToolTipText = command.Tooltip, Enabled = owner.IsCommandEnabled(id) });
                 }
                 addInMenu.DropDownItems.Add(item);
             }

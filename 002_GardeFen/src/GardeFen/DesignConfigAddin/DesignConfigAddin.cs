@@ -47,10 +47,11 @@ namespace GardeFen.DesignConfigAddin
                         SolidEdgeAddIn.DebugLevel = level;
                 }
 
-                // Registry writes and the assembly resolver run only in the default AppDomain, so
-                // a secondary domain that loads this type does not install a second handler.
+                // Visual styles, registry writes and the assembly resolver run only in the default
+                // AppDomain, so a secondary domain that loads this type does not install a second handler.
                 if (AppDomain.CurrentDomain.IsDefaultAppDomain())
                 {
+                    System.Windows.Forms.Application.EnableVisualStyles();
                     Models.AppSettings.WriteInstallPathToRegistry();
                     SolidEdgeAddIn.LogDebug("*** Initializing DesignConfigAddin.");
 

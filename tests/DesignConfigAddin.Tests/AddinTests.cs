@@ -1,0 +1,87 @@
+using System;
+using System.IO;
+using System.Linq;
+using AddInStorage;
+using GardeFen.DesignConfigAddin;
+using GardeFen.Managers;
+using Newtonsoft.Json;
+using SolidEdge.Framework.Interop;
+using Xunit;
+
+namespace DesignConfigAddinTests
+{
+    /// <summary>The add-in connected in the host stand-in, with an assembly open.</summary>
+    public class AddinTests : IDisposable
+    {
+        private const string AppName = "DesignConfig";
+        private readonly SolidEdgeHost.Application app = new SolidEdgeHost.Application { Visible = true };
+        private readonly SolidEdgeDocument asm;
+
+        public AddinTests()
+        {
+            asm = (SolidEdgeDocument)app.Documents.Add("SolidEdge.AssemblyDocument");
+        }
+
+        public void Dispose() => app.Quit();
+
+        [Fact]
+        public void TheCommandIsRegisteredForAssembliesButDisabledAndThePageHiddenWithoutALicence()
+        {
+            var addIn = ((SolidEdgeHost.AddIns)app.AddIns).Connect(new DesignConfigAddin());
+
+            var command = Assert.Single(addIn.Commands);
+            Assert.Equal(Const.COMMAND_DESIGN_CONFIG, command.Id);
+            Assert.Equal(SolidEdgeHost.EnvironmentCatIds.Assembly, command.EnvironmentCatId);
+            Assert.Null(addIn.LastError);
+            Assert.False(addIn.IsCommandEnabled(Const.COMMAND_DESIGN_CONFIG));
+            Assert.Empty(addIn.Pages);
+        }
+
+        /// <summary>Behind the check: the page the add-in creates for the assembly, with the control working as if a licence were held.</summary>
+        [Fact]
+        public void TheEdgeBarControlLoadsTheStoredModelAndSavesItBackBeforeTheDocumentIsSaved()
+        {
+            var stored = StorageTests.SampleModel();
+            StorageManager<DataModel>.SetDataModelToStorage(AppName, asm, stored);
+            var addIn = new DesignConfigAddin();
+            ((SolidEdgeHost.AddIns)app.AddIns).Connect(addIn);
+            ((ISEAddInEdgeBarEvents)addIn).AddPage(asm);
+            var ctrl = (MyEdgeBarControl)addIn.EdgeBarController.EdgeBarPages.Single().Control;
+
+            ctrl.InitByPage();
+            Assert.Equal(JsonConvert.SerializeObject(stored), JsonConvert.SerializeObject(ctrl.Data));
+
+            ctrl.AddInActive = true;
+            ctrl.Data.Inputs.Add(new InputField { Name = "Height", Label = "Height", DataType = InputField.EFieldDataType.@double });
+            var file = Path.Combine(Path.GetTempPath(), "dc-addin-" + Guid.NewGuid().ToString("N") + ".asm");
+            try
+            {
+                asm.SaveAs(file);
+                var saved = StorageManager<DataModel>.GetDataModelFromStorage(AppName, asm, false);
+                Assert.Equal(JsonConvert.SerializeObject(ctrl.Data), JsonConvert.SerializeObject(saved));
+                Assert.Contains(saved.Inputs, i => i.Name == "Height");
+            }
+            finally
+            {
+                File.Delete(file);
+            }
+        }
+
+        [Fact]
+        public void TheActionManagerCreatesEachActionTypeUnderItsKey()
+        {
+            var manager = new ActionManager();
+            manager.InitializeAllActions(new MyEdgeBarControl());
+
+            var types = Enum.GetValues(typeof(ModelAction.EActionType)).Cast<ModelAction.EActionType>().ToList();
+            Assert.Equal(23, types.Count);
+            foreach (var type in types)
+            {
+                var action = manager.Get(type);
+                Assert.NotNull(action);
+                Assert.Equal(type, action.ActionEnumType);
+            }
+            Assert.Equal(types.Count, manager.OrderedRuleActions.Select(a => ((GardeFen.DesignConfigAddin.Actions.BaseAction)a).Order).Distinct().Count());
+        }
+    }
+}
