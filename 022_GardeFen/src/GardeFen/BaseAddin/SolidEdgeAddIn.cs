@@ -27,7 +27,14 @@ namespace GardeFen.BaseAddin
                 return;
             var line = string.IsNullOrEmpty(DebugPrefix) ? message : DebugPrefix + ": " + message;
             Trace.WriteLine(line);
-            Console.Error.WriteLine(line);
+            // The add-in's finalizer logs too, and at process exit the console is closed already.
+            try
+            {
+                Console.Error.WriteLine(line);
+            }
+            catch (Exception)
+            {
+            }
         }
 
         public static void LogDebug(Exception ex, int level = 1)
