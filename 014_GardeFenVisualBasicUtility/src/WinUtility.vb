@@ -19,13 +19,13 @@ Public Module WinUtility
 
     Private Declare Function GetAsyncKeyStateUser32 Lib "user32" Alias "GetAsyncKeyState" (ByVal vKey As Integer) As Short
 
-    ' Where user32 is missing (Mono) a key counts as down while WinForms reports its modifier down (either side).
+    ''' <summary>Where user32 is missing (Mono), the key's side is not known: the modifier state Windows Forms keeps is read.</summary>
     Private Function GetAsyncKeyState(ByVal vKey As Integer) As Short
         Try
             Return GetAsyncKeyStateUser32(vKey)
         Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
-            Dim m As System.Windows.Forms.Keys = If(vKey = VK_LSHIFT, System.Windows.Forms.Keys.Shift, If(vKey = VK_LCTRL, System.Windows.Forms.Keys.Control, System.Windows.Forms.Keys.Alt))
-            Return If((System.Windows.Forms.Control.ModifierKeys And m) = m, Short.MinValue, 0S)
+            Dim k As System.Windows.Forms.Keys = If(vKey = VK_LSHIFT, System.Windows.Forms.Keys.Shift, If(vKey = VK_LCTRL, System.Windows.Forms.Keys.Control, System.Windows.Forms.Keys.Alt))
+            Return If((System.Windows.Forms.Control.ModifierKeys And k) = k, CShort(-1), CShort(0))
         End Try
     End Function
 

@@ -56,14 +56,14 @@ namespace DesignConfigAddinTests
             var form = new Form { Text = "Design Configurator", Width = 460, Height = 1000, StartPosition = FormStartPosition.Manual, Location = new System.Drawing.Point(0, 0) };
             try
             {
-                foreach (var part in new[] { ("Top.par", "Thickness", "25"), ("Leg.par", "Height", "700") })
+                foreach (var part in new[] { ("Top.par", "Thickness", 25.0), ("Leg.par", "Height", 700.0) })
                 {
                     var doc = (SolidEdgeDocument)app.Documents.Add("SolidEdge.PartDocument");
-                    ((SolidEdgeHost.Variables)doc.Variables).Add(part.Item2, part.Item3);
+                    ((SolidEdgeHost.Variables)doc.Variables).SetSystemValue(part.Item2, part.Item3, (int)UnitTypeConstants.igUnitScalar);
                     doc.SaveAs(Path.Combine(dir, part.Item1));
                 }
                 var asm = (SolidEdgeDocument)app.Documents.Add("SolidEdge.AssemblyDocument");
-                ((SolidEdgeHost.Variables)asm.Variables).Add("Length", "1200");
+                ((SolidEdgeHost.Variables)asm.Variables).SetSystemValue("Length", 1200, (int)UnitTypeConstants.igUnitScalar);
                 var occs = ((SolidEdge.Assembly.Interop.AssemblyDocument)asm).Occurrences;
                 occs.AddByFilename(Path.Combine(dir, "Top.par"));
                 occs.AddByFilename(Path.Combine(dir, "Leg.par"));

@@ -8,6 +8,10 @@ using GardeFen.DesignConfigAddin.WizardPages;
 using SolidEdge.Framework.Interop;
 using Xunit;
 
+// The edge-bar control is created by the pages' and the add-in's tests: Mono's Windows Forms and its
+// GDI+ do not take controls made on several threads at once, so the classes run one after another.
+[assembly: CollectionBehavior(DisableTestParallelization = true)]
+
 namespace DesignConfigAddinTests
 {
     /// <summary>
@@ -25,7 +29,7 @@ namespace DesignConfigAddinTests
         public PagesTests()
         {
             asm = (SolidEdgeDocument)app.Documents.Add("SolidEdge.AssemblyDocument");
-            ((SolidEdgeHost.Variables)asm.Variables).Add("Length", "100");
+            ((SolidEdgeHost.Variables)asm.Variables).SetSystemValue("Length", 100, (int)UnitTypeConstants.igUnitScalar);
             // The control works on a saved assembly: its folder is the base of the model keys.
             Directory.CreateDirectory(dir);
             asm.SaveAs(Path.Combine(dir, "Frame.asm"));

@@ -274,12 +274,12 @@ namespace GardeFen.DesignConfigAddin
                 foreach (Occurrence occ in occs)
                 {
                     TraverseOccurrence(occInfo, occ, FilterCallback);
-                    if (Marshal.IsComObject(occ)) Marshal.ReleaseComObject(occ);
+                    Marshal.ReleaseComObject(occ);
                 }
             }
             finally
             {
-                if (occs != null && Marshal.IsComObject(occs))
+                if (occs != null)
                     Marshal.ReleaseComObject(occs);
             }
             return occInfo;
