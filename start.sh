@@ -27,5 +27,6 @@ case "$name" in
   seholexml) mono "$out/SEholeXML.exe" "$@" ;;
   designconfig-api) gui "$out/DesignConfigApiExample.exe" "$@" ;;
   seer) gui "$out/SEHost.exe" --addin SEERStartUp.dll "$@" ;;
+  designconfig) gui "$out/SEHost.exe" --addin DesignConfigAddin.dll "$@" ;;
   *) echo "usage: ./start.sh NAME [args]   (see README.md for the names)"; exit 2 ;;
 esac

@@ -27,8 +27,14 @@ namespace GardeFen.BaseAddin
                 return;
             var line = string.IsNullOrEmpty(DebugPrefix) ? message : DebugPrefix + ": " + message;
             Trace.WriteLine(line);
-            // A finalizer logging while the process ends (Mono has closed the console by then) writes nowhere.
-            try { Console.Error.WriteLine(line); } catch (NotSupportedException) { } catch (ObjectDisposedException) { }
+            // The add-in's finalizer logs too, and at process exit the console is closed already.
+            try
+            {
+                Console.Error.WriteLine(line);
+            }
+            catch (Exception)
+            {
+            }
         }
 
         public static void LogDebug(Exception ex, int level = 1)
