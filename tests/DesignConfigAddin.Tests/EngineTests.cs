@@ -41,13 +41,13 @@ namespace DesignConfigAddinTests
             return asm;
         }
 
-        internal static DataModel TwoInputModel(string plateKey, params ModelAction[] actions)
+        private DataModel TwoInputModel(string plateKey, params ModelAction[] actions)
         {
             var data = new DataModel { Activated = true };
             data.Inputs.Add(new InputField { Name = "Width", Label = "Width", Position = 1, DataType = InputField.EFieldDataType.@double, Required = true });
             data.Inputs.Add(new InputField { Name = "Height", Label = "Height", Position = 2, DataType = InputField.EFieldDataType.@double, Required = true });
             data.Rules.Add(new RuleItem { Name = "Area", RuleType = RuleItem.ERuleType.expression, DataType = InputField.EFieldDataType.@double, SimpleExp = "Input.Width * Input.Height" });
-            var plate = new ModelInfo { ID = "M1", Name = "Plate.par:1", File = "Plate.par", Refkey = plateKey, Type = ModelInfo.EModelType.part, Selected = true, Position = 1 };
+            var plate = new ModelInfo { ID = "M1", Name = "Plate.par:1", File = Path.Combine(dir, "Plate.par"), Refkey = plateKey, Type = ModelInfo.EModelType.part, Selected = true, Position = 1 };
             int pos = 0;
             foreach (var action in actions)
             {
@@ -199,7 +199,6 @@ namespace DesignConfigAddinTests
             var data = TwoInputModel(key,
                 new ModelAction { Type = ModelAction.EActionType.modelrename, Expression = "\"Plate_B\"" },
                 new ModelAction { Type = ModelAction.EActionType.modelsaveas, Expression = "\"PlateCopy.par\"" });
-            data.Models[key].File = Path.Combine(dir, "Plate.par");
             var control = Open(asm, data);
             control.AddinLicense = AILicenseManager.ELicenseType.standard; // behind the licence check: rename and save-as need the standard tier
             var log = new LogManager();
