@@ -93,6 +93,7 @@ Friend Class Commands
         ' For each command ID, a nonzero strStandardType updates the selected part with that
         ' value, and zero starts a new part with stdChoosen. An ID outside 1 to 13 matches no
         ' case, and only the cleanup below runs.
+        SEERCommon.SEERIOProperties.Standard = If(CShort(strStandardType) <> 0, CShort(strStandardType), stdChoosen)
         Select Case (nCmdID)
             Case 1          ' SHAFT Component
                 Dim clShaft As New Shaft.clsShaft

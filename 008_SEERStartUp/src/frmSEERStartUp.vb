@@ -444,6 +444,7 @@ Friend Class frmSEERStartUp
 
             ' stdChoosen is recomputed from the combo box so the tool gets the current selection.
             stdChoosen = cboStandard.SelectedIndex + 1
+            SEERCommon.SEERIOProperties.Standard = stdChoosen
 
             ' Every tool class is created on each call, whichever one is selected.
             Dim Shaft As Shaft.clsShaft

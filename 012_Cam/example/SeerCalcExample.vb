@@ -54,6 +54,7 @@ Option Explicit On
                 Dim Clock As New Timer() With {.Interval = 2000}
                 AddHandler Clock.Tick, AddressOf PressNext
                 Clock.Start()
+                SEERCommon.SEERIOProperties.Standard = Standard
                 Select Case Command
                     Case 1 : Call New Shaft.clsShaft().StartShaft(Standard)
                     Case 3 : Call New SpurGear.clsSpurGear().StartSpurGear(Standard)

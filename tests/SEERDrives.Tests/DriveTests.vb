@@ -7,11 +7,13 @@ Public Class DriveTests
     Private Shared ReadOnly Templates As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SEER", "Templates")
 
     ' Opens a calculator's dialog for a new design (ISO) in a host with a saved assembly, presses
-    ' Calculate once it is shown, hands the dialog to the checks and closes it with Cancel.
-    Private Shared Sub WithDialog(ByVal frm As Form, ByVal checks As Action(Of Form))
+    ' Calculate once it is shown, hands the dialog to the checks and closes it with Cancel; keep
+    ' writes last inputs into the fresh store first.
+    Private Shared Sub WithDialog(ByVal frm As Form, ByVal checks As Action(Of Form), Optional ByVal keep As Action = Nothing)
         Dim folder As String = Path.Combine(Path.GetTempPath(), "SEERDrives_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         SEERCommon.SEERIOProperties.StoreFile = Path.Combine(folder, "LastCommands.txt")
+        If keep IsNot Nothing Then keep()
         Dim host As New SolidEdgeHost.Application()
         Try
             host.Documents.Add("SolidEdge.AssemblyDocument").SaveAs(Path.Combine(folder, "Assembly1.asm"))
@@ -101,6 +103,26 @@ Public Class DriveTests
         For i As Integer = 0 To 1
             Assert.Equal(pd(1) + 2 * 0.002, od(i), 6)
         Next
+    End Sub
+
+    ' The last inputs kept when a chain was made in DIN are not handed to the chain opened in ISO
+    ' (its load rejected them and the dialog closed): it opens with its default design and calculates.
+    <Fact>
+    Public Sub ChainInIsoOpensWithItsDefaultsBesideLastInputsKeptInDin()
+        Chain.modIOVariables.StdChoosen = 2
+        Chain.modIOVariables.EditFlag = False
+        Dim pitch As Double
+        Try
+            WithDialog(New Chain.frmChains(), Sub(frm) pitch = Field(frm, "Chains").ChainPitchResult,
+                       Sub()
+                           SEERCommon.SEERIOProperties.Standard = 3
+                           Call New SEERCommon.SEERIOProperties().Save_LastCommand("SEERCH3#ER#3#ER#1000#ER#2#ER#1#ER#104.72#ER#9.54#ER#100#ER#1#ER#1", 6)
+                           SEERCommon.SEERIOProperties.Standard = 2
+                       End Sub)
+        Finally
+            SEERCommon.SEERIOProperties.Standard = 0
+        End Try
+        Assert.True(pitch > 0)
     End Sub
 
     ' Chain, default design: the centre distance is below the least one of the two sprockets, so
