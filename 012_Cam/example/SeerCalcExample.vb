@@ -14,7 +14,8 @@ Option Explicit On
     ''' (closing it ends the program) unless Create closed it. With --edit the first part placed in
     ''' the assembly is then selected and the calculator opened again to edit it (as the add-in's
     ''' right-click Edit does), pressing the buttons given after --edit. At the end the host's
-    ''' documents with their variables, occurrences and relations are printed.
+    ''' documents with their variables, occurrences (with their parts' variables) and relations are
+    ''' printed.
     ''' </summary>
     Module SeerCalcExample
 
@@ -101,6 +102,11 @@ Option Explicit On
                     If TypeOf Doc Is SolidEdgeHost.AssemblyDocument Then
                         For Each O As Object In Doc.Occurrences
                             Console.WriteLine("  occurrence " & O.Name & "  " & O.OccurrenceFileName)
+                            If O.OccurrenceDocument IsNot Nothing Then
+                                For Each V As Object In O.OccurrenceDocument.Variables
+                                    Console.WriteLine("    " & V.Name & " = " & V.Formula)
+                                Next
+                            End If
                         Next
                         For Each R As Object In Doc.Relations3d
                             Console.WriteLine("  relation " & R.Name & " " & R.Occurrence1 & " - " & R.Occurrence2 & "  ratio " & R.RatioValue1 & ":" & R.RatioValue2 & "  offset " & R.Offset & "  " & String.Join(",", CType(R.AttributeSets, IEnumerable(Of String))))
