@@ -24,6 +24,10 @@ INSERT INTO VBelts_GrooveDimensions ("Belt_Type", "BeltWidth", "BeltHeight", "Be
  ('P8', 8, 5, 6.7, 40, 10, 7, 6.7, 40, 2.0, 7.0, '13', 11),
  ('P20', 20, 12.5, 17, 40, 23, 15, 17, 160, 5.1, 16.9, '14', 17),
  ('P25', 25, 16, 21, 40, 29, 19, 21, 250, 6.3, 20.7, '15', 15);
+-- The dialog lists the sections in table order and looks them up by Belt_ID: rows in Belt_ID order.
+CREATE TABLE VBelts_GrooveDimensionsDIN AS SELECT * FROM VBelts_GrooveDimensions ORDER BY "Belt_ID";
+DROP TABLE VBelts_GrooveDimensions;
+ALTER TABLE VBelts_GrooveDimensionsDIN RENAME TO VBelts_GrooveDimensions;
 CREATE TABLE VBelts_BeltLenghtsDIN ("IndexNumber" INTEGER, "P5" REAL, "5_cor" REAL, "P6" REAL, "6_cor" REAL, "P8" REAL, "8_cor" REAL, "P20" REAL, "20_cor" REAL, "P25" REAL, "25_cor" REAL, "P32" REAL, "32_cor" REAL, "P40" REAL, "40_cor" REAL, "P10" REAL, "10_cor" REAL, "P13" REAL, "13_cor" REAL, "P17" REAL, "17_cor" REAL, "P22" REAL, "22_cor" REAL);
 INSERT INTO VBelts_BeltLenghtsDIN SELECT "IndexNumber", "Y", "Y_cor", "Y", "Y_cor", "Z", "Z_cor", "C", "C_cor", "D", "D_cor", "D", "D_cor", "E", "E_cor", "SPZ", "SPZ_cor", "SPA", "SPA_cor", "SPB", "SPB_cor", "SPC", "SPC_cor" FROM VBelts_BeltLenghts ORDER BY "IndexNumber";
 DROP TABLE VBelts_BeltLenghts;
