@@ -30,6 +30,8 @@ Public Class DriveTests
             Catch ex As ObjectDisposedException
                 ' The dialogs dispose themselves (or their database connection) while they close.
             End Try
+            ' The messages the closed dialog left are handled here, or they end the next dialog's loop.
+            Application.DoEvents()
         Finally
             host.Quit()
             Directory.Delete(folder, True)
@@ -123,6 +125,27 @@ Public Class DriveTests
             SEERCommon.SEERIOProperties.Standard = 0
         End Try
         Assert.True(pitch > 0)
+    End Sub
+
+    ' V-belt in DIN (default section P8) and JIS (default section A): the engine reads these
+    ' standards' sections under their own names, so the DIN design computes its ratio (NaN before)
+    ' with the P8 groove (outside diameter 125 + 2 x 2.0 mm) and the JIS design interpolates the length
+    ' correction of section A (0.85 at 790 mm, 0.87 at 890 mm) at its belt length of 792.5 mm.
+    <Fact>
+    Public Sub VBeltDefaultDesignsOfDinAndJisUseTheSectionsOfTheirStandard()
+        Dim od, ratio, factor As Double
+        VBelt.modIOVariables.EditFlag = False
+        VBelt.modIOVariables.StdChoosen = 3
+        WithDialog(New VBelt.frmVBelt(), Sub(frm)
+                                             od = Field(frm, "VBelt").Item(0).OutsideDiameter
+                                             ratio = Field(frm, "VBelt").TransmissionRatioResult_1_2
+                                         End Sub)
+        VBelt.modIOVariables.StdChoosen = 4
+        WithDialog(New VBelt.frmVBelt(), Sub(frm) factor = Field(frm, "VBelt").BeltLengthCorrectionFactor)
+        VBelt.modIOVariables.StdChoosen = 2
+        Assert.Equal(0.129, od, 6)
+        Assert.Equal(1.0, ratio, 6)
+        Assert.Equal(0.8505, factor, 4)
     End Sub
 
     ' Chain, default design: the centre distance is below the least one of the two sprockets, so
