@@ -42,15 +42,18 @@ Public Class DriveTests
         Return frm.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(frm)
     End Function
 
-    ' Chain, default design (transmission ratio 2): the first sprocket's pitch circle diameter is
-    ' p / sin(180 deg / z1), the second sprocket has twice its teeth.
+    ' Chain, default design (16A, 25 teeth, 1000 rev/min, transmission ratio 2): the first sprocket's
+    ' pitch circle diameter is p / sin(180 deg / z1), the second sprocket has twice its teeth; the
+    ' corrected power is the 16A rating in hp at 1000 rev/min (linear between 43.8462 at 900 and
+    ' 33.8694 at 1200) times the tooth factor (19 / 25)^1.08 and 0.746 kW/hp.
     <Fact>
     Public Sub ChainDefaultDesignGivesThePitchCircleOfEachSprocket()
         Chain.modIOVariables.StdChoosen = 2
         Chain.modIOVariables.EditFlag = False
-        Dim pitch, teeth1, teeth2, pcd1, pcd2 As Double
+        Dim pitch, teeth1, teeth2, pcd1, pcd2, corrected As Double
         WithDialog(New Chain.frmChains(), Sub(frm)
                                               Dim chains As Object = Field(frm, "Chains")
+                                              corrected = chains.CorrectedPower
                                               pitch = chains.ChainPitchResult
                                               teeth1 = chains.Item(0).SprocketTeethResult
                                               teeth2 = chains.Item(1).SprocketTeethResult
@@ -60,6 +63,7 @@ Public Class DriveTests
         Assert.True(pitch > 0 AndAlso teeth1 > 0 AndAlso teeth2 > 0)
         Assert.Equal(pitch / Math.Sin(Math.PI / teeth1), pcd1, 4)
         Assert.Equal(2 * teeth1, teeth2)
+        Assert.Equal((43.8462 + (33.8694 - 43.8462) * 100 / 300) * (19 / 25) ^ 1.08 * 0.746, corrected / 1000, 2)
     End Sub
 
     ' Timing belt, default design (L belt, 9.525 mm pitch, 10 teeth, ratio 1): both pulleys get

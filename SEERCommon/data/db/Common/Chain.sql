@@ -39,10 +39,10 @@ INSERT INTO Chain_DimensionsB ("ID", "ChainNo", "Pitch", "RollerDiameter", "Widt
  (5, '16B', 25.4, 15.88, 17.02, 8.28, 8.33, 21.34, 21.08, 31.88, 25.45, 25.58, 60.0, 106.0, 160.0, 2.7, 5.4, 8.0),
  (6, '20B', 31.75, 19.05, 19.56, 10.19, 10.24, 26.68, 26.42, 36.45, 29.01, 29.14, 95.0, 170.0, 250.0, 3.6, 7.2, 10.8);
 -- Chain_PowerRating, _A, _AH, _B: power rating of one strand on a 19-tooth small sprocket by speed
--- (RPM, rev/min), one column per chain (the column after RPM is chain ID 1, and so on). Chain_PowerRating
--- is in hp (the ANSI calculation converts with 0.746), the ISO tables in kW; both from the ANSI link-plate
--- and roller-bush formulas, the smaller of the two:
--- 0.004 z^1.08 n^0.9 p^(3 - 0.07 p) and 17000 z^1.5 p^0.8 / n^1.5 (p in inches, result in hp).
+-- (RPM, rev/min), one column per chain (the column after RPM is chain ID 1, and so on), in hp (the
+-- calculation of every standard converts with 0.746); from the ANSI link-plate and roller-bush formulas,
+-- the smaller of the two: 0.004 z^1.08 n^0.9 p^(3 - 0.07 p) and 17000 z^1.5 p^0.8 / n^1.5 (p in inches,
+-- result in hp). The ISO tables are written in kW and put in hp after them.
 CREATE TABLE Chain_PowerRating ("RPM" REAL, "40" REAL, "50" REAL, "60" REAL, "80" REAL, "100" REAL, "120" REAL);
 INSERT INTO Chain_PowerRating ("RPM", "40", "50", "60", "80", "100", "120") VALUES
  (50, 0.4165, 0.8105, 1.3929, 3.2523, 6.2293, 10.5189),
@@ -111,6 +111,9 @@ INSERT INTO Chain_PowerRatingB ("RPM", "06B", "08B", "10B", "12B", "16B", "20B")
  (2500, 3.8338, 4.826, 5.7692, 6.6751, 8.4025, 10.0447);
 INSERT INTO Chain_PowerRatingB ("RPM", "06B", "08B", "10B", "12B", "16B", "20B") VALUES
  (3000, 2.9165, 3.6712, 4.3887, 5.0779, 6.392, 7.6412);
+UPDATE Chain_PowerRatingA SET "08A" = ROUND("08A" / 0.746, 4), "10A" = ROUND("10A" / 0.746, 4), "12A" = ROUND("12A" / 0.746, 4), "16A" = ROUND("16A" / 0.746, 4), "20A" = ROUND("20A" / 0.746, 4), "24A" = ROUND("24A" / 0.746, 4);
+UPDATE Chain_PowerRatingAH SET "08AH" = ROUND("08AH" / 0.746, 4), "10AH" = ROUND("10AH" / 0.746, 4), "12AH" = ROUND("12AH" / 0.746, 4), "16AH" = ROUND("16AH" / 0.746, 4), "20AH" = ROUND("20AH" / 0.746, 4), "24AH" = ROUND("24AH" / 0.746, 4);
+UPDATE Chain_PowerRatingB SET "06B" = ROUND("06B" / 0.746, 4), "08B" = ROUND("08B" / 0.746, 4), "10B" = ROUND("10B" / 0.746, 4), "12B" = ROUND("12B" / 0.746, 4), "16B" = ROUND("16B" / 0.746, 4), "20B" = ROUND("20B" / 0.746, 4);
 -- Chain_ToothFactor: the correction of the power rating for a small sprocket of other than 19 teeth,
 -- (z / 19)^1.08.
 CREATE TABLE Chain_ToothFactor ("Teeth" REAL, "Factor" REAL);
