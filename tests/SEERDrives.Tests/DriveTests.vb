@@ -7,11 +7,13 @@ Public Class DriveTests
     Private Shared ReadOnly Templates As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SEER", "Templates")
 
     ' Opens a calculator's dialog for a new design (ISO) in a host with a saved assembly, presses
-    ' Calculate once it is shown, hands the dialog to the checks and closes it with Cancel.
-    Private Shared Sub WithDialog(ByVal frm As Form, ByVal checks As Action(Of Form))
+    ' Calculate once it is shown, hands the dialog to the checks and closes it with Cancel; keep
+    ' writes last inputs into the fresh store first.
+    Private Shared Sub WithDialog(ByVal frm As Form, ByVal checks As Action(Of Form), Optional ByVal keep As Action = Nothing)
         Dim folder As String = Path.Combine(Path.GetTempPath(), "SEERDrives_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         SEERCommon.SEERIOProperties.StoreFile = Path.Combine(folder, "LastCommands.txt")
+        If keep IsNot Nothing Then keep()
         Dim host As New SolidEdgeHost.Application()
         Try
             host.Documents.Add("SolidEdge.AssemblyDocument").SaveAs(Path.Combine(folder, "Assembly1.asm"))
@@ -28,6 +30,8 @@ Public Class DriveTests
             Catch ex As ObjectDisposedException
                 ' The dialogs dispose themselves (or their database connection) while they close.
             End Try
+            ' The messages the closed dialog left are handled here, or they end the next dialog's loop.
+            Application.DoEvents()
         Finally
             host.Quit()
             Directory.Delete(folder, True)
@@ -38,15 +42,18 @@ Public Class DriveTests
         Return frm.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(frm)
     End Function
 
-    ' Chain, default design (transmission ratio 2): the first sprocket's pitch circle diameter is
-    ' p / sin(180 deg / z1), the second sprocket has twice its teeth.
+    ' Chain, default design (16A, 25 teeth, 1000 rev/min, transmission ratio 2): the first sprocket's
+    ' pitch circle diameter is p / sin(180 deg / z1), the second sprocket has twice its teeth; the
+    ' corrected power is the 16A rating in hp at 1000 rev/min (linear between 43.8462 at 900 and
+    ' 33.8694 at 1200) times the tooth factor (19 / 25)^1.08 and 0.746 kW/hp.
     <Fact>
     Public Sub ChainDefaultDesignGivesThePitchCircleOfEachSprocket()
         Chain.modIOVariables.StdChoosen = 2
         Chain.modIOVariables.EditFlag = False
-        Dim pitch, teeth1, teeth2, pcd1, pcd2 As Double
+        Dim pitch, teeth1, teeth2, pcd1, pcd2, corrected As Double
         WithDialog(New Chain.frmChains(), Sub(frm)
                                               Dim chains As Object = Field(frm, "Chains")
+                                              corrected = chains.CorrectedPower
                                               pitch = chains.ChainPitchResult
                                               teeth1 = chains.Item(0).SprocketTeethResult
                                               teeth2 = chains.Item(1).SprocketTeethResult
@@ -56,6 +63,7 @@ Public Class DriveTests
         Assert.True(pitch > 0 AndAlso teeth1 > 0 AndAlso teeth2 > 0)
         Assert.Equal(pitch / Math.Sin(Math.PI / teeth1), pcd1, 4)
         Assert.Equal(2 * teeth1, teeth2)
+        Assert.Equal((43.8462 + (33.8694 - 43.8462) * 100 / 300) * (19 / 25) ^ 1.08 * 0.746, corrected / 1000, 2)
     End Sub
 
     ' Timing belt, default design (L belt, 9.525 mm pitch, 10 teeth, ratio 1): both pulleys get
@@ -101,6 +109,47 @@ Public Class DriveTests
         For i As Integer = 0 To 1
             Assert.Equal(pd(1) + 2 * 0.002, od(i), 6)
         Next
+    End Sub
+
+    ' The last inputs kept when a chain was made in DIN are not handed to the chain opened in ISO
+    ' (its load rejected them and the dialog closed): it opens with its default design and calculates.
+    <Fact>
+    Public Sub ChainInIsoOpensWithItsDefaultsBesideLastInputsKeptInDin()
+        Chain.modIOVariables.StdChoosen = 2
+        Chain.modIOVariables.EditFlag = False
+        Dim pitch As Double
+        Try
+            WithDialog(New Chain.frmChains(), Sub(frm) pitch = Field(frm, "Chains").ChainPitchResult,
+                       Sub()
+                           SEERCommon.SEERIOProperties.Standard = 3
+                           Call New SEERCommon.SEERIOProperties().Save_LastCommand("SEERCH3#ER#3#ER#1000#ER#2#ER#1#ER#104.72#ER#9.54#ER#100#ER#1#ER#1", 6)
+                           SEERCommon.SEERIOProperties.Standard = 2
+                       End Sub)
+        Finally
+            SEERCommon.SEERIOProperties.Standard = 0
+        End Try
+        Assert.True(pitch > 0)
+    End Sub
+
+    ' V-belt in DIN (default section P8) and JIS (default section A): the engine reads these
+    ' standards' sections under their own names, so the DIN design computes its ratio (NaN before)
+    ' with the P8 groove (outside diameter 125 + 2 x 2.0 mm) and the JIS design interpolates the length
+    ' correction of section A (0.85 at 790 mm, 0.87 at 890 mm) at its belt length of 792.5 mm.
+    <Fact>
+    Public Sub VBeltDefaultDesignsOfDinAndJisUseTheSectionsOfTheirStandard()
+        Dim od, ratio, factor As Double
+        VBelt.modIOVariables.EditFlag = False
+        VBelt.modIOVariables.StdChoosen = 3
+        WithDialog(New VBelt.frmVBelt(), Sub(frm)
+                                             od = Field(frm, "VBelt").Item(0).OutsideDiameter
+                                             ratio = Field(frm, "VBelt").TransmissionRatioResult_1_2
+                                         End Sub)
+        VBelt.modIOVariables.StdChoosen = 4
+        WithDialog(New VBelt.frmVBelt(), Sub(frm) factor = Field(frm, "VBelt").BeltLengthCorrectionFactor)
+        VBelt.modIOVariables.StdChoosen = 2
+        Assert.Equal(0.129, od, 6)
+        Assert.Equal(1.0, ratio, 6)
+        Assert.Equal(0.8505, factor, 4)
     End Sub
 
     ' Chain, default design: the centre distance is below the least one of the two sprockets, so
