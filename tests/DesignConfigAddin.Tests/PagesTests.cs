@@ -110,12 +110,81 @@ namespace DesignConfigAddinTests
             var browser = Field<Microsoft.Web.WebView2.WinForms.WebView2>(page, "_browser");
             for (int i = 0; i < 50 && browser.CoreWebView2 == null; i++) { System.Windows.Forms.Application.DoEvents(); Thread.Sleep(100); }
             dynamic form = browser.CoreWebView2.HostObjects["addin"];
+            // The form is built on a worker thread; a value given before it stands is lost.
+            for (int i = 0; i < 50 && !form.FormState.ContainsKey("Width"); i++) { System.Windows.Forms.Application.DoEvents(); Thread.Sleep(100); }
             form.addvalue("Width", "60");
             form.submit("CONFIG");
             var length = ((SolidEdgeHost.Variables)asm.Variables).Find("Length");
             for (int i = 0; i < 100 && (length.Value != 120 || ctl.CurrentRunner != null); i++) { System.Windows.Forms.Application.DoEvents(); Thread.Sleep(100); }
 
             Assert.Equal(120, length.Value, 6);
+        }
+
+        [Fact]
+        public void RulesSavedToJsonAndLoadedIntoAnotherAssemblyGiveItTheSameInputsRulesAndActions()
+        {
+            ctl.Data.Inputs.Add(new InputField { Name = "Width", Label = "Width", DataType = InputField.EFieldDataType.@double, InitialValue = "10", Position = 1 });
+            ctl.Data.Rules.Add(new RuleItem { Name = "Area", RuleType = RuleItem.ERuleType.expression, DataType = InputField.EFieldDataType.@double, SimpleExp = "Input.Width * 2" });
+            var asmPage = Page<ucPageAssembly>("PAGE_ASM");
+            Field<ToolStripButton>(asmPage, "tsbMode").PerformClick();
+            Field<TreeView>(asmPage, "treeViewAsm").Nodes.Cast<TreeNode>().Single(n => (string)n.Tag == "$MAINASMKEY$").Checked = true;
+            ctl.Data.Models.Values.Single().ModelActions.Add(new ModelAction { ID = "A1", Type = ModelAction.EActionType.variableset, Position = 1, RefEntity = "Length", Expression = "Rule.Area" });
+            string json = Path.Combine(dir, "rules.json");
+            Answer(Field<SaveFileDialog>(ctl, "saveFileDialog1"), json);
+            ctl.DoSaveRules();
+
+            string dir2 = Path.Combine(dir, "other");
+            Directory.CreateDirectory(dir2);
+            var asm2 = (SolidEdgeDocument)app.Documents.Add("SolidEdge.AssemblyDocument");
+            asm2.SaveAs(Path.Combine(dir2, "Other.asm"));
+            using (var host2 = new Form { Width = 420, Height = 700, ShowInTaskbar = false })
+            {
+                MyEdgeBarControl ctl2 = PagesSample.Open(host2, asm2);
+                Answer(Field<OpenFileDialog>(ctl2, "openFileDialog1"), json);
+                ctl2.DoLoadRules();
+
+                string Rules(DataModel d) => Newtonsoft.Json.JsonConvert.SerializeObject(new object[] { d.Inputs, d.Rules, d.Models.Values.Select(m => m.ModelActions) });
+                Assert.Equal(Rules(ctl.Data), Rules(ctl2.Data));
+                Assert.Single(ctl2.Data.Inputs);
+                Assert.Equal(Rules(ctl.Data), Rules(AddInStorage.StorageManager<DataModel>.GetDataModelFromStorage("DesignConfig", asm2, false)));
+            }
+        }
+
+        /// <summary>When <paramref name="dialog"/> opens, types <paramref name="file"/> into its name box and presses its Save/Open button, as the user does.</summary>
+        private static void Answer(FileDialog dialog, string file)
+        {
+            // Mono's dialog keeps its window and controls in FileDialog's fields.
+            T Part<T>(string name) => (T)typeof(FileDialog).GetField(name, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(dialog);
+            var timer = new System.Windows.Forms.Timer { Interval = 200 };
+            timer.Tick += (s, e) =>
+            {
+                if (!Part<Form>("form").Visible) return;
+                timer.Dispose();
+                Part<ComboBox>("fileNameComboBox").Text = file;
+                Part<Button>("openSaveButton").PerformClick();
+            };
+            timer.Start();
+        }
+
+        [Fact]
+        public void ThePlayersChangeReEvaluatesTheInputsThatDependOnTheChangedOne()
+        {
+            ctl.Data.Inputs.Add(new InputField { Name = "Width", Label = "Width", DataType = InputField.EFieldDataType.@double, InitialValue = "10", Position = 1 });
+            ctl.Data.Inputs.Add(new InputField { Name = "Depth", Label = "Depth", DataType = InputField.EFieldDataType.@double, ImpliedValue = "Input.Width * 2", VisibleRule = "Input.Width > 50", Position = 2 });
+
+            var page = Page<ucPagePlayer>("PAGE_PLAYER");
+            var browser = Field<Microsoft.Web.WebView2.WinForms.WebView2>(page, "_browser");
+            for (int i = 0; i < 50 && browser.CoreWebView2 == null; i++) { System.Windows.Forms.Application.DoEvents(); Thread.Sleep(100); }
+            dynamic form = browser.CoreWebView2.HostObjects["addin"];
+            System.Collections.Generic.Dictionary<string, WebFormFieldState> state = form.FormState;
+            for (int i = 0; i < 50 && !(state.ContainsKey("Depth") && !state["Depth"].Visibile); i++) { System.Windows.Forms.Application.DoEvents(); Thread.Sleep(100); state = form.FormState; }
+            Assert.False(state["Depth"].Visibile);
+
+            form.fieldchanged("Width", "60");
+            for (int i = 0; i < 50 && !state["Depth"].Visibile; i++) { System.Windows.Forms.Application.DoEvents(); Thread.Sleep(100); }
+
+            Assert.Equal("120", state["Depth"].CurrentValue);
+            Assert.True(state["Depth"].Visibile);
         }
     }
 }
