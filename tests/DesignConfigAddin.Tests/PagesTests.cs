@@ -25,6 +25,7 @@ namespace DesignConfigAddinTests
         private readonly MyEdgeBarControl ctl;
         private readonly SolidEdgeDocument asm;
         private readonly string dir = Path.Combine(Path.GetTempPath(), "dc-pages-" + Guid.NewGuid().ToString("N"));
+        private string extra;
 
         public PagesTests()
         {
@@ -41,6 +42,7 @@ namespace DesignConfigAddinTests
             host.Dispose();
             app.Quit();
             Directory.Delete(dir, true);
+            if (extra != null) File.Delete(extra);
         }
 
         private T Page<T>(string key) where T : class
@@ -129,7 +131,10 @@ namespace DesignConfigAddinTests
             Field<ToolStripButton>(asmPage, "tsbMode").PerformClick();
             Field<TreeView>(asmPage, "treeViewAsm").Nodes.Cast<TreeNode>().Single(n => (string)n.Tag == "$MAINASMKEY$").Checked = true;
             ctl.Data.Models.Values.Single().ModelActions.Add(new ModelAction { ID = "A1", Type = ModelAction.EActionType.variableset, Position = 1, RefEntity = "Length", Expression = "Rule.Area" });
-            string json = Path.Combine(dir, "rules.json");
+            // The dialogs' files lie in the temp folder, which Mono keeps as the file dialogs' last folder
+            // (the test's own folder is deleted after it).
+            string json = Path.Combine(Path.GetTempPath(), Path.GetFileName(dir) + ".json");
+            extra = json;
             Answer(Field<SaveFileDialog>(ctl, "saveFileDialog1"), json);
             ctl.DoSaveRules();
 
@@ -150,11 +155,44 @@ namespace DesignConfigAddinTests
             }
         }
 
+        [Fact]
+        public void TheModelBrowsedInTheReplaceActionsModelSelectorBecomesItsEntity()
+        {
+            var asmPage = Page<ucPageAssembly>("PAGE_ASM");
+            Field<ToolStripButton>(asmPage, "tsbMode").PerformClick();
+            Field<TreeView>(asmPage, "treeViewAsm").Nodes.Cast<TreeNode>().Single(n => (string)n.Tag == "$MAINASMKEY$").Checked = true;
+            ModelInfo model = ctl.Data.Models.Values.Single();
+            var page = Page<ucPageModels>("PAGE_MODELS");
+            ModelAction action = page.AddAction(model, ModelAction.EActionType.modelreplace);
+            string other = Path.Combine(Path.GetTempPath(), Path.GetFileName(dir) + ".asm");
+            extra = other;
+            File.WriteAllText(other, "");
+            // The user adds a file under the browsed documents (its context menu and file dialog) and presses OK.
+            var timer = new System.Windows.Forms.Timer { Interval = 200 };
+            timer.Tick += (s, e) =>
+            {
+                var selector = System.Windows.Forms.Application.OpenForms.OfType<GardeFen.DesignConfigAddin.Forms.FormModelSelector>().FirstOrDefault(f => f.Visible);
+                if (selector == null) return;
+                timer.Dispose();
+                Field<TreeView>(selector, "treeView1").SelectedNode = Field<TreeView>(selector, "treeView1").Nodes[2];
+                Answer(Field<OpenFileDialog>(selector, "openFileDialog1"), other);
+                Field<ToolStripMenuItem>(selector, "tsiAddFile").PerformClick();
+                Field<Button>(selector, "btnOk").PerformClick();
+            };
+            timer.Start();
+
+            Assert.True(page.EditActionEntity(model, action));
+            Assert.Equal(other, Path.GetFullPath(Path.Combine(dir, action.RefEntity)));
+        }
+
         /// <summary>When <paramref name="dialog"/> opens, types <paramref name="file"/> into its name box and presses its Save/Open button, as the user does.</summary>
         private static void Answer(FileDialog dialog, string file)
         {
             // Mono's dialog keeps its window and controls in FileDialog's fields.
             T Part<T>(string name) => (T)typeof(FileDialog).GetField(name, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(dialog);
+            // Where the code names no folder, the dialog starts in the file's (else Mono's dialog starts
+            // in the folder it was last in, which may be gone); the user gives the file's full name.
+            dialog.InitialDirectory = Path.GetDirectoryName(file);
             var timer = new System.Windows.Forms.Timer { Interval = 200 };
             timer.Tick += (s, e) =>
             {

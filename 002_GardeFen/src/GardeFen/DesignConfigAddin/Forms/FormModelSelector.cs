@@ -112,6 +112,10 @@ namespace GardeFen.DesignConfigAddin.Forms
                         );
                 // Cleared first, so a cancelled dialog yields null. It is set again only on OK.
                 selectedItem = null;
+                // Read while the dialog closes: Mono destroys a closed dialog's window, and its tree
+                // then no longer has a selected node.
+                string selectedOnClose = null;
+                form.FormClosed += (s, e) => selectedOnClose = form.GetSelectedValue();
                 result = form.ShowDialog(owner);
                 // Size and location are stored only on OK. Cancel leaves the settings untouched.
                 if (settings != null && result == DialogResult.OK)
@@ -123,7 +127,7 @@ namespace GardeFen.DesignConfigAddin.Forms
                         );
                 if (result == DialogResult.OK)
                 {
-                    selectedItem = form.GetSelectedValue();
+                    selectedItem = selectedOnClose;
                 }
             }
             finally
