@@ -30,6 +30,8 @@ namespace SERecordAndPublish.Tests
             Properties.Settings.Default["AuthorizationUrl"] = BaseUrl + "o/oauth2/auth";
             Properties.Settings.Default["AuthorizationEndpoint"] = BaseUrl + "o/oauth2/v2/auth";
             Properties.Settings.Default["TokenEndpoint"] = BaseUrl + "oauth2/v4/token";
+            // A user with no saved settings yet gets the first run's Upgrade, which would load them again.
+            Properties.Settings.Default["UpgradeRequired"] = false;
         }
 
         public TokenEndpointServer Server { get; private set; }
