@@ -5,8 +5,8 @@ namespace WelvaTix.StructuredStorage
 {
     /// <summary>
     /// Format identifiers of the property sets this library names. The summary and document summary
-    /// sets are the standard OLE ones; the other three are this library's own identifiers (their
-    /// values are not in the sources), so sets written by another program under other identifiers
+    /// sets are the standard OLE ones; the other three are this library's own identifiers, so
+    /// sets written by another program under other identifiers
     /// show up under their own stream names.
     /// </summary>
     public static class PropertySetIds

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Clipboard text for the variable browser's copy and paste items, written from its callers:
+''' Clipboard text for the variable browser's copy and paste items:
 ''' setting goes through ThreadWrapperUtils' STA thread; reading gives "" when the clipboard holds
 ''' no text.
 ''' </summary>

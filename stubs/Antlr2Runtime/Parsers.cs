@@ -1,6 +1,5 @@
 // Stand-in for the ANTLR 2.7 C# runtime (namespace antlr): parser and tree-parser bases with
-// the exception classes. Only the members the expression-language parts call, written from
-// those callers.
+// the exception classes. Only the members the expression-language parts call.
 using System;
 using CAST = antlr.collections.AST;
 

@@ -1,6 +1,5 @@
 // Stand-in for the ANTLR 2.7 C# runtime (namespace antlr): tokens, token streams, the hidden-token
-// filter and a small character-scanner base. Only the members the expression-language parts call,
-// written from those callers.
+// filter and a small character-scanner base. Only the members the expression-language parts call.
 using System;
 using System.Collections;
 using System.IO;

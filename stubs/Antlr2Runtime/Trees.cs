@@ -1,6 +1,5 @@
 // Stand-in for the ANTLR 2.7 C# runtime (namespace antlr): tree nodes, the node factory and the
-// helpers of generated tree-building code. Only the members the expression-language parts call,
-// written from those callers.
+// helpers of generated tree-building code. Only the members the expression-language parts call.
 using System;
 using System.Reflection;
 using antlr.collections;

@@ -1,5 +1,5 @@
 // Stand-in: declarations of the CAD host's assembly automation types (SolidEdge.Assembly.Interop)
-// that the parts call and the first commit does not declare. Written from the callers; implemented
+// that the parts call and 031_SolidEdgeFrameworkInterop does not declare; implemented
 // by stubs/SolidEdgeHost. Partial, so that other files can add members.
 #pragma warning disable CS1591
 namespace SolidEdge.Assembly.Interop

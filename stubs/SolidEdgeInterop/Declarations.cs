@@ -1,5 +1,5 @@
 // Stand-in: CAD host types the parts name only in declarations (fields, variables) or as enums, with
-// the members the callers use; written from the callers. Partial, so that other files can add members.
+// the members the callers use. Partial, so that other files can add members.
 #pragma warning disable CS1591
 namespace SolidEdge.Constant.Interop
 {

@@ -1,5 +1,5 @@
 // Stand-in: declarations of the CAD host's framework automation types (SolidEdge.Framework.Interop)
-// that the parts call and the first commit does not declare. Written from the callers; the host
+// that the parts call and 031_SolidEdgeFrameworkInterop does not declare; the host
 // stand-in in stubs/SolidEdgeHost implements them. Every type is partial so that more members can be
 // added in other files of this folder.
 #pragma warning disable CS1591

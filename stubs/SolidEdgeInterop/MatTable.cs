@@ -1,5 +1,5 @@
-// Stand-in: members of the CAD host's material table that the parts call beside the two the first
-// commit declares (031_SolidEdgeFrameworkInterop/src/MatTable.cs); implemented by stubs/SolidEdgeHost.
+// Stand-in: members of the CAD host's material table that the parts call beside the two that
+// 031_SolidEdgeFrameworkInterop/src/MatTable.cs declares; implemented by stubs/SolidEdgeHost.
 #pragma warning disable CS1591
 namespace SolidEdge.Framework.Interop
 {

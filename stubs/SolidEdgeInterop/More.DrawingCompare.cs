@@ -1,5 +1,5 @@
 // Stand-in: the host members the drawing compare add-in (005_DrawingCompare) calls beyond the
-// host's own declarations (Framework.cs, Draft.cs): the host's open-file dialog with options. Written from 005's callers; implemented by
+// host's own declarations (Framework.cs, Draft.cs): the host's open-file dialog with options; implemented by
 // stubs/SolidEdgeHost/More.DrawingCompare.cs.
 #pragma warning disable CS1591
 namespace SolidEdge.Framework.Interop

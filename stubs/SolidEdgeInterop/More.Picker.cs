@@ -1,7 +1,7 @@
 // Stand-in: the host's command and mouse automation that 002's graphics picker (SolidEdgePicker,
 // MousePickerManager, used by the assembly and player pages) calls: a command created by the
 // application, its mouse with the locate settings, the two event sinks, and the constants the picker
-// names. Written from the picker's calls; implemented by stubs/SolidEdgeHost/More.Picker.cs.
+// names; implemented by stubs/SolidEdgeHost/More.Picker.cs.
 #pragma warning disable CS1591
 namespace SolidEdge.Framework.Interop
 {

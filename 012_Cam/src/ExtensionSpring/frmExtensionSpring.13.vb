@@ -7,7 +7,7 @@ Partial Friend Class frmExtensionSpring
 #Region "SEL lists"
 
     ''' <summary>
-    ''' Rebuilds the input dimensions list (written from the compression spring's buildSELInputs):
+    ''' Rebuilds the input dimensions list (like the compression spring's buildSELInputs):
     ''' the rows the guide offers (flag 0), each with the row number its DataChanged handler reads.
     ''' The wire diameter is a drop-down of the material's diameters.
     ''' </summary>
@@ -81,7 +81,7 @@ Partial Friend Class frmExtensionSpring
     End Sub
 
     ''' <summary>
-    ''' Rebuilds the general parameters list (written from the compression spring's routine of the
+    ''' Rebuilds the general parameters list (like the compression spring's routine of the
     ''' same name): the rows the guide offers, then safety factor, coil direction and coiling
     ''' process, then the hook type and hook height; row numbers as SELGeneralParameters_DataChanged
     ''' reads them.

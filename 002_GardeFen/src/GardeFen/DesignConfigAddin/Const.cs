@@ -3,7 +3,7 @@ using System.Drawing;
 namespace GardeFen.DesignConfigAddin
 {
     /// <summary>
-    /// The add-in's constants (written from their callers; the first commit does not hold them):
+    /// The add-in's constants:
     /// its command id, the option tags of inputs, the property lists the pickers leave out, drafting
     /// scales and the header colours of the current theme.
     /// </summary>

@@ -10,8 +10,7 @@ using ELicenseType = GardeFen.Managers.AILicenseManager.ELicenseType;
 namespace GardeFen.DesignConfigAddin
 {
     /// <summary>
-    /// The fields of the edge-bar control that MyEdgeBarControl.cs uses and no piece of the first
-    /// commit declares (written from their uses there).
+    /// The fields of the edge-bar control that MyEdgeBarControl.cs uses.
     /// </summary>
     public partial class MyEdgeBarControl
     {

@@ -1,6 +1,6 @@
 -- Tables of the V-belt calculator (012 VBelt) and its engine (019 clsVBeltsC), for the classical
 -- (Y, Z, A, B, C, D, E; ISO 4184) and narrow (SPZ, SPA, SPB, SPC; ISO 4184) sections of the ISO and ANSI
--- standards (1 and 2); the column layout of the other standards' sections (P5 ..., M, 3V ...) is not shipped.
+-- standards (1 and 2); the other standards' sections (P5 ..., M, 3V ...) are not in these tables.
 -- VBelts_GrooveDimensions (ISO 4183): Belt_Type, belt top width, belt height, belt pitch width (mm), belt
 -- angle (degrees), groove pitch e, face distance f, datum width bd, least datum diameter, least height
 -- above the datum line b, least depth below it h (mm), Belt_ID (groove profile 1 classical / 2 narrow,

@@ -73,8 +73,8 @@ INSERT INTO WormGear_Material (ID, W_ID, WG_ID, C_ID, UTS, E_red, Cont_Stress, B
  (18, 9, 3, '4G', 250, 98000, 350, 60, 12, 8, 120, 50, 1, 1, 1);
 
 -- The rating curves the worm engine interpolates (019 WormGearInterpolation: a row key column and,
--- for the two-way tables, columns named by the second key). The printed charts of the rating
--- standard are not in the sources: these rows are points of smooth curves of the same trend, from
+-- for the two-way tables, columns named by the second key). These rows are not the printed charts
+-- of the rating standard: they are points of smooth curves of the same trend, from
 -- the formulas given with each table; replace them with the chart values where those are at hand.
 -- Speed factor for wear Xc by rubbing speed vs (m/s, rows) and speed n (rpm, columns):
 -- Xc = 1 / ((1 + 0.25 vs^0.9) (1 + n / 40000)).

@@ -8,8 +8,8 @@ using GardeFen.DesignConfigAddin.Controls;
 namespace GardeFen.DesignConfigAddin.Actions
 {
     /// <summary>
-    /// Base of the rule actions (written from the actions and their callers; the first commit does
-    /// not hold it): the edge-bar control the action works for, its place in the default order, the
+    /// Base of the rule actions: the edge-bar control the action works for, its place in the
+    /// default order, the
     /// named parameters kept on a ModelAction, the texts shown for an action, and the default
     /// editing of an action's expression (a text box whose button opens the expression editor).
     /// </summary>

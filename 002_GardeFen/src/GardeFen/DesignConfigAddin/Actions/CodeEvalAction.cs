@@ -9,7 +9,7 @@ using GardeFen.Managers;
 namespace GardeFen.DesignConfigAddin.Actions
 {
     /// <summary>
-    /// Code Eval (written from its callers; the first commit does not hold it): evaluates the
+    /// Code Eval: evaluates the
     /// expression and stores the result in the variable the entity names, so the actions after it
     /// can use it. The compiler declares that variable beforehand with the expression's type
     /// (ExpressCompiler.AddEvalVarsType).

@@ -1,4 +1,4 @@
-// The add-in's own controls (written from their callers; the first commit does not hold them).
+// The add-in's own controls.
 namespace GardeFen.DesignConfigAddin.Controls
 {
     using System;

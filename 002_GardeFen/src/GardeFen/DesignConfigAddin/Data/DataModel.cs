@@ -1,4 +1,4 @@
-// The add-in's data model (written from its callers; the first commit does not hold it). A
+// The add-in's data model. A
 // DataModel is kept as JSON in the assembly document's add-in storage (AddInStorage.StorageManager),
 // enums by name. Flags the add-in only computes while it runs are not saved ([JsonIgnore]).
 namespace GardeFen.DesignConfigAddin

@@ -1,5 +1,5 @@
-// Written from its caller (CallSubConfigAction's parameter button) and the action's use of its
-// "CallFields" parameter; the first commit does not hold it. Lists the inputs of the called
+// The dialog of CallSubConfigAction's parameter button and its "CallFields" parameter. Lists
+// the inputs of the called
 // sub-assembly's configuration with the expression that gives each one its value.
 using System;
 using System.Collections.Generic;

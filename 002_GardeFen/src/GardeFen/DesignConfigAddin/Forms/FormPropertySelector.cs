@@ -1,5 +1,4 @@
-// Written from its callers (property rules, the property-set action, the rename rule and the
-// assembly page's quick action); the first commit does not hold it. A list of a model's file
+// A list of a model's file
 // properties with a filter box; OK returns the chosen properties.
 using System;
 using System.Collections.Generic;

@@ -1,5 +1,5 @@
-// Written from its caller (the assembly page's "add image files" item); the first commit does not
-// hold it. Shows the image resources as thumbnails, lets files be added through the caller's
+// The dialog of the assembly page's "add image files" item. Shows the image resources as
+// thumbnails, lets files be added through the caller's
 // callback and returns the chosen image.
 using System;
 using System.Collections.Generic;

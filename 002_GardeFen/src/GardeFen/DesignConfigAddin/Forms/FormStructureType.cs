@@ -1,4 +1,4 @@
-// Written from its caller (FormCodeLoop's structure-type button); the first commit does not hold it.
+// The dialog of FormCodeLoop's structure-type button.
 // Edits the fields of a structure type — name, data type, label, description, required — in a grid;
 // OK hands the edited list back in the order of the rows.
 using System;

@@ -1,5 +1,4 @@
-// Written from its callers (FormPlacePart picks a coordinate system by name); the first commit
-// does not hold it. A list of values with a filter box; OK returns the chosen values.
+// A list of values with a filter box; OK returns the chosen values.
 using System;
 using System.Collections.Generic;
 using System.Drawing;

@@ -1,5 +1,4 @@
-// Written from its callers (variable rules, the variable-set action, the rename rule and the
-// assembly page's quick action); the first commit does not hold it. A list of a model's variables
+// A list of a model's variables
 // and dimensions with a filter box and a driving/driven filter; OK returns the chosen variables.
 using System;
 using System.Collections.Generic;

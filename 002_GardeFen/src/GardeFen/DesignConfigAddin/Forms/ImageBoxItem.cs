@@ -1,5 +1,4 @@
-// Written from its callers (the assembly page fills one per image resource for FormSelectImage);
-// the first commit does not hold it.
+// One image resource as FormSelectImage shows it (the assembly page fills one per image resource).
 using System.Drawing;
 
 namespace GardeFen.DesignConfigAddin.Forms

@@ -1,6 +1,4 @@
-// The wizard's inputs page (step 2), written from its callers (MyEdgeBarControl.LoadPages,
-// MoveToPage("PAGE_INPUTS", field link), the value panels pnlExpressionValues/pnlExternalValues and
-// the data model); the first commit does not hold it. It lists the DataModel's InputFields and
+// The wizard's inputs page (step 2). It lists the DataModel's InputFields and
 // edits the selected one: its properties and where its values come from (a table, an expression
 // or an external source).
 using System;

@@ -1,6 +1,4 @@
-// The wizard's models page (step 4), written from its callers (MyEdgeBarControl.LoadPages,
-// SwitchToModelsPage/SignalToModelsPage, the player's links, the actions' IRuleAction editors and
-// FormActionTags.EditModelActionProperties); the first commit does not hold it. It lists the
+// The wizard's models page (step 4). It lists the
 // DataModel's ModelInfos and the selected model's ModelActions, which are added, ordered, deleted
 // and edited with each action's own entity and parameter dialogs.
 using System;

@@ -1,6 +1,5 @@
-// The wizard's rules page (step 3), written from its callers (MyEdgeBarControl.LoadPages and
-// SignalToRulesPage, the rule panels' IRulePanel and OnSelectText); the first commit does not hold
-// it. It lists the DataModel's RuleItems and edits the selected one in the panel of its rule type.
+// The wizard's rules page (step 3). It lists the DataModel's RuleItems and edits the selected
+// one in the panel of its rule type.
 using System;
 using System.Collections.Generic;
 using System.Drawing;
