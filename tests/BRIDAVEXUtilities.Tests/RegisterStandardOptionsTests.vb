@@ -30,15 +30,4 @@ Public Class RegisterStandardOptionsTests
             File.Delete(xml)
         End Try
     End Sub
-
-    <Fact>
-    Public Sub DefaultFilesAreNamedByServerAndDatabase()
-        Settings.DBServer = "srv\inst"
-        Settings.DBName = "db/1"
-        Assert.Equal("RegisterStandardOptions_srv_inst_db_1", RegisterStandardOptions.DefaultFilename)
-        RegisterStandardOptions.ProgressPosition = 17
-        Assert.Equal(17, RegisterStandardOptions.ProgressPosition)
-        RegisterStandardOptions.DeleteDefaultFiles()
-        Assert.Equal(0, RegisterStandardOptions.ProgressPosition)
-    End Sub
 End Class

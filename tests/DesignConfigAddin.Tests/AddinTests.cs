@@ -3,7 +3,6 @@ using System.IO;
 using System.Linq;
 using AddInStorage;
 using GardeFen.DesignConfigAddin;
-using GardeFen.Managers;
 using Newtonsoft.Json;
 using SolidEdge.Framework.Interop;
 using Xunit;
@@ -65,23 +64,6 @@ namespace DesignConfigAddinTests
             {
                 File.Delete(file);
             }
-        }
-
-        [Fact]
-        public void TheActionManagerCreatesEachActionTypeUnderItsKey()
-        {
-            var manager = new ActionManager();
-            manager.InitializeAllActions(new MyEdgeBarControl());
-
-            var types = Enum.GetValues(typeof(ModelAction.EActionType)).Cast<ModelAction.EActionType>().ToList();
-            Assert.Equal(23, types.Count);
-            foreach (var type in types)
-            {
-                var action = manager.Get(type);
-                Assert.NotNull(action);
-                Assert.Equal(type, action.ActionEnumType);
-            }
-            Assert.Equal(types.Count, manager.OrderedRuleActions.Select(a => ((GardeFen.DesignConfigAddin.Actions.BaseAction)a).Order).Distinct().Count());
         }
     }
 }

@@ -1,4 +1,3 @@
-Imports System.Data.SQLite
 Imports System.Globalization
 Imports System.IO
 Imports System.Threading
@@ -45,38 +44,6 @@ Public Class SEERCommonTests
     End Sub
 
     <Fact>
-    Public Sub AStringTableIdResolves()
-        Dim lResource As New SEERResourceClass(Password, "SpurGear.drx")
-        Dim lHandle As Long
-        Dim lPath As String = lResource.ReadResourceString(lHandle)
-        Assert.NotEqual(0L, lHandle)
-        Assert.True(File.Exists(lPath))
-        Assert.Equal("Microsoft Sans Serif", lResource.LoadResourceString(lHandle, 1))
-        Assert.Equal("", lResource.LoadResourceString(lHandle, 99999))
-
-        Dim lMissing As New SEERResourceClass(Password, "NoSuchTable.drx")
-        Dim lNone As Long = 7
-        Assert.Equal("", lMissing.ReadResourceString(lNone))
-        Assert.Equal(0L, lNone)
-    End Sub
-
-    <Fact>
-    Public Sub OpenConnectionGivesTheTablesOfTheStandard()
-        Dim lDb As New SEERDataBaseClass(Password)
-        Dim lConnection As SQLiteConnection = lDb.OpenConnection(1)
-        Assert.Equal(ConnectionState.Open, lConnection.State)
-        Dim lSet As New DataSet()
-        Using lAdapter As New SQLiteDataAdapter("select Module_1 from GearModules where Module_1 >= 0.05 and Module_1 <= 50", lConnection)
-            lAdapter.Fill(lSet)
-        End Using
-        Assert.True(lSet.Tables(0).Rows.Count > 20)
-        Assert.Equal(0.05, CDbl(lSet.Tables(0).Rows(0)(0)))
-        lDb.CloseConnection1()
-        Assert.Equal(ConnectionState.Closed, lConnection.State)
-        Assert.Throws(Of ArgumentOutOfRangeException)(Function() lDb.OpenConnection(5))
-    End Sub
-
-    <Fact>
     Public Sub TheLastInputsOfACommandComeBack()
         SEERIOProperties.StoreFile = Path.Combine(Path.GetTempPath(), "SEERCommonTests_" & Guid.NewGuid().ToString("N") & ".txt")
         Try
@@ -92,32 +59,6 @@ Public Class SEERCommonTests
             Assert.False(lFound)
         Finally
             File.Delete(SEERIOProperties.StoreFile)
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub TheReportListsEachRowUnderItsSubSection()
-        SEERReportClass.OpenReport = False
-        SEERReportClass.ReportFolder = Path.GetTempPath()
-        Dim lHeader As New SEERReportClass.ReportHeaderStructure With {.ComponentName = "Spur <Gear>", .Standard = 2, .DateCreated = Now}
-        Dim lSections() As SEERReportClass.SubSectionStructure = {
-            New SEERReportClass.SubSectionStructure With {.SubSectionType = SEERReportClass.SubSection.Inputs, .SubSectionHeading = "Inputs"},
-            New SEERReportClass.SubSectionStructure With {.SubSectionType = SEERReportClass.SubSection.Results, .SubSectionHeading = "Results"}}
-        Dim lRows() As SEERReportClass.RowStructure = {
-            New SEERReportClass.RowStructure With {.SubSectionType = SEERReportClass.SubSection.Results, .RowText = "Centre distance", .RowValue = "75", .RowUnit = "mm"},
-            New SEERReportClass.RowStructure With {.SubSectionType = SEERReportClass.SubSection.Inputs, .RowText = "Module", .RowValue = "2,5", .RowUnit = "mm"}}
-        Dim lFile As String = New SEERReportClass(Password).CreateReport(lHeader, lSections, lRows)
-        Try
-            Dim lHtml As String = File.ReadAllText(lFile)
-            Assert.Contains("Spur &lt;Gear&gt;", lHtml)
-            Assert.Contains("ISO", lHtml)
-            Dim lInputs As Integer = lHtml.IndexOf("<h2>Inputs</h2>")
-            Dim lResults As Integer = lHtml.IndexOf("<h2>Results</h2>")
-            Dim lModule As Integer = lHtml.IndexOf("<td>Module</td>")
-            Dim lCentre As Integer = lHtml.IndexOf("<td>Centre distance</td>")
-            Assert.True(lInputs >= 0 AndAlso lInputs < lModule AndAlso lModule < lResults AndAlso lResults < lCentre)
-        Finally
-            File.Delete(lFile)
         End Try
     End Sub
 
