@@ -171,6 +171,7 @@ namespace BRIDAVEX.Base.DB
                if (cat.GetDocByID(Convert.ToInt32(r["id_doc"])) != null) continue;
                I_Document d = cat.getNew();
                d.SetDBData(r);
+               cat.Add(d);
             }
             return true;
          }

@@ -155,8 +155,9 @@ Public Class Category
         Return DocbyID.ContainsKey(id)
     End Function
 
-    ''' <summary>Indexes the document by its ID (a temporary one when it has none) and its path.</summary>
+    ''' <summary>Indexes the document by its ID (a temporary one when it has none) and its path; a document held already anew.</summary>
     Protected Sub InnerAdd(ByVal value As I_Document)
+        If DocbyID.ContainsValue(value) Then DocbyID.RemoveAt(DocbyID.IndexOfValue(value))
         If value.ID = -1 OrElse DocbyID.ContainsKey(value.ID) Then
             value.ID = m_NextTempId
             m_NextTempId -= 1
