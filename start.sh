@@ -16,6 +16,7 @@ case "$name" in
   stdpartsloader) mono "$out/StandardPartsDBLoader.exe" "$@" ;;
   drawingcompare) gui "$out/SEHost.exe" --addin DrawingCompare.dll "$@" ;;
   bridavexprogress) gui "$out/BRIDAVEXProgressExample.exe" "$@" ;;
+  bridavex-docs) mono "$out/BRIDAVEXDocsExample.exe" "$@" ;;
   expr) mono "$out/ExprDemo.exe" "$@" ;;
   expr-editor) gui "$out/ExprEditorExample.exe" "$@" ;;
   partcompare-group) mono "$out/PartCompareExample.exe" "$@" ;;
