@@ -197,7 +197,7 @@ Public Class ucExpressionEditor
         Select Case cmd.Tag
             Case state.CMD_GET_DATE
                 Dim d As Date? = frmDate.GetDate()
-                If d.HasValue Then sText = """" & d.Value.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & """"
+                If d.HasValue Then sText = String.Format("NewDate({0}, {1}, {2})", d.Value.Year, d.Value.Month, d.Value.Day)
             Case state.CMD_GET_BOOLEAN
                 Dim b As Boolean
                 If frmBoolean.GetValue(b) Then sText = If(b, "True", "False")

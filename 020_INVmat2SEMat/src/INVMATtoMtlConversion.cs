@@ -171,10 +171,11 @@ namespace INVmat2SEMat
                                     ShowWindow(_HideWindow, SW_HIDE);
                                 }
                                 bIsUIApplication = true;
-                                // This blocks until the form closes. The closing handler calls
-                                // Environment.Exit, so the call below only does the work in
-                                // command-line mode.
+                                // This blocks until the form closes. The dialog has done its
+                                // work by then, so the program ends here; the call below only does
+                                // the work in command-line mode.
                                 System.Windows.Forms.Application.Run(new INVMATtoMtlConversion());
+                                return;
                             }
                             INVMaterialDataMigartionToSE();
                         }
@@ -1132,8 +1133,8 @@ namespace INVmat2SEMat
         }
 
         /// <summary>
-        /// This quits any application instance the program started and then ends the whole process.
-        /// Main relies on that exit when it returns from Application.Run.
+        /// This quits any application instance the program started. Application.Run then returns
+        /// and Main ends the program.
         /// </summary>
         private void INVMATtoMtlConversion_FormClosing(object sender, FormClosingEventArgs e)
         {
@@ -1141,14 +1142,15 @@ namespace INVmat2SEMat
             {
                 StopInventor();
                 _invApp = null;
+                isINVStarted = false;
             }
 
             if (isSEStarted == true)
             {
                 quitUtility();
                 application = null;
+                isSEStarted = false;
             }
-            Environment.Exit(0);
         }
         private void INVMATtoMtlConversion_Load(Object sender, EventArgs e)
         {

@@ -1,5 +1,5 @@
 // Stand-in for SERecordWrapper.exe, the native screen recorder that SERecordAndPublish starts
-// (not in the first commit). Started as "SERecordWrapper.exe <pipeName> [logDir]", it serves the
+// (which can't be had here). Started as "SERecordWrapper.exe <pipeName> [logDir]", it serves the
 // named pipe <pipeName>: one message a connection, a line of fields split by '|':
 //   STW|file|window|w|h|codec|audio          record a window (here: the whole screen)
 //   STR|file|left|top|right|bottom|w|h|codec|audio   record a screen region

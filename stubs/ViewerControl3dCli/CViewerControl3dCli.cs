@@ -109,6 +109,7 @@ namespace ViewerControl3dCli
             m_frameScale = 1;
             m_clipX = 0.01 * size;
             m_clipY = 4 * size;
+            Render();
         }
 
         public void Zoom(int delta)
