@@ -1006,8 +1006,8 @@ Module Chains_Cal
                     Out_NoOfChainLinks = Out_NoOfChainLinks
                 End If
             End If
-            c = (cNoOfTeeth_S1 + cTrRatio12) / 2
-            d = ((Out_NoOfChainLinks - c) ^ 2 - 8 * ((cTrRatio12 - cNoOfTeeth_S1) / (2 * PI)) ^ 2) ^ 0.5
+            c = (cNoOfTeeth_S1 + Out_NoOfTeeth_S2) / 2
+            d = ((Out_NoOfChainLinks - c) ^ 2 - 8 * ((Out_NoOfTeeth_S2 - cNoOfTeeth_S1) / (2 * PI)) ^ 2) ^ 0.5
             Out_CD12Corrected = (Out_ChainPitch / 4) * (Out_NoOfChainLinks - c + d)
             'calculations for the transmission ratio and no of links as known parameter
         ElseIf (cDCriteriaFlag = 1 And cDMethodFlag = 1) Then
@@ -1028,7 +1028,7 @@ Module Chains_Cal
 
             Out_CenterDistance_12 = MinCD_12
 
-            R_Exp = 2 * Out_CenterDistance_12 / Out_ChainPitch + (cNoOfTeeth_S1 + cTrRatio12) / 2 + Out_ChainPitch * (cTrRatio12 - cNoOfTeeth_S1) ^ 2 / (4 * PI ^ 2 * Out_CenterDistance_12)
+            R_Exp = 2 * Out_CenterDistance_12 / Out_ChainPitch + (cNoOfTeeth_S1 + Out_NoOfTeeth_S2) / 2 + Out_ChainPitch * (Out_NoOfTeeth_S2 - cNoOfTeeth_S1) ^ 2 / (4 * PI ^ 2 * Out_CenterDistance_12)
             L_Exp = cCenterDistance12
             Out_ChainLength = L_Exp * Out_ChainPitch
             If L_Exp < R_Exp Then
@@ -1037,7 +1037,7 @@ Module Chains_Cal
             ElseIf L_Exp > R_Exp Then
                 Out_CD12Corrected = MinCD_12
                 While L_Exp >= R_Exp
-                    R_Exp = 2 * Out_CD12Corrected / Out_ChainPitch + (cNoOfTeeth_S1 + cTrRatio12) / 2 + Out_ChainPitch * (cTrRatio12 - cNoOfTeeth_S1) ^ 2 / (4 * PI ^ 2 * Out_CD12Corrected)
+                    R_Exp = 2 * Out_CD12Corrected / Out_ChainPitch + (cNoOfTeeth_S1 + Out_NoOfTeeth_S2) / 2 + Out_ChainPitch * (Out_NoOfTeeth_S2 - cNoOfTeeth_S1) ^ 2 / (4 * PI ^ 2 * Out_CD12Corrected)
                     Out_CD12Corrected = Out_CD12Corrected + 0.1
                 End While
                 Out_CenterDistance_12 = Out_CD12Corrected

@@ -1025,12 +1025,14 @@ L4:
 
             nd = Inputs.endDia
 
-            ' Only the strength in the first row of the table is used, whatever wire diameter was
-            ' entered.
+            ' The strength is that of the given wire's row of the table.
             If Temp_UTS = 0 Then
                 Uts = Inputs.txtMaterialStrength
             Else
                 Uts = DataSet1.Tables(0).Rows(0)(Temp_UTS)
+                For Each lRow As DataRow In DataSet1.Tables(0).Rows
+                    If Math.Abs(lRow(0) - lwd) < 0.0001 Then Uts = lRow(Temp_UTS)
+                Next
             End If
 
 
@@ -1272,6 +1274,9 @@ L4:
             Uts = Inputs.txtMaterialStrength
         Else
             Uts = DataSet1.Tables(0).Rows(0)(Temp_UTS)
+            For Each lRow As DataRow In DataSet1.Tables(0).Rows
+                If Math.Abs(lRow(0) - lwd) < 0.0001 Then Uts = lRow(Temp_UTS)
+            Next
         End If
 
 
@@ -1855,6 +1860,9 @@ L4:
             Uts = Inputs.txtMaterialStrength
         Else
             Uts = DataSet1.Tables(0).Rows(0)(Temp_UTS)
+            For Each lRow As DataRow In DataSet1.Tables(0).Rows
+                If Math.Abs(lRow(0) - lwd) < 0.0001 Then Uts = lRow(Temp_UTS)
+            Next
         End If
 
         If Inputs.stdChoosen = 1 Or Inputs.stdChoosen = 2 Then '' The Selected Standard is ANSI)
@@ -2129,6 +2137,9 @@ L0:
             Uts = Inputs.txtMaterialStrength
         Else
             Uts = DataSet1.Tables(0).Rows(0)(Temp_UTS)
+            For Each lRow As DataRow In DataSet1.Tables(0).Rows
+                If Math.Abs(lRow(0) - lwd) < 0.0001 Then Uts = lRow(Temp_UTS)
+            Next
         End If
 
 

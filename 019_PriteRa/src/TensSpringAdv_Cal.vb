@@ -444,11 +444,10 @@ L2:
             FailureString = FailureString & FailureNumber & "##"
         End If
         results.FailureString = FailureString
-        ' GetOutputsAll builds a new structure, so every value placed in results before this call
-        ' is replaced, including FailureString and the lengths set under G_IAD. The failure codes
-        ' reach the caller through the module field FailureString, which GetOutputsAll copies and
-        ' may extend.
-        results = GetOutputsAll(1)
+        ' GetOutputsAll completes results: it replaces FailureString and the lengths set under
+        ' G_IAD and keeps the hook type chosen above. The failure codes reach the caller through
+        ' the module field FailureString, which GetOutputsAll copies and may extend.
+        results = GetOutputsAll(1, results)
         Return results
 L0:
     End Function
@@ -785,7 +784,7 @@ L2:
             FailureString = FailureString & FailureNumber & "##"
         End If
         results.FailureString = FailureString
-        results = GetOutputsAll(2)
+        results = GetOutputsAll(2, results)
         Return results
 L0:
     End Function
@@ -1132,7 +1131,7 @@ L5:
             FailureString = FailureString & FailureNumber & "##"
         End If
         results.FailureString = FailureString
-        results = GetOutputsAll(3)
+        results = GetOutputsAll(3, results)
         Return results
 L0:
     End Function
@@ -1380,7 +1379,7 @@ L2:
             FailureString = FailureString & FailureNumber & "##"
         End If
         results.FailureString = FailureString
-        results = GetOutputsAll(4)
+        results = GetOutputsAll(4, results)
         Return results
 L0:
     End Function
@@ -1685,7 +1684,7 @@ L5:
         results.FailureString = FailureString
         ' gHookHeight is declared Integer, so mHookHeight is rounded to a whole number on the way
         ' in, with halves going to the even number. 9.45 arrives as 9, and 2.5 arrives as 2.
-        results = GetOutputsAll(5, mHookHeight)
+        results = GetOutputsAll(5, results, mHookHeight)
         Return results
 L0:
     End Function
@@ -1851,15 +1850,12 @@ L2:
                                 GoTo L5
                             End If
                         Case 4
+                            ' The eyes, 1.2·ID each, take what the coils and the preload
+                            ' deflection leave of PL: as for the hooks above, the search stops at
+                            ' the first stroke that leaves them less than Lval = 2.4·ID.
                             HT_cal = RegionalObj1.FormatNumber(PL - CL - DFmin, "0")
-                            If HT_cal >= Lval Then
-                                If HT_cal > Lval Then
-                                    If HT_cal < Uval Then
-                                        HT = 1.2 * (lsd - lwd)
-                                        GoTo L5
-                                    End If
-                                End If
-                            End If
+                            HT = 1.2 * (lsd - lwd)
+                            If HT_cal < Lval Then GoTo L5
                     End Select
                 End If
             End If
@@ -1867,8 +1863,10 @@ L2:
 L3:
         ST = ST + 0.01
 L4:
-        ' Strokes are tried from 1 upward until ST reaches the given stroke.
+        ' Strokes are tried from 1 upward until ST reaches the given stroke, which a spring that
+        ' fits keeps.
         If mHookHeight > ST Then GoTo L2
+        ST = mHookHeight
 L5:
         SC = (Fmax - Fmin) / ST
         FailureString = "" : FailureNumber = 0
@@ -1934,7 +1932,7 @@ L5:
             FailureString = FailureString & FailureNumber & "##"
         End If
         results.FailureString = FailureString
-        results = GetOutputsAll(6)
+        results = GetOutputsAll(6, results)
         Return results
 L0:
     End Function
@@ -2179,7 +2177,7 @@ L2:
                 FailureString = FailureString & FailureNumber & "##"
             End If
             results.FailureString = FailureString
-            results = GetOutputsAll(7)
+            results = GetOutputsAll(7, results)
             Return results
         End If
 L0:
@@ -2247,6 +2245,9 @@ L0:
                 UTS = inputs.txtMaterialStrength
             Else
                 UTS = DataSet1.Tables(0).Rows(0)(Temp_UTS)
+                For Each lRow As DataRow In DataSet1.Tables(0).Rows
+                    If Math.Abs(lRow(0) - lwd) < 0.0001 Then UTS = lRow(Temp_UTS)
+                Next
             End If
             If inputs.stdChoosen = 1 Or inputs.stdChoosen = 2 Then
                 PST = 0.5 * UTS / FS
@@ -2499,7 +2500,7 @@ L1:
                 FailureString = FailureString & FailureNumber & "##"
             End If
             results.FailureString = FailureString
-            results = GetOutputsAll(8)
+            results = GetOutputsAll(8, results)
             Return results
         End If
 L0:
@@ -2559,6 +2560,9 @@ L0:
                 UTS = inputs.txtMaterialStrength
             Else
                 UTS = DataSet1.Tables(0).Rows(0)(Temp_UTS)
+                For Each lRow As DataRow In DataSet1.Tables(0).Rows
+                    If Math.Abs(lRow(0) - lwd) < 0.0001 Then UTS = lRow(Temp_UTS)
+                Next
             End If
             If inputs.stdChoosen = 1 Or inputs.stdChoosen = 2 Then
                 PST = 0.5 * UTS / FS
@@ -2809,7 +2813,7 @@ L1:
                 FailureString = FailureString & FailureNumber & "##"
             End If
             results.FailureString = FailureString
-            results = GetOutputsAll(9)
+            results = GetOutputsAll(9, results)
             Return results
         End If
 L0:
@@ -2954,12 +2958,11 @@ L0:
     End Function
     ''' <summary>
     ''' CalIndex names the caller, from 1 for D1_M1 to 9 for D3_M1, and chooses where the lengths
-    ''' and hook height come from. Infinite or NaN values, for example from division by zero, are
-    ''' reported as 0.
+    ''' and hook height come from. results is the caller's, with the hook type it chose. Infinite or
+    ''' NaN values, for example from division by zero, are reported as 0.
     ''' </summary>
-    Private Function GetOutputsAll(ByVal CalIndex As Integer, Optional ByVal gHookHeight As Integer = 0) As clsTensSpringC.Struct_TensSpgOutputs
+    Private Function GetOutputsAll(ByVal CalIndex As Integer, ByVal results As clsTensSpringC.Struct_TensSpgOutputs, Optional ByVal gHookHeight As Integer = 0) As clsTensSpringC.Struct_TensSpgOutputs
 
-        Dim results As clsTensSpringC.Struct_TensSpgOutputs
         If Flag_check = 1 Then
             results.lblSprChkRes = False
         ElseIf Flag_check = 0 Then
@@ -3163,6 +3166,11 @@ L0:
             results.txtminimumforce = 0
         Else
             results.txtminimumforce = Fmin
+        End If
+        If Double.IsInfinity(Fmax) Or Double.IsNaN(Fmax) Then
+            results.txtmaximumforce = 0
+        Else
+            results.txtmaximumforce = Fmax
         End If
         If Double.IsInfinity(Math.Round(ln + 1, 0)) Or Double.IsNaN(Math.Round(ln + 1, 0)) Then
             results.txtTotCoils = 0

@@ -445,6 +445,7 @@ Partial Module VBelts_Cal
         out_TheoroticalLoad = (60000000 * CPW) / (PI * out_Speed_P1 * out_PitchDiameter_P1)
         'find pulley contact correction factor for belt - large pulley
         out_ContCorrFactor_P1 = Angarc_correction(out_ArcOfContact_P1)
+        out_ContCorrFactor_P2 = Angarc_correction(out_ArcOfContact_P2)
         'get power
         out_InputPower = cPower
         'begin highlight

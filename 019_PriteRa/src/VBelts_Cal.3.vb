@@ -254,6 +254,8 @@ Partial Module VBelts_Cal
         ' N.
         out_TheoroticalLoad = 6 * 10 ^ 7 * (CPW) / (PI * out_Speed_P1 * out_PitchDiameter_P1)
         out_ContCorrFactor_P1 = Angarc_correction(out_ArcOfContact_P1)
+        out_ContCorrFactor_P2 = Angarc_correction(out_ArcOfContact_P2)
+        out_ContCorrFactor_P3 = Angarc_correction(out_ArcOfContact_P3)
         out_InputPower = cPower
         ' Example: 3 kW × 0.95 × 0.8 × 0.95 × 3 belts = 6.498 kW, before efficiency is applied.
         out_PowerRating = CPW * out_BLenCorrFactor * out_ContCorrFactor_P1 * out_BeltNoFactor * cBeltNo 'Power rating
@@ -347,45 +349,47 @@ L0:
     End Function
 
     ''' <summary>
-    ''' Ranges overlap and the first match wins, so 177 gives 0.76 from the 176-180 branch. Angles
-    ''' above 180, below 84, or in gaps such as 136.5 return whatever Kd held before.
+    ''' The arc-of-contact factor of a V-belt on two grooved pulleys, 1.25 (1 - 5^(-angle/180)),
+    ''' at the lower table angle of each row: 1 from 180 up, 0.99 at 177 from the 176-180 branch.
+    ''' Ranges overlap and the first match wins. Angles below 84, or in gaps such as 136.5, return
+    ''' whatever Kd held before.
     ''' </summary>
     Private Function Angarc_correction(ByVal cAng_C As Double) As Double
         On Error Resume Next
-        If cAng_C = 180 Then
-            Kd = 0.75
+        If cAng_C >= 180 Then
+            Kd = 1
         ElseIf cAng_C < 180 And cAng_C >= 176 Then
-            Kd = 0.76
+            Kd = 0.99
         ElseIf cAng_C <= 177 And cAng_C >= 173 Then
-            Kd = 0.76
+            Kd = 0.99
         ElseIf cAng_C <= 174 And cAng_C >= 170 Then
-            Kd = 0.77
+            Kd = 0.98
         ElseIf cAng_C <= 171 And cAng_C >= 168 Then
-            Kd = 0.78
+            Kd = 0.97
         ElseIf cAng_C <= 169 And cAng_C >= 165 Then
-            Kd = 0.79
+            Kd = 0.97
         ElseIf cAng_C <= 166 And cAng_C >= 162 Then
-            Kd = 0.79
+            Kd = 0.96
         ElseIf cAng_C <= 163 And cAng_C >= 159 Then
-            Kd = 0.8
+            Kd = 0.95
         ElseIf cAng_C <= 160 And cAng_C >= 156 Then
-            Kd = 0.8
+            Kd = 0.94
         ElseIf cAng_C <= 157 And cAng_C >= 153 Then
-            Kd = 0.81
+            Kd = 0.93
         ElseIf cAng_C <= 154 And cAng_C >= 150 Then
-            Kd = 0.81
+            Kd = 0.93
         ElseIf cAng_C <= 151 And cAng_C >= 147 Then
-            Kd = 0.83
+            Kd = 0.92
         ElseIf cAng_C <= 148 And cAng_C >= 144 Then
-            Kd = 0.83
+            Kd = 0.91
         ElseIf cAng_C <= 145 And cAng_C >= 141 Then
-            Kd = 0.84
+            Kd = 0.9
         ElseIf cAng_C <= 142 And cAng_C >= 138 Then
-            Kd = 0.85
+            Kd = 0.89
         ElseIf cAng_C <= 139 And cAng_C >= 137 Then
-            Kd = 0.85
+            Kd = 0.88
         ElseIf cAng_C <= 136 And cAng_C >= 132 Then
-            Kd = 0.86
+            Kd = 0.87
         ElseIf cAng_C <= 133 And cAng_C >= 129 Then
             Kd = 0.86
         ElseIf cAng_C <= 130 And cAng_C >= 126 Then

@@ -50,8 +50,8 @@ Module modCamSimpleHarmonic
                 ' These are unitless coefficients. Lift and time scaling are applied later, when
                 ' the graph arrays are filled.
                 actualVelocity = Math.Sin(formatedSegmentPoint1) * (Math.PI / 2)
-                Actualacceleration = Math.Cos(formatedSegmentPoint1) * ((Math.PI / 2) ^ 2)
-                actualJerk = (Math.Sin(formatedSegmentPoint1) * -(Math.PI / 2) ^ 3)
+                Actualacceleration = Math.Cos(formatedSegmentPoint1) * (Math.PI ^ 2 / 2)
+                actualJerk = (Math.Sin(formatedSegmentPoint1) * -(Math.PI ^ 3 / 2))
                 ' Stored before the fall sign flip below, so fall segments keep positive
                 ' coefficients here.
                 DispCoefficient(J) = actualDisplacement

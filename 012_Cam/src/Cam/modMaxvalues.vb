@@ -326,9 +326,10 @@ Module modMaxvalues
             ' profile 2 (coefficient 2) give 10 / 1.5708 * 2 ≈ 12.73.
             lvalue = ((A / (B * Math.PI / 180)) * lvalue3)
 
-            lvalue1 = cPitchRadius + (A * 0.5)
-            ' Continuing with pitch radius 50: 12.73 / (50 + 5) ≈ 0.2315, and its arctangent is
-            ' about 13.0°. An angle span of 0 divides by zero; with a non-zero lift and
+            lvalue1 = cPitchRadius + (cInitialLift + cFinalLift) * 0.5
+            ' The follower stands at the segment's middle lift, (initial + final) / 2. With pitch
+            ' radius 50 and lifts 0 to 10: 12.73 / (50 + 5) ≈ 0.2315, and its arctangent is about
+            ' 13.0°. An angle span of 0 divides by zero; with a non-zero lift and
             ' coefficient the angle then comes out as ±90°.
             lMaxPressureAngle = Math.Atan(lvalue / lvalue1)
             'converting radian to degree
@@ -367,7 +368,7 @@ Module modMaxvalues
             B = cEndAngle - cStartingAngle
 
             lvalue = ((A / (B * Math.PI / 180)) * lvalue3)
-            lvalue1 = cPitchRadius + (A * 0.5)
+            lvalue1 = cPitchRadius + (cInitialLift + cFinalLift) * 0.5
             lMaxPressureAngle = Math.Atan(lvalue / lvalue1)
             'converting radian to degree
             lMaxPressureAngle = lMaxPressureAngle * (180 / Math.PI)

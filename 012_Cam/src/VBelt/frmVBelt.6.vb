@@ -8,8 +8,9 @@ Partial Friend Class frmVBelt
 
     ''' <summary>
     ''' Rebuilds the pulley grid from scratch. Column 0 holds row labels and columns 1 to 3 hold the
-    ''' pairs 1-2, 1-3 and 2-3. A row is added only when at least one pair's flag is DoNotAdd, and
-    ''' only those pairs get a value.
+    ''' pairs 1-2, 1-3 and 2-3. A row is added only when at least one pair's flag is DoNotAdd (not
+    ''' an input), and only those pairs get a value; the corrected center distance flags are result
+    ''' flags, whose pairs are shown when they are Add.
     ''' </summary>
     Private Sub BuildSELPulleyParameters2()
         Dim itemIndex As Object
@@ -215,7 +216,7 @@ Partial Friend Class frmVBelt
             If VBelt.NumberOfPullys = 2 Then
 
                 'If Infinity Result is selected, skip Center Distance
-                If CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.DoNotAdd Then
+                If CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.Add Then
                     'Add row header (item)
                     '-----------------------------------------------
                     itemIndex = SELPulleyParameters2.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELPullyParameters2_row3, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
@@ -226,7 +227,7 @@ Partial Friend Class frmVBelt
                     flag = True
                 End If
 
-                If CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.DoNotAdd Then
+                If CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.Add Then
                     SELPulleyParameters2.SetItem(itemIndex, 1, ErrNumber, 0, 0, Convert.ToString(doc.UnitsOfMeasure.FormatUnit(1, VBelt.CorrectedCenterDistanceResult_1_2, VBelt.UOM.LengthPrecision)), 0, 0, "", 0, 0, 0, 0, 3)
                 ElseIf CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.DoNotAdd And flag = True Then
                     SELPulleyParameters2.SetItem(itemIndex, 1, ErrNumber, 0, 0, " - ", 0, 0, "", 0, 0, 0, 0, 3)
@@ -250,19 +251,19 @@ Partial Friend Class frmVBelt
                     flag = True
                 End If
 
-                If CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.DoNotAdd Then
+                If CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.Add Then
                     SELPulleyParameters2.SetItem(itemIndex, 1, ErrNumber, 0, 0, Convert.ToString(doc.UnitsOfMeasure.FormatUnit(1, VBelt.CorrectedCenterDistanceResult_1_2, VBelt.UOM.LengthPrecision)), 0, 0, "", 0, 0, 0, 0, 3)
                 ElseIf CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.DoNotAdd And flag = True Then
                     SELPulleyParameters2.SetItem(itemIndex, 1, ErrNumber, 0, 0, " - ", 0, 0, "", 0, 0, 0, 0, 3)
                 End If
 
-                If CorrectedCenterDistanceResultFlag_1_3 = AddAsPerGuide.DoNotAdd Then
+                If CorrectedCenterDistanceResultFlag_1_3 = AddAsPerGuide.Add Then
                     SELPulleyParameters2.SetItem(itemIndex, 2, ErrNumber, 0, 0, Convert.ToString(doc.UnitsOfMeasure.FormatUnit(1, VBelt.CorrectedCenterDistanceResult_1_3, VBelt.UOM.LengthPrecision)), 0, 0, "", 0, 0, 0, 0, 3)
                 ElseIf CorrectedCenterDistanceResultFlag_1_3 = AddAsPerGuide.DoNotAdd And flag = True Then
                     SELPulleyParameters2.SetItem(itemIndex, 2, ErrNumber, 0, 0, " - ", 0, 0, "", 0, 0, 0, 0, 3)
                 End If
 
-                If CorrectedCenterDistanceResultFlag_2_3 = AddAsPerGuide.DoNotAdd Then
+                If CorrectedCenterDistanceResultFlag_2_3 = AddAsPerGuide.Add Then
                     SELPulleyParameters2.SetItem(itemIndex, 3, ErrNumber, 0, 0, Convert.ToString(doc.UnitsOfMeasure.FormatUnit(1, VBelt.CorrectedCenterDistanceResult_2_3, VBelt.UOM.LengthPrecision)), 0, 0, "", 0, 0, 0, 0, 3)
                 ElseIf CorrectedCenterDistanceResultFlag_2_3 = AddAsPerGuide.DoNotAdd And flag = True Then
                     SELPulleyParameters2.SetItem(itemIndex, 3, ErrNumber, 0, 0, " - ", 0, 0, "", 0, 0, 0, 0, 3)

@@ -1,0 +1,138 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+
+' (One host runs at a time: the test classes that start one share a collection.)
+' Results of the cam and spring calculators (ANSI) against the hand calculation of the stated design.
+<Collection("The running host")>
+Public Class HandCalcTests
+    Implements IDisposable
+
+    Private ReadOnly mHost As New SolidEdgeHost.Application()
+    Private ReadOnly mFolder As String = Path.Combine(Path.GetTempPath(), "SEERSprings.HandCalc." & Guid.NewGuid().ToString("N"))
+    Private ReadOnly mLastCommands As String = SEERCommon.SEERIOProperties.StoreFile
+
+    Public Sub New()
+        Directory.CreateDirectory(mFolder)
+        SEERCommon.SEERIOProperties.StoreFile = Path.Combine(mFolder, "LastCommands.txt")
+        mHost.Documents.Add("SolidEdge.AssemblyDocument").SaveAs(Path.Combine(mFolder, "Springs.asm"))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each lForm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            lForm.Dispose()
+        Next
+        mHost.Quit()
+        SEERCommon.SEERIOProperties.StoreFile = mLastCommands
+        Directory.Delete(mFolder, True)
+    End Sub
+
+    Private Shared Sub Calculate(ByVal Dialog As Form)
+        CType(Dialog.Controls.Find("btnCalculate", True)(0), Button).PerformClick()
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function Shown(Of T As Form)(ByVal Dialog As T) As T
+        Dialog.Show()
+        Application.DoEvents()
+        Return Dialog
+    End Function
+
+    ' Default cam, segment 2: simple harmonic rise h 15 mm (10 to 25 mm) over b = 120 degrees at
+    ' w 157.08 rad/s: a = pi^2 h w^2 / (2 b^2), jerk pi^3 h w^3 / (2 b^3) (negative at mid-rise),
+    ' and the pressure angle at mid-rise atan((pi h / (2 b)) / (Rp + 17.5 mm)), Rp 75 mm: 6.93 deg.
+    <Fact>
+    Public Sub SimpleHarmonicCamSegmentHasTheAccelerationJerkAndPressureAngleOfItsLift()
+        Cam.modIOVariables.StdChoosen = 1
+        Cam.modIOVariables.EditFlag = False
+        Dim lDialog As Cam.frmCams32 = Shown(New Cam.frmCams32())
+        Calculate(lDialog)
+
+        Dim h As Double = 0.015, b As Double = 2 * Math.PI / 3, w As Double = 157.08
+        Dim lSegment As Object = lDialog.Cam(2)
+        Assert.InRange(CDbl(lSegment.MaxAcceleration) / (Math.PI ^ 2 * h * w ^ 2 / (2 * b ^ 2)), 0.999, 1.001)
+        Assert.InRange(CDbl(lSegment.MaxPulseN) / -(Math.PI ^ 3 * h * w ^ 3 / (2 * b ^ 3)), 0.999, 1.001)
+        Dim lAngle As Double = Math.Atan(Math.PI * 15 / (2 * b) / (75 + (10 + 25) / 2)) * 180 / Math.PI
+        Assert.Equal(6.93, lAngle, 2)
+        Assert.Equal(lAngle, lSegment.MaxPressureAngle * 180 / Math.PI, 3)
+    End Sub
+
+    ' Default compression spring: music wire (ASTM A228) of 6 mm, whose row of the wire table gives
+    ' a tensile strength of 1705 MPa (the first row, 0.7 mm, gives 2328), and a permissible shear
+    ' stress 0.5 x 1705 / safety factor 1.
+    <Fact>
+    Public Sub CompressionSpringTakesTheTensileStrengthOfItsWire()
+        CompressionSpring.modIOVariables.stdChoosen = 1
+        CompressionSpring.modIOVariables.EditFlag = False
+        Dim lDialog As CompressionSpring.frmCompressionSpring32 = Shown(New CompressionSpring.frmCompressionSpring32())
+        Calculate(lDialog)
+        Dim lSpring As Object = lDialog.GetType().GetField("CompressionSpring", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(lDialog)
+
+        Assert.Equal(6.0, lSpring.WireDiaResult * 1000, 6)
+        Assert.Equal(1705.0, lSpring.TensileStrength / 1000000.0, 6)
+        Assert.Equal(0.5 * 1705.0, lSpring.PermissibleShearStress / 1000000.0, 6)
+    End Sub
+
+    ' Extension spring, ANSI, OD 25 mm, length at applied load 120 mm, stroke 10 mm, forces
+    ' 200/500 N (G 81370 MPa).
+    Private Shared Function ExtensionSpringOf(ByVal HookType As Short) As ExtensionSpring.frmExtensionSpring
+        ExtensionSpring.modIOVariables.stdChoosen = 1
+        ExtensionSpring.modIOVariables.EditFlag = False
+        Dim lDialog As ExtensionSpring.frmExtensionSpring = Shown(New ExtensionSpring.frmExtensionSpring())
+        Dim lSpring As Object = lDialog.ExtensionSpring
+        lSpring.OutsideDiameter = 0.025
+        lSpring.LengthAtAppliedLoad = 0.12
+        lSpring.WorkingDeflection = 0.01
+        lSpring.MinimumForce = 200.0
+        lSpring.MaximumForce = 500.0
+        lSpring.HookType = HookType
+        Return lDialog
+    End Function
+
+    ' With form F eyes (1.2 ID each) the chosen spring keeps the typed stroke: preload length
+    ' 120 - 10 = 110 mm, wire 3.5 mm, ID 25 - 2 x 3.5 = 18 mm, eye height 21.6 mm.
+    <Fact>
+    Public Sub ExtensionSpringWithEyesKeepsTheTypedStroke()
+        Dim lDialog As ExtensionSpring.frmExtensionSpring = ExtensionSpringOf(4)
+        Calculate(lDialog)
+        Dim lSpring As Object = lDialog.ExtensionSpring
+
+        Assert.Equal(10.0, lSpring.WorkingDeflectionResult * 1000, 6)
+        Assert.Equal(120.0, lSpring.LengthAtAppliedLoadResult * 1000, 6)
+        Assert.Equal(110.0, lSpring.LengthAtPreloadResult * 1000, 6)
+        Assert.Equal(18.0, lSpring.InsideDiameterResult * 1000, 6)
+        Assert.Equal(1.2 * 18.0, lSpring.HookHeightResult * 1000, 6)
+    End Sub
+
+    ' The same spring by method 3 (the hook is a result): the length the coils and the preload
+    ' deflection leave for both hooks exceeds 2.2 ID, so the engine chooses eyes, form F. As a
+    ' force analysis of wire 3.5 mm, free length 100 mm and hook height 15 mm: n = (100 - 30) /
+    ' (1.03 x 3.5) - 1 active coils, deflection at preload 110 - 100 mm, so the maximum force is
+    ' G d^4 (10 + 10) / (8 n D^3) = 166.8 N with D = 21.5 mm.
+    <Fact>
+    Public Sub ExtensionSpringResultsShowTheChosenHookAndTheMaximumForce()
+        Dim lDialog As ExtensionSpring.frmExtensionSpring = ExtensionSpringOf(0)
+        Dim lSpring As Object = lDialog.ExtensionSpring
+        lSpring.Guide.ExtensionDesignMethod = ExtensionSpring.SEERExtensionGuide.DesignMethod.Method3
+        Calculate(lDialog)
+        Dim lHook As Short = lSpring.HookTypeResult
+        Dim lHooks As Double = 2 * lSpring.HookHeightResult
+        Dim lInside As Double = lSpring.InsideDiameterResult
+
+        lSpring.Guide.ExtensionDesignCriteria = ExtensionSpring.SEERExtensionGuide.DesignCriteria.ForceAnalysis
+        lSpring.Guide.ExtensionSpringDimensions = ExtensionSpring.SEERExtensionGuide.SpringDimensions.FindSpringIndex
+        lSpring.Guide.ExtensionOutParameters = ExtensionSpring.SEERExtensionGuide.OutParameters.TotalNoCoils
+        lSpring.WireDia = 0.0035
+        lSpring.Freelength = 0.1
+        lSpring.HookHeight = 0.015
+        Calculate(lDialog)
+
+        Assert.True(lHooks > 2.2 * lInside)
+        Assert.Equal(4S, lHook)
+        Dim n As Double = (100 - 30) / (1.03 * 3.5) - 1
+        Dim lForce As Double = 81370 * 3.5 ^ 4 * 20 / (8 * n * 21.5 ^ 3)
+        Assert.Equal(166.78, lForce, 2)
+        Assert.Equal(lForce, CDbl(lSpring.MaximumForceResult), 6)
+    End Sub
+End Class
