@@ -5,8 +5,19 @@ set -u
 here="$(cd "$(dirname "$0")" && pwd)"
 out="$here/out"
 export MONO_IOMAP=all
+all=("$@")
 name="${1:-}"; shift || true
-gui() { if [ -n "${DISPLAY:-}" ]; then mono "$@"; else xvfb-run -a mono "$@"; fi; }
+# A window program runs on the display in DISPLAY, or else in an Xvfb session of its own (xvfb-run).
+# A window manager (openbox) manages its windows as a desktop does (a form's Activated fires); on a
+# display that has one already it leaves at once.
+gui() {
+  if [ -z "${DISPLAY:-}" ]; then xvfb-run -a "$here/start.sh" "${all[@]}"; return; fi
+  openbox >/dev/null 2>&1 & local wm=$!
+  sleep 1
+  mono "$@"; local rc=$?
+  kill "$wm" 2>/dev/null
+  return "$rc"
+}
 case "$name" in
   # one line per program
   host) gui "$out/SEHost.exe" "$@" ;;

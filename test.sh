@@ -6,6 +6,10 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all
 # one X display (Xvfb) for the whole run, for the WinForms code under test
 if [ -z "${DISPLAY:-}" ]; then exec xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" "$0" "$@"; fi
+# a window manager (openbox) manages the windows as a desktop does (a form's Activated fires); on a
+# display that has one already it leaves at once
+openbox >/dev/null 2>&1 & wm=$!
+trap 'kill "$wm" 2>/dev/null' EXIT
 dotnet build Suite.slnx -nologo -v:q -clp:ErrorsOnly || { echo "build failed"; echo "0 passed, 1 failed"; exit 1; }
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"

@@ -1,8 +1,9 @@
 ' Stand-in for the host's ActiveX list control (AxSELISTCTRLXLib.AxSEListCtrlX) that the SEER
 ' calculators use for their input and result lists: a WinForms grid of rows (handles from
 ' InsertItem) and columns (InsertColumn). Column 0 holds each row's caption; the other cells are
-' edited in place, as text or, when SetItem is given a list of strings, as a drop-down list. An
-' edit raises DataChanged, a click OnItemClicked. Only the members the calculators call are here.
+' edited in place, as text or, when SetItem is given a list of strings, as a drop-down list; a cell
+' of state 8 is read-only. A user's change raises DataChanged once its edit has ended (a choice in a
+' drop-down list ends it), a click OnItemClicked. Only the members the calculators call are here.
 Imports System.ComponentModel
 
 Namespace AxSELISTCTRLXLib
@@ -27,6 +28,95 @@ Namespace AxSELISTCTRLXLib
 
     Public Delegate Sub _DSEListCtrlXEvents_DataChangedEventHandler(ByVal sender As Object, ByVal e As _DSEListCtrlXEvents_DataChangedEvent)
     Public Delegate Sub _DSEListCtrlXEvents_OnItemClickedEventHandler(ByVal sender As Object, ByVal e As _DSEListCtrlXEvents_OnItemClickedEvent)
+
+    ''' <summary>
+    ''' The text GetItem gives for a drop-down cell: its entries by index, Text(CellData) being the
+    ''' chosen one, and, read as a string, the entry shown.
+    ''' </summary>
+    Public Class ListText
+        Implements IConvertible
+
+        Private ReadOnly mEntries() As String
+        Private ReadOnly mShown As String
+
+        Friend Sub New(ByVal Entries() As String, ByVal Shown As String)
+            mEntries = Entries
+            mShown = Shown
+        End Sub
+
+        ''' <summary>Index of the entry shown.</summary>
+        Public ReadOnly Property Index() As Integer
+            Get
+                Return Array.IndexOf(mEntries, mShown)
+            End Get
+        End Property
+
+        Default Public ReadOnly Property Item(ByVal Index As Integer) As String
+            Get
+                Return mEntries(Index)
+            End Get
+        End Property
+
+        Public Overrides Function ToString() As String
+            Return mShown
+        End Function
+
+        Private Function Shown() As IConvertible
+            Return DirectCast(ToString(), IConvertible)
+        End Function
+
+        Public Function GetTypeCode() As TypeCode Implements IConvertible.GetTypeCode
+            Return TypeCode.String
+        End Function
+        Public Overloads Function ToString(ByVal provider As IFormatProvider) As String Implements IConvertible.ToString
+            Return ToString()
+        End Function
+        Public Function ToBoolean(ByVal provider As IFormatProvider) As Boolean Implements IConvertible.ToBoolean
+            Return Shown().ToBoolean(provider)
+        End Function
+        Public Function ToChar(ByVal provider As IFormatProvider) As Char Implements IConvertible.ToChar
+            Return Shown().ToChar(provider)
+        End Function
+        Public Function ToSByte(ByVal provider As IFormatProvider) As SByte Implements IConvertible.ToSByte
+            Return Shown().ToSByte(provider)
+        End Function
+        Public Function ToByte(ByVal provider As IFormatProvider) As Byte Implements IConvertible.ToByte
+            Return Shown().ToByte(provider)
+        End Function
+        Public Function ToInt16(ByVal provider As IFormatProvider) As Short Implements IConvertible.ToInt16
+            Return Shown().ToInt16(provider)
+        End Function
+        Public Function ToUInt16(ByVal provider As IFormatProvider) As UShort Implements IConvertible.ToUInt16
+            Return Shown().ToUInt16(provider)
+        End Function
+        Public Function ToInt32(ByVal provider As IFormatProvider) As Integer Implements IConvertible.ToInt32
+            Return Shown().ToInt32(provider)
+        End Function
+        Public Function ToUInt32(ByVal provider As IFormatProvider) As UInteger Implements IConvertible.ToUInt32
+            Return Shown().ToUInt32(provider)
+        End Function
+        Public Function ToInt64(ByVal provider As IFormatProvider) As Long Implements IConvertible.ToInt64
+            Return Shown().ToInt64(provider)
+        End Function
+        Public Function ToUInt64(ByVal provider As IFormatProvider) As ULong Implements IConvertible.ToUInt64
+            Return Shown().ToUInt64(provider)
+        End Function
+        Public Function ToSingle(ByVal provider As IFormatProvider) As Single Implements IConvertible.ToSingle
+            Return Shown().ToSingle(provider)
+        End Function
+        Public Function ToDouble(ByVal provider As IFormatProvider) As Double Implements IConvertible.ToDouble
+            Return Shown().ToDouble(provider)
+        End Function
+        Public Function ToDecimal(ByVal provider As IFormatProvider) As Decimal Implements IConvertible.ToDecimal
+            Return Shown().ToDecimal(provider)
+        End Function
+        Public Function ToDateTime(ByVal provider As IFormatProvider) As Date Implements IConvertible.ToDateTime
+            Return Shown().ToDateTime(provider)
+        End Function
+        Public Function ToType(ByVal conversionType As Type, ByVal provider As IFormatProvider) As Object Implements IConvertible.ToType
+            Return Shown().ToType(conversionType, provider)
+        End Function
+    End Class
 
     Public Class AxSEListCtrlX
         Inherits UserControl
@@ -53,6 +143,8 @@ Namespace AxSELISTCTRLXLib
         Private mDirtyFontType As Integer = 0
         Private mFilling As Integer = 0
         Private mSingleRowSelection As Boolean = True
+        Private mEditCell As DataGridViewCell
+        Private mEditText As String = ""
 
         Public Event DataChanged As _DSEListCtrlXEvents_DataChangedEventHandler
         Public Event OnItemClicked As _DSEListCtrlXEvents_OnItemClickedEventHandler
@@ -68,8 +160,13 @@ Namespace AxSELISTCTRLXLib
             mGrid.EditMode = DataGridViewEditMode.EditOnEnter
             mGrid.BackgroundColor = Drawing.SystemColors.Window
             mGrid.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize
+            ' A binding context of its own: the one a form makes when a drop-down cell first asks
+            ' for it would end the edit that cell begins.
+            mGrid.BindingContext = New BindingContext()
             AddHandler mGrid.CellValueChanged, AddressOf Grid_CellValueChanged
-            AddHandler mGrid.CurrentCellDirtyStateChanged, AddressOf Grid_CurrentCellDirtyStateChanged
+            AddHandler mGrid.CellBeginEdit, AddressOf Grid_CellBeginEdit
+            AddHandler mGrid.CellEndEdit, AddressOf Grid_CellEndEdit
+            AddHandler mGrid.EditingControlShowing, AddressOf Grid_EditingControlShowing
             AddHandler mGrid.CellClick, AddressOf Grid_CellClick
             AddHandler mGrid.DataError, Sub(s, e) e.ThrowException = False
             Controls.Add(mGrid)
@@ -148,6 +245,7 @@ Namespace AxSELISTCTRLXLib
             Dim lInfo As CellInfo = InfoOf(lCell)
             mFilling += 1
             Try
+                If lCell Is mGrid.CurrentCell AndAlso mGrid.IsCurrentCellInEditMode Then mGrid.EndEdit()
                 If TypeOf Text Is Array Then
                     Dim lList As New List(Of String)
                     For Each lEntry As Object In DirectCast(Text, Array)
@@ -172,6 +270,7 @@ Namespace AxSELISTCTRLXLib
                 End If
                 If (lMask And MaskData) <> 0 Then lInfo.Data = If(CellData, 0)
                 If (lMask And MaskState) <> 0 Then lInfo.State = If(State, 0)
+                lCell.ReadOnly = IsReadOnly(lCell.ColumnIndex, lInfo)
                 If ToolTip IsNot Nothing AndAlso CStr(ToolTip) <> "" Then
                     lInfo.ToolTip = CStr(ToolTip)
                     lCell.ToolTipText = lInfo.ToolTip
@@ -183,25 +282,29 @@ Namespace AxSELISTCTRLXLib
         End Function
 
         '***************************************************************************
-        ' Reads a cell: State (3), Text (5), its data (7: what SetItem stored as CellData,
-        ' else the row's data given to InsertItem), the tool tip (9),
-        ' the list format and index (11, 12) and the cell's data (13).
+        ' Reads a cell: State (3), Text (5; a drop-down cell's ListText), its data (7: what
+        ' SetItem stored as CellData, else the row's data given to InsertItem), the tool tip (9),
+        ' the list format and index (11, 12) and the cell's data (13: a drop-down cell's chosen
+        ' index, else the same as 7).
         '***************************************************************************
         Public Function GetItem(ByVal hItem As Object, ByVal hColumn As Object, ByVal Mask As Object, Optional ByRef State As Object = Nothing, Optional ByRef StateMask As Object = Nothing, Optional ByRef Text As Object = Nothing, Optional ByRef Image As Object = Nothing, Optional ByRef RowData As Object = Nothing, Optional ByRef ToolTip As Object = Nothing, Optional ByRef TextColor As Object = Nothing, Optional ByRef BackColor As Object = Nothing, Optional ByRef ListFormat As Object = Nothing, Optional ByRef ListIndex As Object = Nothing, Optional ByRef CellData As Object = Nothing) As Boolean
             Dim lCell As DataGridViewCell = FindCell(hItem, hColumn)
             If lCell Is Nothing Then Return False
             Dim lInfo As CellInfo = InfoOf(lCell)
             State = lInfo.State
-            Text = ToText(lCell.Value)
             RowData = lInfo.Data
             ToolTip = lInfo.ToolTip
             ListFormat = lInfo.ListFormat
             If lInfo.List IsNot Nothing Then
-                ListIndex = Array.IndexOf(lInfo.List, CStr(Text))
+                Dim lText As New ListText(lInfo.List, ToText(lCell.Value))
+                Text = lText
+                ListIndex = lText.Index
+                CellData = lText.Index
             Else
+                Text = ToText(lCell.Value)
                 ListIndex = lInfo.ListIndex
+                CellData = lInfo.Data
             End If
-            CellData = lInfo.Data
             Return True
         End Function
 
@@ -212,6 +315,7 @@ Namespace AxSELISTCTRLXLib
         End Function
 
         Public Sub DeleteAllItems()
+            LeaveCurrentCell()
             mFilling += 1
             Try
                 mGrid.Rows.Clear()
@@ -257,6 +361,11 @@ Namespace AxSELISTCTRLXLib
         End Function
 
         Private Function MakeListCell(ByVal Cell As DataGridViewCell, ByVal Info As CellInfo) As DataGridViewCell
+            If TypeOf Cell Is DataGridViewComboBoxCell Then
+                DirectCast(Cell, DataGridViewComboBoxCell).Items.Clear()
+                DirectCast(Cell, DataGridViewComboBoxCell).Items.AddRange(Info.List)
+                Return Cell
+            End If
             Dim lCombo As New DataGridViewComboBoxCell()
             lCombo.FlatStyle = FlatStyle.Flat
             lCombo.Items.AddRange(Info.List)
@@ -268,28 +377,79 @@ Namespace AxSELISTCTRLXLib
         End Function
 
         Private Function ReplaceCell(ByVal OldCell As DataGridViewCell, ByVal NewCell As DataGridViewCell, ByVal Info As CellInfo) As DataGridViewCell
+            If OldCell Is mGrid.CurrentCell Then LeaveCurrentCell()
             Dim lRow As DataGridViewRow = OldCell.OwningRow
             Dim lIndex As Integer = OldCell.ColumnIndex
             NewCell.Tag = Info
             lRow.Cells(lIndex) = NewCell
-            NewCell.ReadOnly = (lIndex = 0)
+            NewCell.ReadOnly = IsReadOnly(lIndex, Info)
             Return lRow.Cells(lIndex)
         End Function
 
-        Private Sub Grid_CurrentCellDirtyStateChanged(ByVal sender As Object, ByVal e As EventArgs)
-            ' A choice in a drop-down list counts at once, not when the cell is left.
-            If mGrid.IsCurrentCellDirty AndAlso TypeOf mGrid.CurrentCell Is DataGridViewComboBoxCell Then
-                mGrid.CommitEdit(DataGridViewDataErrorContexts.Commit)
+        ''' <summary>Column 0 (the captions) and the cells of state 8 take no input.</summary>
+        Private Shared Function IsReadOnly(ByVal ColumnIndex As Integer, ByVal Info As CellInfo) As Boolean
+            Return ColumnIndex = 0 OrElse (CLng(Val(If(Info.State, 0))) And MaskState) <> 0
+        End Function
+
+        ''' <summary>Ends the edit in progress, keeping its text without a DataChanged, and leaves no cell current.</summary>
+        Private Sub LeaveCurrentCell()
+            If mGrid.CurrentCell Is Nothing Then Return
+            mFilling += 1
+            Try
+                mGrid.EndEdit()
+                mGrid.CurrentCell = Nothing
+            Finally
+                mFilling -= 1
+            End Try
+        End Sub
+
+        ''' <summary>Runs Action once the grid has finished handling the present message.</summary>
+        Private Sub Later(ByVal Action As Action)
+            If IsHandleCreated Then BeginInvoke(Action) Else Action()
+        End Sub
+
+        Private Sub RaiseDataChanged(ByVal Cell As DataGridViewCell)
+            If IsDisposed OrElse Cell.DataGridView IsNot mGrid OrElse Cell.RowIndex < 0 Then Return
+            If mDirtyFontType = 1 Then Cell.Style.Font = New Drawing.Font(mGrid.Font, Drawing.FontStyle.Italic)
+            RaiseEvent DataChanged(Me, New _DSEListCtrlXEvents_DataChangedEvent(CInt(Cell.OwningRow.Tag), Cell.ColumnIndex))
+        End Sub
+
+        Private Sub Grid_CellBeginEdit(ByVal sender As Object, ByVal e As DataGridViewCellCancelEventArgs)
+            mEditCell = mGrid.Rows(e.RowIndex).Cells(e.ColumnIndex)
+            mEditText = ToText(mEditCell.Value)
+        End Sub
+
+        ' The grid commits an edit (CellValueChanged, also for an unchanged value) before it ends
+        ' it; DataChanged follows once the grid is done, for a changed value only.
+        Private Sub Grid_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+            Dim lCell As DataGridViewCell = mEditCell
+            mEditCell = Nothing
+            If mFilling > 0 OrElse lCell Is Nothing OrElse ToText(lCell.Value) = mEditText Then Return
+            Later(Sub() RaiseDataChanged(lCell))
+        End Sub
+
+        ' A value set in a cell that is not being edited counts at once.
+        Private Sub Grid_CellValueChanged(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+            If mFilling > 0 OrElse e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
+            Dim lCell As DataGridViewCell = mGrid.Rows(e.RowIndex).Cells(e.ColumnIndex)
+            If lCell IsNot mEditCell Then RaiseDataChanged(lCell)
+        End Sub
+
+        Private Sub Grid_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs)
+            If TypeOf e.Control Is ComboBox Then
+                RemoveHandler DirectCast(e.Control, ComboBox).SelectedIndexChanged, AddressOf List_SelectedIndexChanged
+                AddHandler DirectCast(e.Control, ComboBox).SelectedIndexChanged, AddressOf List_SelectedIndexChanged
             End If
         End Sub
 
-        Private Sub Grid_CellValueChanged(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
-            If mFilling > 0 OrElse e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
-            Dim lRow As DataGridViewRow = mGrid.Rows(e.RowIndex)
-            If mDirtyFontType = 1 Then
-                lRow.Cells(e.ColumnIndex).Style.Font = New Drawing.Font(mGrid.Font, Drawing.FontStyle.Italic)
-            End If
-            RaiseEvent DataChanged(Me, New _DSEListCtrlXEvents_DataChangedEvent(CInt(lRow.Tag), e.ColumnIndex))
+        ' A choice in a drop-down list counts at once: it ends the edit.
+        Private Sub List_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
+            Dim lList As ComboBox = DirectCast(sender, ComboBox)
+            If mEditCell Is Nothing OrElse lList IsNot mGrid.EditingControl OrElse lList.SelectedIndex < 0 OrElse ToText(lList.SelectedItem) = mEditText Then Return
+            Dim lCell As DataGridViewCell = mEditCell
+            Later(Sub()
+                      If lCell Is mEditCell AndAlso lCell Is mGrid.CurrentCell Then mGrid.EndEdit()
+                  End Sub)
         End Sub
 
         Private Sub Grid_CellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
