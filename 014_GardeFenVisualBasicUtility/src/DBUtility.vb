@@ -828,6 +828,9 @@ Public Class DBUtility
             Return True
         ElseIf DBUtility.IsAS400ConnString(conn) = True Then
             Return True
+        ElseIf DBUtility.IsMySqlConnString(conn) OrElse VBNetUtility.IsTagInString(conn, "mariadb") Then
+            ' MySQL and MariaDB take no square brackets either
+            Return True
         Else
             Return False
         End If
@@ -934,7 +937,11 @@ Public Class DBUtility
                 ' Each cast requires the connection type that matches the flags returned by
                 ' OpenDBConnection. An InvalidCastException is not caught here and reaches the
                 ' caller.
-                Return CType(dbConn, Odbc.OdbcConnection).GetSchema("tables")
+                Try
+                    Return CType(dbConn, Odbc.OdbcConnection).GetSchema("tables")
+                Catch ex As ArgumentNullException
+                    Return GetOdbcInformationSchemaTables(CType(dbConn, Odbc.OdbcConnection), "BASE TABLE")
+                End Try
             ElseIf UseMsOra Then            'Try to read specific ORACLE TABLES
                 Return CType(dbConn, OracleClient.OracleConnection).GetSchema("tables")
             ElseIf UseMsSql Then            'Try to read specific SQL-SERVER TABLES
@@ -971,7 +978,11 @@ Public Class DBUtility
 10:
                 ' Only an ODBC connection takes this branch. Every other connection, including
                 ' Oracle and SqlClient, is cast to OleDbConnection below.
-                Return CType(dbConn, Odbc.OdbcConnection).GetSchema("views")
+                Try
+                    Return CType(dbConn, Odbc.OdbcConnection).GetSchema("views")
+                Catch ex As ArgumentNullException
+                    Return GetOdbcInformationSchemaTables(CType(dbConn, Odbc.OdbcConnection), "VIEW")
+                End Try
             Else                            'Try to read generic OLEDB views
 20:
                 ' Uses the same Tables schema as GetDBTablesDataTable, filtered on TABLE_TYPE
@@ -989,6 +1000,21 @@ Public Class DBUtility
             MessageBox.Show("Cannot read SQL schema: (" & ex.ErrorCode & ") " & ex.Message, "Import views schema from DB", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
         Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Return the tables or views (TABLE_TYPE "BASE TABLE" or "VIEW") of the database of an ODBC connection,
+    ''' with their TABLE_NAME, from the standard INFORMATION_SCHEMA views: GetSchema fails where the
+    ''' provider holds no ODBC metadata collections (Mono: ArgumentNullException "xmlStream")
+    ''' </summary>
+    Private Shared Function GetOdbcInformationSchemaTables(ByVal dbConn As Odbc.OdbcConnection, ByVal tableType As String) As DataTable
+        Dim odbcDbCmd As New OdbcCommand("SELECT TABLE_NAME, TABLE_TYPE FROM INFORMATION_SCHEMA.TABLES WHERE TABLE_TYPE = ? AND (TABLE_SCHEMA = ? OR TABLE_CATALOG = ?) ORDER BY TABLE_NAME", dbConn)
+        odbcDbCmd.Parameters.AddWithValue("TABLE_TYPE", tableType)
+        odbcDbCmd.Parameters.AddWithValue("TABLE_SCHEMA", dbConn.Database)
+        odbcDbCmd.Parameters.AddWithValue("TABLE_CATALOG", dbConn.Database)
+        Dim dtTables As New DataTable(tableType)
+        Call New OdbcDataAdapter(odbcDbCmd).Fill(dtTables)
+        Return dtTables
     End Function
 
     ''' <summary>

@@ -173,11 +173,11 @@ namespace GardeFen.DesignConfigAddin
         }
 
         public object Value { get; set; }
-        public string Prompt { get; set; }
-        public string Image { get; set; }
-        public string Tags { get; set; }
-        public string EnableRule { get; set; }
-        public string SelectRule { get; set; }
+        public string Prompt { get; set; } = "";
+        public string Image { get; set; } = "";
+        public string Tags { get; set; } = "";
+        public string EnableRule { get; set; } = "";
+        public string SelectRule { get; set; } = "";
 
         [JsonIgnore]
         public string StringValue => Value == null ? string.Empty : Convert.ToString(Value, System.Globalization.CultureInfo.InvariantCulture);

@@ -37,13 +37,14 @@ namespace GardeFen.DesignConfigAddin.Forms
             if (UseOdbc)
             {
                 this.Name = row["ColumnName"]?.ToString() ?? "";
-                this.Description = row["Description"]?.ToString() ?? "";
+                // The ODBC reader's schema table holds no description and names the position ColumnOrdinal.
+                this.Description = "";
                 this.DataType = row["DataType"]?.ToString() ?? "";
                 // A column counts as key only if its name is in pkList, and a null list means no
                 // key.
                 this.IsPrimaryKey = pkList?.Contains(this.Name) ?? false;
                 this.IsAutoincrement = false;
-                this.Position = SafeUtil.ParseInt(row["OrdinalPosition"], -1);
+                this.Position = SafeUtil.ParseInt(row["ColumnOrdinal"], -1);
                 this.MaxChar = SafeUtil.ParseInt(row["ColumnSize"], -1);
             }
             else
