@@ -24,12 +24,23 @@ static class Program
             Console.WriteLine("Licence tier: " + api.GetActiveLicense(false));
             Console.WriteLine("Input fields: " + string.Join(", ", api.GetInputFields(false)));
             string inputs = args.Length > 1 ? args[1] : "{\"Width\": 2, \"Height\": 3.5}";
-            Console.WriteLine("StartExecuteRulesJson(" + inputs + "): " + api.StartExecuteRulesJson(inputs, ""));
+            bool started;
+            try { started = api.StartExecuteRulesJson(inputs, ""); }
+            catch (Exception e)
+            {
+                // The add-in's exception (e.g. JSON that does not read) comes wrapped by the late-bound call.
+                Console.WriteLine("Failed: " + (e.InnerException ?? e).Message);
+                return 1;
+            }
+            Console.WriteLine("StartExecuteRulesJson(" + inputs + "): " + started);
             while (api.IsExecuteRulesRunning()) Thread.Sleep(100);
-            if (api.IsLastExecutionFailed() || !string.IsNullOrEmpty(api.GetLastErrorMessage()))
+            // A run that started and failed; a call refused before the run (unknown input, failed
+            // validation) started none, and only a run writes a log.
+            bool runFailed = api.IsLastExecutionFailed();
+            if (runFailed || !string.IsNullOrEmpty(api.GetLastErrorMessage()))
             {
                 Console.WriteLine("Failed: " + api.GetLastErrorMessage());
-                Console.WriteLine(api.GetLastLogResult());
+                if (started || runFailed) Console.WriteLine(api.GetLastLogResult());
                 return 1;
             }
             Console.WriteLine(api.GetLastLogResult());

@@ -446,10 +446,10 @@ namespace C1.Win.C1FlexGrid
             if (b.IsEmpty) return;
             if (editor == null)
             {
-                editor = new TextBox { BorderStyle = System.Windows.Forms.BorderStyle.None, Visible = false };
+                editor = new CellEditor { BorderStyle = System.Windows.Forms.BorderStyle.None, Visible = false };
                 editor.KeyDown += (s, e) =>
                 {
-                    if (e.KeyCode == Keys.Enter) { CommitEdit(); Focus(); e.Handled = true; }
+                    if (e.KeyCode == Keys.Enter) { CommitEdit(); if (editRow + 1 < Rows.Count) Select(editRow + 1, editCol); Focus(); e.Handled = true; }
                     else if (e.KeyCode == Keys.Escape) { editor.Visible = false; Focus(); e.Handled = true; }
                 };
                 editor.Leave += (s, e) => CommitEdit();
@@ -462,6 +462,25 @@ namespace C1.Win.C1FlexGrid
             editor.Visible = true;
             editor.Focus();
             editor.SelectAll();
+        }
+
+        /// <summary>Typing a character on the cursor's cell starts its editor with that character.</summary>
+        protected override void OnKeyPress(KeyPressEventArgs e)
+        {
+            base.OnKeyPress(e);
+            if (e.Handled || char.IsControl(e.KeyChar)) return;
+            StartEditing(cursorRow, Math.Max(cursorCol, 0));
+            if (editor == null || !editor.Visible) return;
+            editor.Text = e.KeyChar.ToString();
+            editor.SelectionStart = editor.Text.Length;
+            e.Handled = true;
+        }
+
+        /// <summary>The cell editor: Enter and Escape reach its KeyDown (end the edit) instead of the form's accept and cancel buttons.</summary>
+        private class CellEditor : TextBox
+        {
+            protected override bool IsInputKey(Keys keyData) =>
+                (keyData & Keys.KeyCode) == Keys.Enter || (keyData & Keys.KeyCode) == Keys.Escape || base.IsInputKey(keyData);
         }
 
         private void CommitEdit()

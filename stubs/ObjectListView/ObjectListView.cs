@@ -205,6 +205,9 @@ namespace BrightIdeasSoftware
     {
         public enum CellEditActivateMode { None, SingleClick, DoubleClick, F2Only, SingleClickAlways }
 
+        /// <summary>The collection the rows are built from: the caller's (SetObjects keeps it, not a copy), or the list the add, remove and move calls make.</summary>
+        private IEnumerable source = new List<object>();
+        /// <summary>The objects of the rows as last built.</summary>
         private List<object> objects = new List<object>();
         private readonly ToolTip toolTip = new ToolTip();
 
@@ -254,13 +257,13 @@ namespace BrightIdeasSoftware
 
         public IEnumerable Objects
         {
-            get => objects.ToList();
+            get => source;
             set => SetObjects(value);
         }
 
         public void SetObjects(IEnumerable collection)
         {
-            objects = collection == null ? new List<object>() : collection.Cast<object>().ToList();
+            source = collection ?? new List<object>();
             BuildList();
         }
 
@@ -276,18 +279,21 @@ namespace BrightIdeasSoftware
         public void AddObjects(ICollection modelObjects)
         {
             objects.AddRange(modelObjects.Cast<object>());
+            source = objects;
             BuildList();
         }
 
         public void RemoveObject(object modelObject)
         {
             objects.Remove(modelObject);
+            source = objects;
             BuildList();
         }
 
-        /// <summary>Rebuilds every row from the objects, keeping the selection.</summary>
+        /// <summary>Rebuilds every row from the collection as it is now, keeping the selection.</summary>
         public void BuildList()
         {
+            objects = source.Cast<object>().ToList();
             var selected = SelectedObjects.Cast<object>().ToList();
             var check = CheckedObjects.Cast<object>().ToList();
             BeginUpdate();
@@ -639,6 +645,7 @@ namespace BrightIdeasSoftware
             int before = objects.Take(Math.Min(index, objects.Count)).Count(o => moving.Contains(o));
             objects.RemoveAll(o => moving.Contains(o));
             objects.InsertRange(Math.Max(0, Math.Min(index - before, objects.Count)), moving);
+            source = objects;
             BuildList();
             SelectedObjects = moving;
         }

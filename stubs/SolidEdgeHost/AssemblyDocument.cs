@@ -87,7 +87,7 @@ namespace SolidEdgeHost
         }
     }
 
-    /// <summary>A placed file. Its document is read from the file when first asked for.</summary>
+    /// <summary>A placed file. Its document is the host's one of that file (the open one, else read from the file when it is placed or loaded), shared with the file's other occurrences.</summary>
     public partial class Occurrence : SEA.Occurrence
     {
         private readonly AssemblyDocument assembly;
@@ -98,6 +98,7 @@ namespace SolidEdgeHost
             this.assembly = assembly;
             Name = name;
             this.fileName = fileName;
+            document = (assembly.Host?.Documents as Documents)?.Placed(fileName);
         }
 
         public string Name { get; set; }
@@ -114,12 +115,7 @@ namespace SolidEdgeHost
         {
             get
             {
-                if (document == null)
-                {
-                    var open = ((Documents)assembly.Host.Documents).Cast<Document>()
-                        .FirstOrDefault(d => string.Equals(d.FullName, OccurrenceFileName, StringComparison.OrdinalIgnoreCase));
-                    document = open ?? (File.Exists(OccurrenceFileName) ? DocumentFile.Load(assembly.Host, OccurrenceFileName) : null);
-                }
+                if (document == null) document = ((Documents)assembly.Host.Documents).Placed(OccurrenceFileName);
                 return document;
             }
         }

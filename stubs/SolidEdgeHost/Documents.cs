@@ -13,6 +13,8 @@ namespace SolidEdgeHost
         private readonly Application application;
         private readonly List<Document> list = new List<Document>();
         private readonly Dictionary<string, int> counters = new Dictionary<string, int>();
+        /// <summary>The documents of placed files: one a file, shared by its occurrences and handed out again by Open.</summary>
+        private readonly List<Document> placed = new List<Document>();
 
         internal Documents(Application application)
         {
@@ -55,7 +57,8 @@ namespace SolidEdgeHost
 
         /// <summary>
         /// Opens a document saved by the host. Text after a line break in the name holds open options;
-        /// one containing "ReadOnly" opens the document read-only. A document already open is activated.
+        /// one containing "ReadOnly" opens the document read-only. A document already open is activated;
+        /// a placed file opens as the document its occurrences show.
         /// </summary>
         public object Open(string Filename, object DocRelationAutoServer = null, object AltPath = null, object RecognizeFeaturesIfPartTemplate = null, object RevisionRuleOption = null, object StopFileOpenIfRevisionRuleNotApplicable = null)
         {
@@ -67,11 +70,20 @@ namespace SolidEdgeHost
                 Activate(open);
                 return open;
             }
-            var doc = DocumentFile.Load(application, path);
+            var doc = placed.FirstOrDefault(d => string.Equals(d.FullName, path, StringComparison.OrdinalIgnoreCase)) ?? DocumentFile.Load(application, path);
             doc.ReadOnly = parts.Skip(1).Any(o => o.IndexOf("ReadOnly", StringComparison.OrdinalIgnoreCase) >= 0);
             list.Add(doc);
             application.ConnectionPoints.Raise<SEF.ISEApplicationEvents>(s => s.AfterDocumentOpen(doc));
             Activate(doc);
+            return doc;
+        }
+
+        /// <summary>The document of a placed file: the open one, the one its occurrences already have, else read from the file (null when there is none).</summary>
+        internal Document Placed(string path)
+        {
+            Func<Document, bool> same = d => string.Equals(d.FullName, path, StringComparison.OrdinalIgnoreCase);
+            var doc = list.FirstOrDefault(same) ?? placed.FirstOrDefault(same) ?? (File.Exists(path) ? DocumentFile.Load(application, path) : null);
+            if (doc != null && !placed.Contains(doc)) placed.Add(doc);
             return doc;
         }
 

@@ -2177,11 +2177,12 @@ namespace GardeFen.DesignConfigAddin.Engine
         }
 
         /// <summary>
-        /// Input rows are evaluated in order with an early exit. The first true OR row returns
-        /// true, and the first false row with any other operator returns false. If no exit happens,
+        /// Condition rows (type boolean, as the condition table panel makes them) are evaluated in
+        /// order with an early exit. The first true OR row returns true, and the first false row
+        /// with any other operator returns false. If no exit happens,
         /// the result is true only when at least one non-OR row was seen. For example, A (AND,
         /// true) then B (OR, false) gives true, and only OR rows that are all false give false. A
-        /// table with no input rows returns false.
+        /// table with no condition rows returns false.
         /// </summary>
         private FMValue ExecuteCondtableRule(RuleItem rule, out string outErrors)
         {
@@ -2189,7 +2190,7 @@ namespace GardeFen.DesignConfigAddin.Engine
             bool HasAnd = false;
             foreach (ConditionRow cond in rule.Conditions)
             {
-                if (cond.RowType != ConditionRow.ECondRowType.inrow) continue;
+                if (cond.RowType != ConditionRow.ECondRowType.boolean) continue;
                 bool HasOr = cond.Operator == "OR";
                 if (!HasOr) HasAnd = true;
                 bool cr = _XR.EvalAsBool(cond.Expression, out outErrors);

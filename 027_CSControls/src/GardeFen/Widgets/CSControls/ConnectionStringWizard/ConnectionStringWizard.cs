@@ -83,6 +83,7 @@ namespace GardeFen.Widgets.CSControls.ConnectionStringWizard {
 			this.chkReadOnly.TabIndex = 29;
 			this.chkReadOnly.Text = "Read Only";
 			this.chkReadOnly.UseVisualStyleBackColor = true;
+			this.chkReadOnly.CheckedChanged += new System.EventHandler(this.chkReadOnly_CheckedChanged);
 			//
 			//tbInitialCatalog
 			//
