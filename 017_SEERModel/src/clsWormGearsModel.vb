@@ -99,13 +99,13 @@ Public Class clsWormGearsModel
     End Structure
 
     ''' <summary>
-    ''' Worm: width and length, outside and pitch diameters, tooth depth and width (mm), pressure
-    ''' angle (degrees), axial pitch (mm), lead hand (0 right, 1 left) and the blank dimensions
-    ''' (R1, PD, L1, R2). Sets the part's variables, adds the thread (helix cutout) and gives back
-    ''' its system name; a worm has one thread start, so its pattern is added suppressed. Returns
-    ''' 0, or 1 when a dimension is not positive or the part cannot be edited.
+    ''' Worm: number of starts (z1), length, outside and pitch diameters, tooth depth and width
+    ''' (mm), pressure angle (degrees), axial pitch (mm), lead hand (0 right, 1 left) and the blank
+    ''' dimensions (R1, PD, L1, R2). Sets the part's variables, adds the thread (helix cutout) and
+    ''' its pattern of one thread a start (suppressed for a single start) and gives back their
+    ''' system names. Returns 0, or 1 when a dimension is not positive or the part cannot be edited.
     ''' </summary>
-    Public Function RSE_Worm(ByVal WormWidth As Double, ByVal WormLength As Double, ByVal OutsideDiameter As Double, ByVal PitchDiameter As Double,
+    Public Function RSE_Worm(ByVal NoOfStarts As Double, ByVal WormLength As Double, ByVal OutsideDiameter As Double, ByVal PitchDiameter As Double,
                              ByVal PressureAngle As Double, ByVal AxialPitch As Double, ByVal ToothWidth As Double, ByVal ToothDepth As Double,
                              ByVal LeadDirection As Short, ByVal cvalue_arr() As dim_array, ByRef ToothNames As SystemNames) As Short
         Try
@@ -117,7 +117,7 @@ Public Class clsWormGearsModel
             EditVariable(objDoc, "TW", ToothWidth)
             EditVariable(objDoc, "TD", ToothDepth)
             EditVariable(objDoc, "LeadHand", LeadDirection)
-            Return AddToothAndPattern(objDoc, "HelixCutout", 1, ToothNames.ToothFeatureName, ToothNames.ToothPatternName,
+            Return AddToothAndPattern(objDoc, "HelixCutout", NoOfStarts, ToothNames.ToothFeatureName, ToothNames.ToothPatternName,
                                       ToothNames.SimplyProtFeatureName, ToothNames.SimplyCutFeatureName)
         Catch ex As Exception
             Return 1

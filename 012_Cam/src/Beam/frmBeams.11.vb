@@ -99,7 +99,7 @@ Partial Friend Class frmBeams
         End Try
     End Sub
 
-    ''' <summary>The support chosen (1, a list of the supports), its distance (2), fixed (3) and axially rigid (4).</summary>
+    ''' <summary>The support chosen (1, a list of the supports), its distance (2), axially rigid (3) and fixed (4).</summary>
     Private Sub buildSELSupports(ByVal SupportNumber As Short)
         Dim oApp As SolidEdge.Framework.Interop.Application = GetObject(, "SolidEdge.Application")
         Dim Uom As Object = oApp.ActiveDocument.UnitsOfMeasure
@@ -111,8 +111,8 @@ Partial Friend Class frmBeams
             Next
             AddRow(SELSupports, hCol, SELSupports_Row1, Numbers, 1, False, SupportNumber - 1)
             AddRow(SELSupports, hCol, SELSupports_Row2, Uom.FormatUnit(1, mBeams(SupportNumber).SupportDistance), 2)
-            AddRow(SELSupports, hCol, SELSupports_Row3, strYesNo, 3, False, If(mBeams(SupportNumber).Fixed, 0, 1))
-            AddRow(SELSupports, hCol, SELSupports_Row4, strYesNo, 4, False, If(mBeams(SupportNumber).AxiallyRigid, 0, 1))
+            AddRow(SELSupports, hCol, SELSupports_Row3, strYesNo, 3, False, If(mBeams(SupportNumber).AxiallyRigid, 1, 0))
+            AddRow(SELSupports, hCol, SELSupports_Row4, strYesNo, 4, False, If(mBeams(SupportNumber).Fixed, 1, 0))
         Catch ex As Exception
             If oApp.DisplayAlerts Then MsgBox(strErrorGeneral, MsgBoxStyle.Information, Me.Text)
         Finally

@@ -51,19 +51,19 @@ Partial Friend Class frmShaft
 
         AddSubSection(lSubSection, groupSupportParameters.Text, Inputs_Dim1)
         For i = 1 To mShaft.SupportCount
-            AddRow(lRows, idxRows, Inputs_Dim1, i & ". " & SELSupports_Row1, Uom.FormatUnit(1, mShaft.Supports(i).SupportDistance), "")
+            AddRow(lRows, idxRows, Inputs_Dim1, i & ". " & SELSupports_Row3, Uom.FormatUnit(1, mShaft.Supports(i).SupportDistance), "")
         Next
 
         AddSubSection(lSubSection, groupLoadParameters.Text, Inputs_Dim2)
         For i = 1 To mShaft.LoadCount
             With mShaft.Loads(i)
-                AddRow(lRows, idxRows, Inputs_Dim2, i & ". " & SELLoads_Row1, Uom.FormatUnit(1, .loadDistance), "")
-                AddRow(lRows, idxRows, Inputs_Dim2, i & ". " & SELLoads_Row2 & " XY", regionalObj.FormatNumber(.RadialForce_XYPlane, ""), strUnit_N)
-                AddRow(lRows, idxRows, Inputs_Dim2, i & ". " & SELLoads_Row2 & " XZ", regionalObj.FormatNumber(.RadialForce_XZPlane, ""), strUnit_N)
-                AddRow(lRows, idxRows, Inputs_Dim2, i & ". " & SELLoads_Row3 & " XY", regionalObj.FormatNumber(.BendingMoment_XYPlane, ""), strUnit_Nm)
-                AddRow(lRows, idxRows, Inputs_Dim2, i & ". " & SELLoads_Row3 & " XZ", regionalObj.FormatNumber(.BendingMoment_XZPlane, ""), strUnit_Nm)
-                AddRow(lRows, idxRows, Inputs_Dim2, i & ". " & SELLoads_Row4, regionalObj.FormatNumber(.AxialForce, ""), strUnit_N)
-                AddRow(lRows, idxRows, Inputs_Dim2, i & ". " & SELLoads_Row5, regionalObj.FormatNumber(.Torque, ""), strUnit_Nm)
+                AddRow(lRows, idxRows, Inputs_Dim2, i & ". " & SELLoads_Row3, Uom.FormatUnit(1, .loadDistance), "")
+                AddRow(lRows, idxRows, Inputs_Dim2, i & ". " & SELLoads_Row4, regionalObj.FormatNumber(.RadialForce_XYPlane, ""), strUnit_N)
+                AddRow(lRows, idxRows, Inputs_Dim2, i & ". " & SELLoads_Row5, regionalObj.FormatNumber(.RadialForce_XZPlane, ""), strUnit_N)
+                AddRow(lRows, idxRows, Inputs_Dim2, i & ". " & SELLoads_Row6, regionalObj.FormatNumber(.BendingMoment_XYPlane, ""), strUnit_Nm)
+                AddRow(lRows, idxRows, Inputs_Dim2, i & ". " & SELLoads_Row7, regionalObj.FormatNumber(.BendingMoment_XZPlane, ""), strUnit_Nm)
+                AddRow(lRows, idxRows, Inputs_Dim2, i & ". " & SELLoads_Row8, regionalObj.FormatNumber(.AxialForce, ""), strUnit_N)
+                AddRow(lRows, idxRows, Inputs_Dim2, i & ". " & SELLoads_Row9, regionalObj.FormatNumber(.Torque, ""), strUnit_Nm)
             End With
         Next
         lRowsLastIndex = idxRows

@@ -1,0 +1,77 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+
+' The parts the gear calculators' Create writes beside a saved assembly in the host stand-in, read
+' back from their files.
+<Collection("The running host")>
+Public Class ResultsTests
+    Implements IDisposable
+
+    Private ReadOnly mHost As New SolidEdgeHost.Application()
+    Private ReadOnly mFolder As String = Path.Combine(Path.GetTempPath(), "SEERGearsResults_" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(mFolder)
+        SEERCommon.SEERIOProperties.StoreFile = Path.Combine(mFolder, "LastCommands.txt")
+        SEERCommon.SEERReportClass.ReportFolder = mFolder
+        SEERCommon.SEERReportClass.OpenReport = False
+        CType(mHost.Documents.Add("SolidEdge.AssemblyDocument"), Object).SaveAs(Path.Combine(mFolder, "Gears.asm"))
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mHost.Quit()
+        Directory.Delete(mFolder, True)
+    End Sub
+
+    ''' <summary>Shows the dialog, hands it to Change, clicks the buttons in turn (a button hides or closes the dialog as it does for a user), disposes it.</summary>
+    Private Shared Sub Press(ByVal Dialog As Form, ByVal Change As Action(Of Form), ParamArray Buttons() As String)
+        Try
+            Dialog.Show()
+            Application.DoEvents()
+            If Change IsNot Nothing Then Change(Dialog)
+            For Each Name As String In Buttons
+                CType(Dialog.Controls.Find(Name, True)(0), Button).PerformClick()
+                Application.DoEvents()
+            Next
+        Finally
+            Dialog.Dispose()
+        End Try
+    End Sub
+
+    Private Function PartVariable(ByVal File As String, ByVal Name As String) As Double
+        Return CDbl(SolidEdgeHost.DocumentFile.Load(Nothing, Path.Combine(mFolder, File)).Variables.Item(Name).Value)
+    End Function
+
+    ' A placed spur pair edited: the report (its material section opens the placed part) and then
+    ' Update with a wider pinion rewrite the pinion's part file.
+    <Fact>
+    Public Sub SpurGearReportThenUpdateRewritesThePlacedPart()
+        SpurGear.modIOVariables.stdChoosen = 2
+        SpurGear.modIOVariables.EditFlag = False
+        Press(New SpurGear.frmSpurGear(), Nothing, "btnCreate")
+        Assert.Equal(0.03, PartVariable("Part1.par", "GW"), 9)
+
+        Dim Assembly As Object = mHost.ActiveDocument
+        Assembly.SelectSet.Add(Assembly.Occurrences.Item(1))
+        SpurGear.modIOVariables.EditFlag = True
+        mHost.DisplayAlerts = False
+        Press(New SpurGear.frmSpurGear(),
+              Sub(f) f.GetType().GetField("SpurGear", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(f).FaceWidthP = 0.04,
+              "btnCalculate", "btnSaveAs", "btnCreate")
+
+        Assert.True(File.Exists(Path.Combine(mFolder, "Spur_Gear_Report.html")))
+        Assert.Equal(0.04, PartVariable("Part1.par", "GW"), 9)
+    End Sub
+
+    ' The default worm pair has a two-start worm (z1 = 2): the worm part gets two thread starts.
+    <Fact>
+    Public Sub TwoStartWormGivesATwoStartPart()
+        WormGear.modIOVariables.StdChoosen = 2
+        WormGear.modIOVariables.EditFlag = False
+        Press(New WormGear.frmWormGear(), Nothing, "btnCreate")
+        Assert.Equal(2.0, PartVariable("Part1.par", "NoOfTeeth"), 9)
+    End Sub
+
+End Class
