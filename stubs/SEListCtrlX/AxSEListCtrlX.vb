@@ -1,9 +1,10 @@
 ' Stand-in for the host's ActiveX list control (AxSELISTCTRLXLib.AxSEListCtrlX) that the SEER
 ' calculators use for their input and result lists: a WinForms grid of rows (handles from
 ' InsertItem) and columns (InsertColumn). Column 0 holds each row's caption; the other cells are
-' edited in place, as text or, when SetItem is given a list of strings, as a drop-down list; a cell
-' of state 8 is read-only. A user's change raises DataChanged once its edit has ended (a choice in a
-' drop-down list ends it), a click OnItemClicked. Only the members the calculators call are here.
+' edited in place, as text or, when SetItem is given a list of strings, as a drop-down list, or, of
+' list format 10, as a check box (checked by state 4); a cell of state 8 is read-only. A user's
+' change raises DataChanged once its edit has ended (a choice in a drop-down list or a click in a
+' check box ends it), a click OnItemClicked. Only the members the calculators call are here.
 Imports System.ComponentModel
 
 Namespace AxSELISTCTRLXLib
@@ -125,6 +126,8 @@ Namespace AxSELISTCTRLXLib
         Private Const MaskText As Integer = 1
         Private Const MaskData As Integer = 4
         Private Const MaskState As Integer = 8
+        Private Const CheckFormat As Integer = 10
+        Private Const StateChecked As Integer = 4
 
         ''' <summary>What the grid keeps per cell besides its text.</summary>
         Private Class CellInfo
@@ -167,6 +170,7 @@ Namespace AxSELISTCTRLXLib
             AddHandler mGrid.CellBeginEdit, AddressOf Grid_CellBeginEdit
             AddHandler mGrid.CellEndEdit, AddressOf Grid_CellEndEdit
             AddHandler mGrid.EditingControlShowing, AddressOf Grid_EditingControlShowing
+            AddHandler mGrid.CellContentClick, AddressOf Grid_CellContentClick
             AddHandler mGrid.CellClick, AddressOf Grid_CellClick
             AddHandler mGrid.DataError, Sub(s, e) e.ThrowException = False
             Controls.Add(mGrid)
@@ -261,8 +265,12 @@ Namespace AxSELISTCTRLXLib
                     ElseIf lInfo.List.Length > 0 Then
                         lCell.Value = lInfo.List(0)
                     End If
+                ElseIf CInt(Val(If(ListFormat, 0))) = CheckFormat Then
+                    lInfo.List = Nothing
+                    lInfo.ListFormat = ListFormat
+                    If Not TypeOf lCell Is DataGridViewCheckBoxCell Then lCell = ReplaceCell(lCell, New DataGridViewCheckBoxCell(), lInfo)
                 ElseIf (lMask And MaskText) <> 0 OrElse (TypeOf Text Is String AndAlso CStr(Text) <> "") Then
-                    If lInfo.List IsNot Nothing Then
+                    If Not TypeOf lCell Is DataGridViewTextBoxCell Then
                         lInfo.List = Nothing
                         lCell = MakeTextCell(lCell, lInfo)
                     End If
@@ -270,6 +278,7 @@ Namespace AxSELISTCTRLXLib
                 End If
                 If (lMask And MaskData) <> 0 Then lInfo.Data = If(CellData, 0)
                 If (lMask And MaskState) <> 0 Then lInfo.State = If(State, 0)
+                If TypeOf lCell Is DataGridViewCheckBoxCell Then lCell.Value = (CLng(Val(lInfo.State)) And StateChecked) <> 0
                 lCell.ReadOnly = IsReadOnly(lCell.ColumnIndex, lInfo)
                 If ToolTip IsNot Nothing AndAlso CStr(ToolTip) <> "" Then
                     lInfo.ToolTip = CStr(ToolTip)
@@ -410,6 +419,8 @@ Namespace AxSELISTCTRLXLib
 
         Private Sub RaiseDataChanged(ByVal Cell As DataGridViewCell)
             If IsDisposed OrElse Cell.DataGridView IsNot mGrid OrElse Cell.RowIndex < 0 Then Return
+            ' A check box the user toggled reads state 7 when now checked, 3 when now cleared.
+            If TypeOf Cell Is DataGridViewCheckBoxCell Then InfoOf(Cell).State = If(CBool(Cell.Value), 7, 3)
             If mDirtyFontType = 1 Then Cell.Style.Font = New Drawing.Font(mGrid.Font, Drawing.FontStyle.Italic)
             RaiseEvent DataChanged(Me, New _DSEListCtrlXEvents_DataChangedEvent(CInt(Cell.OwningRow.Tag), Cell.ColumnIndex))
         End Sub
@@ -447,6 +458,15 @@ Namespace AxSELISTCTRLXLib
             Dim lList As ComboBox = DirectCast(sender, ComboBox)
             If mEditCell Is Nothing OrElse lList IsNot mGrid.EditingControl OrElse lList.SelectedIndex < 0 OrElse ToText(lList.SelectedItem) = mEditText Then Return
             Dim lCell As DataGridViewCell = mEditCell
+            Later(Sub()
+                      If lCell Is mEditCell AndAlso lCell Is mGrid.CurrentCell Then mGrid.EndEdit()
+                  End Sub)
+        End Sub
+
+        ' A click in a check box counts at once: it ends the edit.
+        Private Sub Grid_CellContentClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+            Dim lCell As DataGridViewCell = mGrid.CurrentCell
+            If Not TypeOf lCell Is DataGridViewCheckBoxCell Then Return
             Later(Sub()
                       If lCell Is mEditCell AndAlso lCell Is mGrid.CurrentCell Then mGrid.EndEdit()
                   End Sub)

@@ -6,7 +6,7 @@ Public Class BeamTests
 
     ' Opens the beam dialog as command 12 does (a new design, ISO) in a host with a saved assembly,
     ' activates it (the beam picture is made on the first activation), runs the steps, closes it.
-    Private Shared Sub WithBeamDialog(ByVal steps As Action(Of Beam.frmBeams), ByRef asm As Object)
+    Friend Shared Sub WithBeamDialog(ByVal steps As Action(Of Beam.frmBeams), ByRef asm As Object)
         Dim folder As String = Path.Combine(Path.GetTempPath(), "SeerStructures_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         SEERCommon.SEERIOProperties.StoreFile = Path.Combine(folder, "LastCommands.txt")

@@ -18,10 +18,12 @@ Partial Friend Class frmBeams
         List.DeleteAllItems()
     End Function
 
-    ''' <summary>Adds a row with its caption and value; Tag is the number the DataChanged handlers select on.</summary>
+    ''' <summary>Adds a row with its caption and value (a Boolean as a check box); Tag is the number the DataChanged handlers select on.</summary>
     Private Sub AddRow(ByVal List As AxSELISTCTRLXLib.AxSEListCtrlX, ByVal hValueCol As Object, ByVal Caption As String, ByVal Value As Object, ByVal Tag As Integer, Optional ByVal ReadOnlyRow As Boolean = False, Optional ByVal ListIndex As Integer = -1, Optional ByVal Style As Integer = 6157)
         Dim Item As Object = List.InsertItem(0, SELISTCTRLXLib.SELVInsertAfter.SELVInsertLast, 1, Caption, 0, 0, 0, 0, "", 0, 0, 0, 0, Tag)
-        If ListIndex >= 0 Then
+        If TypeOf Value Is Boolean Then
+            List.SetItem(Item, hValueCol, 2061, If(Value, 4, 0) Or If(ReadOnlyRow, 8, 0), 0, 0, 0, 0, "", 0, 0, 10, 0, Tag)
+        ElseIf ListIndex >= 0 Then
             List.SetItem(Item, hValueCol, Style, If(EditFlag Or ReadOnlyRow, 8, 0), 0, Value, 0, 0, "", 0, 0, 2, ListIndex, Tag)
         Else
             List.SetItem(Item, hValueCol, Style, If(ReadOnlyRow, 8, 0), 0, Value, 0, 0, "", 0, 0, 1, 0, Tag)
@@ -44,18 +46,18 @@ Partial Friend Class frmBeams
                 Select Case .SectionType
                     Case BeamSections.eSectionTpe.Circular
                         AddRow(SELBeamParameters, hCol, SELCircular_Row1, Uom.FormatUnit(1, .OutsideDiameter), 11)
-                        AddRow(SELBeamParameters, hCol, SELBeamParameters_Hole, 0, 12, False, -1, If(.Hole, 7, 6157))
+                        AddRow(SELBeamParameters, hCol, SELBeamParameters_Hole, .Hole, 12)
                         If .Hole Then AddRow(SELBeamParameters, hCol, SELCircular_Row2, Uom.FormatUnit(1, .InsideDiameter), 13)
                     Case BeamSections.eSectionTpe.Hexagonal
                         AddRow(SELBeamParameters, hCol, SELHexagonal_Row1, Uom.FormatUnit(1, .Height), 21)
                     Case BeamSections.eSectionTpe.Square
                         AddRow(SELBeamParameters, hCol, SELSquare_Row1, Uom.FormatUnit(1, .Width), 31)
-                        AddRow(SELBeamParameters, hCol, SELBeamParameters_Hole, 0, 32, False, -1, If(.Hole, 7, 6157))
+                        AddRow(SELBeamParameters, hCol, SELBeamParameters_Hole, .Hole, 32)
                         If .Hole Then AddRow(SELBeamParameters, hCol, SELSquare_Row2, Uom.FormatUnit(1, .SlotWidth), 33)
                     Case BeamSections.eSectionTpe.Rectangular
                         AddRow(SELBeamParameters, hCol, SELRectangular_Row1, Uom.FormatUnit(1, .Width), 41)
                         AddRow(SELBeamParameters, hCol, SELRectangular_Row2, Uom.FormatUnit(1, .Height), 42)
-                        AddRow(SELBeamParameters, hCol, SELBeamParameters_Hole, 0, 43, False, -1, If(.Hole, 7, 6157))
+                        AddRow(SELBeamParameters, hCol, SELBeamParameters_Hole, .Hole, 43)
                         If .Hole Then
                             AddRow(SELBeamParameters, hCol, SELRectangular_Row3, Uom.FormatUnit(1, .SlotWidth), 44)
                             AddRow(SELBeamParameters, hCol, SELRectangular_Row4, Uom.FormatUnit(1, .SlotHeight), 45)
@@ -111,8 +113,9 @@ Partial Friend Class frmBeams
             Next
             AddRow(SELSupports, hCol, SELSupports_Row1, Numbers, 1, False, SupportNumber - 1)
             AddRow(SELSupports, hCol, SELSupports_Row2, Uom.FormatUnit(1, mBeams(SupportNumber).SupportDistance), 2)
-            AddRow(SELSupports, hCol, SELSupports_Row3, strYesNo, 3, False, If(mBeams(SupportNumber).AxiallyRigid, 1, 0))
-            AddRow(SELSupports, hCol, SELSupports_Row4, strYesNo, 4, False, If(mBeams(SupportNumber).Fixed, 1, 0))
+            ' While a support is fixed a click on axially rigid changes nothing: its check box is greyed.
+            AddRow(SELSupports, hCol, SELSupports_Row3, mBeams(SupportNumber).AxiallyRigid, 3, mBeams(SupportNumber).Fixed OrElse mBeams(GetOtherSupportNumber(SupportNumber)).Fixed)
+            AddRow(SELSupports, hCol, SELSupports_Row4, mBeams(SupportNumber).Fixed, 4)
         Catch ex As Exception
             If oApp.DisplayAlerts Then MsgBox(strErrorGeneral, MsgBoxStyle.Information, Me.Text)
         Finally
@@ -345,7 +348,8 @@ Partial Friend Class frmBeams
         If EditFlag Then
             Part = oApp.Documents.Open(oApp.ActiveDocument.SelectSet.Item(1).OccurrenceFileName)
         Else
-            Part = oApp.Documents.Add("solidedge.partdocument", System.IO.Path.Combine(regObj.ReadRegistryKey(SEERCommon.SEERRegistryClass.RegistryKeyString.Template_Directory), Template))
+            ' A registry object of its own: the form's closing leaves the shared regObj Nothing.
+            Part = oApp.Documents.Add("solidedge.partdocument", System.IO.Path.Combine(New SEERCommon.SEERRegistryClass("DTSEERV19").ReadRegistryKey(SEERCommon.SEERRegistryClass.RegistryKeyString.Template_Directory), Template))
         End If
         Dim Dims As New List(Of SEERModel.clsBeamColumnModel.dim_array)
         Dim AddDim = Sub(Name As String, Value As Double) Dims.Add(New SEERModel.clsBeamColumnModel.dim_array With {.dim_name = Name, .dim_value = Value * 1000})
