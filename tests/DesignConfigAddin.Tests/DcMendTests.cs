@@ -15,13 +15,10 @@ namespace DesignConfigAddinTests
     /// Condition tables built in the rules page, Pack and Go of a part placed twice and the connection
     /// string wizard's Read Only, through the edge-bar control created behind the licence check.
     /// </summary>
-    public class DcMendTests : IDisposable
+    public class DcMendTests : RunningHost
     {
-        private readonly SolidEdgeHost.Application app = new SolidEdgeHost.Application();
-        private readonly Form host = new Form { Width = 420, Height = 700, ShowInTaskbar = false };
         private readonly MyEdgeBarControl ctl;
         private readonly SolidEdgeDocument asm;
-        private readonly string dir = Path.Combine(Path.GetTempPath(), "dc-mend-" + Guid.NewGuid().ToString("N"));
 
         public DcMendTests()
         {
@@ -35,15 +32,6 @@ namespace DesignConfigAddinTests
             asm.SaveAs(Path.Combine(dir, "Table.asm"));
             ctl = PagesSample.Open(host, asm);
         }
-
-        public void Dispose()
-        {
-            host.Dispose();
-            app.Quit();
-            Directory.Delete(dir, true);
-        }
-
-        private static T Field<T>(object owner, string name) => PagesSample.Field<T>(owner, name);
 
         private RuleItem AddConditionTable(out ucPageRules page)
         {

@@ -18,13 +18,10 @@ namespace DesignConfigAddinTests
     /// The wizard pages on a host stand-in assembly. The edge-bar page is not displayable without a
     /// licence, so each test creates the edge-bar control for the assembly directly (behind the check).
     /// </summary>
-    public class PagesTests : IDisposable
+    public class PagesTests : RunningHost
     {
-        private readonly SolidEdgeHost.Application app = new SolidEdgeHost.Application();
-        private readonly Form host = new Form { Width = 420, Height = 700, ShowInTaskbar = false };
         private readonly MyEdgeBarControl ctl;
         private readonly SolidEdgeDocument asm;
-        private readonly string dir = Path.Combine(Path.GetTempPath(), "dc-pages-" + Guid.NewGuid().ToString("N"));
         private string extra;
 
         public PagesTests()
@@ -37,11 +34,9 @@ namespace DesignConfigAddinTests
             ctl = PagesSample.Open(host, asm);
         }
 
-        public void Dispose()
+        public override void Dispose()
         {
-            host.Dispose();
-            app.Quit();
-            Directory.Delete(dir, true);
+            base.Dispose();
             if (extra != null) File.Delete(extra);
         }
 
@@ -51,8 +46,6 @@ namespace DesignConfigAddinTests
             Assert.Equal(key, ctl.CurrentPageKey);
             return page;
         }
-
-        private static T Field<T>(object owner, string name) => PagesSample.Field<T>(owner, name);
 
         [Fact]
         public void AnInputAddedOnTheInputsPageLandsInTheDataModel()

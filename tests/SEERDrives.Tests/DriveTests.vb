@@ -7,9 +7,9 @@ Public Class DriveTests
     Private Shared ReadOnly Templates As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SEER", "Templates")
 
     ' Opens a calculator's dialog for a new design (ISO) in a host with a saved assembly, presses
-    ' Calculate once it is shown, hands the dialog to the checks and closes it with Cancel; keep
-    ' writes last inputs into the fresh store first.
-    Private Shared Sub WithDialog(ByVal frm As Form, ByVal checks As Action(Of Form), Optional ByVal keep As Action = Nothing)
+    ' Calculate once it is shown (unless pressCalculate is False), hands the dialog to the checks and
+    ' closes it with Cancel; keep writes last inputs into the fresh store first.
+    Friend Shared Sub WithDialog(ByVal frm As Form, ByVal checks As Action(Of Form), Optional ByVal keep As Action = Nothing, Optional ByVal pressCalculate As Boolean = True)
         Dim folder As String = Path.Combine(Path.GetTempPath(), "SEERDrives_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         SEERCommon.SEERIOProperties.StoreFile = Path.Combine(folder, "LastCommands.txt")
@@ -19,7 +19,7 @@ Public Class DriveTests
             host.Documents.Add("SolidEdge.AssemblyDocument").SaveAs(Path.Combine(folder, "Assembly1.asm"))
             AddHandler frm.Shown, Sub()
                                       Try
-                                          CType(frm.Controls.Find("btnCalculate", True)(0), Button).PerformClick()
+                                          If pressCalculate Then CType(frm.Controls.Find("btnCalculate", True)(0), Button).PerformClick()
                                           checks(frm)
                                       Finally
                                           If Not frm.IsDisposed Then CType(frm.Controls.Find("btnCancel", True)(0), Button).PerformClick()
@@ -38,7 +38,7 @@ Public Class DriveTests
         End Try
     End Sub
 
-    Private Shared Function Field(ByVal frm As Object, ByVal name As String) As Object
+    Friend Shared Function Field(ByVal frm As Object, ByVal name As String) As Object
         Return frm.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(frm)
     End Function
 

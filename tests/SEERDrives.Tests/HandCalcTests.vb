@@ -1,40 +1,7 @@
-Imports System.IO
-Imports System.Reflection
 Imports Xunit
 
 ' Results of the chain and V-belt calculators (ISO) against the hand calculation of the stated design.
 Public Class HandCalcTests
-
-    ' Opens the calculator's dialog for a new design in a host with a saved assembly, lets the
-    ' steps set inputs and press Calculate once it is shown, and closes it with Cancel.
-    Private Shared Sub WithDialog(ByVal frm As Form, ByVal steps As Action(Of Form))
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "SEERHandCalc_" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        SEERCommon.SEERIOProperties.StoreFile = Path.Combine(folder, "LastCommands.txt")
-        Dim host As New SolidEdgeHost.Application()
-        Try
-            host.Documents.Add("SolidEdge.AssemblyDocument").SaveAs(Path.Combine(folder, "Assembly1.asm"))
-            AddHandler frm.Shown, Sub()
-                                      Try
-                                          steps(frm)
-                                      Finally
-                                          If Not frm.IsDisposed Then CType(frm.Controls.Find("btnCancel", True)(0), Button).PerformClick()
-                                      End Try
-                                  End Sub
-            Try
-                frm.ShowDialog()
-            Catch ex As ObjectDisposedException
-            End Try
-            Application.DoEvents()
-        Finally
-            host.Quit()
-            Directory.Delete(folder, True)
-        End Try
-    End Sub
-
-    Private Shared Function Field(ByVal frm As Object, ByVal name As String) As Object
-        Return frm.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(frm)
-    End Function
 
     Private Shared Sub Calculate(ByVal frm As Form)
         CType(frm.Controls.Find("btnCalculate", True)(0), Button).PerformClick()
@@ -55,21 +22,21 @@ Public Class HandCalcTests
         Chain.modIOVariables.StdChoosen = 2
         Chain.modIOVariables.EditFlag = False
         Dim pitch, teeth2, links, corrected, byLinks As Double
-        WithDialog(New Chain.frmChains(), Sub(frm)
-                                              Dim chains As Object = Field(frm, "Chains")
-                                              chains.Item(0).NumberOfTeethInput = 19
-                                              chains.TransmissionRatioInput_1_2 = 3.0
-                                              chains.CenterDistanceInput_1_2 = 0.6
-                                              Calculate(frm)
-                                              pitch = chains.ChainPitchResult * 1000
-                                              teeth2 = chains.Item(1).SprocketTeethResult
-                                              links = chains.NumOfChainLinksResult
-                                              corrected = chains.CorrectedCenterDistanceResult_1_2 * 1000
-                                              chains.Guide.DesignCriteria = Chain.SEERChainsGuide.ChainsDesignCriteria.BasedOnChainLinks
-                                              chains.NumOfLinksInput = 87
-                                              Calculate(frm)
-                                              byLinks = chains.CorrectedCenterDistanceResult_1_2 * 1000
-                                          End Sub)
+        DriveTests.WithDialog(New Chain.frmChains(), Sub(frm)
+                                                         Dim chains As Object = DriveTests.Field(frm, "Chains")
+                                                         chains.Item(0).NumberOfTeethInput = 19
+                                                         chains.TransmissionRatioInput_1_2 = 3.0
+                                                         chains.CenterDistanceInput_1_2 = 0.6
+                                                         Calculate(frm)
+                                                         pitch = chains.ChainPitchResult * 1000
+                                                         teeth2 = chains.Item(1).SprocketTeethResult
+                                                         links = chains.NumOfChainLinksResult
+                                                         corrected = chains.CorrectedCenterDistanceResult_1_2 * 1000
+                                                         chains.Guide.DesignCriteria = Chain.SEERChainsGuide.ChainsDesignCriteria.BasedOnChainLinks
+                                                         chains.NumOfLinksInput = 87
+                                                         Calculate(frm)
+                                                         byLinks = chains.CorrectedCenterDistanceResult_1_2 * 1000
+                                                     End Sub, pressCalculate:=False)
         Assert.Equal(25.4, pitch, 6)
         Assert.Equal(57.0, teeth2)
         Assert.Equal(Math.Round(2 * 600 / pitch + (19 + 57) / 2 + pitch * 38 ^ 2 / (4 * Math.PI ^ 2 * 600)), links)
@@ -89,14 +56,13 @@ Public Class HandCalcTests
         VBelt.modIOVariables.EditFlag = False
         Dim corrected, standard As Double
         Dim pairs, pulleys As List(Of String())
-        WithDialog(New VBelt.frmVBelt(), Sub(frm)
-                                             Calculate(frm)
-                                             Dim belt As Object = Field(frm, "VBelt")
-                                             corrected = belt.CorrectedCenterDistanceResult_1_2 * 1000
-                                             standard = belt.StandardBeltPitchLengthResult * 1000
-                                             pairs = Rows(frm, "SELPulleyParameters2")
-                                             pulleys = Rows(frm, "SELPulleyParameters1")
-                                         End Sub)
+        DriveTests.WithDialog(New VBelt.frmVBelt(), Sub(frm)
+                                                        Dim belt As Object = DriveTests.Field(frm, "VBelt")
+                                                        corrected = belt.CorrectedCenterDistanceResult_1_2 * 1000
+                                                        standard = belt.StandardBeltPitchLengthResult * 1000
+                                                        pairs = Rows(frm, "SELPulleyParameters2")
+                                                        pulleys = Rows(frm, "SELPulleyParameters1")
+                                                    End Sub)
         Assert.Equal(780.0, standard, 6)
         Assert.InRange(corrected, (780 - Math.PI * 125) / 2 - 0.1, (780 - Math.PI * 125) / 2 + 0.1)
         Assert.Equal({"Corrected center distance", "193.60 mm"}, pairs.Single())
@@ -111,18 +77,18 @@ Public Class HandCalcTests
         VBelt.modIOVariables.StdChoosen = 2
         VBelt.modIOVariables.EditFlag = False
         Dim factors(3), arcs(1) As Double
-        WithDialog(New VBelt.frmVBelt(), Sub(frm)
-                                             Dim belt As Object = Field(frm, "VBelt")
-                                             Calculate(frm)
-                                             factors(0) = belt.Item(0).ArcOfContactCorrectionFactor
-                                             factors(1) = belt.Item(1).ArcOfContactCorrectionFactor
-                                             belt.TransmissionRatio_1_2 = 2.0
-                                             Calculate(frm)
-                                             arcs(0) = belt.Item(0).ArcOfContact * 180 / Math.PI
-                                             arcs(1) = belt.Item(1).ArcOfContact * 180 / Math.PI
-                                             factors(2) = belt.Item(0).ArcOfContactCorrectionFactor
-                                             factors(3) = belt.Item(1).ArcOfContactCorrectionFactor
-                                         End Sub)
+        DriveTests.WithDialog(New VBelt.frmVBelt(), Sub(frm)
+                                                        Dim belt As Object = DriveTests.Field(frm, "VBelt")
+                                                        Calculate(frm)
+                                                        factors(0) = belt.Item(0).ArcOfContactCorrectionFactor
+                                                        factors(1) = belt.Item(1).ArcOfContactCorrectionFactor
+                                                        belt.TransmissionRatio_1_2 = 2.0
+                                                        Calculate(frm)
+                                                        arcs(0) = belt.Item(0).ArcOfContact * 180 / Math.PI
+                                                        arcs(1) = belt.Item(1).ArcOfContact * 180 / Math.PI
+                                                        factors(2) = belt.Item(0).ArcOfContactCorrectionFactor
+                                                        factors(3) = belt.Item(1).ArcOfContactCorrectionFactor
+                                                    End Sub, pressCalculate:=False)
         Assert.Equal({1.0, 1.0}, {factors(0), factors(1)})
         Assert.Equal(144.0, arcs(0), 6)
         Assert.Equal(216.0, arcs(1), 6)

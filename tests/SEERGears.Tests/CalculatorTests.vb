@@ -1,5 +1,3 @@
-Imports System.IO
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
 
@@ -8,37 +6,7 @@ Imports Xunit
 ' calculates the default design, whose results are checked against the formulas by hand.
 <Collection("The running host")>
 Public Class CalculatorTests
-    Implements IDisposable
-
-    Private ReadOnly mHost As New SolidEdgeHost.Application()
-    Private ReadOnly mFolder As String = Path.Combine(Path.GetTempPath(), "SEERGearsTests_" & Guid.NewGuid().ToString("N"))
-
-    Public Sub New()
-        Directory.CreateDirectory(mFolder)
-        ' No last inputs: every calculator starts from its default design.
-        SEERCommon.SEERIOProperties.StoreFile = Path.Combine(mFolder, "LastCommands.txt")
-        CType(mHost.Documents.Add("SolidEdge.AssemblyDocument"), Object).SaveAs(Path.Combine(mFolder, "Gears.asm"))
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mHost.Quit()
-        Directory.Delete(mFolder, True)
-    End Sub
-
-    Private Shared Function Field(ByVal Owner As Object, ByVal Name As String) As Object
-        Return Owner.GetType().GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Owner)
-    End Function
-
-    ''' <summary>Shows the dialog (its Load runs), hands it to the check, closes it.</summary>
-    Private Shared Sub WithDialog(ByVal Dialog As Form, ByVal Check As Action(Of Form))
-        Try
-            Dialog.Show()
-            Application.DoEvents()
-            Check(Dialog)
-        Finally
-            Dialog.Dispose()
-        End Try
-    End Sub
+    Inherits RunningHost
 
     ' Default bevel pair: module 3 mm, 30 teeth on both, shaft angle 90 degrees, 1 kW at
     ' 104.72 rad/s. By hand: d = m z = 90 mm, pitch angle delta = atan(sin 90 / (30/30 + cos 90))

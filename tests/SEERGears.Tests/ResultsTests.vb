@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
 
@@ -7,37 +6,22 @@ Imports Xunit
 ' back from their files.
 <Collection("The running host")>
 Public Class ResultsTests
-    Implements IDisposable
-
-    Private ReadOnly mHost As New SolidEdgeHost.Application()
-    Private ReadOnly mFolder As String = Path.Combine(Path.GetTempPath(), "SEERGearsResults_" & Guid.NewGuid().ToString("N"))
+    Inherits RunningHost
 
     Public Sub New()
-        Directory.CreateDirectory(mFolder)
-        SEERCommon.SEERIOProperties.StoreFile = Path.Combine(mFolder, "LastCommands.txt")
         SEERCommon.SEERReportClass.ReportFolder = mFolder
         SEERCommon.SEERReportClass.OpenReport = False
-        CType(mHost.Documents.Add("SolidEdge.AssemblyDocument"), Object).SaveAs(Path.Combine(mFolder, "Gears.asm"))
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mHost.Quit()
-        Directory.Delete(mFolder, True)
     End Sub
 
     ''' <summary>Shows the dialog, hands it to Change, clicks the buttons in turn (a button hides or closes the dialog as it does for a user), disposes it.</summary>
     Private Shared Sub Press(ByVal Dialog As Form, ByVal Change As Action(Of Form), ParamArray Buttons() As String)
-        Try
-            Dialog.Show()
-            Application.DoEvents()
-            If Change IsNot Nothing Then Change(Dialog)
-            For Each Name As String In Buttons
-                CType(Dialog.Controls.Find(Name, True)(0), Button).PerformClick()
-                Application.DoEvents()
-            Next
-        Finally
-            Dialog.Dispose()
-        End Try
+        WithDialog(Dialog, Sub(f)
+                               If Change IsNot Nothing Then Change(f)
+                               For Each Name As String In Buttons
+                                   CType(f.Controls.Find(Name, True)(0), Button).PerformClick()
+                                   Application.DoEvents()
+                               Next
+                           End Sub)
     End Sub
 
     Private Function PartVariable(ByVal File As String, ByVal Name As String) As Double
@@ -58,7 +42,7 @@ Public Class ResultsTests
         SpurGear.modIOVariables.EditFlag = True
         mHost.DisplayAlerts = False
         Press(New SpurGear.frmSpurGear(),
-              Sub(f) f.GetType().GetField("SpurGear", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(f).FaceWidthP = 0.04,
+              Sub(f) Field(f, "SpurGear").FaceWidthP = 0.04,
               "btnCalculate", "btnSaveAs", "btnCreate")
 
         Assert.True(File.Exists(Path.Combine(mFolder, "Spur_Gear_Report.html")))

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
 
@@ -10,35 +9,7 @@ Imports Xunit
 ' of Create on the calculator's template part.
 <Collection("The running host")>
 Public Class CalculatorTests
-    Implements IDisposable
-
-    Private ReadOnly mHost As New SolidEdgeHost.Application()
-    Private ReadOnly mFolder As String = Path.Combine(Path.GetTempPath(), "SEERSprings.Tests." & Guid.NewGuid().ToString("N"))
-    Private ReadOnly mLastCommands As String = SEERCommon.SEERIOProperties.StoreFile
-
-    Public Sub New()
-        Directory.CreateDirectory(mFolder)
-        SEERCommon.SEERIOProperties.StoreFile = Path.Combine(mFolder, "LastCommands.txt")
-        mHost.Documents.Add("SolidEdge.AssemblyDocument").SaveAs(Path.Combine(mFolder, "Springs.asm"))
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each lForm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            lForm.Dispose()
-        Next
-        mHost.Quit()
-        SEERCommon.SEERIOProperties.StoreFile = mLastCommands
-        Directory.Delete(mFolder, True)
-    End Sub
-
-    Private Shared Function Field(ByVal Owner As Object, ByVal Name As String) As Object
-        Return Owner.GetType().GetField(Name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(Owner)
-    End Function
-
-    Private Shared Sub Press(ByVal Dialog As Form, ByVal ButtonName As String)
-        CType(Dialog.Controls.Find(ButtonName, True)(0), Button).PerformClick()
-        Application.DoEvents()
-    End Sub
+    Inherits RunningHost
 
     ''' <summary>Opens the template part as the active document, as CreatePart does.</summary>
     Private Function Template(ByVal Name As String) As Object

@@ -1,5 +1,3 @@
-Imports System.IO
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Xunit
 
@@ -7,31 +5,7 @@ Imports Xunit
 ' Results of the cam and spring calculators (ANSI) against the hand calculation of the stated design.
 <Collection("The running host")>
 Public Class HandCalcTests
-    Implements IDisposable
-
-    Private ReadOnly mHost As New SolidEdgeHost.Application()
-    Private ReadOnly mFolder As String = Path.Combine(Path.GetTempPath(), "SEERSprings.HandCalc." & Guid.NewGuid().ToString("N"))
-    Private ReadOnly mLastCommands As String = SEERCommon.SEERIOProperties.StoreFile
-
-    Public Sub New()
-        Directory.CreateDirectory(mFolder)
-        SEERCommon.SEERIOProperties.StoreFile = Path.Combine(mFolder, "LastCommands.txt")
-        mHost.Documents.Add("SolidEdge.AssemblyDocument").SaveAs(Path.Combine(mFolder, "Springs.asm"))
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        For Each lForm As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            lForm.Dispose()
-        Next
-        mHost.Quit()
-        SEERCommon.SEERIOProperties.StoreFile = mLastCommands
-        Directory.Delete(mFolder, True)
-    End Sub
-
-    Private Shared Sub Calculate(ByVal Dialog As Form)
-        CType(Dialog.Controls.Find("btnCalculate", True)(0), Button).PerformClick()
-        Application.DoEvents()
-    End Sub
+    Inherits RunningHost
 
     Private Shared Function Shown(Of T As Form)(ByVal Dialog As T) As T
         Dialog.Show()
@@ -47,7 +21,7 @@ Public Class HandCalcTests
         Cam.modIOVariables.StdChoosen = 1
         Cam.modIOVariables.EditFlag = False
         Dim lDialog As Cam.frmCams32 = Shown(New Cam.frmCams32())
-        Calculate(lDialog)
+        Press(lDialog, "btnCalculate")
 
         Dim h As Double = 0.015, b As Double = 2 * Math.PI / 3, w As Double = 157.08
         Dim lSegment As Object = lDialog.Cam(2)
@@ -66,8 +40,8 @@ Public Class HandCalcTests
         CompressionSpring.modIOVariables.stdChoosen = 1
         CompressionSpring.modIOVariables.EditFlag = False
         Dim lDialog As CompressionSpring.frmCompressionSpring32 = Shown(New CompressionSpring.frmCompressionSpring32())
-        Calculate(lDialog)
-        Dim lSpring As Object = lDialog.GetType().GetField("CompressionSpring", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(lDialog)
+        Press(lDialog, "btnCalculate")
+        Dim lSpring As Object = Field(lDialog, "CompressionSpring")
 
         Assert.Equal(6.0, lSpring.WireDiaResult * 1000, 6)
         Assert.Equal(1705.0, lSpring.TensileStrength / 1000000.0, 6)
@@ -95,7 +69,7 @@ Public Class HandCalcTests
     <Fact>
     Public Sub ExtensionSpringWithEyesKeepsTheTypedStroke()
         Dim lDialog As ExtensionSpring.frmExtensionSpring = ExtensionSpringOf(4)
-        Calculate(lDialog)
+        Press(lDialog, "btnCalculate")
         Dim lSpring As Object = lDialog.ExtensionSpring
 
         Assert.Equal(10.0, lSpring.WorkingDeflectionResult * 1000, 6)
@@ -115,7 +89,7 @@ Public Class HandCalcTests
         Dim lDialog As ExtensionSpring.frmExtensionSpring = ExtensionSpringOf(0)
         Dim lSpring As Object = lDialog.ExtensionSpring
         lSpring.Guide.ExtensionDesignMethod = ExtensionSpring.SEERExtensionGuide.DesignMethod.Method3
-        Calculate(lDialog)
+        Press(lDialog, "btnCalculate")
         Dim lHook As Short = lSpring.HookTypeResult
         Dim lHooks As Double = 2 * lSpring.HookHeightResult
         Dim lInside As Double = lSpring.InsideDiameterResult
@@ -126,7 +100,7 @@ Public Class HandCalcTests
         lSpring.WireDia = 0.0035
         lSpring.Freelength = 0.1
         lSpring.HookHeight = 0.015
-        Calculate(lDialog)
+        Press(lDialog, "btnCalculate")
 
         Assert.True(lHooks > 2.2 * lInside)
         Assert.Equal(4S, lHook)

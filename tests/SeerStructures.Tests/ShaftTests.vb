@@ -5,13 +5,13 @@ Imports Xunit
 Public Class ShaftTests
 
     ' The shaft model the dialog works on (a shared field of the form).
-    Private Shared Function ShaftModel() As Object
+    Friend Shared Function ShaftModel() As Object
         Return GetType(Shaft.frmShaft).GetField("mShaft", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
     End Function
 
     ' Opens the shaft dialog as command 1 does (a new design, ISO) in a host with a saved assembly,
     ' activates it (the dialog builds its lists on the first activation), runs the steps, closes it.
-    Private Shared Sub WithShaftDialog(ByVal steps As Action(Of Shaft.frmShaft), ByRef asm As Object)
+    Friend Shared Sub WithShaftDialog(ByVal steps As Action(Of Shaft.frmShaft), ByRef asm As Object)
         Dim folder As String = Path.Combine(Path.GetTempPath(), "SeerStructures_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         SEERCommon.SEERIOProperties.StoreFile = Path.Combine(folder, "LastCommands.txt")
