@@ -1029,10 +1029,7 @@ L4:
             If Temp_UTS = 0 Then
                 Uts = Inputs.txtMaterialStrength
             Else
-                Uts = DataSet1.Tables(0).Rows(0)(Temp_UTS)
-                For Each lRow As DataRow In DataSet1.Tables(0).Rows
-                    If Math.Abs(lRow(0) - lwd) < 0.0001 Then Uts = lRow(Temp_UTS)
-                Next
+                Uts = WireRowStrength(DataSet1.Tables(0), Temp_UTS, lwd)
             End If
 
 
@@ -1273,10 +1270,7 @@ L4:
         If Temp_UTS = 0 Then
             Uts = Inputs.txtMaterialStrength
         Else
-            Uts = DataSet1.Tables(0).Rows(0)(Temp_UTS)
-            For Each lRow As DataRow In DataSet1.Tables(0).Rows
-                If Math.Abs(lRow(0) - lwd) < 0.0001 Then Uts = lRow(Temp_UTS)
-            Next
+            Uts = WireRowStrength(DataSet1.Tables(0), Temp_UTS, lwd)
         End If
 
 
@@ -1859,10 +1853,7 @@ L4:
         If Temp_UTS = 0 Then
             Uts = Inputs.txtMaterialStrength
         Else
-            Uts = DataSet1.Tables(0).Rows(0)(Temp_UTS)
-            For Each lRow As DataRow In DataSet1.Tables(0).Rows
-                If Math.Abs(lRow(0) - lwd) < 0.0001 Then Uts = lRow(Temp_UTS)
-            Next
+            Uts = WireRowStrength(DataSet1.Tables(0), Temp_UTS, lwd)
         End If
 
         If Inputs.stdChoosen = 1 Or Inputs.stdChoosen = 2 Then '' The Selected Standard is ANSI)
@@ -2136,10 +2127,7 @@ L0:
         If Temp_UTS = 0 Then
             Uts = Inputs.txtMaterialStrength
         Else
-            Uts = DataSet1.Tables(0).Rows(0)(Temp_UTS)
-            For Each lRow As DataRow In DataSet1.Tables(0).Rows
-                If Math.Abs(lRow(0) - lwd) < 0.0001 Then Uts = lRow(Temp_UTS)
-            Next
+            Uts = WireRowStrength(DataSet1.Tables(0), Temp_UTS, lwd)
         End If
 
 
@@ -2933,5 +2921,13 @@ L0:
         bOutputs.FailureString = FailureString
 
         Return bOutputs
+    End Function
+
+    ''' <summary>The strength in column StrengthColumn of the wire table's row of wire diameter WireDiameter; the first row's when no row has it.</summary>
+    Friend Function WireRowStrength(ByVal Table As DataTable, ByVal StrengthColumn As Integer, ByVal WireDiameter As Double) As Object
+        WireRowStrength = Table.Rows(0)(StrengthColumn)
+        For Each lRow As DataRow In Table.Rows
+            If Math.Abs(lRow(0) - WireDiameter) < 0.0001 Then WireRowStrength = lRow(StrengthColumn)
+        Next
     End Function
 End Module

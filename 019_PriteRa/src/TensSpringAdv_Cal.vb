@@ -2244,10 +2244,7 @@ L0:
             If Temp_UTS = 0 Then
                 UTS = inputs.txtMaterialStrength
             Else
-                UTS = DataSet1.Tables(0).Rows(0)(Temp_UTS)
-                For Each lRow As DataRow In DataSet1.Tables(0).Rows
-                    If Math.Abs(lRow(0) - lwd) < 0.0001 Then UTS = lRow(Temp_UTS)
-                Next
+                UTS = WireRowStrength(DataSet1.Tables(0), Temp_UTS, lwd)
             End If
             If inputs.stdChoosen = 1 Or inputs.stdChoosen = 2 Then
                 PST = 0.5 * UTS / FS
@@ -2559,10 +2556,7 @@ L0:
             If Temp_UTS = 0 Then
                 UTS = inputs.txtMaterialStrength
             Else
-                UTS = DataSet1.Tables(0).Rows(0)(Temp_UTS)
-                For Each lRow As DataRow In DataSet1.Tables(0).Rows
-                    If Math.Abs(lRow(0) - lwd) < 0.0001 Then UTS = lRow(Temp_UTS)
-                Next
+                UTS = WireRowStrength(DataSet1.Tables(0), Temp_UTS, lwd)
             End If
             If inputs.stdChoosen = 1 Or inputs.stdChoosen = 2 Then
                 PST = 0.5 * UTS / FS
