@@ -457,18 +457,18 @@ Namespace AxSELISTCTRLXLib
         Private Sub List_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
             Dim lList As ComboBox = DirectCast(sender, ComboBox)
             If mEditCell Is Nothing OrElse lList IsNot mGrid.EditingControl OrElse lList.SelectedIndex < 0 OrElse ToText(lList.SelectedItem) = mEditText Then Return
-            Dim lCell As DataGridViewCell = mEditCell
-            Later(Sub()
-                      If lCell Is mEditCell AndAlso lCell Is mGrid.CurrentCell Then mGrid.EndEdit()
-                  End Sub)
+            EndEditLater(mEditCell)
         End Sub
 
         ' A click in a check box counts at once: it ends the edit.
         Private Sub Grid_CellContentClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
-            Dim lCell As DataGridViewCell = mGrid.CurrentCell
-            If Not TypeOf lCell Is DataGridViewCheckBoxCell Then Return
+            If TypeOf mGrid.CurrentCell Is DataGridViewCheckBoxCell Then EndEditLater(mGrid.CurrentCell)
+        End Sub
+
+        ''' <summary>Ends the edit of Cell once the grid is done, if it is still the cell being edited.</summary>
+        Private Sub EndEditLater(ByVal Cell As DataGridViewCell)
             Later(Sub()
-                      If lCell Is mEditCell AndAlso lCell Is mGrid.CurrentCell Then mGrid.EndEdit()
+                      If Cell Is mEditCell AndAlso Cell Is mGrid.CurrentCell Then mGrid.EndEdit()
                   End Sub)
         End Sub
 
