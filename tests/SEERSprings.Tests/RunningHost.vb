@@ -8,7 +8,7 @@ Public MustInherit Class RunningHost
     Implements IDisposable
 
     Protected ReadOnly mHost As New SolidEdgeHost.Application()
-    Private ReadOnly mFolder As String = Path.Combine(Path.GetTempPath(), "SEERSprings.Tests." & Guid.NewGuid().ToString("N"))
+    Protected ReadOnly mFolder As String = Path.Combine(Path.GetTempPath(), "SEERSprings.Tests." & Guid.NewGuid().ToString("N"))
     Private ReadOnly mLastCommands As String = SEERCommon.SEERIOProperties.StoreFile
 
     Protected Sub New()
