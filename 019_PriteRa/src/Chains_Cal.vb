@@ -1133,10 +1133,10 @@ Module Chains_Cal
                 Out_ToothWidth = 0.91 * Out_WidthInnerPlate
             End If
         End If
-        Out_MaxRollerSeatingRadius_S1 = 0.505 * Out_PitchDiameter_S1 + 0.069 * (Out_PitchDiameter_S1 ^ 0.3333333333333333)
-        Out_MinRollerSeatingRadius_S1 = 0.505 * Out_PitchDiameter_S1
-        Out_MaxRollerSeatingRadius_S2 = 0.505 * Out_PitchDiameter_S2 + 0.069 * (Out_PitchDiameter_S2 ^ 0.3333333333333333)
-        Out_MinRollerSeatingRadius_S2 = 0.505 * Out_PitchDiameter_S2
+        Out_MaxRollerSeatingRadius_S1 = 0.505 * Out_RollerDiameter + 0.069 * (Out_RollerDiameter ^ 0.3333333333333333)
+        Out_MinRollerSeatingRadius_S1 = 0.505 * Out_RollerDiameter
+        Out_MaxRollerSeatingRadius_S2 = 0.505 * Out_RollerDiameter + 0.069 * (Out_RollerDiameter ^ 0.3333333333333333)
+        Out_MinRollerSeatingRadius_S2 = 0.505 * Out_RollerDiameter
 
         ' Width over teeth is (n - 1)·pt + bf1. For example two strands with pt = 14.38 and bf1 =
         ' 7.30 give 21.68 mm. A single strand does not use the transverse pitch.
@@ -1487,12 +1487,12 @@ Module Chains_Cal
                 Out_ToothWidth = 0.91 * Out_WidthInnerPlate
             End If
         End If
-        Out_MaxRollerSeatingRadius_S1 = 0.505 * Out_PitchDiameter_S1 + 0.069 * (Out_PitchDiameter_S1 ^ 0.3333333333333333)
-        Out_MinRollerSeatingRadius_S1 = 0.505 * Out_PitchDiameter_S1
-        Out_MaxRollerSeatingRadius_S2 = 0.505 * Out_PitchDiameter_S2 + 0.069 * (Out_PitchDiameter_S2 ^ 0.3333333333333333)
-        Out_MinRollerSeatingRadius_S2 = 0.505 * Out_PitchDiameter_S2
-        Out_MaxRollerSeatingRadius_S3 = 0.505 * Out_PitchDiameter_S3 + 0.069 * (Out_PitchDiameter_S3 ^ 0.3333333333333333)
-        Out_MinRollerSeatingRadius_S3 = 0.505 * Out_PitchDiameter_S3
+        Out_MaxRollerSeatingRadius_S1 = 0.505 * Out_RollerDiameter + 0.069 * (Out_RollerDiameter ^ 0.3333333333333333)
+        Out_MinRollerSeatingRadius_S1 = 0.505 * Out_RollerDiameter
+        Out_MaxRollerSeatingRadius_S2 = 0.505 * Out_RollerDiameter + 0.069 * (Out_RollerDiameter ^ 0.3333333333333333)
+        Out_MinRollerSeatingRadius_S2 = 0.505 * Out_RollerDiameter
+        Out_MaxRollerSeatingRadius_S3 = 0.505 * Out_RollerDiameter + 0.069 * (Out_RollerDiameter ^ 0.3333333333333333)
+        Out_MinRollerSeatingRadius_S3 = 0.505 * Out_RollerDiameter
         Out_WidthOverTeeth = (cNoOfStrands - 1) * Out_TransversePitch + Out_ToothWidth
         Out_ToothSideRadius = Out_ChainPitch
         ' Speeds and torques follow the two-sprocket rule, with S3 using the 1-3 ratio. For
