@@ -171,7 +171,7 @@ Partial Friend Class frmBeams
             For j = 1 To mBeams.LoadCount
                 AddRow(List, hCol, strDeflectionArLoad & " " & j, Uom.FormatUnit(1, If(XYPlane, mBeams.Loads(j).Deflection_XYPlane, mBeams.Loads(j).Deflection_XZPlane)), 30 + j, True, -1, 2061)
             Next
-            If XYPlane Then AddRow(List, hCol, strBeamWeight, Uom.FormatUnit(26, GetBeamWeight() * 9.81), 50, True, -1, 2061)
+            If XYPlane Then AddRow(List, hCol, strBeamWeight, Uom.FormatUnit(3, mBeams.BeamWeight()), 50, True, -1, 2061)
         Catch ex As Exception
             If oApp.DisplayAlerts Then MsgBox(strErrorGeneral, MsgBoxStyle.Information, Me.Text)
         Finally
