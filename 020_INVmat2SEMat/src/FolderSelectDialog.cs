@@ -1,6 +1,7 @@
 namespace VistaStyleFolderBrowser
 {
     using System;
+    using System.Reflection;
     using System.Windows.Forms;
 
     /// <summary>
@@ -24,6 +25,10 @@ namespace VistaStyleFolderBrowser
                 dialog.SelectedPath = InitialDirectory ?? "";
                 dialog.ShowNewFolderButton = true;
                 Control owner = Control.FromHandle(hWndOwner);
+                // Mono's picker is a form of its own that ShowDialog does not make the owner's transient window, so a
+                // window manager may keep the owner above it; as the owner's owned form it comes up above the owner.
+                var picker = typeof(CommonDialog).GetField("form", BindingFlags.NonPublic | BindingFlags.Instance)?.GetValue(dialog) as Form;
+                if (picker != null) picker.Owner = owner as Form;
                 DialogResult result = owner != null ? dialog.ShowDialog(owner) : dialog.ShowDialog();
                 if (result != DialogResult.OK) return false;
                 FileName = dialog.SelectedPath;

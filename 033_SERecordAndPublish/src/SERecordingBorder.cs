@@ -33,6 +33,16 @@ namespace SERecordAndPublish
             }
         }
 
+        protected override CreateParams CreateParams
+        {
+            get
+            {
+                CreateParams cp = base.CreateParams;
+                cp.Style |= unchecked((int)0x80000000); // WS_POPUP: on Mono's X11 driver a window that the window manager neither places nor sizes
+                return cp;
+            }
+        }
+
         protected override bool ShowWithoutActivation
         {
             get { return true; }
