@@ -253,7 +253,7 @@ Partial Friend Class frmSyncBelt
                     ArrayNoOfTeeths(newValue) = CDbl(v(newValue))
                     deletedrow = newValue
                 End If
-                SELPulleyDimensions2.SetItem(hItem, hColumn, dataitem, 0, 0, ArrayNoOfTeeths, _
+                SELPulleyDimensions1.SetItem(hItem, hColumn, dataitem, 0, 0, ArrayNoOfTeeths, _
                                                         0, 0, "", CUInt(0), CUInt(0), 3, deletedrow, valueType)
             Case 2 'Mounting Hole Dia
                 tmppagerow = CInt(CStr(hColumn))
