@@ -8,7 +8,7 @@ Public Class InputListTests
     Inherits RunningHost
 
     ''' <summary>Shows the dialog (its Load builds the lists), enters the value cell of the row with Caption in list ListName, chooses the entry Entry gives from its drop-down list and hands the dialog to the check.</summary>
-    Private Shared Sub Choose(ByVal Dialog As Form, ByVal ListName As String, ByVal Caption As String, ByVal Entry As Func(Of ComboBox, Integer), ByVal Check As Action(Of Form))
+    Friend Shared Sub Choose(ByVal Dialog As Form, ByVal ListName As String, ByVal Caption As String, ByVal Entry As Func(Of ComboBox, Integer), ByVal Check As Action(Of Form))
         WithDialog(Dialog, Sub(f)
                                Dim lList As DataGridView = CType(f.Controls.Find(ListName, True)(0).Controls(0), DataGridView)
                                lList.CurrentCell = lList.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = Caption).Cells(1)

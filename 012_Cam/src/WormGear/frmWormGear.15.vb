@@ -14,15 +14,15 @@ Partial Friend Class frmWormGear
     ' units.
 
     ''' <summary>
-    ''' Fills the table with the rows of QueryListControl3 (set by ChangeQueryForSEList3). In user
-    ''' mode the table is one editable row holding the typed values. With SelectFirstRow (after a
-    ''' new guide choice) the first row is selected and taken as the inputs, as a click on it does;
-    ''' otherwise the row holding the current inputs stays selected.
+    ''' Fills the table with the rows of the query ChangeQueryForSEList3 makes for the present guide
+    ''' and inputs (QueryListControl3). In user mode the table is one editable row holding the typed
+    ''' values. With SelectFirstRow (after a new guide choice) the first row is selected and taken as
+    ''' the inputs, as a click on it does; otherwise the row holding the current inputs stays selected.
     ''' </summary>
     Private Sub BuildSEList3(ByVal SelectFirstRow As Boolean)
         Try
             Dim Table As New DataTable()
-            If QueryListControl3 = "" Then ChangeQueryForSEList3()
+            ChangeQueryForSEList3()
             Using Adapter As New SQLiteDataAdapter(QueryListControl3, DbConnection)
                 Adapter.Fill(Table)
             End Using
