@@ -92,9 +92,9 @@ Namespace SELISTCTRLXLib
         seColHeaderAlignCenter = 2
     End Enum
 
-    ''' <summary>Origin of a value shown in a list: typed by the user.</summary>
+    ''' <summary>Origin of a value shown in a list: typed by the user (the flag of a row added for input).</summary>
     Public Enum SELFlag
-        SELFlag_UserInput = 1
+        SELFlag_UserInput = 0
     End Enum
 
 End Namespace
