@@ -291,7 +291,8 @@ Namespace AxSELISTCTRLXLib
         End Function
 
         '***************************************************************************
-        ' Reads a cell: State (3), Text (5; a drop-down cell's ListText), its data (7: what
+        ' Reads a cell: State (3: a check box's state, of any other cell its data, as SetItem
+        ' stored it), Text (5; a drop-down cell's ListText), its data (7: what
         ' SetItem stored as CellData, else the row's data given to InsertItem), the tool tip (9),
         ' the list format and index (11, 12) and the cell's data (13: a drop-down cell's chosen
         ' index, else the same as 7).
@@ -300,7 +301,7 @@ Namespace AxSELISTCTRLXLib
             Dim lCell As DataGridViewCell = FindCell(hItem, hColumn)
             If lCell Is Nothing Then Return False
             Dim lInfo As CellInfo = InfoOf(lCell)
-            State = lInfo.State
+            State = If(TypeOf lCell Is DataGridViewCheckBoxCell, lInfo.State, lInfo.Data)
             RowData = lInfo.Data
             ToolTip = lInfo.ToolTip
             ListFormat = lInfo.ListFormat
