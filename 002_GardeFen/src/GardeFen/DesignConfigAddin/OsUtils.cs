@@ -56,8 +56,9 @@ namespace GardeFen.DesignConfigAddin
                         OSVersionInfoSize = System.Runtime.InteropServices.Marshal.SizeOf(typeof(OSVERSIONINFOEX))
                     };
 
-                    // A nonzero status leaves the struct unreliable, so the result becomes false.
-                    int retVal = RtlGetVersion(ref osInfo);
+                    // A nonzero status leaves the struct unreliable, so the result becomes false;
+                    // outside Windows there is no ntdll to ask.
+                    int retVal = Environment.OSVersion.Platform == PlatformID.Win32NT ? RtlGetVersion(ref osInfo) : -1;
 
                     if (retVal == 0)
                         _isRunningOnWidows11 = osInfo.MajorVersion > 10 || (osInfo.MajorVersion == 10 && !(osInfo.BuildNumber < 22000));

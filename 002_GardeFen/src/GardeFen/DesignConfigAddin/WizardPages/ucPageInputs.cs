@@ -339,6 +339,7 @@ namespace GardeFen.DesignConfigAddin.WizardPages
         /// <summary>Options may name an input by its link id (as the assembly page's quick actions do).</summary>
         public void OnEnterPage(string options)
         {
+            InputField selected = SelectedInput;
             FillInputList();
             if (!string.IsNullOrEmpty(options))
             {
@@ -346,6 +347,10 @@ namespace GardeFen.DesignConfigAddin.WizardPages
                 if (field != null)
                     SelectInput(field);
             }
+            // The page reopens the input selected before (its edit ended on leaving the page).
+            if (SelectedInput == null)
+                SelectInput(selected);
+            EditInput(SelectedInput);
         }
 
         public void OnLeavePage()

@@ -158,22 +158,48 @@ namespace GardeFen.DesignConfigAddin.WizardPages
             Main.MarkDocumentAsDirty();
         }
 
-        /// <summary>The action's entity picker (variable, property, feature…); true when the entity changed.</summary>
+        /// <summary>The action's entity picker (variable, property…); true when the entity changed. A list-type entity (feature, model, material…) is chosen in its drop-down list over the action's Entity cell and taken when chosen.</summary>
         public bool EditActionEntity(ModelInfo model, ModelAction action)
         {
             IRuleAction ra = RuleActionOf(action);
             if (model == null || ra == null)
                 return false;
             Control ctl = ra.RefEntityCreateControl(model, action, action.RefEntity);
-            if (ctl == null || !ra.RefEntityButtonClickEvent(ctl, model))
+            if (ctl == null)
                 return false;
-            string text = ctl.Text;
-            if (!ra.RefEntityAfterCellEdit(ctl, action, ref text))
+            if (!ra.RefEntityButtonClickEvent(ctl, model))
+                return ctl is ComboBox combo && ShowEntityList(ra, combo, action);
+            return TakeEntity(ra, ctl, action);
+        }
+
+        /// <summary>The entity control's value through the action's RefEntityAfterCellEdit, which either returns it or sets the action itself; true when the entity changed.</summary>
+        private bool TakeEntity(IRuleAction ra, Control ctl, ModelAction action)
+        {
+            string old = action.RefEntity, text = ctl.Text;
+            if (ra.RefEntityAfterCellEdit(ctl, action, ref text))
+                action.RefEntity = text;
+            else if (action.RefEntity == old)
                 return false;
-            action.RefEntity = text;
             UpdateActionItem(action);
             Main.MarkDocumentAsDirty();
             return true;
+        }
+
+        /// <summary>Opens <paramref name="combo"/> over the action's Entity cell; each choice in it is taken, and it goes when hidden or left.</summary>
+        private bool ShowEntityList(IRuleAction ra, ComboBox combo, ModelAction action)
+        {
+            ListViewItem lvi = listViewActions.Items.Cast<ListViewItem>().FirstOrDefault(i => i.Tag == action);
+            if (lvi == null)
+                return false;
+            combo.Bounds = lvi.SubItems[1].Bounds;
+            combo.SelectedIndexChanged += (s, e) => TakeEntity(ra, combo, action);
+            combo.VisibleChanged += (s, e) => { if (!combo.Visible) listViewActions.Controls.Remove(combo); };
+            combo.Leave += (s, e) => combo.Visible = false;
+            listViewActions.Controls.Add(combo);
+            combo.BringToFront();
+            combo.Focus();
+            combo.DroppedDown = true;
+            return false;
         }
 
         /// <summary>The action's expression editor or parameter dialog; true when the action changed.</summary>

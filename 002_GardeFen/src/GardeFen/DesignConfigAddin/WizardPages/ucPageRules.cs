@@ -113,6 +113,8 @@ namespace GardeFen.DesignConfigAddin.WizardPages
             };
             if (ruleType == RuleItem.ERuleType.renamerule || ruleType == RuleItem.ERuleType.propbinding)
                 rule.DataType = InputField.EFieldDataType.@string;
+            else if (ruleType == RuleItem.ERuleType.condtable)
+                rule.DataType = InputField.EFieldDataType.boolean;
             Main.Data.Rules.Add(rule);
             FillRuleList();
             SelectRule(rule);
