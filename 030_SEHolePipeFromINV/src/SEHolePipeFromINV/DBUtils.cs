@@ -151,6 +151,11 @@ namespace SEHolePipeFromINV
             Worksheet XLtaperedWrksht = null;
             WriteMode copyMode = WriteMode.Append;
             DirectoryInfo INV = null;
+            // A run begins with no sheet mapped and no database made or skipped (the dialog may
+            // run again).
+            mapDataBaseNames.Clear();
+            SkipFile.Clear();
+            ProcessedFiles.Clear();
 
             OpenExcelApp();
 
