@@ -37,10 +37,10 @@ Module modColumnsCalculations
 
         RankinCriticalStress = YieldStrength / (1 + (YieldStrength * System.Math.Pow(SlendernessRatio, 2)) / (System.Math.Pow(System.Math.PI, 2) * ModulusOfElasticity))
         EulerCriticalStress = (System.Math.Pow(System.Math.PI, 2) * ModulusOfElasticity) / System.Math.Pow(SlendernessRatio, 2)
-        ' Johnson's denominator falls to zero at slenderness² = 4π²E/Sy and goes negative beyond
-        ' it, so a negative Johnson stress marks a column too slender for the Johnson formula.
-        ' Failure code 3 is tied to that case.
-        JohnsonCriticalStress = YieldStrength / (1 - (YieldStrength * System.Math.Pow(SlendernessRatio, 2) / (4 * System.Math.PI ^ 2 * ModulusOfElasticity)))
+        ' Johnson's parabola Sy·(1 − Sy·λ²/(4π²E)) falls to zero at slenderness² = 4π²E/Sy and goes
+        ' negative beyond it, so a negative Johnson stress marks a column too slender for the
+        ' Johnson formula. Failure code 3 is tied to that case.
+        JohnsonCriticalStress = YieldStrength * (1 - (YieldStrength * System.Math.Pow(SlendernessRatio, 2) / (4 * System.Math.PI ^ 2 * ModulusOfElasticity)))
 
         ' Direct yield check, made regardless of any buckling formula.
         If PressureStress * SafetyFactor > YieldStrength Then
@@ -101,7 +101,7 @@ Module modColumnsCalculations
         Do
             RankinCriticalStress = CalculatedMinimumMaterialYieldStrength / (1 + (CalculatedMinimumMaterialYieldStrength * System.Math.Pow(SlendernessRatio, 2)) / (System.Math.Pow(System.Math.PI, 2) * ModulusOfElasticity))
             EulerCriticalStress = (System.Math.Pow(System.Math.PI, 2) * ModulusOfElasticity) / System.Math.Pow(SlendernessRatio, 2)
-            JohnsonCriticalStress = CalculatedMinimumMaterialYieldStrength / (1 - (CalculatedMinimumMaterialYieldStrength * System.Math.Pow(SlendernessRatio, 2) / (4 * System.Math.PI ^ 2 * ModulusOfElasticity)))
+            JohnsonCriticalStress = CalculatedMinimumMaterialYieldStrength * (1 - (CalculatedMinimumMaterialYieldStrength * System.Math.Pow(SlendernessRatio, 2) / (4 * System.Math.PI ^ 2 * ModulusOfElasticity)))
 
             tempStress = GetMinimumValue(RankinCriticalStress, EulerCriticalStress)
             tempStress = GetMinimumValue(tempStress, JohnsonCriticalStress)

@@ -8,7 +8,7 @@ Public Class ColumnTests
 
     ' Opens the column dialog as command 13 does (a new design, ISO) in a host with a saved
     ' assembly, runs the given steps once it is shown, and closes it.
-    Private Shared Sub WithColumnDialog(ByVal steps As Action(Of Column.frmColumns), ByRef asm As Object)
+    Friend Shared Sub WithColumnDialog(ByVal steps As Action(Of Column.frmColumns), ByRef asm As Object)
         Dim folder As String = Path.Combine(Path.GetTempPath(), "SeerStructures_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         SEERCommon.SEERIOProperties.StoreFile = Path.Combine(folder, "LastCommands.txt")

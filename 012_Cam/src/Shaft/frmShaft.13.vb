@@ -297,8 +297,6 @@ Partial Friend Class frmShaft
         Try
 
 
-            Dim CalculatedForceInkN As Double
-
             Dim objLinePen As New Pen(Color.Gray)
 
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
@@ -368,7 +366,7 @@ Partial Friend Class frmShaft
                             txtValue.Text = CStr( _
                                 objIDocXLS.UnitsOfMeasure.FormatUnit( _
                                  SolidEdgeConstants.UnitTypeConstants.igUnitForce, _
-                                  getForceValue_XY(CalculatedForceInkN)))
+                                  getForceValue_XY(XCoordinate)))
 
                             objIDocXLS = Nothing
 
