@@ -165,7 +165,7 @@ Partial Public Class RDBasicFunctions
     <Description("Returns a carriage return + line feed"),
      Category("Misc")>
     Public Shared Function CrLf() As String
-        Return System.Environment.NewLine
+        Return vbCrLf
     End Function
 
     <Description("Returns a single carriage return"),
