@@ -21,10 +21,15 @@ Public Class InputListTests
                                        loads.CurrentCell = ValueCell(loads, "Radial force XY")
                                        loads.EditingControl.Text = "500"
                                        loads.GetType().GetMethod("ProcessDialogKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(loads, {Keys.Enter})
-                                       Application.DoEvents()
+                                       ' The list raises DataChanged by a posted call once the grid is done: the
+                                       ' messages are pumped until the load has a force or a second has passed.
+                                       Dim model As Object = ShaftTests.ShaftModel()
+                                       Dim watch As Stopwatch = Stopwatch.StartNew()
+                                       Do
+                                           Application.DoEvents()
+                                       Loop Until model.Loads(1).RadialForce_XYPlane <> 0 OrElse watch.ElapsedMilliseconds > 1000
                                        loads.CurrentCell = ValueCell(loads, "Load distance")
                                        Application.DoEvents()
-                                       Dim model As Object = ShaftTests.ShaftModel()
                                        force = model.Loads(1).RadialForce_XYPlane
                                    End Sub, Nothing)
         Assert.Equal(500.0, force, 6)
