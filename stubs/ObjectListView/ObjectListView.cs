@@ -417,12 +417,13 @@ namespace BrightIdeasSoftware
                 if (i == 0) item.Text = sub.Text; else item.SubItems.Add(sub);
                 if (i == 0)
                 {
+                    item.SubItems[0] = sub;
                     var image = column.ImageGetter?.Invoke(model);
                     if (image is int index) item.ImageIndex = index;
                     else if (image is string key) item.ImageKey = key;
                 }
                 if (UseCellFormatEvents && FormatCell != null)
-                    FormatCell(this, new FormatCellEventArgs { ListView = this, Item = item, SubItem = i == 0 ? null : sub, Column = column, Model = model, ColumnIndex = i, RowIndex = item.Index >= 0 ? item.Index : objects.IndexOf(model) });
+                    FormatCell(this, new FormatCellEventArgs { ListView = this, Item = item, SubItem = sub, Column = column, Model = model, ColumnIndex = i, RowIndex = item.Index >= 0 ? item.Index : objects.IndexOf(model) });
             }
         }
 
