@@ -349,7 +349,13 @@ namespace BrightIdeasSoftware
         }
 
         /// <summary>Builds the rows again after columns were added or removed.</summary>
-        public void RebuildColumns() => BuildList();
+        /// <summary>Shows the columns of AllColumns, in its order, and rebuilds the rows.</summary>
+        public void RebuildColumns()
+        {
+            Columns.Clear();
+            Columns.AddRange(AllColumns.ToArray());
+            BuildList();
+        }
 
         public object SelectedObject
         {

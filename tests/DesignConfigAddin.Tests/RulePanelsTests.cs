@@ -1,4 +1,5 @@
 using System.IO;
+using System.Linq;
 using System.Windows.Forms;
 using GardeFen.DesignConfigAddin;
 using GardeFen.DesignConfigAddin.WizardPages;
@@ -21,13 +22,33 @@ namespace DesignConfigAddinTests
         }
 
         [Fact]
-        public void ATruthTableAddedOnTheRulesPageShowsItsInputAndOutputRows()
+        public void ATruthTableAddedOnTheRulesPageShowsItsRowsAndTheValueColumnsAdded()
         {
             var page = PagesSample.Page<ucPageRules>(ctl, "PAGE_RULES");
 
             page.AddRule(RuleItem.ERuleType.truthtable);
+            Control panel = page.GetRulePanel(RuleItem.ERuleType.truthtable);
+            Field<ToolStripButton>(panel, "tsbAddColumn").PerformClick();
 
-            Assert.Equal(2, Field<ListView>(page.GetRulePanel(RuleItem.ERuleType.truthtable), "listViewConditions").Items.Count);
+            var list = Field<ListView>(panel, "listViewConditions");
+            Assert.Equal(2, list.Items.Count);
+            Assert.Equal(new[] { "C1", "C2" }, list.Columns.Cast<ColumnHeader>().Skip(2).Select(c => c.Text));
+        }
+
+        [Fact]
+        public void ASegmentTypeChosenInItsDropDownOnTheRenameRulePanelIsKept()
+        {
+            var page = PagesSample.Page<ucPageRules>(ctl, "PAGE_RULES");
+            RuleItem rule = page.AddRule(RuleItem.ERuleType.renamerule);
+            Control panel = page.GetRulePanel(RuleItem.ERuleType.renamerule);
+            Field<ToolStripButton>(panel, "tsbAddRow").PerformClick();
+            var list = Field<BrightIdeasSoftware.ObjectListView>(panel, "listViewSegments");
+
+            list.StartCellEdit((BrightIdeasSoftware.OLVListItem)list.Items[0], 0);
+            ComboBox types = list.Controls.OfType<ComboBox>().Single();
+            types.SelectedIndex = types.FindStringExact("Text");
+
+            Assert.Equal(ConditionRow.ESegmentType.Text, rule.Conditions.Single().SegmentType);
         }
     }
 }

@@ -89,7 +89,7 @@ namespace GardeFen.DesignConfigAddin.Panels
                 // Changing the segment type also changes which editor _SegmentEditor builds for
                 // the expression cell.
                 UpdatePageUI();
-            }, typeof(ConditionRow.ESegmentType), false, false, false);
+            }, typeof(ConditionRow.ESegmentType), false, false, true);
             olvColSegment.AspectGetter = row =>
             {
                 string name = null;
