@@ -348,7 +348,6 @@ namespace BrightIdeasSoftware
             }
         }
 
-        /// <summary>Builds the rows again after columns were added or removed.</summary>
         /// <summary>Shows the columns of AllColumns, in its order, and rebuilds the rows.</summary>
         public void RebuildColumns()
         {
