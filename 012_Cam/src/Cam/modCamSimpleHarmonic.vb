@@ -54,7 +54,7 @@ Module modCamSimpleHarmonic
                 actualJerk = (Math.Sin(formatedSegmentPoint1) * -(Math.PI ^ 3 / 2))
                 ' Stored before the fall sign flip below, so fall segments keep positive
                 ' coefficients here.
-                DispCoefficient(J) = actualDisplacement
+                DispCoefficient(J) = actualDisplacement / (2 * segmentCamLift)
                 VelocityCoefficient(J) = actualVelocity
                 AccCoefficient(J) = Actualacceleration
 
