@@ -379,10 +379,10 @@ Module SyncBeltsC
             ' exit early.
             out_NoOfBeltTeeth = getBteeth(BeltIndex, out_CalBeltTeeth)
             ' Designation = teeth × pitch / 25.4 × 10, stored in an Integer and so rounded.
-            ' Example: 100 × 5.08 = 508, which gives 200. The standard length back is 200 × 2.54 =
+            ' Example: 100 × 5.08 = 508, which gives 200. The standard length is teeth × pitch,
             ' 508.
             out_BeltDesignation = (out_NoOfBeltTeeth * out_BeltPitch) / 25.4 * 10
-            out_stdBeltPitchLength = out_BeltDesignation * 2.54
+            out_stdBeltPitchLength = out_NoOfBeltTeeth * out_BeltPitch
 
 
             ' Failure 2: more teeth than the section allows. No correction runs, and
@@ -474,7 +474,7 @@ Module SyncBeltsC
             out_BeltPitchLength = out_CalBeltTeeth * out_BeltPitch
             out_NoOfBeltTeeth = getBteeth(BeltIndex, out_CalBeltTeeth)
             out_BeltDesignation = (out_NoOfBeltTeeth * out_BeltPitch) / 25.4 * 10
-            out_stdBeltPitchLength = out_BeltDesignation * 2.54
+            out_stdBeltPitchLength = out_NoOfBeltTeeth * out_BeltPitch
 
             If out_CalBeltTeeth > MaxBeltTeeth Then
                 FailureNumber = 2
