@@ -1183,9 +1183,9 @@ Module Chains_Cal
         ' Chain speed v = π d n / 60000 gives m/s when d is in mm. Tractive force is F = 1000 P /
         ' v. For example 77.16 mm at 1450 rpm gives 5.86 m/s, and 5 kW gives 853 N.
         Out_TractiveForce = Val(1000 * cPower / Out_circumferetialVelocity)
-        ' Centrifugal force is q·v², with q the table's mass per metre (kg/m) for the chosen strand
-        ' count. It grows with the square of chain speed.
-        Out_CentrifugalForce = Val(Chainweight * Out_circumferetialVelocity ^ 2)
+        ' Centrifugal force is q·v²/9.81, with q the table's weight per metre (N/m) for the chosen
+        ' strand count. It grows with the square of chain speed.
+        Out_CentrifugalForce = Val(Chainweight / 9.81 * Out_circumferetialVelocity ^ 2)
         Out_TotalTensileForce = Out_TractiveForce + Out_CentrifugalForce
 
         ' ANSI checks the power rating and the load coefficients only. ISO, DIN and JIS also check
@@ -1506,7 +1506,7 @@ Module Chains_Cal
         'Common Force Calculations
         Out_circumferetialVelocity = PI * Out_PitchDiameter_S1 * Out_Speed_S1 / 60000
         Out_TractiveForce = Val(1000 * cPower / Out_circumferetialVelocity)
-        Out_CentrifugalForce = Val(Chainweight * (Out_circumferetialVelocity) ^ 2)
+        Out_CentrifugalForce = Val(Chainweight / 9.81 * (Out_circumferetialVelocity) ^ 2)
         Out_TotalTensileForce = Out_TractiveForce + Out_CentrifugalForce
         If StdChoosen = 1 Then
             'Chain rating Calculations for ANSI

@@ -3,8 +3,8 @@ Imports Xunit
 ' Chain and timing belt results of the default designs (ISO) against the hand calculation.
 Public Class ForceAndLengthTests
 
-    ' Chain 16A (2.6 kg/m), z1 25 at 1000 rev/min: d1 = 25.4 / sin(7.2 deg) = 202.66 mm, chain speed
-    ' v = pi d1 n / 60000 = 10.61 m/s, centrifugal force m v^2 = 292.76 N.
+    ' Chain 16A (25.506 N/m, 2.6 kg/m), z1 25 at 1000 rev/min: d1 = 25.4 / sin(7.2 deg) = 202.66 mm,
+    ' chain speed v = pi d1 n / 60000 = 10.61 m/s, centrifugal force q v^2 / 9.81 = m v^2 = 292.76 N.
     <Fact>
     Public Sub ChainCentrifugalForceIsItsMassPerMetreTimesTheSpeedSquared()
         Chain.modIOVariables.StdChoosen = 2

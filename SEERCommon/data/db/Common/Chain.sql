@@ -4,40 +4,40 @@
 -- pitch p, roller diameter d1 max, width between inner plates b1 min, pin diameter d2 max, bush bore
 -- d3 min, chain path depth h1 min, inner plate depth h2 max, transverse pitch pt, width over inner link
 -- b2 max, width between outer plates b3 min (mm), least tensile strength for 1, 2, 3 strands (kN) and
--- mass per length for 1, 2, 3 strands (kg/m). The heavy series takes the A series dimensions with
--- plates 1.6 mm wider over the links and 13 % more strength.
-CREATE TABLE Chain_Dimensions ("ID" INTEGER, "ChainNo" TEXT, "Pitch" REAL, "RollerDiameter" REAL, "WidthInnerPlate" REAL, "BearingPinDiameter" REAL, "BushBore" REAL, "ChainPathDepth" REAL, "InnerPlateDepth" REAL, "TransversePitch" REAL, "WidthInnerLink" REAL, "WidthOuterPlate" REAL, "TensileForce1" REAL, "TensileForce2" REAL, "TensileForce3" REAL, "Mass1" REAL, "Mass2" REAL, "Mass3" REAL);
-INSERT INTO Chain_Dimensions ("ID", "ChainNo", "Pitch", "RollerDiameter", "WidthInnerPlate", "BearingPinDiameter", "BushBore", "ChainPathDepth", "InnerPlateDepth", "TransversePitch", "WidthInnerLink", "WidthOuterPlate", "TensileForce1", "TensileForce2", "TensileForce3", "Mass1", "Mass2", "Mass3") VALUES
- (1, '40', 12.7, 7.92, 7.85, 3.98, 4.0, 12.33, 12.07, 14.38, 11.17, 11.31, 13.9, 27.8, 41.7, 0.6, 1.2, 1.8),
- (2, '50', 15.875, 10.16, 9.4, 5.09, 5.12, 15.35, 15.09, 18.11, 13.84, 13.97, 21.8, 43.6, 65.4, 1.0, 2.0, 3.0),
- (3, '60', 19.05, 11.91, 12.57, 5.96, 5.98, 18.34, 18.1, 22.78, 17.75, 17.88, 31.3, 62.6, 93.9, 1.5, 2.9, 4.4),
- (4, '80', 25.4, 15.88, 15.75, 7.94, 7.96, 24.39, 24.13, 29.29, 22.6, 22.74, 55.6, 111.2, 166.8, 2.6, 5.0, 7.5),
- (5, '100', 31.75, 19.05, 18.9, 9.54, 9.56, 30.48, 30.17, 35.76, 27.45, 27.59, 87.0, 174.0, 261.0, 3.8, 7.6, 11.3),
- (6, '120', 38.1, 22.23, 25.22, 11.11, 11.14, 36.55, 36.2, 45.44, 35.45, 35.59, 125.0, 250.0, 375.0, 5.6, 11.1, 16.6);
-CREATE TABLE Chain_DimensionsA ("ID" INTEGER, "ChainNo" TEXT, "Pitch" REAL, "RollerDiameter" REAL, "WidthInnerPlate" REAL, "BearingPinDiameter" REAL, "BushBore" REAL, "ChainPathDepth" REAL, "InnerPlateDepth" REAL, "TransversePitch" REAL, "WidthInnerLink" REAL, "WidthOuterPlate" REAL, "TensileForce1" REAL, "TensileForce2" REAL, "TensileForce3" REAL, "Mass1" REAL, "Mass2" REAL, "Mass3" REAL);
-INSERT INTO Chain_DimensionsA ("ID", "ChainNo", "Pitch", "RollerDiameter", "WidthInnerPlate", "BearingPinDiameter", "BushBore", "ChainPathDepth", "InnerPlateDepth", "TransversePitch", "WidthInnerLink", "WidthOuterPlate", "TensileForce1", "TensileForce2", "TensileForce3", "Mass1", "Mass2", "Mass3") VALUES
- (1, '08A', 12.7, 7.92, 7.85, 3.98, 4.0, 12.33, 12.07, 14.38, 11.17, 11.31, 13.9, 27.8, 41.7, 0.6, 1.2, 1.8),
- (2, '10A', 15.875, 10.16, 9.4, 5.09, 5.12, 15.35, 15.09, 18.11, 13.84, 13.97, 21.8, 43.6, 65.4, 1.0, 2.0, 3.0),
- (3, '12A', 19.05, 11.91, 12.57, 5.96, 5.98, 18.34, 18.1, 22.78, 17.75, 17.88, 31.3, 62.6, 93.9, 1.5, 2.9, 4.4),
- (4, '16A', 25.4, 15.88, 15.75, 7.94, 7.96, 24.39, 24.13, 29.29, 22.6, 22.74, 55.6, 111.2, 166.8, 2.6, 5.0, 7.5),
- (5, '20A', 31.75, 19.05, 18.9, 9.54, 9.56, 30.48, 30.17, 35.76, 27.45, 27.59, 87.0, 174.0, 261.0, 3.8, 7.6, 11.3),
- (6, '24A', 38.1, 22.23, 25.22, 11.11, 11.14, 36.55, 36.2, 45.44, 35.45, 35.59, 125.0, 250.0, 375.0, 5.6, 11.1, 16.6);
-CREATE TABLE Chain_DimensionsAH ("ID" INTEGER, "ChainNo" TEXT, "Pitch" REAL, "RollerDiameter" REAL, "WidthInnerPlate" REAL, "BearingPinDiameter" REAL, "BushBore" REAL, "ChainPathDepth" REAL, "InnerPlateDepth" REAL, "TransversePitch" REAL, "WidthInnerLink" REAL, "WidthOuterPlate" REAL, "TensileForce1" REAL, "TensileForce2" REAL, "TensileForce3" REAL, "Mass1" REAL, "Mass2" REAL, "Mass3" REAL);
-INSERT INTO Chain_DimensionsAH ("ID", "ChainNo", "Pitch", "RollerDiameter", "WidthInnerPlate", "BearingPinDiameter", "BushBore", "ChainPathDepth", "InnerPlateDepth", "TransversePitch", "WidthInnerLink", "WidthOuterPlate", "TensileForce1", "TensileForce2", "TensileForce3", "Mass1", "Mass2", "Mass3") VALUES
- (1, '08AH', 12.7, 7.92, 7.85, 3.98, 4.0, 12.33, 12.07, 15.88, 12.77, 12.91, 15.707, 31.414, 47.121, 0.69, 1.38, 2.07),
- (2, '10AH', 15.875, 10.16, 9.4, 5.09, 5.12, 15.35, 15.09, 19.61, 15.44, 15.57, 24.634, 49.268, 73.902, 1.15, 2.3, 3.45),
- (3, '12AH', 19.05, 11.91, 12.57, 5.96, 5.98, 18.34, 18.1, 24.28, 19.35, 19.48, 35.369, 70.738, 106.107, 1.725, 3.335, 5.06),
- (4, '16AH', 25.4, 15.88, 15.75, 7.94, 7.96, 24.39, 24.13, 30.79, 24.2, 24.34, 62.828, 125.656, 188.484, 2.99, 5.75, 8.625),
- (5, '20AH', 31.75, 19.05, 18.9, 9.54, 9.56, 30.48, 30.17, 37.26, 29.05, 29.19, 98.31, 196.62, 294.93, 4.37, 8.74, 12.995),
- (6, '24AH', 38.1, 22.23, 25.22, 11.11, 11.14, 36.55, 36.2, 46.94, 37.05, 37.19, 141.25, 282.5, 423.75, 6.44, 12.765, 19.09);
-CREATE TABLE Chain_DimensionsB ("ID" INTEGER, "ChainNo" TEXT, "Pitch" REAL, "RollerDiameter" REAL, "WidthInnerPlate" REAL, "BearingPinDiameter" REAL, "BushBore" REAL, "ChainPathDepth" REAL, "InnerPlateDepth" REAL, "TransversePitch" REAL, "WidthInnerLink" REAL, "WidthOuterPlate" REAL, "TensileForce1" REAL, "TensileForce2" REAL, "TensileForce3" REAL, "Mass1" REAL, "Mass2" REAL, "Mass3" REAL);
-INSERT INTO Chain_DimensionsB ("ID", "ChainNo", "Pitch", "RollerDiameter", "WidthInnerPlate", "BearingPinDiameter", "BushBore", "ChainPathDepth", "InnerPlateDepth", "TransversePitch", "WidthInnerLink", "WidthOuterPlate", "TensileForce1", "TensileForce2", "TensileForce3", "Mass1", "Mass2", "Mass3") VALUES
- (1, '06B', 9.525, 6.35, 5.72, 3.28, 3.33, 8.52, 8.26, 10.24, 8.53, 8.66, 9.0, 16.9, 24.9, 0.41, 0.78, 1.18),
- (2, '08B', 12.7, 8.51, 7.75, 4.45, 4.5, 12.07, 11.81, 13.92, 11.3, 11.43, 18.0, 31.1, 44.5, 0.7, 1.35, 2.0),
- (3, '10B', 15.875, 10.16, 9.65, 5.08, 5.13, 14.99, 14.73, 16.59, 13.28, 13.41, 22.4, 44.5, 66.7, 0.95, 1.85, 2.8),
- (4, '12B', 19.05, 12.07, 11.68, 5.72, 5.77, 16.39, 16.13, 19.46, 15.62, 15.75, 29.0, 57.8, 86.7, 1.25, 2.5, 3.8),
- (5, '16B', 25.4, 15.88, 17.02, 8.28, 8.33, 21.34, 21.08, 31.88, 25.45, 25.58, 60.0, 106.0, 160.0, 2.7, 5.4, 8.0),
- (6, '20B', 31.75, 19.05, 19.56, 10.19, 10.24, 26.68, 26.42, 36.45, 29.01, 29.14, 95.0, 170.0, 250.0, 3.6, 7.2, 10.8);
+-- weight per length for 1, 2, 3 strands (N/m: the mass in kg/m times 9.81). The heavy series takes the
+-- A series dimensions with plates 1.6 mm wider over the links and 13 % more strength.
+CREATE TABLE Chain_Dimensions ("ID" INTEGER, "ChainNo" TEXT, "Pitch" REAL, "RollerDiameter" REAL, "WidthInnerPlate" REAL, "BearingPinDiameter" REAL, "BushBore" REAL, "ChainPathDepth" REAL, "InnerPlateDepth" REAL, "TransversePitch" REAL, "WidthInnerLink" REAL, "WidthOuterPlate" REAL, "TensileForce1" REAL, "TensileForce2" REAL, "TensileForce3" REAL, "Weight1" REAL, "Weight2" REAL, "Weight3" REAL);
+INSERT INTO Chain_Dimensions ("ID", "ChainNo", "Pitch", "RollerDiameter", "WidthInnerPlate", "BearingPinDiameter", "BushBore", "ChainPathDepth", "InnerPlateDepth", "TransversePitch", "WidthInnerLink", "WidthOuterPlate", "TensileForce1", "TensileForce2", "TensileForce3", "Weight1", "Weight2", "Weight3") VALUES
+ (1, '40', 12.7, 7.92, 7.85, 3.98, 4.0, 12.33, 12.07, 14.38, 11.17, 11.31, 13.9, 27.8, 41.7, 5.886, 11.772, 17.658),
+ (2, '50', 15.875, 10.16, 9.4, 5.09, 5.12, 15.35, 15.09, 18.11, 13.84, 13.97, 21.8, 43.6, 65.4, 9.81, 19.62, 29.43),
+ (3, '60', 19.05, 11.91, 12.57, 5.96, 5.98, 18.34, 18.1, 22.78, 17.75, 17.88, 31.3, 62.6, 93.9, 14.715, 28.449, 43.164),
+ (4, '80', 25.4, 15.88, 15.75, 7.94, 7.96, 24.39, 24.13, 29.29, 22.6, 22.74, 55.6, 111.2, 166.8, 25.506, 49.05, 73.575),
+ (5, '100', 31.75, 19.05, 18.9, 9.54, 9.56, 30.48, 30.17, 35.76, 27.45, 27.59, 87.0, 174.0, 261.0, 37.278, 74.556, 110.853),
+ (6, '120', 38.1, 22.23, 25.22, 11.11, 11.14, 36.55, 36.2, 45.44, 35.45, 35.59, 125.0, 250.0, 375.0, 54.936, 108.891, 162.846);
+CREATE TABLE Chain_DimensionsA ("ID" INTEGER, "ChainNo" TEXT, "Pitch" REAL, "RollerDiameter" REAL, "WidthInnerPlate" REAL, "BearingPinDiameter" REAL, "BushBore" REAL, "ChainPathDepth" REAL, "InnerPlateDepth" REAL, "TransversePitch" REAL, "WidthInnerLink" REAL, "WidthOuterPlate" REAL, "TensileForce1" REAL, "TensileForce2" REAL, "TensileForce3" REAL, "Weight1" REAL, "Weight2" REAL, "Weight3" REAL);
+INSERT INTO Chain_DimensionsA ("ID", "ChainNo", "Pitch", "RollerDiameter", "WidthInnerPlate", "BearingPinDiameter", "BushBore", "ChainPathDepth", "InnerPlateDepth", "TransversePitch", "WidthInnerLink", "WidthOuterPlate", "TensileForce1", "TensileForce2", "TensileForce3", "Weight1", "Weight2", "Weight3") VALUES
+ (1, '08A', 12.7, 7.92, 7.85, 3.98, 4.0, 12.33, 12.07, 14.38, 11.17, 11.31, 13.9, 27.8, 41.7, 5.886, 11.772, 17.658),
+ (2, '10A', 15.875, 10.16, 9.4, 5.09, 5.12, 15.35, 15.09, 18.11, 13.84, 13.97, 21.8, 43.6, 65.4, 9.81, 19.62, 29.43),
+ (3, '12A', 19.05, 11.91, 12.57, 5.96, 5.98, 18.34, 18.1, 22.78, 17.75, 17.88, 31.3, 62.6, 93.9, 14.715, 28.449, 43.164),
+ (4, '16A', 25.4, 15.88, 15.75, 7.94, 7.96, 24.39, 24.13, 29.29, 22.6, 22.74, 55.6, 111.2, 166.8, 25.506, 49.05, 73.575),
+ (5, '20A', 31.75, 19.05, 18.9, 9.54, 9.56, 30.48, 30.17, 35.76, 27.45, 27.59, 87.0, 174.0, 261.0, 37.278, 74.556, 110.853),
+ (6, '24A', 38.1, 22.23, 25.22, 11.11, 11.14, 36.55, 36.2, 45.44, 35.45, 35.59, 125.0, 250.0, 375.0, 54.936, 108.891, 162.846);
+CREATE TABLE Chain_DimensionsAH ("ID" INTEGER, "ChainNo" TEXT, "Pitch" REAL, "RollerDiameter" REAL, "WidthInnerPlate" REAL, "BearingPinDiameter" REAL, "BushBore" REAL, "ChainPathDepth" REAL, "InnerPlateDepth" REAL, "TransversePitch" REAL, "WidthInnerLink" REAL, "WidthOuterPlate" REAL, "TensileForce1" REAL, "TensileForce2" REAL, "TensileForce3" REAL, "Weight1" REAL, "Weight2" REAL, "Weight3" REAL);
+INSERT INTO Chain_DimensionsAH ("ID", "ChainNo", "Pitch", "RollerDiameter", "WidthInnerPlate", "BearingPinDiameter", "BushBore", "ChainPathDepth", "InnerPlateDepth", "TransversePitch", "WidthInnerLink", "WidthOuterPlate", "TensileForce1", "TensileForce2", "TensileForce3", "Weight1", "Weight2", "Weight3") VALUES
+ (1, '08AH', 12.7, 7.92, 7.85, 3.98, 4.0, 12.33, 12.07, 15.88, 12.77, 12.91, 15.707, 31.414, 47.121, 6.7689, 13.5378, 20.3067),
+ (2, '10AH', 15.875, 10.16, 9.4, 5.09, 5.12, 15.35, 15.09, 19.61, 15.44, 15.57, 24.634, 49.268, 73.902, 11.2815, 22.563, 33.8445),
+ (3, '12AH', 19.05, 11.91, 12.57, 5.96, 5.98, 18.34, 18.1, 24.28, 19.35, 19.48, 35.369, 70.738, 106.107, 16.9223, 32.7163, 49.6386),
+ (4, '16AH', 25.4, 15.88, 15.75, 7.94, 7.96, 24.39, 24.13, 30.79, 24.2, 24.34, 62.828, 125.656, 188.484, 29.3319, 56.4075, 84.6112),
+ (5, '20AH', 31.75, 19.05, 18.9, 9.54, 9.56, 30.48, 30.17, 37.26, 29.05, 29.19, 98.31, 196.62, 294.93, 42.8697, 85.7394, 127.4809),
+ (6, '24AH', 38.1, 22.23, 25.22, 11.11, 11.14, 36.55, 36.2, 46.94, 37.05, 37.19, 141.25, 282.5, 423.75, 63.1764, 125.2247, 187.2729);
+CREATE TABLE Chain_DimensionsB ("ID" INTEGER, "ChainNo" TEXT, "Pitch" REAL, "RollerDiameter" REAL, "WidthInnerPlate" REAL, "BearingPinDiameter" REAL, "BushBore" REAL, "ChainPathDepth" REAL, "InnerPlateDepth" REAL, "TransversePitch" REAL, "WidthInnerLink" REAL, "WidthOuterPlate" REAL, "TensileForce1" REAL, "TensileForce2" REAL, "TensileForce3" REAL, "Weight1" REAL, "Weight2" REAL, "Weight3" REAL);
+INSERT INTO Chain_DimensionsB ("ID", "ChainNo", "Pitch", "RollerDiameter", "WidthInnerPlate", "BearingPinDiameter", "BushBore", "ChainPathDepth", "InnerPlateDepth", "TransversePitch", "WidthInnerLink", "WidthOuterPlate", "TensileForce1", "TensileForce2", "TensileForce3", "Weight1", "Weight2", "Weight3") VALUES
+ (1, '06B', 9.525, 6.35, 5.72, 3.28, 3.33, 8.52, 8.26, 10.24, 8.53, 8.66, 9.0, 16.9, 24.9, 4.0221, 7.6518, 11.5758),
+ (2, '08B', 12.7, 8.51, 7.75, 4.45, 4.5, 12.07, 11.81, 13.92, 11.3, 11.43, 18.0, 31.1, 44.5, 6.867, 13.2435, 19.62),
+ (3, '10B', 15.875, 10.16, 9.65, 5.08, 5.13, 14.99, 14.73, 16.59, 13.28, 13.41, 22.4, 44.5, 66.7, 9.3195, 18.1485, 27.468),
+ (4, '12B', 19.05, 12.07, 11.68, 5.72, 5.77, 16.39, 16.13, 19.46, 15.62, 15.75, 29.0, 57.8, 86.7, 12.2625, 24.525, 37.278),
+ (5, '16B', 25.4, 15.88, 17.02, 8.28, 8.33, 21.34, 21.08, 31.88, 25.45, 25.58, 60.0, 106.0, 160.0, 26.487, 52.974, 78.48),
+ (6, '20B', 31.75, 19.05, 19.56, 10.19, 10.24, 26.68, 26.42, 36.45, 29.01, 29.14, 95.0, 170.0, 250.0, 35.316, 70.632, 105.948);
 -- Chain_PowerRating, _A, _AH, _B: power rating of one strand on a 19-tooth small sprocket by speed
 -- (RPM, rev/min), one column per chain (the column after RPM is chain ID 1, and so on), in hp (the
 -- calculation of every standard converts with 0.746); from the ANSI link-plate and roller-bush formulas,
