@@ -338,7 +338,7 @@ Partial Friend Class frmBevelGear
             If (str_item = 10) Then
                 Dim displayAFValue As New SEERCommon.SEERDisplayForms("DTSEERV19")
 
-                Dim nApplication_Factor_Answer As Double = displayAFValue.DisplayServiceFactor(Font_Name, Font_Size, AppFactorFormCaption, AppFactorLabel, AppFactorLabelDrivingMachine, AppFactorLabelDrivingMachine, AppFactorOption1, AppFactorOption2, AppFactorOption3, AppFactorOption4, btnOkCaption, btnHelpCaption, "SEER_Help.chm", "bgear_design.htm", BevelGear.ApplicationFactor)
+                Dim nApplication_Factor_Answer As Double = displayAFValue.DisplayServiceFactor(Font_Name, Font_Size, AppFactorFormCaption, AppFactorLabel, AppFactorLabelDrivingMachine, AppFactorLabelDrivenMachine, AppFactorOption1, AppFactorOption2, AppFactorOption3, AppFactorOption4, btnOkCaption, btnHelpCaption, "SEER_Help.chm", "bgear_design.htm", BevelGear.ApplicationFactor)
                 BevelGear.ApplicationFactor = regionalObj.Get_ValidLocalValue(BevelGear.ApplicationFactor, nApplication_Factor_Answer, "")
                 SEList1.SetItem(ItemX, 1, 5, 0, 0, regionalObj.FormatNumber(BevelGear.ApplicationFactor, ""), 0, 0, "", 0, 0, 0, 0, GlobalID)
                 SEList1.Refresh()

@@ -1,10 +1,11 @@
 -- Materials of the spur and bevel gear calculators (012 SpurGear, BevelGear), read by their
 -- material dialogs and by the engine (019: select sHlim,sFlim,E from BgSg_Material_ISO where ID = @ID).
 -- ID is the position of the material in the calculators' list (strings 206-251 of SpurGear.drx
--- and BevelGear.drx); sHlim and sFlim are the contact and bending endurance limits (MPa) of its
--- heat treatment, E its modulus of elasticity (MPa). BgSg_Material_BM holds the same values.
+-- and BevelGear.drx); the dialogs read sHlim as the bending and sFlim as the contact endurance
+-- limit (MPa) of its heat treatment, E its modulus of elasticity (MPa). BgSg_Material_BM holds the
+-- same values.
 CREATE TABLE BgSg_Material_ISO (ID INTEGER PRIMARY KEY, sHlim REAL NOT NULL, sFlim REAL NOT NULL, E REAL NOT NULL);
-INSERT INTO BgSg_Material_ISO (ID, sHlim, sFlim, E) VALUES
+INSERT INTO BgSg_Material_ISO (ID, sFlim, sHlim, E) VALUES
  (1,560,220,206000), (2,700,300,206000), (3,1170,360,206000), (4,1170,360,206000), (5,1500,460,206000), (6,1500,460,206000),
  (7,700,300,206000), (8,700,300,206000), (9,1000,370,206000), (10,1500,460,206000), (11,700,300,206000), (12,1500,460,206000),
  (13,1500,460,206000), (14,700,300,206000), (15,560,220,206000), (16,560,220,206000), (17,560,220,206000), (18,560,220,206000),
@@ -14,7 +15,7 @@ INSERT INTO BgSg_Material_ISO (ID, sHlim, sFlim, E) VALUES
  (37,1500,460,206000), (38,1500,460,206000), (39,1000,370,206000), (40,370,110,110000), (41,500,210,170000), (42,420,170,202000),
  (43,560,220,206000), (44,700,300,206000), (45,700,300,206000), (46,1500,460,206000);
 CREATE TABLE BgSg_Material_BM (ID INTEGER PRIMARY KEY, sHlim REAL NOT NULL, sFlim REAL NOT NULL, E REAL NOT NULL);
-INSERT INTO BgSg_Material_BM (ID, sHlim, sFlim, E) VALUES
+INSERT INTO BgSg_Material_BM (ID, sFlim, sHlim, E) VALUES
  (1,560,220,206000), (2,700,300,206000), (3,1170,360,206000), (4,1170,360,206000), (5,1500,460,206000), (6,1500,460,206000),
  (7,700,300,206000), (8,700,300,206000), (9,1000,370,206000), (10,1500,460,206000), (11,700,300,206000), (12,1500,460,206000),
  (13,1500,460,206000), (14,700,300,206000), (15,560,220,206000), (16,560,220,206000), (17,560,220,206000), (18,560,220,206000),

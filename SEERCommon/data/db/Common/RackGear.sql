@@ -1,8 +1,8 @@
 -- Materials of the rack and pinion calculator (012 RackGear), read by the engine (019:
 -- select sHlim,sFlim,E from RackGear_BgSg_Material_ISO where ID = @ID). ID is the position in the
--- calculator's material list (RackGear.drx); the values as in BevelGear.sql.
+-- calculator's material list (RackGear.drx); the values and columns as in BevelGear.sql.
 CREATE TABLE RackGear_BgSg_Material_ISO (ID INTEGER PRIMARY KEY, sHlim REAL NOT NULL, sFlim REAL NOT NULL, E REAL NOT NULL);
-INSERT INTO RackGear_BgSg_Material_ISO (ID, sHlim, sFlim, E) VALUES
+INSERT INTO RackGear_BgSg_Material_ISO (ID, sFlim, sHlim, E) VALUES
  (1,560,220,206000), (2,700,300,206000), (3,1170,360,206000), (4,1170,360,206000), (5,1500,460,206000), (6,1500,460,206000),
  (7,700,300,206000), (8,700,300,206000), (9,1000,370,206000), (10,1500,460,206000), (11,700,300,206000), (12,1500,460,206000),
  (13,1500,460,206000), (14,700,300,206000), (15,560,220,206000), (16,560,220,206000), (17,560,220,206000), (18,560,220,206000),

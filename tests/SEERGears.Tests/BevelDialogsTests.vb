@@ -1,0 +1,79 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+
+' The bevel gear's application factor and material dialogs, reached through its lists and its
+' Material button as a user reaches them.
+<Collection("The running host")>
+Public Class BevelDialogsTests
+    Inherits RunningHost
+
+    ' The advanced strength calculation chosen under Options shows the application factor row; a
+    ' click on it opens the service-factor dialog, whose second list is the driven machine's:
+    ' moderate shocks driving, light shocks driven give 1.5.
+    <Fact>
+    Public Sub BevelApplicationFactorDialogAsksForTheDrivenMachine()
+        BevelGear.modIOVariables.stdChoosen = 2
+        BevelGear.modIOVariables.EditFlag = False
+        Dim Labels As New List(Of String)
+        Dim Clock As New Timer() With {.Interval = 200}
+        AddHandler Clock.Tick,
+            Sub()
+                For Each Open As Form In Application.OpenForms
+                    If TypeOf Open Is BevelGear.frmBevelGearGuide Then
+                        CType(Open, BevelGear.frmBevelGearGuide).optionStrengthCal_1.Checked = True
+                        CType(Open, BevelGear.frmBevelGearGuide).btnOk.PerformClick()
+                        Exit For
+                    ElseIf Open.AcceptButton IsNot Nothing AndAlso Open.Controls.OfType(Of ComboBox)().Count = 2 Then
+                        Labels.AddRange(Open.Controls.OfType(Of Label)().Select(Function(l) l.Text))
+                        Open.Controls.OfType(Of ComboBox)()(0).SelectedIndex = 2
+                        Open.Controls.OfType(Of ComboBox)()(1).SelectedIndex = 1
+                        Open.AcceptButton.PerformClick()
+                        Exit For
+                    End If
+                Next
+            End Sub
+        WithDialog(New BevelGear.frmBevelGear(),
+            Sub(f)
+                Clock.Start()
+                CType(f.Controls.Find("btnOptions", True)(0), Button).PerformClick()
+                Dim Grid As DataGridView = CType(f.Controls.Find("SEList1", True)(0).Controls(0), DataGridView)
+                Dim Row As DataGridViewRow = Grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "Application factor")
+                Grid.GetType().GetMethod("OnCellClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Grid, {New DataGridViewCellEventArgs(1, Row.Index)})
+                Clock.Stop()
+                Assert.Contains("Driving machine", Labels)
+                Assert.Contains("Driven machine", Labels)
+                Assert.Equal(1.5, CDbl(Field(f, "BevelGear").ApplicationFactor), 9)
+            End Sub)
+        Clock.Dispose()
+    End Sub
+
+    ' S45C quenched and tempered (third entry) chosen for the pinion: contact (pitting) endurance
+    ' limit 700 MPa, bending 300 MPa, the values of its row in BevelGear.sql.
+    <Fact>
+    Public Sub BevelMaterialChosenGivesItsContactAndBendingLimits()
+        BevelGear.modIOVariables.stdChoosen = 2
+        BevelGear.modIOVariables.EditFlag = False
+        Dim Clock As New Timer() With {.Interval = 200}
+        AddHandler Clock.Tick,
+            Sub()
+                For Each Open As Form In Application.OpenForms
+                    If TypeOf Open Is BevelGear.frmBevelGearMaterial Then
+                        CType(Open, BevelGear.frmBevelGearMaterial).comboSelectMaterial.SelectedIndex = 2
+                        CType(Open, BevelGear.frmBevelGearMaterial).btnOk.PerformClick()
+                        Exit For
+                    End If
+                Next
+            End Sub
+        WithDialog(New BevelGear.frmBevelGear(),
+            Sub(f)
+                Clock.Start()
+                CType(f.Controls.Find("btnMaterial", True)(0), Button).PerformClick()
+                Clock.Stop()
+                Assert.Equal(700.0, CDbl(Field(f, "BevelGear").ContactStress1), 9)
+                Assert.Equal(300.0, CDbl(Field(f, "BevelGear").BendingStress1), 9)
+            End Sub)
+        Clock.Dispose()
+    End Sub
+
+End Class
