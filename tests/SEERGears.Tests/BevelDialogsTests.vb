@@ -16,23 +16,20 @@ Public Class BevelDialogsTests
         BevelGear.modIOVariables.stdChoosen = 2
         BevelGear.modIOVariables.EditFlag = False
         Dim Labels As New List(Of String)
-        Dim Clock As New Timer() With {.Interval = 200}
-        AddHandler Clock.Tick,
-            Sub()
-                For Each Open As Form In Application.OpenForms
-                    If TypeOf Open Is BevelGear.frmBevelGearGuide Then
-                        CType(Open, BevelGear.frmBevelGearGuide).optionStrengthCal_1.Checked = True
-                        CType(Open, BevelGear.frmBevelGearGuide).btnOk.PerformClick()
-                        Exit For
-                    ElseIf Open.AcceptButton IsNot Nothing AndAlso Open.Controls.OfType(Of ComboBox)().Count = 2 Then
-                        Labels.AddRange(Open.Controls.OfType(Of Label)().Select(Function(l) l.Text))
-                        Open.Controls.OfType(Of ComboBox)()(0).SelectedIndex = 2
-                        Open.Controls.OfType(Of ComboBox)()(1).SelectedIndex = 1
-                        Open.AcceptButton.PerformClick()
-                        Exit For
-                    End If
-                Next
-            End Sub
+        Dim Clock As Timer = Answering(Function(Open)
+                                           Dim Guide As BevelGear.frmBevelGearGuide = TryCast(Open, BevelGear.frmBevelGearGuide)
+                                           If Guide IsNot Nothing Then
+                                               Guide.optionStrengthCal_1.Checked = True
+                                               Guide.btnOk.PerformClick()
+                                               Return True
+                                           End If
+                                           If Open.AcceptButton Is Nothing OrElse Open.Controls.OfType(Of ComboBox)().Count <> 2 Then Return False
+                                           Labels.AddRange(Open.Controls.OfType(Of Label)().Select(Function(l) l.Text))
+                                           Open.Controls.OfType(Of ComboBox)()(0).SelectedIndex = 2
+                                           Open.Controls.OfType(Of ComboBox)()(1).SelectedIndex = 1
+                                           Open.AcceptButton.PerformClick()
+                                           Return True
+                                       End Function)
         WithDialog(New BevelGear.frmBevelGear(),
             Sub(f)
                 Clock.Start()
@@ -54,17 +51,13 @@ Public Class BevelDialogsTests
     Public Sub BevelMaterialChosenGivesItsContactAndBendingLimits()
         BevelGear.modIOVariables.stdChoosen = 2
         BevelGear.modIOVariables.EditFlag = False
-        Dim Clock As New Timer() With {.Interval = 200}
-        AddHandler Clock.Tick,
-            Sub()
-                For Each Open As Form In Application.OpenForms
-                    If TypeOf Open Is BevelGear.frmBevelGearMaterial Then
-                        CType(Open, BevelGear.frmBevelGearMaterial).comboSelectMaterial.SelectedIndex = 2
-                        CType(Open, BevelGear.frmBevelGearMaterial).btnOk.PerformClick()
-                        Exit For
-                    End If
-                Next
-            End Sub
+        Dim Clock As Timer = Answering(Function(Open)
+                                           Dim Material As BevelGear.frmBevelGearMaterial = TryCast(Open, BevelGear.frmBevelGearMaterial)
+                                           If Material Is Nothing Then Return False
+                                           Material.comboSelectMaterial.SelectedIndex = 2
+                                           Material.btnOk.PerformClick()
+                                           Return True
+                                       End Function)
         WithDialog(New BevelGear.frmBevelGear(),
             Sub(f)
                 Clock.Start()

@@ -27,19 +27,14 @@ Public Class PairsAndFactorTests
     Public Sub RackApplicationFactorClickedIsChosenInItsDialog()
         RackGear.modIOVariables.StdChoosen = 2
         RackGear.modIOVariables.EditFlag = False
-        Dim Clock As New Timer() With {.Interval = 200}
-        AddHandler Clock.Tick,
-            Sub()
-                For Each Open As Form In Application.OpenForms
-                    If Open.AcceptButton IsNot Nothing AndAlso Open.Controls.OfType(Of ComboBox)().Count = 2 Then
-                        For Each Box As ComboBox In Open.Controls.OfType(Of ComboBox)()
-                            Box.SelectedIndex = 3
-                        Next
-                        Open.AcceptButton.PerformClick()
-                        Exit For
-                    End If
-                Next
-            End Sub
+        Dim Clock As Timer = Answering(Function(Open)
+                                           If Open.AcceptButton Is Nothing OrElse Open.Controls.OfType(Of ComboBox)().Count <> 2 Then Return False
+                                           For Each Box As ComboBox In Open.Controls.OfType(Of ComboBox)()
+                                               Box.SelectedIndex = 3
+                                           Next
+                                           Open.AcceptButton.PerformClick()
+                                           Return True
+                                       End Function)
         WithDialog(New RackGear.frmRackGear(),
             Sub(f)
                 Dim Grid As DataGridView = CType(f.Controls.Find("SELGearingParameters", True)(0).Controls(0), DataGridView)

@@ -36,4 +36,15 @@ Public MustInherit Class RunningHost
             Dialog.Dispose()
         End Try
     End Sub
+
+    ''' <summary>A clock that, started before a modal dialog opens, hands the open forms to Answer every 200 ms until Answer takes one (returns True); stopped and disposed by the caller.</summary>
+    Protected Shared Function Answering(ByVal Answer As Func(Of Form, Boolean)) As Timer
+        Dim Clock As New Timer() With {.Interval = 200}
+        AddHandler Clock.Tick, Sub()
+                                   For Each Open As Form In Application.OpenForms
+                                       If Answer(Open) Then Exit For
+                                   Next
+                               End Sub
+        Return Clock
+    End Function
 End Class
