@@ -419,7 +419,6 @@ namespace BrightIdeasSoftware
                 var column = columns[i];
                 var value = column.GetValue(model);
                 var sub = new OLVListSubItem { Text = column.ValueToString(value), ModelValue = value };
-                if (i == 0) item.Text = sub.Text; else item.SubItems.Add(sub);
                 if (i == 0)
                 {
                     item.SubItems[0] = sub;
@@ -427,6 +426,7 @@ namespace BrightIdeasSoftware
                     if (image is int index) item.ImageIndex = index;
                     else if (image is string key) item.ImageKey = key;
                 }
+                else item.SubItems.Add(sub);
                 if (UseCellFormatEvents && FormatCell != null)
                     FormatCell(this, new FormatCellEventArgs { ListView = this, Item = item, SubItem = sub, Column = column, Model = model, ColumnIndex = i, RowIndex = item.Index >= 0 ? item.Index : objects.IndexOf(model) });
             }

@@ -291,9 +291,9 @@ Namespace AxSELISTCTRLXLib
         End Function
 
         '***************************************************************************
-        ' Reads a cell: State (3: a check box's state, of any other cell its data, as SetItem
-        ' stored it), Text (5; a drop-down cell's ListText), its data (7: what
-        ' SetItem stored as CellData, else the row's data given to InsertItem), the tool tip (9),
+        ' Reads a cell: State (3: a check box's state, for any other cell its data, as SetItem
+        ' stored it), Text (5; a drop-down cell's ListText), its data (7: what SetItem stored as
+        ' CellData, else the row's data given to InsertItem), the tool tip (9),
         ' the list format and index (11, 12) and the cell's data (13: a drop-down cell's chosen
         ' index, else the same as 7).
         '***************************************************************************

@@ -21,7 +21,7 @@ Public Class CalculatorTests
     End Function
 
     ''' <summary>Types the text into the value cell of the grid's row with the caption, as a user does.</summary>
-    Private Shared Function Typed(ByVal Dialog As Form, ByVal GridName As String, ByVal Caption As String, ByVal Text As String) As String
+    Friend Shared Function Typed(ByVal Dialog As Form, ByVal GridName As String, ByVal Caption As String, ByVal Text As String) As String
         Dim lGrid As DataGridView = CType(Dialog.Controls.Find(GridName, True)(0).Controls(0), DataGridView)
         Dim lRow As DataGridViewRow = lGrid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = Caption)
         lRow.Cells(1).Value = Text

@@ -19,11 +19,7 @@ Public Class CamTorqueTests
         Dim lDialog As New Cam.frmCams32()
         lDialog.Show()
         Application.DoEvents()
-        Dim lGrid As DataGridView = CType(lDialog.Controls.Find("SELCamLoads", True)(0).Controls(0), DataGridView)
-        Dim lRow As DataGridViewRow = lGrid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "Spring rating")
-        lRow.Cells(1).Value = "1"
-        Application.DoEvents()
-        Assert.Equal("1 N/mm", CStr(lRow.Cells(1).Value))
+        Assert.Equal("1 N/mm", CalculatorTests.Typed(lDialog, "SELCamLoads", "Spring rating", "1"))
         Press(lDialog, "btnCalculate")
 
         Dim p As Double = 20.0 / 35.0, lCoefficient As Double = 0

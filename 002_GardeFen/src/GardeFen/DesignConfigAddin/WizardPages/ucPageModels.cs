@@ -167,9 +167,11 @@ namespace GardeFen.DesignConfigAddin.WizardPages
             Control ctl = ra.RefEntityCreateControl(model, action, action.RefEntity);
             if (ctl == null)
                 return false;
-            if (!ra.RefEntityButtonClickEvent(ctl, model))
-                return ctl is ComboBox combo && ShowEntityList(ra, combo, action);
-            return TakeEntity(ra, ctl, action);
+            if (ra.RefEntityButtonClickEvent(ctl, model))
+                return TakeEntity(ra, ctl, action);
+            if (ctl is ComboBox combo)
+                ShowEntityList(ra, combo, action);
+            return false;
         }
 
         /// <summary>The entity control's value through the action's RefEntityAfterCellEdit, which either returns it or sets the action itself; true when the entity changed.</summary>
@@ -186,11 +188,11 @@ namespace GardeFen.DesignConfigAddin.WizardPages
         }
 
         /// <summary>Opens <paramref name="combo"/> over the action's Entity cell; each choice in it is taken, and it goes when hidden or left.</summary>
-        private bool ShowEntityList(IRuleAction ra, ComboBox combo, ModelAction action)
+        private void ShowEntityList(IRuleAction ra, ComboBox combo, ModelAction action)
         {
             ListViewItem lvi = listViewActions.Items.Cast<ListViewItem>().FirstOrDefault(i => i.Tag == action);
             if (lvi == null)
-                return false;
+                return;
             combo.Bounds = lvi.SubItems[1].Bounds;
             combo.SelectedIndexChanged += (s, e) => TakeEntity(ra, combo, action);
             combo.VisibleChanged += (s, e) => { if (!combo.Visible) listViewActions.Controls.Remove(combo); };
@@ -199,7 +201,6 @@ namespace GardeFen.DesignConfigAddin.WizardPages
             combo.BringToFront();
             combo.Focus();
             combo.DroppedDown = true;
-            return false;
         }
 
         /// <summary>The action's expression editor or parameter dialog; true when the action changed.</summary>
