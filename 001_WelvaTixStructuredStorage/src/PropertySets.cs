@@ -237,8 +237,11 @@ namespace WelvaTix.StructuredStorage
                         DocumentStatus status = DocumentStatus.Unknown;
 
                         // TryParse sets status to 0 on failure, overwriting the Unknown default.
-                        // An unparsable value therefore returns 0, which is no member.
-                        Enum.TryParse(itemValue.ToString(), true, out status);
+                        // An unparsable value is therefore mapped back to Unknown here.
+                        if (!Enum.TryParse(itemValue.ToString(), true, out status))
+                        {
+                            return DocumentStatus.Unknown;
+                        }
 
                         return status;
                     }

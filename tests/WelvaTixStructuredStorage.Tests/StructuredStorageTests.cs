@@ -43,6 +43,11 @@ public class StructuredStorageTests : IDisposable
             Assert.Equal(DocumentStatus.Released, sets.Status);
             Assert.Throws<InvalidOperationException>(() => summary.Add("Subject", "x"));
         }
+        using (PropertySets sets = PropertySets.Open(file, false))
+        {
+            sets[PropertySetIds.ExtendedSummaryInformation][7].Value = "In work";
+            Assert.Equal(DocumentStatus.Unknown, sets.Status);
+        }
         using (RootStorage root = RootStorage.OpenRead(file, StorageModeFlags.None))
         {
             Assert.Contains("AddIns", root.EnumerateEntries().Select(e => e.Name));
