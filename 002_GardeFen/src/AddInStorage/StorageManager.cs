@@ -51,7 +51,9 @@ namespace AddInStorage
                 }
                 catch { }
 
-                return OStream != null;
+                bool exists = OStream != null;
+                if (exists && Marshal.IsComObject(OStream)) { Marshal.ReleaseComObject(OStream); }
+                return exists;
             }
             catch (Exception ex)
             {
@@ -97,7 +99,14 @@ namespace AddInStorage
 
                         // OStream is now assigned, just serialize it into the document
                         result = new T();
-                        _WriteToStream(OStream, result);
+                        try
+                        {
+                            _WriteToStream(OStream, result);
+                        }
+                        finally
+                        {
+                            if (Marshal.IsComObject(OStream)) { Marshal.ReleaseComObject(OStream); }
+                        }
 
                         OStream = null;
                     }
@@ -105,7 +114,14 @@ namespace AddInStorage
                     return result;
                 }
 
-                _ReadFromStream(OStream, out result);
+                try
+                {
+                    _ReadFromStream(OStream, out result);
+                }
+                finally
+                {
+                    if (Marshal.IsComObject(OStream)) { Marshal.ReleaseComObject(OStream); }
+                }
 
                 OStream = null;
                 return result;
@@ -170,7 +186,14 @@ namespace AddInStorage
                 }
 
                 // OStream is now assigned, just serialize it into the document
-                _WriteToStream(OStream, data);
+                try
+                {
+                    _WriteToStream(OStream, data);
+                }
+                finally
+                {
+                    if (Marshal.IsComObject(OStream)) { Marshal.ReleaseComObject(OStream); }
+                }
             }
             catch
             {
