@@ -220,7 +220,7 @@ namespace GardeFen.DesignConfigAddin.Actions
         public CompilerResult CheckAction(ModelInfo model, ModelAction action)
         {
             string strUnknown = LanguageManager.LNG("actions_unknown_command", "Unknown command: {0}");
-            string cmd = action.RefEntity.ToUpperInvariant();
+            string cmd = (action.RefEntity ?? "").ToUpperInvariant();
 
             switch (cmd)
             {

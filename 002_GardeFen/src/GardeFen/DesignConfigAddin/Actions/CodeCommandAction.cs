@@ -195,7 +195,7 @@ namespace GardeFen.DesignConfigAddin.Actions
 
             // The name is upper-cased before matching, so the stored command name is
             // case-insensitive.
-            refEntity = action.RefEntity.ToUpperInvariant();
+            refEntity = (action.RefEntity ?? "").ToUpperInvariant();
             switch (refEntity)
             {
                 case "EXECUTE":

@@ -153,7 +153,7 @@ namespace GardeFen.DesignConfigAddin.Actions
 		public CompilerResult CheckAction(ModelInfo model, ModelAction action) {
 			// The command is upper-cased before the switch, so the check accepts the same
 			// case-insensitive names that ExecuteAction runs.
-			string command = action.RefEntity.ToUpperInvariant();
+			string command = (action.RefEntity ?? "").ToUpperInvariant();
 			if (String.IsNullOrEmpty(command)) {
 				return CompilerResult.Fail("DraftUpdate", "Command is mandatory", action.LinkID(model));
 			}

@@ -182,7 +182,7 @@ namespace GardeFen.DesignConfigAddin.Actions
     public CompilerResult CheckAction(ModelInfo model, ModelAction action)
     {
       // If we have a memory or embedded resource name
-      string RefUpper = action.RefEntity.ToUpperInvariant();
+      string RefUpper = (action.RefEntity ?? "").ToUpperInvariant();
 
       // The template is mandatory. Once it is present, the expression must check as a string.
       if (string.IsNullOrEmpty(RefUpper))
