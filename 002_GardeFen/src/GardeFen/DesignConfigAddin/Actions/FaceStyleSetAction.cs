@@ -263,9 +263,13 @@ namespace GardeFen.DesignConfigAddin.Actions
 
                 // Find face style in the parent assembly data
                 SolidEdgeDocument asmDoc = null;
-                // The fixed style is looked up only in the parent assembly, not in the part's own
-                // document as the editor list does.
+                // The fixed style is looked up in the parent assembly, or in the model's own
+                // document when there is no parent, as the editor list does.
                 asmDoc = (SolidEdgeDocument)SolidEdgeUtil.GetParentAsmFromBase64Key(Main.KeyContext, model.Refkey);
+                if (asmDoc == null)
+                {
+                    asmDoc = SolidEdgeUtil.GetDocumentFromBase64Key(Main.KeyContext, model.Refkey, "");
+                }
 
                 bool exists = asmDoc.FaceStyleExist(action.RefEntity);
                 if (!exists)
