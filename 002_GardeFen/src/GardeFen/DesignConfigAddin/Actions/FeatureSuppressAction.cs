@@ -190,7 +190,7 @@ namespace GardeFen.DesignConfigAddin.Actions
          // The feature is looked up before the expression is checked, so a missing feature is
          // reported first.
          var feature = SolidEdgeUtil.FindFeature(doc, action.RefEntity);
-         if (feature == null)
+         if (feature == null && action.RefEntity != "PATTERN_ITEM")
          {
             return CompilerResult.Fail("SuppressFeature", LanguageManager.LNG1("cmn_notFound_feat", "Feature not found: {0}", action.RefEntityUI()));
          }
