@@ -265,7 +265,7 @@ namespace GardeFen.DesignConfigAddin.Actions
       }
       else
       {
-        newFileName = model.File.Replace(Path.GetFileNameWithoutExtension(oldFileName), newNameNoExtension);
+        newFileName = Path.Combine(Path.GetDirectoryName(oldFileName), newNameNoExtension + Path.GetExtension(oldFileName));
       }
 
       UpdateLog(parResult);
