@@ -121,6 +121,39 @@ namespace DesignConfigAddinTests
         }
 
         [Fact]
+        public void ARequiredInputKeyedByAFieldNameThatIsNoVariableNamePassesValidation()
+        {
+            var asm = NewAssembly(out string key);
+            var data = TwoInputModel(key);
+            data.Inputs.Add(new InputField { Name = "Leg Height", Label = "Leg Height", Position = 3, DataType = InputField.EFieldDataType.@double, Required = true });
+            var control = Open(asm, data);
+            Assert.False(control.Compiler.CompileDataModelForInput().Failed);
+
+            var values = new System.Collections.Hashtable { ["Width"] = 2.0, ["Height"] = 3.5, ["Leg Height"] = 70.0 };
+            var result = control.Compiler.SetInputValuesAndValidate(values, out bool invalid);
+
+            Assert.False(result.Failed || invalid, result.ToString());
+        }
+
+        [Fact]
+        public void APlacePartWithAMatrixExpressionAndNoStoredModePlacesThePartByItsMatrix()
+        {
+            var asm = NewAssembly(out string key);
+            var data = TwoInputModel(key);
+            var frame = new ModelInfo { ID = "M0", Name = "Frame.asm", File = Path.Combine(dir, "Frame.asm"), Refkey = DataModelExt.MainAsmKey, Type = ModelInfo.EModelType.assembly, Selected = true };
+            frame.ModelActions.Add(new ModelAction { ID = "P1", Position = 1, Version = "1", Type = ModelAction.EActionType.placepart, RefEntity = Path.Combine(dir, "Plate.par"), Expression = "PosMatrix(Vectorize(Input.Width,0,0),0,0,0)" });
+            data.Models.Add(frame.Refkey, frame);
+            var control = Open(asm, data);
+            control.AddinLicense = AILicenseManager.ELicenseType.standard; // behind the licence check: placing a part needs the standard tier
+
+            RunOk(control, new LogManager(), ("Width", 2.0), ("Height", 3.5));
+
+            Assert.Equal(2, asm.Occurrences.Count);
+            asm.Occurrences.Item(2).GetOrigin(out double x, out double y, out double z);
+            Assert.NotEqual(0.0, x);
+        }
+
+        [Fact]
         public void CodeLoopRepeatsItsBodyOverAList()
         {
             var asm = NewAssembly(out string key);

@@ -68,9 +68,9 @@ namespace GardeFen.DesignConfigAddin.Actions
 
 		public PlacePartAction.EPlacePartMode GetPlacePartMode(ModelAction mdlAction)
 		{
-			// An action with no expression defaults to Matrix and one with an expression to
-			// Position; a mode stored on the action overrides this default.
-			PlacePartAction.EPlacePartMode defval = string.IsNullOrEmpty(mdlAction.Expression) ? PlacePartAction.EPlacePartMode.Matrix : PlacePartAction.EPlacePartMode.Position;
+			// An action with no expression defaults to Position and one with an expression to
+			// Matrix; a mode stored on the action overrides this default.
+			PlacePartAction.EPlacePartMode defval = string.IsNullOrEmpty(mdlAction.Expression) ? PlacePartAction.EPlacePartMode.Position : PlacePartAction.EPlacePartMode.Matrix;
 			return GetMode(mdlAction, defval);
 		}
 		public void SetPlacePartMode(ModelAction mdlAction, PlacePartAction.EPlacePartMode mode)
@@ -660,6 +660,7 @@ namespace GardeFen.DesignConfigAddin.Actions
 						{
 							result = CompilerResult.Fail(refLog, errmsg);
 						}
+						if (result.Failed) return result;
 
 						if (refMap != null && refMap.Count > 0)
 						{
