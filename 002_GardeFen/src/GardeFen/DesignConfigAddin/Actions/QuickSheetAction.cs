@@ -226,7 +226,7 @@ namespace GardeFen.DesignConfigAddin.Actions
           if (resd == null) return CompilerResult.Fail(msg, string.Format(resMissFile, refent));
 
           // Save the file in temporary folder
-          string resfile = Path.Combine(model.ModelFolder(), resd.Name);
+          string resfile = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + "_" + resd.Name);
           resd.SaveAs(resfile, true);
 
           // Switch it to refent
