@@ -905,7 +905,7 @@ namespace GardeFen.DesignConfigAddin
 			var fileItem = dataModel.FindResourceFile(resFileName);
 			if (fileItem == null) return null;
 			byte[] ImageBytes = Convert.FromBase64String(fileItem.Content);
-			using (MemoryStream ms = new MemoryStream(ImageBytes))
+			MemoryStream ms = new MemoryStream(ImageBytes);
 			{
 				return Image.FromStream(ms);
 			}
@@ -973,7 +973,7 @@ namespace GardeFen.DesignConfigAddin
 		public static Image GetFileResourceImage(this FileResourceItem fItem)
 		{
 			byte[] ImageBytes = Convert.FromBase64String(fItem.Content);
-			using (MemoryStream ms = new MemoryStream(ImageBytes))
+			MemoryStream ms = new MemoryStream(ImageBytes);
 			{
 				switch (fItem.FileExtension())
 				{
