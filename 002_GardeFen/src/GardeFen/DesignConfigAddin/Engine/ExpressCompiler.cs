@@ -951,7 +951,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                 }
             }
 
-            if (!string.IsNullOrEmpty(expectedType))
+            if (!string.IsNullOrEmpty(expectedType) && expectedType != "structure")
             {
                 if (!CanConvertTypes(actualType, expectedType))
                 {
@@ -1956,7 +1956,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                             case "double[]": typeKind = FormCodeLoop.EItemValueDataType.Vector; break;
                             case "string[]": typeKind = FormCodeLoop.EItemValueDataType.Tablerow; break;
                             case "structure": typeKind = FormCodeLoop.EItemValueDataType.Structure; break;
-                            case Type_Model: typeKind = FormCodeLoop.EItemValueDataType.Model; break;
+                            case "modeltype": typeKind = FormCodeLoop.EItemValueDataType.Model; break;
                         }
 
                         // GETLOOPVALUES only works while the runner is executing a loop action
@@ -2318,6 +2318,7 @@ namespace GardeFen.DesignConfigAddin.Engine
             double cr = SolidEdgeActions.GetVariableValue(Main.KeyContext, rule.ModelRef, rule.VarRef, out outErrors);
             if (!string.IsNullOrEmpty(rule.SimpleExp))
             {
+                if (!string.IsNullOrEmpty(outErrors)) return null;
                 _XR.AddMeVar("double", FMValue.NewDouble(cr), "", "");
                 cr = _XR.EvalAsDouble(rule.SimpleExp, out outErrors);
                 if (!string.IsNullOrEmpty(outErrors)) return null;
@@ -2870,7 +2871,7 @@ namespace GardeFen.DesignConfigAddin.Engine
                     string errTitle = this.lng_input_validation + " (" + fname + ")";
                     InputField fld = Main.Data.GetFieldByName(fname);
 
-                    object value = Inputs[fname];
+                    object value = Inputs[fld.VariabilizedName()];
                     bool bValue = false;
                     string sValue = string.Empty;
                     if (value != null)
