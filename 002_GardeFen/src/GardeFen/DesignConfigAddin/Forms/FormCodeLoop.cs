@@ -12,7 +12,6 @@ using System.Globalization;
 using System.Collections.Generic;
 using System.Linq;
 using GardeFen.VisualBasic.Utility;
-using System.Threading.Tasks;
 using System.IO;
 
 namespace GardeFen.DesignConfigAddin.Forms
@@ -88,6 +87,7 @@ namespace GardeFen.DesignConfigAddin.Forms
             this.tbfxToRng.TextChanged += Expression_TextChanged;
 
             this.tbfxStepRng.ButtonClick += Expression_ButtonClick;
+            this.tbfxStepRng.TextChanged += Expression_TextChanged;
 
             this.gridValues.AfterEdit += (object sender, RowColEventArgs e) => {
                 OnControlModified(sender);
@@ -508,9 +508,9 @@ namespace GardeFen.DesignConfigAddin.Forms
 
             else if (_action.Expression.DecodeFuncArgsInString("TableDB", ref strFuncArgs))
             {
-                // Only the first two comma-separated pieces are used, as connection string and
+                // The text before the first comma is the connection string and the rest is the
                 // query.
-                var args = strFuncArgs.Split(",".ToCharArray());
+                var args = strFuncArgs.Split(",".ToCharArray(), 2);
                 tabControl1.SelectedTab = tabPageDatasource;
                 InputField inDataDb = new InputField() { Name = "Loop", SourceType = InputField.EValueSourceType.external, ExternalSource = InputField.EExternalSourceType.database };
 
@@ -543,7 +543,7 @@ namespace GardeFen.DesignConfigAddin.Forms
             }
             else if (_action.Expression.DecodeFuncArgsInString("ReadTableFromFile", ref strFuncArgs))
             {
-                var args = strFuncArgs.Split(",".ToCharArray());
+                var args = strFuncArgs.Split(",".ToCharArray(), 2);
                 tabControl1.SelectedTab = tabPageDatasource;
                 InputField inDataTxt = new InputField() { Name = "Loop", SourceType = InputField.EValueSourceType.external, ExternalSource = InputField.EExternalSourceType.datafile };
 
@@ -865,8 +865,8 @@ namespace GardeFen.DesignConfigAddin.Forms
         }
 
         /// <summary>
-        /// Only digits and a point are accepted, in the invariant culture. "2.5" passes. "-2.5",
-        /// "1,5", "1e3" and " 2" fail.
+        /// Only a leading sign, digits and a point are accepted, in the invariant culture. "2.5"
+        /// and "-2.5" pass. "1,5", "1e3" and " 2" fail.
         /// </summary>
         private bool ValidateDoubleList()
         {
@@ -874,7 +874,7 @@ namespace GardeFen.DesignConfigAddin.Forms
 
             if (rows.ToList().Any(s =>
             {
-                return !double.TryParse(s, NumberStyles.AllowDecimalPoint, CultureInfo.InvariantCulture, out _);
+                return !double.TryParse(s, NumberStyles.AllowDecimalPoint | NumberStyles.AllowLeadingSign, CultureInfo.InvariantCulture, out _);
             }))
             {
                 UIUtil.ShowWarningDialog(this, "One or more elements appear not of decimal type.");
@@ -1095,11 +1095,12 @@ namespace GardeFen.DesignConfigAddin.Forms
         #region //Grid
 
         /// <summary>
-        /// This is the same rule as ValidateDoubleList, so "-3" or "1e5" count as non-numeric.
+        /// This is the same rule as ValidateDoubleList, so "-3" counts as numeric and "1e5" does
+        /// not.
         /// </summary>
         private bool IsNumeric(string s)
         {
-            return (Double.TryParse(s, NumberStyles.AllowDecimalPoint, CultureInfo.InvariantCulture, out _));
+            return (Double.TryParse(s, NumberStyles.AllowDecimalPoint | NumberStyles.AllowLeadingSign, CultureInfo.InvariantCulture, out _));
         }
 
         /// <summary>
@@ -1543,9 +1544,9 @@ namespace GardeFen.DesignConfigAddin.Forms
 
         private void btnEditExcel_Click(object sender, EventArgs e)
         {
-            // This runs off the UI thread so the dialog stays responsive while Excel is open. Grid
-            // updates go back through InvokeIfRequired.
-            Task.Run(EditWithExcel);
+            // This runs on the UI thread, so the grid and dialogs are only used from that thread.
+            // The dialog waits while Excel is open.
+            EditWithExcel();
         }
 
         private void EditWithExcel()
@@ -1692,6 +1693,7 @@ namespace GardeFen.DesignConfigAddin.Forms
                         if (_ValuesSavePending)
                         {
                             DoCreateValuesExp();
+                            if (_ValuesSavePending) return;
                         }
                         break;
 
