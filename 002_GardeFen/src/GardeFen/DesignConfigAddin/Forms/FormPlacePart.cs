@@ -211,6 +211,10 @@ namespace GardeFen.DesignConfigAddin.Forms {
                 combo.Items.Insert(0, "BY_EXP");
                 combo.Items.Insert(0, "BASE_ASM");
             } catch (Exception ex) {
+                if (combo != null) {
+                    combo.Items.Clear();
+                    combo.Items.AddRange(new object[] { "BASE_ASM", "BY_EXP", "LAST_SELECTED", "LAST_PLACED" });
+                }
                 UIUtil.ShowExceptionDialog(_main,ex);
             }
         }
