@@ -91,7 +91,7 @@ namespace GardeFen.DesignConfigAddin.Forms
 				}
 				return retVal;
 			}
-			public bool IsValueTag { get { return Tag.Contains("="); } }
+			public bool IsValueTag { get { return Tag != null && Tag.Contains("="); } }
 			/// <summary>
 			/// Keeps the text before the first '=' and adds '='. For example, "W=5)" gives "W=".
 			/// </summary>
@@ -109,7 +109,7 @@ namespace GardeFen.DesignConfigAddin.Forms
 						OrigTag = $"{ValueTag}{ValueStr})";
 						return true;
 					}
-				}else if(TagsUtil.IsTagInString(tagStr, Tag))
+				}else if(Tag != null && TagsUtil.IsTagInString(tagStr, Tag))
 				{
 					OrigTag =Tag;
 					return true;
