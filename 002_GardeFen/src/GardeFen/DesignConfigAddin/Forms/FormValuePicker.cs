@@ -447,7 +447,8 @@ namespace GardeFen.DesignConfigAddin.Forms
 			if (this.RectangleToScreen(this.ClientRectangle).Contains(Cursor.Position))
 			{
 				if (MultiMode) return;
-				CANCEL();
+				OK();
+				return;
 			}
 
 			if (e.Button == MouseButtons.Right)
