@@ -168,9 +168,8 @@ namespace GardeFen.DesignConfigAddin
                 Type = ModelInfo.EModelType.drawing,
             };
 
-            // Document data is read from the unresolved dftFile name as passed in, not from
-            // resolvedDraftPath.
-            SolidEdgeUtil.GetDocNumRevPrjFromSEFile(dftFile, ref mi.DocNum, ref mi.DocRev, ref mi.DocPrj);
+            // Document data is read from resolvedDraftPath.
+            SolidEdgeUtil.GetDocNumRevPrjFromSEFile(resolvedDraftPath, ref mi.DocNum, ref mi.DocRev, ref mi.DocPrj);
 
             mi.UpdateRelativePath(basePath);
 
