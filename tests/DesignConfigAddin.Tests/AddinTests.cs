@@ -65,5 +65,31 @@ namespace DesignConfigAddinTests
                 File.Delete(file);
             }
         }
+
+        [Fact]
+        public void StoredRulesThatCannotBeReadAreKeptWhenTheDocumentIsSaved()
+        {
+            var storage = (System.Runtime.InteropServices.ComTypes.IStorage)asm[AppName, 0];
+            storage.CreateStream("DataModel", 0x1012, 0, 0, out var stream);
+            byte[] damaged = System.Text.Encoding.UTF8.GetBytes("{ \"Models\": [");
+            stream.Write(damaged, damaged.Length, IntPtr.Zero);
+            var addIn = new DesignConfigAddin();
+            ((SolidEdgeHost.AddIns)app.AddIns).Connect(addIn);
+            ((ISEAddInEdgeBarEvents)addIn).AddPage(asm);
+            var ctrl = (MyEdgeBarControl)addIn.EdgeBarController.EdgeBarPages.Single().Control;
+            ctrl.InitByPage();
+            ctrl.AddInActive = true;
+
+            var file = Path.Combine(Path.GetTempPath(), "dc-addin-" + Guid.NewGuid().ToString("N") + ".asm");
+            try
+            {
+                asm.SaveAs(file);
+                Assert.True(StorageManager<DataModel>.HasDataModelFromStorage(AppName, asm));
+            }
+            finally
+            {
+                File.Delete(file);
+            }
+        }
     }
 }

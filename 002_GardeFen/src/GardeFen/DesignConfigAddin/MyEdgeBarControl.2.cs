@@ -968,14 +968,14 @@ namespace GardeFen.DesignConfigAddin
 					catch { }
 
 					// A non-empty model is written together with a custom property holding the
-					// add-in version. An empty model removes both, so that a document with nothing
-					// to configure carries no marker.
+					// add-in version. An empty model removes both, unless the stored rules could not
+					// be read, so that a document with nothing to configure carries no marker.
 					if (!Data.IsEmpty())
 					{
 						SaveDataModelToStorage();
 						GardeFen.DesignConfigAddin.SolidEdgeUtil.SetCustomProperty(doc, Const.Prop_SEDC, GetSEDCVersion().ToString());
 					}
-					else
+					else if (!_dataLoadFailed)
 					{
 						DeleteDataModelInStorage();
 						GardeFen.DesignConfigAddin.SolidEdgeUtil.DelCustomProperty(doc, Const.Prop_SEDC);
@@ -1134,14 +1134,18 @@ namespace GardeFen.DesignConfigAddin
 			catch (Exception exc)
 			{
 				SystemUtil.Debug("SaveDataModelToStorage", exc);
+				throw;
 			}
 		}
+
+		private bool _dataLoadFailed;
 
 		public void LoadDataModelFromStorage(bool createIfMissing)
 		{
 			try
 			{
 				DataModel model = StorageManager<DataModel>.GetDataModelFromStorage("DesignConfig", (SolidEdgeDocument)_asmDoc, createIfMissing);
+				_dataLoadFailed = false;
 				// A null result from storage keeps the current model. DraftModels is never left
 				// null after loading.
 				if (model != null)
@@ -1153,6 +1157,7 @@ namespace GardeFen.DesignConfigAddin
 			catch (Exception exc)
 			{
 				SystemUtil.Debug("LoadDataModelFromStorage", exc);
+				_dataLoadFailed = true;
 			}
 		}
 

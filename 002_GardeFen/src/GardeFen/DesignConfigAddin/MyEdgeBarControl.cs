@@ -898,14 +898,15 @@ namespace GardeFen.DesignConfigAddin
                     }
                     catch { }
                     // A non-empty model is stored and the document is tagged with the add-in
-                    // version. An empty model clears both, so other code that looks for the tag
-                    // finds only assemblies that really carry rules.
+                    // version. An empty model clears both, unless the stored rules could not be
+                    // read, so other code that looks for the tag finds only assemblies that really
+                    // carry rules.
                     if (!_data.IsEmpty())
                     {
                         SaveDataModelToStorage();
                         doc.SetCustomProperty(Const.Prop_SEDC, GetSEDCVersion().ToString());      // to spot SE Design Config enabled assemblies
                     }
-                    else
+                    else if (string.IsNullOrEmpty(_rule_loading_error))
                     {
                         DeleteDataModelInStorage();
                         doc.DelCustomProperty(Const.Prop_SEDC);
@@ -1053,6 +1054,7 @@ namespace GardeFen.DesignConfigAddin
             catch (Exception e)
             {
                 SystemUtil.Debug("SaveDataModelToStorage", e);
+                throw;
             }
         }
 
