@@ -641,7 +641,7 @@ namespace GardeFen.DesignConfigAddin
                 _seApp = doc.Application;
                 // The base path follows the worker document's folder, which KeyContext then uses
                 // for key lookups.
-                MasterBasePath = this.AsmPath;
+                MasterBasePath = (_asmDoc != null) ? this.AsmPath : Path.GetDirectoryName(doc.FullName.StripNonPrintableCharacters());
                 InitByPage();
             }
             catch ( Exception ex ) { UIUtil.ShowExceptionDialog(this.Window, ex); }
@@ -688,9 +688,12 @@ namespace GardeFen.DesignConfigAddin
             // not be null, as checked above.
             _seApp = (asm != null) ? asm.Application : occ.Application;
             // The cached path and file name are filled while _asmDoc is set. With a null assembly,
-            // reading _asmDoc.FullName throws here.
-            _ = AsmPath;
-            _ = AsmFile;
+            // they are left empty.
+            if (_asmDoc != null)
+            {
+                _ = AsmPath;
+                _ = AsmFile;
+            }
             InitEnvironment();
 
             //
