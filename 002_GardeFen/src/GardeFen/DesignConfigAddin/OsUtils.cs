@@ -11,6 +11,7 @@ namespace GardeFen.DesignConfigAddin
         /// Layout must match the native structure field for field; SizeOf on this struct is what
         /// the size field receives.
         /// </summary>
+        [StructLayout(LayoutKind.Sequential, CharSet = CharSet.Unicode)]
         internal struct OSVERSIONINFOEX
         {
             //
