@@ -121,8 +121,7 @@ namespace GardeFen.DesignConfigAddin.Panels
         public void OnStartEditRule(RuleItem rule)
         {
             thisRule = rule;
-            // This clone lets OnRestoreEditRule undo the edits and gives SaveRule the starting
-            // name.
+            // This clone lets OnRestoreEditRule undo the edits.
             _ruleBackup = rule.Clone();
             // The combo must be filled before LoadRule so that SetModelRef can select the model.
             UIUtil.FillComboWithObjectList(cbSourceModel, Main.Data.SelectedModels(), "Name", false);
@@ -167,9 +166,9 @@ namespace GardeFen.DesignConfigAddin.Panels
         {
             if (thisRule == null) return;
 
-            // The old name comes from the clone taken when editing began, so a rename is detected
-            // against that name even if the rule was saved in between.
-            string oldname = _ruleBackup?.Name;
+            // The old name comes from the rule as last saved, so a rename is detected
+            // against the name its references currently use.
+            string oldname = thisRule.Name;
             string newname = tbRuleName.Text;
 
             if ((oldname.IsStringRenamed(newname)))
