@@ -35,6 +35,26 @@ namespace DesignConfigAddinTests
             Assert.Equal(new[] { "C1", "C2" }, list.Columns.Cast<ColumnHeader>().Skip(2).Select(c => c.Text));
         }
 
+        [Theory]
+        [InlineData(RuleItem.ERuleType.propbinding)]
+        [InlineData(RuleItem.ERuleType.varbinding)]
+        [InlineData(RuleItem.ERuleType.truthtable)]
+        public void ARuleRenamedAndSavedTwiceInOneEditKeepsTheRulesThatUseItPointingAtIt(RuleItem.ERuleType type)
+        {
+            var page = PagesSample.Page<ucPageRules>(ctl, "PAGE_RULES");
+            RuleItem rule = page.AddRule(type);
+            var user = new RuleItem { Name = "Total", RuleType = RuleItem.ERuleType.expression, SimpleExp = rule.Name + " + 1" };
+            ctl.Data.Rules.Add(user);
+            var name = Field<TextBox>(page.GetRulePanel(type), "tbRuleName");
+
+            name.Text = "Width";
+            page.OnBeforeSave();
+            name.Text = "Depth";
+            page.OnBeforeSave();
+
+            Assert.Equal("Depth + 1", user.SimpleExp);
+        }
+
         [Fact]
         public void ASegmentTypeChosenInItsDropDownOnTheRenameRulePanelIsKept()
         {

@@ -212,11 +212,11 @@ namespace GardeFen.DesignConfigAddin.Panels
             if (thisRule == null)
                 return;
 
-            string oldName = _ruleBackup?.Name;
+            string oldName = thisRule.Name;
             string newName = tbRuleName.Text;
 
-            // Variable references are renamed from the name held when editing started, not the
-            // last saved name, and only when that old name is in use. This runs before
+            // Variable references are renamed from the last saved name, and only when that old
+            // name is in use. This runs before
             // thisRule.Name changes.
             if (SafeUtil.IsStringRenamed(oldName, newName))
             {

@@ -289,8 +289,8 @@ namespace GardeFen.DesignConfigAddin.Panels
     {
       this.thisRule = rule;
 
-      // The backup is taken before loading, so a restore or a rename check sees the rule as it was
-      // when editing started.
+      // The backup is taken before loading, so a restore sees the rule as it was when editing
+      // started.
       _ruleBackup = thisRule.Clone();
       this.LoadRule();
     }
@@ -404,10 +404,10 @@ namespace GardeFen.DesignConfigAddin.Panels
       if (this.thisRule == null)
         return;
 
-      var originalName = _ruleBackup?.Name;
+      var originalName = this.thisRule.Name;
       var newName = this.tbRuleName.Text;
-      // The rename is compared with the name held when editing started, and other rules are
-      // rewritten only if they use that name.
+      // The rename is compared with the name as last saved, and other rules are rewritten only
+      // if they use that name.
       if (SafeUtil.IsStringRenamed(originalName, newName))
       {
         List<string> usedByRules;

@@ -178,7 +178,7 @@ namespace GardeFen.DesignConfigAddin.Panels
                 return;
 
             //check if variable is renamed, then update any occurrance in rules
-            var oldVarName = _ruleBackup?.Name;
+            var oldVarName = thisRule.Name;
             var newVarName = tbRuleName.Text;
             if (SafeUtil.IsStringRenamed(oldVarName, newVarName))
             {

@@ -106,8 +106,7 @@ namespace GardeFen.DesignConfigAddin.Panels
     public void OnStartEditRule(RuleItem rule)
     {
       this.thisRule = rule;
-      // The clone serves OnRestoreEditRule and gives SaveRule the name the rule had when editing
-      // began.
+      // The clone serves OnRestoreEditRule.
       _ruleBackup = rule.Clone() as RuleItem;
 
       // Fill the model combo
@@ -183,9 +182,8 @@ namespace GardeFen.DesignConfigAddin.Panels
     {
       if (thisRule == null) return;
 
-      // The old name comes from the backup, not thisRule.Name, which a previous save may already
-      // have changed; no backup gives null.
-      string prevRuleName = _ruleBackup?.Name;
+      // The old name is the rule's name as last saved, the name its references currently use.
+      string prevRuleName = thisRule.Name;
       string nextRuleName = tbRuleName.Text;
       if (SafeUtil.IsStringRenamed(prevRuleName, nextRuleName))
       {
