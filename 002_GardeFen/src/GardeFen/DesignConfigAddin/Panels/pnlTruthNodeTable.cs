@@ -539,6 +539,12 @@ namespace GardeFen.DesignConfigAddin.Panels
           return;
 
         int maxlen = txt.Max(dt => dt.Length);
+        var knownMarkers = new[] { "TYPE", "IN", "OUT" };
+        if (txt.Any(row => !knownMarkers.Contains(row[0].RemoveQuote())))
+        {
+          UIUtil.ShowWarningDialog(this, LanguageManager.LNG("pnlTruthNodeTable_ExcelImportFail", "Cannot read back TruthTable file, expected TYPE|IN|OUT markers on first column."));
+          return;
+        }
         foreach (string[] item in txt)
         {
           switch (item[0].RemoveQuote())
