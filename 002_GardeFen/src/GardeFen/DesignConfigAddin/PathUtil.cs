@@ -177,6 +177,7 @@ namespace GardeFen.DesignConfigAddin
             // If the URIs differ in host, the result stays absolute. Only the file prefix is
             // stripped from it.
             if (relativePath.StartsWith(@"file:\\\")) relativePath = relativePath.Replace(@"file:\\\", "");
+            else if (relativePath.StartsWith(@"file:\\")) relativePath = relativePath.Substring("file:".Length);
             return relativePath;
         }
 
