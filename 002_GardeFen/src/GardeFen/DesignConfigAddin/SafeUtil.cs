@@ -84,10 +84,9 @@ namespace GardeFen.DesignConfigAddin
             // Empty input counts as parseable, matching ParseDbl returning 0 for it.
             if (string.IsNullOrEmpty(s)) return true;
             double val = ParseDbl(s);
+            // ParseDbl gives NaN for text it cannot parse; any zero text, such as "0.0" or
+            // "0,00", is accepted.
             if (double.IsNaN(val)) return false;
-            // A result of 0 is accepted only for the literal "0". So "0.0" or "0,00" are reported
-            // as not parseable.
-            if (val == 0.0 && s != "0") return false; //ParseDbl return 0 by default!
             return true;
         }
 
@@ -198,10 +197,10 @@ namespace GardeFen.DesignConfigAddin
             T value = defvalue;
             if (!string.IsNullOrEmpty(s))
             {
-                // On failure, TryParse sets value to default(T), not defvalue, so an unknown name
-                // yields the zero member. Matching is case-sensitive, and numeric strings are
+                // On failure, TryParse sets value to default(T), so defvalue is restored for an
+                // unknown name. Matching is case-sensitive, and numeric strings are
                 // accepted even if undefined.
-                Enum.TryParse(s, out value);
+                if (!Enum.TryParse(s, out value)) value = defvalue;
             }
             return value;
         }
@@ -300,13 +299,11 @@ namespace GardeFen.DesignConfigAddin
             string newValue = value + "_2";
             int length = value.Length;
             // A trailing digit is bumped instead of appending "_2": "Part1" becomes "Part2". A
-            // trailing '9' produces "10", which Convert.ToChar cannot turn into a char, so it
-            // throws.
+            // trailing '9' becomes "10".
             char lastchar = value[length - 1];
             if (char.IsNumber(lastchar))
             {
-                lastchar = Convert.ToChar((int.Parse(lastchar.ToString()) + 1).ToString());
-                newValue = value.Substring(0, length - 1) + lastchar.ToString();
+                newValue = value.Substring(0, length - 1) + (int.Parse(lastchar.ToString()) + 1).ToString();
             }
             // Recursion repeats until no clash remains. The result of the inner call is written
             // back through newValue.
