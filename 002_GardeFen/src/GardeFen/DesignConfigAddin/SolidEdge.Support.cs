@@ -874,7 +874,7 @@ namespace GardeFen.DesignConfigAddin
                 // copied-part link is repointed to replaceFile.
                 if (options.ReplaceIntoPartCopy)
                 {
-                    return ReplacePartCopy((SolidEdgeDocument)occ.OccurrenceDocument, options.OldPartCopyFile, replaceFile, false, out outError);
+                    return ReplacePartCopy((SolidEdgeDocument)(occ ?? subocc.ThisAsOccurrence).OccurrenceDocument, options.OldPartCopyFile, replaceFile, false, out outError);
                 }
 
                 // --------------------------
