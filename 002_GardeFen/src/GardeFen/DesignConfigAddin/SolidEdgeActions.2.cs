@@ -237,11 +237,23 @@ namespace GardeFen.DesignConfigAddin
             catch (Exception ex)
             {
                 outError = ex.Message;
+                if (propSets != null)
+                {
+                    try
+                    {
+                        propSets.Close();
+                    }
+                    catch
+                    {
+                    }
+                    Marshal.ReleaseComObject(propSets);
+                    propSets = null;
+                }
                 return false;
             }
             finally
             {
-                // This runs on every early return from a match and after an exception. The file is
+                // This runs on every early return from a match. The file is
                 // saved, closed and released here, which is what commits a prop.Save() made above.
                 if (propSets != null)
                 {
