@@ -258,6 +258,7 @@ namespace GardeFen.DesignConfigAddin
                 // The retry budget is for CreateReferenceCSys only. After five failed retries the
                 // exception is rethrown, carrying the inner exception of the last failure.
                 int tryCount = 5;
+                double[][] basePosMX = posMX;
 
                 SolidEdge.Framework.Interop.SolidEdgeDocument newModelDoc = null;
                 SolidEdge.Framework.Interop.Reference mdlCsysRef = null;
@@ -266,13 +267,14 @@ namespace GardeFen.DesignConfigAddin
                 // This loop runs once for every path except the csys-mate path. There, a failed
                 // CreateReferenceCSys is retried up to five times, waiting for idle about 500 ms
                 // each time. On each retry newModelDoc and the csys locals are read again, and
-                // posMX is multiplied again.
+                // posMX is recomputed from the caller's value.
                 while (true)
                 {
                     newModelDoc = newOcc.OccurrenceDocument as SolidEdge.Framework.Interop.SolidEdgeDocument;
 
                     mdlCsysRef = null;
                     mdlCsys = null;
+                    posMX = basePosMX;
 
                     if (string.IsNullOrEmpty(options.OrigCSys))
                     {
@@ -427,8 +429,8 @@ namespace GardeFen.DesignConfigAddin
 
                                     SolidEdgeUtil.WaitForIdleWithTimeout(context.seApp, 500);
 
-                                    // posMX has already been multiplied in this pass, so a retry
-                                    // compounds the transform again before the next attempt.
+                                    // posMX is reset to the caller's value at the start of the
+                                    // next pass before it is multiplied again.
                                     continue;
                                 }
 
