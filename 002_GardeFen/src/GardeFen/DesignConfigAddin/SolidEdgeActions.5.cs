@@ -258,8 +258,8 @@ namespace GardeFen.DesignConfigAddin
                 if (!string.IsNullOrEmpty(options.ModelLink))
                 {
                     // A ModelConf starting with "#" names a sub-model for ChangeSource, for
-                    // example "#Sub1" passes "Sub1". The same ModelConf, trimmed, is still
-                    // assigned as Configuration below.
+                    // example "#Sub1" passes "Sub1". Such a ModelConf is not assigned as
+                    // Configuration below.
                     if (!string.IsNullOrEmpty(options.ModelConf) && options.ModelConf.StartsWith("#"))
                     {
                         string refSubModel = options.ModelConf.Substring(1);
@@ -277,7 +277,7 @@ namespace GardeFen.DesignConfigAddin
                 // MatchConfiguration keeps the view on the assigned configuration. ForceUpdate
                 // rebuilds the view so the later origin, crop and scale steps work on the new
                 // geometry.
-                if (!string.IsNullOrEmpty(options.ModelConf))
+                if (!string.IsNullOrEmpty(options.ModelConf) && !options.ModelConf.StartsWith("#"))
                 {
                     cv.view.Configuration = options.ModelConf.Trim();
                     cv.view.MatchConfiguration = true;
