@@ -243,6 +243,19 @@ namespace DesignConfigAddinTests
         }
 
         [Fact]
+        public void ASaveAsToAnImageLeavesTheHostsAlertsOn()
+        {
+            var asm = NewAssembly(out string key);
+            var control = Open(asm, TwoInputModel(key, new ModelAction { Type = ModelAction.EActionType.modelsaveas, Expression = "\"Plate.png\"" }));
+            control.AddinLicense = AILicenseManager.ELicenseType.standard;
+
+            RunOk(control, new LogManager(), ("Width", 2.0), ("Height", 3.5));
+
+            Assert.True(File.Exists(Path.Combine(dir, "Plate.png")));
+            Assert.True(app.DisplayAlerts);
+        }
+
+        [Fact]
         public void FeatureSuppressSuppressesTheNamedFeatureWhenItsExpressionHolds()
         {
             var asm = NewAssembly(out string key);

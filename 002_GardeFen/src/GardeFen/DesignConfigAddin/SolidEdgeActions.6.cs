@@ -411,8 +411,9 @@ namespace GardeFen.DesignConfigAddin
                                         default(SeImageQualityType), false);
                                     // Alerts are turned off here even when SuppressWarnings is
                                     // false, so closing the temporary window raises no prompt. The
-                                    // finally block restores the old value only if it was saved
-                                    // earlier.
+                                    // old value is kept first if not already kept, and the finally
+                                    // block restores it.
+                                    if (!oldConfDisplayAlerts.HasValue) oldConfDisplayAlerts = appSE.DisplayAlerts;
                                     appSE.DisplayAlerts = false;
                                     window.Close(false, Type.Missing, Type.Missing);
                                     appSE.DoIdle();
@@ -622,7 +623,7 @@ namespace GardeFen.DesignConfigAddin
                     } catch (Exception cexc) {
                         if (retry > 0) { retry--; continue; }
                         errors = "SaveFlatPattern: " + cexc.Message + "\n\rStackTrace: " + cexc.StackTrace;
-                        break;
+                        return false;
                     }
                 }
                 overallResult = true;
