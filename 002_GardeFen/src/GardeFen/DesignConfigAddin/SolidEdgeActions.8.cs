@@ -737,12 +737,13 @@ namespace GardeFen.DesignConfigAddin
                 p.StartInfo.CreateNoWindow = true;
                 p.StartInfo.UseShellExecute = false;
                 p.Start();
-                // The output streams are read only after the process has exited, so a script that
-                // writes more than the pipe buffer holds can block before it exits.
+                // Both output streams are drained while the process runs, so a script that writes
+                // a lot of text does not block on a full pipe.
+                System.Threading.Tasks.Task<string> errTask = p.StandardError.ReadToEndAsync();
+                string sOutput = p.StandardOutput.ReadToEnd();
                 p.WaitForExit();
                 System.Threading.Thread.Sleep(100); // short delay to let error capture complete
-                string sOutput = p.StandardOutput.ReadToEnd();
-                string sError = p.StandardError.ReadToEnd();
+                string sError = errTask.Result;
 
                 outMessage = FixEncoding(sOutput);
                 if (p.ExitCode != 0)
