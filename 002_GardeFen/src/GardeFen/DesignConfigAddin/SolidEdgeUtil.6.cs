@@ -656,7 +656,7 @@ namespace GardeFen.DesignConfigAddin
                 null, featObject, null);
 
                 // Check if feature has Suppress property
-                System.Reflection.MethodInfo methodInfo = featureType.GetMethod("Suppress");
+                System.Reflection.PropertyInfo methodInfo = featureType.GetProperty("Suppress");
                 // Only features that expose Suppress report a state; all others are treated as
                 // unsuppressed, so a Suppressed selection never returns them.
                 if (methodInfo != null)
