@@ -571,20 +571,20 @@ namespace GardeFen.DesignConfigAddin
             object objSubInterface = subOcc.ThisAsOccurrence;
             object subParent = GetParentOccOrSubOcc(subOcc);
 
-            // This builds the chain from the inside outward. Each parent occurrence's own assembly
-            // document creates a reference that wraps the one made on the previous pass. The loop
+            // This builds the chain from the inside outward. The top-level document of each parent
+            // occurrence creates a reference that wraps the one made on the previous pass. The loop
             // runs at least once, so subOcc must have a parent. If there is none, ThisAsOccurrence
             // returns null and the next line throws.
             do
             {
                 Occurrence objOccurrence = ThisAsOccurrence(subParent);
 
-                AssemblyDocument objAssemblyDocument = AsAssemblyDocument(objOccurrence.OccurrenceDocument);
+                AssemblyDocument objAssemblyDocument = AsAssemblyDocument(objOccurrence.TopLevelDocument);
                 objReference = (Reference)objAssemblyDocument.CreateReference(objOccurrence, objSubInterface);
 
                 // The loop stops once the parent becomes a plain Occurrence, because
-                // GetParentOccOrSubOcc returns null for one. So the final reference is made within
-                // the document of the outermost occurrence, not within the top-level document.
+                // GetParentOccOrSubOcc returns null for one. So the final reference is made for the
+                // outermost occurrence within the top-level document.
                 subParent = GetParentOccOrSubOcc(subParent);
                 objSubInterface = objReference;
 
@@ -629,11 +629,12 @@ namespace GardeFen.DesignConfigAddin
 
                     // The parent object from the previous pass is released before it is replaced,
                     // so that each COM parent wrapper is freed once.
+                    object objNextParent = oSubOcc?.Parent;
                     InteropUtility.SafeReleaseComObject(ref objParent);
                     // Only the sub-occurrence chain is walked upward. Once the loop reaches a
                     // plain Occurrence, oSubOcc becomes null, objParent turns null and the loop
                     // ends after that level.
-                    objParent = oSubOcc?.Parent;
+                    objParent = objNextParent;
 
                     if (objParent != null)
                     {
