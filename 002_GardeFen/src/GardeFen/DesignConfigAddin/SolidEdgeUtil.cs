@@ -137,7 +137,6 @@ namespace GardeFen.DesignConfigAddin
                             SaveOccurrence(suboccOcc, newPath, alreadySaved);
                             Marshal.ReleaseComObject(suboccOcc);
                         }
-                        return;
                     }
                     if (suboccs != null)
                     {
