@@ -175,12 +175,12 @@ namespace GardeFen.DesignConfigAddin
 			}
 			using (Process p = new Process())
 			{
-				p.StartInfo.FileName = exe;
-				p.StartInfo.Arguments = "\"" + path + "\"";
-				p.Start();
-				// Blocks until the launched process exits; with explorer that process may end
-				// before the document is closed, so the change check can run too early.
-				p.WaitForExit();
+				p.StartInfo.FileName = exe == "explorer" ? path : exe;
+				p.StartInfo.Arguments = exe == "explorer" ? "" : "\"" + path + "\"";
+				p.StartInfo.UseShellExecute = true;
+				// Blocks until the launched process exits; a document handed to an already
+				// running instance starts no process, so the change check runs at once.
+				if (p.Start()) p.WaitForExit();
 			}
 			var dtNew = File.GetLastWriteTime(path);
 			return dtNew > dt;
