@@ -1002,7 +1002,7 @@ namespace GardeFen.DesignConfigAddin
                 res = (Enum)item.Value;
             }
 
-            return (T)res;
+            return res == null ? default(T) : (T)res;
         }
 
         public static T GetComboSelectedValue<T>(ComboBox cmb)
@@ -1530,14 +1530,14 @@ namespace GardeFen.DesignConfigAddin
             if (string.IsNullOrEmpty(str)) return "";
 
             int idx = str.Length;
-            // Walks back from the end while the characters are digits, but never moves past index
-            // 1. For "Part12" the walk stops at idx 4, so the tail is "12".
-            while (IsDigit(str[idx - 1]) && idx > 1)
+            // Walks back from the end while the characters are digits, stopping at the start of
+            // the string. For "Part12" the walk stops at idx 4, so the tail is "12".
+            while (idx > 0 && IsDigit(str[idx - 1]))
                 idx--;
 
             // When the walk reaches the start, the whole string is returned as the tail. For
             // example, "123" gives "123", and IncrementString then turns it into "124".
-            if (idx <= 1) // Entire string is numeric (could specifically check for this and return "" but that seems okay to do)
+            if (idx <= 0) // Entire string is numeric (could specifically check for this and return "" but that seems okay to do)
                 return str;
 
             return str.Substring(idx);
