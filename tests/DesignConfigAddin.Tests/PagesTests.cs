@@ -115,6 +115,28 @@ namespace DesignConfigAddinTests
             Assert.Equal(120, length.Value, 6);
         }
 
+        /// <summary>A run started in debug mode (Shift held on submit) waits paused for the runner page's Play or Step.</summary>
+        [Fact]
+        public void ADebugRunPausesWithPlayStepAndAbortEnabledOnTheRunnerPage()
+        {
+            var asmPage = Page<ucPageAssembly>("PAGE_ASM");
+            Field<ToolStripButton>(asmPage, "tsbMode").PerformClick();
+            Field<TreeView>(asmPage, "treeViewAsm").Nodes.Cast<TreeNode>().Single(n => (string)n.Tag == "$MAINASMKEY$").Checked = true;
+            var page = Page<ucPagePlayer>("PAGE_PLAYER");
+            var browser = Field<Microsoft.Web.WebView2.WinForms.WebView2>(page, "_browser");
+            for (int i = 0; i < 50 && browser.CoreWebView2 == null; i++) { System.Windows.Forms.Application.DoEvents(); Thread.Sleep(100); }
+
+            var runner = (GardeFen.DesignConfigAddin.Engine.ExpressRunner)page.GetType().GetMethod("GetRunner", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(page, null);
+            runner.GoConfigure(true, false);
+            string Button(string id) => System.Text.RegularExpressions.Regex.Match(browser.DocumentHtml, "<input[^>]*id=\"" + id + "\"[^>]*>").Value;
+            for (int i = 0; i < 30; i++) { System.Windows.Forms.Application.DoEvents(); Thread.Sleep(100); }
+            string play = Button("btnPlay"), step = Button("btnStep"), abort = Button("btnAbort");
+            runner.SetCommand("STOP");
+            for (int i = 0; i < 50 && ctl.CurrentRunner != null; i++) { System.Windows.Forms.Application.DoEvents(); Thread.Sleep(100); }
+
+            Assert.All(new[] { play, step, abort }, button => Assert.Matches("^<input(?!.*disabled)", button));
+        }
+
         [Fact]
         public void RulesSavedToJsonAndLoadedIntoAnotherAssemblyGiveItTheSameInputsRulesAndActions()
         {

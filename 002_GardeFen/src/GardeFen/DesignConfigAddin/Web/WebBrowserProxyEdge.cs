@@ -100,7 +100,7 @@ namespace GardeFen.DesignConfigAddin.Web
                 var options = new CoreWebView2EnvironmentOptions(@"–incognito ", null, null, false);
                 // Browser profile data is kept under %LocalAppData%\WindowsFormsWebView2.
                 var taskEnvironment = CoreWebView2Environment.CreateAsync(null, cacheFolder, options);
-                CoreWebView2Environment environment = taskEnvironment.Result;
+                CoreWebView2Environment environment = await taskEnvironment;
 
                 // Subscribed before EnsureCoreWebView2Async so the completion event cannot be
                 // missed.
