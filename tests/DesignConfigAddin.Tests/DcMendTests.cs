@@ -13,7 +13,7 @@ namespace DesignConfigAddinTests
 {
     /// <summary>
     /// Condition tables built in the rules page, Pack and Go of a part placed twice and the connection
-    /// string wizard's Read Only, through the edge-bar control created behind the licence check.
+    /// string wizard's Read Only and the atomic BOM, through the edge-bar control created behind the licence check.
     /// </summary>
     public class DcMendTests : RunningHost
     {
@@ -74,6 +74,14 @@ namespace DesignConfigAddinTests
             var copy = (AssemblyDocument)SolidEdgeHost.DocumentFile.Load(app, Path.Combine(target, "Table.asm"));
             Assert.Equal(new[] { Path.Combine(target, "Leg.par"), Path.Combine(target, "Leg.par") },
                 copy.Occurrences.Cast<Occurrence>().Select(o => o.OccurrenceFileName));
+        }
+
+        [Fact]
+        public void AnAtomicBomCountsTheAssemblyOnceAndThePartPlacedTwiceTwice()
+        {
+            var items = Newtonsoft.Json.JsonConvert.DeserializeObject<BomItem[]>(ctl.GetBomAsJson("(ATOMICBOM)"));
+
+            Assert.Equal(new[] { ("Table.asm", 1.0), ("Leg.par", 2.0) }, items.Select(i => (i.FileName, i.Quantity)));
         }
 
         [Fact]

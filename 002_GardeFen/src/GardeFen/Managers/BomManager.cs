@@ -140,7 +140,7 @@ namespace GardeFen.Managers
                 bomItem.Quantity = qty;
                 bomDict.Add(key, bomItem);
             }
-            else
+            else if (!ReferenceEquals(bomDict[key], bomItem))
             {
                 bomDict[key].Quantity = bomDict[key].Quantity + qty;
             }
