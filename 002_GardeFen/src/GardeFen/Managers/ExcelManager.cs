@@ -55,8 +55,8 @@ namespace GardeFen.Managers {
             string[] header;
             if ( options.FirstRowIsHeader ) {
                 header = data[0];
-                // This removes the header from the caller's list, so if the edit fails or the
-                // read-back is empty, the caller's data has lost its first row.
+                // This removes the header from the caller's list; it is put back if the edit
+                // fails or the read-back is empty.
                 data.RemoveAt(0);
             }
             else {
@@ -78,15 +78,21 @@ namespace GardeFen.Managers {
             });
             MiniExcel.SaveAs(xlsFile, datarows);
             bool rc = SystemUtil.EditWithExcel(xlsFile);
-            if ( !rc )
+            if ( !rc ) {
+                if ( options.FirstRowIsHeader )
+                    data.Insert(0, header);
                 return false;
+            }
 
             // Everything, header included, is read back from the saved file, so after the round
             // trip the header row sits in data again as the first row. An empty sheet is taken as
             // a failed edit and data keeps its rows.
             var edited = MiniExcel.Query(xlsFile).ToList();
-            if ( edited.Count == 0 )
+            if ( edited.Count == 0 ) {
+                if ( options.FirstRowIsHeader )
+                    data.Insert(0, header);
                 return false;
+            }
 
             data.Clear();
             edited.ForEach(row => {
