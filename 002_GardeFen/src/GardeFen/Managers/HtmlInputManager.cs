@@ -522,7 +522,7 @@ namespace GardeFen.Managers
 
                 // {NAME} is replaced by the numbered name before ReplaceEngine runs, so both name
                 // and id become e.g. Size_1 and each image checkbox is sent under its own name.
-                // count is never incremented in this loop, so every entry gets the suffix _1.
+                // count is incremented per entry, so the suffixes run _1, _2 and so on.
                 radio = radio.Replace("{NAME}", name + "_" + count.ToString());
                 radio = radio.Replace("{VALUE}", SafeUtil.ValEscapeHtml(SafeUtil.CSafeStr(fv.Value)));
                 radio = radio.Replace("{LABEL}", fv.Prompt);
@@ -542,6 +542,7 @@ namespace GardeFen.Managers
                 radio = radio.Replace("{IMGATTR}", cIAtr);
 
                 sRadios += radio + Environment.NewLine;
+                count++;
             }
             HTML = HTML.Replace("{RADIOS}", sRadios);
 
@@ -1011,9 +1012,8 @@ namespace GardeFen.Managers
                 FieldValue fv = field.Values.FirstOrDefault(val => val.Value.ToString().IsSameString(value));
                 if (fv != null)
                 {
-                    // This assumes a matching value always has an image; a null image reference
-                    // throws here before the empty check below is reached.
-                    if (fv.Image.StartsWith("{F:"))
+                    // A matching value without an image keeps the field image.
+                    if (!string.IsNullOrEmpty(fv.Image) && fv.Image.StartsWith("{F:"))
                     {
                         var resItem = data.FindResourceFile(fv.Image);
                         if (resItem != null)
