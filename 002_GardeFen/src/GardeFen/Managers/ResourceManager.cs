@@ -45,7 +45,10 @@ namespace GardeFen.Managers
                 if (resource == null)
                     throw new Exception("Unknown resource: " + resourceName);
 
-                return new Bitmap(resource);
+                var memory = new MemoryStream();
+                resource.CopyTo(memory);
+                memory.Position = 0;
+                return new Bitmap(memory);
             }
         }
     }
