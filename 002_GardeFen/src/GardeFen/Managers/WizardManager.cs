@@ -248,7 +248,7 @@ namespace GardeFen.Managers
                             pageTo.OnEnterPage(options);
                         }
 
-                        _CurrPageIdx = index;
+                        _CurrPageIdx = index > Count ? 0 : index;
                         if (_CurrPageIdx <= 0)
                         {
                             _CurrPageKey = "";
