@@ -158,6 +158,7 @@ namespace DotNetExcel
                                     // column.
                                     var cells = row.Descendants<Cell>().Select(cell => cell);
                                     var isBlank = false;
+                                    var keysSeen = new HashSet<int>();
                                     var j = 0;
                                     foreach (var cell in cells)
                                     {
@@ -178,6 +179,7 @@ namespace DotNetExcel
                                             j++;
                                             continue;
                                         }
+                                        keysSeen.Add(j);
 
                                         if (cell != null)
                                         {
@@ -213,6 +215,8 @@ namespace DotNetExcel
 
                                     // A row element with no cells at all always counts as blank.
                                     if (cells.Count() == 0)
+                                        isBlank = true;
+                                    if (keysSeen.Count < blankValueColumnsDic.Count)
                                         isBlank = true;
 
                                     if (isBlank == false)
@@ -350,6 +354,7 @@ namespace DotNetExcel
                                 if (bNoBlankValue == true)
                                 {
                                     var isBlank = false;
+                                    var keysSeen = new HashSet<int>();
                                     j = 0;
 
                                     foreach (var cell in cells)
@@ -365,6 +370,7 @@ namespace DotNetExcel
                                             j++;
                                             continue;
                                         }
+                                        keysSeen.Add(j);
 
                                         if (cell != null)
                                         {
@@ -394,6 +400,8 @@ namespace DotNetExcel
 
                                     if (cells.Count() == 0)
                                         isBlank = true;
+                                    if (keysSeen.Count < blankValueColumnsDic.Count)
+                                        isBlank = true;
 
                                     // A blank row is dropped before any of its cells are written.
                                     if (isBlank == true)
@@ -409,6 +417,9 @@ namespace DotNetExcel
                                     if (columnToIndex.TryGetValue(GetColumnName(cell.CellReference.Value), out iColumn)
                                         && (iColumn != j))
                                         j = iColumn;
+
+                                    if (j >= nColumns)
+                                        break;
 
                                     // Cleared first, then set to true only once a value has been
                                     // written for this cell.

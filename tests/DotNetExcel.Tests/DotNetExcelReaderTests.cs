@@ -7,7 +7,7 @@ using Xunit;
 
 public class DotNetExcelReaderTests
 {
-    // Writes a one-sheet workbook: header row, then rows of (name, value); a null name leaves the key cell blank.
+    // Writes a one-sheet workbook: header row, then rows of (name, value); an empty name leaves the key cell blank, a null one leaves it out.
     static string MakeWorkbook(params (string name, double value)[] rows)
     {
         var path = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() + ".xlsx");
@@ -25,7 +25,7 @@ public class DotNetExcelReaderTests
             foreach (var (name, value) in rows)
             {
                 var row = new Row { RowIndex = i };
-                row.AppendChild(Text("A" + i, name ?? ""));
+                if (name != null) row.AppendChild(Text("A" + i, name));
                 row.AppendChild(new Cell { CellReference = "B" + i, CellValue = new CellValue(value.ToString(System.Globalization.CultureInfo.InvariantCulture)) });
                 data.AppendChild(row); i++;
             }
@@ -39,7 +39,7 @@ public class DotNetExcelReaderTests
     [Fact]
     public void ReadsBackRowsSkippingBlankKeys()
     {
-        var file = MakeWorkbook(("M6", 1.0), (null, 9.0), ("M8", 1.25));
+        var file = MakeWorkbook(("M6", 1.0), ("", 9.0), (null, 5.0), ("M8", 1.25));
         ExcelReader reader = new DotNetExcelReader();
 
         Assert.Equal(0, reader.GetExcelSheetCount(file, out var sheets));
@@ -53,6 +53,17 @@ public class DotNetExcelReaderTests
         Assert.Equal("M8", s[1, 0]);
         Assert.Equal(1.25, d[1, 1]);
         Assert.True(inDb[1, 1]);
+    }
+
+    [Fact]
+    public void ARowWithoutKeyCellIsReadIntoFewerColumnsThanTheSheetHas()
+    {
+        var file = MakeWorkbook(("M6", 1.0), (null, 9.0));
+        ExcelReader reader = new DotNetExcelReader();
+        var s = new string[2, 1]; var d = new double[2, 1]; var inDb = new bool[2, 1]; var refs = new string[2, 1];
+        Assert.Equal(0, reader.GetExcelData(file, 0, 1, 1, new[] { 1 }, false, 0, new int[0], ref s, ref d, ref inDb, ref refs));
+        Assert.Equal("M6", s[0, 0]);
+        Assert.False(inDb[1, 0]);
     }
 
     [Fact]
