@@ -68,11 +68,11 @@ namespace DrawingCompare
             e.DrawBackground();
             e.DrawFocusRectangle();
 
-            // The index is checked against the shared list because Items and colors may differ in
-            // length.
-            if (e.Index >= 0 && e.Index < colors.Count)
+            // The index is checked against this box's own items, which may differ from the shared
+            // list.
+            if (e.Index >= 0 && e.Index < Items.Count)
             {
-                var item = colors[e.Index];
+                var item = (DropDownItem)Items[e.Index];
                 e.Graphics.DrawImage(item.Image, e.Bounds.Left, e.Bounds.Top - 1);
 
                 using (var brush = new System.Drawing.SolidBrush(e.ForeColor))
@@ -169,10 +169,12 @@ namespace DrawingCompare
             var item = colors.FirstOrDefault(c => c.Color.A == color.A && c.Color.B == color.B
                                                   && c.Color.G == color.G && c.Color.R == color.R);
 
-            if (item != null)
+            if (item == null)
+                item = new DropDownItem(color, $"{Properties.Resources.customColor} {++customColorsCount}");
+            if (Items.Contains(item))
                 Text = item.Value;
             else
-                addColor(new DropDownItem(color, $"{Properties.Resources.customColor} {++customColorsCount}"), true);
+                addColor(item, true);
         }
 
         /// <summary>
@@ -232,9 +234,8 @@ namespace DrawingCompare
 
             if (updateSelectedIndex)
             {
-                // Selects the new item, which sits just before the entry that was selected: "More
-                // Colors".
-                SelectedIndex = SelectedIndex - 1;
+                // Selects the new item.
+                SelectedIndex = Items.IndexOf(item);
             }
         }
 

@@ -82,6 +82,31 @@ public class SavedComparisonTests : IDisposable
         }
     }
 
+    [Fact]
+    public void SavedComparisonReopensWithColoursOutsideThePalette()
+    {
+        var first = System.Drawing.Color.FromArgb(12, 34, 56);
+        var second = System.Drawing.Color.FromArgb(65, 43, 21);
+        foreach (string suffix in new[] { "original", "new", "diff" })
+            using (var bmp = new System.Drawing.Bitmap(20, 20))
+            {
+                bmp.SetPixel(19, 19, first);
+                bmp.SetPixel(19, 18, second);
+                bmp.SetPixel(19, 17, System.Drawing.Color.White);
+                bmp.Save(Path.Combine(folder, "custom_" + suffix + ".bmp"), System.Drawing.Imaging.ImageFormat.Bmp);
+            }
+
+        using (var form = new DrawingCompareForm(app))
+        {
+            form.Show();
+            ClickAndAnswer(Field<Button>(form, "btn_OpenExistingComparison"), Path.Combine(folder, "custom_diff.bmp"));
+
+            Assert.Equal(first.ToArgb(), ((DropDownItem)Field<ColorBox>(form, "cmb_FirstFileDisplayColor").SelectedItem).Color.ToArgb());
+            Assert.Equal(second.ToArgb(), ((DropDownItem)Field<ColorBox>(form, "cmb_SecondFileDisplayColor").SelectedItem).Color.ToArgb());
+            form.Close();
+        }
+    }
+
     static class Properties
     {
         public const string Red = "Red";
