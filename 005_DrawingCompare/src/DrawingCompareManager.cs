@@ -126,17 +126,21 @@ namespace DrawingCompare
             Rectangle firstRect = ImageWrapper.GetCropCoordinates(bmpFirst, defineBackColor.ToArgb(), bmpFirst.Width * bmpFirst.Height);
             Rectangle secondRect = ImageWrapper.GetCropCoordinates(bmpSecond, defineBackColor.ToArgb(), bmpSecond.Width * bmpSecond.Height);
 
-            // Takes the smaller origin and the larger size. For example, rectangles (10,20,100,50)
+            // Takes the smaller origin and the farther edges. For example, rectangles (10,20,100,50)
             // and (15,5,90,80) give (10,5,100,80).
             int xPos = Math.Min(firstRect.X, secondRect.X);
             int yPos = Math.Min(firstRect.Y, secondRect.Y);
-            int width = Math.Max(firstRect.Width, secondRect.Width);
-            int height = Math.Max(firstRect.Height, secondRect.Height);
+            int width = Math.Max(firstRect.Right, secondRect.Right) - xPos;
+            int height = Math.Max(firstRect.Bottom, secondRect.Bottom) - yPos;
 
-            // Clone replaces the full-size bitmaps without disposing them; the cropped copies are
+            // Clone replaces the full-size bitmaps, which are then disposed; the cropped copies are
             // what the viewers take over.
-            bmpFirst = bmpFirst.Clone(new Rectangle(xPos, yPos, width, height), bmpFirst.PixelFormat);
-            bmpSecond = bmpSecond.Clone(new Rectangle(xPos, yPos, width, height), bmpSecond.PixelFormat);
+            Bitmap fullFirst = bmpFirst;
+            Bitmap fullSecond = bmpSecond;
+            bmpFirst = fullFirst.Clone(new Rectangle(xPos, yPos, width, height), fullFirst.PixelFormat);
+            bmpSecond = fullSecond.Clone(new Rectangle(xPos, yPos, width, height), fullSecond.PixelFormat);
+            fullFirst.Dispose();
+            fullSecond.Dispose();
             Bitmap bmpDiff = null;
             differentPixelsPercent = 0f;
 
