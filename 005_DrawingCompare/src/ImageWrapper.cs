@@ -147,20 +147,19 @@ namespace DrawingCompare
             // If not found, fall back to the whole range
             left_x = left_x == int.MaxValue ? 0 : left_x;
             top_y = top_y == int.MaxValue ? 0 : top_y;
-            // With no content, right and bottom become length - 1, a pixel count rather than a
-            // coordinate, so the rectangle is far larger than the image.
-            right_x = right_x == int.MinValue ? length - 1 : right_x;
-            bottom_y = bottom_y == int.MinValue ? length - 1 : bottom_y;
+            // With no content, right and bottom become the last column and row of the image.
+            right_x = right_x == int.MinValue ? originalBitmap.Width - 1 : right_x;
+            bottom_y = bottom_y == int.MinValue ? originalBitmap.Height - 1 : bottom_y;
 
             originalBitmap.UnlockBits(origBits);
             origBits = null;
 
-            // Adds a 10-pixel margin on each side; left and top are clamped at 0, but width and
-            // height are not clamped to the image.
-            return new Rectangle(left_x > MARGIN ? left_x - MARGIN : 0,
+            // Adds a 10-pixel margin on each side, kept within the image.
+            return Rectangle.Intersect(new Rectangle(0, 0, originalBitmap.Width, originalBitmap.Height),
+                            new Rectangle(left_x > MARGIN ? left_x - MARGIN : 0,
                             top_y > MARGIN ? top_y - MARGIN : 0,
                             right_x - left_x + MARGIN + 1 + MARGIN,
-                            bottom_y - top_y + MARGIN + 1 + MARGIN);
+                            bottom_y - top_y + MARGIN + 1 + MARGIN));
         }
 
         /// <summary>

@@ -86,4 +86,12 @@ public class DrawingCompareManagerTests : IDisposable
         }
         manager.CloseDocuments();
     }
+
+    [Fact]
+    public void BlankSheetsCompareAsEqual()
+    {
+        var manager = Drafts("", "");
+        Assert.Equal(0f, CompareSheet(manager, "Sheet1"));
+        manager.CloseDocuments();
+    }
 }
