@@ -182,6 +182,10 @@ namespace MtlConversion
                         File.Delete(xmlFilePath);
                         Console.WriteLine("The material Library is successfully created in {0}", mtlFilePath);
                     }
+                    else if (application != null)
+                    {
+                        quitUtility();
+                    }
                 }
                 else
                 {
@@ -422,6 +426,7 @@ namespace MtlConversion
             }
             catch (Exception)
             {
+                throw;
             }
 
         }
