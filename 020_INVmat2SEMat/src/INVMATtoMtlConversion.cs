@@ -271,7 +271,10 @@ namespace INVmat2SEMat
             if (IsProcessRunning("Inventor") != ErrorCode.Success)
             {
                 Console.WriteLine("\nEnter any key to exit.");
-                Console.ReadKey();
+                if (!bIsUIApplication)
+                {
+                    Console.ReadKey();
+                }
                 return ErrorCode.InvProcExists;
             }
             try
@@ -546,7 +549,7 @@ namespace INVmat2SEMat
             }
             catch (Exception)
             {
-
+                return ErrorCode.SELibCreateFail;
             }
             return ErrorCode.Success;
         }
@@ -562,7 +565,10 @@ namespace INVmat2SEMat
                 if (IsProcessRunning("Edge") != ErrorCode.Success)
                 {
                     Console.WriteLine("\nEnter any key to exit.");
-                    Console.ReadKey();
+                    if (!bIsUIApplication)
+                    {
+                        Console.ReadKey();
+                    }
                     return ErrorCode.SEProcExists;
                 }
 
@@ -619,7 +625,7 @@ namespace INVmat2SEMat
             }
             catch (Exception)
             {
-
+                return ErrorCode.SELibWriteFail;
             }
             return ErrorCode.Success;
         }
