@@ -149,16 +149,8 @@ namespace PartCompare
         public static string ReportOptionsUsedModel_CompareGeometry => GetLocalization("STRID_Compare_Geometry");
         public static string ReportOptionsUsedModel_CompareProperties => GetLocalization("STRID_Compare_Properties");
         public static string ReportOptionsUsedModel_DocumentType => GetLocalization("STRID_Document_Type");
-        /// <summary>
-        /// The property name and the key it looks up do not match here. Check which label the
-        /// report expects before changing either one.
-        /// </summary>
-        public static string ReportOptionsUsedModel_ReferenceCoordinateSystem => GetLocalization("STRID_Working_CS_Alignment");
-        /// <summary>
-        /// Same case as above: the property name does not match its key, so verify the intended
-        /// label before changing it.
-        /// </summary>
-        public static string ReportOptionsUsedModel_WorkingCoordinateSystem => GetLocalization("STRID_Reference_CS_Alignment");
+        public static string ReportOptionsUsedModel_ReferenceCoordinateSystem => GetLocalization("STRID_Reference_CS_Alignment");
+        public static string ReportOptionsUsedModel_WorkingCoordinateSystem => GetLocalization("STRID_Working_CS_Alignment");
 
         public static string SupplierPartNumber => GetLocalization("STRID_Supplier_Part_Number");
 
