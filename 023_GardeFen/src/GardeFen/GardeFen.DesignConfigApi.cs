@@ -143,8 +143,15 @@ namespace GardeFen
 
             object addInControl = null;
             // A missing item yields an exception, not null, because Invoke does not swallow
-            // errors; the second identifier is tried only when the first returns null.
-            addInControl = LateBindingUtil.Invoke<object>(addIns, "Item", "{86406E62-96AA-4C8C-8AA7-22D75AF1246D}");
+            // errors; the second identifier is tried when the first lookup fails or returns null.
+            try
+            {
+                addInControl = LateBindingUtil.Invoke<object>(addIns, "Item", "{86406E62-96AA-4C8C-8AA7-22D75AF1246D}");
+            }
+            catch (Exception)
+            {
+                addInControl = null;
+            }
             if (addInControl == null)
             {
                 addInControl = LateBindingUtil.Invoke<object>(addIns, "Item", "{BF1C1BB8-75EE-444A-8DCE-0F1521D07640}");
