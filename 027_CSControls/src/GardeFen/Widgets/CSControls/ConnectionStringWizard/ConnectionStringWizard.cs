@@ -386,10 +386,10 @@ namespace GardeFen.Widgets.CSControls.ConnectionStringWizard {
 
 		private void cmdOk_Click(System.Object sender, System.EventArgs e)
 			{
-				// A blank data source, or a blank catalog for anything but Access, leaves the
+				// A blank data source, or a blank catalog for SQL Server, leaves the
 				// dialog open without a message.
 				if (string.IsNullOrEmpty(tbDataSource.Text.Trim())) return;
-				if (!rbAccess.Checked)
+				if (rbSQLServer.Checked)
 				{
 
 					if (string.IsNullOrEmpty(tbInitialCatalog.Text.Trim())) return;
