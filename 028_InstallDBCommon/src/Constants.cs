@@ -97,10 +97,9 @@ namespace InstallDBCommon
         /// </summary>
         public const string STD_PARTS_DB_UPDATE_DOC_FILEPATH = "UPDATE documents SET filePath = (select path from paths) + '\\' + filePath from documents";
         /// <summary>
-        /// Unlike the install-side update, this does not skip '#' values, so they are prefixed as
-        /// well.
+        /// Like the install-side update, this skips '#' values, so they are left as they are.
         /// </summary>
-        public const string STD_PARTS_DB_UPDATE_DOC_SRCFILEPATH = "UPDATE documents SET sourcefilepath = (select path from paths) + '\\' + sourcefilepath from documents";
+        public const string STD_PARTS_DB_UPDATE_DOC_SRCFILEPATH = "UPDATE documents SET sourcefilepath = (select path from paths) + '\\' + sourcefilepath from documents where sourcefilepath not in ('#')";
 
         public const string SQLITE_GET_ALL_DB_TABLES = "SELECT name FROM sqlite_master WHERE type='table'";
 

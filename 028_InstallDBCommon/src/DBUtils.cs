@@ -79,7 +79,8 @@ namespace InstallDBCommon
       /// Replaces the rows of every install table in dst: the categories of catItems (scatalog)
       /// and normIds (id_norm), their documents, property values and texts, the texts for lang and
       /// language 2, and all rows of the other tables. The documents' paths, stored relative in
-      /// the install database, are then put under standardFolder.
+      /// the install database, are then put under standardFolder; a source path of '#', which
+      /// marks none, stays as it is.
       /// </summary>
       internal static void Load(SqliteConnection src, SqliteConnection dst, int lang, string standardFolder, List<int> catItems, List<int> normIds)
       {
@@ -120,7 +121,7 @@ namespace InstallDBCommon
             Exec(dst, string.Format(Constants.SQLSERVER_DELETE_FROM, Constants.PATHS_TBL_NAME));
             Exec(dst, "INSERT INTO paths (path, pathtype, std) VALUES (@p, '-1', -1)", "@p", standardFolder);
             Exec(dst, "UPDATE documents SET filepath = (SELECT path FROM paths) || '\\' || filepath");
-            Exec(dst, "UPDATE documents SET sourcefilepath = (SELECT path FROM paths) || '\\' || sourcefilepath");
+            Exec(dst, "UPDATE documents SET sourcefilepath = (SELECT path FROM paths) || '\\' || sourcefilepath WHERE sourcefilepath NOT IN ('#')");
             Exec(dst, string.Format(Constants.SQLSERVER_DELETE_FROM, Constants.DBCONFIG_TBL_NAME));
             Exec(dst, "INSERT INTO dbconfig (version, deflang) VALUES (@v, @l)", "@v", Constants.STD_PARTS_CURRENT_VERSION, "@l", lang);
             tr.Commit();

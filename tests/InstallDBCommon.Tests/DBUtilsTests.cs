@@ -65,5 +65,18 @@ namespace InstallDBCommon.Tests
             Assert.Equal("/std", Access.Query(dst, "SELECT path FROM paths").Rows[0][0]);
          }
       }
+
+      [Fact]
+      public void LoadKeepsTheNoSourceMark()
+      {
+         using (var src = InstallDb())
+         using (var dst = Access.OpenFile(Path.Combine(_dir, "std.sqlite"), false))
+         {
+            DBUtils.Load(src, dst, 3, "/std", null, null);
+
+            Assert.Equal("/std\\iso\\src.par", Access.Query(dst, "SELECT sourcefilepath FROM documents WHERE id_doc = 10").Rows[0][0]);
+            Assert.Equal(2, Scalar(dst, "SELECT COUNT(*) FROM documents WHERE sourcefilepath = '#'"));
+         }
+      }
    }
 }
