@@ -140,4 +140,43 @@ public class MigrationTests
             Directory.Delete(target, true);
         }
     }
+
+    [Fact]
+    public void RowsWithoutAKnownThreadNameAndAHeaderOnlyTemplateSheet()
+    {
+        string target = NewFolder();
+        try
+        {
+            // A second trapezoidal thread (no known prefix) and a metric template whose Threaded sheet holds only its header.
+            string inventor = Path.Combine(target, "Inventor");
+            Directory.CreateDirectory(inventor);
+            File.Copy(Path.Combine(Samples, "Inventor", "clearance.xls"), Path.Combine(inventor, "clearance.xls"));
+            IWorkbook threads = Open(Path.Combine(Samples, "Inventor", "thread.xls"));
+            ISheet tr = threads.GetSheet("ISO Metric Trapezoidal Threads");
+            IRow row = tr.CopyRow(3, 4);
+            row.GetCell(0).SetCellValue(12);
+            row.GetCell(1).SetCellValue("Tr12x3");
+            row.GetCell(2).SetCellValue("Tr12x3");
+            row.GetCell(4).SetCellValue(3);
+            using (var stream = File.Create(Path.Combine(inventor, "thread.xls"))) threads.Write(stream);
+            string metricTemplate = Path.Combine(target, "Metric.xlsx");
+            IWorkbook template = Open(Path.Combine(Samples, "ISO Metric.xlsx"));
+            ISheet threaded = template.GetSheetAt(3);
+            for (int r = threaded.LastRowNum; r > 0; r--) threaded.RemoveRow(threaded.GetRow(r));
+            using (var stream = File.Create(metricTemplate)) template.Write(stream);
+            string output = Path.Combine(target, "out");
+            Directory.CreateDirectory(output);
+
+            string log = Run(inventor, output, Path.Combine(Samples, "ANSI Inch.xlsx"), metricTemplate);
+
+            Assert.Contains("Hole Data is successfully Migrated", log);
+            IWorkbook metric = Open(Path.Combine(output, "INV_ISO Metric.xlsx"));
+            Assert.StartsWith("Thread Type", metric.GetSheetAt(3).GetRow(0).GetCell(0).StringCellValue);
+            Assert.Equal(new[] { "Mx1", "Mx1.25", "Trx2_Class7H", "Trx3_Class7H", "G", "Rcx0.907" }, Rows(metric, 4, 3).Select(r => r[2]));
+        }
+        finally
+        {
+            Directory.Delete(target, true);
+        }
+    }
 }

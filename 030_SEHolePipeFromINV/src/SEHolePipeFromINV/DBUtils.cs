@@ -578,8 +578,11 @@ namespace SEHolePipeFromINV
                 for (int i = 3; i <= countWs; i++)
                 {
                     Worksheet ws = XlInWorkBook.Sheets[i];
-                    var range = ws.get_Range("A2:A" + ws.UsedRange.Rows.Count);
-                    range.EntireRow.Clear();
+                    if (ws.UsedRange.Rows.Count > 1)
+                    {
+                        var range = ws.get_Range("A2:A" + ws.UsedRange.Rows.Count);
+                        range.EntireRow.Clear();
+                    }
                     XlInWorkBook.Save();
                 }
                 return "";
@@ -706,6 +709,7 @@ namespace SEHolePipeFromINV
                         row_thread_type = ThreadType.Standard_Thread;
                     #endregion
                     // Get the name of the current thread
+                    threadName = null;
                     foreach (string standard in sizeableThreads)
                     {
                         if (units == UnitSystem.Metric)
