@@ -343,9 +343,9 @@ namespace SEHolePipeFromINV
 
             if (!string.IsNullOrEmpty(HOLE_DB_MIGRATED_SE))
             {
-                // Directory.GetFiles throws DirectoryNotFoundException when the folder does not
-                // exist. With a literal pattern it returns at most the one exact name.
-                string[] INVInchtempFilePath = Directory.GetFiles(HOLE_DB_MIGRATED_SE, "ANSI Inch.xlsx");
+                // A folder that does not exist gives no file. With a literal pattern GetFiles
+                // returns at most the one exact name.
+                string[] INVInchtempFilePath = Directory.Exists(HOLE_DB_MIGRATED_SE) ? Directory.GetFiles(HOLE_DB_MIGRATED_SE, "ANSI Inch.xlsx") : new string[0];
                 // The match below joins the folder and the name as GetFiles does, with the
                 // separator of the system.
                 string strInchCheck = Path.Combine(HOLE_DB_MIGRATED_SE, "ANSI Inch.xlsx");
@@ -405,7 +405,7 @@ namespace SEHolePipeFromINV
 
             if (!string.IsNullOrEmpty(HOLE_DB_MIGRATED_SE))
             {
-                string[] INVMetrictempFilePath = Directory.GetFiles(HOLE_DB_MIGRATED_SE, "ANSI Metric.xlsx");
+                string[] INVMetrictempFilePath = Directory.Exists(HOLE_DB_MIGRATED_SE) ? Directory.GetFiles(HOLE_DB_MIGRATED_SE, "ANSI Metric.xlsx") : new string[0];
                 string strMetricCheck = Path.Combine(HOLE_DB_MIGRATED_SE, "ANSI Metric.xlsx");
                 foreach (string path in INVMetrictempFilePath)
                 {
