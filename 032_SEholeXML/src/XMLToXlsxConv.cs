@@ -1300,6 +1300,7 @@ namespace SEholeXML
                 }
                 catch (Exception err)
                 {
+                    sMsg = err.Message;
                 }
 
                 //  Write out column B
@@ -1313,7 +1314,7 @@ namespace SEholeXML
                     }
                 }
                 catch (Exception err)
-                { }
+                { sMsg = err.Message; }
 
                 //  Write out column C
                 try
@@ -1327,6 +1328,7 @@ namespace SEholeXML
                 }
                 catch (Exception erro)
                 {
+                    sMsg = erro.Message;
                 }
 
                 //  Write out column D - numbers on the simple sheet, text otherwise.
@@ -1349,6 +1351,7 @@ namespace SEholeXML
                 }
                 catch (Exception err)
                 {
+                    sMsg = err.Message;
                 }
 
                 //  Write out column E and remember the diameters per unit.
@@ -1385,6 +1388,7 @@ namespace SEholeXML
                 catch (Exception err)
                 {
                     Console.WriteLine(err.Message);
+                    sMsg = err.Message;
                 }
 
                 try
@@ -1398,6 +1402,7 @@ namespace SEholeXML
                 }
                 catch (Exception Err)
                 {
+                    sMsg = Err.Message;
                 }
 
                 try
@@ -1411,6 +1416,7 @@ namespace SEholeXML
                 }
                 catch (Exception Err)
                 {
+                    sMsg = Err.Message;
                 }
 
                 try
@@ -1424,6 +1430,7 @@ namespace SEholeXML
                 }
                 catch (Exception Err)
                 {
+                    sMsg = Err.Message;
                 }
 
                 try
@@ -1437,6 +1444,7 @@ namespace SEholeXML
                 }
                 catch (Exception Err)
                 {
+                    sMsg = Err.Message;
                 }
 
                 try
@@ -1450,6 +1458,7 @@ namespace SEholeXML
                 }
                 catch (Exception Err)
                 {
+                    sMsg = Err.Message;
                 }
 
                 try
@@ -1463,6 +1472,7 @@ namespace SEholeXML
                 }
                 catch (Exception Err)
                 {
+                    sMsg = Err.Message;
                 }
 
                 try
@@ -1476,6 +1486,7 @@ namespace SEholeXML
                 }
                 catch (Exception Err)
                 {
+                    sMsg = Err.Message;
                 }
 
                 try
@@ -1489,6 +1500,7 @@ namespace SEholeXML
                 }
                 catch (Exception Err)
                 {
+                    sMsg = Err.Message;
                 }
 
                 try
@@ -1502,6 +1514,7 @@ namespace SEholeXML
                 }
                 catch (Exception Err)
                 {
+                    sMsg = Err.Message;
                 }
 
                 // The pitch goes to the last column of the sheet.
@@ -1517,7 +1530,7 @@ namespace SEholeXML
                 }
                 catch (Exception err)
                 {
-
+                    sMsg = err.Message;
                 }
 
 
