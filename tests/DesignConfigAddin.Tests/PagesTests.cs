@@ -152,6 +152,8 @@ namespace DesignConfigAddinTests
             extra = json;
             Answer(Field<SaveFileDialog>(ctl, "saveFileDialog1"), json);
             ctl.DoSaveRules();
+            // A save that wrote no file fails here, not in the load dialog's "does not exist" box.
+            Assert.True(File.Exists(json));
 
             string dir2 = Path.Combine(dir, "other");
             Directory.CreateDirectory(dir2);
