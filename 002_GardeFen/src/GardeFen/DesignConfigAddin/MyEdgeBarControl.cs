@@ -641,7 +641,7 @@ namespace GardeFen.DesignConfigAddin
                 _seApp = doc.Application;
                 // The base path follows the worker document's folder, which KeyContext then uses
                 // for key lookups.
-                MasterBasePath = this.AsmPath;
+                MasterBasePath = (_asmDoc != null) ? this.AsmPath : Path.GetDirectoryName(doc.FullName.StripNonPrintableCharacters());
                 InitByPage();
             }
             catch ( Exception ex ) { UIUtil.ShowExceptionDialog(this.Window, ex); }
@@ -688,9 +688,12 @@ namespace GardeFen.DesignConfigAddin
             // not be null, as checked above.
             _seApp = (asm != null) ? asm.Application : occ.Application;
             // The cached path and file name are filled while _asmDoc is set. With a null assembly,
-            // reading _asmDoc.FullName throws here.
-            _ = AsmPath;
-            _ = AsmFile;
+            // they are left empty.
+            if (_asmDoc != null)
+            {
+                _ = AsmPath;
+                _ = AsmFile;
+            }
             InitEnvironment();
 
             //
@@ -898,14 +901,15 @@ namespace GardeFen.DesignConfigAddin
                     }
                     catch { }
                     // A non-empty model is stored and the document is tagged with the add-in
-                    // version. An empty model clears both, so other code that looks for the tag
-                    // finds only assemblies that really carry rules.
+                    // version. An empty model clears both, unless the stored rules could not be
+                    // read, so other code that looks for the tag finds only assemblies that really
+                    // carry rules.
                     if (!_data.IsEmpty())
                     {
                         SaveDataModelToStorage();
                         doc.SetCustomProperty(Const.Prop_SEDC, GetSEDCVersion().ToString());      // to spot SE Design Config enabled assemblies
                     }
-                    else
+                    else if (string.IsNullOrEmpty(_rule_loading_error))
                     {
                         DeleteDataModelInStorage();
                         doc.DelCustomProperty(Const.Prop_SEDC);
@@ -1053,6 +1057,7 @@ namespace GardeFen.DesignConfigAddin
             catch (Exception e)
             {
                 SystemUtil.Debug("SaveDataModelToStorage", e);
+                throw;
             }
         }
 
