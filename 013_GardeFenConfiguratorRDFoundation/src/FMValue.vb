@@ -1303,7 +1303,7 @@ Public Class FMValue
                                     Exit Sub
                                 End If
                                 Try
-                                    ' NOTE: (FIX 2047) Microsoft parsing fails sometime (Bug on MS Platform)
+                                    ' NOTE: Microsoft parsing fails sometime (Bug on MS Platform)
                                     m_oVal = CSafeDbl(o)
                                     ' If the first parse gives 0, Val reads the leading number
                                     ' with "." as the decimal separator and stops at the first

@@ -196,11 +196,11 @@ Public Module XmlUtility
     End Function
 
     '\\將xmlstring內容重新Indent排過，讓xml更漂亮一些
-    '\\手動設定Indentation及IndentChar，讓產生出來的檔案使用TAB空白或4格空白 Issue #744
+    '\\手動設定Indentation及IndentChar，讓產生出來的檔案使用TAB空白或4格空白
     '\\Indentation 指定要在每個層級輸出的縮排字元數。預設值為 2。
     '\\IndentChar 指定將在輸出中縮排時使用的縮排字元，預設值為空格字元。
     '\\(TAB)
-    '\\task #744 - 自動排版方式，加入Tab+4空白選項 Issue #744
+    '\\自動排版方式，加入Tab+4空白選項
     Public Function IndentXml(ByVal xml As String, ByVal options As String) As String
         Dim memoryStream As MemoryStream = New MemoryStream
         ' Encoding.Unicode writes UTF-16 with a byte-order mark, which the StreamReader below
@@ -215,7 +215,7 @@ Public Module XmlUtility
             document.LoadXml(xml)
             writer.Formatting = Formatting.Indented
 
-            '\\task #744 - 自動排版方式，加入Tab+4空白選項 Issue #744
+            '\\自動排版方式，加入Tab+4空白選項
             If UseTab = True Then
                 ' Indentation counts IndentChar copies per level: one tab, or four spaces.
                 writer.Indentation = 1

@@ -732,7 +732,7 @@ Partial Friend Class frmBevelGear
         FailureReasonNumbersArray = Split(FailureReasonNumbers, FailReasonNumberstring)
 
         'Adding this subroutine to sort the failure strings wrt number and to avoid repetition  
-        'as some failure strings occur repeatedly : Issue No. 6947
+        'as some failure strings occur repeatedly
         SortFailureStringsnumber(FailureReasonNumbersArray, TempFailureStringArray)
 
         'At this point the TempFailureStringArray() contains the failure numbers and repeatation also removed

@@ -16,7 +16,6 @@ Friend Class frmFactors
 
     End Sub
 
-    '2/21/2007 Mantis 2158 UK2 Add locationtoHelp button. Mantis 2219
     Private Sub frmMaterial_HelpRequested(ByVal sender As Object, _
       ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
 
@@ -33,7 +32,6 @@ Friend Class frmFactors
         Me.Font = myFont
 
         SetFlatStyleForAllButtons(Me)
-        '2023/01/02 Mantis 2154
         SetBackColorForAllTextBoxes(Me)
 
     End Sub
