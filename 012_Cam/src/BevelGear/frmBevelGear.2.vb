@@ -370,7 +370,7 @@ Partial Friend Class frmBevelGear
     ''' <summary>
     ''' F1 opens the same topics as the Help button.
     ''' </summary>
-    Private Sub frmBevelGear32_HelpRequested(ByVal sender As Object, ByVal hlpevent As HelpEventArgs) Handles Me.HelpRequested
+    Private Sub frmBevelGear_HelpRequested(ByVal sender As Object, ByVal hlpevent As HelpEventArgs) Handles Me.HelpRequested
         Try
             Select Case TabControl1.SelectedIndex
 

@@ -239,7 +239,7 @@ Friend Class frmChainsServiceFactor
 
     End Sub
 
-    Private Sub frmChainsGuide_HelpRequested(ByVal sender As Object, ByVal hlpevent As HelpEventArgs) Handles Me.HelpRequested
+    Private Sub frmChainsServiceFactor_HelpRequested(ByVal sender As Object, ByVal hlpevent As HelpEventArgs) Handles Me.HelpRequested
         ShowHtmlHelp("SEER_Help.chm", "Sprockets_DesignTab.htm")
     End Sub
 

@@ -265,7 +265,7 @@ Partial Friend Class frmSpurGear
     ''' <summary>
     ''' F1 opens the help topic for the selected tab. Tabs past index 2 open no help.
     ''' </summary>
-    Private Sub frmSpurGear32_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
+    Private Sub frmSpurGear_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
         Try
 
             Select Case Me.TabControl1.SelectedIndex

@@ -16,7 +16,7 @@ Friend Class frmFactors
 
     End Sub
 
-    Private Sub frmMaterial_HelpRequested(ByVal sender As Object, _
+    Private Sub frmFactors_HelpRequested(ByVal sender As Object, _
       ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
 
         ' F1 opens the same topic as the Help button, so keep both topic names in step.

@@ -22,7 +22,7 @@ Friend Class frmFactorsDIN
 
     End Sub
 
-    Private Sub frmMaterial_HelpRequested(ByVal sender As Object, _
+    Private Sub frmFactorsDIN_HelpRequested(ByVal sender As Object, _
         ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles MyBase.HelpRequested
 
         ' F1 opens the same topic as the Help button, so keep both file names in step.
@@ -31,7 +31,7 @@ Friend Class frmFactorsDIN
     End Sub
 
 
-    Private Sub frmFactors_Load(ByVal sender As Object, _
+    Private Sub frmFactorsDIN_Load(ByVal sender As Object, _
                                 ByVal e As System.EventArgs) _
                             Handles MyBase.Load
 
