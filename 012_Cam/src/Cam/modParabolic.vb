@@ -40,8 +40,8 @@ Module modParabolic
             ' This runs only for the segment starting at angle 0. Example: cBaseRadius 100 and
             ' roller 10 give 50 − 10 = 40 and 25 − 10 = 15.
             If modIOVariables.tempAngle3 = 0 Then
-                modIOVariables.Camshapetempbaseradius = CDbl(modIOVariables.Camshapebaseradius) - CDbl(cFollowerRadius)
-                modIOVariables.Camshapesegmentstartradius = CDbl(CDbl(modIOVariables.Camshapebaseradius) / 2) - CDbl(cFollowerRadius)
+                modIOVariables.Camshapetempbaseradius = modIOVariables.Camshapebaseradius - cFollowerRadius
+                modIOVariables.Camshapesegmentstartradius = modIOVariables.Camshapebaseradius / 2 - cFollowerRadius
             End If
 
             ' J is not reset here. The loop runs from its current value through cSteps inclusive,

@@ -148,7 +148,7 @@ Module modFillCombo
 
             While m <= lbounds
                 ' Stored values are divided by 1000, so a stored 500 becomes 0.5.
-                ArrayWireDia(m) = CDbl(CDbl(ArrayWireDia(m)) / 1000)
+                ArrayWireDia(m) = ArrayWireDia(m) / 1000
                 m = m + 1
             End While
         End If
@@ -215,7 +215,7 @@ Module modFillCombo
         m = 0
 
         While m <= lbounds
-            ArrayWireDia(m) = CDbl(CDbl(ArrayWireDia(m)) / 1000)
+            ArrayWireDia(m) = ArrayWireDia(m) / 1000
             m = m + 1
         End While
     End Sub
@@ -290,7 +290,7 @@ Module modFillCombo
         m = 0
 
         While m <= lbounds
-            ArrayWireDia(m) = CDbl(CDbl(ArrayWireDia(m)) / 1000)
+            ArrayWireDia(m) = ArrayWireDia(m) / 1000
             m = m + 1
         End While
     End Sub
