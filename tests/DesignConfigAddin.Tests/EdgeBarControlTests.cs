@@ -15,12 +15,12 @@ namespace DesignConfigAddinTests
     /// Condition tables built in the rules page, Pack and Go of a part placed twice and the connection
     /// string wizard's Read Only, through the edge-bar control created behind the licence check.
     /// </summary>
-    public class DcMendTests : RunningHost
+    public class EdgeBarControlTests : RunningHost
     {
         private readonly MyEdgeBarControl ctl;
         private readonly SolidEdgeDocument asm;
 
-        public DcMendTests()
+        public EdgeBarControlTests()
         {
             Directory.CreateDirectory(dir);
             var part = (SolidEdgeDocument)app.Documents.Add("SolidEdge.PartDocument");
