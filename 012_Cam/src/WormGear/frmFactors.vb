@@ -16,8 +16,7 @@ Friend Class frmFactors
 
     End Sub
 
-    '2/21/2007 Mantis 2158 UK2 Add locationtoHelp button. Mantis 2219
-    Private Sub frmMaterial_HelpRequested(ByVal sender As Object, _
+    Private Sub frmFactors_HelpRequested(ByVal sender As Object, _
       ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
 
         ' F1 opens the same topic as the Help button, so keep both topic names in step.
@@ -33,7 +32,6 @@ Friend Class frmFactors
         Me.Font = myFont
 
         SetFlatStyleForAllButtons(Me)
-        '2023/01/02 Mantis 2154
         SetBackColorForAllTextBoxes(Me)
 
     End Sub
