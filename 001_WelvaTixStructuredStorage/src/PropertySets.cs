@@ -225,7 +225,7 @@ namespace WelvaTix.StructuredStorage
                 PropertySet item = this[PropertySetIds.ExtendedSummaryInformation];
 
                 // Check if it has Status
-                if (item.Contains((int)7))
+                if (item.Contains(7))
                 {
                     object itemValue = item[7].Value;
                     if (itemValue == null)
@@ -266,7 +266,7 @@ namespace WelvaTix.StructuredStorage
                 {
                     item = this.Add(PropertySetIds.ExtendedSummaryInformation, false);
                 }
-                if (item.Contains((int)7))
+                if (item.Contains(7))
                 {
                     item[7].Value = (int)value;
                 }
@@ -278,7 +278,7 @@ namespace WelvaTix.StructuredStorage
                 // If there is no backslash, LastIndexOf returns -1, so Substring(0) keeps the
                 // whole name.
                 userName = userName.Substring(userName.LastIndexOf('\\') + 1);
-                if (item.Contains((int)8))
+                if (item.Contains(8))
                 {
                     item[8].Value = userName;
                 }

@@ -234,7 +234,7 @@ namespace GardeFen.DesignConfigAddin
                 {
                     // The match ignores case, and the first coordinate system in edge-bar order
                     // wins when two names differ only by case.
-                    if (String.Compare(csysname, csys.EdgebarName, true) == (int)0)
+                    if (String.Compare(csysname, csys.EdgebarName, true) == 0)
                         return csys;
                 }
             }
@@ -244,7 +244,7 @@ namespace GardeFen.DesignConfigAddin
             {
                 foreach (SolidEdge.Part.Interop.CoordinateSystem csys in smDoc.CoordinateSystems)
                 {
-                    if (String.Compare(csysname, csys.EdgebarName, true) == (int)0)
+                    if (String.Compare(csysname, csys.EdgebarName, true) == 0)
                         return csys;
                 }
             }
@@ -254,7 +254,7 @@ namespace GardeFen.DesignConfigAddin
             {
                 foreach (SolidEdge.Part.Interop.CoordinateSystem csys in asmDoc.CoordinateSystems)
                 {
-                    if (String.Compare(csysname, csys.EdgebarName, true) == (int)0)
+                    if (String.Compare(csysname, csys.EdgebarName, true) == 0)
                         return csys;
                 }
             }
