@@ -2,6 +2,7 @@ using System;
 using System.Numerics;
 using System.IO;
 using GardeFen.BaseAddIn;
+using GardeFen.VisualBasic.Utility;
 
 using Newtonsoft.Json;
 using System.Runtime.InteropServices.ComTypes;
@@ -52,7 +53,7 @@ namespace AddInStorage
                 catch { }
 
                 bool exists = OStream != null;
-                if (exists && Marshal.IsComObject(OStream)) { Marshal.ReleaseComObject(OStream); }
+                InteropUtility.ReleaseComObject(OStream);
                 return exists;
             }
             catch (Exception ex)
@@ -61,7 +62,7 @@ namespace AddInStorage
             }
             finally
             {
-                if (storage != null && Marshal.IsComObject(storage)) { Marshal.ReleaseComObject(storage); }
+                InteropUtility.ReleaseComObject(storage);
             }
         }
 
@@ -105,7 +106,7 @@ namespace AddInStorage
                         }
                         finally
                         {
-                            if (Marshal.IsComObject(OStream)) { Marshal.ReleaseComObject(OStream); }
+                            InteropUtility.ReleaseComObject(OStream);
                         }
 
                         OStream = null;
@@ -120,7 +121,7 @@ namespace AddInStorage
                 }
                 finally
                 {
-                    if (Marshal.IsComObject(OStream)) { Marshal.ReleaseComObject(OStream); }
+                    InteropUtility.ReleaseComObject(OStream);
                 }
 
                 OStream = null;
@@ -133,7 +134,7 @@ namespace AddInStorage
             }
             finally
             {
-                if (storage != null && Marshal.IsComObject(storage)) { Marshal.ReleaseComObject(storage); }
+                InteropUtility.ReleaseComObject(storage);
             }
         }
 
@@ -192,7 +193,7 @@ namespace AddInStorage
                 }
                 finally
                 {
-                    if (Marshal.IsComObject(OStream)) { Marshal.ReleaseComObject(OStream); }
+                    InteropUtility.ReleaseComObject(OStream);
                 }
             }
             catch
@@ -201,7 +202,7 @@ namespace AddInStorage
             }
             finally
             {
-                if (storage != null && Marshal.IsComObject(storage)) { Marshal.ReleaseComObject(storage); }
+                InteropUtility.ReleaseComObject(storage);
             }
         }
         #endregion
