@@ -874,7 +874,7 @@ namespace GardeFen.DesignConfigAddin.Forms
 
             if (rows.ToList().Any(s =>
             {
-                return !double.TryParse(s, NumberStyles.AllowDecimalPoint | NumberStyles.AllowLeadingSign, CultureInfo.InvariantCulture, out _);
+                return !IsNumeric(s);
             }))
             {
                 UIUtil.ShowWarningDialog(this, "One or more elements appear not of decimal type.");

@@ -539,6 +539,7 @@ namespace GardeFen.DesignConfigAddin.Panels
           return;
 
         int maxlen = txt.Max(dt => dt.Length);
+        // Any other first-cell marker stops the import before the rule's rows are touched.
         var knownMarkers = new[] { "TYPE", "IN", "OUT" };
         if (txt.Any(row => !knownMarkers.Contains(row[0].RemoveQuote())))
         {
@@ -587,10 +588,6 @@ namespace GardeFen.DesignConfigAddin.Panels
               thisRule.Conditions.Add(condOut);
               break;
 
-            // Any other first-cell marker stops the import before FillConditions runs.
-            default:
-              UIUtil.ShowWarningDialog(this, LanguageManager.LNG("pnlTruthNodeTable_ExcelImportFail", "Cannot read back TruthTable file, expected TYPE|IN|OUT markers on first column."));
-              return;
           }
         }
 
