@@ -277,14 +277,18 @@ Public Class EL
 
 #Region "Public Shared Method"
     ''' <summary>
-    ''' Empties both caches and resets both counters. It takes no lock, unlike the adds in Parse
-    ''' and Check.
+    ''' Empties both caches and resets both counters. It takes the same locks as the adds in
+    ''' Parse and Check.
     ''' </summary>
     Public Shared Sub ClearASTCache()
-        m_ASTRDBasicCache.Clear()
-        m_ASTRDCheckerCache.Clear()
-        m_ASTRDBasicCount = 0
-        m_ASTRDCheckerCount = 0
+        SyncLock m_ASTRDBasicCache.SyncRoot
+            m_ASTRDBasicCache.Clear()
+            m_ASTRDBasicCount = 0
+        End SyncLock
+        SyncLock m_ASTRDCheckerCache.SyncRoot
+            m_ASTRDCheckerCache.Clear()
+            m_ASTRDCheckerCount = 0
+        End SyncLock
     End Sub
 #End Region
 
@@ -296,8 +300,8 @@ Public Class EL
         Dim oAst As ELCommon.RDAST = Nothing
         ' This lookup runs outside the lock, so two threads may parse the same text. The
         ' ContainsKey test under the lock keeps the first tree stored.
-        If m_ASTRDBasicCache.ContainsKey(sText) Then
-            oAst = DirectCast(m_ASTRDBasicCache.Item(sText), ELCommon.RDAST)
+        oAst = DirectCast(m_ASTRDBasicCache.Item(sText), ELCommon.RDAST)
+        If Not oAst Is Nothing Then
             Return oAst
         End If
         RD_DEBUG(">>> Start AntLr parsing for: %1", 3, sText)
@@ -327,17 +331,18 @@ Public Class EL
     End Function
 
     ''' <summary>
-    ''' Type-cache reads happen only when UseTypeCache is set. Writes happen even without it,
-    ''' unless RestrictToReference is set or the text is "Me". Entries are keyed by text alone,
-    ''' so a hit returns the type from whichever semantic environment first checked that text.
+    ''' Type-cache reads happen only when UseTypeCache is set and RestrictToReference is not.
+    ''' Writes happen even without UseTypeCache, unless RestrictToReference is set or the text
+    ''' is "Me". Entries are keyed by text alone, so a hit returns the type from whichever
+    ''' semantic environment first checked that text.
     ''' </summary>
     Private Function Check(ByVal sText As String, ByVal oAST As ELCommon.RDAST, ByVal RestrictToReference As Boolean, ByVal UseTypeCache As Boolean, ByVal semEnv As FMSemanticEnv, ByRef oELErrorManager As ELErrorManager) As FMType
         Dim oRet As FMType = Nothing
         ' The parameter is ByRef, so a caller's Nothing variable receives this new manager.
         If oELErrorManager Is Nothing Then oELErrorManager = New ELErrorManager
-        If UseTypeCache Then
-            If m_ASTRDCheckerCache.ContainsKey(sText) Then
-                oRet = DirectCast(m_ASTRDCheckerCache.Item(sText), FMType)
+        If UseTypeCache AndAlso Not RestrictToReference Then
+            oRet = DirectCast(m_ASTRDCheckerCache.Item(sText), FMType)
+            If Not oRet Is Nothing Then
                 Return oRet
             End If
         End If
