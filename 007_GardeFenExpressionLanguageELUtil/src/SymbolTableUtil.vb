@@ -671,7 +671,8 @@ Public Class SymbolTableUtil
             xmlw.Close()
         Catch ex As Exception
             VBNetUtility.ErrHandlerRaise(ex, "")
-            xmlw.Close()
+        Finally
+            If xmlw IsNot Nothing Then xmlw.Close()
         End Try
     End Sub
 
