@@ -7,7 +7,7 @@ Imports System.Runtime.InteropServices.ComTypes
 ''' </summary>
 Module EventManager
     ''' <summary> List of Event Interface Connection structures </summary>
-    Private connectionList As List(Of EventInterfaceConnection)
+    Private connectionList As New List(Of EventInterfaceConnection)
 
     ''' <summary> Advise to the object for the event interface </summary>
     ''' <param name="objEventImplementor"> Class implementing event interface</param>
