@@ -164,7 +164,7 @@ Public Class SEERResourceClass
 				If lFileName = "" Then
 					Return (0)
 				End If
-				api_LoadLibraryEx(lFileName, lNull, 1)
+				api_FreeLibrary(api_LoadLibraryEx(lFileName, lNull, 1))
 				'************************************************************************
 				' Get Handle to the resource file passed on to this function
 				'************************************************************************
