@@ -643,7 +643,7 @@ Public Class addin
         arrSelectedSheets = pApplication.ActiveDocument.SelectSet
 
         ' Only a selection of exactly one part passes.
-        If arrSelectedSheets.Count <> 1 Or arrSelectedSheets.Item(1).Type <> SolidEdge.Framework.Interop.ObjectType.igPart Then
+        If arrSelectedSheets.Count <> 1 OrElse arrSelectedSheets.Item(1).Type <> SolidEdge.Framework.Interop.ObjectType.igPart Then
             Exit Sub
         End If
 
