@@ -65,9 +65,11 @@ Friend Class frmSEERStartUp
             .Height = Me.Height - 40
         End With
 
-        ' Init refills the list and resets cboStandard to its second entry, so every resize also
-        ' resets the chosen standard.
+        ' Init refills the list and resets cboStandard to its second entry, so the chosen standard
+        ' is put back afterwards.
+        Dim selIndex As Integer = cboStandard.SelectedIndex
         Init()
+        If selIndex >= 0 Then cboStandard.SelectedIndex = selIndex
         RedrawForm(Me.Handle.ToInt32)
     End Sub
 
@@ -197,6 +199,7 @@ Friend Class frmSEERStartUp
 
         ' Update cboStandard reference
         cboStandard = duplicatedComboBox
+        originalComboBox.Dispose()
     End Sub
 
 
@@ -400,11 +403,12 @@ Friend Class frmSEERStartUp
         Dim bIsReadOnly As Object = Nothing
         Dim bIsReadOnly_IndirectFiles As Object = Nothing
         Dim bIsReadOnly_IndirectFilesyBool As Boolean = False
+        Dim wasStarted As Boolean = StartFlag
 
         Try
             Dim comp As Short
-            ' FocusedItem is Nothing when no item has focus; the exception is caught below and no
-            ' tool is opened.
+            ' FocusedItem is Nothing when no item has focus; the exception is caught and shown
+            ' below, and no tool is opened.
             comp = GetComponentAt(CShort(ListView1.FocusedItem.Index))
 
             ' Only standards 1 to 4 are accepted, one for each entry in cboStandard.
@@ -584,7 +588,9 @@ Friend Class frmSEERStartUp
             End Select
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         Finally
+            If Not wasStarted Then StartFlag = False
             'set back to original value
             If app IsNot Nothing Then
                 ' The original value is restored even after an exception. When app is Nothing, no
