@@ -111,9 +111,8 @@ Public Class Util
             For Each fld As FMField In semEnv.LookupFields(oType.Name)
                 'the name can have spaces therefore it must be enclosed in { }
                 FldName = fld.Name
-                ' Because the test is > 0, braces are added only when an illegal character
-                ' appears at index 1 or later.
-                If FldName.IndexOfAny(IllegalFieldChars.ToCharArray) > 0 Then
+                ' Braces are added whenever an illegal character appears at any index.
+                If FldName.IndexOfAny(IllegalFieldChars.ToCharArray) >= 0 Then
                     FldName = AUX_CURLY_BRACKETS_OPEN & FldName & AUX_CURLY_BRACKETS_CLOSE
                 End If
 50:                 fi = New ValueInfo(FldName, RDImageListManager.GetImageIndex(Enumerate.E_ELEMENT_IMGKEY.TYPE_FIELD))
@@ -242,8 +241,8 @@ Public Class LimitedSizeStack(Of T)
     End Property
 
     ''' <summary>
-    ''' Returns the most recently undone entry and removes it from the redo buffer. This stack
-    ''' itself is left as it is.
+    ''' Returns the most recently undone entry and moves it from the redo buffer back onto this
+    ''' stack.
     ''' </summary>
     Public Function Redo() As T
         If Not CanRedo Then
@@ -251,6 +250,7 @@ Public Class LimitedSizeStack(Of T)
         Else
             Dim res As T = _PopBuffer.First.Value
             _PopBuffer.RemoveFirst()
+            MyBase.AddFirst(res)
             Return res
         End If
     End Function
