@@ -307,7 +307,7 @@ Public Class ucRTB
 
             iKind = 100
             'restore cursor position and text selection
-            MyBase.SelectionStart = iPos + sText.Length
+            MyBase.SelectionStart = iPos
             If parFound Then MyBase.SelectionStart -= 1
 
             System.Windows.Forms.Application.DoEvents()
@@ -1296,7 +1296,7 @@ Public Class ucRTB
     End Sub
 
     Private Sub RTBExpression_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.LostFocus
-        If Not Me.oList.Focus Then
+        If Not Me.oList.Focused Then
             Me.HideList()
         End If
     End Sub
