@@ -246,7 +246,8 @@ Partial Public Class ucVars
     Private m_RootHereMode As Boolean
 
     ''' <summary>
-    ''' Copy of m_VarList taken when a root is made; unrooting and RefreshAll rebuild from it.
+    ''' Copy of m_VarList taken when a root is made; unrooting, and RefreshAll while rooted,
+    ''' rebuild from it.
     ''' </summary>
     Private ReadOnly m_CachedVars As New List(Of FMVar)
     ''' <summary>
@@ -1098,13 +1099,14 @@ Partial Public Class ucVars
     ''' Rebuilds the watcher tree from scratch and leaves root mode.
     ''' </summary>
     Public Sub RefreshAll()
+        Dim wasRooted As Boolean = m_RootHereMode
         m_RootHereMode = False
         mnuCtxRootHere.Checked = False
 
 
-        ' m_CachedVars is preferred once any root has been made. The ArrayList is filled before
+        ' m_CachedVars is preferred while a root is active. The ArrayList is filled before
         ' ResetVarWatcher clears m_VarList.
-        If (m_CachedVars.Count > 0) Then
+        If (wasRooted AndAlso m_CachedVars.Count > 0) Then
             Dim vList As New ArrayList
             vList.AddRange(m_CachedVars)
             ResetVarWatcher(vList)
@@ -1188,10 +1190,9 @@ Partial Public Class ucVars
             If (Not matchExact) Then
                 step_ = 10
 
-                ' sText is placed inside a Like pattern, so ?, *, # and [ in it act as pattern
-                ' characters. Example: searching "[0]" matches any name containing "0", not the
-                ' text "[0]".
-                If (sv IsNot Nothing AndAlso sv.ToLowerInvariant Like "*" & sText.ToLowerInvariant & "*") Then
+                ' sText is matched literally as a substring. Example: searching "[0]" matches
+                ' only names containing the text "[0]".
+                If (sv IsNot Nothing AndAlso sv.ToLowerInvariant.Contains(sText.ToLowerInvariant)) Then
                     step_ = 20
                     oItem.Node.EnsureVisible()
                     oItem.Selected = True
@@ -1463,7 +1464,7 @@ Partial Public Class ucVars
                     For Each oFMField As FMField In fields
                         Dim oFieldName As String = oFMField.Name
                         'dictionary generated struct is enclosed with '{'
-                        If (oFieldName.IndexOfAny(SyntaxRD.IllegalFieldChars.ToCharArray) > 0) Then
+                        If (oFieldName.IndexOfAny(SyntaxRD.IllegalFieldChars.ToCharArray) >= 0) Then
                             ' These braces must stay in step with UpdateItemValue, which strips
                             ' every brace before comparing labels with field names.
                             oFieldName = New StringBuilder("{").Append(oFieldName).Append("}").ToString()
@@ -2735,6 +2736,9 @@ Partial Public Class ucVars
                 'first header row
                 Dim sListElementTypeName As String = fvValue.List.ItemListTypeName
                 Dim itemType As FMType = m_SemEnv.LookupType(sListElementTypeName)
+                If (itemType Is Nothing) Then
+                    GoTo dump_generic
+                End If
 
                 Dim sb As New Text.StringBuilder
                 If (itemType.IsBaseType) Then
@@ -2794,11 +2798,10 @@ Partial Public Class ucVars
 
             ElseIf (fvValue.IsBaseType(TypeRD.E_BASETYPE.Text)) Then
 
-                ' The HTML test looks at the cell text, but the file gets the full value. It runs
-                ' before DumpToFile is checked, so HTML-like text opens with iexplore.exe even
-                ' from Save to File. Text containing "<html>" is saved as .htm, other HTML-like
-                ' text as .xml.
-                If (VBNetUtility.IsHTMLText(varValue)) Then
+                ' The HTML test looks at the cell text, but the file gets the full value. It is
+                ' skipped for Save to File, which goes through the save dialog. Text containing
+                ' "<html>" is saved as .htm, other HTML-like text as .xml.
+                If (Not DumpToFile AndAlso VBNetUtility.IsHTMLText(varValue)) Then
 
                     varValue = fvValue.ToString
                     Dim ext As String = "xml"
@@ -3209,8 +3212,8 @@ dump_toFile:
                     Exit Sub
                 End If
 
-                ' m_VarList is copied before ResetVarWatcher clears it. The copy is kept after
-                ' unrooting, so RefreshAll rebuilds from it from then on.
+                ' m_VarList is copied before ResetVarWatcher clears it. RefreshAll rebuilds from
+                ' the copy only while the root is active.
                 m_CachedVars.Clear()
                 For Each oVar As FMVar In m_VarList.Values
                     m_CachedVars.Add(oVar)
