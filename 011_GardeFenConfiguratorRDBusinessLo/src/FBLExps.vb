@@ -746,7 +746,7 @@ NO_TAGS:
             End If
 
             ' NOTE: Blanks and / , ; have to be used as field separators.
-            lcList = ExtractStrWideFromTo(sConst, "{", "}") ' i.e. includes the tags
+            lcList = ExtractStrWideFromTo(sConst, "{", "}") ' i.e. excludes the tags
             lcList = lcList.Trim
 
             ' --- Reg.Exp Tokenizer: (Include separator , to set apart items)
@@ -805,7 +805,8 @@ NO_TAGS:
                             fmValueStruct.Structure.FieldValue(key).Base.ClearValue()
                             Continue For
                         End If
-                        If Not VBNetUtility.IsNumeric(value) Then
+                        If fmValueStruct.Structure.FieldValue(key).Base.BaseType = G.Enumerate.TypeRD.E_BASETYPE.NUMBER _
+                                AndAlso Not VBNetUtility.IsNumeric(value) Then
                             resultItem = ResultItem.Fail( _
                                     "This structure field cannot be converted to a numeric value: " & varName)
                             Return Nothing
