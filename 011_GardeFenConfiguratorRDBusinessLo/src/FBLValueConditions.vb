@@ -134,8 +134,9 @@ Public Class FBLValueConditions
       Return False
     End If
 
-    If resType.IsBaseType = False AndAlso resType.baseType <> E_BASETYPE.BOOLEAN Then
+    If resType.IsBaseType = False OrElse resType.baseType <> E_BASETYPE.BOOLEAN Then
       resItem = ResultItem.Fail("condition expression do not return a boolean type")
+      Return False
     End If
 
     Return True
