@@ -226,9 +226,9 @@ Public Class FBLValues
                                  TypeCode.Int16, TypeCode.UInt16,
                                  TypeCode.Int32, TypeCode.UInt32, TypeCode.SByte,
                                  TypeCode.Int64, TypeCode.UInt64
-                                ' All integral parameter types take GetInt's result as is. It
-                                ' is not narrowed or widened to the declared type here.
-                                Return value.Base.GetInt()
+                                ' All integral parameter types take GetInt's result, converted
+                                ' to the declared type here (to its underlying type for an enum).
+                                Return Convert.ChangeType(value.Base.GetInt(), System.Type.GetTypeCode(paramType))
 
                             Case TypeCode.Boolean
                                 Return value.Base.GetBool()
@@ -250,7 +250,7 @@ Public Class FBLValues
                     End If
 
                     ' ParamType Nullable(Of Boolean) and then we have %none% 
-                    If Nullable.GetUnderlyingType(paramType) Is GetType(Boolean) Then
+                    If paramType IsNot Nothing AndAlso Nullable.GetUnderlyingType(paramType) Is GetType(Boolean) Then
                         ' An empty value gives a Nullable without a value. Anything else goes
                         ' through GetBool.
                         Dim nbool As New Nullable(Of Boolean)
@@ -377,6 +377,7 @@ Public Class FBLValues
                 If typ.isVariant Then GoTo convertHash
 60:                 If typ.isStructure = False Then
                     result = ResultItem.Fail("Need a structure type for return value instead of type " + typeNameRD)
+                    Return Nothing
                 End If
             End If
 
