@@ -64,7 +64,10 @@ Public Class FBLVars
             End If
 
             errStep = 100
-            Return FBLExps.Check(expRef, semEnv, False, Nothing, resultItem)
+            Dim varType As FMType
+            varType = FBLExps.Check(expRef, semEnv, False, Nothing, resultItem)
+            If varType Is Nothing AndAlso resultItem.IsFail = False Then resultItem = ResultItem.Fail("Var reference have unknown type")
+            Return varType
 
         Catch ex As Exception
             ErrHandlerRaise(ex, "")
@@ -257,7 +260,7 @@ Public Class FBLVars
             For idx = varVal.List.Count To posToAdd.Base.GetInt() - 1
                 errStep = 810
                 Dim typ As FMType
-                typ = semEnv.LookupType(valueToAdd.TypeName)
+                typ = semEnv.LookupType(varVal.List.ItemListTypeName)
 
                 errStep = 820
                 Dim newVal As FMValue
