@@ -89,6 +89,8 @@ Partial Friend Class frmBeams
         Dim PropertyCollection As SolidEdge.Assembly.Interop.AssemblyDocument
         Dim PartDocument As SolidEdge.Part.Interop.PartDocument
         Dim UnitsOfMeasure As SolidEdge.Framework.Interop.UnitsOfMeasure
+        Dim SubSectionUBoundAtStart As Integer = UBound(lSubSection)
+        Dim RowsUBoundAtStart As Integer = UBound(lRows)
 
         Try
             CommonAppObject = GetObject(, "SolidEdge.Application")
@@ -209,22 +211,29 @@ Partial Friend Class frmBeams
             lRows(RowIndex).RowValue = UnitsOfMeasure.FormatUnit(58, PropertySet.Item(12).Value)
             ReDim Preserve lRows(UBound(lRows) + 1)
 
+            ' Set only after every row was written. An exception part way through removes the
+            ' subsection and rows already added, and the growth of both arrays, while
+            ' lRowsLastIndex keeps its incoming value.
+            lRowsLastIndex = RowIndex
+
+        Catch ex As Exception
+            If UBound(lSubSection) > SubSectionUBoundAtStart Then
+                ReDim Preserve lSubSection(SubSectionUBoundAtStart)
+                lSubSection(SubSectionUBoundAtStart) = Nothing
+                For k As Integer = lRowsStartIndex To Math.Min(RowIndex, RowsUBoundAtStart)
+                    lRows(k) = Nothing
+                Next k
+                ReDim Preserve lRows(RowsUBoundAtStart)
+            End If
+
+        Finally
             ' Undoes the edit-mode open: the part is closed with False passed so it is not saved,
             ' and the assembly is activated again for later reads of ActiveDocument.
-            If EditFlag Then
+            If EditFlag AndAlso PartDocument IsNot Nothing Then
                 Me.Focus()
                 PartDocument.Close(False)
                 PropertyCollection.Activate()
             End If
-
-            ' Set only after every row was written. An exception part way through leaves the rows
-            ' already added, and the grown arrays, in place while lRowsLastIndex keeps its
-            ' incoming value.
-            lRowsLastIndex = RowIndex
-
-        Catch ex As Exception
-
-        Finally
             ' Runs on Exit Sub and on a caught exception alike, dropping the COM references.
             PartDocument = Nothing
             PropertyCollection = Nothing
@@ -398,11 +407,12 @@ Partial Friend Class frmBeams
                 ReDim Preserve lRows(UBound(lRows) + 1)
             Next i
 
-            ' Same rule as in the material section: an exception before this line leaves written
-            ' rows in place and lRowsLastIndex unchanged.
+            ' An exception before this line is passed on to the caller, with lRowsLastIndex
+            ' unchanged.
             lRowsLastIndex = RowIndex
 
         Catch ex As Exception
+            Throw
         Finally
             ActiveDocToBeReported = Nothing
             CommonAppObjectForResults = Nothing
