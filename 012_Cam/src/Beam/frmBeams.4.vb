@@ -14,8 +14,10 @@ Partial Friend Class frmBeams
         If bFirstTimeActivated = False Then
             ' Both bitmaps are sized to the whole form, not to their picture boxes, so drawing
             ' never runs past the bitmap edge.
-            bmpBeam = New System.Drawing.Bitmap(Me.Width, Me.Height, pictureBeam.CreateGraphics)
-            bmpGraphs = New System.Drawing.Bitmap(Me.Width, Me.Height, pictureGraph.CreateGraphics)
+            Using gBeam As Graphics = pictureBeam.CreateGraphics, gGraphs As Graphics = pictureGraph.CreateGraphics
+                bmpBeam = New System.Drawing.Bitmap(Me.Width, Me.Height, gBeam)
+                bmpGraphs = New System.Drawing.Bitmap(Me.Width, Me.Height, gGraphs)
+            End Using
             grBeam = Graphics.FromImage(bmpBeam)
             grGraphs = Graphics.FromImage(bmpGraphs)
             bFirstTimeActivated = True
@@ -23,7 +25,9 @@ Partial Friend Class frmBeams
             ' box.
             modGraphics.StartBeamGraphics(grBeam, pictureBeam.Width, pictureBeam.Height, ActiveLoadNumber, ActiveSupportNumber, False)
             DrawXYZAxisOnBeam()
-            pictureBeam.CreateGraphics().DrawImage(bmpBeam, 0, 0)
+            Using g As Graphics = pictureBeam.CreateGraphics()
+                g.DrawImage(bmpBeam, 0, 0)
+            End Using
             pictureBeam.Refresh()
         End If
 
@@ -151,6 +155,8 @@ Partial Friend Class frmBeams
                 ' refuses to open.
                 If (myApp.ActiveDocumentType = SolidEdge.Framework.Interop.DocumentTypeConstants.igAssemblyDocument Or myApp.ActiveDocumentType = SolidEdge.Framework.Interop.DocumentTypeConstants.igSyncAssemblyDocument) AndAlso (myDoc.Path = "") Then
                     MsgBox(strErrorAssemblyNotSaved, MsgBoxStyle.Critical, ComponentTitle)
+                    Dbconnection.Close()
+                    Dbconnection.Dispose()
                     Me.Dispose(True)
                     myDoc = Nothing
                     myApp = Nothing
@@ -282,7 +288,9 @@ Partial Friend Class frmBeams
                 Call buildSELSupports(ActiveSupportNumber)
                 modGraphics.StartBeamGraphics(grBeam, pictureBeam.Width, pictureBeam.Height, ActiveLoadNumber, ActiveSupportNumber, False)
                 DrawXYZAxisOnBeam()
-                pictureBeam.CreateGraphics().DrawImage(bmpBeam, 0, 0)
+                Using g As Graphics = pictureBeam.CreateGraphics()
+                    g.DrawImage(bmpBeam, 0, 0)
+                End Using
                 pictureBeam.Refresh()
 
             End If
@@ -317,7 +325,7 @@ Partial Friend Class frmBeams
                 mBeams.ArrangeSupportsAscendingOrder()
 
                 ReDim vSupportNumber(mBeams.SupportCount)
-                For i = 1 To mBeams.SupportCount
+                For i = 0 To mBeams.SupportCount
                     vSupportNumber(i) = CStr(i + 1)
                 Next i
 
@@ -331,7 +339,9 @@ Partial Friend Class frmBeams
                 Call buildSELSupports(ActiveSupportNumber)
                 modGraphics.StartBeamGraphics(grBeam, pictureBeam.Width, pictureBeam.Height, ActiveLoadNumber, ActiveSupportNumber, False)
                 DrawXYZAxisOnBeam()
-                pictureBeam.CreateGraphics().DrawImage(bmpBeam, 0, 0)
+                Using g As Graphics = pictureBeam.CreateGraphics()
+                    g.DrawImage(bmpBeam, 0, 0)
+                End Using
                 pictureBeam.Refresh()
             End If
 
@@ -370,7 +380,9 @@ Partial Friend Class frmBeams
                 buildSELLoads(ActiveLoadNumber)
                 modGraphics.StartBeamGraphics(grBeam, pictureBeam.Width, pictureBeam.Height, ActiveLoadNumber, ActiveSupportNumber, False)
                 DrawXYZAxisOnBeam()
-                pictureBeam.CreateGraphics().DrawImage(bmpBeam, 0, 0)
+                Using g As Graphics = pictureBeam.CreateGraphics()
+                    g.DrawImage(bmpBeam, 0, 0)
+                End Using
                 pictureBeam.Refresh()
 
             End If
@@ -403,7 +415,7 @@ Partial Friend Class frmBeams
                 mBeams.ArrangeLoadsAscendingOrder()
 
                 ReDim vLoadNumber(mBeams.LoadCount)
-                For i = 1 To mBeams.LoadCount
+                For i = 0 To mBeams.LoadCount
                     vLoadNumber(i) = CStr(i + 1)
                 Next i
 
@@ -417,7 +429,9 @@ Partial Friend Class frmBeams
                 buildSELLoads(ActiveLoadNumber)
                 modGraphics.StartBeamGraphics(grBeam, pictureBeam.Width, pictureBeam.Height, ActiveLoadNumber, ActiveSupportNumber, False)
                 DrawXYZAxisOnBeam()
-                pictureBeam.CreateGraphics().DrawImage(bmpBeam, 0, 0)
+                Using g As Graphics = pictureBeam.CreateGraphics()
+                    g.DrawImage(bmpBeam, 0, 0)
+                End Using
                 pictureBeam.Refresh()
             End If
 
@@ -442,9 +456,10 @@ Partial Friend Class frmBeams
             Cursor = Cursors.WaitCursor
             ' The True argument is passed through to Calculate unchanged.
             Calculate(True)
-            Cursor = Cursors.Default
         Catch ex As Exception
             MsgBox(strErrorGeneral, MsgBoxStyle.Information, ComponentTitle)
+        Finally
+            Cursor = Cursors.Default
         End Try
 
     End Sub
@@ -501,7 +516,7 @@ Partial Friend Class frmBeams
         Catch ex As Exception
             ' The error box appears only while Solid Edge alerts are enabled, so batch or silent
             ' sessions are not interrupted.
-            If myApp.DisplayAlerts Then MsgBox(strErrorGeneral, MsgBoxStyle.Information, ComponentTitle)
+            If myApp IsNot Nothing AndAlso myApp.DisplayAlerts Then MsgBox(strErrorGeneral, MsgBoxStyle.Information, ComponentTitle)
         Finally
             myApp = Nothing
             myDoc = Nothing
@@ -525,6 +540,8 @@ Partial Friend Class frmBeams
             Cursor = Cursors.Default
         Catch ex As Exception
             MsgBox(strErrorGeneral, MsgBoxStyle.Information, ComponentTitle)
+        Finally
+            frmMaterial.Dispose()
         End Try
 
     End Sub
@@ -573,7 +590,7 @@ Partial Friend Class frmBeams
             End If
 
         Catch ex As Exception
-            If mtheApp.DisplayAlerts Then MsgBox(strErrorGeneral, MsgBoxStyle.Information, Me.Text)
+            If mtheApp IsNot Nothing AndAlso mtheApp.DisplayAlerts Then MsgBox(strErrorGeneral, MsgBoxStyle.Information, Me.Text)
         Finally
             mtheApp = Nothing
             mtheDoc = Nothing
@@ -600,7 +617,7 @@ Partial Friend Class frmBeams
                 End If
             End If
         Catch ex As Exception
-            If mtheApp.DisplayAlerts Then MsgBox(strErrorGeneral, MsgBoxStyle.Information, Me.Text)
+            If mtheApp IsNot Nothing AndAlso mtheApp.DisplayAlerts Then MsgBox(strErrorGeneral, MsgBoxStyle.Information, Me.Text)
         Finally
             mtheApp = Nothing
             mtheDoc = Nothing
