@@ -71,7 +71,9 @@ Partial Friend Class frmBeams
                 ' drawing survives a repaint.
                 StartBeamGraphics(grBeam, pictureBeam.Width, pictureBeam.Height, ActiveLoadNumber, ActiveSupportNumber, False)
                 DrawXYZAxisOnBeam()
-                pictureBeam.CreateGraphics.DrawImage(bmpBeam, 0, 0)
+                Using g As System.Drawing.Graphics = pictureBeam.CreateGraphics
+                    g.DrawImage(bmpBeam, 0, 0)
+                End Using
                 pictureBeam.Refresh()
             Case 12, 32, 43
                 If EditFlag = False Then
@@ -158,7 +160,9 @@ Partial Friend Class frmBeams
         buildSELSupports(ActiveSupportNumber)
         StartBeamGraphics(grBeam, pictureBeam.Width, pictureBeam.Height, ActiveLoadNumber, ActiveSupportNumber, False)
         DrawXYZAxisOnBeam()
-        pictureBeam.CreateGraphics.DrawImage(bmpBeam, 0, 0)
+        Using g As System.Drawing.Graphics = pictureBeam.CreateGraphics
+            g.DrawImage(bmpBeam, 0, 0)
+        End Using
         pictureBeam.Refresh()
 
         SELSupports.Refresh()
@@ -244,7 +248,9 @@ Partial Friend Class frmBeams
             Dim sliderValue As Double = GetSliderValue(XCoordinate)
             DrawGraphAndSlider(sliderValue)
             ' The new graph is drawn at once from bmpGraphs; Paint redraws it on later repaints.
-            pictureGraph.CreateGraphics.DrawImage(bmpGraphs, 0, 0)
+            Using g As System.Drawing.Graphics = pictureGraph.CreateGraphics
+                g.DrawImage(bmpGraphs, 0, 0)
+            End Using
         End If
 
         Me.Cursor = Cursors.Default
@@ -393,8 +399,10 @@ Partial Friend Class frmBeams
             ' above has been stored.
             buildSELResultsXYPlane()
             buildSELResultsXZPlane()
+            Return True
 
         Catch ex As Exception
+            Return False
         End Try
 
     End Function
