@@ -46,7 +46,9 @@ Partial Friend Class frmBeams
                 ' the bitmap copied to the picture box.
                 StartBeamGraphics(grBeam, pictureBeam.Width, pictureBeam.Height, ActiveLoadNumber, ActiveSupportNumber, False)
                 DrawXYZAxisOnBeam()
-                pictureBeam.CreateGraphics.DrawImage((bmpBeam), 0, 0)
+                Using gBeam As Graphics = pictureBeam.CreateGraphics
+                    gBeam.DrawImage((bmpBeam), 0, 0)
+                End Using
                 pictureBeam.Refresh()
             Case 2      'Distance
                 'enter distance
@@ -67,7 +69,9 @@ Partial Friend Class frmBeams
                 buildSELLoads(ActiveLoadNumber)
                 StartBeamGraphics(grBeam, pictureBeam.Width, pictureBeam.Height, ActiveLoadNumber, ActiveSupportNumber, False)
                 DrawXYZAxisOnBeam()
-                pictureBeam.CreateGraphics.DrawImage((bmpBeam), 0, 0)
+                Using gBeam As Graphics = pictureBeam.CreateGraphics
+                    gBeam.DrawImage((bmpBeam), 0, 0)
+                End Using
                 pictureBeam.Refresh()
             Case 3      'Pointing Force XY Plane
                 'enter force value
@@ -161,7 +165,9 @@ Partial Friend Class frmBeams
         ' Half the picture width maps to half the beam length because the margins are symmetric:
         ' (0.5W - 0.1W) / 0.8W = 0.5. This matches the text box set above.
         DrawGraphAndSlider(pictureGraph.Width / 2)
-        pictureGraph.CreateGraphics.DrawImage((bmpGraphs), 0, 0)
+        Using gGraph As Graphics = pictureGraph.CreateGraphics
+            gGraph.DrawImage((bmpGraphs), 0, 0)
+        End Using
         pictureGraph.Refresh()
         TabControl1.SelectedTab = TabPage2
         SolidEdgeFile = Nothing
@@ -292,7 +298,9 @@ Partial Friend Class frmBeams
             End Select
             DrawXYZAxisOnGraphs()
             ' Paint the resultant graph bitmap onto the picturebox
-            pictureGraph.CreateGraphics.DrawImage(bmpGraphs, 0, 0)
+            Using gGraph As Graphics = pictureGraph.CreateGraphics
+                gGraph.DrawImage(bmpGraphs, 0, 0)
+            End Using
             pictureGraph.Refresh()
         Catch ex As Exception
         Finally
@@ -518,7 +526,7 @@ Partial Friend Class frmBeams
             Dim tThick As Double
             tThick = mBeams.Section1.FlangeThickness
             ' Check height for I Beam
-            If mBeams.Section1.SectionType = BeamSections.eSectionTpe.I_Beam Or BeamSections.eSectionTpe.C_Channel Then
+            If mBeams.Section1.SectionType = BeamSections.eSectionTpe.I_Beam Or mBeams.Section1.SectionType = BeamSections.eSectionTpe.C_Channel Then
                 ' Height must be more than twice the flange thickness
                 If NewHeight > 2 * tThick Then
                     CheckHeight = NewHeight
