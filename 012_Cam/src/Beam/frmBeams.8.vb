@@ -196,10 +196,12 @@ Partial Friend Class frmBeams
             InitializeReportClass(lReportHeader, lSubSection, lRows)
 
             lReport.CreateReport(lReportHeader, lSubSection, lRows)
-            ' Fail reasons are cleared only after CreateReport returns. If it throws, they stay
-            ' for the next report.
+            ' Fail reasons are cleared after CreateReport returns, and also when it throws.
             ReDim FailReasonStringsForReport(0)
         Catch ex As Exception
+
+            ReDim FailReasonStringsForReport(0)
+            MsgBox(strErrorGeneral, MsgBoxStyle.Information, ComponentTitle)
 
         End Try
 
@@ -239,7 +241,7 @@ Partial Friend Class frmBeams
 
             lReportHeader = locReportHeader
         Catch ex As Exception
-
+            Throw
         End Try
 
 	End Sub
