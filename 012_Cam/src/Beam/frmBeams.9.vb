@@ -22,7 +22,7 @@ Partial Friend Class frmBeams
             Dim linecount As Integer
             Dim Index As Integer
             ' This needs a running Solid Edge instance with an active document. Otherwise the
-            ' exception goes to the empty Catch below, lRowsLastIndex keeps the caller's value,
+            ' exception is passed on to the caller, lRowsLastIndex keeps the caller's value,
             ' and any rows already written stay in the arrays.
             Dim SEApp As SolidEdge.Framework.Interop.Application = GetObject(, "SolidEdge.Application")
             SEDoc = SEApp.ActiveDocument
@@ -453,6 +453,7 @@ Partial Friend Class frmBeams
             lRowsLastIndex = linecount
 
         Catch ex As Exception
+            Throw
         Finally
             ' This runs on success and on failure, and clears the document reference held by this
             ' method.
