@@ -148,7 +148,7 @@ Friend Class frmMaterial
             If regionalObj.Get_ValidLocalValue(BeamsObj.Beams.SpecificMass, txtSpecificMass.Text, "") <> 0 Then BeamsObj.Beams.SpecificMass = txtSpecificMass.Text
             Me.Close()
         Catch ex As Exception
-
+            MsgBox(strErrorGeneral, vbInformation, ComponentTitle)
         End Try
 
     End Sub
@@ -202,13 +202,13 @@ Friend Class frmMaterial
         Dim parentObject As New frmBeams
         ' The text is passed to Get_ValidLocalValue together with the current beam value, then
         ' shown again in the regional number format.
-        parentObject.Beams.ModulusOfElasticity = regionalObj.Get_ValidLocalValue(parentObject.Beams.ModulusOfElasticity, txtModulusOFElasticity.Text, "")
+        tsValue = regionalObj.Get_ValidLocalValue(parentObject.Beams.ModulusOfElasticity, txtModulusOFElasticity.Text, "")
         txtModulusOFElasticity.Text = regionalObj.FormatNumber(parentObject.Beams.ModulusOfElasticity, "")
         If tsValue > 0 And tsValue < Double.MaxValue Then
             parentObject.Beams.ModulusOfElasticity = tsValue
-            txtModulusOFElasticity.Text = tsValue
+            txtModulusOFElasticity.Text = regionalObj.FormatNumber(tsValue, "")
         Else
-            txtModulusOFElasticity.Text = parentObject.Beams.ModulusOfElasticity
+            txtModulusOFElasticity.Text = regionalObj.FormatNumber(parentObject.Beams.ModulusOfElasticity, "")
         End If
 
     End Sub
@@ -216,13 +216,13 @@ Friend Class frmMaterial
         On Error Resume Next
         Dim tsValue As Double
         Dim parentObject As New frmBeams
-        parentObject.Beams.SpecificMass = regionalObj.Get_ValidLocalValue(parentObject.Beams.SpecificMass, txtSpecificMass.Text, "")
+        tsValue = regionalObj.Get_ValidLocalValue(parentObject.Beams.SpecificMass, txtSpecificMass.Text, "")
         txtSpecificMass.Text = regionalObj.FormatNumber(parentObject.Beams.SpecificMass, "")
         If tsValue > 0 And tsValue < Double.MaxValue Then
             parentObject.Beams.SpecificMass = tsValue
-            txtSpecificMass.Text = tsValue
+            txtSpecificMass.Text = regionalObj.FormatNumber(tsValue, "")
         Else
-            txtSpecificMass.Text = parentObject.Beams.SpecificMass
+            txtSpecificMass.Text = regionalObj.FormatNumber(parentObject.Beams.SpecificMass, "")
         End If
 
     End Sub
@@ -230,13 +230,13 @@ Friend Class frmMaterial
         On Error Resume Next
         Dim tsValue As Double
         Dim parentObject As New frmBeams
-        parentObject.Beams.ModulusOfRigidity = regionalObj.Get_ValidLocalValue(parentObject.Beams.ModulusOfRigidity, txtModulusOfRigidity.Text, "")
+        tsValue = regionalObj.Get_ValidLocalValue(parentObject.Beams.ModulusOfRigidity, txtModulusOfRigidity.Text, "")
         txtModulusOfRigidity.Text = regionalObj.FormatNumber(parentObject.Beams.ModulusOfRigidity, "")
         If tsValue > 0 And tsValue < Double.MaxValue Then
             parentObject.Beams.ModulusOfRigidity = tsValue
-            txtModulusOfRigidity.Text = tsValue
+            txtModulusOfRigidity.Text = regionalObj.FormatNumber(tsValue, "")
         Else
-            txtModulusOfRigidity.Text = parentObject.Beams.ModulusOfRigidity
+            txtModulusOfRigidity.Text = regionalObj.FormatNumber(parentObject.Beams.ModulusOfRigidity, "")
         End If
 
     End Sub
