@@ -8,8 +8,7 @@ Module modCalculationForBothFixedSupports
   Public Function CalculationForBothFixedSupports() As Boolean
     Try
       'main calculations
-      Call Calculate()
-      Return True
+      Return Calculate()
     Catch ex As Exception
       Return False
     End Try
