@@ -14,8 +14,7 @@ Friend Module modCalculationsForOneSupport
 
     Public Function CalculationsForOneSupport() As Boolean
         Try
-            Calculate()
-            Return True
+            Return Calculate()
         Catch ex As Exception
             Return False
         End Try
