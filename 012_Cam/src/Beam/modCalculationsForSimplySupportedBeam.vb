@@ -16,8 +16,7 @@ Module modCalculationsForSimplySupportedBeam
 
     Public Function CalculationsForSimplySupportedBeam() As Boolean
         Try
-            Calculate()
-            Return True
+            Return Calculate()
         Catch ex As Exception
             Return False
         End Try
@@ -45,7 +44,7 @@ Module modCalculationsForSimplySupportedBeam
             FT(2) = 0.0#
             Mt(1) = 0.0#
             Mt(2) = 0.0#
-            For i = 0 To nn
+            For i = 1 To nn
                 ' Distance from support 1, negative for loads before it.
                 d = f.Loads(CShort(i)).LoadDistance * 1000.0# - x1
                 FT(1) = FT(1) + f.Loads(CShort(i)).RadialForce_XYPlane * d / 1000.0#
