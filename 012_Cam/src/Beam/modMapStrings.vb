@@ -524,6 +524,7 @@ Module modMapStrings
 			SELBeamParameters_CentreOfGravityXX = SEERResourceObj.LoadResourceString(KeyID, i)
 			i = 146
 			SELBeamParameters_BendingSectionModulusXX = SEERResourceObj.LoadResourceString(KeyID, i)
+			MapStrings = True
 
 		Catch ex As Exception
 			' A value of 2 marks a failed string load.
