@@ -19,8 +19,8 @@ Module modRotationDeflection
         Dim SectionLength As Double
         Dim FirstSupportDistance As Double
         Dim SecondSupportDistance As Double
-        ' Any exception ends the calculation silently, leaving the arrays as far as they were
-        ' filled.
+        ' Any exception ends the calculation and is passed to the caller, leaving the arrays as
+        ' far as they were filled.
         Try
             SectionLength = frm.Beams.Section1.SectionLength * 1000
             ' Length in metres times 1000 gives one row per millimetre: 1.5 m gives rows 0 to
@@ -88,6 +88,7 @@ Module modRotationDeflection
             End If
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
@@ -262,6 +263,7 @@ Module modRotationDeflection
                 Next Count
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     'This procedure calculates the deflection values on different positions between the support and consider this value as deflection 
@@ -314,6 +316,7 @@ Module modRotationDeflection
             Next Count
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -450,6 +453,7 @@ Module modRotationDeflection
                                      RotationGraphValues(FirstSupportDistance, 2) ^ 2) ^ 0.5
             End With
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 End Module
