@@ -31,6 +31,7 @@ Module modRotationGraph
             End Select
             DrawRotationGraph(GraphicsObject, GraphValues, SectionLength, SectionLengthOnPictureBox)
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
     
@@ -56,8 +57,8 @@ Module modRotationGraph
                     Min = GraphValues(Count)
                 End If
             Next Count
-            ' Clamping keeps zero inside the range. Values from -2 to 6 give a span of 8, so
-            ' DistributeY = (ControlHeight - 80) / 8 per unit.
+            ' Clamping keeps zero inside the range. Values from -2 to 6 give a largest magnitude of 6, so
+            ' DistributeY = (ControlHeight - 80) / 12 per unit.
             If Min < 0 Then
                 Min = 0
             End If
@@ -70,7 +71,7 @@ Module modRotationGraph
             ElseIf Min + Math.Abs(Max) = 0 Then
                 DistributeY = ControlHeight - 80
             Else
-                DistributeY = (ControlHeight - 80) / (Min + Math.Abs(Max))
+                DistributeY = (ControlHeight - 80) / (2 * Math.Max(Min, Math.Abs(Max)))
             End If
             DistributeX = modGlobal.ControlWidth * 0.1
 
@@ -89,6 +90,7 @@ Module modRotationGraph
                  DistributeX, ControlHeight / 2)
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 End Module
