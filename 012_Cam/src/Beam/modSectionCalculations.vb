@@ -248,7 +248,7 @@ Module modSectionCalculations
             ' For the same example the coefficient is 37600/5760 ≈ 6.528, so Ixx ≈ 417,778 and Zxx
             ' ≈ 19,282.
             Dim SectionMomentofAreaI_XX As Double = ((6 * (TopWidth ^ 2) + 6 * TopWidth * TopWidthReduction + TopWidthReduction ^ 2) / (36 * (2 * TopWidth + TopWidthReduction))) * Height ^ 3
-            Dim SectionMomentofAreaI_YY As Double = ((6 * (TopWidth ^ 2) + 6 * TopWidth * TopWidthReduction + TopWidthReduction ^ 2) / (36 * (2 * TopWidth + TopWidthReduction))) * BaseWidth ^ 3
+            Dim SectionMomentofAreaI_YY As Double = (Height * (BaseWidth + TopWidth) * (BaseWidth ^ 2 + TopWidth ^ 2)) / 48
 
             ' Distance from the TopWidth edge to the centroid, which is the farther edge when
             ' TopWidth is the smaller width. BaseWidth 100, TopWidth 60 and Height 40 give
@@ -311,10 +311,9 @@ Module modSectionCalculations
             SectionMomentofAreaI_XX = (i_xx_1 + i_xx_2 + i_xx_3)
 
             Dim SectionMomentofAreaI_YY As Double
-            ' The offset term is zero whenever BottomFlangeWidth is the wider flange or the
-            ' flanges are equal, because MaximumDistanceFromNeutralAxis_YY is half the wider
-            ' width.
-            Dim j_xx_1 As Double = (FlangeThickness * BottomFlangeWidth ^ 3 / 12) + (BottomFlangeWidth * FlangeThickness * (MaximumDistanceFromNeutralAxis_YY - BottomFlangeWidth / 2) ^ 2)
+            ' Both flanges and the web are centred on the YY axis, so no parallel-axis offset
+            ' term is needed.
+            Dim j_xx_1 As Double = (FlangeThickness * BottomFlangeWidth ^ 3 / 12)
             Dim j_xx_2 As Double = (FlangeThickness * TopFlangeWidth ^ 3 / 12)
             Dim j_xx_3 As Double = ((Height - 2 * FlangeThickness) * WebThickness ^ 3 / 12)
             SectionMomentofAreaI_YY = (j_xx_1 + j_xx_2 + j_xx_3)
