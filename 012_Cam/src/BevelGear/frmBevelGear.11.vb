@@ -138,13 +138,15 @@ Partial Friend Class frmBevelGear
 
             End If
 
-            ' 0 means the tooth form was built. Any other value closes this unsaved part and
-            ' leaves before anything is stored or placed.
+            ' 0 means the tooth form was built. Any other value closes this unsaved part, deletes
+            ' the first gear file a new design has already saved, and leaves before anything is
+            ' placed.
             Dim DesignType As Int16 = ModelABlock(i)
 
             If DesignType <> 0 Then
                 MsgBox(errModelCreation, MsgBoxStyle.Information, Me.Text)
                 oPartDoc.Close()
+                If i = 1 AndAlso Not EditFlag Then Kill(strFiles(0))
                 Exit Function
             End If
 
