@@ -176,7 +176,7 @@ Partial Friend Class frmBevelGear
                 CircularPitch = PI * (2 * PitchDiameter) / nPtgx
 
                 'ToothRootThk at pitch diameter
-                PitchDia2 = BevelGear.PitchDiameterP * 1000.0# / Cos(PitchAngleP * (PI / 180)) / 2
+                PitchDia2 = BevelGear.PitchDiameterG * 1000.0# / Cos(PitchAngleG * (PI / 180)) / 2
                 ToothRootThk = 2 * PitchDia2 * Cos(cPressureAngle) * (CircularPitch / 2 / (2 * PitchDia2) + FBC)
 
                 If RootDiamater > BaseDiamater Then
@@ -612,7 +612,7 @@ Partial Friend Class frmBevelGear
             Dim interval As Integer = Math.Ceiling(GearWidth / 6)      'Spacing of the pitch points (length not angle)
 
             ' ===== Big end of the tooth =====
-            Dim ModuleBigEnd As Double = fillet * ((add1 + interval) / add1)
+            Dim ModuleBigEnd As Double = m * ((add1 + interval) / add1)
             If GearNumber = 0 Then
                 PitchDia1 = PinionNumberOfTeeth * ModuleBigEnd
                 ' BevelGear.PressureAngle is used in radians.
@@ -761,7 +761,7 @@ Partial Friend Class frmBevelGear
             PitchDias(0) = PitchDia1
 
             ' ===== Small end of the tooth =====
-            ModuleSmallEnd = fillet * ((add1 - (GearWidth + interval)) / add1)
+            ModuleSmallEnd = m * ((add1 - (GearWidth + interval)) / add1)
             If GearNumber = 0 Then
                 PitchDia2 = PinionNumberOfTeeth * ModuleSmallEnd
                 BaseDia2 = PitchDia2 * Math.Cos(BevelGear.PressureAngle)
