@@ -517,22 +517,27 @@ Partial Friend Class frmBevelGear
                 tempy = Innerpitchcir * Math.Cos(SpiralAngle_tap)  'z variation not needed
                 If SpiralAngDirection = 0 Then
                     If GearNumber = 0 Then
-                        SpiralAngle(SpiralAngle.Count - 1) = tempx / 1000
-                        SpiralAngle(SpiralAngle.Count - 1) = -tempy / 1000
+                        SpiralAngle(indxvar) = tempx / 1000
+                        indxvar = indxvar + 1
+                        SpiralAngle(indxvar) = -tempy / 1000
                     Else
-                        SpiralAngle(SpiralAngle.Count - 1) = -tempx / 1000
-                        SpiralAngle(SpiralAngle.Count - 1) = -tempy / 1000
+                        SpiralAngle(indxvar) = -tempx / 1000
+                        indxvar = indxvar + 1
+                        SpiralAngle(indxvar) = -tempy / 1000
 
                     End If
                 ElseIf SpiralAngDirection = 1 Then
                     If GearNumber = 0 Then
-                        SpiralAngle(SpiralAngle.Count - 1) = -tempx / 1000
-                        SpiralAngle(SpiralAngle.Count - 1) = -tempy / 1000
+                        SpiralAngle(indxvar) = -tempx / 1000
+                        indxvar = indxvar + 1
+                        SpiralAngle(indxvar) = -tempy / 1000
                     Else
-                        SpiralAngle(SpiralAngle.Count - 1) = tempx / 1000
-                        SpiralAngle(SpiralAngle.Count - 1) = -tempy / 1000
+                        SpiralAngle(indxvar) = tempx / 1000
+                        indxvar = indxvar + 1
+                        SpiralAngle(indxvar) = -tempy / 1000
                     End If
                 End If
+                indxvar = indxvar + 1
 
             End If
             ' This is the twist of the spiral at the inner end and the arc it covers there. With a
@@ -627,7 +632,7 @@ Partial Friend Class frmBevelGear
 
             If GearNumber = 0 Then
                 PitchRadius = PitchDiameter_pinion / 2
-                HalfLatA_rst = PitchDiameter_pinion
+                HalfLatA_rst = PitchRadius / (Math.Tan(PitchAngle_pinion * Math.PI / 180))
                 AddendumRadius_rcd = Math.Sqrt(Math.Pow(PitchRadius, 2) + Math.Pow(HalfLatA_rst, 2))
                 HalfLatB_rst = Math.Sqrt(Math.Pow(AddendumRadius_rcd, 2) + Math.Pow(RcdAddendum_gear, 2))
                 DedendumRadius_rcd = Math.Sqrt(Math.Pow(AddendumRadius_rcd, 2) + Math.Pow(Mod_coeff, 2))
@@ -642,8 +647,8 @@ Partial Friend Class frmBevelGear
                 ' is in degrees.
                 InvolutePlaneAngle = 180 - (90 + (PitchAngle_pinion - RstDedendum_pinion))
             ElseIf GearNumber = 1 Then
-                PitchRadius = PitchDiameter_pinion / 2
-                HalfLatA_rst = PitchDiameter_pinion
+                PitchRadius = PitchDiameter_gear / 2
+                HalfLatA_rst = PitchRadius / (Math.Tan(PitchAngle_gear * Math.PI / 180))
                 AddendumRadius_rcd = Math.Sqrt(Math.Pow(PitchRadius, 2) + Math.Pow(HalfLatA_rst, 2))
                 HalfLatB_rst = Math.Sqrt(Math.Pow(AddendumRadius_rcd, 2) + Math.Pow(RcdAddendum_gear, 2))
                 DedendumRadius_rcd = Math.Sqrt(Math.Pow(AddendumRadius_rcd, 2) + Math.Pow(Mod_coeff, 2))
@@ -804,8 +809,8 @@ Partial Friend Class frmBevelGear
         Next i
         ' Both moduli are reset to the same value each time the dialog opens, whatever material is
         ' chosen.
-        modOfElasticityP = CStr(regionalObj.FormatNumber(20600, ""))
-        modOfElasticityG = CStr(regionalObj.FormatNumber(20600, ""))
+        modOfElasticityP = CStr(regionalObj.FormatNumber(206000, ""))
+        modOfElasticityG = CStr(regionalObj.FormatNumber(206000, ""))
         ' mat1ID and mat2ID must be −1 or a valid index into ArrayMaterial, or SelectedIndex
         ' throws.
         MatObj.comboSelectMaterial.SelectedIndex = mat1ID
@@ -821,7 +826,7 @@ Partial Friend Class frmBevelGear
             BevelGear.ContactStress1 = Convert.ToDouble(MatObj.txtContactStress1.Text)
             BevelGear.ContactStress2 = Convert.ToDouble(MatObj.txtContactStress2.Text)
         End If
-        MatObj = Nothing
+        MatObj.Dispose()
     End Sub
 End Class
 End Namespace
