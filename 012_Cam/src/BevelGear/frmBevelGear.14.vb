@@ -132,8 +132,9 @@ Partial Friend Class frmBevelGear
                 buildSElist2()
             End If
         Catch ex As Exception
-
+            MsgBox(errCheckInput, MsgBoxStyle.Information, Me.Text)
         End Try
+        Formopt.Dispose()
 
     End Sub
 
@@ -223,6 +224,7 @@ Partial Friend Class frmBevelGear
         ' The dialog result is not checked here.
         Advanced.LengthPrecision = CShort(BevelGear.UOM.LengthPrecision)
         Advanced.ShowDialog()
+        Advanced.Dispose()
     End Sub
     Private Sub btnSaveAs_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSaveAs.Click
         StartReportWriting()
@@ -249,6 +251,7 @@ Partial Friend Class frmBevelGear
 
 
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, Me.Text)
         End Try
 
     End Sub
@@ -297,6 +300,7 @@ Partial Friend Class frmBevelGear
             lReportHeader = lTotalReportHeader
 
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
