@@ -37,7 +37,7 @@ Partial Friend Class frmBevelGear
         '</EhHeader>
         objDocument = CType(GetObject(, "SolidEdge.Application"), SED.Application).ActiveDocument
         ' The GetObject call above needs a running Solid Edge instance with an active document.
-        ' Otherwise the exception is swallowed and no rows are added.
+        ' Otherwise the exception reaches the caller and no rows are added.
         i = lRowsStartIndex
         ' Start one below the first slot because every row block increments i before writing.
         i = i - 1
@@ -261,14 +261,15 @@ Partial Friend Class frmBevelGear
             ReDim Preserve lRows(UBound(lRows) + 1)
         End If
 
-        ' This is reached only when every row was written. If any step throws, the exception is
-        ' swallowed, lRowsLastIndex keeps the caller's value and the rows already written stay in
-        ' place.
+        ' This is reached only when every row was written. If any step throws, the exception
+        ' reaches the caller, lRowsLastIndex keeps the caller's value and the rows already written
+        ' stay in place.
         lRowsLastIndex = i
         '<EhFooter>
         Exit Sub
 
         Catch ex As Exception
+            Throw
         Finally
             ' The Finally block drops the COM reference whether or not the rows were built.
             objDocument = Nothing
