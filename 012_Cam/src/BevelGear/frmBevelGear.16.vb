@@ -681,7 +681,7 @@ Partial Friend Class frmBevelGear
 				iCount = iCount + 1
 				lRows(iCount).SubSectionType = lSubSection(iLastSubSectionIndex).SubSectionType
 				lRows(iCount).RowText = AdvancedWorkHardenFactorC
-				lRows(iCount).RowValue = regionalObj.Convert_LocalisedNegativeSignToMinus(regionalObj.FormatNumber(BevelGear.LifeFactorContactG, ""))
+				lRows(iCount).RowValue = regionalObj.Convert_LocalisedNegativeSignToMinus(regionalObj.FormatNumber(BevelGear.WorkHardenFactor, ""))
 				ReDim Preserve lRows(UBound(lRows) + 1)
 
 				iLastSubSectionIndex = UBound(lSubSection)
