@@ -110,7 +110,7 @@ Partial Friend Class frmBevelGear
             buildSELGeneralResults()
 
             ' Runs the calculation at load so the result lists are filled before the form shows.
-            ' Its handler swallows any exception, so a failed calculation does not stop the load.
+            ' Its handler reports any exception without rethrowing, so a failed calculation does not stop the load.
             ' It also selects tab 1, which is why tab 0 is selected again further down.
             btnCalculate_Click(btnCalculate, New System.EventArgs()) 'Readings equations
             'This operation must be done before the relations are added in to it
@@ -356,7 +356,7 @@ Partial Friend Class frmBevelGear
             'UPGRADE_NOTE: Object GlobalID may not be destroyed until it is garbage collected. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6E35BFF6-CD74-4B09-9689-3E1A43DF8969"'
             GlobalID = Nothing
         Catch ex As Exception
-
+            MsgBox(errCheckInput, MsgBoxStyle.Information, Text)
         End Try
     End Sub
 
@@ -402,7 +402,7 @@ Partial Friend Class frmBevelGear
             ' Shows the results tab after a calculation.
             TabControl1.SelectTab(1)
         Catch ex As Exception
-
+            MsgBox(errCheckInput, MsgBoxStyle.Information, Text)
         End Try
 
     End Sub
