@@ -101,9 +101,9 @@ Partial Friend Class frmBevelGear
 
         Catch ex As Exception
             ' Any failure while filling stops at the row that failed, and the rows added before it
-            ' stay in the grid. The message appears only when the application has alerts turned
-            ' on.
-            If MyApp.DisplayAlerts = True Then
+            ' stay in the grid. The message appears when the application could not be reached or
+            ' has alerts turned on.
+            If MyApp Is Nothing OrElse MyApp.DisplayAlerts = True Then
                 MsgBox(errCheckInput, vbInformation, Text)
             End If
         Finally
@@ -204,7 +204,7 @@ Partial Friend Class frmBevelGear
             End If
 
         Catch ex As Exception
-            If MyApp.DisplayAlerts = True Then
+            If MyApp Is Nothing OrElse MyApp.DisplayAlerts = True Then
                 MsgBox(errCheckInput, vbInformation, Text)
             End If
         Finally
