@@ -113,7 +113,7 @@ Partial Friend Class frmBevelGear
             ' Both builders share this flag, so once the input-error message has been shown,
             ' neither list shows it again until the flag is cleared. Rows added before the failure
             ' stay in the list.
-            If SEapp.DisplayAlerts = True Then
+            If SEapp Is Nothing OrElse SEapp.DisplayAlerts = True Then
                 If (InfinityResultPresent = False) Then
                     MsgBox(errCheckInput, MsgBoxStyle.Information, Me.Text)
                     InfinityResultPresent = True
@@ -199,7 +199,7 @@ Partial Friend Class frmBevelGear
             End If
 
         Catch ex As Exception
-            If SEapp.DisplayAlerts = True Then
+            If SEapp Is Nothing OrElse SEapp.DisplayAlerts = True Then
                 If (InfinityResultPresent = False) Then
                     MsgBox(errCheckInput, MsgBoxStyle.Information, Me.Text)
                     InfinityResultPresent = True
