@@ -73,9 +73,9 @@ Partial Friend Class frmBevelGear
             SELBasicDimensions.SetItem(k2, 2, 5, 0, 0, regionalObj.Convert_LocalisedNegativeSignToMinus(regionalObj.FormatNumber(BevelGear.EquivalentNumOfTeethG, "")), 0, 0, "", System.Convert.ToUInt32(0), System.Convert.ToUInt32(0), 0, 0, 10)
 
         Catch ex As Exception
-            ' A failure partway leaves the rows filled so far in place. The warning appears only
-            ' when Solid Edge alerts are enabled.
-            If oApp.DisplayAlerts = True Then
+            ' A failure partway leaves the rows filled so far in place. The warning appears when
+            ' Solid Edge could not be reached or its alerts are enabled.
+            If oApp Is Nothing OrElse oApp.DisplayAlerts = True Then
                 If InfinityResultPresent = False Then
                     MsgBox(errCheckInput, vbInformation, Me.Text)
                     InfinityResultPresent = True
