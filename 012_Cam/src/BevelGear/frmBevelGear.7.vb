@@ -101,10 +101,10 @@ Partial Class frmBevelGear
                 SELGeneralResults.SetItem(objItem, 2, 5, 0, 0, modIOVariables.regionalObj.Convert_LocalisedNegativeSignToMinus(CStr(modIOVariables.regionalObj.FormatNumber(Me.BevelGear.UnitCorrectionResultG, ""))), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, 18)
             End If
         Catch ex As Exception
-            ' The warning appears only when the application's DisplayAlerts is on and no earlier
-            ' failure has already set InfinityResultPresent, so repeated rebuilds with bad input
-            ' show one message rather than one per call.
-            If objApp.DisplayAlerts AndAlso Not InfinityResultPresent Then
+            ' The warning appears only when there is no application or its DisplayAlerts is on,
+            ' and no earlier failure has already set InfinityResultPresent, so repeated rebuilds
+            ' with bad input show one message rather than one per call.
+            If (objApp Is Nothing OrElse objApp.DisplayAlerts) AndAlso Not InfinityResultPresent Then
                 MsgBox(modIOVariables.errCheckInput, MsgBoxStyle.Information, Me.Text)
                 ' This flag stays True until other code clears it, so every later failure skips
                 ' the message box.
