@@ -31,7 +31,7 @@ Partial Friend Class frmBevelGear
                 VirtualOutsideDiaP = 0.0
                 VirtualOutsideDiaG = 0.0
                 VirtualBaseDiaP = 0.0
-                VirtualBaseDiaP = 0.0
+                VirtualBaseDiaG = 0.0
                 VirtualPitchDiaP = 0.0
                 VirtualPitchDiaG = 0.0
                 VirtualRootDiaP = 0.0
@@ -123,7 +123,7 @@ Partial Friend Class frmBevelGear
                 .AllowablePittingLoadP = Outputs.txtAllLoadP1 * 1000000
                 .AllowablePittingLoadG = Outputs.txtAllLoadP2 * 1000000
                 .SafetyFactorPittingP = Outputs.txtFactRpitting1
-                .SafetyFactorPittingG = Outputs.txtFactRpitting1
+                .SafetyFactorPittingG = Outputs.txtFactRpitting2
                 .BendingStress1Result = Outputs.txtMV1 * 1000000
                 .BendingStress2Result = Outputs.txtMV2 * 1000000
                 .ContactStress1Result = Outputs.txtMV1_Contact * 1000000
@@ -225,13 +225,13 @@ Partial Friend Class frmBevelGear
                 OrigAngle = PitchAngleP - DedendumAngleP  'Pinion angle
                 Dim Hti, BH, VirtualRadius As Double
                 Hti = ((.RootDiameterP * 1000 / 2) / (Math.Sin(OrigAngle * Math.PI / 180))) - .FaceWidthP * 1000
-                BH = .TanModuleP * 1000 * Math.Cos((.ShaftAngle / 2) * Math.PI / 180)
+                BH = .TanModuleP * 1000 * Math.Cos(.ShaftAngle / 2)
                 VirtualRadius = (Hti * Math.Sin(OrigAngle * Math.PI / 180)) - BH
                 CriticalHoleDiaP = 2 * VirtualRadius
 
                 OrigAngle = PitchAngleG - DedendumAngleG  'Gear angle
                 Hti = ((.RootDiameterG * 1000 / 2) / (Math.Sin(OrigAngle * Math.PI / 180))) - .FaceWidthP * 1000
-                BH = .TanModuleP * 1000 * Math.Cos((.ShaftAngle / 2) * Math.PI / 180)
+                BH = .TanModuleP * 1000 * Math.Cos(.ShaftAngle / 2)
                 VirtualRadius = (Hti * Math.Sin(OrigAngle * Math.PI / 180)) - BH
                 CriticalHoleDiaG = 2 * VirtualRadius
 
@@ -419,7 +419,7 @@ ErrAddRows:
 
             ' Any selection other than a single part returns without loading and without changing
             ' loadStatus.
-            If (oSeeds.Count <> 1 Or oSeeds.Item(1).Type <> SolidEdge.Constant.Interop.ObjectType.igPart) Then
+            If (oSeeds.Count <> 1 OrElse oSeeds.Item(1).Type <> SolidEdge.Constant.Interop.ObjectType.igPart) Then
                 Exit Sub
             End If
 
