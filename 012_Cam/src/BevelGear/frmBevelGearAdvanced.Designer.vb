@@ -440,7 +440,7 @@ Partial Class frmBevelGearAdvanced
         Me.txtlLifeFactCG.AcceptsReturn = True
         Me.txtlLifeFactCG.BackColor = System.Drawing.SystemColors.Control
         Me.txtlLifeFactCG.Cursor = System.Windows.Forms.Cursors.IBeam
-        Me.txtlLifeFactCG.Location = New System.Drawing.Point(302, 208)
+        Me.txtlLifeFactCG.Location = New System.Drawing.Point(302, 236)
         Me.txtlLifeFactCG.MaxLength = 0
         Me.txtlLifeFactCG.Name = "txtlLifeFactCG"
         Me.txtlLifeFactCG.ReadOnly = True
