@@ -105,6 +105,7 @@ Friend Class frmBevelGearAdvanced
         ' dialog opens.
         oDrawDoc = Nothing
         oSEFrmGear.ShowDialog()
+        oSEFrmGear.Dispose()
 
     End Sub
 
