@@ -212,7 +212,7 @@ ComboSelectIndexChanged_ERR:
         org_matIndex1 = Me.comboSelectMaterial.SelectedIndex
         org_BendingStress1 = Me.txtBendingStress1.Text
         org_ContactStress1 = Me.txtContactStress1.Text
-        org_matIndex1 = Me.comboSelectMaterial2.SelectedIndex
+        org_matIndex2 = Me.comboSelectMaterial2.SelectedIndex
         org_ContactStress2 = Me.txtContactStress2.Text
         org_BendingStress2 = Me.txtBendingStress2.Text
 	End Sub
@@ -235,8 +235,8 @@ ComboSelectIndexChanged_ERR:
         Me.comboSelectMaterial.SelectedIndex = 0
         Me.comboSelectMaterial2.SelectedIndex = 0
 		
-        modOfElasticityP = CDbl(CStr(regionalObj.FormatNumber(20600.0#, "")))
-        modOfElasticityG = CDbl(CStr(regionalObj.FormatNumber(20600.0#, "")))
+        modOfElasticityP = CDbl(CStr(regionalObj.FormatNumber(206000.0#, "")))
+        modOfElasticityG = CDbl(CStr(regionalObj.FormatNumber(206000.0#, "")))
 	End Sub
 	
     Private Sub txtBendingStress1_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBendingStress1.Leave
