@@ -62,7 +62,7 @@ Partial Class frmBevelGearParameters
         Me.frameGearParam.Controls.Add(Me.lblGear)
         Me.frameGearParam.Location = New System.Drawing.Point(8, 8)
         Me.frameGearParam.Name = "frameGearParam"
-        Me.frameGearParam.Size = New System.Drawing.Size(457, 100)
+        Me.frameGearParam.Size = New System.Drawing.Size(457, 130)
         Me.frameGearParam.TabIndex = 2
         Me.frameGearParam.TabStop = False
         Me.frameGearParam.Text = "Gear Parameters"
@@ -73,7 +73,7 @@ Partial Class frmBevelGearParameters
 		Me.txtCircumRunOutP.AcceptsReturn = True
 		Me.txtCircumRunOutP.BackColor = System.Drawing.SystemColors.Control
 		Me.txtCircumRunOutP.Cursor = System.Windows.Forms.Cursors.IBeam
-		Me.txtCircumRunOutP.Location = New System.Drawing.Point(264, 125)
+		Me.txtCircumRunOutP.Location = New System.Drawing.Point(264, 97)
 		Me.txtCircumRunOutP.MaxLength = 0
 		Me.txtCircumRunOutP.Name = "txtCircumRunOutP"
 		Me.txtCircumRunOutP.ReadOnly = True
@@ -143,7 +143,7 @@ Partial Class frmBevelGearParameters
 		Me.txtCircumRunOutG.AcceptsReturn = True
 		Me.txtCircumRunOutG.BackColor = System.Drawing.SystemColors.Control
 		Me.txtCircumRunOutG.Cursor = System.Windows.Forms.Cursors.IBeam
-		Me.txtCircumRunOutG.Location = New System.Drawing.Point(360, 125)
+		Me.txtCircumRunOutG.Location = New System.Drawing.Point(360, 97)
 		Me.txtCircumRunOutG.MaxLength = 0
 		Me.txtCircumRunOutG.Name = "txtCircumRunOutG"
 		Me.txtCircumRunOutG.ReadOnly = True
@@ -157,7 +157,7 @@ Partial Class frmBevelGearParameters
 		Me.lblCircumRunOut.AutoSize = True
 		Me.lblCircumRunOut.BackColor = System.Drawing.SystemColors.Control
 		Me.lblCircumRunOut.Cursor = System.Windows.Forms.Cursors.Default
-		Me.lblCircumRunOut.Location = New System.Drawing.Point(10, 128)
+		Me.lblCircumRunOut.Location = New System.Drawing.Point(10, 100)
 		Me.lblCircumRunOut.Name = "lblCircumRunOut"
 		Me.lblCircumRunOut.RightToLeft = System.Windows.Forms.RightToLeft.No
 		Me.lblCircumRunOut.Size = New System.Drawing.Size(147, 13)
@@ -216,7 +216,7 @@ Partial Class frmBevelGearParameters
         '
         Me.btnHelp.BackColor = System.Drawing.SystemColors.Control
         Me.btnHelp.Cursor = System.Windows.Forms.Cursors.Default
-        Me.btnHelp.Location = New System.Drawing.Point(384, 114)
+        Me.btnHelp.Location = New System.Drawing.Point(384, 144)
         Me.btnHelp.Name = "btnHelp"
         Me.btnHelp.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.btnHelp.Size = New System.Drawing.Size(79, 25)
@@ -229,7 +229,7 @@ Partial Class frmBevelGearParameters
         Me.btnOk.BackColor = System.Drawing.SystemColors.Control
         Me.btnOk.Cursor = System.Windows.Forms.Cursors.Default
         Me.btnOk.DialogResult = System.Windows.Forms.DialogResult.OK
-        Me.btnOk.Location = New System.Drawing.Point(296, 114)
+        Me.btnOk.Location = New System.Drawing.Point(296, 144)
         Me.btnOk.Name = "btnOk"
         Me.btnOk.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.btnOk.Size = New System.Drawing.Size(79, 25)
@@ -241,7 +241,7 @@ Partial Class frmBevelGearParameters
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(472, 146)
+        Me.ClientSize = New System.Drawing.Size(472, 176)
         Me.Controls.Add(Me.frameGearParam)
         Me.Controls.Add(Me.btnHelp)
         Me.Controls.Add(Me.btnOk)
