@@ -48,6 +48,7 @@ Partial Friend Class frmCams32
             Cam.MatID1 = lfrmMaterial.comboMaterial1.SelectedIndex
             Cam.MatID2 = lfrmMaterial.comboMaterial2.SelectedIndex
         End If
+        lfrmMaterial.Dispose()
         lfrmMaterial = Nothing
     End Sub
 
@@ -77,7 +78,7 @@ Partial Friend Class frmCams32
         ' This resets the structure to its default values before it is filled.
         ReportHeader = Nothing
 
-        ' Any exception ends report writing quietly and nothing is reported to the user.
+        ' Any exception ends report writing and its message is shown to the user.
         Try
             Call InitializeReportClass(ReportHeader, arrSubSection, arrRows)
             Call objSEERReport.CreateReport(ReportHeader, arrSubSection, arrRows)
@@ -85,6 +86,7 @@ Partial Friend Class frmCams32
             ReDim FailReasonStringsForReport(0)
 
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -146,16 +148,19 @@ Partial Friend Class frmCams32
                 ' unsaved below, and the assembly is activated again so the user's view returns to
                 ' it.
                 swModelDocSW = CType(SolidEdgeApplication.Documents.Open(sFileName), SolidEdgePart.PartDocument)
-                swSumInfoSE = swModelDocSW.SummaryInfo()
-                lReportHeader.FileName = sFileName
-                lReportHeader.Author = swSumInfoSE.Author
-                lReportHeader.Title = swSumInfoSE.Title
-                lReportHeader.DocumentNumber = swSumInfoSE.DocumentNumber
-                lReportHeader.RevisionNumber = swSumInfoSE.RevisionNumber
-                lReportHeader.ProjectName = swSumInfoSE.ProjectName
-                Me.Focus()
-                swModelDocSW.Close(False)
-                SolidEdgeAssemblyDoc.Activate()
+                Try
+                    swSumInfoSE = swModelDocSW.SummaryInfo()
+                    lReportHeader.FileName = sFileName
+                    lReportHeader.Author = swSumInfoSE.Author
+                    lReportHeader.Title = swSumInfoSE.Title
+                    lReportHeader.DocumentNumber = swSumInfoSE.DocumentNumber
+                    lReportHeader.RevisionNumber = swSumInfoSE.RevisionNumber
+                    lReportHeader.ProjectName = swSumInfoSE.ProjectName
+                    Me.Focus()
+                Finally
+                    swModelDocSW.Close(False)
+                    SolidEdgeAssemblyDoc.Activate()
+                End Try
             Else
                 ' Outside edit mode these fields are set explicitly to empty strings, so the
                 ' report shows blanks.
@@ -365,6 +370,7 @@ Partial Friend Class frmCams32
             ' it.
             lRowsLastIndex = idx(0)
         Catch ex As Exception
+            lRowsLastIndex = UBound(lRows) - 1
         Finally
             SolidEdgeDoc = Nothing
         End Try
