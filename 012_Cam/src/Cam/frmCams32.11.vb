@@ -116,7 +116,7 @@ Partial Friend Class frmCams32
         Dim partDoc As SolidEdge.Part.Interop.PartDocument = Nothing
         Try
             ' GetObject with no path attaches only to an already running instance. If none is
-            ' running it throws, the empty Catch swallows it, and no rows are added.
+            ' running it throws, the Catch shows the message, and no rows are added.
             app = GetObject(, "SolidEdge.Application")
 
             ' In edit mode the part of the first selected occurrence is opened so it becomes the
@@ -189,8 +189,8 @@ Partial Friend Class frmCams32
             RowCounter = RowCounter + 1
             lRows(RowCounter).SubSectionType = lSubSection(ultimaSubSezione).SubSectionType
             lRows(RowCounter).RowText = props.Item(5).Name
-            ' CDbl needs numeric property values. A non-numeric value throws, and the silent Catch
-            ' leaves the rows written so far in place.
+            ' CDbl needs numeric property values. A non-numeric value throws, and the Catch shows
+            ' the message and leaves the rows written so far in place.
             lRows(RowCounter).RowValue = uom.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igUnitPressureOrStress, CDbl(props.Item(5).Value))
 
             ReDim Preserve lRows(UBound(lRows) + 1)
@@ -246,9 +246,12 @@ Partial Friend Class frmCams32
                 asmDoc.Activate()
             End If
 
-            ' This is only set on full success.
+            ' On full success this is the last row; after an error the Catch keeps the rows written
+            ' so far.
             lRowsLastIndex = RowCounter
         Catch ex As Exception
+            lRowsLastIndex = UBound(lRows) - 1
+            MsgBox(ex.Message)
         Finally
             ' Runs on every exit path, including the early Exit Sub and exceptions, and drops all
             ' COM references held by this method.
