@@ -111,13 +111,19 @@ Partial Friend Class frmCams32
 			Me.chkDisplacement.CheckState = System.Windows.Forms.CheckState.Checked
 			Me.cboSegment.SelectedIndex = 0
 			'Graphs
-			objBitmapGraphDisplay = New Bitmap(Me.Width, Me.Height, picGraphDisplay.CreateGraphics)
+			Using objGraphicsRef As Graphics = picGraphDisplay.CreateGraphics
+				objBitmapGraphDisplay = New Bitmap(Me.Width, Me.Height, objGraphicsRef)
+			End Using
 			objGraphicsGraphDisplay = Graphics.FromImage(objBitmapGraphDisplay)
 
-			objBitmapCamProfile = New Bitmap(Me.Width, Me.Height, picCamProfileDisplay.CreateGraphics)
+			Using objGraphicsRef As Graphics = picCamProfileDisplay.CreateGraphics
+				objBitmapCamProfile = New Bitmap(Me.Width, Me.Height, objGraphicsRef)
+			End Using
 			objGraphicsCamProfile = Graphics.FromImage(objBitmapCamProfile)
 
-			objBitmapTestLabels = New Bitmap(Me.Width, Me.Height, testPBox.CreateGraphics)
+			Using objGraphicsRef As Graphics = testPBox.CreateGraphics
+				objBitmapTestLabels = New Bitmap(Me.Width, Me.Height, objGraphicsRef)
+			End Using
 			objGraphicsTestLabels = Graphics.FromImage(objBitmapTestLabels)
 
 			'Adjust graphs scale after setting the scale in CalculateSegmentPoints()
@@ -153,16 +159,16 @@ Partial Friend Class frmCams32
 			TabControl1.SelectTab(0)
 			btnCalculate.Select()
 			' Subtracting twice Left leaves the same margin on the right as on the left.
-			SELCamParameters.Width = frmCamParameter.Width - (SEERCommon.FileUtils.SEDPIHelperScalePixelsX(2) * SELCamParameters.Left)
+			SELCamParameters.Width = frmCamParameter.Width - (2 * SELCamParameters.Left)
 			' With unscaled values this works out to Height × 193 / 225 (a 225-pixel frame gives a
 			' 193-pixel list). The two 100 factors cancel.
 			SELCamParameters.Height = frmCamParameter.Height * (SEERCommon.FileUtils.SEDPIHelperScalePixelsX(193) * SEERCommon.FileUtils.SEDPIHelperScalePixelsX(100) / SEERCommon.FileUtils.SEDPIHelperScalePixelsX(225)) / SEERCommon.FileUtils.SEDPIHelperScalePixelsX(100)
-			SELCamLoads.Width = frmCamLoads.Width - (SEERCommon.FileUtils.SEDPIHelperScalePixelsX(2) * SELCamLoads.Left)
+			SELCamLoads.Width = frmCamLoads.Width - (2 * SELCamLoads.Left)
 			SELCamLoads.Height = frmCamLoads.Height * (SEERCommon.FileUtils.SEDPIHelperScalePixelsX(193) * SEERCommon.FileUtils.SEDPIHelperScalePixelsX(100) / SEERCommon.FileUtils.SEDPIHelperScalePixelsX(225)) / SEERCommon.FileUtils.SEDPIHelperScalePixelsX(100)
-			SELSegmentSettings.Width = frmSegmentSettings.Width - (SEERCommon.FileUtils.SEDPIHelperScalePixelsX(2) * SELSegmentSettings.Left)
+			SELSegmentSettings.Width = frmSegmentSettings.Width - (2 * SELSegmentSettings.Left)
 			' Same rule with 230 / 252: a 252-pixel frame gives a 230-pixel list.
 			SELSegmentSettings.Height = frmSegmentSettings.Height * (SEERCommon.FileUtils.SEDPIHelperScalePixelsX(230) * SEERCommon.FileUtils.SEDPIHelperScalePixelsX(100) / SEERCommon.FileUtils.SEDPIHelperScalePixelsX(252)) / SEERCommon.FileUtils.SEDPIHelperScalePixelsX(100)
-			SELMaxValResults.Width = frmMaxValResults.Width - (SEERCommon.FileUtils.SEDPIHelperScalePixelsX(2) * SELMaxValResults.Left)
+			SELMaxValResults.Width = frmMaxValResults.Width - (2 * SELMaxValResults.Left)
 			SELMaxValResults.Height = frmMaxValResults.Height * (SEERCommon.FileUtils.SEDPIHelperScalePixelsX(230) * SEERCommon.FileUtils.SEDPIHelperScalePixelsX(100) / SEERCommon.FileUtils.SEDPIHelperScalePixelsX(252)) / SEERCommon.FileUtils.SEDPIHelperScalePixelsX(100)
 			SELCamParameters.Top = SEERCommon.FileUtils.SEDPIHelperScalePixelsX(15)
 			SELCamLoads.Top = SEERCommon.FileUtils.SEDPIHelperScalePixelsX(15)
