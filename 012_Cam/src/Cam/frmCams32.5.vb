@@ -74,9 +74,9 @@ Partial Friend Class frmCams32
             SELCamParameters.SetItem(mRowInsertIndex, 1, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtCellItemType, 8, 0, CStr(regionalObj.FormatNumber(Cam.CycleSpeed, "")) & " " & SELCamParameters_row7_unit, 0, 0, "", 0, 0, 0, 0, 7)
 
         Catch ex As Exception
-            ' Rows added before the failure stay in the grid. The message appears only when the
-            ' application's alerts are on.
-            If swApp.DisplayAlerts Then MsgBox(errCheckInput, MsgBoxStyle.Information, Me.Text)
+            ' Rows added before the failure stay in the grid. The message appears only when an
+            ' application instance was found and its alerts are on.
+            If swApp IsNot Nothing AndAlso swApp.DisplayAlerts Then MsgBox(errCheckInput, MsgBoxStyle.Information, Me.Text)
         Finally
 
             ' Runs in Finally so the grid is sized and set to single selection even when filling
@@ -124,7 +124,7 @@ Partial Friend Class frmCams32
             SELCamLoads.SetItem(mRowInsertIndex, 1, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtDisplayString, 0, 0, CStr(regionalObj.FormatNumber(Cam.SpringRating, "")) & " " & SELCamLoads_row3_unit, 0, 0, "", 0, 0, 0, 0, 3)
 
         Catch ex As Exception
-            If swApp.DisplayAlerts Then MsgBox(errCheckInput, MsgBoxStyle.Information, Me.Text)
+            If swApp IsNot Nothing AndAlso swApp.DisplayAlerts Then MsgBox(errCheckInput, MsgBoxStyle.Information, Me.Text)
         Finally
 
             SELCamLoads.BestFitAllColumns()
@@ -258,7 +258,7 @@ Partial Friend Class frmCams32
             SELSegmentSettings.SetItem(mRowInsertIndex, 1, hdrFmtMask, SELISTCTRLXLib.SELVCellItemTypeMask.SELVCellItemTypeComboEditable, 0, vProfileValues, 0, 0, "", 0, 0, SELISTCTRLXLib.SELVStringListFmt.SELVStringListFmtEditing Or SELISTCTRLXLib.SELVStringListFmt.SELVStringListFmtTextOrEdit Or SELISTCTRLXLib.SELVStringListFmt.SELVStringListFmtIntFromCustomStart, iSel, 7)
 
         Catch ex As Exception
-            If swApp.DisplayAlerts Then MsgBox(errCheckInput, MsgBoxStyle.Information, Me.Text)
+            If swApp IsNot Nothing AndAlso swApp.DisplayAlerts Then MsgBox(errCheckInput, MsgBoxStyle.Information, Me.Text)
         Finally
 
             ' As in the other grids, sizing and selection mode are applied whether or not filling
