@@ -94,7 +94,7 @@ Namespace Cam
                 ' Any failure while filling the list ends here. After the first message
                 ' InfinityResultPresent stays True, so later failures show nothing until that flag
                 ' is reset. No message appears when alerts are off.
-                If SolidEdgeApplication.DisplayAlerts Then
+                If SolidEdgeApplication IsNot Nothing AndAlso SolidEdgeApplication.DisplayAlerts Then
                     If InfinityResultPresent = False Then
                         MsgBox(errCheckInput, MsgBoxStyle.Information, Me.Text)
                         InfinityResultPresent = True
