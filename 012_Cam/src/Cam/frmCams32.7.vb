@@ -387,6 +387,8 @@ err_trap:
 
             left = left + (sizeOfStr.Width / 2)
             objGraphicsGraphDisplay.DrawString(drawString, drawFont, Brushes.Black, left, top, drawFormat)
+            drawFont.Dispose()
+            drawFormat.Dispose()
         End Sub
 
         Public Sub AdjustScale()
@@ -443,7 +445,9 @@ err_trap:
             ChangeOrigin(objGraphicsCamProfile, xShift, yShift)
 
             'draw from bitmap image to the graph
-            Me.picCamProfileDisplay.CreateGraphics.DrawImage(objBitmapCamProfile, 0, 0)
+            Using tempDisplayGraphics As Graphics = Me.picCamProfileDisplay.CreateGraphics
+                tempDisplayGraphics.DrawImage(objBitmapCamProfile, 0, 0)
+            End Using
         End Sub
 
         Public Sub AdjustGraphScale()
@@ -496,7 +500,9 @@ err_trap:
                 Seg0_X = Convert.ToSingle(xShift)
 
                 'draw from bitmap image to the graph
-                Me.picGraphDisplay.CreateGraphics.DrawImage(objBitmapGraphDisplay, 0, 0)
+                Using tempDisplayGraphics As Graphics = Me.picGraphDisplay.CreateGraphics
+                    tempDisplayGraphics.DrawImage(objBitmapGraphDisplay, 0, 0)
+                End Using
 
                 'TEST LABELS GRAPH
 
@@ -507,7 +513,9 @@ err_trap:
 
                 ChangeOrigin(Me.objGraphicsTestLabels, xShift, 0)
 
-                Me.testPBox.CreateGraphics.DrawImage(objBitmapTestLabels, 0, 0)
+                Using tempDisplayGraphics As Graphics = Me.testPBox.CreateGraphics
+                    tempDisplayGraphics.DrawImage(objBitmapTestLabels, 0, 0)
+                End Using
 
             Catch ex As Exception
                 MsgBox(ex.Message)
@@ -521,7 +529,7 @@ err_trap:
 
             'LINE PENS
 
-            generalPen.Width = ScaleWidth_GraphDisplay * (0.001)
+            generalPen.Width = ScaleWidth_CamProfileDisplay * (0.001)
 
             'guide Lines
             generalPen.Color = Color.Black
@@ -551,7 +559,7 @@ err_trap:
             ' last point. CInt rounds them to whole units.
             Me.objGraphicsCamProfile.DrawLine(System.Drawing.Pens.Red, CInt(0), CInt(0), CInt(-(pointArray(Seg1_LastPoint)).X_Coordinate), CInt(pointArray(Seg1_LastPoint).Y_Coordinate))
             Me.objGraphicsCamProfile.DrawLine(System.Drawing.Pens.Red, CInt(0), CInt(0), CInt(-(pointArray(Seg2_LastPoint)).X_Coordinate), CInt(pointArray(Seg2_LastPoint).Y_Coordinate))
-            Me.objGraphicsCamProfile.DrawLine(System.Drawing.Pens.Red, CInt(0), CInt(0), CInt(-(pointArray(pointArrayCounter)).X_Coordinate), CInt(pointArray(pointArrayCounter).Y_Coordinate))
+            Me.objGraphicsCamProfile.DrawLine(System.Drawing.Pens.Red, CInt(0), CInt(0), CInt(-(pointArray(pointArrayCounter - 1)).X_Coordinate), CInt(pointArray(pointArrayCounter - 1).Y_Coordinate))
 
             Me.lblStartAngle.Text = 0
 
@@ -565,7 +573,9 @@ err_trap:
             Me.lblAngle1.Left = Me.picCamProfileDisplay.Left + (Me.lblAngle1.Width / 4)
 
             'draw from bitmap image to the graph
-            Me.picCamProfileDisplay.CreateGraphics.DrawImage(objBitmapCamProfile, 0, 0)
+            Using tempDisplayGraphics As Graphics = Me.picCamProfileDisplay.CreateGraphics
+                tempDisplayGraphics.DrawImage(objBitmapCamProfile, 0, 0)
+            End Using
 
         End Sub
 
