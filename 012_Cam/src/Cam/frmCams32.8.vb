@@ -115,14 +115,22 @@ Partial Friend Class frmCams32
 
             ' Transfers image created above to the visible control.
 
-            picGraphDisplay.CreateGraphics.DrawImage(objBitmapGraphDisplay, 0, 0)
+            Using displayGraphics As System.Drawing.Graphics = picGraphDisplay.CreateGraphics()
+                displayGraphics.DrawImage(objBitmapGraphDisplay, 0, 0)
+            End Using
             testPBox.BackColor = Color.Transparent
             ' Images drawn through CreateGraphics are not kept, so a repaint erases them until
             ' this method runs again.
-            testPBox.CreateGraphics().DrawImage(objBitmapTestLabels, 0, 0)
+            Using labelGraphics As System.Drawing.Graphics = testPBox.CreateGraphics()
+                labelGraphics.DrawImage(objBitmapTestLabels, 0, 0)
+            End Using
 
         Catch ex As System.Exception
-            MsgBox(-ScaleHeight_GraphDisplay)
+            MsgBox(ex.Message)
+        Finally
+            myPen.Dispose()
+            redBrush.Dispose()
+            stringFormat.Dispose()
         End Try
     End Sub
 
