@@ -85,9 +85,13 @@ Partial Class frmCams32
                 ' arrays. Each segment starts at the point where the previous one ended, and
                 ' segment 3 runs to ArrayDisplacementCounter.
                 If SectionNo = 1 Then
+                    ' The boundary is half of Counter1, converted to Short. VB rounds a .5 result
+                    ' to the even value, so 361 gives 180 and 363 gives 182.
+                    Seg1_LastPoint = Counter1 / 2
                     tempFirstPoint = 0
                     tempSecondPoint = Seg1_LastPoint
                 ElseIf SectionNo = 2 Then
+                    Seg2_LastPoint = Counter1 / 2
                     tempFirstPoint = Seg1_LastPoint
                     tempSecondPoint = Seg2_LastPoint
                 ElseIf SectionNo = 3 Then
@@ -183,12 +187,8 @@ Partial Class frmCams32
 
 
                 If SectionNo = 1 Then
-                    ' The boundary is half of Counter1, converted to Short. VB rounds a .5 result
-                    ' to the even value, so 361 gives 180 and 363 gives 182.
-                    Seg1_LastPoint = Counter1 / 2
                     SP_Flag1 = SP_Flag
                 ElseIf SectionNo = 2 Then
-                    Seg2_LastPoint = Counter1 / 2
                     SP_Flag2 = SP_Flag
                 ElseIf SectionNo = 3 Then
                     SP_Flag3 = SP_Flag
