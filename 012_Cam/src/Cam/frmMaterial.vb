@@ -103,6 +103,10 @@ Friend Class frmMaterial
         Catch ex As Exception
 			MsgBox(errCheckInput, MsgBoxStyle.Information, Me.Text)
             Exit Sub
+        Finally
+            sqlTransmissionAdap.Dispose()
+            sqlTransmissionComm.Dispose()
+            sqlTransmissionSet.Dispose()
         End Try
     End Sub
 
@@ -135,6 +139,10 @@ Friend Class frmMaterial
         Catch ex As Exception
             MsgBox(errCheckInput, MsgBoxStyle.Information, Me.Text)
             Exit Sub
+        Finally
+            sqlTransmissionAdap.Dispose()
+            sqlTransmissionComm.Dispose()
+            sqlTransmissionSet.Dispose()
         End Try
     End Sub
     Private Sub MapStrings()
