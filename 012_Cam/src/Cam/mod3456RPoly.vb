@@ -200,9 +200,9 @@ Module mod3456RPoly
                 Actualdisplacement3456 = actualDisplacement
                 ActualVelocity3456 = actualVelocity
                 Actualacceleration3456 = Actualacceleration
-                L = segmentRadius + (cFinalLift - cInitialLift) * Actualdisplacement3456
-                alpha = (cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * 0.0174532925199433) * ActualVelocity3456
-                beta = ((cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * 0.0174532925199433) ^ 2)) * Actualacceleration3456
+                L = segmentRadius
+                alpha = Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * 0.0174532925199433) * ActualVelocity3456
+                beta = (Math.Abs(cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * 0.0174532925199433) ^ 2)) * Actualacceleration3456
                 x = (cEndAngle - cStartinAngle)
                 ' Time share of the cycle for this segment. For example, a 1 s cycle and a 90
                 ' degree span give 0.25.
