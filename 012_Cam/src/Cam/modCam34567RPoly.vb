@@ -291,10 +291,10 @@ skip2:
                 'http://www.geometrictools.com/Documentation/MovingFrames.pdf  Radius of Curvature
 
 
-                x2 = segmentRadius + ((cFinalLift - cInitialLift) * FactDispX)
-                y2 = (((cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (PI / 180)))) * FactVelocityX)
+                x2 = segmentRadius
+                y2 = ((Abs(cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (PI / 180)))) * FactVelocityX)
 
-                y22 = (((cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (PI / 180)) ^ 2) * FactAccX)
+                y22 = ((Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (PI / 180)) ^ 2) * FactAccX)
 
                 angleDiff = cEndAngle - cStartinAngle
 
@@ -379,7 +379,7 @@ skip2:
             Camshapesegmentstartradius = Camshapesegmentradius
 
         Catch ex As Exception
-
+            Throw
         End Try
 
 
