@@ -88,12 +88,12 @@ Module modCam345Poly
 
                 End If
                 If tempAngle3 > 0 And tempAngle3 < 180 Then
-                    ' 0.01745 converts degrees to radians.
-                    xPoint111 = Sin(tempAngle2 * 0.01745) * segmentRadius
+                    ' PI / 180 converts degrees to radians.
+                    xPoint111 = Sin(tempAngle2 * (PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
 
-                    yPoint111 = (Cos(tempAngle2 * 0.01745) * segmentRadius)
+                    yPoint111 = (Cos(tempAngle2 * (PI / 180)) * segmentRadius)
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
                     pointArray(pointArrayCounter).X_Coordinate = xPoint111
@@ -107,10 +107,10 @@ Module modCam345Poly
 
                 End If
                 If tempAngle3 >= 180 And tempAngle3 < 180.0001 Then
-                    xPoint111 = Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = Sin(tempAngle2 * (PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
-                    yPoint111 = (Cos(tempAngle2 * 0.01745) * segmentRadius)
+                    yPoint111 = (Cos(tempAngle2 * (PI / 180)) * segmentRadius)
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
                     pointArray(pointArrayCounter).X_Coordinate = xPoint111
@@ -123,10 +123,10 @@ Module modCam345Poly
                     modelCounter = CShort(modelCounter + 2)
                 End If
                 If tempAngle3 > 180.0001 And tempAngle3 < 360 Then
-                    xPoint111 = Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = Sin(tempAngle2 * (PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
-                    yPoint111 = Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = Cos(tempAngle2 * (PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
                     pointArray(pointArrayCounter).X_Coordinate = xPoint111
@@ -166,11 +166,11 @@ Module modCam345Poly
                 cDisplacement = actualDisplacement
                 cVelocity = actualVelocity
                 cAcceleration = Actualacceleration
-                cPinPosition = segmentRadius + (cFinalLift - cInitialLift) * cDisplacement
+                cPinPosition = segmentRadius
                 ' Lift change per radian of sweep times the coefficient. Example: lift 10 over 90
                 ' degrees (1.5708 rad) at u = 0.5 gives 10 / 1.5708 * 1.875 = 11.94.
-                cVelocity = (cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (PI / 180)) * actualVelocity
-                cAcceleration = (cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (PI / 180)) ^ 2) * Actualacceleration
+                cVelocity = Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (PI / 180)) * actualVelocity
+                cAcceleration = Abs(cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (PI / 180)) ^ 2) * Actualacceleration
 
 
                 Dim sweepAngle, cPinStrokeAngle As Double
