@@ -1,8 +1,8 @@
 Namespace Cam
 Module modCamCycloidal
     Sub prepCamCycloidalRoller(ByVal cBaseRadius As Double, ByVal cFollowerRadius As Double, ByVal cMaximumLift As Double, ByVal cInitialLift As Double, ByVal cFinalLift As Double, ByVal cStartinAngle As Double, ByVal cEndAngle As Double, ByVal cSteps As Double, ByVal cCycleTime As Double, ByVal cScaleheight As Double, ByVal cScalewidth As Double, ByVal cprofile As Short, ByVal cScaleheightProfileDisplay As Double, ByVal cScalewidthProfileDisplay As Double, ByVal cScaleleftProfileDisplay As Double, ByVal cScaletopProfileDisplay As Double, ByVal cEccentricity As Double)
-        ' Any exception ends the segment silently, leaving the shared arrays filled only up to
-        ' that step.
+        ' Any exception ends the segment and is passed to the caller, leaving the shared arrays
+        ' filled only up to that step.
         Try
             Scaleheight = cScaleheight
             Scalewidth = cScalewidth
@@ -177,7 +177,7 @@ Module modCamCycloidal
                 Dim volt1 As Double = actualVelocity
                 Dim volt2 As Double = Actualacceleration
 
-                Dim rttheta As Double = segmentRadius + ((cFinalLift - cInitialLift) * volt)
+                Dim rttheta As Double = segmentRadius
                 ' The derivatives are taken over the segment angle in radians. For example, a lift
                 ' of 20 over 90° gives 20 / 1.5708 = 12.73 times the velocity coefficient.
                 Dim rprimetheta As Double = ((cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180))) * volt1
@@ -257,6 +257,7 @@ Module modCamCycloidal
             Camshapesegmentstartradius = Camshapesegmentradius
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 End Module
