@@ -68,6 +68,7 @@ Module modCamDwell
             Picdisplacementfactor1 = ((cEndAngle - cStartinAngle) / cSteps * 0.7) / 2
             Picdisplacementfactor1 = regionalObj.FormatNumber(Picdisplacementfactor1, "0.00")
             displacementCounter1 = origin2
+            Dim motionSignApplied As Boolean = False
 
             ' Loop J from 0 up to cSteps.
             While J < (cSteps + 1)
@@ -153,9 +154,10 @@ Module modCamDwell
                     gArray(modelCounter) = xPoint1 / 1000 : gArray(modelCounter + 1) = yPoint1 / 1000
                 End If
 
-                If cFinalLift < cInitialLift Then
+                If cFinalLift < cInitialLift AndAlso Not motionSignApplied Then
                     actualDisplacement = -actualDisplacement : Actualacceleration = -Actualacceleration
                     actualVelocity = -actualVelocity : actualJerk = -actualJerk
+                    motionSignApplied = True
                 End If
                 If cFinalLift = 0 Then
                     actualDisplacement = 0
