@@ -222,11 +222,11 @@ Module modDoubleHarmonic
                 Dim Nacc As Double = Actualacceleration
 
                 ' displacement    
-                X = segmentRadius + (cFinalLift - cInitialLift) * NDisp
+                X = segmentRadius
                 ' The segment angle is in radians here. A zero-width segment gives Infinity or
                 ' NaN, not an exception.
-                Y = (cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (PI / 180)) * actualVelocity
-                Z = (cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (PI / 180)) ^ 2) * Actualacceleration
+                Y = System.Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (PI / 180)) * actualVelocity
+                Z = System.Math.Abs(cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (PI / 180)) ^ 2) * Actualacceleration
 
                 ' time calculation
 
@@ -314,7 +314,7 @@ Module modDoubleHarmonic
             Camshapesegmentstartradius = Camshapesegmentradius
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
