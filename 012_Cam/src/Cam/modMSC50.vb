@@ -265,7 +265,7 @@ Module modMSC50
                 ' className and newAcceleration scale the unit-free velocity and acceleration by
                 ' the lift change over the segment angle in radians, once and twice. Equal start
                 ' and end angles divide by zero.
-                newRadius = modIOVariables.segmentRadius + (cFinalLift - cInitialLift) * Displacement
+                newRadius = modIOVariables.segmentRadius
                 className = (cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) * modIOVariables.actualVelocity
                 newAcceleration = (cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) ^ 2 * modIOVariables.Actualacceleration
                 ' Bug Id : 12311 
