@@ -234,11 +234,11 @@ Module modModSine
 
                 'x-axis use constant value
 
-                Angle2 = segmentRadius + (cFinalLift - cInitialLift) * acce
+                Angle2 = segmentRadius
                 'y-axis
-                Angle3 = ((cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * Math.PI / 180)) * actualVelocity
+                Angle3 = (Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * Math.PI / 180)) * actualVelocity
                 'z-axis
-                Angle4 = ((cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * Math.PI / 180) ^ 2) * Actualacceleration
+                Angle4 = (Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * Math.PI / 180) ^ 2) * Actualacceleration
 
                 'define ds
 
