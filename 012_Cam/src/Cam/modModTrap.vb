@@ -247,7 +247,7 @@ Module modModTrap
 
 
                 'Calculation of actudata based on application
-                trueR = segmentRadius + (cFinalLift - cInitialLift) * followerLift
+                trueR = segmentRadius
                 ' The coefficients are per unit of normalized position. Dividing the lift by the
                 ' segment angle in radians turns them into rates per radian. Example: a lift from
                 ' 0 to 10 over 0 to 90 degrees gives 10 / 1.5708, about 6.37, so the peak
