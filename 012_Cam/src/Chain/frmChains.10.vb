@@ -110,7 +110,7 @@ Partial Friend Class frmChains
                     TransmissionRatioInputCol_1 = rowDecision.Add
                     TransmissionRatioInputCol_2 = rowDecision.AddButDisabled 'TransmissionRatio2 is already mentionned in the cell 1.
                     CenterDistanceInputCol_1_2 = rowDecision.Add
-                    CenterDistanceInputCol_1_3 = rowDecision.AddButDisabled
+                    CenterDistanceInputCol_1_3 = rowDecision.DoNotAdd
                     CenterDistanceInputCol_2_3 = rowDecision.DoNotAdd
                     ' Sprocket 1 teeth are an input in this method, so result column 1 keeps its
                     ' cell but shows no value. The derived teeth appear in column 2.
