@@ -228,6 +228,10 @@ Partial Friend Class frmChains
             End If
 
         Catch ex As Exception
+            btnCreate.Enabled = False
+            ' The list builders below show the same notice only while InfinityResultPresent is False.
+            MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
+            InfinityResultPresent = True
         Finally
 
             ' The Finally block always runs, so the result lists are rebuilt even when the
