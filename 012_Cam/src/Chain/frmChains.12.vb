@@ -268,7 +268,7 @@ Namespace Chain
                         Dim i3 As Integer
                         ' Second pass for the cut recorded as CutFeatureName2. It only occurs with
                         ' three strands.
-                        For i3 = 1 To RevolvedCount
+                        For i3 = 1 To smModel.RevolvedCutouts.Count
 
                             smRevolvedCutout = smModel.RevolvedCutouts.Item(i3)
 
