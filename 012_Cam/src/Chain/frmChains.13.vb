@@ -111,10 +111,16 @@ Namespace Chain
                 errCode = ModelABlock(arrayIndex + 1)
 
                 ' Returning here skips the cleanup below and the assignment to PartFileNames.
-                ' Parts saved earlier in this loop stay on disk.
+                ' Parts saved earlier in this loop are deleted for a new design.
                 If errCode <> 0 Then
                     MsgBox(errModelCreation, MsgBoxStyle.Information, Me.Text)
                     oChildDocument.Close(False)
+                    If EditFlag = False Then
+                        Dim savedIndex As Short
+                        For savedIndex = 0 To arrayIndex - 1
+                            Kill(arrayFileNames(savedIndex))
+                        Next savedIndex
+                    End If
                     Return
                 End If
 
@@ -155,9 +161,11 @@ Namespace Chain
             End If
             If arrayIndex = 1 Then
                 If boolPart = False Then
-                    ' Part files already saved for earlier sprockets are deleted, so a failed run
-                    ' does not leave a partial set on disk.
-                    Kill(arrayFileNames(0))
+                    ' For a new design, part files already saved for earlier sprockets are deleted,
+                    ' so a failed run does not leave a partial set on disk.
+                    If EditFlag = False Then
+                        Kill(arrayFileNames(0))
+                    End If
                     oChildDocument.Close(False)
                     System.Windows.Forms.Application.DoEvents()
                     oReference = Nothing
@@ -167,8 +175,10 @@ Namespace Chain
             End If
             If arrayIndex = 2 Then
                 If boolPart = False Then
-                    Kill(arrayFileNames(0))
-                    Kill(arrayFileNames(1))
+                    If EditFlag = False Then
+                        Kill(arrayFileNames(0))
+                        Kill(arrayFileNames(1))
+                    End If
                     oChildDocument.Close(False)
                     System.Windows.Forms.Application.DoEvents()
                     oReference = Nothing
@@ -417,7 +427,7 @@ Namespace Chain
 
 #Region "Report Writing Calls"
         ''' <summary>
-        ''' Any error while building or writing the report is swallowed, and no report is produced.
+        ''' An error while building or writing the report is shown, and no report is produced.
         ''' </summary>
         Private Sub StartReportWriting()
             Dim objseerdata As New SEERCommon.SEERReportClass("DTSEERV19")
@@ -437,6 +447,7 @@ Namespace Chain
 
 
             Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Information, Me.Text)
             End Try
         End Sub
 
@@ -477,6 +488,7 @@ Namespace Chain
                 lReportHeader = lNewReportHeader
 
             Catch ex As Exception
+                Throw
             End Try
         End Sub
 
