@@ -10,7 +10,7 @@ Partial Friend Class frmChains
     ''' Appends the input rows from lRowsStartIndex onward and opens three subsections. The caller's
     ''' lRows must already have a slot at lRowsStartIndex. Every write below is followed by a
     ''' one-element ReDim Preserve, so one empty slot always stays past rowcount. Any exception is
-    ''' caught here; lRowsLastIndex is then left as the caller passed it.
+    ''' caught here and shown to the user; lRowsLastIndex is then left as the caller passed it.
     ''' </summary>
     Private Sub InitializeReportFor_Inputs(ByRef lSubSection() As SubSectionStructure, ByRef lRows() As RowStructure, ByVal lRowsStartIndex As Integer, ByRef lRowsLastIndex As Integer)
 
@@ -347,7 +347,7 @@ EndImportantData:
             Exit Sub
 
         Catch ex As Exception
-
+            MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
         Finally
             ' Releases the document reference on every exit path, including after an exception.
             swDoc = Nothing
