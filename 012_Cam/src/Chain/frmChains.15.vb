@@ -53,6 +53,10 @@ Partial Friend Class frmChains
 			' If the first material property is empty, the section is skipped entirely. No
 			' subsection or rows are added, and lRowsLastIndex is left unchanged.
 			If myProperties.Item(1).Value = "" Then
+				If EditFlag Then
+					myEditPartDoc.Close(False)
+					AsmDoc.Activate()
+				End If
 				myEditPartDoc = Nothing
 				AsmDoc = Nothing
 				myPartDocument = Nothing
@@ -158,14 +162,22 @@ Partial Friend Class frmChains
 			If EditFlag Then
 				Me.Focus()
 				myEditPartDoc.Close(False)
+				myEditPartDoc = Nothing
 				AsmDoc.Activate()
 			End If
 
 			lRowsLastIndex = myIndex
 		Catch ex As System.Exception
 		Finally
-			' Only the references are dropped here. The opened part is closed only on the success
-			' path.
+			' A part opened for editing and not yet closed is closed without saving, and the
+			' assembly becomes active again. Then the references are dropped.
+			If myEditPartDoc IsNot Nothing Then
+				Try
+					myEditPartDoc.Close(False)
+					AsmDoc.Activate()
+				Catch
+				End Try
+			End If
 			myEditPartDoc = Nothing
 			AsmDoc = Nothing
 			myPartDocument = Nothing
