@@ -78,7 +78,7 @@ Partial Friend Class frmChains
 			End If
 
 		Catch ex As Exception
-
+			Throw
 		End Try
 
 	End Sub
