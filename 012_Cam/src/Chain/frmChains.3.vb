@@ -213,8 +213,8 @@ Partial Friend Class frmChains
                 End If
             End If
         Catch ex As Exception
-            ' The message is shown only when Solid Edge has alerts turned on.
-            If (SEAppObject.DisplayAlerts = True) Then
+            ' The message is shown when Solid Edge is not attached or has alerts turned on.
+            If (SEAppObject Is Nothing OrElse SEAppObject.DisplayAlerts = True) Then
                 VB.MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
             End If
         Finally
@@ -341,6 +341,7 @@ Partial Friend Class frmChains
         Catch ex As Exception
             VB.MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
         Finally
+            dlgGuide.Dispose()
             dlgGuide = Nothing
         End Try
     End Sub
@@ -415,6 +416,7 @@ Partial Friend Class frmChains
 
                 Call BuildSEList1()
             End If
+            dlgServiceFactor.Dispose()
         End If
 
         Me.Cursor = Windows.Forms.Cursors.Default
@@ -461,7 +463,7 @@ Partial Friend Class frmChains
             End If
 
         Catch ex As Exception
-            If (SEAppObject.DisplayAlerts = True) Then
+            If (SEAppObject Is Nothing OrElse SEAppObject.DisplayAlerts = True) Then
                 VB.MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
             End If
         Finally
@@ -487,6 +489,7 @@ Partial Friend Class frmChains
             ' stays.
             Me.TabControl1.SelectedIndex = 1
         Catch ex As Exception
+            VB.MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
         End Try
     End Sub
 
