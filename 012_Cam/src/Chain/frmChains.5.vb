@@ -178,7 +178,7 @@ Partial Friend Class frmChains
 			End With
 
 		Catch ex As Exception
-			If SEApp.DisplayAlerts Then
+			If SEApp Is Nothing OrElse SEApp.DisplayAlerts Then
 				MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
 			End If
 		Finally
@@ -290,7 +290,7 @@ Partial Friend Class frmChains
 			End With
 
 		Catch ex As Exception
-			If SEApp.DisplayAlerts Then
+			If SEApp Is Nothing OrElse SEApp.DisplayAlerts Then
 				MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
 			End If
 		Finally
@@ -364,10 +364,10 @@ Partial Friend Class frmChains
 						SEListControl3.SetItem(lListIterator, 2, mask, 0, 0, CStr(Chains.TransmissionRatioInput_1_3), 0, 0, "", 0, 0, 0, 0, 1)
 					Case rowDecision.AddButDisabled
 						mask = 13
-						SEListControl3.SetItem(lListIterator, 2, mask, 0, 0, CStr(Chains.TransmissionRatioInput_1_3), 8, 0, "", 0, 0, 0, 0, 1)
+						SEListControl3.SetItem(lListIterator, 2, mask, 8, 0, CStr(Chains.TransmissionRatioInput_1_3), 0, 0, "", 0, 0, 0, 0, 1)
 					Case rowDecision.AddButNoResult
 						mask = 13
-						SEListControl3.SetItem(lListIterator, 2, mask, 0, 0, "", 8, 0, "", 0, 0, 0, 0, 1)
+						SEListControl3.SetItem(lListIterator, 2, mask, 8, 0, "", 0, 0, "", 0, 0, 0, 0, 1)
 				End Select
 				' Only ratios 1-2 and 1-3 exist, so column 3 of the ratio row is written as an
 				' empty cell whenever that row is in use.
@@ -409,7 +409,7 @@ Partial Friend Class frmChains
 				mask = 5
 			End With
 		Catch ex As Exception
-			If SEApp.DisplayAlerts Then
+			If SEApp Is Nothing OrElse SEApp.DisplayAlerts Then
 				MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
 			End If
 		Finally
