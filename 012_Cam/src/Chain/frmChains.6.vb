@@ -88,11 +88,13 @@ Partial Friend Class frmChains
                     SEListControl5.SetItem(lNewIndex, 1, iAlignment, 0, 0, regionalObj.Convert_LocalisedNegativeSignToMinus(regionalObj.FormatNumber(Chains.TransmissionRatioResult_1_2, "")), 0, 0, "", 0, 0, 0, 0, 1)
                 Case rowDecision.AddButDisabled
                     iAlignment = 13
-                    ' The disabled state gets alignment 13 and no new row is inserted here, unlike
-                    ' the Add case.
+                    ' The disabled state gets alignment 13 and inserts the row as the Add case
+                    ' does.
+                    lNewIndex = SEListControl5.InsertItem(0, SELISTCTRLXLib.SELVInsertAfter.SI_AFTER_ROOT, 1, SEListControl5_row1, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
                     SEListControl5.SetItem(lNewIndex, 1, iAlignment, 8, 0, regionalObj.Convert_LocalisedNegativeSignToMinus(regionalObj.FormatNumber(Chains.TransmissionRatioResult_1_2, "")), 0, 0, "", 0, 0, 0, 0, 1)
                 Case rowDecision.AddButNoResult
                     iAlignment = 9
+                    lNewIndex = SEListControl5.InsertItem(0, SELISTCTRLXLib.SELVInsertAfter.SI_AFTER_ROOT, 1, SEListControl5_row1, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
                     SEListControl5.SetItem(lNewIndex, 1, iAlignment, 8, 0, " - ", 0, 0, "", 0, 0, 0, 0, 1)
             End Select
 
@@ -203,7 +205,7 @@ Partial Friend Class frmChains
             ' The notice appears only when Solid Edge has alerts enabled, and at most once per
             ' form instance. InfinityResultPresent is shared with BuildSEList6, so after the first
             ' failure in either list, later failures stay silent.
-            If objApplication.DisplayAlerts Then
+            If objApplication IsNot Nothing AndAlso objApplication.DisplayAlerts Then
                 If InfinityResultPresent = False Then
                     MsgBox(errGeneric, MsgBoxStyle.Information, Text)
                     InfinityResultPresent = True
@@ -309,7 +311,7 @@ Partial Friend Class frmChains
 
         Catch excp As Exception
             ' This is the same once-only notice as in BuildSEList5, guarded by the shared flag.
-            If objApplication.DisplayAlerts Then
+            If objApplication IsNot Nothing AndAlso objApplication.DisplayAlerts Then
                 If InfinityResultPresent = False Then
                     MsgBox(errGeneric, MsgBoxStyle.Information, Text)
                     InfinityResultPresent = True
