@@ -69,7 +69,7 @@ Partial Friend Class frmChains
             ' InfinityResultPresent limits the generic alert to one showing, and nothing in this
             ' file resets it. The host's DisplayAlerts setting can also silence the alert
             ' entirely.
-            If Application.DisplayAlerts = True Then
+            If Application Is Nothing OrElse Application.DisplayAlerts = True Then
                 If InfinityResultPresent = False Then
                     MsgBox(modIOVariables.errGeneric, MsgBoxStyle.Information, Me.Text)
                     InfinityResultPresent = True
