@@ -22,7 +22,7 @@ Partial Friend Class frmChains
 
             ' Exactly one selected item, and it must be a part; any other selection returns
             ' without touching loadStatus.
-            If Not (selectedSet.Count = 1) Or selectedSet.Item(1).Type <> SolidEdge.Constant.Interop.ObjectType.igPart Then
+            If Not (selectedSet.Count = 1) OrElse selectedSet.Item(1).Type <> SolidEdge.Constant.Interop.ObjectType.igPart Then
                 Exit Sub
             End If
 
