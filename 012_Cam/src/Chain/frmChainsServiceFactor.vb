@@ -244,11 +244,14 @@ Friend Class frmChainsServiceFactor
     End Sub
 
     Private Sub txtServiceFactor_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles txtServiceFactor.LostFocus
-        ' Val reads only a period as the decimal separator and stops at the first character it
-        ' cannot use, unlike the localizer in btnOk_Click. Out-of-range input reverts the text to
-        ' the stored value.
-        If Val(txtServiceFactor.Text) >= 1 And Val(txtServiceFactor.Text) <= 7 Then
-            ServiceFactor = Val(txtServiceFactor.Text)
+        ' The localizer reads the decimal separator of the current locale, as in btnOk_Click.
+        ' Out-of-range input reverts the text to the stored value.
+        On Error Resume Next
+        Dim servicefactorNumber As Double
+        Dim localizer As New SEERReginalSetttingsClass("DTSEERV19")
+        servicefactorNumber = localizer.FormatNumber(localizer.Get_ValidLocalValue(ServiceFactor, txtServiceFactor.Text, ""), "")
+        If servicefactorNumber >= 1 And servicefactorNumber <= 7 Then
+            ServiceFactor = servicefactorNumber
         End If
         txtServiceFactor.Text = ServiceFactor
     End Sub
