@@ -180,8 +180,7 @@ Module modIOVariables
         Dim dAdapt As SQLiteDataAdapter = New SQLiteDataAdapter
         Dim dSet As New DataSet
         Dim sqlcmd As SQLiteCommand = New SQLiteCommand
-        ' Every exception is swallowed, so callers get no error signal and have to inspect the
-        ' array instead.
+        ' Every exception is passed on to the caller, and the array keeps its earlier contents.
         Try
             If StdChoosen = 1 Then
                 strchainDimension = "Chain_Dimensions"
@@ -224,7 +223,7 @@ Module modIOVariables
             ReDim Preserve ArrayChainSelectionInput(i - 1)
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
