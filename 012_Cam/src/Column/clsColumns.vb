@@ -23,6 +23,8 @@ Namespace Column
 
             CuFrm.ShowDialog()
 
+            CuFrm.Dispose()
+
         End Sub
 
     End Class
