@@ -431,6 +431,9 @@ Partial Friend Class frmColumns
                 If (swApp.ActiveDocumentType = SolidEdge.Framework.Interop.DocumentTypeConstants.igAssemblyDocument _
             Or swApp.ActiveDocumentType = SolidEdge.Framework.Interop.DocumentTypeConstants.igSyncAssemblyDocument) AndAlso swAssemDoc.Path = "" Then
                     MsgBox(AssemblyBeginErr, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, Me.Text)
+                    Dbconnection.Close()
+                    Dbconnection.Dispose()
+                    Dbconnection = Nothing
                     Me.Dispose(True)
                     swAssemDoc = Nothing
                     swApp = Nothing
@@ -527,10 +530,11 @@ Partial Friend Class frmColumns
 
 			'Calls the ColumnsCalculation Sub to perform calculations.
 			ColumnsCalculation()
-			Cursor = System.Windows.Forms.Cursors.Default
 
 		Catch ex As System.Exception
 			MsgBox(strErrorGeneral, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, Me.Text)
+		Finally
+			Cursor = System.Windows.Forms.Cursors.Default
 		End Try
 	End Sub
 End Class
