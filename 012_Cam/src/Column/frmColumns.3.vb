@@ -207,9 +207,9 @@ Partial Friend Class frmColumns
                         ArrayUBound = UBound(SafetyFactorArray)
                         ReDim Preserve SafetyFactorArray(ArrayUBound + 1)
                         SafetyFactorArray(ArrayUBound + 1) = CellValue(NewCellValue)
-                        ' Array.Sort uses each element's own comparison, so string entries sort as
-                        ' text and numeric entries sort by value.
-                        Array.Sort(SafetyFactorArray)
+                        ' The entries are compared by numeric value, whether they are held as
+                        ' strings or as numbers.
+                        Array.Sort(SafetyFactorArray, New NumericValueComparer())
                         'Find first instance of the value after it is added to the array
                         For Curr = 0 To UBound(SafetyFactorArray)
                             If CValue = SafetyFactorArray(Curr) Then
@@ -259,12 +259,13 @@ Partial Friend Class frmColumns
 
     Private Sub btnMaterial_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnMaterial.Click
         Try
-            Dim MaterialForm As New frmMaterial
+            Using MaterialForm As New frmMaterial
 
-            ' Only an OK from the material dialog invalidates Create.
-            If MaterialForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
-                btnCreate.Enabled = False
-            End If
+                ' Only an OK from the material dialog invalidates Create.
+                If MaterialForm.ShowDialog = System.Windows.Forms.DialogResult.OK Then
+                    btnCreate.Enabled = False
+                End If
+            End Using
         Catch er As Exception
             MsgBox(strErrorGeneral, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, Text)
 
@@ -284,6 +285,7 @@ Partial Friend Class frmColumns
             Cursor = System.Windows.Forms.Cursors.Default
         Catch excep As Exception
             'Fix for 201.
+            Cursor = System.Windows.Forms.Cursors.Default
             MsgBox(excep.Message)
             Exit Sub
         End Try
@@ -320,6 +322,7 @@ Partial Friend Class frmColumns
         Catch ex As Exception
             MsgBox(strErrorGeneral, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, Text)
         End Try
+        ColumnsGuide.Dispose()
 
     End Sub
 
@@ -374,7 +377,7 @@ Partial Friend Class frmColumns
 
         Catch excep As Exception
             ' The error message is shown only when Solid Edge alerts are on.
-            If SEApp.DisplayAlerts = True Then MsgBox(strErrorGeneral, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, ComponentTitle)
+            If SEApp IsNot Nothing AndAlso SEApp.DisplayAlerts = True Then MsgBox(strErrorGeneral, MsgBoxStyle.Information + MsgBoxStyle.OkOnly, ComponentTitle)
         Finally
             SEApp = Nothing
             SEDoc = Nothing
@@ -433,7 +436,7 @@ Partial Friend Class frmColumns
 
     ''' <summary>
     ''' Both initialisers hold the same values. This one stores them as strings, the other as
-    ''' numbers, and the element type decides how the lookups compare and how the sort orders.
+    ''' numbers, and the element type decides how the lookups compare.
     ''' </summary>
     Private Sub InitilialiseArrays()
 
@@ -478,5 +481,12 @@ Partial Friend Class frmColumns
         SafetyFactorArray(8) = 10
 
     End Sub
+
+    Private Class NumericValueComparer
+        Implements System.Collections.IComparer
+        Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements System.Collections.IComparer.Compare
+            Return CDbl(x).CompareTo(CDbl(y))
+        End Function
+    End Class
 End Class
 End Namespace
