@@ -425,7 +425,8 @@ Partial Friend Class frmColumns
             End With
 
         Catch ex As Exception
-
+            mColumns.StrenghtCheck = False
+            MsgBox(ex.Message)
         End Try
 
     End Sub
