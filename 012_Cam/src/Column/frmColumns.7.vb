@@ -290,6 +290,8 @@ Partial Friend Class frmColumns
             ReDim FailReasonStringsForReport(0)
 
         Catch ex As Exception
+            ReDim FailReasonStringsForReport(0)
+            MsgBox(strErrorGeneral, MsgBoxStyle.Information, ComponentTitle)
         End Try
     End Sub
 
