@@ -77,7 +77,11 @@ Partial Friend Class frmColumns
         Dim uom As SolidEdge.Framework.Interop.UnitsOfMeasure
         Dim oAsmDoc As SolidEdge.Assembly.Interop.AssemblyDocument = Nothing
         Dim oPartDoc As SolidEdge.Part.Interop.PartDocument = Nothing
+        Dim oSubSaved() As SubSectionStructure = Nothing
+        Dim oRowsSaved() As RowStructure = Nothing
         Try
+            oSubSaved = DirectCast(lSubSection.Clone(), SubSectionStructure())
+            oRowsSaved = DirectCast(lRows.Clone(), RowStructure())
             ' Attaches to a running Solid Edge instance. If none is running, the exception is
             ' swallowed and nothing is added.
             SolidEdgeApp = CType(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
@@ -201,10 +205,12 @@ Partial Friend Class frmColumns
                 oAsmDoc.Activate()
             End If
 
-            ' This is reached only when every row was written. An exception after the subsection
-            ' was added leaves rows written, but this index stays at the caller's value.
+            ' This is reached only when every row was written. An exception restores both arrays
+            ' to the caller's state, and this index stays at the caller's value.
             lRowsLastIndex = iRow
         Catch ex As Exception
+            If oSubSaved IsNot Nothing Then lSubSection = oSubSaved
+            If oRowsSaved IsNot Nothing Then lRows = oRowsSaved
         Finally
             oPartDoc = Nothing
             oAsmDoc = Nothing
