@@ -342,10 +342,8 @@ Module modCreateModel
                 mParamIndex = mParamIndex + 1
         End Select
 
-        ' A nonzero result from RSE_CreateModel only shows a message here.
-        If mmodelBeamCol.RSE_CreateModel(parFileName, mColumnParams) <> 0 Then
-            MsgBox(strErrorInModelCreation, MsgBoxStyle.Information, ComponentTitle)
-        End If
+        ' The result of RSE_CreateModel is returned; the caller reports a nonzero one.
+        ModelABlock = mmodelBeamCol.RSE_CreateModel(parFileName, mColumnParams)
     End Function
 #End Region
 End Module
