@@ -14,6 +14,7 @@ Module modStartUpStub
         modIOVariables.EditFlag = False
         StdChoosen = StandardChoosen
         frm.ShowDialog()
+        frm.Dispose()
 	End Sub
 End Module
 End Namespace
