@@ -72,9 +72,12 @@ Partial Friend Class frmCompressionSpring32
         Dim swAssembly As SolidEdge.Assembly.Interop.AssemblyDocument = Nothing
         Dim swCurrPart As SolidEdge.Part.Interop.PartDocument = Nothing
 
+        Dim lSubSectionLast As Integer = UBound(lSubSection)
+        Dim lRowsLast As Integer = UBound(lRows)
+
         ' Any exception is swallowed, such as having no running session or a property value that
-        ' CDbl cannot convert. Rows written before it stay in the arrays, but lRowsLastIndex is
-        ' not set.
+        ' CDbl cannot convert. The subsection and rows written before it are removed from the
+        ' arrays again, and lRowsLastIndex is not set.
         Try
             swEditApp = CType(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
 
@@ -101,6 +104,12 @@ Partial Friend Class frmCompressionSpring32
 
             ' An empty first value ends the method before any subsection or row is added.
             If SW_Props.Item(1).Value = "" Then
+                If EditFlag = True Then
+                    Me.Focus()
+                    swCurrPart.Close(False)
+                    swCurrPart = Nothing
+                    swAssembly.Activate()
+                End If
                 swCurrPart = Nothing
                 swAssembly = Nothing
                 SW_Document = Nothing
@@ -206,11 +215,25 @@ Partial Friend Class frmCompressionSpring32
             If EditFlag = True Then
                 Me.Focus()
                 swCurrPart.Close(False)
+                swCurrPart = Nothing
                 swAssembly.Activate()
             End If
 
             lRowsLastIndex = CurrentRow
         Catch ex As Exception
+            If swCurrPart IsNot Nothing Then
+                Try
+                    swCurrPart.Close(False)
+                    swAssembly.Activate()
+                Catch
+                End Try
+            End If
+            If UBound(lSubSection) > lSubSectionLast Then
+                ReDim Preserve lSubSection(lSubSectionLast)
+                lSubSection(lSubSectionLast) = Nothing
+                ReDim Preserve lRows(lRowsLast)
+                lRows(lRowsLast) = Nothing
+            End If
         Finally
             ' Runs on every exit, including the Exit Sub paths inside Try, so the COM references
             ' are always dropped here.
