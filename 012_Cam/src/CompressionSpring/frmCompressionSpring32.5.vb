@@ -241,6 +241,7 @@ Partial Friend Class frmCompressionSpring32
             ' The match uses exact Double equality, so the safety factor is preselected only when
             ' it equals an entry exactly. Exit For keeps the first match.
             ii = CompressionSpring.SaftyFactor
+            SwError2 = 0
             For i As Short = 0 To UBound(ArraySafty)
                 If ii = ArraySafty(i) Then
                     SwError2 = i
