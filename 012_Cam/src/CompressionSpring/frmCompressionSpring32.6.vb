@@ -104,7 +104,7 @@ Partial Friend Class frmCompressionSpring32
             ' enabled and no message has been shown yet. Both table builders share
             ' InfinityResultPresent, so one failure silences later messages from either table
             ' until the flag is set back to False.
-            If objSolidEdge.DisplayAlerts AndAlso Not InfinityResultPresent Then
+            If objSolidEdge IsNot Nothing AndAlso objSolidEdge.DisplayAlerts AndAlso Not InfinityResultPresent Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
                 InfinityResultPresent = True
             End If
@@ -239,7 +239,7 @@ Partial Friend Class frmCompressionSpring32
         Catch ex As Exception
             ' This shares InfinityResultPresent with buildSELStrengths, so a message shown there
             ' already suppresses this one, and the reverse.
-            If objSolidEdge.DisplayAlerts AndAlso Not InfinityResultPresent Then
+            If objSolidEdge IsNot Nothing AndAlso objSolidEdge.DisplayAlerts AndAlso Not InfinityResultPresent Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
                 InfinityResultPresent = True
             End If
