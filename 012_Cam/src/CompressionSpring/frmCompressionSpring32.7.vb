@@ -45,15 +45,12 @@ Partial Class frmCompressionSpring32
                         End If
                     Next Count
                     ' addflag is a Short, so False compares as 0, meaning no standard size
-                    ' matched. The entered value then takes slot itemData, and the rebuilt list
-                    ' ends at that slot. For example, itemData = 3 gives a four-entry list.
+                    ' matched. The entered value is then added after all the standard sizes
+                    ' in the rebuilt list and selected.
                     If addflag = False Then
-                        ReDim dblTemp1(CInt(itemData))
-                        ArrayWireDia(CInt(itemData)) = CompressionSpring.WireDia
-                        For Count = 0 To CShort(itemData)
-                            dblTemp1(Count) = objDoc.UnitsOfMeasure.FormatUnit(1, ArrayWireDia(Count), Me.CompressionSpring.UOM.LengthPrecision)
-                        Next Count
-                        wireDiaCount = itemData
+                        ReDim Preserve dblTemp1(ArrayWireDiaSize + 1)
+                        dblTemp1(ArrayWireDiaSize + 1) = objDoc.UnitsOfMeasure.FormatUnit(1, CompressionSpring.WireDia, Me.CompressionSpring.UOM.LengthPrecision)
+                        wireDiaCount = ArrayWireDiaSize + 1
                     End If
                 Else
                     ' In this branch the list always holds every size, and the selection is the
