@@ -391,7 +391,7 @@ Partial Friend Class frmCompressionSpring32
 
         Try
             oSelect = CType(CType(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application).ActiveDocument, SolidEdge.Framework.Interop.SolidEdgeDocument).SelectSet
-            If (oSelect.Count <> 1) Or (oSelect.Item(1).Type <> SolidEdge.Constant.Interop.ObjectType.igPart) Then Exit Sub
+            If (oSelect.Count <> 1) OrElse (oSelect.Item(1).Type <> SolidEdge.Constant.Interop.ObjectType.igPart) Then Exit Sub
             sSave = oSelect.Item(1).OccurrenceDocument.Properties("Custom")("SEER_Parameters").Value
             vSavedData = sSave
             ' Seperate_Data must accept the string format written by Concat_Data.
