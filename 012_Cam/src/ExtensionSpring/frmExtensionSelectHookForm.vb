@@ -35,6 +35,7 @@ Friend Class frmExtensionSelectHookForm
         Me.Cursor = Cursors.Default
         Exit Sub
 ErrorHandler:
+        Me.Cursor = Cursors.Default
         MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
     End Sub
     Private Sub Mapstrings()
