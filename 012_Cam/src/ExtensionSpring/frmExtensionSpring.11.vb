@@ -30,8 +30,8 @@ Partial Friend Class frmExtensionSpring
             Dim lLastRowIndex As Integer
 
             ' This attaches to an already running Solid Edge instance. If none is running, or it
-            ' has no active document, the exception is caught below and no sub section or row is
-            ' added.
+            ' has no active document, the exception is passed on to the caller and no sub section
+            ' or row is added.
             doc = CType(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application).ActiveDocument
 
             ' This fills the empty slot at the end rather than adding a new one. It only works
@@ -190,7 +190,7 @@ Partial Friend Class frmExtensionSpring
                 lRows(lLastRowIndex).SubSectionType = lSubSection(lLastSubSecitonIndex).SubSectionType
                 lRows(lLastRowIndex).RowText = SELGeneralParameters_row3
                 ' The stored selection is used directly as an index into the lookup array. A value
-                ' outside the array throws, and the catch below ends the report at that point.
+                ' outside the array throws, and the exception is passed on to the caller.
                 lRows(lLastRowIndex).RowValue = Me.ArrayAssemblyDimensionsInput(Me.ExtensionSpring.SelectAssemblyDimensionsInputs)
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
@@ -226,7 +226,7 @@ Partial Friend Class frmExtensionSpring
             lRows(lLastRowIndex).SubSectionType = lSubSection(lLastSubSecitonIndex).SubSectionType
             lRows(lLastRowIndex).RowText = SELGeneralParameters_row7
             ' The coil direction value must be a valid index into ArrayCoilDirection. An
-            ' out-of-range value ends the method early through the catch.
+            ' out-of-range value ends the method early with an exception to the caller.
             lRows(lLastRowIndex).RowValue = Me.ArrayCoilDirection(Me.ExtensionSpring.CoilDirection)
             ReDim Preserve lRows(UBound(lRows) + 1)
 
@@ -261,7 +261,7 @@ Partial Friend Class frmExtensionSpring
             ' some rows were already written.
             lRowsLastIndex = lLastRowIndex
         Catch ex As Exception
-
+            Throw
         Finally
             ' This releases this method's reference to the Solid Edge document on every path.
             doc = Nothing
@@ -322,7 +322,7 @@ Partial Friend Class frmExtensionSpring
 
             lRows(lLastRowIndex).RowText = modIOVariables.MaterialAllowTortionalStress
             lRows(lLastRowIndex).RowValue = Me.ExtensionSpring.AllowableTorsionalStress
-            lRows(lLastRowIndex).RowUnit = modIOVariables.MaterialAllowTortionalStress
+            lRows(lLastRowIndex).RowUnit = modIOVariables.MaterialAllowTortionalStressUnit
             ReDim Preserve lRows(UBound(lRows) + 1)
         End If
 
