@@ -61,6 +61,13 @@ Partial Class frmExtensionSpring
             'This hierarchial procedure checks the blank property of Material SE, if blank detected it exits from the procedure with blanking the SE object
 
             If SE_Properties.Item(1).Value = "" Then
+                If EditFlag = True Then
+                    Me.Focus()
+                    'Closing the part without saving
+                    SE_PartDocument.Close(False)
+                    'Activating the assembly again
+                    SE_AssemblyDocument.Activate()
+                End If
                 SE_PartDocument = Nothing
                 SE_AssemblyDocument = Nothing
                 SE_Document = Nothing
@@ -190,6 +197,7 @@ Partial Class frmExtensionSpring
                 Me.Focus()
                 'Closing the part without saving
                 SE_PartDocument.Close(False)
+                SE_PartDocument = Nothing
                 'Activating the assembly again
                 SE_AssemblyDocument.Activate()
             End If
@@ -201,6 +209,15 @@ Partial Class frmExtensionSpring
         Catch ex As Exception
 
         Finally
+            ' A part opened for editing and not yet closed is closed without saving, and the
+            ' assembly becomes active again.
+            If SE_PartDocument IsNot Nothing Then
+                Try
+                    SE_PartDocument.Close(False)
+                    SE_AssemblyDocument.Activate()
+                Catch
+                End Try
+            End If
 
             ' The references are released on every path, including the early exits and the
             ' swallowed exception.
