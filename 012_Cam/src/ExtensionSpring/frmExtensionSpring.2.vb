@@ -213,6 +213,7 @@ Namespace ExtensionSpring
                         btnCreate.Enabled = False
                         HookTypeOkClickedFlag = 0
                     End If
+                    HookForm.Dispose()
 
             End Select
 
