@@ -212,6 +212,7 @@ Partial Friend Class frmExtensionSpring
 
         Finally
             Cursor = Cursors.Default
+            f.Dispose()
             f = Nothing
         End Try
     End Sub
@@ -263,6 +264,7 @@ Partial Friend Class frmExtensionSpring
 
         Finally
             Cursor = Cursors.Default
+            f.Dispose()
             f = Nothing
         End Try
     End Sub
