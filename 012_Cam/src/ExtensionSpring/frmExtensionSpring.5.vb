@@ -137,7 +137,7 @@ Partial Friend Class frmExtensionSpring
         Catch
             ' Stays silent when Solid Edge alerts are off. Otherwise the message shows only the
             ' first time an error occurs.
-            If SEApp.DisplayAlerts Then
+            If SEApp Is Nothing OrElse SEApp.DisplayAlerts Then
                 If (InfinityResultPresent = False) Then
                     MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
                     InfinityResultPresent = True
