@@ -79,7 +79,7 @@ Partial Friend Class frmExtensionSpring
 			
 		Catch ex As Exception
 			
-			If (SolidEdgeFrameworkSupport.DisplayAlerts) Then
+			If (SolidEdgeFrameworkSupport Is Nothing OrElse SolidEdgeFrameworkSupport.DisplayAlerts) Then
 				' The flag is set after the first message and never cleared here. Later failures
 				' stay silent so repeated rebuilds do not stack message boxes.
 				If Not InfinityResultPresent Then
