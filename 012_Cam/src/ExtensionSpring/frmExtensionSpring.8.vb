@@ -401,7 +401,7 @@ Partial Friend Class frmExtensionSpring
             objSelectSet = CType(CType(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application).ActiveDocument, SolidEdge.Framework.Interop.SolidEdgeDocument).SelectSet
 
             ' Goes on only when exactly one item is selected and that item is a part.
-            If Not (objSelectSet.Count = 1) Or objSelectSet.Item(1).Type <> SolidEdge.Constant.Interop.ObjectType.igPart Then
+            If Not (objSelectSet.Count = 1) OrElse objSelectSet.Item(1).Type <> SolidEdge.Constant.Interop.ObjectType.igPart Then
                 Return
             End If
 
