@@ -123,7 +123,7 @@ Partial Friend Class frmExtensionSpring
                     .Material = dataPart(23)
                     .ModulusOfElasticity = dataPart(24)
                     .Density = dataPart(25)
-                    .MaterialTorsionalStress = dataPart(26)
+                    .AllowableTorsionalStress = dataPart(26)
                     .Guide.ExtensionSpringCondition = SEERRegionalSettings.Convert_DecimalNumToLocalisedDecimalNum(dataPart(27))
                     .Guide.ExtensionDesignCriteria = SEERRegionalSettings.Convert_DecimalNumToLocalisedDecimalNum(dataPart(28))
                     .Guide.ExtensionDesignMethod = SEERRegionalSettings.Convert_DecimalNumToLocalisedDecimalNum(dataPart(29))
