@@ -144,14 +144,14 @@ Partial Friend Class frmExtensionSpringGuide
 	Private Sub BuildGuideValues()
 		optionSpringCondition_0.Checked = mSpringCondition_0
 		optionSpringCondition_1.Checked = mSpringCondition_1
-		optionDesignCriteria_0.Checked = mDesignCriteria_0
-		optionDesignCriteria_1.Checked = mDesignCriteria_1
-		optionDesignCriteria_2.Checked = mDesignCriteria_2
 		optionDesignMethod_0.Checked = mDesignMethod_0
 		optionDesignMethod_1.Checked = mDesignMethod_1
 		optionDesignMethod_2.Checked = mDesignMethod_2
 		optionDesignMethod_3.Checked = mDesignMethod_3
 		optionDesignMethod_4.Checked = mDesignMethod_4
+		optionDesignCriteria_0.Checked = mDesignCriteria_0
+		optionDesignCriteria_1.Checked = mDesignCriteria_1
+		optionDesignCriteria_2.Checked = mDesignCriteria_2
 		optionSpringDimensions_0.Checked = mSpringDimensions_0
 		optionSpringDimensions_1.Checked = mSpringDimensions_1
 		optionDiameter_0.Checked = mDiameterInputs_0
@@ -382,7 +382,7 @@ Partial Friend Class frmExtensionSpringGuide
     ''' </summary>
     Private Sub optionSpringDimensions_0_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optionSpringDimensions_0.CheckedChanged
 		Try
-            If optionSpringDimensions_0.Checked = True Then
+            If optionSpringDimensions_0.Checked = True AndAlso frmSpringDimensions.Enabled Then
                 frmDiameter.Enabled = True
                 If Not mDiameterInputs_0 And Not mDiameterInputs_1 And Not mDiameterInputs_2 Then
                     optionDiameter_0.Checked = True
