@@ -119,6 +119,9 @@ Partial Friend Class frmRackGear
             If SolidEdgeVolume <> 0 Then
                 MsgBox(errModelCreation, MsgBoxStyle.Information, Me.Text)
                 MyDoc.Close()
+                If iPartCounter = 1 And Not EditFlag Then
+                    Kill(PartFiles(0))
+                End If
                 Exit Sub
             End If
 
@@ -262,10 +265,12 @@ Partial Friend Class frmRackGear
 
             'Add Report Header, SubHeadings and Rows of Information to the Report
             ReportRackGearObj.CreateReport(ReportHeader, SubSectionsUserInfo, RowsUserInfo)
-            ' The fail reasons are cleared only after CreateReport returns; if any step throws,
-            ' the exception is swallowed and no report is written.
+            ' The fail reasons are cleared after CreateReport returns; if any step throws,
+            ' the user is shown the message and the fail reasons are cleared as well.
             ReDim FailReasonStringsForReport(0)
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, Me.Text)
+            ReDim FailReasonStringsForReport(0)
         End Try
     End Sub
 
@@ -313,6 +318,7 @@ Partial Friend Class frmRackGear
             lReportHeader = RR
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
