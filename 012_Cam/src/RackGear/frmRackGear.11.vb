@@ -48,6 +48,10 @@ Partial Friend Class frmRackGear
             SEProperties = SEdoc.Properties.Item(7)
             ' A document whose first material property is empty gets no section at all.
             If SEProperties.Item(1).Value = "" Then
+                If EditFlag = True Then
+                    PartDoc.Close(False)
+                    AssemblyDoc.Activate()
+                End If
                 PartDoc = Nothing
                 AssemblyDoc = Nothing
                 SEdoc = Nothing
