@@ -25,8 +25,8 @@ Partial Friend Class frmRackGear
 		Try
 
 			' GetObject with no path attaches to the running Solid Edge instance. If none is
-			' running it throws, and the Catch swallows it, so no rows are added and
-			' lRowsLastIndex keeps its incoming value.
+			' running it throws, and the exception is passed on to the caller with no rows added
+			' and lRowsLastIndex at its incoming value.
 			lSEDocument = CType(CType(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application).ActiveDocument, SolidEdgeDocument)
 			lCurrentIndex = lRowsStartIndex - 1
 			' The caller's trailing blank slot becomes the gearing subsection, and the ReDim below
@@ -221,7 +221,7 @@ Partial Friend Class frmRackGear
 			lRowsLastIndex = lCurrentIndex
 
 		Catch ex As Exception
-
+			Throw
 		Finally
 			' Drops the COM reference to the active document on every path, including after an
 			' exception.
