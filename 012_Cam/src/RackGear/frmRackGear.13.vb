@@ -17,9 +17,9 @@ Partial Friend Class frmRackGear
         Dim li_TempRowIndex, li_TempSubSectionIndex As Integer 'Temporary indexes are use to sort the data as per the sequence.
         Dim ActiveSolidEdgeDocument As SolidEdge.Framework.Interop.SolidEdgeDocument
 
-        ' The empty Catch swallows any exception, including no running Solid Edge instance or an
-        ' index past the end of lRows. The arrays then keep the rows written so far, and
-        ' lRowsLastIndex keeps the value it came in with.
+        ' The Catch passes any exception on to the caller, including no running Solid Edge
+        ' instance or an index past the end of lRows. The arrays then keep the rows written so
+        ' far, and lRowsLastIndex keeps the value it came in with.
         Try
             ' GetObject with no path returns the running Solid Edge instance and raises an error
             ' if none is running. The active document is needed because every value with a unit
@@ -1163,9 +1163,10 @@ Partial Friend Class frmRackGear
             lRowsLastIndex = li_TempRowIndex
 
         Catch excep As Exception
+            Throw
         Finally
-            ' This local reference is cleared on every exit path, including after a swallowed
-            ' exception.
+            ' This local reference is cleared on every exit path, including when an exception is
+            ' passed on.
             ActiveSolidEdgeDocument = Nothing
         End Try
     End Sub
