@@ -224,7 +224,9 @@ Partial Friend Class frmRackGear
             End Select
 
 
-            If Arr_AlphaInvolute(2 * AR - 1 - 1) >= 0 Then
+            If (RackGear.Guide.TypeOfRack = SEERRackGuide.RackType.CircularRackExternal OrElse _
+                RackGear.Guide.TypeOfRack = SEERRackGuide.RackType.CircularRackInternal) AndAlso _
+                Arr_AlphaInvolute(2 * AR - 1 - 1) >= 0 Then
                 OutStructObj.FailureReasonNumbersOut = OutStructObj.FailureReasonNumbersOut + CStr(12) + "##"
                 OutStructObj.IsGeometryCorrect = False
                 OutStructObj.StrengthValidationOut = False
@@ -444,13 +446,13 @@ Partial Friend Class frmRackGear
         ' Callers rely on 2 * AR - 2 being the x index of the last point.
         AR = ((an11 - 1) - 1) / 2 + 1
 
-        p = RackGear.CircularPitchPinionResult   'Circular_pitch
-        phi = (Math.Tan(cPressureAngle) - cPressureAngle)
+        p = RackGear.CircularPitchPinionResult * 1000   'Circular_pitch
+        phi = (Math.Tan(cPressureAngle / 180 * Math.PI) - (cPressureAngle / 180 * Math.PI))
 
         Dim Temp_Var_0 As Double
         Temp_Var_0 = (cBaseDiameter * ((p / 2.0 / cPitchDiameter) + phi)) + (2 * cToothRootRadius)
 
-        If Temp_Var_0 > RackGear.BaseCircularPitchResult Then
+        If Temp_Var_0 > RackGear.BaseCircularPitchResult * 1000 Then
             Root_Flag = 1
         End If
 
