@@ -112,7 +112,7 @@ Partial Friend Class frmRackGear
 
                         Cnt2 = swSimplyModel.ExtrudedProtrusions.Count
                         For Cnt3 = 1 To Cnt2
-                            swSimplyExtrudedProtrusion = swSimplyModel.ExtrudedProtrusions.Item(1)
+                            swSimplyExtrudedProtrusion = swSimplyModel.ExtrudedProtrusions.Item(Cnt3)
                             If swSimplyExtrudedProtrusion.SystemName = EditSimplyProtFeatureNamePinion Then
                                 swSimplyExtrudedProtrusion.Delete()
                                 Exit For
@@ -122,7 +122,7 @@ Partial Friend Class frmRackGear
 
                         Cnt4 = swSimplyModel.ExtrudedCutouts.Count
                         For Cnt5 = 1 To Cnt4
-                            swSimplyExtrudedCutout = swSimplyModel.ExtrudedCutouts.Item(1)
+                            swSimplyExtrudedCutout = swSimplyModel.ExtrudedCutouts.Item(Cnt5)
                             If swSimplyExtrudedCutout.SystemName = EditSimplyCutFeatureNamePinion Then
                                 swSimplyExtrudedCutout.Delete()
                                 Exit For
@@ -189,7 +189,7 @@ Partial Friend Class frmRackGear
                         swSimplyModel = swSimplyModels.Item(ii)
                         Cnt2 = swSimplyModel.ExtrudedProtrusions.Count
                         For Cnt3 = 1 To Cnt2
-                            swSimplyExtrudedProtrusion = swSimplyModel.ExtrudedProtrusions.Item(1)
+                            swSimplyExtrudedProtrusion = swSimplyModel.ExtrudedProtrusions.Item(Cnt3)
                             If swSimplyExtrudedProtrusion.SystemName = EditSimplyProtFeatureNameRack Then
                                 swSimplyExtrudedProtrusion.Delete()
                                 Exit For
@@ -197,7 +197,7 @@ Partial Friend Class frmRackGear
                         Next Cnt3
                         Cnt4 = swSimplyModel.ExtrudedCutouts.Count
                         For Cnt5 = 1 To Cnt4
-                            swSimplyExtrudedCutout = swSimplyModel.ExtrudedCutouts.Item(1)
+                            swSimplyExtrudedCutout = swSimplyModel.ExtrudedCutouts.Item(Cnt5)
                             If swSimplyExtrudedCutout.SystemName = EditSimplyCutFeatureNameRack Then
                                 swSimplyExtrudedCutout.Delete()
                                 Exit For
@@ -239,7 +239,7 @@ Partial Friend Class frmRackGear
                         swSimplyModel = swSimplyModels.Item(Cnt88888)
                         Cnt2 = swSimplyModel.ExtrudedProtrusions.Count
                         For Cnt3 = 1 To Cnt2
-                            swSimplyExtrudedProtrusion = swSimplyModel.ExtrudedProtrusions.Item(1)
+                            swSimplyExtrudedProtrusion = swSimplyModel.ExtrudedProtrusions.Item(Cnt3)
                             If swSimplyExtrudedProtrusion.SystemName = EditSimplyProtFeatureNameRack Then
                                 swSimplyExtrudedProtrusion.Delete()
                                 Exit For
@@ -247,7 +247,7 @@ Partial Friend Class frmRackGear
                         Next Cnt3
                         Cnt4 = swSimplyModel.ExtrudedCutouts.Count
                         For Cnt5 = 1 To Cnt4
-                            swSimplyExtrudedCutout = swSimplyModel.ExtrudedCutouts.Item(1)
+                            swSimplyExtrudedCutout = swSimplyModel.ExtrudedCutouts.Item(Cnt5)
                             If swSimplyExtrudedCutout.SystemName = EditSimplyCutFeatureNameRack Then
                                 swSimplyExtrudedCutout.Delete()
                                 Exit For
