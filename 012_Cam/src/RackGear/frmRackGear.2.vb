@@ -105,6 +105,8 @@ Partial Friend Class frmRackGear
                 If objApp.ActiveDocumentType = SolidEdge.Framework.Interop.DocumentTypeConstants.igAssemblyDocument Or objApp.ActiveDocumentType = SolidEdge.Framework.Interop.DocumentTypeConstants.igSyncAssemblyDocument Then
                     If ActiveDoc.Path = "" Then
                         MsgBox(AssemblyBeginErr, MsgBoxStyle.Critical, Me.Text)
+                        Dbconnection.Close()
+                        Dbconnection.Dispose()
                         Me.Dispose()
                         ActiveDoc = Nothing
                         objApp = Nothing
