@@ -132,7 +132,9 @@ Partial Friend Class frmRackGear
                 End If
                 ' The checkbox maps to Yes or No first. The check below must come after it so that
                 ' Locked overrides that choice.
-                If f.chkAssemblyRelation.Checked Then
+                If RackGear.Guide.AssemblyRelation = SEERRackGuide.RackAssemblyRelation.Locked Then
+                    ' Locked is kept as it is; its checkbox is always disabled.
+                ElseIf f.chkAssemblyRelation.Checked Then
                     RackGear.Guide.AssemblyRelation = SEERRackGuide.RackAssemblyRelation.Yes
                 ElseIf (Not f.chkAssemblyRelation.Checked) Then
                     RackGear.Guide.AssemblyRelation = SEERRackGuide.RackAssemblyRelation.No
@@ -202,18 +204,29 @@ Partial Friend Class frmRackGear
 
         If f.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
 
+            Dim bending1, bending2, contact1, contact2 As Double
+            ' The text is parsed with the current culture, before anything is stored. Text that
+            ' isn't a number shows a message and keeps the previous values.
+            Try
+                bending1 = Convert.ToDouble(f.txtBendingStress1.Text)
+                bending2 = Convert.ToDouble(f.txtBendingStress2.Text)
+                contact1 = Convert.ToDouble(f.txtContactStress1.Text)
+                contact2 = Convert.ToDouble(f.txtContactStress2.Text)
+            Catch
+                MsgBox(errGeneric, MsgBoxStyle.Information, Text)
+                Exit Sub
+            End Try
+
             btnCreate.Enabled = False
             ' Indexes and stresses change only on OK. Cancel keeps the previous values.
             mat1ID = f.comboSelectMaterial.SelectedIndex
             mat2ID = f.comboSelectMaterial2.SelectedIndex
 
-            ' The text is parsed with the current culture. Text that isn't a number raises an
-            ' exception out of this handler.
-            RackGear.BendingStress1 = Convert.ToDouble(f.txtBendingStress1.Text)
-            RackGear.BendingStress2 = Convert.ToDouble(f.txtBendingStress2.Text)
+            RackGear.BendingStress1 = bending1
+            RackGear.BendingStress2 = bending2
 
-            RackGear.ContactStress1 = Convert.ToDouble(f.txtContactStress1.Text)
-            RackGear.ContactStress2 = Convert.ToDouble(f.txtContactStress2.Text)
+            RackGear.ContactStress1 = contact1
+            RackGear.ContactStress2 = contact2
 
         End If
 
@@ -294,7 +307,7 @@ Partial Friend Class frmRackGear
 
         Catch ex As Exception
             ' The message shows only while Solid Edge has alerts turned on.
-            If SEApp.DisplayAlerts = True Then
+            If SEApp Is Nothing OrElse SEApp.DisplayAlerts = True Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
             End If
 
