@@ -200,7 +200,7 @@ Partial Friend Class frmRackGear
 
 
         Catch ex As Exception
-            If app.DisplayAlerts Then
+            If app Is Nothing OrElse app.DisplayAlerts Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
             End If
         Finally
