@@ -111,6 +111,7 @@ Friend Class frmRackGearAdvanced
         SEdoc = Nothing
 
         frm.ShowDialog()
+        frm.Dispose()
 
     End Sub
 
