@@ -179,7 +179,7 @@ Err_Renamed:
 		org_BendingStress1 = CDbl(txtBendingStress1.Text)
 		org_ContactStress1 = CDbl(txtContactStress1.Text)
 		'
-		org_matIndex1 = comboSelectMaterial2.SelectedIndex
+		org_matIndex2 = comboSelectMaterial2.SelectedIndex
 		org_ContactStress2 = CDbl(txtContactStress2.Text)
 		org_BendingStress2 = CDbl(txtBendingStress2.Text)
 	End Sub
