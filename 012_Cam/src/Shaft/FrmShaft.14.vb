@@ -44,6 +44,7 @@ Partial Friend Class frmShaft
     y2 = pictCalRes.Height
 
     objGraphics_GraphDrawing.DrawLine(objPen, x1, y1, x2, y2)
+    objPen.Dispose()
 
     XCoordinate = XCoordinate / 1000
     ' ParseUnit reads the typed position in the document's length units, and the next line treats
@@ -129,7 +130,7 @@ Partial Friend Class frmShaft
             txtValue.Text = CStr(oSEDoc.UnitsOfMeasure.FormatUnit(27, (getMomentValue_Sum(XCoordinate) / 10 ^ -6)))
         End Select
 
-      Case 6 'Force in kN
+      Case 6 'Shear stress: with optShear checked the force functions give N/mm2
         ForceGraph()
         Select Case PlaneSelected
           Case 1
@@ -153,7 +154,9 @@ Partial Friend Class frmShaft
     ' Axes are added after the curve and slider line, then the whole bitmap is copied to the
     ' picture box.
     ShowAxis_Graphs()
-    pictCalRes.CreateGraphics.DrawImage(objBitmap_GraphDrawing, 0, 0)
+    Dim objGraphics_Control As Graphics = pictCalRes.CreateGraphics
+    objGraphics_Control.DrawImage(objBitmap_GraphDrawing, 0, 0)
+    objGraphics_Control.Dispose()
     pictCalRes.Refresh()
   End Sub
 
@@ -207,10 +210,9 @@ Partial Friend Class frmShaft
       Dim shaftLength_MM As Double = shaftLength * 1000
       Dim loopCtr As Double
       Dim tmpIndex As Double
-      ' The array runs from 0 to CInt(mm), one sample per millimetre. For a 150.6 mm shaft it has
-      ' 152 slots, the loop fills 0 to 150, and the last slot stays 0. For 150.4 mm, slots 0 to
-      ' 150 are all filled.
-      Dim arrForce(CInt(shaftLength_MM)) As Double
+      ' The array runs from 0 to the whole millimetres, one sample per millimetre. For a 150.6 mm
+      ' or a 150.4 mm shaft it has 151 slots, and the loop fills 0 to 150.
+      Dim arrForce(CInt(Int(shaftLength_MM))) As Double
 
       ' If no plane button is checked, the array stays all zeros and a flat line is drawn.
       If optXYPlane.Checked = True Then
@@ -300,7 +302,7 @@ Partial Friend Class frmShaft
       Dim shaftLength_MM As Double = shaftLength * 1000
       Dim loopCtr As Double
       Dim tmpIndex As Double
-      Dim arrMoment(CInt(shaftLength_MM)) As Double
+      Dim arrMoment(CInt(Int(shaftLength_MM))) As Double
 
       If optXYPlane.Checked = True Then
         tmpIndex = 0
@@ -488,7 +490,7 @@ Partial Friend Class frmShaft
     Try
       Dim ctr As Double
       Dim Shaftlength = calculateShaftLength() * 1000 'for metre to millimetre
-      Dim arrTorque(CInt(Shaftlength)) As Double
+      Dim arrTorque(CInt(Int(Shaftlength))) As Double
       Dim tmpctr As Double
 
       tmpctr = 0
@@ -559,7 +561,7 @@ Partial Friend Class frmShaft
     Try
       Dim ctr As Double
       Dim Shaftlength = calculateShaftLength() * 1000 'for metre to millimetre
-      Dim arrTension(CInt(Shaftlength)) As Double
+      Dim arrTension(CInt(Int(Shaftlength))) As Double
       Dim tmpctr As Double
 
       tmpctr = 0
@@ -650,7 +652,9 @@ Partial Friend Class frmShaft
       Next
 
       ' The bitmap is copied to the control once, after all segments are drawn.
-      pictCalRes.CreateGraphics.DrawImage(objBitmap_GraphDrawing, 0, 0)
+      Using objGraphics_Control As Graphics = pictCalRes.CreateGraphics
+        objGraphics_Control.DrawImage(objBitmap_GraphDrawing, 0, 0)
+      End Using
     Catch ex As Exception
     Finally
       ' The pen is released even when drawing fails part way.
