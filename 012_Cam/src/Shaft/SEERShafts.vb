@@ -343,7 +343,9 @@ Friend Class SEERShafts
     Public Function AddSupport() As Short 'if support count is less than 4 then do the following
         If mSupportCount < 4 Then
             newSupportDistance = newSupportDistance - 0.001
-            ' Writes into the object already held in the next slot rather than creating a new one.
+            ' A fresh object is created, so this slot works even after RemoveSupport has set it to
+            ' Nothing.
+            mSupports(mSupportCount + 1) = New ShaftsSupports
             mSupports(mSupportCount + 1).ElementNumber = mCount
             mSupports(mSupportCount + 1).SupportDistance = newSupportDistance
             mSupports(mSupportCount + 1).AxiallyRigid = False
