@@ -147,6 +147,9 @@ Friend Class frmMaterial
             End If
         Catch excep As Exception
             MsgBox(errGeneric, MsgBoxStyle.Information, ComponentTitle)
+        Finally
+            da.Dispose()
+            cmd.Dispose()
         End Try
     End Sub
 
