@@ -510,7 +510,9 @@ Partial Friend Class frmShaft
             ' Initialize the graphics variables for the shaft
             InitialiseGraphics(objGraphics_ShaftDrawing, False, picShaft.Width, picShaft.Height, activeLoad, activeSupport, CShort(CInt(cboSection.Text)))
             ShowAxis_Shaft(objGraphics_ShaftDrawing)
-            picShaft.CreateGraphics().DrawImage(objBitmap_ShaftDrawing, 0, 0)
+            Using gShaft As Graphics = picShaft.CreateGraphics()
+                gShaft.DrawImage(objBitmap_ShaftDrawing, 0, 0)
+            End Using
             picShaft.Refresh()
 
         Catch exStack As Exception
@@ -627,6 +629,8 @@ NextPart:
         End If
 
         ' Create a shaft with the information in sheets.
+        ' Stays nonzero when there is no document or the call below raises.
+        FileeErr = 1
         FileeErr = ModelABlock(objPrtDoc.FullName)
 
 
