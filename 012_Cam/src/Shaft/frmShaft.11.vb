@@ -305,9 +305,9 @@ ErrorHandler:
             Dim seDocument As SolidEdge.Framework.Interop.SolidEdgeDocument = CType(seApp.ActiveDocument, SolidEdge.Framework.Interop.SolidEdgeDocument)
             Dim seSelectSet As SolidEdge.Framework.Interop.SelectSet = seApp.ActiveDocument.SelectSet
 
-            ' Or evaluates both sides, so an empty selection still calls Item(1). Any exception
+            ' OrElse stops at the count test, so an empty selection never calls Item(1). Any exception
             ' raised here goes to the Catch.
-            If seSelectSet.Count <> 1 Or seSelectSet.Item(1).Type <> SolidEdge.Framework.Interop.ObjectType.igPart Then
+            If seSelectSet.Count <> 1 OrElse seSelectSet.Item(1).Type <> SolidEdge.Framework.Interop.ObjectType.igPart Then
                 Exit Sub
             End If
 
