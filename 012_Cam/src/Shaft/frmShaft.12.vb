@@ -18,7 +18,7 @@ Partial Friend Class frmShaft
 		Dim index As Short
         Dim RegSetng As New SEERCommon.SEERReginalSetttingsClass("DTSEERV19")
         ' A record shorter than its counts require fails at the first missing field. Values
-        ' already assigned stay set, and loadStatus is left unchanged.
+        ' already assigned stay set, and loadStatus is marked as not loaded.
         Try
 			sectionName = "SEERSH"
 			separator = "#ER#"
@@ -155,7 +155,7 @@ Partial Friend Class frmShaft
 			End If
 			
 		Catch excep As Exception
-			
+			loadStatus = 2
 		End Try
 	End Sub
 End Class
