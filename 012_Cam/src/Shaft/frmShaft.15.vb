@@ -118,6 +118,10 @@ Partial Friend Class frmShaft
             ' An empty first property value also ends the method before any subsection or row is
             ' added.
             If swProp.Item(1).Value = "" Then
+                If swPartDoc IsNot Nothing Then
+                    swPartDoc.Close(False)
+                    swAsmDoc.Activate()
+                End If
                 swPartDoc = Nothing
                 swAsmDoc = Nothing
                 swDoc = Nothing
@@ -234,6 +238,13 @@ Partial Friend Class frmShaft
             lRowsLastIndex = idxRows
 
         Catch ex As Exception
+            If swPartDoc IsNot Nothing Then
+                Try
+                    swPartDoc.Close(False)
+                    swAsmDoc.Activate()
+                Catch
+                End Try
+            End If
 
         Finally
             swPartDoc = Nothing
