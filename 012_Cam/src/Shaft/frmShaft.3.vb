@@ -570,7 +570,9 @@ EndPath:
                 Call DrawSlider(e.X)
                 ' The bitmap is drawn straight onto the control so the slider appears at once,
                 ' without waiting for Paint.
-                Me.pictCalRes.CreateGraphics.DrawImage(objBitmap_GraphDrawing, 0, 0)
+                Using objGraphics_Click As System.Drawing.Graphics = Me.pictCalRes.CreateGraphics
+                    objGraphics_Click.DrawImage(objBitmap_GraphDrawing, 0, 0)
+                End Using
             Else
                 DragSlider = False
             End If
