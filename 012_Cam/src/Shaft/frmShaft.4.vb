@@ -43,7 +43,9 @@ Namespace Shaft
 						'draw slider at location XCoordinate
 						DrawSlider((e.X))
 						'redisplay drawing
-						pictCalRes.CreateGraphics().DrawImage(objBitmap_GraphDrawing, 0, 0)
+						Using g As System.Drawing.Graphics = pictCalRes.CreateGraphics()
+							g.DrawImage(objBitmap_GraphDrawing, 0, 0)
+						End Using
 					End If
 
 				End If
@@ -51,7 +53,7 @@ Namespace Shaft
 			Catch exc As Exception
 				' The generic message is shown only when Solid Edge alerts are enabled, so a
 				' failed drag stays silent otherwise.
-				If objApp.DisplayAlerts = True Then MsgBox(errGeneric, MsgBoxStyle.Information, ComponentTitle)
+				If objApp IsNot Nothing AndAlso objApp.DisplayAlerts = True Then MsgBox(errGeneric, MsgBoxStyle.Information, ComponentTitle)
 			Finally
 				objApp = Nothing
 				objDoc = Nothing
@@ -248,7 +250,9 @@ Namespace Shaft
 
 				' Drawing through CreateGraphics is not kept by the control and is lost when the
 				' picture box repaints.
-				pictCalRes.CreateGraphics().DrawImage(objBitmap_GraphDrawing, 0, 0)
+				Using g As System.Drawing.Graphics = pictCalRes.CreateGraphics()
+					g.DrawImage(objBitmap_GraphDrawing, 0, 0)
+				End Using
 
 			End If
 
@@ -302,7 +306,9 @@ Namespace Shaft
 
 				DrawSlider(sliderValue)
 
-				pictCalRes.CreateGraphics().DrawImage(objBitmap_GraphDrawing, 0, 0)
+				Using g As System.Drawing.Graphics = pictCalRes.CreateGraphics()
+					g.DrawImage(objBitmap_GraphDrawing, 0, 0)
+				End Using
 
 			End If
 
@@ -334,7 +340,7 @@ Namespace Shaft
 
 				activeLoad = 1
 
-				buildShaftParameters(1) 'Section number = 1
+				buildShaftParameters(Val(cboSection.Text)) 'Section number selected in the combo
 				buildSupports(activeSupport)
 				buildLoads(activeLoad) 'Put loads into LOADS class
 
@@ -348,7 +354,7 @@ Namespace Shaft
 				btnCalculate.Select()
 
 			Catch exc As Exception
-
+				MsgBox(errGeneric, MsgBoxStyle.Information, ComponentTitle)
 			End Try
 		End Sub
 
@@ -408,6 +414,7 @@ Namespace Shaft
 				'Change cursor back to default
 				Me.Cursor = System.Windows.Forms.Cursors.Default
 			Catch exc As Exception
+				Me.Cursor = System.Windows.Forms.Cursors.Default
 				MsgBox(errGeneric, MsgBoxStyle.Information, ComponentTitle)
 
 			End Try
