@@ -196,7 +196,7 @@ Partial Friend Class frmShaft
 
         'Setting the updated selected section number from the dropdown list.
 
-        On Error Resume Next
+        On Error GoTo ErrHandler
 
         Dim ls As Short
 
@@ -435,6 +435,11 @@ Partial Friend Class frmShaft
         ' The grid is rebuilt after every edit, so clamped or reset values replace what the user
         ' typed.
         Call buildShaftParameters(sSection)
+        Exit Sub
+ErrHandler:
+        MsgBox(errGeneric, MsgBoxStyle.Information, ComponentTitle)
+        ' The grid shows the values kept, not the text that failed.
+        Call buildShaftParameters(sSection)
     End Sub
 
     Private Sub LetRingGrooveParameters(ByVal sectionNumber As Short, ByVal cellID As Object, ByVal strCell As Object)
@@ -444,7 +449,6 @@ Partial Friend Class frmShaft
         'Groove Width
         'Groove Min Diameter
         'Active Length
-        On Error Resume Next
 
 
         Dim App As SolidEdge.Framework.Interop.Application = GetObject(, "SolidEdge.Application")
