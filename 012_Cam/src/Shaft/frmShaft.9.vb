@@ -130,10 +130,10 @@ Partial Friend Class frmShaft
                 j = j - 1
             Next k
 
-            j = Math.Round(LastSupportLocation + 1)
+            j = Math.Round(LastSupportLocation) + 1
             ' Continues from one past the support to the shaft end, building sample k from sample
             ' k - 1.
-            For k = Math.Floor(LastSupportLocation + 1) To ShaftLength
+            For k = Math.Round(LastSupportLocation) + 1 To ShaftLength
                 arrRotation_XY(j) = getRotationValue(k, arrMoment_XY(k - 1), arrMoment_XY(k), arrRotation_XY(k - 1))
                 arrRotation_XZ(j) = getRotationValue(k, arrMoment_XZ(k - 1), arrMoment_XZ(k), arrRotation_XZ(k - 1))
                 j = j + 1
@@ -294,10 +294,12 @@ Partial Friend Class frmShaft
             ' Absolute load positions are the load's offset within its element plus the lengths of
             ' all earlier elements. Example: offset 0.02 on element 3, after elements of 0.1 and
             ' 0.05, gives 20 + 100 + 50 = 170 scaled units. With no loads the array has only index
-            ' 0, so reading index 1 below raises an exception and the function returns 0.
+            ' 0, and no load is counted.
             ReDim LoadDistance(j_short)
+            Dim LoadIndex(j_short) As Short
             For LoadCounter = 1 To j_short
                 LoadDistance(LoadCounter) = 0
+                LoadIndex(LoadCounter) = LoadCounter
                 If mShaft.Loads(LoadCounter).ElementNumber = 1 Then
                     LoadDistance(LoadCounter) = mShaft.Loads(LoadCounter).loadDistance * 1000
                 ElseIf mShaft.Loads(LoadCounter).ElementNumber <> 1 Then
@@ -316,6 +318,9 @@ Partial Friend Class frmShaft
                         Temp_double = LoadDistance(LoadCounter)
                         LoadDistance(LoadCounter) = LoadDistance(j)
                         LoadDistance(j) = Temp_double
+                        i = LoadIndex(LoadCounter)
+                        LoadIndex(LoadCounter) = LoadIndex(j)
+                        LoadIndex(j) = i
                     End If
                 Next j
             Next LoadCounter
@@ -324,13 +329,13 @@ Partial Friend Class frmShaft
             LoadCounter = 1
             ForceToLeftSideLoads = 0
             ' A load exactly at X_Force is not yet left of the section and is not counted.
-            If X_Force <= LoadDistance(LoadCounter) Then
+            If NumLoads = 0 OrElse X_Force <= LoadDistance(LoadCounter) Then
                 ForceToLeftSideLoads = 0
             Else
-                ForceToLeftSideLoads = ForceToLeftSideLoads + mShaft.Loads(LoadCounter).RadialForce_XYPlane
+                ForceToLeftSideLoads = ForceToLeftSideLoads + mShaft.Loads(LoadIndex(LoadCounter)).RadialForce_XYPlane
                 For LoadCounter = LoadCounter + 1 To NumLoads
                     If X_Force > LoadDistance(LoadCounter) Then
-                        ForceToLeftSideLoads = ForceToLeftSideLoads + mShaft.Loads(LoadCounter).RadialForce_XYPlane
+                        ForceToLeftSideLoads = ForceToLeftSideLoads + mShaft.Loads(LoadIndex(LoadCounter)).RadialForce_XYPlane
                     End If
                 Next LoadCounter
             End If
@@ -452,8 +457,10 @@ Partial Friend Class frmShaft
 
             j_short = NumLoads
             ReDim LoadDistance(j_short)
+            Dim LoadIndex(j_short) As Short
             For LoadCounter = 1 To j_short
                 LoadDistance(LoadCounter) = 0
+                LoadIndex(LoadCounter) = LoadCounter
                 If mShaft.Loads(LoadCounter).ElementNumber = 1 Then
                     LoadDistance(LoadCounter) = mShaft.Loads(LoadCounter).loadDistance * 1000
                 ElseIf mShaft.Loads(LoadCounter).ElementNumber <> 1 Then
@@ -471,6 +478,9 @@ Partial Friend Class frmShaft
                         Temp_Double = LoadDistance(LoadCounter)
                         LoadDistance(LoadCounter) = LoadDistance(j)
                         LoadDistance(j) = Temp_Double
+                        i = LoadIndex(LoadCounter)
+                        LoadIndex(LoadCounter) = LoadIndex(j)
+                        LoadIndex(j) = i
                     End If
                 Next j
             Next LoadCounter
@@ -478,13 +488,13 @@ Partial Friend Class frmShaft
             '++++++++++++++++++++++++++++++    calculate force on left element for radial forces +++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
             LoadCounter = 1
             ForceToLeftSideLoads = 0
-            If X_Force <= LoadDistance(LoadCounter) Then
+            If NumLoads = 0 OrElse X_Force <= LoadDistance(LoadCounter) Then
                 ForceToLeftSideLoads = 0
             Else
-                ForceToLeftSideLoads = ForceToLeftSideLoads + mShaft.Loads(LoadCounter).RadialForce_XZPlane
+                ForceToLeftSideLoads = ForceToLeftSideLoads + mShaft.Loads(LoadIndex(LoadCounter)).RadialForce_XZPlane
                 For LoadCounter = LoadCounter + 1 To NumLoads
                     If X_Force > LoadDistance(LoadCounter) Then
-                        ForceToLeftSideLoads = ForceToLeftSideLoads + mShaft.Loads(LoadCounter).RadialForce_XZPlane
+                        ForceToLeftSideLoads = ForceToLeftSideLoads + mShaft.Loads(LoadIndex(LoadCounter)).RadialForce_XZPlane
                     End If
                 Next LoadCounter
             End If
@@ -638,12 +648,20 @@ Partial Friend Class frmShaft
                     Next ElementCounter
                 End If
             Next LoadCounter
+            Dim LoadIndex(j_short) As Short
+            Dim Temp_Index As Short
+            For LoadCounter = 1 To j_short
+                LoadIndex(LoadCounter) = LoadCounter
+            Next LoadCounter
             For LoadCounter = 1 To j_short
                 For j = LoadCounter + 1 To j_short
                     If arrLoadDistance(LoadCounter) > arrLoadDistance(j) Then
                         Temp_Double = arrLoadDistance(LoadCounter)
                         arrLoadDistance(LoadCounter) = arrLoadDistance(j)
                         arrLoadDistance(j) = Temp_Double
+                        Temp_Index = LoadIndex(LoadCounter)
+                        LoadIndex(LoadCounter) = LoadIndex(j)
+                        LoadIndex(j) = Temp_Index
                     End If
                 Next j
             Next LoadCounter
@@ -670,15 +688,15 @@ Partial Friend Class frmShaft
             ' Each load to the left adds its concentrated moment plus its radial force times its
             ' arm. The concentrated moment is scaled by 1000 to match force times scaled distance.
             ForceToLeftSideLoads = 0
-            If X_Moment <= arrLoadDistance(LoadCounter) Then
+            If NumLoads = 0 OrElse X_Moment <= arrLoadDistance(LoadCounter) Then
                 ForceToLeftSideLoads = 0
             Else
                 ' bending moments due to sudden forces
-                ForceToLeftSideLoads = ForceToLeftSideLoads + mShaft.Loads(LoadCounter).BendingMoment_XYPlane * 1000 + mShaft.Loads(LoadCounter).RadialForce_XYPlane * (X_Moment - arrLoadDistance(LoadCounter))
+                ForceToLeftSideLoads = ForceToLeftSideLoads + mShaft.Loads(LoadIndex(LoadCounter)).BendingMoment_XYPlane * 1000 + mShaft.Loads(LoadIndex(LoadCounter)).RadialForce_XYPlane * (X_Moment - arrLoadDistance(LoadCounter))
                 For LoadCounter = LoadCounter + 1 To NumLoads
                     If X_Moment >= arrLoadDistance(LoadCounter) Then
                         ' bending moments due to sudden forces
-                        ForceToLeftSideLoads = ForceToLeftSideLoads + mShaft.Loads(LoadCounter).BendingMoment_XYPlane * 1000 + mShaft.Loads(LoadCounter).RadialForce_XYPlane * (X_Moment - arrLoadDistance(LoadCounter))
+                        ForceToLeftSideLoads = ForceToLeftSideLoads + mShaft.Loads(LoadIndex(LoadCounter)).BendingMoment_XYPlane * 1000 + mShaft.Loads(LoadIndex(LoadCounter)).RadialForce_XYPlane * (X_Moment - arrLoadDistance(LoadCounter))
                     End If
                 Next LoadCounter
             End If
@@ -780,12 +798,20 @@ Partial Friend Class frmShaft
                 End If
             Next LoadCounter
 
+            Dim LoadIndex(j_short) As Short
+            Dim Temp_Index As Short
+            For LoadCounter = 1 To j_short
+                LoadIndex(LoadCounter) = LoadCounter
+            Next LoadCounter
             For LoadCounter = 1 To j_short
                 For j = LoadCounter + 1 To j_short
                     If arrLoadDistance(LoadCounter) > arrLoadDistance(j) Then
                         Temp_Double = arrLoadDistance(LoadCounter)
                         arrLoadDistance(LoadCounter) = arrLoadDistance(j)
                         arrLoadDistance(j) = Temp_Double
+                        Temp_Index = LoadIndex(LoadCounter)
+                        LoadIndex(LoadCounter) = LoadIndex(j)
+                        LoadIndex(j) = Temp_Index
                     End If
                 Next j
             Next LoadCounter
@@ -808,15 +834,15 @@ Partial Friend Class frmShaft
             '++++++++++++++++++++++    calculate force on left element for loads      ++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
             LoadCounter = 1
             ForceToLeftSideLoads = 0
-            If X_Moment <= arrLoadDistance(LoadCounter) Then
+            If NumLoads = 0 OrElse X_Moment <= arrLoadDistance(LoadCounter) Then
                 ForceToLeftSideLoads = 0
             Else
                 ' bending moments due to sudden forces
-                ForceToLeftSideLoads = ForceToLeftSideLoads + mShaft.Loads(LoadCounter).BendingMoment_XZPlane * 1000 + mShaft.Loads(LoadCounter).RadialForce_XZPlane * (X_Moment - arrLoadDistance(LoadCounter))
+                ForceToLeftSideLoads = ForceToLeftSideLoads + mShaft.Loads(LoadIndex(LoadCounter)).BendingMoment_XZPlane * 1000 + mShaft.Loads(LoadIndex(LoadCounter)).RadialForce_XZPlane * (X_Moment - arrLoadDistance(LoadCounter))
                 For LoadCounter = LoadCounter + 1 To NumLoads
                     If X_Moment > arrLoadDistance(LoadCounter) Then
                         ' bending moments due to sudden forces
-                        ForceToLeftSideLoads = ForceToLeftSideLoads + mShaft.Loads(LoadCounter).BendingMoment_XZPlane * 1000 + mShaft.Loads(LoadCounter).RadialForce_XZPlane * (X_Moment - arrLoadDistance(LoadCounter))
+                        ForceToLeftSideLoads = ForceToLeftSideLoads + mShaft.Loads(LoadIndex(LoadCounter)).BendingMoment_XZPlane * 1000 + mShaft.Loads(LoadIndex(LoadCounter)).RadialForce_XZPlane * (X_Moment - arrLoadDistance(LoadCounter))
                     End If
                 Next LoadCounter
             End If
