@@ -4367,7 +4367,7 @@ err_Handler:
                     ' A support at the very start of its element means the last span segment lies
                     ' in the previous element.
                     If frm.Shaft.Supports(nSupportNumber).SupportDistance = 0 Then
-                        moiIndex = moiIndex - 1
+                        moiIndex = frm.Shaft.Supports(nSupportNumber).ElementNumber - 1
                     Else
                         moiIndex = frm.Shaft.Supports(nSupportNumber).ElementNumber
                     End If
@@ -4386,7 +4386,7 @@ err_Handler:
                         SupportDistance_FromFirstElement(nSupportNumber) - SupportDistance_FromFirstElement(mSupportNumber), mSupportNumber, nSupportNumber)
                 End If
 
-                If FormatNumber(MaxMoment, 4) <= FormatNumber(actionCrossSection(rowIndex, 2), 4) Then
+                If Math.Round(MaxMoment, 4) <= Math.Round(actionCrossSection(rowIndex, 2), 4) Then
                     UDLTable(itr + 1, 1) = (actionCrossSection(rowIndex, 2) * endLength) / (6 * (MomentOfInertia(moiIndex) / I_T))
                 Else
                     UDLTable(itr + 1, 1) = (2 * MaxMoment * endLength) / (12 * (MomentOfInertia(moiIndex) / I_T))
@@ -4939,7 +4939,7 @@ err_Handler:
                     elementLength = frm.Shaft.Item(itr).Length * 1000
                     support_distance = frm.Shaft.Supports(m_Distance).SupportDistance * 1000
                     endLength = elementLength - support_distance
-                    m_Distance = m_Distance + 1
+                    If m_Distance < supportCount Then m_Distance = m_Distance + 1
                     startLength = 0
                 Else
                     elementLength = frm.Shaft.Item(itr).Length * 1000
