@@ -55,17 +55,17 @@ Module modRegionalSettings
 			dblkNewValue = CDbl(strCheckNewValue)
 		End If
 
-		' Every negative value takes this branch and keeps four decimals. Other examples: 5.12345
-		' -> 5.123, 12.345 -> 12.3, 123.456 -> 123.46, 1234.56 -> 1234.6.
-		If dblkNewValue < 1 Then
+		' Negative values are rounded by their magnitude. Examples: 5.12345
+		' -> 5.123, 12.345 -> 12.35, 123.456 -> 123.5, 1234.56 -> 1234.6.
+		If Math.Abs(dblkNewValue) < 1 Then
 			dblkNewValue = CDbl(Format(dblkNewValue, "0.0000"))
-		ElseIf dblkNewValue >= 1 And dblkNewValue < 10 Then
+		ElseIf Math.Abs(dblkNewValue) >= 1 And Math.Abs(dblkNewValue) < 10 Then
 			dblkNewValue = CDbl(Format(dblkNewValue, "0.000"))
-		ElseIf dblkNewValue >= 10 And dblkNewValue < 100 Then
-			dblkNewValue = CDbl(Format(dblkNewValue, "0.0"))
-		ElseIf dblkNewValue >= 100 And dblkNewValue < 1000 Then
+		ElseIf Math.Abs(dblkNewValue) >= 10 And Math.Abs(dblkNewValue) < 100 Then
 			dblkNewValue = CDbl(Format(dblkNewValue, "0.00"))
-    ElseIf dblkNewValue >= 1000 Then
+		ElseIf Math.Abs(dblkNewValue) >= 100 And Math.Abs(dblkNewValue) < 1000 Then
+			dblkNewValue = CDbl(Format(dblkNewValue, "0.0"))
+    ElseIf Math.Abs(dblkNewValue) >= 1000 Then
       dblkNewValue = CDbl(Format(dblkNewValue, "0.0"))
     End If
 
