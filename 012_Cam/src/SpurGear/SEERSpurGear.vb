@@ -301,7 +301,7 @@ Friend Class SEERSpurGear
         ' divided by 1000.
         mMinimumBcklsCircular = 0.04544
         mMaximumBcklsCircular = 0.134558
-        mMinimumBcklsNormal = 0.427
+        mMinimumBcklsNormal = 0.0427
         mMaximumBcklsNormal = 0.1264439
 
     End Sub
