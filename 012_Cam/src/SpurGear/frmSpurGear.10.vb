@@ -194,8 +194,7 @@ Partial Friend Class frmSpurGear
 					SpurGear.HelixAngle = CDbl(regionalSetings_Client.Convert_DecimalNumToLocalisedDecimalNum(GearValueList(60)))
 					' This second read of Direction overrides the value taken from field 5, so
 					' field 61 is the one that counts when present. If the record stops before
-					' here, the Catch below still resets Direction to gearLeft, discarding the
-					' field 5 value.
+					' here, the Catch below restores the field 5 value.
 					SpurGear.Direction = CShort(regionalSetings_Client.Convert_DecimalNumToLocalisedDecimalNum(GearValueList(61)))
 					EditSimplyProtFeatureNameP = GearValueList(62)
 					EditSimplyCutFeatureNameP = GearValueList(63)
@@ -203,7 +202,7 @@ Partial Friend Class frmSpurGear
 					EditSimplyCutFeatureNameG = GearValueList(65)
 				Catch ex As Exception
 					SpurGear.HelixAngle = 0
-					SpurGear.Direction = SEERSpurGear.gearDirection.gearLeft
+					SpurGear.Direction = CDbl(regionalSetings_Client.Convert_DecimalNumToLocalisedDecimalNum(GearValueList(5)))
 					EditSimplyProtFeatureNameP = ""
 					EditSimplyCutFeatureNameP = ""
 					EditSimplyProtFeatureNameG = ""
@@ -215,10 +214,10 @@ Partial Friend Class frmSpurGear
 				Try
 					SpurGear.Guide.AssemblyRelation = GearValueList(66)
 					SpurGear.Guide.AdvancedCalculations = GearValueList(67)
-					' Fields 68 and 69 override the unit corrections read from fields 20 and 21.
-					' Those earlier values survive only if the record ends before field 68.
-					SpurGear.UnitCorrectionP = GearValueList(68)
-					SpurGear.UnitCorrectionG = GearValueList(69)
+					' Fields 68 and 69 repeat the unit corrections in localised text, so the
+					' portable values from fields 20 and 21 are used instead.
+					SpurGear.UnitCorrectionP = CDbl(regionalSetings_Client.Convert_DecimalNumToLocalisedDecimalNum(GearValueList(20)))
+					SpurGear.UnitCorrectionG = CDbl(regionalSetings_Client.Convert_DecimalNumToLocalisedDecimalNum(GearValueList(21)))
 					SpurGear.BacklashCal = GearValueList(70)
 					SpurGear.TeethType = GearValueList(71)
 				Catch ex As Exception
