@@ -31,6 +31,7 @@ Partial Friend Class frmSpurGear
         Dim TemplateName As String
         Dim IOProperty As SEERIOProperties = New SEERIOProperties()
         Dim tempAnotherEditFileName As String = ""
+        Dim SaveFailed As Boolean
 
         ' GetObject attaches to an already running Solid Edge and fails if none is running.
         aApp = CType(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
@@ -145,15 +146,17 @@ Partial Friend Class frmSpurGear
                 Catch ex As Exception
 
                 End Try
+                If iCount = 1 AndAlso Not EditFlag Then Kill(FilePart(0))
                 Exit Sub
 
             End If
             aApp.DisplayAlerts = True
+            SaveFailed = False
             Try
                 pNewPartDoc.Save()
             Catch ex As Exception
-                ' A failed Save is only traced here. The empty-Path check below is what decides
-                ' failure.
+                ' A failed Save is traced and flagged here. The check below decides failure.
+                SaveFailed = True
                 System.Diagnostics.Trace.WriteLine(ex.Source & ": " & ex.TargetSite.ToString)
                 System.Diagnostics.Trace.WriteLine(ex.StackTrace)
             End Try
@@ -162,7 +165,7 @@ Partial Friend Class frmSpurGear
             ThreadSuspendFlag = False
             ' An empty Path means the part never got a file, so both passes stop with ModelOK
             ' False.
-            If pNewPartDoc.Path = "" Then
+            If pNewPartDoc.Path = "" OrElse SaveFailed Then
                 ThreadSuspendFlag = True
                 ModelOK = False
                 Exit For
@@ -194,10 +197,10 @@ Partial Friend Class frmSpurGear
             aApp = Nothing
         End If
 
-        ' This is reached only when the second part failed. The first part's file is deleted so no
-        ' unpaired gear file is left.
+        ' This is reached only when the second part failed. In new mode the first part's file is
+        ' deleted so no unpaired gear file is left.
         If iCount = 1 Then
-            If ModelOK = False Then
+            If ModelOK = False AndAlso Not EditFlag Then
                 Kill(FilePart(0))
             End If
 
@@ -263,6 +266,13 @@ Partial Friend Class frmSpurGear
             Try
                 pNewPartDoc.Save()
             Catch ex As Exception
+                MsgBox(errModelCreation, MsgBoxStyle.Information, Me.Text)
+                Try
+                    pNewPartDoc.Close(False)
+                    If Not (IsNothing(pDoc)) Then pDoc.Close(False)
+                Catch
+                End Try
+                Exit Sub
             End Try
             Try
                 pNewPartDoc.Close(False)
@@ -312,6 +322,13 @@ Partial Friend Class frmSpurGear
             Try
                 pNewPartDoc.Save()
             Catch ex As Exception
+                MsgBox(errModelCreation, MsgBoxStyle.Information, Me.Text)
+                Try
+                    pNewPartDoc.Close(False)
+                    If Not (IsNothing(pDoc)) Then pDoc.Close(False)
+                Catch
+                End Try
+                Exit Sub
             End Try
             Try
                 pNewPartDoc.Close(False)
