@@ -402,9 +402,9 @@ Partial Friend Class frmSpurGear
                     Me.SpurGear.Guide.FaceWidthValues = SEERSpurGuide.SpurFaceWidthValues.Designed
                 End If
 
-                If tmpOptionsFrm.chkAssemblyRelation.Checked = True Then
+                If tmpOptionsFrm.chkAssemblyRelation.Checked = True And tmpOptionsFrm.chkAssemblyRelation.Enabled = True Then
                     Me.SpurGear.Guide.AssemblyRelation = SEERSpurGuide.SpurAssemblyRelations.Yes
-                ElseIf tmpOptionsFrm.chkAssemblyRelation.Checked = False Then
+                ElseIf tmpOptionsFrm.chkAssemblyRelation.Checked = False And tmpOptionsFrm.chkAssemblyRelation.Enabled = True Then
                     Me.SpurGear.Guide.AssemblyRelation = SEERSpurGuide.SpurAssemblyRelations.No
                 End If
 
@@ -415,7 +415,7 @@ Partial Friend Class frmSpurGear
                 End If
 
 
-                ' This must follow the checkbox copy above, which has just written No. A disabled
+                ' This must follow the checkbox copy above, which skips a disabled box. A disabled
                 ' box outside edit mode was Locked on entry, so Locked is put back.
                 If tmpOptionsFrm.chkAssemblyRelation.Enabled = False And EditFlag = False Then
                     Me.SpurGear.Guide.AssemblyRelation = SEERSpurGuide.SpurAssemblyRelations.Locked
@@ -429,10 +429,13 @@ Partial Friend Class frmSpurGear
                 Call buildSELGeneralResults()
                 Call buildSEStrengthCheck()
 
+                tmpOptionsFrm.Dispose()
                 tmpOptionsFrm = Nothing
             End If
         Catch ex As Exception
 
+        Finally
+            If tmpOptionsFrm IsNot Nothing Then tmpOptionsFrm.Dispose()
         End Try
     End Sub
 
