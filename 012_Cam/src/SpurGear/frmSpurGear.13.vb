@@ -42,6 +42,7 @@ Partial Friend Class frmSpurGear
 			SpurGear.ContactStress1 = Convert.ToDouble(frm.txtContactStress1.Text)
 			SpurGear.ContactStress2 = Convert.ToDouble(frm.txtContactStress2.Text)
 		End If
+		frm.Dispose()
 		frm = Nothing
 	End Sub
 
@@ -136,6 +137,7 @@ Partial Friend Class frmSpurGear
 		frm.LengthPrecision = SpurGear.UOM.LengthPrecision
 		' The dialog result is not checked here.
 		frm.ShowDialog()
+		frm.Dispose()
 		frm = Nothing
 	End Sub
 	Private Sub btnSaveAs_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnSaveAs.Click
@@ -152,9 +154,10 @@ Partial Friend Class frmSpurGear
 			InitializeReportClass(lReportHeader, lSubSection, lRows)
 			lReports.CreateReport(lReportHeader, lSubSection, lRows)
 			' The fail reasons are cleared only after CreateReport returns. On an exception they
-			' keep their old contents, and no report or message is produced.
+			' keep their old contents, no report is produced and the error message is shown.
 			ReDim FailReasonStringsForReport(0)
 		Catch ex As Exception
+			MsgBox(ex.Message, MsgBoxStyle.Information, Me.Text)
 		End Try
 	End Sub
 
@@ -193,6 +196,7 @@ Partial Friend Class frmSpurGear
 			lReportHeader = lReportHeader_Temp
 
 		Catch ex As Exception
+			Throw
 		End Try
 	End Sub
 
