@@ -16,7 +16,7 @@ Partial Friend Class frmSpurGear
 
             Dim objSolidEdge1 As SolidEdge.Framework.Interop.Application
             ' With an empty path, GetObject attaches to the running Solid Edge instance. If none
-            ' is running it raises an error, the Catch ends the section, and no rows are reported.
+            ' is running it raises an error, which the Catch passes on to the caller.
             objSolidEdge1 = GetObject(, "SolidEdge.Application")
             objSEdoc1 = objSolidEdge1.ActiveDocument
 
@@ -344,10 +344,10 @@ Partial Friend Class frmSpurGear
             lRowsLastIndex = i
 
         Catch ex As Exception
-
+            Throw
         Finally
             ' The reference is released in Finally, so it is also cleared when an error was
-            ' swallowed above.
+            ' raised above.
             objSEdoc1 = Nothing
         End Try
 
