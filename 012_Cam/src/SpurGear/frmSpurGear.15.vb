@@ -101,7 +101,8 @@ Partial Friend Class frmSpurGear
     ''' </summary>
     Private Sub InitializeReportFor_MaterialSE(ByRef lSubSection() As SEERCommon.SEERReportClass.SubSectionStructure, ByRef lRows() As SEERCommon.SEERReportClass.RowStructure, ByVal lRowsStartIndex As Integer, ByRef lRowsLastIndex As Integer)
         Dim X As Integer
-        Dim ArrayIndex As Integer
+        Dim ArrayIndex As Integer = -1
+        Dim RowsUBound As Integer
         Dim SEApp As SolidEdge.Framework.Interop.Application
         Dim SEDoc As SolidEdge.Framework.Interop.SolidEdgeDocument
         Dim Properties As SolidEdge.Framework.Interop.Properties
@@ -140,6 +141,11 @@ Partial Friend Class frmSpurGear
             ' A blank first value is taken to mean the material is not set, so the whole section
             ' is left out.
             If Properties.Item(1).Value = "" Then
+                If EditFlag = True Then
+                    Me.Focus()
+                    SEPartDoc.Close(False)
+                    SEAssemDoc.Activate()
+                End If
                 SEPartDoc = Nothing
                 SEAssemDoc = Nothing
                 SEDoc = Nothing
@@ -147,6 +153,7 @@ Partial Friend Class frmSpurGear
                 Exit Sub
             End If
 
+            RowsUBound = UBound(lRows)
             ArrayIndex = UBound(lSubSection)
             lSubSection(ArrayIndex).SubSectionHeading = ""
             lSubSection(ArrayIndex).SubSectionType = SEERCommon.SEERReportClass.SubSection.MaterialSEyTable
@@ -276,6 +283,14 @@ Partial Friend Class frmSpurGear
             lRowsLastIndex = X
 
         Catch er As Exception
+            If ArrayIndex >= 0 Then
+                For i As Integer = lRowsStartIndex To Math.Min(X, UBound(lRows))
+                    lRows(i) = Nothing
+                Next
+                ReDim Preserve lRows(RowsUBound)
+                lSubSection(ArrayIndex) = Nothing
+                ReDim Preserve lSubSection(ArrayIndex)
+            End If
 
         Finally
             ' Runs on normal exit, on Exit Sub and after an error, releasing the COM references.
