@@ -219,7 +219,7 @@ Partial Friend Class frmSpurGear
                 lRowsArrayIndex = lRowsArrayIndex + 1
                 lRows(lRowsArrayIndex).SubSectionType = lSubSection(lSubSectionArrayIndex).SubSectionType
                 lRows(lRowsArrayIndex).RowText = SEList2_row2
-                lRows(lRowsArrayIndex).RowValue = lDoc.UnitsOfMeasure.FormatUnit(1, SpurGear.FaceWidthResultP, SpurGear.UOM.LengthPrecision)
+                lRows(lRowsArrayIndex).RowValue = lDoc.UnitsOfMeasure.FormatUnit(1, SpurGear.FaceWidthResultG, SpurGear.UOM.LengthPrecision)
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
             lRowsArrayIndex = lRowsArrayIndex + 1
