@@ -103,7 +103,7 @@ Partial Friend Class frmSpurGear
 
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
