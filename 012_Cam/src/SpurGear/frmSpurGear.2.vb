@@ -315,6 +315,7 @@ AppFactorOption2, AppFactorOption3, AppFactorOption4, AppFactorBtnOk, AppFactorB
 
                 Application = Nothing
                 Document = Nothing
+                Form1.Dispose()
                 Form1 = Nothing
 
         End Select
@@ -328,8 +329,8 @@ AppFactorOption2, AppFactorOption3, AppFactorOption4, AppFactorBtnOk, AppFactorB
         Try
             CollectSEList2(e.hItem, e.hColumn)
             btnCreate.Enabled = False
-            SEList1.Visible = False
-            SEList1.Visible = True
+            SEList2.Visible = False
+            SEList2.Visible = True
         Catch ex As Exception
             MsgBox(errCheckInput, MsgBoxStyle.Information, Me.Text) 'Something went wrong
         End Try
