@@ -457,9 +457,6 @@ Partial Friend Class frmSpurGear
         ' leading digit.
         Dim SampleMasureString As String = swDoc.UnitsOfMeasure.FormatUnit(1, 0, 0)
 
-        'to avoid the unit separator while startig to edit
-        DGVBacklashInputs(e.ColumnIndex, e.RowIndex).Value = DGVBacklashInputs(e.ColumnIndex, e.RowIndex).Value.ToString.Replace(SampleMasureString.Substring(1), "")
-
         ' Each editable cell is refilled from its stored tolerance rather than from the text on
         ' screen. It uses the same conversion and format as the initial fill, with row selecting
         ' the quantity and column 1 or 2 selecting upper or lower.
@@ -476,6 +473,9 @@ Partial Friend Class frmSpurGear
         ElseIf e.RowIndex = 2 And e.ColumnIndex = 2 Then
             DGVBacklashInputs(e.ColumnIndex, e.RowIndex).Value = swDoc.UnitsOfMeasure.FormatUnit(1, SpurGear.GearLowerTol / 1000, 4)
         End If
+
+        'to avoid the unit separator while startig to edit
+        DGVBacklashInputs(e.ColumnIndex, e.RowIndex).Value = DGVBacklashInputs(e.ColumnIndex, e.RowIndex).Value.ToString.Replace(SampleMasureString.Substring(1), "")
 
     End Sub
 
