@@ -58,6 +58,7 @@ Partial Class frmSpurGear
             ElseIf (e.RowIndex = 2) And (e.ColumnIndex = 2) Then
                 DGVBacklashInputs(e.ColumnIndex, e.RowIndex).Value = lSEDoc.UnitsOfMeasure.FormatUnit(SolidEdgeConstants.UnitTypeConstants.igUnitDistance, SpurGear.GearLowerTol / 1000, 4)
             End If
+            Exit Sub
         End If
         'give a formatted value in dgv if something isn't entered
         DGVBacklashInputs(e.ColumnIndex, e.RowIndex).Value = lSEDoc.UnitsOfMeasure.FormatUnit(SolidEdgeConstants.UnitTypeConstants.igUnitDistance, DGVBacklashInputs(e.ColumnIndex, e.RowIndex).Value / 1000, 4)
