@@ -82,7 +82,7 @@ Partial Friend Class frmSpurGear
 		Catch ex As Exception
 			' The message is shown once. After that the flag suppresses further messages until
 			' something clears it.
-			If objApp.DisplayAlerts AndAlso Not InfinityResultPresent Then
+			If objApp IsNot Nothing AndAlso objApp.DisplayAlerts AndAlso Not InfinityResultPresent Then
 				Call MsgBox(errCheckInput, MsgBoxStyle.Information, Me.Text)
 				InfinityResultPresent = True
 			End If
