@@ -401,7 +401,7 @@ Partial Friend Class frmSpurGear
                 SpurGear.NumberOfTeethG = OutPuts.cboTeeth2
                 SpurGear.CentreDistance = OutPuts.cboCentDist / 1000
                 SpurGear.HelixAngle = OutPuts.cboHelixAng * PI / 180
-                SpurGear.PressureAngle = OutPuts.txtPressureAngle
+                SpurGear.PressureAngle = OutPuts.txtPressureAngle * PI / 180
                 SpurGear.Module_Renamed = OutPuts.cboModule / 1000
                 SpurGear.ModuleResultP = OutPuts.cboModule / 1000
                 SpurGear.BaseHelixAngleP = OutPuts.txtBaseHelixPreAng * PI / 180
@@ -432,9 +432,9 @@ Partial Friend Class frmSpurGear
                     Dim ye As Double = SpurGear.BaseDiameterP
                 End If
 
-                ' This check always runs, so the pinion can add code 10 twice. For example, root
-                ' 40, base 45 and hole 50 give "##10##10".
-                If SpurGear.MountingHoleDiameterP >= SpurGear.BaseDiameterP Then
+                ' This check runs only when the root lies outside the base circle, so the pinion
+                ' adds code 10 at most once.
+                If SpurGear.RootDiameterP > SpurGear.BaseDiameterP And SpurGear.MountingHoleDiameterP >= SpurGear.BaseDiameterP Then
                     OutPuts.IsGeometryFail = True
                     OutPuts.FailureString = OutPuts.FailureString & "##" & 10
                     OutPuts.txtStrCheck = False
