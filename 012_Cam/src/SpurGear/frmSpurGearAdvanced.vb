@@ -92,6 +92,7 @@ Friend Class frmSpurGearAdvanced
         ' Drops this reference to the document before the modal dialog blocks.
         objdoc = Nothing
         Fget.ShowDialog()
+        Fget.Dispose()
     End Sub
 
     Sub MapStrings()
