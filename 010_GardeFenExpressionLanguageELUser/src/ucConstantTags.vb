@@ -242,10 +242,9 @@ Public Class ucConstantTags
       Dim nStep As Integer
       Try
          sValue = oItem.Text
-         ' Like turns sText into a case-insensitive substring match, but any "*", "?", "#" or "["
-         ' typed in sText acts as a pattern character. The Tag column is tried first, then the
-         ' Description column.
-         nStep = 10 : If sValue IsNot Nothing AndAlso sValue.ToLowerInvariant Like "*" & sText.ToLowerInvariant & "*" Then
+         ' sText is matched literally as a case-insensitive substring. The Tag column is tried
+         ' first, then the Description column.
+         nStep = 10 : If sValue IsNot Nothing AndAlso sValue.ToLowerInvariant.Contains(sText.ToLowerInvariant) Then
             nStep = 20 : oItem.EnsureVisible()
             oItem.Selected = True
             Return True
@@ -253,7 +252,7 @@ Public Class ucConstantTags
 
          ' Index 1 always exists, because PopulateListView adds exactly one subitem per row.
          nStep = 30 : sValue = oItem.SubItems(1).Text
-         nStep = 40 : If sValue IsNot Nothing AndAlso sValue.ToLowerInvariant Like "*" & sText.ToLowerInvariant & "*" Then
+         nStep = 40 : If sValue IsNot Nothing AndAlso sValue.ToLowerInvariant.Contains(sText.ToLowerInvariant) Then
             nStep = 50 : oItem.EnsureVisible()
             oItem.Selected = True
             Return True
