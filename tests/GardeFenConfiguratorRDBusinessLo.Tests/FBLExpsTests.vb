@@ -17,6 +17,9 @@ Public Class FBLExpsTests
         m_Run.AddVar("r", FMValue.NewDouble(10))
         m_Sem.AddVar(New FMVar("n", "integer"))
         m_Run.AddVar("n", FMValue.NewInteger(3))
+        m_Sem.AddType(FMType.NewStructureType("Bolt"))
+        m_Sem.AddField("Bolt", New FMField("Size", "string", False))
+        m_Sem.AddField("Bolt", New FMField("Pitch", "double", False))
     End Sub
 
     Private Function Eval(ByVal text As String, ByVal expectedType As FMType, ByRef ri As ResultItem) As FMValue
@@ -45,6 +48,28 @@ Public Class FBLExpsTests
         Assert.Equal("integer", v.TypeName)
         ' Without E$ the failure is reported.
         Eval("n + Foo()", m_Sem.Integer, ri)
+        Assert.True(ri.IsFail)
+    End Sub
+
+    <Fact>
+    Public Sub StructureConstantTakesTextAndNumberFields()
+        Dim ri As ResultItem = Nothing
+        Dim v As FMValue = Eval("C${Size=M8, Pitch=1.25}", m_Sem.LookupType("Bolt"), ri)
+        Assert.False(ri.IsFail)
+        Assert.Equal("M8", v.Structure.FieldValue("Size").ToString())
+        Assert.Equal("1.25", v.Structure.FieldValue("Pitch").ToString())
+        Eval("C${Size=M8, Pitch=fine}", m_Sem.LookupType("Bolt"), ri)
+        Assert.True(ri.IsFail)
+    End Sub
+
+    <Fact>
+    Public Sub ConditionMustCheckAsBoolean()
+        Dim ri As ResultItem = Nothing
+        Dim cond = Function(text As String) New FMValueCondition(SFMExp.NewExpression(text),
+            GlobalsRD.Enumerate.E_THREESTATE_VALUE.TRUE, GlobalsRD.Enumerate.E_CONDITION_OPER.AND)
+        Assert.True(FBLValueConditions.SemanticCheck(cond("n > 2"), m_Sem, ri))
+        Assert.False(ri.IsFail)
+        Assert.False(FBLValueConditions.SemanticCheck(cond("n + 1"), m_Sem, ri))
         Assert.True(ri.IsFail)
     End Sub
 

@@ -107,6 +107,14 @@ Public Class ELTests
     End Sub
 
     <Fact>
+    Public Sub ReferenceCheckIsNotAnsweredFromTheTypeCache()
+        Dim ast As Object = Nothing
+        Assert.Equal("double", New EL().SemanticCheck("r*3", m_Sem, False, True, New ELErrorManager(), ast).Name)
+        ' The same text, checked as a variable reference, is not a reference.
+        Assert.Null(New EL().SemanticCheck("r*3", m_Sem, True, True, New ELErrorManager(), ast))
+    End Sub
+
+    <Fact>
     Public Sub ReferencedVariablesComeFromTheRawTokens()
         Dim items = New EL().GetReferencedVariables("p.Length + Round(r, 2) ' r is ignored here" & vbCrLf & "+ {Unit Price}")
         Assert.Equal({"p.Length", "r", "{Unit Price}"}, items.Select(Function(v) v.Name).ToArray())

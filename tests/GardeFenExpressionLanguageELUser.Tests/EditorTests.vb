@@ -32,6 +32,21 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub UndoAfterRedoGoesBackOneStep()
+        Dim history As New LimitedSizeStack(Of String)(64)
+        history.Push("a")
+        history.Push("ab")
+        history.Push("abc")
+        Assert.Equal("ab", history.Undo())
+        Assert.Equal("abc", history.Redo())
+        Assert.Equal("ab", history.Undo())
+        Assert.Equal("a", history.Undo())
+        Assert.Equal("ab", history.Redo())
+        Assert.Equal("abc", history.Redo())
+        Assert.False(history.CanRedo)
+    End Sub
+
+    <Fact>
     Public Sub FunctionListHidesFunctionsAboveTheTier()
         Dim all As ICollection = SymbolTableUtil.GetFunctions()
         Dim listed = Function(tier As Integer) As List(Of FunctionEntry)
