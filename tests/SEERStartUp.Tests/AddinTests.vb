@@ -59,6 +59,22 @@ Public Class AddinTests
         File.Delete(lFile)
     End Sub
 
+    ' A right click in an assembly with nothing selected offers no menu.
+    <Fact>
+    Public Sub BuildMenuWithNothingSelectedOffersNothing()
+        mHost.Documents.Add("SolidEdge.AssemblyDocument")
+        Dim lAddin As New Global.SEERStartUp.addin()
+        Connect(lAddin)
+
+        Dim lMenu As Array = Nothing
+        Dim lIds As Array = Nothing
+        DirectCast(lAddin, SEF.ISEShortCutMenuEvents).BuildMenu(SolidEdgeHost.EnvironmentCatIds.Assembly,
+            SEF.ShortCutMenuContextConstants.seShortCutForView, Nothing, lMenu, lIds)
+
+        Assert.Null(lIds)
+        Assert.Null(lMenu)
+    End Sub
+
     ' A command on a read-only document shows the refusal and starts nothing; the host's start
     ' environment is put back and the next command is a new design again.
     <Fact>
