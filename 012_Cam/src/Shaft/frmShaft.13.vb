@@ -335,7 +335,9 @@ Partial Friend Class frmShaft
                             ' Drawing through CreateGraphics is not kept by the control and is
                             ' lost when the picture box repaints. The axes are drawn on top of
                             ' this image afterwards.
-                            pictCalRes.CreateGraphics().DrawImage(objBitmap_GraphDrawing, 0, 0)
+                            Using objGraphics_Control As Graphics = pictCalRes.CreateGraphics()
+                                objGraphics_Control.DrawImage(objBitmap_GraphDrawing, 0, 0)
+                            End Using
 
                             optForce.Checked = True
                             optXYPlane.Checked = True
