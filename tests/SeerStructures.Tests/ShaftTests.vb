@@ -11,8 +11,9 @@ Public Class ShaftTests
 
     ' Opens the shaft dialog as command 1 does (a new design, ISO) in a host with a saved assembly,
     ' activates it (the dialog builds its lists on the first activation), runs the steps, closes it.
-    Friend Shared Sub WithShaftDialog(ByVal steps As Action(Of Shaft.frmShaft), ByRef asm As Object)
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "SeerStructures_" & Guid.NewGuid().ToString("N"))
+    ' The assembly and the last inputs are kept in the folder given, else in a new one.
+    Friend Shared Sub WithShaftDialog(ByVal steps As Action(Of Shaft.frmShaft), ByRef asm As Object, Optional ByVal folder As String = Nothing)
+        If folder Is Nothing Then folder = Path.Combine(Path.GetTempPath(), "SeerStructures_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         SEERCommon.SEERIOProperties.StoreFile = Path.Combine(folder, "LastCommands.txt")
         Dim host As New SolidEdgeHost.Application()
@@ -77,6 +78,48 @@ Public Class ShaftTests
         Finally
             host.Quit()
         End Try
+    End Sub
+
+    ' A shaft whose first support sits half a millimetre off a whole one (12.5 mm) has the
+    ' deflections of one whose support sits at 12.4 mm, within a few percent.
+    <Fact>
+    Public Sub SupportOffAWholeMillimetreKeepsTheDeflections()
+        Dim atLoad(1) As Double
+        Dim position() As Double = {0.0124, 0.0125}
+        For i As Integer = 0 To 1
+            Dim n As Integer = i
+            WithShaftDialog(Sub(frm)
+                                Dim m As Object = ShaftModel()
+                                m.Supports(1).SupportDistance = position(n)
+                                m.Loads(1).RadialForce_XYPlane = 500
+                                frm.btnCalculate.PerformClick()
+                                ' The deflection curve, one sample a millimetre; the load sits at 58 mm.
+                                Dim curve() As Double = GetType(Shaft.frmShaft).GetField("arrDeflection_XY", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm)
+                                atLoad(n) = curve(58)
+                            End Sub, Nothing)
+        Next
+        Assert.NotEqual(0.0, atLoad(0))
+        Assert.InRange(atLoad(1) / atLoad(0), 0.9, 1.1)
+    End Sub
+
+    ' The dialog opens again on the section chosen at the last Create and lists that section's
+    ' parameters (section 3 is 34 mm thick, section 1 22 mm).
+    <Fact>
+    Public Sub ReopenedDialogListsTheChosenSection()
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "SeerStructures_" & Guid.NewGuid().ToString("N"))
+        Dim section As String = Nothing
+        Dim diameter As String = Nothing
+        WithShaftDialog(Sub(frm)
+                            frm.cboSection.SelectedIndex = 2
+                            frm.btnCreate.PerformClick()
+                        End Sub, Nothing, folder)
+        WithShaftDialog(Sub(frm)
+                            section = frm.cboSection.Text
+                            Dim grid As DataGridView = CType(frm.SELShaftParameters.Controls(0), DataGridView)
+                            diameter = CStr(grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "Diameter").Cells(1).Value)
+                        End Sub, Nothing, folder)
+        Assert.Equal("3", section)
+        Assert.Equal("34.00 mm", diameter)
     End Sub
 
     ' Report writes the inputs (sections, supports, loads) and the results of both planes.
