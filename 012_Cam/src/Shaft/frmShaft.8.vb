@@ -7,9 +7,7 @@ Partial Friend Class frmShaft
     Inherits System.Windows.Forms.Form
 
     Private Sub LetKeywayParameters(ByVal sectionNumber As Short, ByVal cellID As Object, ByVal strCell As Object)
-        ' Errors are swallowed, so a failing step, such as no running Solid Edge or no active
-        ' document, leaves the section unchanged rather than raising.
-        On Error Resume Next
+        ' An error, such as text that is no length, goes to LetShaftParameters, which reports it.
         Dim oDoc As SolidEdge.Framework.Interop.SolidEdgeDocument
         Dim oApp As SolidEdge.Framework.Interop.Application
         ' With an empty path, GetObject attaches to an already running Solid Edge instance and
@@ -63,7 +61,6 @@ Partial Friend Class frmShaft
         oApp = Nothing
     End Sub
     Private Sub LetLocknutParameters(ByVal sectionNumber As Short, ByVal cellID As Object, ByVal strCell As Object)
-        On Error Resume Next
         Dim oDoc As SolidEdge.Framework.Interop.SolidEdgeDocument
         Dim oApp As SolidEdge.Framework.Interop.Application
         oApp = GetObject(, "SolidEdge.Application")
@@ -99,7 +96,6 @@ Partial Friend Class frmShaft
         oApp = Nothing
     End Sub
     Private Sub LetConeParameters(ByVal sectionNumber As Short, ByVal cellID As Object, ByVal strCell As Object)
-        On Error Resume Next
         Dim oDoc As SolidEdge.Framework.Interop.SolidEdgeDocument
         Dim oApp As SolidEdge.Framework.Interop.Application
         oApp = GetObject(, "SolidEdge.Application")
@@ -112,7 +108,7 @@ Partial Friend Class frmShaft
         oApp = Nothing
     End Sub
     Private Sub LetSupportParameters(ByVal hItem As Object, ByVal hColumn As Object, ByVal supportNumber As Short)
-        On Error Resume Next
+        On Error GoTo ErrHandler
         Dim oDoc As SolidEdge.Framework.Interop.SolidEdgeDocument
         Dim oApp As SolidEdge.Framework.Interop.Application
         oApp = GetObject(, "SolidEdge.Application")
@@ -153,9 +149,13 @@ Partial Friend Class frmShaft
 
         oDoc = Nothing
         oApp = Nothing
+        Exit Sub
+ErrHandler:
+        MsgBox(errGeneric, MsgBoxStyle.Information, ComponentTitle)
+        Call buildSupports(supportNumber)
     End Sub
     Private Sub LetLoadParameters(ByVal hItem As Object, ByVal hColumn As Object, ByVal loadNumber As Short)
-        On Error Resume Next
+        On Error GoTo ErrHandler
         Dim oDoc As SolidEdge.Framework.Interop.SolidEdgeDocument
         Dim oApp As SolidEdge.Framework.Interop.Application
         oApp = GetObject(, "SolidEdge.Application")
@@ -193,6 +193,10 @@ Partial Friend Class frmShaft
 
         oDoc = Nothing
         oApp = Nothing
+        Exit Sub
+ErrHandler:
+        ' The caller lists the loads again, so the list shows the values kept.
+        MsgBox(errGeneric, MsgBoxStyle.Information, ComponentTitle)
     End Sub
     ''' <summary>
     ''' A distance equal to the element length is accepted. A larger one shows errorStringDistance
