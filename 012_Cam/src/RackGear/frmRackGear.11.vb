@@ -30,7 +30,7 @@ Partial Friend Class frmRackGear
 		Try
 
 			' Attaches to a Solid Edge instance that is already running. If none is running, the
-			' exception is swallowed and nothing is added.
+			' exception is passed on to the caller and nothing is added.
 			doc = GetObject(, "SolidEdge.Application")
 			' In edit mode the first selected occurrence's part file is opened, which makes it the
 			' active document read below.
@@ -178,12 +178,12 @@ Partial Friend Class frmRackGear
 
             End If
 
-            ' Reached only when every row succeeded, so a start of 10 gives 22. After any earlier
-            ' error the caller's value stays and the rows may be partly filled.
+            ' Reached only when every row succeeded, so a start of 10 gives 22. Any earlier error
+            ' is passed on to the caller.
             lRowsLastIndex = iCount
 
 		Catch ex As Exception
-
+			Throw
 		Finally
             PartDoc = Nothing
             AssemblyDoc = Nothing
@@ -194,7 +194,7 @@ Partial Friend Class frmRackGear
 
     ''' <summary>
     ''' Appends the guide subsection with six rows from lRowsStartIndex, using the same spare-slot
-    ''' layout as the material section. Any error is swallowed and leaves lRowsLastIndex unchanged.
+    ''' layout as the material section. Any error is passed on to the caller.
     ''' </summary>
     Private Sub InitializeReportFor_Guide(ByRef lSubSection() As SEERCommon.SEERReportClass.SubSectionStructure, ByRef lRows() As SEERCommon.SEERReportClass.RowStructure, ByVal lRowsStartIndex As Integer, ByRef lRowsLastIndex As Integer)
         Try
@@ -298,7 +298,7 @@ Partial Friend Class frmRackGear
 
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 End Class

@@ -39,13 +39,12 @@ Partial Friend Class frmRackGear
 
                     ReDim Preserve lRows(UBound(lRows) + 1)
                 Next
-                ' If nothing is written, or an exception is caught, lRowsLastIndex keeps the
-                ' caller's value.
+                ' An exception is passed on to the caller.
                 lRowsLastIndex = indx1
 
             End If
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub

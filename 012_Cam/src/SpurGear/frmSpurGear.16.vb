@@ -24,12 +24,12 @@ Partial Friend Class frmSpurGear
         Try
 
             ' GetObject with no path attaches to a Solid Edge instance that is already running. If
-            ' none is running it throws before any row is written, and the Catch leaves both
-            ' arrays and lRowsLastIndex as they came in.
+            ' none is running it throws before any row is written, and the Catch passes the error
+            ' on to the caller.
             lSEApp = CType(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
             ' Every FormatUnit call below goes through this document's UnitsOfMeasure. If there is
-            ' no active document, lDoc is Nothing and the first FormatUnit call throws. The method
-            ' then ends through the Catch, keeping only the rows written before that call.
+            ' no active document, lDoc is Nothing and the first FormatUnit call throws, and the
+            ' error is passed on to the caller.
             lDoc = CType(lSEApp.ActiveDocument, SolidEdgeDocument)
 
 
@@ -59,8 +59,8 @@ Partial Friend Class frmSpurGear
             lRows(lRowsArrayIndex).RowValue = regionalObj.Convert_LocalisedNegativeSignToMinus(regionalObj.FormatNumber(SpurGear.ActualGearRatioP, ""))
             ' Growing after every write keeps a spare slot at lRows(lRowsArrayIndex + 1), so the
             ' next block can increment and write without a bounds check. Dropping any one of these
-            ' ReDims makes a later write land past the end. The Catch below would then swallow
-            ' that exception, and the report would stop at that row.
+            ' ReDims makes a later write land past the end, and the Catch below passes that
+            ' exception on to the caller.
             ReDim Preserve lRows(UBound(lRows) + 1)
             ' Skipping this row uses no slot, so every later row in this call moves up one index.
             If NumOfModuleFlag = AddRowAsPerGuide.DoNotAddRow Then
@@ -778,11 +778,11 @@ Partial Friend Class frmSpurGear
             End If
 
             ' Records the last written index; UBound(lRows) is one higher because of the spare
-            ' slot. Any exception skips this line, so the caller keeps its old value while the
-            ' rows already written stay in lRows.
+            ' slot. Any exception skips this line and is passed on to the caller.
             lRowsLastIndex = lRowsArrayIndex
 
         Catch ex As Exception
+            Throw
         Finally
             ' Runs whether or not the method succeeded. Only the document reference is cleared
             ' here.
