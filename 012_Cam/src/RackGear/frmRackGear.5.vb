@@ -196,7 +196,7 @@ Partial Friend Class frmRackGear
             ' app is read here and is only assigned by GetObject. The error is not rethrown, so
             ' rows added before the failure stay in the grid, and no message appears when Solid
             ' Edge has alerts turned off.
-            If app.DisplayAlerts Then
+            If app Is Nothing OrElse app.DisplayAlerts Then
 
                 MsgBox(errGeneric, vbInformation, Me.Text)
 

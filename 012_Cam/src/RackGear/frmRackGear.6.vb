@@ -141,7 +141,7 @@ Partial Class frmRackGear
         Catch ex As Exception
             ' Once the message has been shown, the flag is set and later failures stay silent.
             ' Nothing in this form clears it again.
-            If SEApp.DisplayAlerts Then
+            If SEApp Is Nothing OrElse SEApp.DisplayAlerts Then
                 If InfinityResultPresent = False Then
                     MsgBox(errGeneric, vbInformation, Text)
                     InfinityResultPresent = True

@@ -220,7 +220,7 @@ Partial Friend Class frmWormGear
             SEApp.ActiveDocument.Properties.Item(4).Add("SEER_Parameters", CObj(sTemp))
 
         Catch ex As Exception
-            If SEApp.DisplayAlerts Then
+            If SEApp Is Nothing OrElse SEApp.DisplayAlerts Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
             End If
         Finally
