@@ -104,6 +104,8 @@ Partial Friend Class frmSpurGear
                     If Application.ActiveDocumentType = SolidEdge.Framework.Interop.DocumentTypeConstants.igAssemblyDocument Or Application.ActiveDocumentType = SolidEdge.Framework.Interop.DocumentTypeConstants.igSyncAssemblyDocument Then
                         If Document.Path = "" Then
                             MsgBox(AssemblyBeginErr, MsgBoxStyle.Critical, Me.Text) 'Kokoonpanon täytyy olla talletettuna
+                            rado.Close()
+                            rado.Dispose()
                             Dispose(True)
                             Document = Nothing
                             Application = Nothing

@@ -125,6 +125,8 @@ Partial Friend Class frmWormGear
                 ' start and closes.
                 If (SEApp.ActiveDocumentType = SolidEdge.Framework.Interop.DocumentTypeConstants.igAssemblyDocument Or SEApp.ActiveDocumentType = SolidEdge.Framework.Interop.DocumentTypeConstants.igSyncAssemblyDocument) AndAlso SEdoc.Path = "" Then
                     MsgBox(AssemblyBeginErr, MsgBoxStyle.Critical, Me.Text)
+                    DbConnection.Close()
+                    DbConnection.Dispose()
                     MyBase.Dispose()
                     SEdoc = Nothing
 
