@@ -199,7 +199,7 @@ Err_Renamed:
         org_matIndex1 = comboSelectMaterial.SelectedIndex
         org_BendingStress1 = txtBendingStress1.Text
         org_ContactStress1 = txtContactStress1.Text
-        org_matIndex1 = comboSelectMaterial2.SelectedIndex
+        org_matIndex2 = comboSelectMaterial2.SelectedIndex
         org_ContactStress2 = txtContactStress2.Text
         org_BendingStress2 = txtBendingStress2.Text
     End Sub
