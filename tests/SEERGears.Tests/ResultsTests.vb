@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Text.RegularExpressions
 Imports System.Windows.Forms
 Imports Xunit
 
@@ -47,6 +48,29 @@ Public Class ResultsTests
 
         Assert.True(File.Exists(Path.Combine(mFolder, "Spur_Gear_Report.html")))
         Assert.Equal(0.04, PartVariable("Part1.par", "GW"), 9)
+    End Sub
+
+    ' Face widths chosen in the options to be designed by the calculation are reported in the
+    ' general results, the pinion's (48 mm) in its block and the gear's (45 mm) in the gear's.
+    <Fact>
+    Public Sub SpurGearReportGivesEachGearItsDesignedFaceWidth()
+        SpurGear.modIOVariables.stdChoosen = 2
+        SpurGear.modIOVariables.EditFlag = False
+        Dim Clock As Timer = Answering(Function(Open)
+                                           If Not TypeOf Open Is SpurGear.frmSpurGearGuide Then Return False
+                                           CType(Open, SpurGear.frmSpurGearGuide).optionFacewidthValues_1.Checked = True
+                                           CType(Open, SpurGear.frmSpurGearGuide).btnOk.PerformClick()
+                                           Return True
+                                       End Function)
+        Press(New SpurGear.frmSpurGear(),
+              Sub(f) Clock.Start(),
+              "btnOptions", "btnCalculate", "btnSaveAs")
+        Clock.Dispose()
+
+        Dim Report As String = File.ReadAllText(Path.Combine(mFolder, "Spur_Gear_Report.html"))
+        Dim Results As String = Report.Substring(Report.IndexOf("<h2>General results</h2>"))
+        Dim Rows = Regex.Matches(Results.Substring(0, Results.IndexOf("<h2>", 5)), "<tr><td>Face width</td><td>([^<]*)</td>")
+        Assert.Equal({"48.00 mm", "45.00 mm"}, Rows.Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
     End Sub
 
     ' The default worm pair has a two-start worm (z1 = 2): the worm part gets two thread starts.
