@@ -339,9 +339,10 @@ Partial Class frmWormGear
             InitializeReportClass(lReportHeader, lSubSection, lRows)
             lRpt.CreateReport(lReportHeader, lSubSection, lRows)
             ' The failure reasons are reset only after a report is created. If any step throws,
-            ' they are kept and no report or message appears.
+            ' they are kept, no report is written and the error message is shown.
             ReDim FailReasonStringsForReport(0)
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Information, Me.Text)
         End Try
 
     End Sub
@@ -374,6 +375,7 @@ Partial Class frmWormGear
             Array.Copy(lRow, lRows, UBound(lRow))
             lReportHeader = lHead
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub

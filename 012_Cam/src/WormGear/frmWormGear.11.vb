@@ -103,9 +103,8 @@ Partial Friend Class frmWormGear
         'Declaration of report objects.
         Dim lSEERDoc As SolidEdge.Framework.Interop.SolidEdgeDocument
 
-        ' Any exception ends the method early. Rows already written stay in lRows, and
-        ' lRowsLastIndex keeps the value the caller passed in. A missing Solid Edge instance or a
-        ' grid with fewer than five columns both end up here. The first argument of each
+        ' Any exception ends the method early and is passed on to the caller. A missing Solid
+        ' Edge instance or a grid with fewer than five columns both end up here. The first argument of each
         ' FormatUnit call picks the unit type, and the result follows the active document's unit
         ' settings. Bearing span, pitch point distance and mounting hole diameter share code 1, so
         ' they are always shown in the same unit.
@@ -534,6 +533,7 @@ Partial Friend Class frmWormGear
 
 
         Catch ex As Exception
+            Throw
         Finally
             lSEERDoc = Nothing
 

@@ -24,8 +24,8 @@ Partial Friend Class frmWormGear
         Dim oAsmdoc As SolidEdge.Assembly.Interop.AssemblyDocument = Nothing
         Dim oPartDoc As SolidEdge.Part.Interop.PartDocument = Nothing
 
-        ' Any exception is swallowed, so lRowsLastIndex keeps the caller's value and the report
-        ' simply lacks this subsection. The early exits below have the same effect.
+        ' Any exception is passed on to the caller. The early exits below leave lRowsLastIndex at
+        ' the caller's value, so the report simply lacks this subsection.
         Try
             oSolidEdgeApplication = GetObject(, "SolidEdge.Application")
             ' When editing inside an assembly, the first selected occurrence's file is opened so
@@ -181,6 +181,7 @@ Partial Friend Class frmWormGear
             lRowsLastIndex = i
 
         Catch ex As Exception
+            Throw
         Finally
             ' Drops the COM references on every path, including the early exits and exceptions.
             oPartDoc = Nothing

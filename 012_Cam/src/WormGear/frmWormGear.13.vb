@@ -23,7 +23,7 @@ ByRef lRowsLastIndex As Integer)
 
         Try
             ' GetObject with no path attaches to an already running Solid Edge instance. If none
-            ' is running it raises, and the Catch leaves both arrays as they came in. Units are
+            ' is running it raises, and the Catch passes the error on to the caller. Units are
             ' taken from whatever document is active at this moment, so values follow that
             ' document's unit settings.
             seDoc = CType(CType(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application).ActiveDocument, SolidEdge.Framework.Interop.SolidEdgeDocument)
@@ -733,7 +733,7 @@ ByRef lRowsLastIndex As Integer)
             ' always added, this is never below lRowsStartIndex.
             lRowsLastIndex = rowIndex
         Catch ex As Exception
-
+            Throw
         Finally
             ' Drops this method's reference to the active document whether the report was filled
             ' or an exception was caught.

@@ -46,6 +46,7 @@ Partial Friend Class frmWormGear
                 lRowsLastIndex = LastRowIndex
             End If
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
