@@ -286,9 +286,10 @@ Module modMomentGraph
             ElseIf MinGraphValue + System.Math.Abs(MaxGraphValue) = 0 Then
                 UnitHeight = ControlHeight - 80
             Else
-                ' Fits the span into ControlHeight minus 80. Samples from -40 to 60 give a span of
-                ' 100, so with ControlHeight 480 each unit gets 4 units of height.
-                UnitHeight = (ControlHeight - 80) / (MinGraphValue + System.Math.Abs(MaxGraphValue))
+                ' Zero sits at mid-height, so the larger extreme fills half of ControlHeight minus
+                ' 80. Samples from -40 to 60 with ControlHeight 480 give 400 / 120, about 3.3 units
+                ' of height per unit.
+                UnitHeight = (ControlHeight - 80) / (2 * System.Math.Max(MinGraphValue, System.Math.Abs(MaxGraphValue)))
             End If
 			DrawGraph(GraphicsObject, GraphValues, unitLength, UnitHeight, LeftRightMargin, ControlHeight / 2)
 

@@ -149,9 +149,9 @@ Module modTensionGraph
                 If (Max + Math.Abs(Min)) = 0 Then
                     Scale_Y = modGlobal.ControlHeight - 80
                 Else
-                    ' Example: height 480, max 2 and min -1.67 give 400 / 3.67, about 109 pixels
-                    ' per unit.
-                    Scale_Y = (modGlobal.ControlHeight - 80) / (Max + Math.Abs(Min))
+                    ' Zero sits at mid-height, so the larger extreme fills half the usable height.
+                    ' Example: height 480, max 2 and min -1.67 give 400 / 4, 100 pixels per unit.
+                    Scale_Y = (modGlobal.ControlHeight - 80) / (2 * Math.Max(Max, Math.Abs(Min)))
                 End If
             End If
             DrawGraph(GraphicsObject, GraphValues, XScaleRatio, Scale_Y, Scale_X, modGlobal.ControlHeight / 2)

@@ -93,7 +93,7 @@ Module modTorsionGraph
                 If (Max + Math.Abs(Min)) = 0 Then
                     Scale_Y = modGlobal.ControlHeight - 80
                 Else
-                    Scale_Y = (modGlobal.ControlHeight - 80) / (Max + Math.Abs(Min))
+                    Scale_Y = (modGlobal.ControlHeight - 80) / (2 * Math.Max(Max, Math.Abs(Min)))
                 End If
             End If
             DrawGraph(GraphicsObject, GraphValues, XScaleRatio, Scale_Y, Scale_X, modGlobal.ControlHeight / 2)
