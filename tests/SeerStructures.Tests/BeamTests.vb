@@ -69,4 +69,25 @@ Public Class BeamTests
         End Try
     End Sub
 
+    ' The moment of inertia about the YY axis (the axis of symmetry) of a trapezoid (base 100, top
+    ' 60, height 40 mm) and of an I-section whose top flange (100 x 10 mm) is wider than its bottom
+    ' flange (80 x 10 mm), web 8 mm, height 200 mm: every part is centred on that axis.
+    <Fact>
+    Public Sub TrapezoidAndUnequalFlangeISectionGiveTheirMomentOfInertiaYY()
+        Dim trapezoid, iSection As Double
+        WithBeamDialog(Sub(frm)
+                           Dim s As Object = Beam.frmBeams.BeamsModel().Section1
+                           s.SectionType = Beam.BeamSections.eSectionTpe.Trapezoidal
+                           s.Width = 0.1 : s.TopWidth = 0.06 : s.Height = 0.04
+                           frm.btnCalculate.PerformClick()
+                           trapezoid = s.MomentOfInertia_YY
+                           s.SectionType = Beam.BeamSections.eSectionTpe.I_Beam
+                           s.Width = 0.08 : s.TopWidth = 0.1 : s.Height = 0.2 : s.FlangeThickness = 0.01 : s.WebThickness = 0.008
+                           frm.btnCalculate.PerformClick()
+                           iSection = s.MomentOfInertia_YY
+                       End Sub, Nothing)
+        Assert.Equal(40 * (100 + 60) * (100 ^ 2 + 60 ^ 2) / 48, trapezoid, 3)
+        Assert.Equal(10 * 80 ^ 3 / 12 + 10 * 100 ^ 3 / 12 + 180 * 8 ^ 3 / 12, iSection, 3)
+    End Sub
+
 End Class
