@@ -151,7 +151,7 @@ Partial Friend Class frmColumns
                                            0, 107)
 
         Catch ex As Exception
-            If oApplication.DisplayAlerts Then
+            If oApplication IsNot Nothing AndAlso oApplication.DisplayAlerts Then
                 MsgBox(strErrorGeneral, MsgBoxStyle.Information, Me.Text)
             End If
         Finally
