@@ -21,8 +21,8 @@ Module modRegionalSettings
     Private Const LOCALE_SNEGATIVESIGN As Integer = &H51 ' Negative sign
     ''' <summary>
     ''' Turns text typed with the user's regional settings into a Double, then rounds it by size:
-    ''' 0.123456 gives 0.1235, 5.12345 gives 5.123, 12.345 gives 12.3, 123.456 gives 123.46. Any
-    ''' negative value takes the four-decimal branch.
+    ''' 0.123456 gives 0.1235, 5.12345 gives 5.123, 12.345 gives 12.35, 123.456 gives 123.5. A
+    ''' negative value is rounded by its magnitude.
     ''' </summary>
     Public Function GetDecimalValue(ByVal OriginalNumber As String, ByVal NewValue As String, Optional ByVal UnitAssigned As String = "") As Double
         Dim FinalDecimalNumber As String
@@ -53,15 +53,15 @@ Module modRegionalSettings
             DecimalValue = CDbl(FinalDecimalNumber)
         End If
 
-        If DecimalValue < 1 Then
+        If Math.Abs(DecimalValue) < 1 Then
             DecimalValue = CDbl(Format(DecimalValue, "0.0000"))
-        ElseIf DecimalValue >= 1 And DecimalValue < 10 Then
+        ElseIf Math.Abs(DecimalValue) >= 1 And Math.Abs(DecimalValue) < 10 Then
             DecimalValue = CDbl(Format(DecimalValue, "0.000"))
-        ElseIf DecimalValue >= 10 And DecimalValue < 100 Then
-            DecimalValue = CDbl(Format(DecimalValue, "0.0"))
-        ElseIf DecimalValue >= 100 And DecimalValue < 1000 Then
+        ElseIf Math.Abs(DecimalValue) >= 10 And Math.Abs(DecimalValue) < 100 Then
             DecimalValue = CDbl(Format(DecimalValue, "0.00"))
-        ElseIf DecimalValue >= 1000 Then
+        ElseIf Math.Abs(DecimalValue) >= 100 And Math.Abs(DecimalValue) < 1000 Then
+            DecimalValue = CDbl(Format(DecimalValue, "0.0"))
+        ElseIf Math.Abs(DecimalValue) >= 1000 Then
             DecimalValue = CDbl(Format(DecimalValue, "0.0"))
         End If
 
