@@ -69,4 +69,38 @@ Public Class BevelDialogsTests
         Clock.Dispose()
     End Sub
 
+    ' The advanced strength check of the default pair (30 and 30 teeth) with a gear whose contact
+    ' limit is twice the pinion's: both flanks carry the same contact stress, so the gear's pitting
+    ' safety factor is about twice the pinion's.
+    <Fact>
+    Public Sub BevelGearPittingSafetyFactorIsTheGearsOwn()
+        BevelGear.modIOVariables.stdChoosen = 2
+        BevelGear.modIOVariables.EditFlag = False
+        WithDialog(New BevelGear.frmBevelGear(),
+            Sub(f)
+                Dim g As Object = Field(f, "BevelGear")
+                g.Guide.StrengthCalculation = BevelGear.SEERBevelGuide.BevelStrengthCalulation.Advanced
+                g.ContactStress2 = 2 * CDbl(g.ContactStress1)
+                CType(f.Controls.Find("btnCalculate", True)(0), Button).PerformClick()
+                Assert.InRange(CDbl(g.SafetyFactorPittingG) / CDbl(g.SafetyFactorPittingP), 1.9, 2.2)
+            End Sub)
+    End Sub
+
+    ' A 50 mm pinion bore in the default pair (module 3, shaft angle 90 degrees, face width 22 mm,
+    ' root diameter 84.70 mm, root angle 45 - 2.77 degrees): the blank leaves room up to
+    ' 84.70 - 2 * 22 * sin 42.23 - 2 * 3 * cos 45 = 50.88 mm, so the bore is accepted.
+    <Fact>
+    Public Sub BevelGearBoreWithinTheRootConeIsAccepted()
+        BevelGear.modIOVariables.stdChoosen = 2
+        BevelGear.modIOVariables.EditFlag = False
+        WithDialog(New BevelGear.frmBevelGear(),
+            Sub(f)
+                Dim g As Object = Field(f, "BevelGear")
+                g.MountingHoleDiameterP = 0.05
+                CType(f.Controls.Find("btnCalculate", True)(0), Button).PerformClick()
+                Assert.DoesNotContain("##7", BevelGear.modIOVariables.FailureReasonNumbers)
+                Assert.True(CBool(g.StrengthCheck))
+            End Sub)
+    End Sub
+
 End Class
