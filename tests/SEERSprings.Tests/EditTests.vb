@@ -78,14 +78,18 @@ Public Class EditTests
 
         mAsm.SelectSet.Add(mAsm.Occurrences.Item(1))
         Dim lReopened As Double
+        Dim lStrength As Double
         Drive(Sub() Call New ExtensionSpring.ClsExtensionSpring().UpdateExtensionSpring(1S),
               Sub(f)
                   Dim lSpring As Object = CType(f, ExtensionSpring.frmExtensionSpring).ExtensionSpring
                   lReopened = lSpring.OutsideDiameter
+                  lStrength = lSpring.MaterialTorsionalStress
                   lSpring.OutsideDiameter = 0.036
               End Sub)
 
         Assert.Equal(0.032, lReopened, 9)
+        ' The saved allowable stress is no material strength: the material keeps its own.
+        Assert.Equal(1100.0, lStrength, 9)
         lPart = PartOfTheOccurrence()
         Assert.Equal(0.036, CDbl(lPart.Variables.Item("D1").Value), 9)
     End Sub
