@@ -60,7 +60,7 @@ Partial Friend Class frmExtensionSpring
             AddInputRow(TotalCoilsFlag, SELInputDimensions_row12, CStr(regionalObj.FormatNumber(ExtensionSpring.TotalCoils, "")), 12)
 
         Catch ex As Exception
-            If SolidEdgeFrameworkSupport_definst.DisplayAlerts = True Then
+            If SolidEdgeFrameworkSupport_definst Is Nothing OrElse SolidEdgeFrameworkSupport_definst.DisplayAlerts = True Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Text)
             End If
         Finally
@@ -126,7 +126,7 @@ Partial Friend Class frmExtensionSpring
             AddGeneralRow(HookHeightFlag, SELGeneralParameters_row11, SwDocument.UnitsOfMeasure.FormatUnit(1, ExtensionSpring.HookHeight, ExtensionSpring.UOM.LengthPrecision), 11)
 
         Catch ex As Exception
-            If SolidEdgeFrameworkSupport_definst.DisplayAlerts = True Then
+            If SolidEdgeFrameworkSupport_definst Is Nothing OrElse SolidEdgeFrameworkSupport_definst.DisplayAlerts = True Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Text)
             End If
         Finally
