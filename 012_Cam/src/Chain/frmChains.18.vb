@@ -83,7 +83,7 @@ Partial Friend Class frmChains
             Next
 
         Catch excp As Exception
-            If objApplication.DisplayAlerts Then
+            If objApplication Is Nothing OrElse objApplication.DisplayAlerts Then
                 If InfinityResultPresent = False Then
                     MsgBox(errGeneric, MsgBoxStyle.Information, Text)
                     InfinityResultPresent = True
@@ -149,7 +149,7 @@ Partial Friend Class frmChains
             Next
 
         Catch excp As Exception
-            If objApplication.DisplayAlerts Then
+            If objApplication Is Nothing OrElse objApplication.DisplayAlerts Then
                 If InfinityResultPresent = False Then
                     MsgBox(errGeneric, MsgBoxStyle.Information, Text)
                     InfinityResultPresent = True
