@@ -96,7 +96,7 @@ Partial Friend Class frmSyncBelt
                 End If
             End With
         Catch excep As Exception
-            If _Application.DisplayAlerts = True Then
+            If _Application Is Nothing OrElse _Application.DisplayAlerts = True Then
                 MsgBox(errGeneric, vbInformation, Me.Text)
             End If
         Finally
@@ -167,7 +167,7 @@ Partial Friend Class frmSyncBelt
             AddResultRow(SELPulleyParameters1, SELPullyParameters1_row5, 5, Outside)
             AddResultRow(SELPulleyParameters1, SELPullyParameters1_row6, 6, Angle)
         Catch ex As Exception
-            If oSEApplication.DisplayAlerts Then
+            If oSEApplication Is Nothing OrElse oSEApplication.DisplayAlerts Then
                 If Not InfinityResultPresent Then
                     MsgBox(errGeneric, vbInformation, Me.Text)
                     InfinityResultPresent = True
@@ -229,7 +229,7 @@ Partial Friend Class frmSyncBelt
             If AnyDistance Then AddResultRow(SELPulleyParameters2, SELPullyParameters2_row2, 2, Distance)
             If AnyCorrected Then AddResultRow(SELPulleyParameters2, SELPullyParameters2_row3, 3, Corrected)
         Catch ex As Exception
-            If oSEApplication.DisplayAlerts Then
+            If oSEApplication Is Nothing OrElse oSEApplication.DisplayAlerts Then
                 If Not InfinityResultPresent Then
                     MsgBox(errGeneric, vbInformation, Me.Text)
                     InfinityResultPresent = True
@@ -267,7 +267,7 @@ Partial Friend Class frmSyncBelt
             If CalculatedBeltPitchLengthResultFlag = AddAsPerGuide.Add Then AddResultRow(SELGeneralResults, SELGeneralResults_row6, 6, regionalObj.Convert_LocalisedNegativeSignToMinus(CStr(regionalObj.FormatNumber(SyncBelt.NoOfTeethOnBeltResult, ""))))
             If StandardBeltLengthDesignationResultFlag = AddAsPerGuide.Add Then AddResultRow(SELGeneralResults, SELGeneralResults_row7, 7, regionalObj.Convert_LocalisedNegativeSignToMinus(CStr(regionalObj.FormatNumber(SyncBelt.StandardBeltLengthDesignationResult, ""))))
         Catch ex As Exception
-            If oSEApplication.DisplayAlerts Then
+            If oSEApplication Is Nothing OrElse oSEApplication.DisplayAlerts Then
                 If Not InfinityResultPresent Then
                     MsgBox(errGeneric, vbInformation, Me.Text)
                     InfinityResultPresent = True

@@ -139,7 +139,7 @@ Namespace SyncBelt
 
             Catch ex As Exception
                 ' The error message is shown only when Solid Edge alerts are enabled.
-                If app.DisplayAlerts Then
+                If app Is Nothing OrElse app.DisplayAlerts Then
                     MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
                 End If
             Finally

@@ -81,7 +81,7 @@ Partial Friend Class frmSyncBelt
             End If
 
         Catch ex As Exception
-            If objApplication.DisplayAlerts Then
+            If objApplication Is Nothing OrElse objApplication.DisplayAlerts Then
                 If Not InfinityResultPresent Then
                     MsgBox(errGeneric, vbInformation, Me.Text)
                     InfinityResultPresent = True
@@ -148,7 +148,7 @@ Partial Friend Class frmSyncBelt
             SELFactors.SetItem(lvitem, 1, state, 0, 0, regionalObj.Convert_LocalisedNegativeSignToMinus(CStr(regionalObj.FormatNumber(Me.SyncBelt.WidthFactorResult, ""))), 0, 0, "", 0, 0, 0, 0, 4)
 
         Catch ex As Exception
-            If objApplication.DisplayAlerts Then
+            If objApplication Is Nothing OrElse objApplication.DisplayAlerts Then
                 If Not InfinityResultPresent Then
                     MsgBox(errGeneric, vbInformation, Me.Text)
                     InfinityResultPresent = True
@@ -231,7 +231,7 @@ Partial Friend Class frmSyncBelt
         Catch ex As Exception
             ' The error box appears only when the application allows alerts, and at most once
             ' while InfinityResultPresent stays set.
-            If objApplication.DisplayAlerts Then
+            If objApplication Is Nothing OrElse objApplication.DisplayAlerts Then
                 If Not InfinityResultPresent Then
                     MsgBox(errGeneric, vbInformation, Me.Text)
                     InfinityResultPresent = True

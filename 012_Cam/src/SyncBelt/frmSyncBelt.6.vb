@@ -76,7 +76,7 @@ Partial Friend Class frmSyncBelt
             SELGrooveDimensions.SetItem(insertedItem, 1, mask, 0, 0, CStr(SEPDoc.UnitsOfMeasure.FormatUnit(UnitTypeConstants.igUnitLength, SyncBelt.UnflangedPulleyWidthResult, SyncBelt.UOM.LengthPrecision)), 0, 0, "", CUInt(0), CUInt(0), 0, 0, 8)
 
         Catch ex As Exception
-            If SEApp.DisplayAlerts Then
+            If SEApp Is Nothing OrElse SEApp.DisplayAlerts Then
                 ' The flag limits the generic message to one showing. It stays True here, so later
                 ' failures stay silent unless something clears it. No message appears when Solid
                 ' Edge alerts are off.

@@ -155,7 +155,7 @@ Partial Friend Class frmSyncBelt
         Catch
             ' The generic message appears only when Solid Edge alerts are on. Otherwise the
             ' failure is silent and the table keeps whatever rows were added before the error.
-            If _Application.DisplayAlerts = True Then
+            If _Application Is Nothing OrElse _Application.DisplayAlerts = True Then
                 MsgBox(errGeneric, vbInformation, Me.Text)
             End If
             Exit Sub
@@ -286,7 +286,7 @@ Partial Friend Class frmSyncBelt
             End With
             Exit Sub
         Catch excep As Exception
-            If _Application.DisplayAlerts = True Then
+            If _Application Is Nothing OrElse _Application.DisplayAlerts = True Then
                 MsgBox(errGeneric, vbInformation, Me.Text)
             End If
             Exit Sub
