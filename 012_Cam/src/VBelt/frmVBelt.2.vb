@@ -345,7 +345,7 @@ Partial Friend Class frmVBelt
 
         Catch ex As Exception
             ' The message is shown only when Solid Edge alerts are enabled.
-            If _seApp.DisplayAlerts = True Then
+            If _seApp Is Nothing OrElse _seApp.DisplayAlerts = True Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
             End If
         Finally

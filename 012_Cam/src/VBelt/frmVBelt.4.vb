@@ -162,7 +162,7 @@ Partial Friend Class frmVBelt
             SELCalculationParameters.SetItem(InsertBeforeOrAfterIndex, 1, ColData, 8, Nothing, CStr(VBelt.ServiceFactor), Nothing, Nothing, "", 0, 0, 0, 0, 11)
 
         Catch
-            If oApp.DisplayAlerts = True Then
+            If oApp Is Nothing OrElse oApp.DisplayAlerts = True Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
             End If
 
@@ -281,7 +281,7 @@ Partial Friend Class frmVBelt
             Next
 
         Catch
-            If oApp.DisplayAlerts = True Then
+            If oApp Is Nothing OrElse oApp.DisplayAlerts = True Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
             End If
 

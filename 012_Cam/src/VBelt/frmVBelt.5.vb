@@ -365,7 +365,7 @@ Partial Friend Class frmVBelt
         Catch
             With Me
                 ' A message is shown only when Solid Edge alerts are enabled.
-                If oSolidEdgeApplication.DisplayAlerts Then
+                If oSolidEdgeApplication Is Nothing OrElse oSolidEdgeApplication.DisplayAlerts Then
                     If Me.InfinityResultPresent = False Then
                         MsgBox(errGeneric, MsgBoxStyle.Information, .Text)
                         ' Marks that the message has been shown, so later failures in the same

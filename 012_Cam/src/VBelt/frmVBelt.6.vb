@@ -293,7 +293,7 @@ Partial Friend Class frmVBelt
 
             ' The message appears only while Solid Edge alerts are enabled. It is shown at most
             ' once per form, since both grids share InfinityResultPresent.
-            If objApplication.DisplayAlerts = True Then
+            If objApplication Is Nothing OrElse objApplication.DisplayAlerts = True Then
                 If InfinityResultPresent = False Then
                     MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
                     InfinityResultPresent = True
@@ -407,7 +407,7 @@ Partial Friend Class frmVBelt
         Catch ex As Exception
             ' Shares InfinityResultPresent with the pulley grid, so a failure in both builders
             ' still shows a single message.
-            If objApplication.DisplayAlerts = True Then
+            If objApplication Is Nothing OrElse objApplication.DisplayAlerts = True Then
                 If InfinityResultPresent = False Then
                     MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
                     InfinityResultPresent = True
