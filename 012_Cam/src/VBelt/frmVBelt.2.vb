@@ -312,6 +312,7 @@ Partial Friend Class frmVBelt
                 Call BuildSELGeneralResults()
                 Me.Refresh()
             End If
+            frmVBeltGuideNew.Dispose()
         Catch ex As Exception
             Me.Cursor = Cursors.Default
             MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
