@@ -98,11 +98,16 @@ Partial Friend Class frmSyncBelt
 
             'Model the part document.
             ErrorCode = ModelABlock(CShort(i + 1))
-            ' On a modelling error the routine leaves at once, so PartFileNames is not updated and
-            ' files saved for earlier pulleys stay on disk.
+            ' On a modelling error the routine leaves at once, so PartFileNames is not updated; the
+            ' files saved for earlier pulleys of a new design are deleted.
             If ErrorCode Then
                 MsgBox(errModelCreation, MsgBoxStyle.Information, Text)
                 PartDocument.Close(False)
+                If Not EditFlag Then
+                    For j As Short = 0 To i - 1
+                        Kill(FN(j))
+                    Next
+                End If
                 Exit Sub
             End If
 
@@ -116,7 +121,7 @@ Partial Friend Class frmSyncBelt
             ThreadSuspendFlag = False
 
             ' An empty path means the save produced no file; the loop stops with Result False so
-            ' the cleanup below removes the pulleys saved before this one.
+            ' the cleanup below runs.
             If PartDocument.Path = "" Then
                 Result = False
                 ThreadSuspendFlag = True
@@ -134,8 +139,8 @@ Partial Friend Class frmSyncBelt
         Next i
 
         ' After Exit For, i is the index of the pulley that failed, so FN(0) to FN(i-1) are the
-        ' saved files to delete. After a full loop i equals NumberOfPullys and Result is True, so
-        ' none of these blocks act.
+        ' saved files to delete for a new design (an edit keeps the files it reopened). After a
+        ' full loop i equals NumberOfPullys and Result is True, so none of these blocks act.
         If i = 0 Then
             If Not Result Then
                 PartDocument.Close(False)
@@ -149,7 +154,7 @@ Partial Friend Class frmSyncBelt
         End If
         If i = 1 Then
             If Not Result Then
-                Kill(FN(0))
+                If Not EditFlag Then Kill(FN(0))
                 PartDocument.Close(False)
                 System.Windows.Forms.Application.DoEvents()
                 item = Nothing
@@ -159,8 +164,10 @@ Partial Friend Class frmSyncBelt
         End If
         If i = 2 Then
             If Not Result Then
-                Kill(FN(0))
-                Kill(FN(1))
+                If Not EditFlag Then
+                    Kill(FN(0))
+                    Kill(FN(1))
+                End If
                 PartDocument.Close(False)
                 System.Windows.Forms.Application.DoEvents()
                 item = Nothing
