@@ -92,10 +92,15 @@ Partial Friend Class frmVBelt
             'create model
             RetVal = ModelABlock(CShort(pulley + 1))
             ' A nonzero result from ModelABlock aborts the whole command; files already saved for
-            ' earlier sheaves are left on disk on this path.
+            ' earlier sheaves of a new design are deleted.
             If RetVal <> 0 Then
                 MsgBox(errModelCreation, MsgBoxStyle.Information, Me.Text)
                 SolidEdgePartDocument.Close(False)
+                If Not EditFlag Then
+                    For j As Short = 0 To pulley - 1
+                        Kill(FullFileName(j))
+                    Next
+                End If
                 Exit Sub
             End If
             SolidEdgeApplication.DisplayAlerts = True
@@ -121,7 +126,8 @@ Partial Friend Class frmVBelt
         Next
 
         ' After Exit For, pulley holds the index of the sheave that failed. For example, a failure
-        ' on the third sheave leaves pulley = 2, and the files of sheaves 0 and 1 are deleted.
+        ' on the third sheave leaves pulley = 2, and the files of sheaves 0 and 1 are deleted (for
+        ' a new design; an edit keeps the files it reopened).
         ' These blocks act only when OkFlag is False.
         If pulley = 0 Then
             If OkFlag = False Then
@@ -135,7 +141,7 @@ Partial Friend Class frmVBelt
 
         If pulley = 1 Then
             If OkFlag = False Then
-                Kill(FullFileName(0))
+                If Not EditFlag Then Kill(FullFileName(0))
 
                 SolidEdgePartDocument.Close(False)
                 System.Windows.Forms.Application.DoEvents()
@@ -147,8 +153,10 @@ Partial Friend Class frmVBelt
 
         If pulley = 2 Then
             If OkFlag = False Then
-                Kill(FullFileName(0))
-                Kill(FullFileName(1))
+                If Not EditFlag Then
+                    Kill(FullFileName(0))
+                    Kill(FullFileName(1))
+                End If
 
                 SolidEdgePartDocument.Close(False)
                 System.Windows.Forms.Application.DoEvents()
