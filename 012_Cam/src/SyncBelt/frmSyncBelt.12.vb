@@ -51,6 +51,10 @@ Partial Friend Class frmSyncBelt
             ' An empty first material property ends the section before any subsection or row is
             ' written.
             If lSEProperties.Item(1).Value = "" Then
+                If EditFlag = True Then
+                    lSEActivePartDoc.Close(False)
+                    lSEActiveAssemblyDoc.Activate()
+                End If
                 lSEActivePartDoc = Nothing
                 lSEActiveAssemblyDoc = Nothing
                 lSEActiveDoc = Nothing
@@ -164,6 +168,7 @@ Partial Friend Class frmSyncBelt
             If EditFlag = True Then
                 Me.Focus()
                 lSEActivePartDoc.Close(False)
+                lSEActivePartDoc = Nothing
                 lSEActiveAssemblyDoc.Activate()
             End If
 
@@ -172,6 +177,15 @@ Partial Friend Class frmSyncBelt
             lRowsLastIndex = lCtr
         Catch ex As Exception
         Finally
+            ' A part opened for editing and not yet closed is closed without saving, and the
+            ' assembly becomes active again.
+            If lSEActivePartDoc IsNot Nothing Then
+                Try
+                    lSEActivePartDoc.Close(False)
+                    lSEActiveAssemblyDoc.Activate()
+                Catch
+                End Try
+            End If
             ' References are dropped whether the rows were built or an error was swallowed.
             lSEActivePartDoc = Nothing
             lSEActiveAssemblyDoc = Nothing
