@@ -47,6 +47,10 @@ Partial Friend Class frmVBelt
             ' An empty first property means no material is set, so the report gets no material
             ' section.
             If SEProperties.Item(1).Value = "" Then
+                If EditFlag Then
+                    SEPartDocument.Close(False)
+                    SEAssemblyDocument.Activate()
+                End If
                 SEPartDocument = Nothing
                 SEAssemblyDocument = Nothing
                 SEDocument = Nothing
@@ -160,6 +164,7 @@ Partial Friend Class frmVBelt
             If EditFlag = True Then
                 Me.Focus()
                 SEPartDocument.Close(False)
+                SEPartDocument = Nothing
                 SEAssemblyDocument.Activate()
             End If
             ' Set only when every row was written. On an exception the rows written so far remain,
@@ -167,6 +172,15 @@ Partial Friend Class frmVBelt
             lRowsLastIndex = iRowIndex
         Catch ex As Exception
         Finally
+            ' A part opened for editing and not yet closed is closed without saving, and the
+            ' assembly becomes active again.
+            If SEPartDocument IsNot Nothing Then
+                Try
+                    SEPartDocument.Close(False)
+                    SEAssemblyDocument.Activate()
+                Catch
+                End Try
+            End If
             ' Runs on every path, including the early exits, to drop the COM references taken
             ' above.
             SEPartDocument = Nothing
