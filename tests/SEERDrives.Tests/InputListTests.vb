@@ -22,4 +22,29 @@ Public Class InputListTests
         Assert.Equal("120", CStr(chosen))
     End Sub
 
+    ' The service factor dialog shows 1.5 as "1,5" where the comma is the decimal separator;
+    ' leaving its box keeps the factor.
+    <Fact>
+    Public Sub ChainServiceFactorShownWithADecimalCommaIsKeptWhenItsBoxIsLeft()
+        Chain.modIOVariables.StdChoosen = 1
+        Chain.modIOVariables.EditFlag = False
+        Dim kept As Double
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        DriveTests.WithDialog(New Chain.frmChains(), Sub(frm)
+                                                         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                                                         Try
+                                                             Using dialog As New Chain.frmChainsServiceFactor()
+                                                                 dialog.ServiceFactor = 1.5
+                                                                 dialog.Show()
+                                                                 Dim box As TextBox = CType(dialog.Controls.Find("txtServiceFactor", True)(0), TextBox)
+                                                                 GetType(Control).GetMethod("OnLostFocus", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {EventArgs.Empty})
+                                                                 kept = dialog.ServiceFactor
+                                                             End Using
+                                                         Finally
+                                                             Threading.Thread.CurrentThread.CurrentCulture = culture
+                                                         End Try
+                                                     End Sub, pressCalculate:=False)
+        Assert.Equal(1.5, kept, 9)
+    End Sub
+
 End Class
