@@ -104,11 +104,11 @@ Module mod3456RPoly
                 End If
 
                 If tempAngle3 > 0 And tempAngle3 < 180 Then
-                    ' 0.01745 converts degrees to radians.
-                    xPoint111 = (Math.Sin(tempAngle2 * 0.01745) * segmentRadius)
+                    ' PI / 180 converts degrees to radians.
+                    xPoint111 = (Math.Sin(tempAngle2 * (Math.PI / 180)) * segmentRadius)
                     xPoint111 = xPoint111
                     xPoint11 = (cMaximumLift + (CamBaseRadius - xPoint111))
-                    yPoint111 = (Math.Cos(tempAngle2 * 0.01745) * segmentRadius)
+                    yPoint111 = (Math.Cos(tempAngle2 * (Math.PI / 180)) * segmentRadius)
                     yPoint111 = yPoint111
                     yPoint11 = (cMaximumLift + (CamBaseRadius + yPoint111))
                     pointArray(pointArrayCounter).X_Coordinate = xPoint111
@@ -127,10 +127,10 @@ Module mod3456RPoly
                 ' A narrow band so that a step landing on 180 after accumulated rounding still
                 ' produces a point.
                 If (tempAngle3 >= 180) And tempAngle3 < 180.0001 Then
-                    xPoint111 = (Math.Sin(tempAngle2 * 0.01745) * segmentRadius)
+                    xPoint111 = (Math.Sin(tempAngle2 * (Math.PI / 180)) * segmentRadius)
                     xPoint111 = xPoint111
                     xPoint11 = (cMaximumLift + (CamBaseRadius - xPoint111))
-                    yPoint111 = (Math.Cos(tempAngle2 * 0.01745) * segmentRadius)
+                    yPoint111 = (Math.Cos(tempAngle2 * (Math.PI / 180)) * segmentRadius)
                     yPoint111 = yPoint111
                     yPoint11 = (cMaximumLift + (CamBaseRadius + yPoint111))
 
@@ -147,10 +147,10 @@ Module mod3456RPoly
 
 
                 If (tempAngle3 > 180.0001 And tempAngle3 < 360) Then
-                    xPoint111 = (Math.Sin(tempAngle2 * 0.01745) * segmentRadius)
+                    xPoint111 = (Math.Sin(tempAngle2 * (Math.PI / 180)) * segmentRadius)
                     xPoint111 = xPoint111
                     xPoint11 = (cMaximumLift + (CamBaseRadius - xPoint111))
-                    yPoint111 = (Math.Cos(tempAngle2 * 0.01745) * segmentRadius)
+                    yPoint111 = (Math.Cos(tempAngle2 * (Math.PI / 180)) * segmentRadius)
                     yPoint111 = yPoint111
                     yPoint11 = (cMaximumLift + (CamBaseRadius + yPoint111))
 

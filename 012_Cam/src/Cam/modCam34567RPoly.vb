@@ -169,14 +169,14 @@ skip2:
 
                 If tempAngle3 > 0 And tempAngle3 < 180 Then
 
-                    ' 0.01745 is close to pi/180, so it converts degrees to radians. Points are
+                    ' PI / 180 converts degrees to radians. Points are
                     ' scaled by 1/1000 for the model array.
-                    xPoint111 = Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = Sin(tempAngle2 * (PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
 
                     xPoint11 = (cMaximumLift + (CamBaseRadius - xPoint111))
 
-                    yPoint111 = Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = Cos(tempAngle2 * (PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -198,12 +198,12 @@ skip2:
                 If tempAngle3 >= 180 And tempAngle3 < 180.0001 Then
 
 
-                    xPoint111 = Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = Sin(tempAngle2 * (PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
 
                     xPoint11 = (cMaximumLift + (CamBaseRadius - xPoint111))
 
-                    yPoint111 = Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = Cos(tempAngle2 * (PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -227,12 +227,12 @@ skip2:
                 If tempAngle3 > 180.0001 And tempAngle3 < 360 Then
 
 
-                    xPoint111 = Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = Sin(tempAngle2 * (PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
 
                     xPoint11 = (cMaximumLift + (CamBaseRadius - xPoint111))
 
-                    yPoint111 = Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = Cos(tempAngle2 * (PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 

@@ -90,11 +90,11 @@ Module modCamCycloidal
 
                 'Find values for quadrant I
                 If tempAngle3 > 0 And tempAngle3 < 180 Then
-                    xPoint111 = Math.Sin((tempAngle2 * 0.01745)) * segmentRadius
+                    xPoint111 = Math.Sin((tempAngle2 * (Math.PI / 180))) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
 
-                    yPoint111 = Math.Cos((tempAngle2 * 0.01745)) * segmentRadius
+                    yPoint111 = Math.Cos((tempAngle2 * (Math.PI / 180))) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
                     pointArray(pointArrayCounter).X_Coordinate = xPoint111
@@ -113,11 +113,11 @@ Module modCamCycloidal
 
                 'Find values for points 3/4 and points 4/3
                 If tempAngle3 >= 180 And tempAngle3 < 180.0001 Then
-                    xPoint111 = Math.Sin((tempAngle2 * 0.01745)) * segmentRadius
+                    xPoint111 = Math.Sin((tempAngle2 * (Math.PI / 180))) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
 
-                    yPoint111 = Math.Cos((tempAngle2 * 0.01745)) * segmentRadius
+                    yPoint111 = Math.Cos((tempAngle2 * (Math.PI / 180))) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -135,10 +135,10 @@ Module modCamCycloidal
 
                 'Find values for quadrant II
                 If tempAngle3 > 180.0001 And tempAngle3 < 360 Then
-                    xPoint111 = Math.Sin((tempAngle2 * 0.01745)) * segmentRadius
+                    xPoint111 = Math.Sin((tempAngle2 * (Math.PI / 180))) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
-                    yPoint111 = Math.Cos((tempAngle2 * 0.01745)) * segmentRadius
+                    yPoint111 = Math.Cos((tempAngle2 * (Math.PI / 180))) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
                     pointArray(pointArrayCounter).X_Coordinate = xPoint111

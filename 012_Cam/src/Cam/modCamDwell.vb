@@ -102,14 +102,12 @@ Module modCamDwell
                         xPoint11 = cMaximumLift + segmentStartRadius
                         yPoint11 = cMaximumLift + 2 * segmentStartRadius
                     Else
-                        ' 0.01745 is a rounded degree-to-radian factor; the curvature code uses
-                        ' the full value.
-                        xPoint111 = Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                        xPoint111 = Math.Sin(tempAngle2 * (Math.PI / 180)) * segmentRadius
                         xPoint111 = xPoint111
 
                         xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
 
-                        yPoint111 = Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                        yPoint111 = Math.Cos(tempAngle2 * (Math.PI / 180)) * segmentRadius
                         yPoint111 = yPoint111
 
 
@@ -133,10 +131,10 @@ Module modCamDwell
                     ANArray(angleCounter) = tempAngle2
                     'plot segment radial line
 
-                    xPoint111 = Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = Math.Sin(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
-                    yPoint111 = Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = Math.Cos(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
                     pointArray(pointArrayCounter).X_Coordinate = xPoint111 : pointArray(pointArrayCounter).Y_Coordinate = yPoint111

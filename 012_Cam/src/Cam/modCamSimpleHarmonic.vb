@@ -90,10 +90,10 @@ Module modCamSimpleHarmonic
                 'for the region angle greater than 0 but less than 180
                 If tempAngle3 > 0 And tempAngle3 < 180 Then
                     'conversion to cartesian system
-                    xPoint111 = Math.Sin(tempAngle2 * (0.01745)) * segmentRadius
+                    xPoint111 = Math.Sin(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + ((CamBaseRadius - xPoint111))
-                    yPoint111 = (Math.Cos(tempAngle2 * (0.01745)) * segmentRadius)
+                    yPoint111 = (Math.Cos(tempAngle2 * (Math.PI / 180)) * segmentRadius)
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + ((CamBaseRadius + yPoint111))
                     '***** Creating Array for Profile Drawing
@@ -111,10 +111,10 @@ Module modCamSimpleHarmonic
                 'for the angle of 180 degree
                 If tempAngle3 >= 180 And tempAngle3 < 180.0001 Then
                     'Conversion to cartesian system
-                    xPoint111 = Math.Sin(tempAngle2 * (0.01745)) * segmentRadius
+                    xPoint111 = Math.Sin(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + ((CamBaseRadius - xPoint111))
-                    yPoint111 = (Math.Cos(tempAngle2 * (0.01745)) * segmentRadius)
+                    yPoint111 = (Math.Cos(tempAngle2 * (Math.PI / 180)) * segmentRadius)
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + ((CamBaseRadius + yPoint111))
                     '***** Creating Array for Profile Drawing
@@ -132,10 +132,10 @@ Module modCamSimpleHarmonic
                 'for angle greater than 180 degree and less than 360 degree
                 If tempAngle3 > 180.0001 And tempAngle3 < 360 Then
                     'Conversion to cartesian system
-                    xPoint111 = Math.Sin(tempAngle2 * (0.01745)) * segmentRadius
+                    xPoint111 = Math.Sin(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + ((CamBaseRadius - xPoint111))
-                    yPoint111 = (Math.Cos(tempAngle2 * (0.01745)) * segmentRadius)
+                    yPoint111 = (Math.Cos(tempAngle2 * (Math.PI / 180)) * segmentRadius)
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + ((CamBaseRadius + yPoint111))
                     '***** Creating Array for Profile Drawing

@@ -130,14 +130,14 @@ Module modCycloidalC50
 
                 If (tempAngle3 > 0 And tempAngle3 < 180) Then
 
-                    ' 0.01745 converts degrees to radians. Adding cMaximumLift and CamBaseRadius
+                    ' PI / 180 converts degrees to radians. Adding cMaximumLift and CamBaseRadius
                     ' places the cam centre at that offset in both axes of gArray. pointArray
                     ' keeps the unshifted values.
-                    xPoint111 = Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = Math.Sin(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
 
-                    yPoint111 = Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = Math.Cos(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -155,11 +155,11 @@ Module modCycloidalC50
                 End If
                 If ((tempAngle3 >= 180) And (tempAngle3 < 180.0001)) Then
 
-                    xPoint111 = Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = Math.Sin(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
 
-                    yPoint111 = Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = Math.Cos(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -176,11 +176,11 @@ Module modCycloidalC50
                     modelCounter = modelCounter + 2
                 End If
                 If (tempAngle3 > 180.0001 And tempAngle3 < 360) Then
-                    xPoint111 = Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = Math.Sin(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
 
-                    yPoint111 = Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = Math.Cos(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 

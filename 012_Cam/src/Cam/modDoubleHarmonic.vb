@@ -113,13 +113,13 @@ Module modDoubleHarmonic
                 If tempAngle3 > 0 And tempAngle3 < 180 Then
                     ' The three angle branches compute identical points, so a change to one must
                     ' be repeated in the others.
-                    xPoint111 = (System.Math.Sin(tempAngle2 * 0.01745) * segmentRadius)
+                    xPoint111 = (System.Math.Sin(tempAngle2 * (System.Math.PI / 180)) * segmentRadius)
                     xPoint111 = xPoint111
                     ' Adding the lift and CamBaseRadius shifts the centre so that model
                     ' coordinates stay positive.
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
 
-                    yPoint111 = (System.Math.Cos(tempAngle2 * 0.01745) * segmentRadius)
+                    yPoint111 = (System.Math.Cos(tempAngle2 * (System.Math.PI / 180)) * segmentRadius)
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -142,11 +142,11 @@ Module modDoubleHarmonic
                 'boundary- 180 degree'
 
                 If tempAngle3 >= 180 And tempAngle3 < 180.0001 Then
-                    xPoint111 = (System.Math.Sin(tempAngle2 * 0.01745) * segmentRadius)
+                    xPoint111 = (System.Math.Sin(tempAngle2 * (System.Math.PI / 180)) * segmentRadius)
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
 
-                    yPoint111 = (System.Math.Cos(tempAngle2 * 0.01745) * segmentRadius)
+                    yPoint111 = (System.Math.Cos(tempAngle2 * (System.Math.PI / 180)) * segmentRadius)
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -164,11 +164,11 @@ Module modDoubleHarmonic
                 End If
                 'Third Quadrant'
                 If tempAngle3 > 180.0001 And tempAngle3 < 360 Then
-                    xPoint111 = (System.Math.Sin(tempAngle2 * 0.01745) * segmentRadius)
+                    xPoint111 = (System.Math.Sin(tempAngle2 * (System.Math.PI / 180)) * segmentRadius)
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
 
-                    yPoint111 = (System.Math.Cos(tempAngle2 * 0.01745) * segmentRadius)
+                    yPoint111 = (System.Math.Cos(tempAngle2 * (System.Math.PI / 180)) * segmentRadius)
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 

@@ -153,14 +153,14 @@ Module modMSC50
                 End If
 
                 ' tempAngle3 only picks the band. The coordinates use segmentAngle through
-                ' tempAngle2, with 0.01745 as the degrees to radians factor. The three band blocks
+                ' tempAngle2, with PI / 180 as the degrees to radians factor. The three band blocks
                 ' run the same code, so a change must go into all of them.
                 If (modIOVariables.tempAngle3 > 0.0) And (modIOVariables.tempAngle3 < 180.0) Then
                     '0 < ANGLE < 180
-                    modIOVariables.xPoint111 = CDbl(System.Math.Sin(modIOVariables.tempAngle2 * 0.01745)) * modIOVariables.segmentRadius
+                    modIOVariables.xPoint111 = CDbl(System.Math.Sin(modIOVariables.tempAngle2 * (System.Math.PI / 180))) * modIOVariables.segmentRadius
                     modIOVariables.xPoint111 = modIOVariables.xPoint111 'x coordinate and y coordinate of points on the circle
                     modIOVariables.xPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius - modIOVariables.xPoint111)
-                    modIOVariables.yPoint111 = CDbl(System.Math.Cos(modIOVariables.tempAngle2 * 0.01745)) * modIOVariables.segmentRadius
+                    modIOVariables.yPoint111 = CDbl(System.Math.Cos(modIOVariables.tempAngle2 * (System.Math.PI / 180))) * modIOVariables.segmentRadius
                     modIOVariables.yPoint111 = modIOVariables.yPoint111
                     modIOVariables.yPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius + modIOVariables.yPoint111)
 
@@ -179,11 +179,11 @@ Module modMSC50
 
                 If (modIOVariables.tempAngle3 >= 180.0) And (modIOVariables.tempAngle3 < 180.0001) Then
                     '180 <= ANGLE < 180.0001
-                    modIOVariables.xPoint111 = CDbl(System.Math.Sin(modIOVariables.tempAngle2 * 0.01745)) * modIOVariables.segmentRadius
+                    modIOVariables.xPoint111 = CDbl(System.Math.Sin(modIOVariables.tempAngle2 * (System.Math.PI / 180))) * modIOVariables.segmentRadius
                     modIOVariables.xPoint111 = modIOVariables.xPoint111 'x coordinate and y coordinate of points on the circle
 
                     modIOVariables.xPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius - modIOVariables.xPoint111)
-                    modIOVariables.yPoint111 = CDbl(System.Math.Cos(modIOVariables.tempAngle2 * 0.01745)) * modIOVariables.segmentRadius
+                    modIOVariables.yPoint111 = CDbl(System.Math.Cos(modIOVariables.tempAngle2 * (System.Math.PI / 180))) * modIOVariables.segmentRadius
                     modIOVariables.yPoint111 = modIOVariables.yPoint111
                     modIOVariables.yPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius + modIOVariables.yPoint111)
 
@@ -200,11 +200,11 @@ Module modMSC50
 
                 If (modIOVariables.tempAngle3 > 180.0001) And (modIOVariables.tempAngle3 < 360.0) Then
                     '180.0001 < ANGLE < 360
-                    modIOVariables.xPoint111 = CDbl(System.Math.Sin(modIOVariables.tempAngle2 * 0.01745)) * modIOVariables.segmentRadius
+                    modIOVariables.xPoint111 = CDbl(System.Math.Sin(modIOVariables.tempAngle2 * (System.Math.PI / 180))) * modIOVariables.segmentRadius
                     modIOVariables.xPoint111 = modIOVariables.xPoint111 'x coordinate and y coordinate of points on the circle
 
                     modIOVariables.xPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius - modIOVariables.xPoint111)
-                    modIOVariables.yPoint111 = CDbl(System.Math.Cos(modIOVariables.tempAngle2 * 0.01745)) * modIOVariables.segmentRadius
+                    modIOVariables.yPoint111 = CDbl(System.Math.Cos(modIOVariables.tempAngle2 * (System.Math.PI / 180))) * modIOVariables.segmentRadius
                     modIOVariables.yPoint111 = modIOVariables.yPoint111
                     modIOVariables.yPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius + modIOVariables.yPoint111)
 

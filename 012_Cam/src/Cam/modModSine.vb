@@ -132,10 +132,10 @@ Module modModSine
 
                 'Rise or Dwell
                 If (tempAngle3 > 0) And tempAngle3 < 180 Then
-                    xPoint111 = System.Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = System.Math.Sin(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
-                    yPoint111 = System.Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = System.Math.Cos(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -156,10 +156,10 @@ Module modModSine
                 ' tempAngle3 of exactly 180.0001 matches none of the three blocks, and no profile
                 ' point is added for it.
                 If tempAngle3 >= 180 And tempAngle3 < 180.0001 Then
-                    xPoint111 = System.Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = System.Math.Sin(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
-                    yPoint111 = System.Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = System.Math.Cos(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -176,10 +176,10 @@ Module modModSine
                 End If
 
                 If tempAngle3 > 180.0001 And tempAngle3 < 360 Then
-                    xPoint111 = System.Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = System.Math.Sin(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
-                    yPoint111 = System.Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = System.Math.Cos(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 

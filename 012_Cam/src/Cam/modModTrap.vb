@@ -148,14 +148,14 @@ Module modModTrap
 
 
                 If tempAngle3 > 0 And tempAngle3 < 180 Then
-                    xPoint111 = System.Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = System.Math.Sin(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111 'Y coord
                     ' X uses minus sine and Y uses cosine, both shifted by cMaximumLift +
                     ' CamBaseRadius. pointArray keeps the unshifted values, while gArray stores
                     ' the shifted pair, divided by 1000, at modelCounter and modelCounter + 1.
                     xPoint11 = cMaximumLift + (CamBaseRadius + -xPoint111) 'X coord
 
-                    yPoint111 = System.Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = System.Math.Cos(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -171,11 +171,11 @@ Module modModTrap
                 End If
 
                 If tempAngle3 >= 180 And tempAngle3 < 180.0001 Then
-                    xPoint111 = System.Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = System.Math.Sin(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111 'Y coord
                     xPoint11 = cMaximumLift + (CamBaseRadius + -xPoint111) 'X coord
 
-                    yPoint111 = System.Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = System.Math.Cos(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -191,11 +191,11 @@ Module modModTrap
                 End If
 
                 If tempAngle3 > 180.0001 And tempAngle3 < 360 Then
-                    xPoint111 = System.Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = System.Math.Sin(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111 'Y coord
                     xPoint11 = cMaximumLift + (CamBaseRadius + -xPoint111) 'X coord
 
-                    yPoint111 = System.Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = System.Math.Cos(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 

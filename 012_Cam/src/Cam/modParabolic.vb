@@ -130,14 +130,13 @@ Module modParabolic
 
                 End If
                 ' The angle is measured from the Y axis, with sin giving X and cos giving Y.
-                ' 0.01745 is slightly under π/180, so 90° becomes 1.5705 rad. The model point
-                ' mirrors X about lift + R and shifts Y by lift + R, while pointArray gets the
-                ' unshifted point.
+                ' The model point mirrors X about lift + R and shifts Y by lift + R, while
+                ' pointArray gets the unshifted point.
                 If (modIOVariables.tempAngle3 > 0 And modIOVariables.tempAngle3 < 180) Then
-                    modIOVariables.xPoint111 = Sin(modIOVariables.tempAngle2 * 0.01745) * modIOVariables.segmentRadius
+                    modIOVariables.xPoint111 = Sin(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.xPoint111 = modIOVariables.xPoint111
                     modIOVariables.xPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius - modIOVariables.xPoint111))
-                    modIOVariables.yPoint111 = Cos(modIOVariables.tempAngle2 * 0.01745) * modIOVariables.segmentRadius
+                    modIOVariables.yPoint111 = Cos(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.yPoint111 = modIOVariables.yPoint111
                     modIOVariables.yPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius + modIOVariables.yPoint111))
 
@@ -170,10 +169,10 @@ Module modParabolic
                 ' angle, or one above 360 that does not round to 360 matches no branch, so that
                 ' step writes no point and no stored value while the counters still advance.
                 If (modIOVariables.tempAngle3 >= 180 And modIOVariables.tempAngle3 < 180.0001) Then
-                    modIOVariables.xPoint111 = Sin(modIOVariables.tempAngle2 * 0.01745) * modIOVariables.segmentRadius
+                    modIOVariables.xPoint111 = Sin(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.xPoint111 = modIOVariables.xPoint111
                     modIOVariables.xPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius - modIOVariables.xPoint111))
-                    modIOVariables.yPoint111 = Cos(modIOVariables.tempAngle2 * 0.01745) * modIOVariables.segmentRadius
+                    modIOVariables.yPoint111 = Cos(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.yPoint111 = modIOVariables.yPoint111
                     modIOVariables.yPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius + modIOVariables.yPoint111))
 
@@ -201,10 +200,10 @@ Module modParabolic
                 End If
 
                 If (modIOVariables.tempAngle3 > 180.0001 And modIOVariables.tempAngle3 < 360) Then
-                    modIOVariables.xPoint111 = Sin(modIOVariables.tempAngle2 * 0.01745) * modIOVariables.segmentRadius
+                    modIOVariables.xPoint111 = Sin(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.xPoint111 = modIOVariables.xPoint111
                     modIOVariables.xPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius - modIOVariables.xPoint111))
-                    modIOVariables.yPoint111 = Cos(modIOVariables.tempAngle2 * 0.01745) * modIOVariables.segmentRadius
+                    modIOVariables.yPoint111 = Cos(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.yPoint111 = modIOVariables.yPoint111
                     modIOVariables.yPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius + modIOVariables.yPoint111))
 
