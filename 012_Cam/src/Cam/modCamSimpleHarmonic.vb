@@ -179,11 +179,11 @@ Module modCamSimpleHarmonic
                 r = actualDisplacement
                 x = actualVelocity
                 xDash = Actualacceleration
-                x = segmentRadius + ((cFinalLift - cInitialLift) * r)
+                x = segmentRadius
                 ' Derivative with respect to cam angle in radians. A lift change of 10 over 90
                 ' degrees gives 10 / 1.5708 = 6.37 per unit of the velocity coefficient.
-                xDash = ((cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) * actualVelocity)
-                xDoubleDash = ((cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (Math.PI / 180)) ^ 2) * Actualacceleration)
+                xDash = (Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) * actualVelocity)
+                xDoubleDash = (Math.Abs(cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (Math.PI / 180)) ^ 2) * Actualacceleration)
 
                 'For calculating total time taken by the segment
                 m = cEndAngle - cStartinAngle

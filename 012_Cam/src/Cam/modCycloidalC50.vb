@@ -239,9 +239,9 @@ Module modCycloidalC50
                 reqB = actualVelocity
                 reqC = Actualacceleration
 
-                reqH = segmentRadius + ((cFinalLift - cInitialLift) * reqK)
-                reqI = ((cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180))) * actualVelocity
-                reqJ = ((cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (Math.PI / 180)) ^ 2)) * Actualacceleration
+                reqH = segmentRadius
+                reqI = (Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180))) * actualVelocity
+                reqJ = (Math.Abs(cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (Math.PI / 180)) ^ 2)) * Actualacceleration
 
                 reqG = cEndAngle - cStartinAngle
                 ' This is the segment duration in the cycle's time unit. For example, a cycle of 2

@@ -266,8 +266,8 @@ Module modMSC50
                 ' the lift change over the segment angle in radians, once and twice. Equal start
                 ' and end angles divide by zero.
                 newRadius = modIOVariables.segmentRadius
-                className = (cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) * modIOVariables.actualVelocity
-                newAcceleration = (cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) ^ 2 * modIOVariables.Actualacceleration
+                className = Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) * modIOVariables.actualVelocity
+                newAcceleration = Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) ^ 2 * modIOVariables.Actualacceleration
                 ' Bug Id : 12311 
                 ' Modified the value of NewAngle to (cEndAngle - cStartinAngle) instead of cEndAngle to fix the RoC wrong calculation.
                 NewAngle = (cEndAngle - cStartinAngle)

@@ -252,8 +252,8 @@ Module modModTrap
                 ' segment angle in radians turns them into rates per radian. Example: a lift from
                 ' 0 to 10 over 0 to 90 degrees gives 10 / 1.5708, about 6.37, so the peak
                 ' coefficient of 2 becomes about 12.7.
-                trueV = (cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (System.Math.PI / 180)) * actualVelocity
-                trueA = (cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (System.Math.PI / 180)) ^ 2) * Actualacceleration
+                trueV = System.Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (System.Math.PI / 180)) * actualVelocity
+                trueA = System.Math.Abs(cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (System.Math.PI / 180)) ^ 2) * Actualacceleration
 
                 Dim CovAngle As Double
                 Dim cycTimePrCovAngle As Double

@@ -271,16 +271,15 @@ Module modParabolic
                 displacementC = modIOVariables.actualDisplacement
                 velocityC = modIOVariables.actualVelocity
                 accelerationC = modIOVariables.Actualacceleration
-                ' On a fall, both the lift difference and the flipped displacement are negative,
-                ' so this added term has the same sign as on a rise. The same holds for the
-                ' velocity and acceleration terms below.
-                segmentRadiusC = modIOVariables.segmentRadius + ((cFinalLift - cInitialLift) * displacementC)
+                ' segmentRadius already holds the displacement, and the flipped velocity and
+                ' acceleration carry the sign of a fall.
+                segmentRadiusC = modIOVariables.segmentRadius
                 ' Derivatives are taken per radian of the stroke. Example: a lift from 0 to 20
                 ' over 0° to 90° gives 20 / 1.5708 = 12.73 per unit of velocity, and 20 / 2.4674 ×
                 ' 4 = 32.42 for an acceleration of 4. Equal start and end angles divide by zero
                 ' and give Infinity or NaN.
-                resolutionOfVelocity = (cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * Math.PI / 180)) * modIOVariables.actualVelocity
-                resolutionOfAcceleration = (cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * Math.PI / 180) ^ 2 * modIOVariables.Actualacceleration
+                resolutionOfVelocity = Abs(cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * Math.PI / 180)) * modIOVariables.actualVelocity
+                resolutionOfAcceleration = Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * Math.PI / 180) ^ 2 * modIOVariables.Actualacceleration
                 CamStrokeAngle = (cEndAngle - cStartinAngle)
                 ' This is the stroke's share of the cycle: a cycle of 2 over a 90° stroke gives
                 ' 0.5. The plot series below use it, while the stored arrays above use the full
