@@ -264,7 +264,7 @@ Module mod3456RPoly
             Camshapesegmentstartradius = Camshapesegmentradius
 
         Catch ex As Exception
-
+            Throw
         End Try
 		
 		

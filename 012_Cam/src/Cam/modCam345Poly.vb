@@ -243,7 +243,7 @@ Module modCam345Poly
 
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub

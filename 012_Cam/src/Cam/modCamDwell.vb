@@ -251,6 +251,7 @@ Module modCamDwell
             '------------------------------------------------------------------------------------------------
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 

@@ -251,6 +251,7 @@ Module modCamSimpleHarmonic
             Camshapesegmentradius = regionalObj.FormatNumber(Camshapesegmentradius, "0.00")
             Camshapesegmentstartradius = Camshapesegmentradius
         Catch myException As Exception
+            Throw
         End Try
     End Sub
 

@@ -1,8 +1,8 @@
 Namespace Cam
 Module modCycloidalC50
     Sub prepCamCycloidalC50Roller(ByVal cBaseRadius As Double, ByVal cFollowerRadius As Double, ByVal cMaximumLift As Double, ByVal cInitialLift As Double, ByVal cFinalLift As Double, ByVal cStartinAngle As Double, ByVal cEndAngle As Double, ByVal cSteps As Double, ByVal cCycleTime As Double, ByVal cScaleheight As Double, ByVal cScalewidth As Double, ByVal cprofile As Short, ByVal cScaleheightProfileDisplay As Double, ByVal cScalewidthProfileDisplay As Double, ByVal cScaleleftProfileDisplay As Double, ByVal cScaletopProfileDisplay As Double, ByVal cEccentricity As Double)
-        ' Any exception ends the calculation silently, leaving the arrays filled up to the failing
-        ' step.
+        ' Any exception ends the calculation and is passed to the caller, leaving the arrays filled
+        ' up to the failing step.
         Try
 
             Dim cnt As Short
@@ -326,6 +326,7 @@ Module modCycloidalC50
             Camshapesegmentradius = regionalObj.FormatNumber(Camshapesegmentradius, "0.00")
             Camshapesegmentstartradius = Camshapesegmentradius
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 

@@ -346,6 +346,7 @@ Module modMSC50
             modIOVariables.Camshapesegmentradius = modIOVariables.regionalObj.FormatNumber(modIOVariables.Camshapesegmentradius, "0.00")
             modIOVariables.Camshapesegmentstartradius = modIOVariables.Camshapesegmentradius
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub

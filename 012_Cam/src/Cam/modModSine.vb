@@ -315,6 +315,7 @@ Module modModSine
             Camshapesegmentstartradius = Camshapesegmentradius
 
         Catch ex As Exception
+            Throw
         End Try
 	End Sub
 #End Region

@@ -9,8 +9,8 @@ Module modModTrap
                            ByVal cScalewidthProfileDisplay As Double, ByVal cScaleleftProfileDisplay As Double,
                            ByVal cScaletopProfileDisplay As Double, ByVal cEccentricity As Double)
 
-        ' Any exception ends the segment silently. The arrays keep the steps already written, and
-        ' the LastX and radius carry-over after the loop is skipped.
+        ' Any exception ends the segment and is passed to the caller. The arrays keep the steps
+        ' already written, and the LastX and radius carry-over after the loop is skipped.
         Try
             Dim fourPointCounter As Short = 0
             Scaleheight = cScaleheight 'Camshape Design values
@@ -330,7 +330,7 @@ Module modModTrap
             Camshapesegmentstartradius = Camshapesegmentradius
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub

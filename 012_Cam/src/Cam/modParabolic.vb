@@ -4,7 +4,7 @@ Imports System.Math
 Namespace Cam
 Module modParabolic
     Public Sub prepCamParabolicRoller(ByVal cBaseRadius As Double, ByVal cFollowerRadius As Double, ByVal cMaximumLift As Double, ByVal cInitialLift As Double, ByVal cFinalLift As Double, ByVal cStartinAngle As Double, ByVal cEndAngle As Double, ByVal cSteps As Double, ByVal cCycleTime As Double, ByVal cScaleheight As Double, ByVal cScalewidth As Double, ByVal cprofile As Short, ByVal cScaleheightProfileDisplay As Double, ByVal cScalewidthProfileDisplay As Double, ByVal cScaleleftProfileDisplay As Double, ByVal cScaletopProfileDisplay As Double, ByVal cEccentricity As Double)
-        ' Any exception, such as an index past an array's bounds, is caught and ignored. The
+        ' Any exception, such as an index past an array's bounds, is passed to the caller. The
         ' arrays and counters stay filled up to the step that failed.
         Try
             Dim modelCounter As Short = 0
@@ -348,6 +348,7 @@ Module modParabolic
             modIOVariables.Camshapesegmentradius = modIOVariables.regionalObj.FormatNumber(modIOVariables.Camshapesegmentradius, "0.00")
             modIOVariables.Camshapesegmentstartradius = modIOVariables.Camshapesegmentradius
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 End Module
