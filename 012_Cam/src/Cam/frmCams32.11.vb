@@ -90,10 +90,11 @@ Partial Friend Class frmCams32
 
             ReDim Preserve lRows(UBound(lRows) + 1)
 
-            ' This is only reached when every row was written, so on failure the caller keeps its
-            ' previous last index.
+            ' This is only reached when every row was written; on failure the Catch keeps the
+            ' rows written so far.
             lRowsLastIndex = RowCounter
         Catch ex As Exception
+            lRowsLastIndex = UBound(lRows) - 1
             ' Errors are shown to the user rather than rethrown, so the caller carries on.
             MsgBox(ex.Message)
         End Try

@@ -133,12 +133,12 @@ Partial Friend Class frmCams32
                 ReDim Preserve lRows(UBound(lRows) + 1)
 
             Next
-            ' Reached only when every segment is written. After a swallowed exception,
-            ' lRowsLastIndex keeps the value the caller passed in, even if some rows were already
-            ' filled.
+            ' Reached only when every segment is written. After an exception the Catch keeps the
+            ' rows already filled.
             lRowsLastIndex = lRowsIndex
 
         Catch ex As Exception
+            lRowsLastIndex = UBound(lRows) - 1
         Finally
             ' Drops the reference to the Solid Edge document whether or not report building
             ' succeeded.
