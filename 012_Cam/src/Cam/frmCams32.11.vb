@@ -140,7 +140,6 @@ Partial Friend Class frmCams32
             ' An empty first item means no rows and no new subsection are added. The Finally block
             ' still runs.
             If props.Item(1).Value = "" Then
-                partDoc = Nothing
                 doc = Nothing
                 uom = Nothing
                 Exit Sub
@@ -244,6 +243,7 @@ Partial Friend Class frmCams32
             If EditFlag Then
                 Me.Focus()
                 partDoc.Close(False)
+                partDoc = Nothing
                 asmDoc.Activate()
             End If
 
@@ -254,8 +254,13 @@ Partial Friend Class frmCams32
             lRowsLastIndex = UBound(lRows) - 1
             MsgBox(ex.Message)
         Finally
-            ' Runs on every exit path, including the early Exit Sub and exceptions, and drops all
-            ' COM references held by this method.
+            ' Runs on every exit path, including the early Exit Sub and exceptions: a part opened
+            ' above and not yet closed is closed unsaved and the assembly is active again, and all
+            ' COM references held by this method are dropped.
+            If partDoc IsNot Nothing Then
+                partDoc.Close(False)
+                asmDoc.Activate()
+            End If
             partDoc = Nothing
             asmDoc = Nothing
             uom = Nothing
