@@ -21,8 +21,8 @@ Partial Friend Class frmCompressionSpring32
         ' lRowsStartIndex must be a valid index into lRows, normally its last, unused element.
         ' Each row is written into the current slot and lRows is then grown by one, so the array
         ' always ends with one unused element. On success lRowsLastIndex receives the index of the
-        ' last row written. On any exception it keeps its incoming value, while rows and
-        ' subsections already added stay in the arrays.
+        ' last row written. On any exception it receives the index of the last row already
+        ' written, and the rows and subsections already added stay in the arrays.
         Dim lRowsIndex As Integer
         Dim lSubSectionIndex As Integer
         Dim localApp As SolidEdge.Framework.Interop.SolidEdgeDocument
@@ -266,8 +266,8 @@ Partial Friend Class frmCompressionSpring32
             lRows(lRowsIndex).SubSectionType = lSubSection(lSubSectionIndex).SubSectionType
             lRows(lRowsIndex).RowText = SELStrengths_row13
             ' BuckleCheckGuide is used directly as an index into ArrayBuckleCheckGuide. A value
-            ' outside that array raises an error after all earlier rows are in place, and
-            ' lRowsLastIndex is then left unchanged.
+            ' outside that array raises an error after all earlier rows are in place, and the
+            ' Catch keeps those rows.
             lRows(lRowsIndex).RowValue = ArrayBuckleCheckGuide(CompressionSpring.BuckleCheckGuide)
             ReDim Preserve lRows(UBound(lRows) + 1)
 
@@ -277,7 +277,7 @@ Partial Friend Class frmCompressionSpring32
             Exit Sub
 
         Catch ex As Exception
-
+            lRowsLastIndex = UBound(lRows) - 1
         Finally
             localApp = Nothing
         End Try
@@ -304,8 +304,7 @@ Partial Friend Class frmCompressionSpring32
                 ReDim Preserve lSubSection(UBound(lSubSection) + 1)
 
                 ' The loop below needs FailReasonStringsForReport to be a dimensioned array. If it
-                ' is Nothing, UBound raises an error, the Catch swallows it, and lRowsLastIndex is
-                ' not set.
+                ' is Nothing, UBound raises an error, and the Catch keeps the rows written so far.
                 lRowsIndex = lRowsStartIndex - 1
 
                 'Getting the array containing reason for faliure
@@ -327,7 +326,7 @@ Partial Friend Class frmCompressionSpring32
             End If
 
         Catch ex As Exception
-
+            lRowsLastIndex = UBound(lRows) - 1
         End Try
     End Sub
 #End Region

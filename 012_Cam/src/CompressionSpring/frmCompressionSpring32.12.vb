@@ -181,7 +181,7 @@ Partial Friend Class frmCompressionSpring32
             AddInputRow(lRows, lLastRowIndex, t, MaxOutsideDiameterFlag, SELGeneralParameters_row2, doc.UnitsOfMeasure.FormatUnit(1, CompressionSpring.MaxOutsideDiameter, p))
             lRowsLastIndex = lLastRowIndex
         Catch excp As Exception
-
+            lRowsLastIndex = UBound(lRows) - 1
         End Try
     End Sub
 
