@@ -55,7 +55,7 @@ Partial Friend Class frmCompressionSpring32
 #Region "Report Generation"
 
     ''' <summary>
-    ''' Exceptions from building or writing the report are swallowed. The failure reasons are reset
+    ''' An exception from writing the report is shown to the user. The failure reasons are reset
     ''' to a single element only after CreateReport succeeds.
     ''' </summary>
     Private Sub StartReportWriting()
@@ -69,7 +69,7 @@ Partial Friend Class frmCompressionSpring32
             SEERReportObj.CreateReport(lReportHeader, lSubSection, lRows)
             ReDim FailReasonStringsForReport(0)
         Catch excp As Exception
-
+            MsgBox(excp.Message, MsgBoxStyle.Information, Me.Text)
         End Try
     End Sub
 
