@@ -244,6 +244,7 @@ Partial Friend Class frmCompressionSpring32
             MyBase.Cursor = Cursors.Default
             ' The cursor is reset in Finally, so it is restored after Cancel and after an error as
             ' well.
+            objForm.Dispose()
             objForm = Nothing
         End Try
     End Sub
@@ -304,6 +305,7 @@ Partial Friend Class frmCompressionSpring32
         Finally
             'reset cursor
             MyBase.Cursor = Cursors.Default
+            objForm.Dispose()
             objForm = Nothing
         End Try
     End Sub
@@ -353,6 +355,7 @@ Partial Friend Class frmCompressionSpring32
         Try
             ' Errors raised while closing are ignored and no message is shown.
             Me.Close()
+            objForm.Dispose()
             objForm = Nothing
         Catch exc As Exception
             'supress
