@@ -32,6 +32,39 @@ Public Class HandCalcTests
         Assert.Equal(lAngle, lSegment.MaxPressureAngle * 180 / Math.PI, 3)
     End Sub
 
+    ' Default cam, segment 3: a fall of h = 25 mm over b = 120 degrees by simple harmonic motion,
+    ' then by the cycloidal law. The roller's centre runs at r = 75 - 10 + 25 - s (pitch radius
+    ' less roller radius, plus the lift not yet fallen); the smallest radius of curvature
+    ' (r^2 + r'^2)^1.5 / (r^2 + 2 r'^2 - r r'') over the 120 steps (r', r'' per radian: 68.57 and
+    ' 61.99 mm), less the roller radius, meets the roller's 10 mm in the contact pressure
+    ' sqrt(F / (w rc) / (pi ((1 - nu1^2) / E1 + (1 - nu2^2) / E2))), with w 12 mm, rc the reduced
+    ' radius of cam and roller and F the normal force.
+    <Fact>
+    Public Sub CamFallHasTheContactPressureOfItsSmallestRadiusOfCurvature()
+        Cam.modIOVariables.StdChoosen = 1
+        Cam.modIOVariables.EditFlag = False
+        Dim lDialog As Cam.frmCams32 = Shown(New Cam.frmCams32())
+        Dim h As Double = 25, b As Double = 2 * Math.PI / 3
+        Dim lLaws As New List(Of Tuple(Of Short, Double, Func(Of Double, Double()))) From {
+            Tuple.Create(0S, 68.57, New Func(Of Double, Double())(Function(u) {h * (1 - Math.Cos(Math.PI * u)) / 2, Math.PI * h / (2 * b) * Math.Sin(Math.PI * u), Math.PI ^ 2 * h / (2 * b ^ 2) * Math.Cos(Math.PI * u)})),
+            Tuple.Create(2S, 61.99, New Func(Of Double, Double())(Function(u) {h * (u - Math.Sin(2 * Math.PI * u) / (2 * Math.PI)), h / b * (1 - Math.Cos(2 * Math.PI * u)), 2 * Math.PI * h / b ^ 2 * Math.Sin(2 * Math.PI * u)}))}
+        For Each lLaw In lLaws
+            lDialog.Cam.Section(3).Profiles = lLaw.Item1
+            Press(lDialog, "btnCalculate")
+
+            Dim lRho As Double = Double.MaxValue
+            For j As Integer = 1 To 120
+                Dim s As Double() = lLaw.Item3(j / 120.0)
+                Dim r As Double = 90 - s(0)
+                lRho = Math.Min(lRho, (r ^ 2 + s(1) ^ 2) ^ 1.5 / (r ^ 2 + 2 * s(1) ^ 2 + r * s(2)))
+            Next
+            Assert.Equal(lLaw.Item2, lRho, 2)
+            Dim rc As Double = (lRho - 10) * 10 / (lRho - 10 + 10)
+            Dim lPressure As Double = Math.Sqrt(lDialog.Cam(3).MaxNormalForce / (12 * rc) / (Math.PI * 2 * (1 - 0.3 ^ 2) / 205000)) * 1000000.0
+            Assert.InRange(lDialog.Cam(3).MaxSpecificPressure / lPressure, 0.998, 1.002)
+        Next
+    End Sub
+
     ' Default compression spring: music wire (ASTM A228) of 6 mm, whose row of the wire table gives
     ' a tensile strength of 1705 MPa (the first row, 0.7 mm, gives 2328), and a permissible shear
     ' stress 0.5 x 1705 / safety factor 1.
