@@ -32,6 +32,21 @@ Public Class HandCalcTests
         Assert.Equal(lAngle, lSegment.MaxPressureAngle * 180 / Math.PI, 3)
     End Sub
 
+    ' Default cam with 360 steps in segment 2 (120 in the others): the segment's maxima come from
+    ' its own points. At w 157.08 rad/s it rises 15 mm over b = 120 degrees, with the largest
+    ' velocity v = pi h w / (2 b) at its middle.
+    <Fact>
+    Public Sub CamSegmentMaximaComeFromTheSegmentsOwnPoints()
+        Cam.modIOVariables.StdChoosen = 1
+        Cam.modIOVariables.EditFlag = False
+        Dim lDialog As Cam.frmCams32 = Shown(New Cam.frmCams32())
+        lDialog.Cam.Section(2).Step_Renamed = 360
+        Press(lDialog, "btnCalculate")
+
+        Dim b As Double = 2 * Math.PI / 3, w As Double = 157.08
+        Assert.InRange(CDbl(lDialog.Cam(2).MaxVelocity) / (Math.PI * 0.015 * w / (2 * b)), 0.999, 1.001)
+    End Sub
+
     ' Default cam, segment 3: a fall of h = 25 mm over b = 120 degrees by simple harmonic motion,
     ' then by the cycloidal law. The roller's centre runs at r = 75 - 10 + 25 - s (pitch radius
     ' less roller radius, plus the lift not yet fallen); the smallest radius of curvature
