@@ -130,7 +130,7 @@ Partial Friend Class frmCompressionSpring32
         Catch ex As Exception
             ' The message box appears only when Solid Edge has DisplayAlerts on, so sessions with
             ' alerts off get no dialog.
-            If SolidEdgeFrameworkSupport_definst.DisplayAlerts = True Then
+            If SolidEdgeFrameworkSupport_definst IsNot Nothing AndAlso SolidEdgeFrameworkSupport_definst.DisplayAlerts = True Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Text)
             End If
         Finally
@@ -274,7 +274,7 @@ Partial Friend Class frmCompressionSpring32
             SELGeneralParameters.SetItem(newItem, 1, m_lColumnType, 0, 0, ArrayCoilingProcess, 0, 0, "", 0, 0, 2, SwError2, 9)
 
         Catch ex As Exception
-            If SolidEdgeFrameworkSupport_definst.DisplayAlerts = True Then
+            If SolidEdgeFrameworkSupport_definst IsNot Nothing AndAlso SolidEdgeFrameworkSupport_definst.DisplayAlerts = True Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Text)
             End If
         Finally
