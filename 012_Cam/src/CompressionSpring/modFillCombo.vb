@@ -107,6 +107,9 @@ Module modFillCombo
 
         End Select
 		
+        da.Dispose()
+        cmd.Dispose()
+        ds.Dispose()
 		If Dbconnection.State = ConnectionState.Open Then
 			da = Nothing
 			ds = Nothing
@@ -171,6 +174,9 @@ Module modFillCombo
             Next i
 
         End If
+        da.Dispose()
+        cmd.Dispose()
+        ds.Dispose()
 		
 	End Sub
 	
@@ -233,6 +239,9 @@ Module modFillCombo
         For i = 0 To ArrayWireDiaSize
             ArrayWireDia(i) = ArrayWireDia(i) / 1000
         Next i
+        da.Dispose()
+        cmd.Dispose()
+        ds.Dispose()
 
     End Sub
 
@@ -314,6 +323,9 @@ Module modFillCombo
         For i = 0 To ArrayWireDiaSize
             ArrayWireDia(i) = ArrayWireDia(i) / 1000
         Next i
+        da.Dispose()
+        cmd.Dispose()
+        ds.Dispose()
 
     End Sub
 End Module
