@@ -139,11 +139,18 @@ Partial Friend Class frmCompressionSpring32
                 lReportHeader.ProjectName = SumInfo.ProjectName
                 Me.Focus()
                 partdoc.Close(False)
+                partdoc = Nothing
                 objAssmdoc.Activate()
             End If
         Catch excp As Exception
 
         Finally
+            ' A part opened above and not yet closed is closed unsaved, and the assembly is
+            ' active again.
+            If partdoc IsNot Nothing Then
+                partdoc.Close(False)
+                objAssmdoc.Activate()
+            End If
             SumInfo = Nothing
             MyApplication = Nothing
         End Try
