@@ -315,7 +315,7 @@ Partial Friend Class frmExtensionSpring
 #Region "Report Generation"
 
     ''' <summary>
-    ''' Exceptions from building or writing the report are swallowed. The failure reasons are reset
+    ''' An exception from building or writing the report is shown. The failure reasons are reset
     ''' to a single element only after CreateReport succeeds.
     ''' </summary>
     Private Sub StartReportWriting()
@@ -332,7 +332,7 @@ Partial Friend Class frmExtensionSpring
             ReDim FailReasonStringsForReport(0)
 
         Catch excp As Exception
-
+            MsgBox(excp.Message, MsgBoxStyle.Information, Me.Text)
         End Try
     End Sub
     Private Sub InitializeReportClass(ByRef lReportHeader As SEERCommon.SEERReportClass.ReportHeaderStructure, ByRef lSubSection() As SEERCommon.SEERReportClass.SubSectionStructure, ByRef lRows() As SEERCommon.SEERReportClass.RowStructure)
@@ -363,7 +363,7 @@ Partial Friend Class frmExtensionSpring
             lReportHeader = lReportHeaderClass
 
         Catch excp As Exception
-
+            Throw
         End Try
     End Sub
     ''' <summary>
