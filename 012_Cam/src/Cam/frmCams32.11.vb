@@ -90,10 +90,11 @@ Partial Friend Class frmCams32
 
             ReDim Preserve lRows(UBound(lRows) + 1)
 
-            ' This is only reached when every row was written, so on failure the caller keeps its
-            ' previous last index.
+            ' This is only reached when every row was written; on failure the Catch keeps the
+            ' rows written so far.
             lRowsLastIndex = RowCounter
         Catch ex As Exception
+            lRowsLastIndex = UBound(lRows) - 1
             ' Errors are shown to the user rather than rethrown, so the caller carries on.
             MsgBox(ex.Message)
         End Try
@@ -116,7 +117,7 @@ Partial Friend Class frmCams32
         Dim partDoc As SolidEdge.Part.Interop.PartDocument = Nothing
         Try
             ' GetObject with no path attaches only to an already running instance. If none is
-            ' running it throws, the empty Catch swallows it, and no rows are added.
+            ' running it throws, the Catch shows the message, and no rows are added.
             app = GetObject(, "SolidEdge.Application")
 
             ' In edit mode the part of the first selected occurrence is opened so it becomes the
@@ -139,7 +140,6 @@ Partial Friend Class frmCams32
             ' An empty first item means no rows and no new subsection are added. The Finally block
             ' still runs.
             If props.Item(1).Value = "" Then
-                partDoc = Nothing
                 doc = Nothing
                 uom = Nothing
                 Exit Sub
@@ -189,8 +189,8 @@ Partial Friend Class frmCams32
             RowCounter = RowCounter + 1
             lRows(RowCounter).SubSectionType = lSubSection(ultimaSubSezione).SubSectionType
             lRows(RowCounter).RowText = props.Item(5).Name
-            ' CDbl needs numeric property values. A non-numeric value throws, and the silent Catch
-            ' leaves the rows written so far in place.
+            ' CDbl needs numeric property values. A non-numeric value throws, and the Catch shows
+            ' the message and leaves the rows written so far in place.
             lRows(RowCounter).RowValue = uom.FormatUnit(SolidEdge.Framework.Interop.UnitTypeConstants.igUnitPressureOrStress, CDbl(props.Item(5).Value))
 
             ReDim Preserve lRows(UBound(lRows) + 1)
@@ -243,15 +243,24 @@ Partial Friend Class frmCams32
             If EditFlag Then
                 Me.Focus()
                 partDoc.Close(False)
+                partDoc = Nothing
                 asmDoc.Activate()
             End If
 
-            ' This is only set on full success.
+            ' On full success this is the last row; after an error the Catch keeps the rows written
+            ' so far.
             lRowsLastIndex = RowCounter
         Catch ex As Exception
+            lRowsLastIndex = UBound(lRows) - 1
+            MsgBox(ex.Message)
         Finally
-            ' Runs on every exit path, including the early Exit Sub and exceptions, and drops all
-            ' COM references held by this method.
+            ' Runs on every exit path, including the early Exit Sub and exceptions: a part opened
+            ' above and not yet closed is closed unsaved and the assembly is active again, and all
+            ' COM references held by this method are dropped.
+            If partDoc IsNot Nothing Then
+                partDoc.Close(False)
+                asmDoc.Activate()
+            End If
             partDoc = Nothing
             asmDoc = Nothing
             uom = Nothing

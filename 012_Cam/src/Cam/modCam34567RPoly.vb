@@ -169,14 +169,14 @@ skip2:
 
                 If tempAngle3 > 0 And tempAngle3 < 180 Then
 
-                    ' 0.01745 is close to pi/180, so it converts degrees to radians. Points are
+                    ' PI / 180 converts degrees to radians. Points are
                     ' scaled by 1/1000 for the model array.
-                    xPoint111 = Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = Sin(tempAngle2 * (PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
 
                     xPoint11 = (cMaximumLift + (CamBaseRadius - xPoint111))
 
-                    yPoint111 = Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = Cos(tempAngle2 * (PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -198,12 +198,12 @@ skip2:
                 If tempAngle3 >= 180 And tempAngle3 < 180.0001 Then
 
 
-                    xPoint111 = Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = Sin(tempAngle2 * (PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
 
                     xPoint11 = (cMaximumLift + (CamBaseRadius - xPoint111))
 
-                    yPoint111 = Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = Cos(tempAngle2 * (PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -227,12 +227,12 @@ skip2:
                 If tempAngle3 > 180.0001 And tempAngle3 < 360 Then
 
 
-                    xPoint111 = Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = Sin(tempAngle2 * (PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
 
                     xPoint11 = (cMaximumLift + (CamBaseRadius - xPoint111))
 
-                    yPoint111 = Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = Cos(tempAngle2 * (PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -291,10 +291,10 @@ skip2:
                 'http://www.geometrictools.com/Documentation/MovingFrames.pdf  Radius of Curvature
 
 
-                x2 = segmentRadius + ((cFinalLift - cInitialLift) * FactDispX)
-                y2 = (((cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (PI / 180)))) * FactVelocityX)
+                x2 = segmentRadius
+                y2 = ((Abs(cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (PI / 180)))) * FactVelocityX)
 
-                y22 = (((cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (PI / 180)) ^ 2) * FactAccX)
+                y22 = ((Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (PI / 180)) ^ 2) * FactAccX)
 
                 angleDiff = cEndAngle - cStartinAngle
 
@@ -379,7 +379,7 @@ skip2:
             Camshapesegmentstartradius = Camshapesegmentradius
 
         Catch ex As Exception
-
+            Throw
         End Try
 
 

@@ -1,8 +1,8 @@
 Namespace Cam
 Module modCamCycloidal
     Sub prepCamCycloidalRoller(ByVal cBaseRadius As Double, ByVal cFollowerRadius As Double, ByVal cMaximumLift As Double, ByVal cInitialLift As Double, ByVal cFinalLift As Double, ByVal cStartinAngle As Double, ByVal cEndAngle As Double, ByVal cSteps As Double, ByVal cCycleTime As Double, ByVal cScaleheight As Double, ByVal cScalewidth As Double, ByVal cprofile As Short, ByVal cScaleheightProfileDisplay As Double, ByVal cScalewidthProfileDisplay As Double, ByVal cScaleleftProfileDisplay As Double, ByVal cScaletopProfileDisplay As Double, ByVal cEccentricity As Double)
-        ' Any exception ends the segment silently, leaving the shared arrays filled only up to
-        ' that step.
+        ' Any exception ends the segment and is passed to the caller, leaving the shared arrays
+        ' filled only up to that step.
         Try
             Scaleheight = cScaleheight
             Scalewidth = cScalewidth
@@ -90,11 +90,11 @@ Module modCamCycloidal
 
                 'Find values for quadrant I
                 If tempAngle3 > 0 And tempAngle3 < 180 Then
-                    xPoint111 = Math.Sin((tempAngle2 * 0.01745)) * segmentRadius
+                    xPoint111 = Math.Sin((tempAngle2 * (Math.PI / 180))) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
 
-                    yPoint111 = Math.Cos((tempAngle2 * 0.01745)) * segmentRadius
+                    yPoint111 = Math.Cos((tempAngle2 * (Math.PI / 180))) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
                     pointArray(pointArrayCounter).X_Coordinate = xPoint111
@@ -113,11 +113,11 @@ Module modCamCycloidal
 
                 'Find values for points 3/4 and points 4/3
                 If tempAngle3 >= 180 And tempAngle3 < 180.0001 Then
-                    xPoint111 = Math.Sin((tempAngle2 * 0.01745)) * segmentRadius
+                    xPoint111 = Math.Sin((tempAngle2 * (Math.PI / 180))) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
 
-                    yPoint111 = Math.Cos((tempAngle2 * 0.01745)) * segmentRadius
+                    yPoint111 = Math.Cos((tempAngle2 * (Math.PI / 180))) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -135,10 +135,10 @@ Module modCamCycloidal
 
                 'Find values for quadrant II
                 If tempAngle3 > 180.0001 And tempAngle3 < 360 Then
-                    xPoint111 = Math.Sin((tempAngle2 * 0.01745)) * segmentRadius
+                    xPoint111 = Math.Sin((tempAngle2 * (Math.PI / 180))) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
-                    yPoint111 = Math.Cos((tempAngle2 * 0.01745)) * segmentRadius
+                    yPoint111 = Math.Cos((tempAngle2 * (Math.PI / 180))) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
                     pointArray(pointArrayCounter).X_Coordinate = xPoint111
@@ -177,11 +177,11 @@ Module modCamCycloidal
                 Dim volt1 As Double = actualVelocity
                 Dim volt2 As Double = Actualacceleration
 
-                Dim rttheta As Double = segmentRadius + ((cFinalLift - cInitialLift) * volt)
+                Dim rttheta As Double = segmentRadius
                 ' The derivatives are taken over the segment angle in radians. For example, a lift
                 ' of 20 over 90° gives 20 / 1.5708 = 12.73 times the velocity coefficient.
-                Dim rprimetheta As Double = ((cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180))) * volt1
-                Dim rdbprimetheta As Double = ((cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) ^ 2) * volt2
+                Dim rprimetheta As Double = (Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180))) * volt1
+                Dim rdbprimetheta As Double = (Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) ^ 2) * volt2
                 Dim phi As Double = cEndAngle - cStartinAngle
                 ' This is the time for the segment: a 2 s cycle over 90° gives 0.5 s.
                 Dim t As Double = cCycleTime * (phi / 360)
@@ -257,6 +257,7 @@ Module modCamCycloidal
             Camshapesegmentstartradius = Camshapesegmentradius
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 End Module

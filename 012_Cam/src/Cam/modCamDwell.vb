@@ -68,6 +68,7 @@ Module modCamDwell
             Picdisplacementfactor1 = ((cEndAngle - cStartinAngle) / cSteps * 0.7) / 2
             Picdisplacementfactor1 = regionalObj.FormatNumber(Picdisplacementfactor1, "0.00")
             displacementCounter1 = origin2
+            Dim motionSignApplied As Boolean = False
 
             ' Loop J from 0 up to cSteps.
             While J < (cSteps + 1)
@@ -101,14 +102,12 @@ Module modCamDwell
                         xPoint11 = cMaximumLift + segmentStartRadius
                         yPoint11 = cMaximumLift + 2 * segmentStartRadius
                     Else
-                        ' 0.01745 is a rounded degree-to-radian factor; the curvature code uses
-                        ' the full value.
-                        xPoint111 = Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                        xPoint111 = Math.Sin(tempAngle2 * (Math.PI / 180)) * segmentRadius
                         xPoint111 = xPoint111
 
                         xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
 
-                        yPoint111 = Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                        yPoint111 = Math.Cos(tempAngle2 * (Math.PI / 180)) * segmentRadius
                         yPoint111 = yPoint111
 
 
@@ -132,10 +131,10 @@ Module modCamDwell
                     ANArray(angleCounter) = tempAngle2
                     'plot segment radial line
 
-                    xPoint111 = Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = Math.Sin(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
-                    yPoint111 = Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = Math.Cos(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
                     pointArray(pointArrayCounter).X_Coordinate = xPoint111 : pointArray(pointArrayCounter).Y_Coordinate = yPoint111
@@ -153,9 +152,10 @@ Module modCamDwell
                     gArray(modelCounter) = xPoint1 / 1000 : gArray(modelCounter + 1) = yPoint1 / 1000
                 End If
 
-                If cFinalLift < cInitialLift Then
+                If cFinalLift < cInitialLift AndAlso Not motionSignApplied Then
                     actualDisplacement = -actualDisplacement : Actualacceleration = -Actualacceleration
                     actualVelocity = -actualVelocity : actualJerk = -actualJerk
+                    motionSignApplied = True
                 End If
                 If cFinalLift = 0 Then
                     actualDisplacement = 0
@@ -251,6 +251,7 @@ Module modCamDwell
             '------------------------------------------------------------------------------------------------
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 

@@ -1,8 +1,8 @@
 Namespace Cam
 Module modCycloidalC50
     Sub prepCamCycloidalC50Roller(ByVal cBaseRadius As Double, ByVal cFollowerRadius As Double, ByVal cMaximumLift As Double, ByVal cInitialLift As Double, ByVal cFinalLift As Double, ByVal cStartinAngle As Double, ByVal cEndAngle As Double, ByVal cSteps As Double, ByVal cCycleTime As Double, ByVal cScaleheight As Double, ByVal cScalewidth As Double, ByVal cprofile As Short, ByVal cScaleheightProfileDisplay As Double, ByVal cScalewidthProfileDisplay As Double, ByVal cScaleleftProfileDisplay As Double, ByVal cScaletopProfileDisplay As Double, ByVal cEccentricity As Double)
-        ' Any exception ends the calculation silently, leaving the arrays filled up to the failing
-        ' step.
+        ' Any exception ends the calculation and is passed to the caller, leaving the arrays filled
+        ' up to the failing step.
         Try
 
             Dim cnt As Short
@@ -130,14 +130,14 @@ Module modCycloidalC50
 
                 If (tempAngle3 > 0 And tempAngle3 < 180) Then
 
-                    ' 0.01745 converts degrees to radians. Adding cMaximumLift and CamBaseRadius
+                    ' PI / 180 converts degrees to radians. Adding cMaximumLift and CamBaseRadius
                     ' places the cam centre at that offset in both axes of gArray. pointArray
                     ' keeps the unshifted values.
-                    xPoint111 = Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = Math.Sin(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
 
-                    yPoint111 = Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = Math.Cos(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -155,11 +155,11 @@ Module modCycloidalC50
                 End If
                 If ((tempAngle3 >= 180) And (tempAngle3 < 180.0001)) Then
 
-                    xPoint111 = Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = Math.Sin(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
 
-                    yPoint111 = Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = Math.Cos(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -176,11 +176,11 @@ Module modCycloidalC50
                     modelCounter = modelCounter + 2
                 End If
                 If (tempAngle3 > 180.0001 And tempAngle3 < 360) Then
-                    xPoint111 = Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = Math.Sin(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
 
-                    yPoint111 = Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = Math.Cos(tempAngle2 * (Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -239,9 +239,9 @@ Module modCycloidalC50
                 reqB = actualVelocity
                 reqC = Actualacceleration
 
-                reqH = segmentRadius + ((cFinalLift - cInitialLift) * reqK)
-                reqI = ((cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180))) * actualVelocity
-                reqJ = ((cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (Math.PI / 180)) ^ 2)) * Actualacceleration
+                reqH = segmentRadius
+                reqI = (Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180))) * actualVelocity
+                reqJ = (Math.Abs(cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (Math.PI / 180)) ^ 2)) * Actualacceleration
 
                 reqG = cEndAngle - cStartinAngle
                 ' This is the segment duration in the cycle's time unit. For example, a cycle of 2
@@ -326,6 +326,7 @@ Module modCycloidalC50
             Camshapesegmentradius = regionalObj.FormatNumber(Camshapesegmentradius, "0.00")
             Camshapesegmentstartradius = Camshapesegmentradius
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 

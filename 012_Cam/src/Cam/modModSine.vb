@@ -132,10 +132,10 @@ Module modModSine
 
                 'Rise or Dwell
                 If (tempAngle3 > 0) And tempAngle3 < 180 Then
-                    xPoint111 = System.Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = System.Math.Sin(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
-                    yPoint111 = System.Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = System.Math.Cos(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -156,10 +156,10 @@ Module modModSine
                 ' tempAngle3 of exactly 180.0001 matches none of the three blocks, and no profile
                 ' point is added for it.
                 If tempAngle3 >= 180 And tempAngle3 < 180.0001 Then
-                    xPoint111 = System.Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = System.Math.Sin(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
-                    yPoint111 = System.Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = System.Math.Cos(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -176,10 +176,10 @@ Module modModSine
                 End If
 
                 If tempAngle3 > 180.0001 And tempAngle3 < 360 Then
-                    xPoint111 = System.Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = System.Math.Sin(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111
                     xPoint11 = cMaximumLift + (CamBaseRadius - xPoint111)
-                    yPoint111 = System.Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = System.Math.Cos(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -234,11 +234,11 @@ Module modModSine
 
                 'x-axis use constant value
 
-                Angle2 = segmentRadius + (cFinalLift - cInitialLift) * acce
+                Angle2 = segmentRadius
                 'y-axis
-                Angle3 = ((cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * Math.PI / 180)) * actualVelocity
+                Angle3 = (Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * Math.PI / 180)) * actualVelocity
                 'z-axis
-                Angle4 = ((cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * Math.PI / 180) ^ 2) * Actualacceleration
+                Angle4 = (Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * Math.PI / 180) ^ 2) * Actualacceleration
 
                 'define ds
 
@@ -315,6 +315,7 @@ Module modModSine
             Camshapesegmentstartradius = Camshapesegmentradius
 
         Catch ex As Exception
+            Throw
         End Try
 	End Sub
 #End Region

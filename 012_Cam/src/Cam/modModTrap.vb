@@ -9,8 +9,8 @@ Module modModTrap
                            ByVal cScalewidthProfileDisplay As Double, ByVal cScaleleftProfileDisplay As Double,
                            ByVal cScaletopProfileDisplay As Double, ByVal cEccentricity As Double)
 
-        ' Any exception ends the segment silently. The arrays keep the steps already written, and
-        ' the LastX and radius carry-over after the loop is skipped.
+        ' Any exception ends the segment and is passed to the caller. The arrays keep the steps
+        ' already written, and the LastX and radius carry-over after the loop is skipped.
         Try
             Dim fourPointCounter As Short = 0
             Scaleheight = cScaleheight 'Camshape Design values
@@ -148,14 +148,14 @@ Module modModTrap
 
 
                 If tempAngle3 > 0 And tempAngle3 < 180 Then
-                    xPoint111 = System.Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = System.Math.Sin(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111 'Y coord
                     ' X uses minus sine and Y uses cosine, both shifted by cMaximumLift +
                     ' CamBaseRadius. pointArray keeps the unshifted values, while gArray stores
                     ' the shifted pair, divided by 1000, at modelCounter and modelCounter + 1.
                     xPoint11 = cMaximumLift + (CamBaseRadius + -xPoint111) 'X coord
 
-                    yPoint111 = System.Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = System.Math.Cos(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -171,11 +171,11 @@ Module modModTrap
                 End If
 
                 If tempAngle3 >= 180 And tempAngle3 < 180.0001 Then
-                    xPoint111 = System.Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = System.Math.Sin(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111 'Y coord
                     xPoint11 = cMaximumLift + (CamBaseRadius + -xPoint111) 'X coord
 
-                    yPoint111 = System.Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = System.Math.Cos(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -191,11 +191,11 @@ Module modModTrap
                 End If
 
                 If tempAngle3 > 180.0001 And tempAngle3 < 360 Then
-                    xPoint111 = System.Math.Sin(tempAngle2 * 0.01745) * segmentRadius
+                    xPoint111 = System.Math.Sin(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     xPoint111 = xPoint111 'Y coord
                     xPoint11 = cMaximumLift + (CamBaseRadius + -xPoint111) 'X coord
 
-                    yPoint111 = System.Math.Cos(tempAngle2 * 0.01745) * segmentRadius
+                    yPoint111 = System.Math.Cos(tempAngle2 * (System.Math.PI / 180)) * segmentRadius
                     yPoint111 = yPoint111
                     yPoint11 = cMaximumLift + (CamBaseRadius + yPoint111)
 
@@ -247,13 +247,13 @@ Module modModTrap
 
 
                 'Calculation of actudata based on application
-                trueR = segmentRadius + (cFinalLift - cInitialLift) * followerLift
+                trueR = segmentRadius
                 ' The coefficients are per unit of normalized position. Dividing the lift by the
                 ' segment angle in radians turns them into rates per radian. Example: a lift from
                 ' 0 to 10 over 0 to 90 degrees gives 10 / 1.5708, about 6.37, so the peak
                 ' coefficient of 2 becomes about 12.7.
-                trueV = (cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (System.Math.PI / 180)) * actualVelocity
-                trueA = (cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (System.Math.PI / 180)) ^ 2) * Actualacceleration
+                trueV = System.Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (System.Math.PI / 180)) * actualVelocity
+                trueA = System.Math.Abs(cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * (System.Math.PI / 180)) ^ 2) * Actualacceleration
 
                 Dim CovAngle As Double
                 Dim cycTimePrCovAngle As Double
@@ -330,7 +330,7 @@ Module modModTrap
             Camshapesegmentstartradius = Camshapesegmentradius
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub

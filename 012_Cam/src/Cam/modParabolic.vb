@@ -4,7 +4,7 @@ Imports System.Math
 Namespace Cam
 Module modParabolic
     Public Sub prepCamParabolicRoller(ByVal cBaseRadius As Double, ByVal cFollowerRadius As Double, ByVal cMaximumLift As Double, ByVal cInitialLift As Double, ByVal cFinalLift As Double, ByVal cStartinAngle As Double, ByVal cEndAngle As Double, ByVal cSteps As Double, ByVal cCycleTime As Double, ByVal cScaleheight As Double, ByVal cScalewidth As Double, ByVal cprofile As Short, ByVal cScaleheightProfileDisplay As Double, ByVal cScalewidthProfileDisplay As Double, ByVal cScaleleftProfileDisplay As Double, ByVal cScaletopProfileDisplay As Double, ByVal cEccentricity As Double)
-        ' Any exception, such as an index past an array's bounds, is caught and ignored. The
+        ' Any exception, such as an index past an array's bounds, is passed to the caller. The
         ' arrays and counters stay filled up to the step that failed.
         Try
             Dim modelCounter As Short = 0
@@ -130,14 +130,13 @@ Module modParabolic
 
                 End If
                 ' The angle is measured from the Y axis, with sin giving X and cos giving Y.
-                ' 0.01745 is slightly under π/180, so 90° becomes 1.5705 rad. The model point
-                ' mirrors X about lift + R and shifts Y by lift + R, while pointArray gets the
-                ' unshifted point.
+                ' The model point mirrors X about lift + R and shifts Y by lift + R, while
+                ' pointArray gets the unshifted point.
                 If (modIOVariables.tempAngle3 > 0 And modIOVariables.tempAngle3 < 180) Then
-                    modIOVariables.xPoint111 = Sin(modIOVariables.tempAngle2 * 0.01745) * modIOVariables.segmentRadius
+                    modIOVariables.xPoint111 = Sin(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.xPoint111 = modIOVariables.xPoint111
                     modIOVariables.xPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius - modIOVariables.xPoint111))
-                    modIOVariables.yPoint111 = Cos(modIOVariables.tempAngle2 * 0.01745) * modIOVariables.segmentRadius
+                    modIOVariables.yPoint111 = Cos(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.yPoint111 = modIOVariables.yPoint111
                     modIOVariables.yPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius + modIOVariables.yPoint111))
 
@@ -170,10 +169,10 @@ Module modParabolic
                 ' angle, or one above 360 that does not round to 360 matches no branch, so that
                 ' step writes no point and no stored value while the counters still advance.
                 If (modIOVariables.tempAngle3 >= 180 And modIOVariables.tempAngle3 < 180.0001) Then
-                    modIOVariables.xPoint111 = Sin(modIOVariables.tempAngle2 * 0.01745) * modIOVariables.segmentRadius
+                    modIOVariables.xPoint111 = Sin(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.xPoint111 = modIOVariables.xPoint111
                     modIOVariables.xPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius - modIOVariables.xPoint111))
-                    modIOVariables.yPoint111 = Cos(modIOVariables.tempAngle2 * 0.01745) * modIOVariables.segmentRadius
+                    modIOVariables.yPoint111 = Cos(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.yPoint111 = modIOVariables.yPoint111
                     modIOVariables.yPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius + modIOVariables.yPoint111))
 
@@ -201,10 +200,10 @@ Module modParabolic
                 End If
 
                 If (modIOVariables.tempAngle3 > 180.0001 And modIOVariables.tempAngle3 < 360) Then
-                    modIOVariables.xPoint111 = Sin(modIOVariables.tempAngle2 * 0.01745) * modIOVariables.segmentRadius
+                    modIOVariables.xPoint111 = Sin(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.xPoint111 = modIOVariables.xPoint111
                     modIOVariables.xPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius - modIOVariables.xPoint111))
-                    modIOVariables.yPoint111 = Cos(modIOVariables.tempAngle2 * 0.01745) * modIOVariables.segmentRadius
+                    modIOVariables.yPoint111 = Cos(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.yPoint111 = modIOVariables.yPoint111
                     modIOVariables.yPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius + modIOVariables.yPoint111))
 
@@ -272,16 +271,15 @@ Module modParabolic
                 displacementC = modIOVariables.actualDisplacement
                 velocityC = modIOVariables.actualVelocity
                 accelerationC = modIOVariables.Actualacceleration
-                ' On a fall, both the lift difference and the flipped displacement are negative,
-                ' so this added term has the same sign as on a rise. The same holds for the
-                ' velocity and acceleration terms below.
-                segmentRadiusC = modIOVariables.segmentRadius + ((cFinalLift - cInitialLift) * displacementC)
+                ' segmentRadius already holds the displacement, and the flipped velocity and
+                ' acceleration carry the sign of a fall.
+                segmentRadiusC = modIOVariables.segmentRadius
                 ' Derivatives are taken per radian of the stroke. Example: a lift from 0 to 20
                 ' over 0° to 90° gives 20 / 1.5708 = 12.73 per unit of velocity, and 20 / 2.4674 ×
                 ' 4 = 32.42 for an acceleration of 4. Equal start and end angles divide by zero
                 ' and give Infinity or NaN.
-                resolutionOfVelocity = (cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * Math.PI / 180)) * modIOVariables.actualVelocity
-                resolutionOfAcceleration = (cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * Math.PI / 180) ^ 2 * modIOVariables.Actualacceleration
+                resolutionOfVelocity = Abs(cFinalLift - cInitialLift) / (((cEndAngle - cStartinAngle) * Math.PI / 180)) * modIOVariables.actualVelocity
+                resolutionOfAcceleration = Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * Math.PI / 180) ^ 2 * modIOVariables.Actualacceleration
                 CamStrokeAngle = (cEndAngle - cStartinAngle)
                 ' This is the stroke's share of the cycle: a cycle of 2 over a 90° stroke gives
                 ' 0.5. The plot series below use it, while the stored arrays above use the full
@@ -350,6 +348,7 @@ Module modParabolic
             modIOVariables.Camshapesegmentradius = modIOVariables.regionalObj.FormatNumber(modIOVariables.Camshapesegmentradius, "0.00")
             modIOVariables.Camshapesegmentstartradius = modIOVariables.Camshapesegmentradius
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 End Module

@@ -55,7 +55,7 @@ Partial Friend Class frmCompressionSpring32
 #Region "Report Generation"
 
     ''' <summary>
-    ''' Exceptions from building or writing the report are swallowed. The failure reasons are reset
+    ''' An exception from writing the report is shown to the user. The failure reasons are reset
     ''' to a single element only after CreateReport succeeds.
     ''' </summary>
     Private Sub StartReportWriting()
@@ -69,7 +69,7 @@ Partial Friend Class frmCompressionSpring32
             SEERReportObj.CreateReport(lReportHeader, lSubSection, lRows)
             ReDim FailReasonStringsForReport(0)
         Catch excp As Exception
-
+            MsgBox(excp.Message, MsgBoxStyle.Information, Me.Text)
         End Try
     End Sub
 
@@ -139,11 +139,18 @@ Partial Friend Class frmCompressionSpring32
                 lReportHeader.ProjectName = SumInfo.ProjectName
                 Me.Focus()
                 partdoc.Close(False)
+                partdoc = Nothing
                 objAssmdoc.Activate()
             End If
         Catch excp As Exception
 
         Finally
+            ' A part opened above and not yet closed is closed unsaved, and the assembly is
+            ' active again.
+            If partdoc IsNot Nothing Then
+                partdoc.Close(False)
+                objAssmdoc.Activate()
+            End If
             SumInfo = Nothing
             MyApplication = Nothing
         End Try
@@ -181,7 +188,7 @@ Partial Friend Class frmCompressionSpring32
             AddInputRow(lRows, lLastRowIndex, t, MaxOutsideDiameterFlag, SELGeneralParameters_row2, doc.UnitsOfMeasure.FormatUnit(1, CompressionSpring.MaxOutsideDiameter, p))
             lRowsLastIndex = lLastRowIndex
         Catch excp As Exception
-
+            lRowsLastIndex = UBound(lRows) - 1
         End Try
     End Sub
 

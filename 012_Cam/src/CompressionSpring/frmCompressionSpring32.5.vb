@@ -130,7 +130,7 @@ Partial Friend Class frmCompressionSpring32
         Catch ex As Exception
             ' The message box appears only when Solid Edge has DisplayAlerts on, so sessions with
             ' alerts off get no dialog.
-            If SolidEdgeFrameworkSupport_definst.DisplayAlerts = True Then
+            If SolidEdgeFrameworkSupport_definst IsNot Nothing AndAlso SolidEdgeFrameworkSupport_definst.DisplayAlerts = True Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Text)
             End If
         Finally
@@ -241,6 +241,7 @@ Partial Friend Class frmCompressionSpring32
             ' The match uses exact Double equality, so the safety factor is preselected only when
             ' it equals an entry exactly. Exit For keeps the first match.
             ii = CompressionSpring.SaftyFactor
+            SwError2 = 0
             For i As Short = 0 To UBound(ArraySafty)
                 If ii = ArraySafty(i) Then
                     SwError2 = i
@@ -273,7 +274,7 @@ Partial Friend Class frmCompressionSpring32
             SELGeneralParameters.SetItem(newItem, 1, m_lColumnType, 0, 0, ArrayCoilingProcess, 0, 0, "", 0, 0, 2, SwError2, 9)
 
         Catch ex As Exception
-            If SolidEdgeFrameworkSupport_definst.DisplayAlerts = True Then
+            If SolidEdgeFrameworkSupport_definst IsNot Nothing AndAlso SolidEdgeFrameworkSupport_definst.DisplayAlerts = True Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Text)
             End If
         Finally

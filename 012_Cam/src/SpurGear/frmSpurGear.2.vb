@@ -104,6 +104,8 @@ Partial Friend Class frmSpurGear
                     If Application.ActiveDocumentType = SolidEdge.Framework.Interop.DocumentTypeConstants.igAssemblyDocument Or Application.ActiveDocumentType = SolidEdge.Framework.Interop.DocumentTypeConstants.igSyncAssemblyDocument Then
                         If Document.Path = "" Then
                             MsgBox(AssemblyBeginErr, MsgBoxStyle.Critical, Me.Text) 'Kokoonpanon täytyy olla talletettuna
+                            rado.Close()
+                            rado.Dispose()
                             Dispose(True)
                             Document = Nothing
                             Application = Nothing
@@ -315,6 +317,7 @@ AppFactorOption2, AppFactorOption3, AppFactorOption4, AppFactorBtnOk, AppFactorB
 
                 Application = Nothing
                 Document = Nothing
+                Form1.Dispose()
                 Form1 = Nothing
 
         End Select
@@ -328,8 +331,8 @@ AppFactorOption2, AppFactorOption3, AppFactorOption4, AppFactorBtnOk, AppFactorB
         Try
             CollectSEList2(e.hItem, e.hColumn)
             btnCreate.Enabled = False
-            SEList1.Visible = False
-            SEList1.Visible = True
+            SEList2.Visible = False
+            SEList2.Visible = True
         Catch ex As Exception
             MsgBox(errCheckInput, MsgBoxStyle.Information, Me.Text) 'Something went wrong
         End Try

@@ -312,6 +312,7 @@ Partial Friend Class frmVBelt
                 Call BuildSELGeneralResults()
                 Me.Refresh()
             End If
+            frmVBeltGuideNew.Dispose()
         Catch ex As Exception
             Me.Cursor = Cursors.Default
             MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
@@ -345,7 +346,7 @@ Partial Friend Class frmVBelt
 
         Catch ex As Exception
             ' The message is shown only when Solid Edge alerts are enabled.
-            If _seApp.DisplayAlerts = True Then
+            If _seApp Is Nothing OrElse _seApp.DisplayAlerts = True Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
             End If
         Finally
