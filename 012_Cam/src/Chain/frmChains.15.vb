@@ -53,12 +53,6 @@ Partial Friend Class frmChains
 			' If the first material property is empty, the section is skipped entirely. No
 			' subsection or rows are added, and lRowsLastIndex is left unchanged.
 			If myProperties.Item(1).Value = "" Then
-				If EditFlag Then
-					myEditPartDoc.Close(False)
-					AsmDoc.Activate()
-				End If
-				myEditPartDoc = Nothing
-				AsmDoc = Nothing
 				myPartDocument = Nothing
 				myApplication = Nothing
 				Exit Sub

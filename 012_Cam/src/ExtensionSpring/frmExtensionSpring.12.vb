@@ -61,15 +61,6 @@ Partial Class frmExtensionSpring
             'This hierarchial procedure checks the blank property of Material SE, if blank detected it exits from the procedure with blanking the SE object
 
             If SE_Properties.Item(1).Value = "" Then
-                If EditFlag = True Then
-                    Me.Focus()
-                    'Closing the part without saving
-                    SE_PartDocument.Close(False)
-                    'Activating the assembly again
-                    SE_AssemblyDocument.Activate()
-                End If
-                SE_PartDocument = Nothing
-                SE_AssemblyDocument = Nothing
                 SE_Document = Nothing
                 SE_APP = Nothing
 

@@ -51,12 +51,6 @@ Partial Friend Class frmSyncBelt
             ' An empty first material property ends the section before any subsection or row is
             ' written.
             If lSEProperties.Item(1).Value = "" Then
-                If EditFlag = True Then
-                    lSEActivePartDoc.Close(False)
-                    lSEActiveAssemblyDoc.Activate()
-                End If
-                lSEActivePartDoc = Nothing
-                lSEActiveAssemblyDoc = Nothing
                 lSEActiveDoc = Nothing
                 lSEApplication = Nothing
                 Exit Sub

@@ -47,12 +47,6 @@ Partial Friend Class frmVBelt
             ' An empty first property means no material is set, so the report gets no material
             ' section.
             If SEProperties.Item(1).Value = "" Then
-                If EditFlag Then
-                    SEPartDocument.Close(False)
-                    SEAssemblyDocument.Activate()
-                End If
-                SEPartDocument = Nothing
-                SEAssemblyDocument = Nothing
                 SEDocument = Nothing
                 SEApplication = Nothing
                 Exit Sub
