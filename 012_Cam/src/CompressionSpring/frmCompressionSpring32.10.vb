@@ -104,14 +104,6 @@ Partial Friend Class frmCompressionSpring32
 
             ' An empty first value ends the method before any subsection or row is added.
             If SW_Props.Item(1).Value = "" Then
-                If EditFlag = True Then
-                    Me.Focus()
-                    swCurrPart.Close(False)
-                    swCurrPart = Nothing
-                    swAssembly.Activate()
-                End If
-                swCurrPart = Nothing
-                swAssembly = Nothing
                 SW_Document = Nothing
                 swEditApp = Nothing
                 Exit Sub
@@ -221,13 +213,6 @@ Partial Friend Class frmCompressionSpring32
 
             lRowsLastIndex = CurrentRow
         Catch ex As Exception
-            If swCurrPart IsNot Nothing Then
-                Try
-                    swCurrPart.Close(False)
-                    swAssembly.Activate()
-                Catch
-                End Try
-            End If
             If UBound(lSubSection) > lSubSectionLast Then
                 ReDim Preserve lSubSection(lSubSectionLast)
                 lSubSection(lSubSectionLast) = Nothing
@@ -235,8 +220,16 @@ Partial Friend Class frmCompressionSpring32
                 lRows(lRowsLast) = Nothing
             End If
         Finally
-            ' Runs on every exit, including the Exit Sub paths inside Try, so the COM references
-            ' are always dropped here.
+            ' Runs on every exit, including the Exit Sub paths inside Try: a part opened for editing
+            ' and not yet closed is closed unsaved and the assembly is active again, and the COM
+            ' references are always dropped here.
+            If swCurrPart IsNot Nothing Then
+                Try
+                    swCurrPart.Close(False)
+                    swAssembly.Activate()
+                Catch
+                End Try
+            End If
             swCurrPart = Nothing
             swAssembly = Nothing
             SW_Document = Nothing
