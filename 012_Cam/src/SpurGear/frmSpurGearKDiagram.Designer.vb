@@ -160,7 +160,7 @@ Partial Class frmSpurGearKDiagram
         Me.txtPitchOfBearingP.Name = "txtPitchOfBearingP"
         Me.txtPitchOfBearingP.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.txtPitchOfBearingP.Size = New System.Drawing.Size(89, 20)
-        Me.txtPitchOfBearingP.TabIndex = 12
+        Me.txtPitchOfBearingP.TabIndex = 1
         '
         'lblGear
         '
