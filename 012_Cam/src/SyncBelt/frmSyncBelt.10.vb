@@ -293,8 +293,8 @@ Partial Friend Class frmSyncBelt
     End Function
 
     ''' <summary>
-    ''' Builds the report data and hands it to the report class. Exceptions are swallowed, so a
-    ''' failed report gives no message here.
+    ''' Builds the report data and hands it to the report class. A failed report shows the
+    ''' exception message to the user.
     ''' </summary>
     Private Sub StartReportWriting()
         Dim REportTemplateName As String = "DTSEERV19"
@@ -313,7 +313,7 @@ Partial Friend Class frmSyncBelt
             ' exception. If it throws, they stay for the next attempt.
             ReDim FailReasonStringsForReport(0)
         Catch ex As System.Exception
-
+            System.Windows.Forms.MessageBox.Show(ex.Message)
         End Try
 
 
@@ -365,7 +365,7 @@ Partial Friend Class frmSyncBelt
             lReportHeader = lCurReportHeader
 
         Catch ex As System.Exception
-
+            Throw
         End Try
 
     End Sub
@@ -381,6 +381,7 @@ Partial Friend Class frmSyncBelt
         Dim lSummaryInfo As SolidEdge.Framework.Interop.SummaryInfo
         Dim lPartDoc As SolidEdge.Part.Interop.PartDocument
         Dim lComponentPath As String
+        Dim lOpenedDoc As Object = Nothing
         Try
             lReportHeader.StrengthValidation = txtStrengthCheck.Text
             ' The date text follows the current culture's format.
@@ -400,7 +401,8 @@ Partial Friend Class frmSyncBelt
 
                 ' The part is opened only to read its SummaryInfo. It is closed again without
                 ' saving.
-                lPartDoc = lApp.Documents.Open(lComponentPath)
+                lOpenedDoc = lApp.Documents.Open(lComponentPath)
+                lPartDoc = lOpenedDoc
                 lSummaryInfo = lPartDoc.SummaryInfo
 
                 lReportHeader.FileName = lComponentPath
@@ -413,6 +415,7 @@ Partial Friend Class frmSyncBelt
                 Focus()
 
                 lPartDoc.Close(False)
+                lOpenedDoc = Nothing
                 ' Makes the assembly the active document again after the part was opened.
                 lAsmDoc.Activate()
 
@@ -431,6 +434,13 @@ Partial Friend Class frmSyncBelt
 
         Finally
             ' Drops the COM references whether or not reading the header failed.
+            If lOpenedDoc IsNot Nothing Then
+                Try
+                    lOpenedDoc.Close(False)
+                Catch
+                End Try
+                lOpenedDoc = Nothing
+            End If
             lSummaryInfo = Nothing
             lApp = Nothing
         End Try
