@@ -212,7 +212,7 @@ Partial Friend Class frmSyncBelt
                 'SELPulleyDimensions1_row2
                 lLocalRowIndex = lLocalRowIndex + 1
                 lRows(lLocalRowIndex).SubSectionType = lSubSection(lSubSectionIndex).SubSectionType
-                lRows(lLocalRowIndex).RowText = SELPulleyDimensions1_row2 & " " & SELPulleyDimensions1_header2
+                lRows(lLocalRowIndex).RowText = SELPulleyDimensions1_row2
                 lRows(lLocalRowIndex).RowValue = Convert.ToString(lSolidEdgeDocument.UnitsOfMeasure.FormatUnit(1, SyncBelt.Pulley(2).MountingHoleDia, SyncBelt.UOM.LengthPrecision))
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
