@@ -41,7 +41,7 @@ Partial Friend Class frmSyncBelt
             lRowsLastIndex = lCurRow
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
