@@ -184,6 +184,7 @@ Partial Friend Class frmSyncBelt
         Catch
 
             MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
+            If loadStatus <> 1 Then Me.Dispose(True)
 
         Finally
 
