@@ -737,7 +737,7 @@ Partial Friend Class frmSyncBelt
         SyncBelt.GrooveDepthResult = ResultsSyncBelts.Struct_PTGrooveDepth / 1000
         SyncBelt.GrooveAngleResult = ResultsSyncBelts.Struct_PTGrooveAngle * 0.017453292519943295 'Convert into Rad
         SyncBelt.MaxInsideRootFilletRadiusResult = ResultsSyncBelts.Struct_PTInsideRootRadius / 1000
-        SyncBelt.MaxOutsideRootFilletRadiusResult = ResultsSyncBelts.Struct_PTInsideRootRadius / 1000
+        SyncBelt.MaxOutsideRootFilletRadiusResult = ResultsSyncBelts.Struct_PTOutsideRoothRadius / 1000
         SyncBelt.NominalPulleyWidthResult = ResultsSyncBelts.Struct_PNomWidth / 1000
         SyncBelt.FlangedPulleyWidthResult = ResultsSyncBelts.Struct_PFlangedWidth / 1000
         SyncBelt.UnflangedPulleyWidthResult = ResultsSyncBelts.Struct_PUnFlangedWidth / 1000
