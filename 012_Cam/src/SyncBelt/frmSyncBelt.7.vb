@@ -238,6 +238,7 @@ Partial Friend Class frmSyncBelt
                 CorrectedCenterDistanceResultFlag_2_3 = AddAsPerGuide.DoNotAdd
                 StandardBeltPitchLengthResultFlag = AddAsPerGuide.Add
                 AdjustCenterDistanceFlag = AddAsPerGuide.DoNotAdd
+                CalculatedBeltPitchLengthResultFlag = AddAsPerGuide.Add
             ElseIf SyncBelt.NumberOfPullys = 3 Then
                 NoOfTeethOnPulleyFlag_1 = AddAsPerGuide.Add
                 NoOfTeethOnPulleyFlag_2 = AddAsPerGuide.DoNotAdd
@@ -267,6 +268,9 @@ Partial Friend Class frmSyncBelt
                 StandardBeltPitchLengthResultFlag = AddAsPerGuide.Add
                 CalculatedBeltPitchLengthResultFlag = AddAsPerGuide.Add
             End If
+
+            NoOfTeethOnBeltResultFlag = AddAsPerGuide.Add
+            StandardBeltLengthDesignationResultFlag = AddAsPerGuide.Add
         End If
 
         '----------------------DBBPL and DBPS----------------
