@@ -477,11 +477,12 @@ Last:
             Call InitializeReportClass(ReportHead, Sections, TableRows)
 
             SEERRTFObj.CreateReport(ReportHead, Sections, TableRows)
-            ' The failure-reason list is reset only after CreateReport returns. If anything
-            ' throws, it keeps its entries.
+            ' The failure-reason list is reset after CreateReport returns. If anything
+            ' throws, it is reset in the Catch.
             ReDim FailReasonStringsForReport(0)
         Catch ex As Exception
-
+            ReDim FailReasonStringsForReport(0)
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
     End Sub
 
