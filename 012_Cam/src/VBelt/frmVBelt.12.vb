@@ -411,7 +411,7 @@ Partial Friend Class frmVBelt
                     lRowsIndex = lRowsIndex + 1
                     lRows(lRowsIndex).SubSectionType = lSubSection(lSubSectionLastIndex).SubSectionType
                     lRows(lRowsIndex).RowText = SELPullyParameters2_row2 & " 2 " & SELPullyParameters2_header2 & " 3"
-                    lRows(lRowsIndex).RowValue = Convert.ToString(ActiveDocument.UnitsOfMeasure.FormatUnit(1, VBelt.CenterDistanceResult_2_3, VBelt.UOM.LengthPrecision))
+                    lRows(lRowsIndex).RowValue = "-"
                     ReDim Preserve lRows(UBound(lRows) + 1)
                 End If
                 ' Cleared so that nothing carries into the corrected centre distance table.
