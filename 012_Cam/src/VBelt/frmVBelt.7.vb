@@ -288,8 +288,10 @@ Partial Friend Class frmVBelt
 				' An unmatched ratio is added at the list's reported index so that it can be shown
 				' as the selection.
 				If ArCount = 0 Then
-					ReDim Preserve ArrayTransmissionRatio(temp_Index)
-					ArrayTransmissionRatio(temp_Index) = CDbl(temp_Text(temp_Index))
+					If CInt(temp_Index) > UBound(ArrayTransmissionRatio) Then
+						ReDim Preserve ArrayTransmissionRatio(temp_Index)
+						ArrayTransmissionRatio(temp_Index) = CDbl(temp_Text(temp_Index))
+					End If
 					InsertIndex = CInt(temp_Index)
 				End If
 
