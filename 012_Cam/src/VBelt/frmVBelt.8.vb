@@ -124,6 +124,8 @@ Partial Friend Class frmVBelt
                     CorrectedCenterDistanceResultFlag_2_3 = AddAsPerGuide.Add
                 End If
 
+                StandardBeltPitchLengthResultFlag = AddAsPerGuide.Add
+
             End If
         End If
 
