@@ -16,6 +16,7 @@ Public Class clsWormGear
 		StdChoosen = StandardChoosen
 		EditFlag = False
 		F_WormGear.ShowDialog()
+		F_WormGear.Dispose()
 
 	End Sub
 
@@ -31,6 +32,7 @@ Public Class clsWormGear
 		' True here marks editing an existing design.
 		EditFlag = True
 		F_WormGear.ShowDialog()
+		F_WormGear.Dispose()
 
 	End Sub
 
