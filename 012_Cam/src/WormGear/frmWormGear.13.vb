@@ -200,7 +200,7 @@ ByRef lRowsLastIndex As Integer)
                 rowIndex += 1
                 lRows(rowIndex).SubSectionType = lSubSection(sectionCount).SubSectionType
                 lRows(rowIndex).RowText = SEListControl7_row5
-                lRows(rowIndex).RowValue = Convert.ToString(seDoc.UnitsOfMeasure.FormatUnit(27, WormGear.MinPermissibleTorqueForStrengthOutput))
+                lRows(rowIndex).RowValue = Convert.ToString(seDoc.UnitsOfMeasure.FormatUnit(59, WormGear.MinPermissibleTorqueForStrengthOutput))
                 ReDim Preserve lRows(UBound(lRows) + 1)
             End If
 
