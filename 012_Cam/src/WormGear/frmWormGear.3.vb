@@ -167,6 +167,7 @@ Partial Class frmWormGear
             BuildSEList3(True)
             BuildSEList4()
             BuildSEList6()
+            fGuide.Dispose()
             fGuide = Nothing
         End Try
 
@@ -217,6 +218,9 @@ Partial Class frmWormGear
             fMat.txtTensileStrengthWG.Text = WormGear.UltimateTensileStrength
 
             If fMat.ShowDialog = Windows.Forms.DialogResult.OK Then
+                If Not (IsNumeric(fMat.txtBendingStressW.Text) AndAlso IsNumeric(fMat.txtContactStressW.Text) AndAlso IsNumeric(fMat.txtBendingStressWG.Text) AndAlso IsNumeric(fMat.txtContactStressWG.Text) AndAlso IsNumeric(fMat.txtTensileStrengthWG.Text)) Then
+                    Throw New FormatException()
+                End If
                 ' Create is disabled whenever the material dialog is confirmed, even if no value
                 ' was changed.
                 btnCreate.Enabled = False
@@ -234,8 +238,9 @@ Partial Class frmWormGear
             End If
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, materialFormCaption)
         Finally
+            fMat.Dispose()
             fMat = Nothing
         End Try
 
