@@ -24,7 +24,7 @@ Partial Friend Class frmWormGear
         ' The feature, pattern and file names go in as plain text. If any of them contains "#ER#",
         ' the split on load would shift every later field.
         Concat_Config = sKeyName & sDelimiter _
-                    & regionalObj.Convert_LocalisedDecimalNumToDecimalNum(CStr(WormGear.PowerOutput)) & sDelimiter _
+                    & regionalObj.Convert_LocalisedDecimalNumToDecimalNum(CStr(WormGear.PowerInput)) & sDelimiter _
                         & regionalObj.Convert_LocalisedDecimalNumToDecimalNum(CStr(WormGear.SpeedInput)) & sDelimiter _
                             & regionalObj.Convert_LocalisedDecimalNumToDecimalNum(CStr(WormGear.TorqueInput)) & sDelimiter _
                                 & regionalObj.Convert_LocalisedDecimalNumToDecimalNum(CStr(WormGear.EfficiencyInput)) & sDelimiter _
@@ -186,7 +186,7 @@ Partial Friend Class frmWormGear
 
             ' Any selection other than exactly one part leaves the form at its defaults, and
             ' loadStatus is not changed.
-            If (parts.Count <> 1) Or _
+            If (parts.Count <> 1) OrElse _
                 (parts.Item(1).Type <> SolidEdge.Constant.Interop.ObjectType.igPart) Then
                 Exit Sub
             End If
