@@ -15,13 +15,16 @@ Partial Friend Class frmWormGear
 
     'For Infinity Result
 
+    Private calculationFailed As Boolean
+
     Private Sub Calculate_Results()
 
         Dim ResultStructure As PriteRa.clsWormGearC.Struct_WormGearOutputs
         Dim UserOrStandardFlag As Boolean
 
-        ' An exception in here is swallowed. Fields already assigned keep their new values, and
-        ' the strength text and lists are not updated.
+        ' An exception in here is reported and Create is disabled. Fields already assigned keep
+        ' their new values, and the strength text and lists are not updated.
+        calculationFailed = False
         Try
             Dim objCalculation As PriteRa.clsWormGearC
 
@@ -190,7 +193,9 @@ Partial Friend Class frmWormGear
             Call BuildSEList8()
 
         Catch ex As Exception
-
+            calculationFailed = True
+            btnCreate.Enabled = False
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
 
     End Sub
@@ -204,8 +209,10 @@ Partial Friend Class frmWormGear
 
         Call Calculate_Results()
 
-        ' The results tab is selected even if the calculation threw and left old values in place.
-        TabControl1.SelectTab(1)
+        ' The results tab is selected only when the calculation completed.
+        If Not calculationFailed Then
+            TabControl1.SelectTab(1)
+        End If
 
 
     End Sub
