@@ -162,6 +162,7 @@ Namespace WormGear
                 ' ErrCode stays False.
                 If PartDoc1.Path = "" Then
                     ErrCode = False
+                    ModFlag = 1
 
                     Exit For
 
@@ -746,6 +747,9 @@ Namespace WormGear
                     P11 = WormGear.CenterDistanceOutput * 1000
                     P18 = WormGear.HelixAngle_WormGear * (180 / PI)
 
+                    If LeadDirection = 1 Then   'if it's right hand, it remains the same.
+                        P18 = 360 - P18
+                    End If
 
                     If P19 = 0 Then
                         P14 = WormToothDepth + ((P3 - P4) / 2)
