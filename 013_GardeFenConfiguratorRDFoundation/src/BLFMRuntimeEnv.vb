@@ -63,7 +63,7 @@ Public Class BLFMRuntimeEnv
        If VarFilterRegExp.Contains(",") Then
          AllMatchingsVarsStr = ""
          OneMatchingVarsStr = ""
-         ' Each part is used as written, so a space after a comma becomes part of that name
+         ' Each part is trimmed, so a space after a comma does not become part of that name
          ' pattern. For example "A*,B" becomes "^A*$|^B$", and later "^A.*$|^B$".
          SubParts = VarFilterRegExp.Split(","c)
          For k = 0 To SubParts.Length - 1
@@ -73,7 +73,7 @@ Public Class BLFMRuntimeEnv
            End If
            ' We can't add a joker at the begin and at the end of each match, because the searched expression could be multiline xml part.
            ' So instead, we anchore the expression with a begin character and a end character
-           AllMatchingsVarsStr = AllMatchingsVarsStr & "^" & OneMatchingVarsStr & "$"
+           AllMatchingsVarsStr = AllMatchingsVarsStr & "^" & OneMatchingVarsStr.Trim() & "$"
          Next
          VarFilterRegExp = AllMatchingsVarsStr
        End If
@@ -271,7 +271,7 @@ Public Class BLFMRuntimeEnv
          If result.IsFail Then Return result
          OutIsEmptyData = False
        Else
-350:      oRuntimeEnv.AddVar(nv.Name, nv.Value)
+350:      oRuntimeEnv.AddVar(varname, nv.Value)
          OutIsEmptyData = False
        End If
      Next
