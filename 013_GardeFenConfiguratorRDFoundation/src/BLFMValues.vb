@@ -367,7 +367,7 @@ Dim _Position As Int32
               If ( itemList.List.Count > 1 ) Then
                   Dim itemKey = itemList.List(0).Base.GetStr()
                   Dim itemValue = itemList.List(1).Base.GetStr()
-                  stringBuilder.Append( ControlChars.Quote & itemKey & ControlChars.Quote & " : " & ControlChars.Quote & itemValue & ControlChars.Quote &
+                  stringBuilder.Append( JsonConvert.ToString(itemKey) & " : " & JsonConvert.ToString(itemValue) &
                                         " , " )
               End If 
             Next  
@@ -381,7 +381,7 @@ Dim _Position As Int32
                 For Each itemStruct as FMValue in Value.List.AllValues
                     Dim itemKey = itemStruct.Structure("key").Base.GetStr()
                     Dim itemValue = itemStruct.Structure("value").Base.GetStr()
-                    stringBuilder.Append( ControlChars.Quote & itemKey & ControlChars.Quote & " : " & ControlChars.Quote & itemValue & ControlChars.Quote &
+                    stringBuilder.Append( JsonConvert.ToString(itemKey) & " : " & JsonConvert.ToString(itemValue) &
                                           " , " )
                 Next 
               End If 
@@ -647,7 +647,9 @@ Dim _Position As Int32
           jReader.Read()
           Select Case jReader.TokenType 
             Case JsonToken.[StartArray]
+              jReader.Skip()
             Case JsonToken.[StartObject]
+              jReader.Skip()
             Case JsonToken.String
               Position = 40 
               vValue = FMValue.NewString(CStr(jReader.Value))
@@ -714,6 +716,7 @@ Dim _Position As Int32
           jReader.Read()
           Select Case jReader.TokenType
             Case JsonToken.[StartObject], JsonToken.[StartArray]
+              jReader.Skip()
             Case  JsonToken.[Boolean]
               Position = 30
               vValue = FMValue.NewBoolean(CBool(jReader.Value))
