@@ -189,7 +189,7 @@ Public Class FMActionDefManager
             ' category name.
             If Not m_CategoryDefs.ContainsKey(categoryName) Then
 310:                m_CategoryDefs.Add(categoryName, New ADCategoryDef(categoryName, categoryName, actionDef.MenuPath, actionDef.ExtensionGroup))
-320:                m_ActionNamesByCategory.Add(categoryName, New List(Of String))
+320:                If Not m_ActionNamesByCategory.ContainsKey(categoryName) Then m_ActionNamesByCategory.Add(categoryName, New List(Of String))
             End If
 330:            m_ActionNamesByCategory(categoryName).Add(actionDef.ActionName)
         Catch ex As Exception
@@ -413,12 +413,15 @@ Public Class FMActionDefManager
                 m_LibraryDefs.Remove(libDef.Name)
             Next
 
-            ' The whole category is removed even if actions of another extension group still
-            ' use it. Those actions stay in m_ActionDefs and are then found only by the
-            ' fallback scan in GetAllActionDefByCategory.
+            ' The category def is removed even if actions of another extension group still
+            ' use it. Those actions stay in m_ActionDefs and keep their place in the name
+            ' index, which is dropped only once no action of the category is left.
             For Each yCat In yCategoryNames
                 If m_CategoryDefs.ContainsKey(yCat) Then m_CategoryDefs.Remove(yCat)
-                If m_ActionNamesByCategory.ContainsKey(yCat) Then m_ActionNamesByCategory.Remove(yCat)
+                If m_ActionNamesByCategory.ContainsKey(yCat) Then
+                    m_ActionNamesByCategory(yCat).RemoveAll(Function(n) Not m_ActionDefs.ContainsKey(n))
+                    If m_ActionNamesByCategory(yCat).Count = 0 Then m_ActionNamesByCategory.Remove(yCat)
+                End If
             Next
         Catch ex As Exception
             ErrHandlerRaise(ex, "")
