@@ -229,12 +229,7 @@ Public Class FMBOMLink
 	Public Sub AddAttribute(attributeName As String, attributeValue As SFMExp)
 		Try
 			Select Case attributeName
-				Case "ParentCode"
-				Case "ChildCode"
-				Case "Description"
-				Case "Qty"
-				Case "QtyUM"
-				Case "Cost"
+				Case "ParentCode", "ChildCode", "Description", "Qty", "QtyUM", "Cost"
 					Throw New Exception("Attempted to add invalid custom attribute with name " & attributeName)
 			End Select
 			
