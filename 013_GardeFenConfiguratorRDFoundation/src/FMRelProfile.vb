@@ -125,7 +125,7 @@ Public Class FMRelProfile
         Public Function CheckSameFieldContainVariant(ByVal sFieldname As String, ByVal sBaseVariantName As String) As Boolean
             If Not sFieldname = FieldName Then
                 Return False
-            ElseIf Not String.IsInterned(m_VariantName) = "" Then
+            ElseIf InStr(m_VariantName, sBaseVariantName) > 0 Then
                 Return True
             End If
         End Function
@@ -240,8 +240,8 @@ Public Class FMRelProfile
     Public Sub New(ByVal pNodeParent As PNode, ByVal pNodeChild As PNode, ByVal inputType As SFMUIInputType, ByVal inputValidation As SFMUIInputValidation,
                ByVal inputSupport As SFMUIInputSupport, ByVal initialValue As FMRPInitialValue, ByVal setFieldValue As SFMExp, ByVal forcedSetValue As SFMExp, ByVal setOptions As SFMExp)
         Me.New()
-        PNodeParent.Set(pNodeParent)
-        PNodeChild.Set(pNodeChild)
+        m_PNodeParent.Set(pNodeParent)
+        m_PNodeChild.Set(pNodeChild)
         m_InputType = inputType
         m_InputValidation = inputValidation
         m_InputSupport = inputSupport
@@ -259,8 +259,8 @@ Public Class FMRelProfile
     ' use this constructor when modifying an element on the GUI, passing an existing related element
     Public Sub New(ByVal pNodeParent As PNode, ByVal pNodeChild As PNode, ByVal oldFMRelProfile As FMRelProfile)
         Me.New()
-        PNodeParent.Set(pNodeParent)
-        PNodeChild.Set(pNodeChild)
+        m_PNodeParent.Set(pNodeParent)
+        m_PNodeChild.Set(pNodeChild)
 
         If Not oldFMRelProfile Is Nothing Then
             m_InputType = oldFMRelProfile.InputType
