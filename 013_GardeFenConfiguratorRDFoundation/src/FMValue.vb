@@ -1638,7 +1638,7 @@ Public Class FMValue
                 Dim fields As String() = FieldNameArray()
                 Dim nst As New Dictionary(Of String, FMValue)(DEF_FIELD_CAPACITY, StringComparer.OrdinalIgnoreCase)
                 For Each fld As String In fields
-                    If fld <> FieldName Then nst.Add(fld, m_structVal(fld))
+                    If Not String.Equals(fld, FieldName, StringComparison.OrdinalIgnoreCase) Then nst.Add(fld, m_structVal(fld))
                 Next
                 m_structVal = nst
             End If
@@ -2045,7 +2045,7 @@ Public Class FMValue
             m_listItemTypeName = listItemTypeName
             m_listValues = New List(Of FMValue)(capacity)
             ' This constructor creates the key table at once, with the given capacity.
-            m_listHashTable = New Hashtable(capacity)
+            m_listHashTable = New Hashtable(capacity, StringComparer.InvariantCultureIgnoreCase)
             m_listItemFields = New Hashtable(LIST_FLD_CAPACITY, StringComparer.InvariantCultureIgnoreCase)
         End Sub
 
@@ -2171,9 +2171,12 @@ Public Class FMValue
 
         Public Sub [Set](ByVal listvalue As FMValue)
             If listvalue.IsListType = False Then Throw New VBNetUtility.RDExecException("Cannot assign a non list value to a list")
+            Dim srcItems As New List(Of FMValue)(listvalue.List.AllValues)
             m_listValues.Clear()
+            ClearListHashTable()
             ' Items are taken by reference from the source list.
-            m_listValues.AddRange(listvalue.List.AllValues)
+            m_listValues.AddRange(srcItems)
+            UpdateHashTableForItem(CType(srcItems, IEnumerable(Of FMValue)))
         End Sub
 
         Public Sub Clear()
@@ -2614,6 +2617,7 @@ nextVal:
             If (i >= m_listValues.Count Or i < 0) Then
                 Throw New Exception("list out of bound while writing element " & i.ToString)
             Else
+                RemoveHashTableForItem(m_listValues(i))
                 m_listValues(i) = val
                 ' The new item is added to the index under its key.
                 UpdateHashTableForItem(val)
