@@ -247,13 +247,7 @@ Public Class FMBOMAdd
         Try
 
             Select Case attributeName
-                Case "ParentCode"
-                Case "ChildCode"
-                Case "AddToParent"
-                Case "Description"
-                Case "Qty"
-                Case "QtyUM"
-                Case "Cost"
+                Case "ParentCode", "ChildCode", "AddToParent", "Description", "Qty", "QtyUM", "Cost"
                     Throw New Exception("Attempted to add preserved custom attribute with name " & attributeName)
 
             End Select
