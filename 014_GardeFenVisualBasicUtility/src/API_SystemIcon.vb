@@ -33,6 +33,14 @@ Public Module API_SystemIcon
 
     Public Declare Auto Function DestroyIcon Lib "user32.dll" Alias "DestroyIcon" (ByVal hIcon As IntPtr) As Int32
 
+    ''' <summary>Where user32 is missing (Mono), the handle that GetHicon gave is left to the runtime.</summary>
+    Private Sub DestroyHicon(ByVal hIcon As IntPtr)
+        Try
+            DestroyIcon(hIcon)
+        Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Image 转换成 Icon
     ''' </summary>
@@ -41,7 +49,11 @@ Public Module API_SystemIcon
     Public Function ToIco(ByVal bmp As Bitmap) As Icon
         If bmp Is Nothing Then Return Nothing
         Dim ip As IntPtr = bmp.GetHicon()
-        Return Icon.FromHandle(ip)
+        Try
+            Return CType(Icon.FromHandle(ip).Clone(), Icon)
+        Finally
+            DestroyHicon(ip)
+        End Try
     End Function
 
     Public Function ToIco(ByVal img As Image) As Icon
@@ -49,7 +61,11 @@ Public Module API_SystemIcon
         If TypeOf img Is Bitmap Then
             Dim bmp As Bitmap = CType(img, Bitmap)
             Dim ip As IntPtr = bmp.GetHicon()
-            Return Icon.FromHandle(ip)
+            Try
+                Return CType(Icon.FromHandle(ip).Clone(), Icon)
+            Finally
+                DestroyHicon(ip)
+            End Try
         Else
             Return Nothing
         End If
