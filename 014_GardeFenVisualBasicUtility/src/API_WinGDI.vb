@@ -65,6 +65,6 @@ Public Module API_WinGDI
     ''' </summary>
     Public Declare Ansi Function GetStockObject Lib "gdi32" (ByVal nIndex As Integer) As IntPtr
     Public Declare Ansi Function DrawState Lib "User32" Alias "DrawStateA" (ByVal hdc As IntPtr, ByVal hBrush As Integer, ByVal lpDrawStateProc As Integer, ByVal lParam As IntPtr, ByVal wParam As Short, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal ct As Integer, ByVal Flag As Integer) As Boolean
-    Public Declare Auto Function DrawState Lib "User32" Alias "DrawStateA" (ByVal hdc As IntPtr, ByVal hBrush As Integer, ByVal lpDrawStateProc As Integer, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef Text As String, ByVal wParam As Short, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal ct As Integer, ByVal Flag As Integer) As Boolean
+    Public Declare Ansi Function DrawState Lib "User32" Alias "DrawStateA" (ByVal hdc As IntPtr, ByVal hBrush As Integer, ByVal lpDrawStateProc As Integer, <MarshalAs(UnmanagedType.VBByRefStr)> ByRef Text As String, ByVal wParam As Short, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal ct As Integer, ByVal Flag As Integer) As Boolean
 
 End Module
