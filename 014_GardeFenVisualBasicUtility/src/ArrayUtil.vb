@@ -2,6 +2,8 @@ Imports System.Runtime.CompilerServices
 
 Public Module ArrayUtil
 
+    Private ReadOnly sharedRng As New Random()
+
     ''' <summary>
     ''' A Nothing or single-item list is returned untouched; an empty list also passes through,
     ''' since the loop never runs.
@@ -13,7 +15,7 @@ Public Module ArrayUtil
     End Sub
 
     Private Class ListShuffler(Of T)
-        Private rng As Random = New Random()
+        Private rng As Random = sharedRng
 
         ''' <summary>
         ''' Fisher–Yates in place: n walks down from the last index, and each step swaps slot n
@@ -26,7 +28,10 @@ Public Module ArrayUtil
 30:                 While n > 1
 40:                     n -= 1
 
-50:                     Dim k = rng.Next(n + 1)
+50:                     Dim k As Integer
+                    SyncLock rng
+                        k = rng.Next(n + 1)
+                    End SyncLock
 
 60:                     Dim value As T = list(k)
 
