@@ -208,7 +208,7 @@ Public Module CryptUtility
         Dim startIndex As Integer = input.IndexOf(prefix)
         Dim endIndex As Integer = input.IndexOf(postfix)
 
-        If (input.Contains(prefix) AndAlso input.Contains(postfix)) Then
+        If (input.Contains(prefix) AndAlso input.Contains(postfix) AndAlso endIndex >= startIndex + prefix.Length) Then
             Dim before As String = ""
             Dim middle As String = input.Substring(startIndex + prefix.Length, endIndex - startIndex - prefix.Length)
             Dim after As String = ""
@@ -240,7 +240,7 @@ Public Module CryptUtility
         Dim startIndex As Integer = input.IndexOf(prefix)
         Dim endIndex As Integer = input.IndexOf(postfix)
 
-        If (input.Contains(prefix) AndAlso input.Contains(postfix)) Then
+        If (input.Contains(prefix) AndAlso input.Contains(postfix) AndAlso endIndex >= startIndex + prefix.Length) Then
             Dim before As String = ""
             Dim middle As String = input.Substring(startIndex + prefix.Length, endIndex - startIndex - prefix.Length)
             Dim after As String = ""
