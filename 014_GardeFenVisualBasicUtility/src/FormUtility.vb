@@ -182,6 +182,7 @@ Public Module FormUtility
 30:         f.Text = caption
             f.Controls.Add(r)
 40:         f.ShowDialog()
+            f.Dispose()
         Catch ex As Exception
             ErrHandler(ex, "")
         End Try
@@ -343,7 +344,7 @@ Public Module FormUtility
                 ' content 60 gives 90, or 80 on the last column; content 120 stays 120.
                 If Col.Index <> lv.Columns.Count - 1 Then
                     Col.Width = iOldColWidth + 10
-                Else
+                ElseIf Col.Width < iOldColWidth Then
                     Col.Width = iOldColWidth
                 End If
             End If
@@ -393,7 +394,7 @@ Public Module FormUtility
                 Dim f As Form = ctrl.FindForm()
                 If f IsNot Nothing Then
                     On Error Resume Next
-                    For Each tStrip As Control In f.Controls
+                    For Each tStrip As Control In ctrl.Controls
                         If tStrip.Parent Is ctrl Then CtrlEnable(tStrip, enable)
                     Next
                     Err.Clear()
