@@ -288,8 +288,8 @@ Public Module MiscUtility
 		If (IsSameValue(Larger, 210)) Then Return "A5"
 		If (IsSameValue(Larger, 148)) Then Return "A6"
 		If (IsSameValue(Larger, 105)) Then Return "A7"
-		' Legal and Letter are tested only when no A size matched and the short edge is near 210.
-		If (IsSameValue(Shorter, 210)) Then
+		' Legal and Letter are tested only when no A size matched and the short edge is near 215.9.
+		If (IsSameValue(Shorter, 215.9)) Then
 			If (IsSameValue(Larger, 355.6)) Then Return "Legal" 'imperial
 			If (IsSameValue(Larger, 279.4)) Then Return "Letter" 'imperial
 		End If
