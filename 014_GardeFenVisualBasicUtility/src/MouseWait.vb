@@ -73,7 +73,7 @@ Public Class MouseWait
                 objForm.Cursor = Cursors.Default
             End If
         End If
-        RefCnt = 1
+        RefCnt = 0
     End Sub
 
     Public Shared Sub HardSet()
