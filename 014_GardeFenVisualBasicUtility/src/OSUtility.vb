@@ -149,7 +149,9 @@ Public Module OSUtility
                                     buffer, INT_SIZE, returnLength)
                 elevationType = CType(Marshal.ReadInt32(buffer), TOKEN_ELEVATION_TYPE)
                 Marshal.FreeHGlobal(buffer)
-                firstAccess = elevationType = TOKEN_ELEVATION_TYPE.TokenElevationTypeFull
+                If Not ret.Equals(IntPtr.Zero) Then API_Process.CloseHandle(ret)
+                firstAccess = elevationType = TOKEN_ELEVATION_TYPE.TokenElevationTypeFull OrElse
+                              (elevationType = TOKEN_ELEVATION_TYPE.TokenElevationTypeDefault AndAlso IsRunningAsAdministrator())
             Catch ex As Exception
                 firstAccess = False
             End Try
@@ -205,8 +207,9 @@ Public Module OSUtility
         startInfo.Arguments = ExtraFlags
         startInfo.Verb = "runas"
         Try
-            Dim p As Process = Process.Start(startInfo)
-            If WaitForTermination Then p.WaitForExit()
+            Using p As Process = Process.Start(startInfo)
+                If WaitForTermination Then p.WaitForExit()
+            End Using
             Return True
         Catch ex As Win32Exception
             'If cancelled, abort.
@@ -225,6 +228,7 @@ Public Module OSUtility
         If LogonUserA(user, domain, pass, LOGON32_LOGON_NEW_CREDENTIALS, LOGON32_PROVIDER_DEFAULT, tokenHandle) <> 0 Then
             newId = New WindowsIdentity(tokenHandle)
             ImpersonateCtx = newId.Impersonate()
+            API_Process.CloseHandle(tokenHandle)
         End If
         Return ImpersonateCtx
     End Function
