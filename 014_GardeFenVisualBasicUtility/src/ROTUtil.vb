@@ -212,7 +212,7 @@ Public Module ROTUtil
                                      Where StringsUtil.SafeToLower(x.DisplayName).Contains(name)
                                      Select x.ComObject
 
-            lIntrested = intrestedInstances.ToList
+            lIntrested = intrestedInstances.FirstOrDefault
 
         Catch ex As Exception
             errors = True
