@@ -21,7 +21,7 @@ Public Module StringsUtil
                                  sep As Char) As Boolean
 
         If list = "" Then Return False
-        If sep = "" Then sep = ","
+        If sep = ControlChars.NullChar Then sep = ","c
         Return list.Split(sep).Where(Function(x) VBNetUtility.IsSameString(x, item)).Any()
 
     End Function
@@ -34,7 +34,7 @@ Public Module StringsUtil
         Dim idx As Integer
 
         If list = "" Then Return ""
-        If sep = "" Then sep = ","
+        If sep = ControlChars.NullChar Then sep = ","c
         arr = list.Split(sep)
         idx = UBound(arr)
         If index <= idx Then
@@ -376,14 +376,14 @@ Public Module StringsUtil
 
         ' A fraction that rounds to N/N moves to the next whole number; 2.99995 gives "3".
         If selectedNumerator = selectedNumeratorDecimal Then
-            result = CStr(value + Math.Sign(value))
+            result = CStr(value + sign)
             If asScale Then result &= ":1"
             Return result
         Else
             If asScale Then
-                result = (selectedNumeratorDecimal * value + selectedNumerator).ToString & ":" & selectedNumeratorDecimal.ToString
+                result = (sign * (selectedNumeratorDecimal * Math.Abs(value) + selectedNumerator)).ToString & ":" & selectedNumeratorDecimal.ToString
             Else
-                result = value.ToString & Str(selectedNumerator) & "/" & selectedNumeratorDecimal.ToString
+                result = If(value = 0 AndAlso sign < 0, "-", "") & value.ToString & Str(selectedNumerator) & "/" & selectedNumeratorDecimal.ToString
             End If
         End If
 
