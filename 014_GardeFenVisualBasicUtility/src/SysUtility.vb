@@ -31,10 +31,10 @@ Public Module SysUtility
         Public dwFlags As Integer
         Public wShowWindow As Short
         Public cbReserved2 As Short
-        Public lpReserved2 As Integer
-        Public hStdInput As Integer
-        Public hStdOutput As Integer
-        Public hStdError As Integer
+        Public lpReserved2 As IntPtr
+        Public hStdInput As IntPtr
+        Public hStdOutput As IntPtr
+        Public hStdError As IntPtr
     End Structure
 
     ' The CharSet must match the CharSet of the corresponding PInvoke signature
@@ -120,6 +120,7 @@ Public Module SysUtility
         ProcEntry.dwSize = Marshal.SizeOf(GetType(PROCESSENTRY32))
 
         If Process32First(SnapShot_Handle, ProcEntry) = False Then
+            API_Process.CloseHandle(SnapShot_Handle)
             Return Nothing
         End If
 
@@ -128,9 +129,10 @@ Public Module SysUtility
                 parentProcessID = ProcEntry.th32ParentProcessID
             End If
         Loop Until parentProcessID <> 0 Or Process32Next(SnapShot_Handle, ProcEntry) = False
+        API_Process.CloseHandle(SnapShot_Handle)
 
         If parentProcessID > 0 Then
-            Return System.Diagnostics.Process.GetProcessById(parentProcessID)
+            Return SafeGetProcessById(parentProcessID)
         End If
 
         Return Nothing
@@ -159,6 +161,7 @@ Public Module SysUtility
             ProcEntry.dwSize = Marshal.SizeOf(GetType(PROCESSENTRY32))
 
             If Process32First(SnapShot_Handle, ProcEntry) = False Then
+                API_Process.CloseHandle(SnapShot_Handle)
                 Return Nothing
             End If
 
@@ -169,6 +172,7 @@ Public Module SysUtility
                     FirstChildProcessID = ProcEntry.th32ProcessID
                 End If
             Loop Until FirstChildProcessID <> 0 Or Process32Next(SnapShot_Handle, ProcEntry) = False
+            API_Process.CloseHandle(SnapShot_Handle)
 
             If FirstChildProcessID > 0 Then
                 Return System.Diagnostics.Process.GetProcessById(FirstChildProcessID)
