@@ -44,7 +44,7 @@ Public Module UOMUtility
                     Case Else
                         sUOM = LCase(Right(sValTrimmed, 2))
                         Select Case sUOM
-                            Case "mm", "cm", "dm", "in", "km", "kg", "dg", "cg", "mg", "tn", "qt", _
+                            Case "mm", "cm", "dm", "in", "km", "kg", "hg", "dg", "cg", "mg", "tn", "qt", _
                                  "dl", "cl", "ml"
                                 uomLength = 2   ' uom is a 2-char string
                             Case Else
@@ -139,6 +139,7 @@ Public Module UOMUtility
         If VolumeUom = "" Then VolumeUom = "L"
 
         SplitUOM(sVal, dValue, sUOM, False)
+        If sUOM Is Nothing Then sUOM = ""
         Select Case CategoryOfUOM(sUOM)
             Case UOM_TYPE.LENGTH
                 dResult = TransformUOM(dValue, sUOM, LengthUom)
@@ -184,9 +185,9 @@ Public Module UOMUtility
                 Return UOM_TYPE.LENGTH
             Case "°", "deg", "rad"
                 Return UOM_TYPE.ANGLE
-            Case "g", "hg", "kg", "qt", "tn", "t", "ton", "oz"
+            Case "mg", "g", "hg", "kg", "q", "qt", "tn", "t", "ton", "oz"
                 Return UOM_TYPE.MASS
-            Case "l", "ml", "cl", "dc", "liter", "m3", "dm3", "cm3", "mm3", "in3"
+            Case "l", "ml", "cl", "dl", "liter", "m3", "dm3", "cm3", "mm3", "in3"
                 Return UOM_TYPE.VOLUME
             Case "n", "num", "qty"
                 Return UOM_TYPE.QUANTITY
