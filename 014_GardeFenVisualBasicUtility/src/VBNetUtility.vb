@@ -414,7 +414,7 @@ Public Module VBNetUtility
                 Return ""
             End If
 
-            If Len(str) < maxlen Then
+            If Len(str) <= maxlen Then
                 Return str
             End If
             str = str.Substring(0, maxlen)
@@ -596,7 +596,7 @@ Public Module VBNetUtility
             Dim str As String
             Dim result As String = ""
             For Each str In s
-                result = ConcatWithSep(str, result, sSep)
+                result = ConcatWithSep(str, result, sSep, IgnoreIfEmpty)
             Next
             Return result
         End Function
@@ -1186,7 +1186,7 @@ Public Module VBNetUtility
                 Return New Date(CInt(parts(0)), CInt(parts(1)), CInt(parts(2)))
             ElseIf dateStr.Contains(":") OrElse dateStr.Contains(".") Then
                 Try
-                    Return Date.ParseExact(dateStr, "yyyy/MM/dd hh:mm:ss", CultureInfo.InvariantCulture, DateTimeStyles.AllowLeadingWhite Or DateTimeStyles.AllowTrailingWhite Or DateTimeStyles.AllowInnerWhite Or DateTimeStyles.AssumeLocal)
+                    Return Date.ParseExact(dateStr, "yyyy/MM/dd HH:mm:ss", CultureInfo.InvariantCulture, DateTimeStyles.AllowLeadingWhite Or DateTimeStyles.AllowTrailingWhite Or DateTimeStyles.AllowInnerWhite Or DateTimeStyles.AssumeLocal)
                 Catch
                     Throw New Exception("(23) Cannot parse date using format #YYYY/MM/DD hh:mm:ss# --> " & sDate)
                 End Try
@@ -1254,7 +1254,7 @@ Public Module VBNetUtility
                 Return DateToISO8601String(d, CSafeInt(Format.Substring(3)))
             End If
         ElseIf Format = "DB" Then
-            Return "#" & d.ToString("yyyy/MM/dd") & "#"
+            Return "#" & d.ToString("yyyy/MM/dd", CultureInfo.InvariantCulture) & "#"
         ElseIf Format.Length = 2 Then
             Dim provider As IFormatProvider = GetCultureInfo(Format)
             Return d.ToString(provider)
@@ -2844,7 +2844,7 @@ Public Module VBNetUtility
         If ToChar = "" Then
             endpos = str.Length - 1
         Else
-            endpos = str.ToUpperInvariant().IndexOf(ToChar.ToUpperInvariant(), startpos + FromChar.Length - 1)
+            endpos = str.ToUpperInvariant().IndexOf(ToChar.ToUpperInvariant(), Math.Max(startpos, startpos + FromChar.Length - 1))
             If endpos < 0 Then
                 Return str
             End If
@@ -4145,7 +4145,7 @@ L0:
 
         Dim tmpPath As String = Filename.Replace("/", "\")
         ' Only drive-rooted "C:\" and UNC "\\" forms count; relative names do not.
-        If Filename.Substring(1, 2) = ":\" Then Return True
+        If tmpPath.Substring(1, 2) = ":\" Then Return True
         If Filename.StartsWith("\\") Then Return True
         Return False
     End Function
@@ -4260,7 +4260,10 @@ L0:
                         File.CopyTo(Path.Combine(DestDir.FullName, File.Name), False)
                     End If
                 End If
-                If RemoveReadOnly Then File.IsReadOnly = False
+                If RemoveReadOnly Then
+                    Dim DestFile As String = Path.Combine(DestDir.FullName, File.Name)
+                    IO.File.SetAttributes(DestFile, IO.File.GetAttributes(DestFile) And Not FileAttributes.ReadOnly)
+                End If
             Next
 
             'Copy all Sub directories to the new location.
@@ -4718,7 +4721,7 @@ L0:
                 For Each i In line
                     ' Only a one-character ColSepChar can ever match here. Unescaped quote
                     ' characters are removed from the cell text.
-                    If CStr(i) = ColSepChar Then
+                    If CStr(i) = ColSepChar AndAlso Not InsideQuote Then
                         Dim strRaw As String = sb.ToString().Replace("§", """").Trim()
                         list.Add(strRaw)
                         sb = New StringBuilder
