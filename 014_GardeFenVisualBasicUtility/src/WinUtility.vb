@@ -24,7 +24,7 @@ Public Module WinUtility
         Try
             Return GetAsyncKeyStateUser32(vKey)
         Catch ex As Exception When TypeOf ex Is EntryPointNotFoundException OrElse TypeOf ex Is DllNotFoundException
-            Dim k As System.Windows.Forms.Keys = If(vKey = VK_LSHIFT, System.Windows.Forms.Keys.Shift, If(vKey = VK_LCTRL, System.Windows.Forms.Keys.Control, System.Windows.Forms.Keys.Alt))
+            Dim k As System.Windows.Forms.Keys = If(vKey = VK_LSHIFT OrElse vKey = VK_RSHIFT, System.Windows.Forms.Keys.Shift, If(vKey = VK_LCTRL OrElse vKey = VK_RCTRL, System.Windows.Forms.Keys.Control, System.Windows.Forms.Keys.Alt))
             Return If((System.Windows.Forms.Control.ModifierKeys And k) = k, CShort(-1), CShort(0))
         End Try
     End Function
@@ -32,9 +32,9 @@ Public Module WinUtility
     Public Function IsShiftPressed() As Boolean
         Dim v As Short
 
-        ' A key that is down right now sets the high bit, which makes the Short negative. Only the
-        ' left key is read, so right Shift alone returns False.
-        v = GetAsyncKeyState(VK_LSHIFT)
+        ' A key that is down right now sets the high bit, which makes the Short negative. Both the
+        ' left and right keys are read, so either Shift key returns True.
+        v = GetAsyncKeyState(VK_LSHIFT) Or GetAsyncKeyState(VK_RSHIFT)
         If v < 0 Then
             Return True
         End If
@@ -44,8 +44,8 @@ Public Module WinUtility
     Public Function IsCtrlPressed() As Boolean
         Dim v As Short
 
-        ' Only left Ctrl is read.
-        v = GetAsyncKeyState(VK_LCTRL)
+        ' Both left and right Ctrl are read.
+        v = GetAsyncKeyState(VK_LCTRL) Or GetAsyncKeyState(VK_RCTRL)
         If v < 0 Then
             Return True
         End If
@@ -55,8 +55,8 @@ Public Module WinUtility
     Public Function IsAltPressed() As Boolean
         Dim v As Short
 
-        ' Only left Alt is read.
-        v = GetAsyncKeyState(VK_LALT)
+        ' Both left and right Alt are read.
+        v = GetAsyncKeyState(VK_LALT) Or GetAsyncKeyState(VK_RALT)
         If v < 0 Then
             Return True
         End If
