@@ -57,7 +57,12 @@ Public Module ZipUtility
             ms.Position = 0
             Using s As GZipStream = New GZipStream(ms, CompressionMode.Decompress)
                 ' we decompress the data
-                s.Read(outblock, 0, outblock.Length)
+                Dim offset As Integer = 0
+                Dim count As Integer
+                Do
+                    count = s.Read(outblock, offset, outblock.Length - offset)
+                    offset += count
+                Loop While count > 0 AndAlso offset < outblock.Length
             End Using
 
             ' trim any trailing \0 (pehaps overkill)
@@ -125,8 +130,8 @@ Public Module ZipUtility
     Public Function deflateStringToFile(ByVal value As String, ByVal file As String) As Integer
 
         Dim compressedBytes As Byte() = Convert.FromBase64String(value)
-        Dim fs As FileStream = New FileStream(file, FileMode.Create)
         Dim size As Integer
+        Using fs As FileStream = New FileStream(file, FileMode.Create)
         Using memoryStream As MemoryStream = New MemoryStream(compressedBytes)
 
             ' skip the zlib header information
@@ -143,6 +148,7 @@ Public Module ZipUtility
                 fs.Flush()
                 fs.Close()
             End Using
+        End Using
         End Using
         Return size
     End Function
