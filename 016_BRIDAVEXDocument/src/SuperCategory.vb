@@ -88,7 +88,7 @@ Public Class SuperCategory : Inherits Category
                 row = T.NewRow
                 row("visible") = True
                 row("id_doc") = doc.ID
-                If mUseViewIndex Then row("view_index") = T.Rows.IndexOf(row)
+                If mUseViewIndex Then row("view_index") = T.Rows.Count
                 If newDocAtt.Count > 0 Then
                     For Each da As DOCATTRIB In newDocAtt
                         colCaption = "DOC_" & da.ToString
@@ -180,7 +180,7 @@ Public Class SuperCategory : Inherits Category
                 If Not value = Nothing Then
                     Dim isEmpty As Boolean = True
                     For j As Integer = 0 To T.Rows.Count - 1
-                        If CStr(T.Rows(j).Item(i)) <> "" Then
+                        If T.Rows(j).Item(i).ToString <> "" Then
                             isEmpty = False
                             Exit For
                         End If
