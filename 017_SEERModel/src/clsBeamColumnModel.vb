@@ -51,7 +51,7 @@ Public Class clsBeamColumnModel
 			' Entries with an empty name are skipped. The value is turned into text using the
 			' current culture and then normalised to a plain decimal separator.
 			If cvalue_arr(lngCounter).dim_name <> "" Then _
-				vars.Edit(cvalue_arr(lngCounter).dim_name, objSEERReg.Convert_LocalisedDecimalNumToDecimalNum(CStr(cvalue_arr(lngCounter).dim_value)))
+				EditVariableRestoringUnits(vars, objDoc, cunits_change, cvalue_arr(lngCounter).dim_name, objSEERReg.Convert_LocalisedDecimalNumToDecimalNum(CStr(cvalue_arr(lngCounter).dim_value)))
 
 		Next
 
@@ -78,4 +78,15 @@ Public Class clsBeamColumnModel
 
 		Return 0
 	End Function
+
+	Private Sub EditVariableRestoringUnits(ByVal vars As SolidEdge.Framework.Interop.Variables,
+										ByVal objDoc As SolidEdge.Part.Interop.PartDocument,
+										ByVal cunits As Short, ByVal cname As String, ByVal cformula As String)
+		Try
+			vars.Edit(cname, cformula)
+		Catch
+			objDoc.UnitsOfMeasure.Item(1).Units = cunits
+			Throw
+		End Try
+	End Sub
 End Class
