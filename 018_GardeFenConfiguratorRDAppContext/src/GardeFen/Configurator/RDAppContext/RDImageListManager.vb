@@ -201,12 +201,15 @@ Namespace Global.GardeFen.Configurator.RDAppContext
                 ' stays a multiple of five only while every addition appends exactly five images.
                 Dim index As Integer = m_RDImageList.Images.Count
                 Try
-120:                icoFile = New Bitmap(fileName)
+120:
+                    Using fileBitmap As New Bitmap(fileName)
+                        icoFile = New Bitmap(fileBitmap)
+                    End Using
                 Catch ex As Exception
 130:                icoFile = m_RDImageList.Images(GetImageIndex(GlobalsRD.Enumerate.E_ELEMENT_IMGKEY.UNKNOWN))
                 End Try
                 Call m_FileIcoDictionary.Add(fileName, index)
-140:            Call m_RDImageList.Images.Add(icoFile)
+140:            Call AddIconThreadSafe(icoFile)
                 'aggiungi gli overlayers disponibile per l'elemento
 160:            Call AddOverlayers(icoFile)
             Catch exc As Exception
@@ -246,7 +249,10 @@ Namespace Global.GardeFen.Configurator.RDAppContext
 20:
                     Dim decodeByte As Byte() = Convert.FromBase64String(base64value)
 30:                 st = New MemoryStream(decodeByte)
-40:                 oIcon = New Bitmap(st)
+40:
+                    Using streamBitmap As New Bitmap(st)
+                        oIcon = New Bitmap(streamBitmap)
+                    End Using
                 Catch ex As Exception
 50:                 oIcon = m_RDImageList.Images(GetImageIndex(GlobalsRD.Enumerate.E_ELEMENT_IMGKEY.UNKNOWN))
                 Finally
@@ -504,7 +510,9 @@ Namespace Global.GardeFen.Configurator.RDAppContext
                 Dim sNameSpace As String = GetRDExecutingAssembly.GetName.Name & "." & sImageName
                 Dim s As Stream
 10:             s = GetRDExecutingAssembly.GetManifestResourceStream(sNameSpace)
-50:             Return New System.Drawing.Icon(s, 16, 16)
+                Using s
+50:                 Return New System.Drawing.Icon(s, 16, 16)
+                End Using
             Catch exc As Exception
                 VBNetUtility.ErrHandler(exc, sImageName)
             End Try
