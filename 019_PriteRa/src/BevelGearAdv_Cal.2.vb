@@ -106,7 +106,7 @@ Partial Module BevelGearAdv_Cal
             Dim B As Double = b1
             Dim B9 As Double = b2
             Sigma_Flim1 = Fmt_1 * FS_Pinbend * S_VGama / (M_mn * B * YFa1) / 0.6
-            Sigma_Flim2 = Fmt_1 * FS_Pinbend * S_VGama / (M_mn * B9 * YFa2) / 0.6
+            Sigma_Flim2 = Fmt_1 * FS_Gearbend * S_VGama / (M_mn * B9 * YFa2) / 0.6
         End If
         Exit Function
 ErrorHandler:
@@ -171,6 +171,9 @@ ErrorHandler:
             lbm = b1 * S_VAlpha / (Math.Cos(Beta_vb * PI / 180) * S_VGama)
         End If
 
+        ' Reverse mode runs no check, so both flags start as passed.
+        Flag_Pitting = 1
+        Flag_Bend = 1
         'Calling Contact Stress Calculation
         ISO_ContactStress(inputs)
         'Calling Bending Stress Calculation
@@ -292,10 +295,10 @@ ErrorHandler:
 
         v50 = 30 'lubricant viscosity at 50 deg C
 
-        ' With v50 = 30 the divisor is (1.2 * 134 / 30) ^ 2 = 28.73. So Czl = 0.83 gives Zlub =
-        ' 0.83 + 0.68 / 28.73 = 0.854.
-        Zlub1 = Czl1 + 4 * (1 - Czl1) / (1.2 * (134 / v50)) ^ 2
-        Zlub2 = Czl2 + 4 * (1 - Czl2) / (1.2 * (134 / v50)) ^ 2
+        ' With v50 = 30 the divisor is (1.2 + 134 / 30) ^ 2 = 32.11. So Czl = 0.83 gives Zlub =
+        ' 0.83 + 0.68 / 32.11 = 0.851.
+        Zlub1 = Czl1 + 4 * (1 - Czl1) / (1.2 + (134 / v50)) ^ 2
+        Zlub2 = Czl2 + 4 * (1 - Czl2) / (1.2 + (134 / v50)) ^ 2
 Exit_Path:
         Exit Function
 ErrorHandler:
@@ -493,18 +496,18 @@ ErrorHandler:
                 End If
             ElseIf inputs.SC2 = 2 Then
                 ' In reverse mode the target safety factors are fixed, and the contact limits
-                ' needed to reach them are solved for. They are then divided by 0.6, like the
-                ' bending limits.
+                ' needed to reach them are solved for. They come back on the same basis as the
+                ' input contact limits, which are not scaled.
                 FS_PinPit = 1.4
                 FS_gearPit = 1.5
                 'calculating Reverse Surface Contact Pinfatigue  Limit Stress Numbers
                 'pinion
                 'safety factor for pinion
                 sigma_HP1 = ZE * ((2000 * TQ_1 * KA * KV * KH_beta * Z_x * Z_xc / (b1 * (d_e1 ^ 2) * ZI)) ^ 0.5)
-                Sigma_Hlim1 = FS_PinPit * sigma_HP1 * (K_theta * Z_z) / (ZNT * ZW1) / 0.6
+                Sigma_Hlim1 = FS_PinPit * sigma_HP1 * (K_theta * Z_z) / (ZNT * ZW1)
 
                 sigma_HP2 = ZE * ((2000 * TQ_1 * KA * KV * KH_beta * Z_x * Z_xc / (b2 * (d_e1 ^ 2) * ZI)) ^ 0.5)
-                Sigma_Hlim2 = FS_gearPit * sigma_HP2 * (K_theta * Z_z) / (ZNT * ZW2) / 0.6
+                Sigma_Hlim2 = FS_gearPit * sigma_HP2 * (K_theta * Z_z) / (ZNT * ZW2)
             End If
         ElseIf inputs.Stdchoosen = 2 Or inputs.Stdchoosen = 3 Or inputs.Stdchoosen = 4 Then
             ' Step 8 Contact strength
@@ -552,14 +555,14 @@ ErrorHandler:
                 Sigma_H1 = Sigma_HO1 * (KA * KV * KH_beta * KH_alpha) ^ 0.5
 
                 sigma_HP1 = FS_PinPit * Sigma_H1
-                Sigma_Hlim1 = (sigma_HP1 / (ZNT * Zlub1 * ZR1 * zv1 * ZW1)) / 0.6
+                Sigma_Hlim1 = (sigma_HP1 / (ZNT * Zlub1 * ZR1 * zv1 * ZW1))
 
                 'gear
                 Sigma_HO2 = (((Fmt_1 * (((u ^ 2) + 1) ^ 0.5)) / (lbm * d_m1 * u)) ^ 0.5) * Z_MB * ZH * ZE * Z_LS * Z_beta * Z_K
                 Sigma_H2 = Sigma_HO2 * (KA * KV * KH_beta * KH_alpha) ^ 0.5
 
                 sigma_HP2 = FS_gearPit * Sigma_H2
-                Sigma_Hlim2 = (sigma_HP2 / (ZNT * Zlub2 * ZR2 * zv2 * ZW2)) / 0.6
+                Sigma_Hlim2 = (sigma_HP2 / (ZNT * Zlub2 * ZR2 * zv2 * ZW2))
             End If
         End If
 Exit_Path:
@@ -627,11 +630,11 @@ ErrorHandler:
             If inputs.SC2 = 1 Or inputs.SC2 = 3 Then
 
                 'calculating safety Factor
-                Sigma_FP1 = (((2000 * TQ_1 * KA * KV * KH_beta * Y_x) / (b1 * d_e1 * Y_x * M_et * YJ_1)))
+                Sigma_FP1 = (((2000 * TQ_1 * KA * KV * KH_beta * Y_x) / (b1 * d_e1 * Y_b * M_et * YJ_1)))
                 FS_Pinbend = Sigma_Flim1 / Sigma_FP1 * (YNT_1 / (K_theta * Y_z))
 
                 'calculating safety Factor
-                Sigma_FP2 = (((2000 * TQ_1 * KA * KV * KH_beta * Y_x) / (b2 * d_e1 * Y_x * M_et * YJ_2)))
+                Sigma_FP2 = (((2000 * TQ_1 * KA * KV * KH_beta * Y_x) / (b2 * d_e1 * Y_b * M_et * YJ_2)))
                 FS_Gearbend = Sigma_Flim2 / Sigma_FP2 * (YNT_1 / (K_theta * Y_z))
 
                 If (FS_Pinbend >= 1) And (FS_Gearbend >= 1) Then
@@ -651,9 +654,9 @@ ErrorHandler:
                 FS_Pinbend = 1.3
                 FS_Gearbend = 1.4
                 'calculating Reverse Bending Fatigue Limit Stress Numbers
-                Sigma_FP1 = (((2000 * TQ_1 * KA * KV * KH_beta * Y_x) / (b1 * d_e1 * Y_x * M_et * YJ_1)))
+                Sigma_FP1 = (((2000 * TQ_1 * KA * KV * KH_beta * Y_x) / (b1 * d_e1 * Y_b * M_et * YJ_1)))
                 Sigma_Flim1 = FS_Pinbend * Sigma_FP1 * (K_theta * Y_z) / YNT_1 / 0.6
-                Sigma_FP2 = (((2000 * TQ_1 * KA * KV * KH_beta * Y_x) / (b2 * d_e1 * Y_x * M_et * YJ_2)))
+                Sigma_FP2 = (((2000 * TQ_1 * KA * KV * KH_beta * Y_x) / (b2 * d_e1 * Y_b * M_et * YJ_2)))
                 Sigma_Flim2 = FS_Gearbend * Sigma_FP2 * (K_theta * Y_z) / YNT_2 / 0.6
             End If
         ElseIf inputs.Stdchoosen = 2 Or inputs.Stdchoosen = 3 Or inputs.Stdchoosen = 4 Then
