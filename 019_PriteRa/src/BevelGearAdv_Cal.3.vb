@@ -30,9 +30,11 @@ Partial Module BevelGearAdv_Cal
         If Cont_ratio > 1 And Cont_ratio <= 1.5 Then
             B3p = 0.75
         ElseIf Cont_ratio > 1.5 And Cont_ratio <= 2.5 Then
-            ' Cont_ratio 2 gives 0.8875 and 2.5 gives 1.0125. Above 2.5, or at most 1, B3p stays
+            ' Cont_ratio 2 gives 0.875 and 2.5 gives 1.0. Above 2.5 B3p is 1.0; at most 1 it stays
             ' 0.
-            B3p = 0.125 * Math.Sin(PI * (Cont_ratio - 2)) + 0.8875
+            B3p = 0.125 * Math.Sin(PI * (Cont_ratio - 2)) + 0.875
+        ElseIf Cont_ratio > 2.5 Then
+            B3p = 1.0
         End If
 
         If inputs.Stdchoosen = 1 Then
@@ -57,9 +59,9 @@ Partial Module BevelGearAdv_Cal
 
                 Gz = 0.00000786 * PI * d_m1 ^ 2 * u ^ 2 / (8 * (Math.Cos((Alpha_n) * (PI / 180)) ^ 2) * (1 + u ^ 2))
                 N_E1 = 30000 / (PI * Z1) * (C_Gama / Gz) ^ 0.5
-                ' With Z1 = 20, vmt_1 = 10 and u = 2 this gives 0.168 * 4/√5 ≈ 0.30, which falls
+                ' With Z1 = 20, vmt_1 = 10 and u = 2 this gives 0.168 * √(4/5) ≈ 0.15, which falls
                 ' in the lowest band.
-                Fa_pd1 = 0.084 * Z1 * vmt_1 / 100 * (u ^ 2 / (1 + u ^ 2) ^ 0.5)
+                Fa_pd1 = 0.084 * Z1 * vmt_1 / 100 * ((u ^ 2 / (1 + u ^ 2)) ^ 0.5)
 
                 Bp = 1 / 18 * ((Sigma_Hlim1 / 97) - 18.45) ^ 2 - 1.5
                 B_1 = 1 / 18 * ((Sigma_Hlim2 / 97) - 18.45) ^ 2 - 1.5
@@ -199,14 +201,14 @@ ErrHandler:
         hao2 = 1.25
         Rho_ao1 = 0.25
         Rho_ao2 = 0.25
-        Sao_n1 = Rho_ao1 / M_mn - hao1 / M_mn - x_hm1
-        Sao_n2 = Rho_ao2 / M_mn - hao2 / M_mn - x_hm2
+        Sao_n1 = Rho_ao1 - hao1 - x_hm1
+        Sao_n2 = Rho_ao2 - hao2 - x_hm2
 
         ' Phi1 and Phi2 are in degrees and are converted with PI/180.
         L = Math.Cos(Phi1 * (PI / 180)) * (ZV_n1 * Math.Cos(Phi1 * (PI / 180)) ^ 2 - 2 * Sao_n1)
-        ppao_n1 = Rho_ao1 / M_mn - ((2 * Sao_n1 ^ 2) / L)
+        ppao_n1 = Rho_ao1 + ((2 * Sao_n1 ^ 2) / L)
         L = Math.Cos(Phi2 * (PI / 180)) * (ZV_n2 * Math.Cos(Phi2 * (PI / 180)) ^ 2 - 2 * Sao_n2)
-        ppao_n2 = Rho_ao2 / M_mn - (2 * Sao_n2 ^ 2) / L
+        ppao_n2 = Rho_ao2 + (2 * Sao_n2 ^ 2) / L
         q_s1 = SFn1_mn / (2 * ppao_n1)
         q_s2 = SFn2_mn / (2 * ppao_n2)
 
@@ -243,7 +245,7 @@ ErrHandler:
         If (S_VBeta = 0) Then
             Y_sigma = 0.25 + 0.75 / S_VAlpha
         ElseIf S_VBeta > 0 And S_VBeta <= 1 Then
-            Y_sigma = 0.25 + 0.75 / S_VAlpha - S_VBeta * (0.75 / S_VBeta - 0.375)
+            Y_sigma = 0.25 + 0.75 / S_VAlpha - S_VBeta * (0.75 / S_VAlpha - 0.375)
         ElseIf S_VBeta > 1 Then
             Y_sigma = 0.625
         End If
