@@ -39,6 +39,7 @@ Partial Module BevelGearAdv_Cal
         cmd.Connection = rado
         cmd.CommandText = Query_Str
         da.SelectCommand = cmd
+        ds.Clear()
         da.Fill(ds)
 
         If ds.Tables(0).Rows.Count Then
@@ -67,7 +68,7 @@ Partial Module BevelGearAdv_Cal
                         Y_alpha1 = Y_alpha1
                     End If
                 ElseIf vmt_1 > 10 Then
-                    If Y_alpha1 > (12800 / Sigma_Hlim1) Then
+                    If Y_alpha1 > (6400 / Sigma_Hlim1) Then
                         Y_alpha1 = 6400 / Sigma_Hlim1
                     Else
                         Y_alpha1 = Y_alpha1
@@ -132,7 +133,7 @@ Partial Module BevelGearAdv_Cal
                         Y_alpha2 = Y_alpha2
                     End If
                 ElseIf vmt_1 > 10 Then
-                    If Y_alpha2 > (12800 / Sigma_Hlim1) Then
+                    If Y_alpha2 > (6400 / Sigma_Hlim1) Then
                         Y_alpha2 = 6400 / Sigma_Hlim1
                     Else
                         Y_alpha2 = Y_alpha2
