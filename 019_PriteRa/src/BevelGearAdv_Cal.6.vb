@@ -199,8 +199,8 @@ Partial Module BevelGearAdv_Cal
 
             If Double.IsInfinity(N_E1) Or Double.IsNaN(N_E1) Then outputs.txtResSpd = 0 Else outputs.txtResSpd = N_E1
             If Double.IsInfinity(Fmt_1) Or Double.IsNaN(Fmt_1) Then outputs.txtTanForce = 0 Else outputs.txtTanForce = Fmt_1
-            If (Double.IsInfinity(Fmt_1 * Tan(Alpha_t * PI / 180) * Sin(Delta_2 * PI / 180)) Or Double.IsNaN(Fmt_1 * Tan(Alpha_t * PI / 180))) Then outputs.txtRadForce = 0 Else outputs.txtRadForce = Fmt_1 * Tan(Alpha_t * PI / 180) * Sin(Delta_2 * PI / 180)
-            If (Double.IsInfinity(Fmt_1 * Tan(Alpha_n * PI / 180) * Cos(Delta_2 * PI / 180)) Or Double.IsNaN(Fmt_1 * Tan(Alpha_n * PI / 180))) Then outputs.txtAxilForce = 0 Else outputs.txtAxilForce = Fmt_1 * Tan(Alpha_n * PI / 180) * Cos(Delta_2 * PI / 180)
+            If (Double.IsInfinity(Fmt_1 * Tan(Alpha_t * PI / 180) * Sin(Delta_2 * PI / 180)) Or Double.IsNaN(Fmt_1 * Tan(Alpha_t * PI / 180) * Sin(Delta_2 * PI / 180))) Then outputs.txtRadForce = 0 Else outputs.txtRadForce = Fmt_1 * Tan(Alpha_t * PI / 180) * Sin(Delta_2 * PI / 180)
+            If (Double.IsInfinity(Fmt_1 * Tan(Alpha_n * PI / 180) * Cos(Delta_2 * PI / 180)) Or Double.IsNaN(Fmt_1 * Tan(Alpha_n * PI / 180) * Cos(Delta_2 * PI / 180))) Then outputs.txtAxilForce = 0 Else outputs.txtAxilForce = Fmt_1 * Tan(Alpha_n * PI / 180) * Cos(Delta_2 * PI / 180)
             If (Double.IsInfinity(Fmt_1 / Cos(Alpha_n * PI / 180)) Or Double.IsNaN(Fmt_1 / Cos(Alpha_n * PI / 180))) Then outputs.txtNormalForce = 0 Else outputs.txtNormalForce = Fmt_1 / Cos(Alpha_n * PI / 180)
             If Double.IsInfinity(vmt_1) Or Double.IsNaN(vmt_1) Then outputs.txtCircV = 0 Else outputs.txtCircV = vmt_1
 
