@@ -28,7 +28,7 @@ Partial Module BevelGearAdv_Cal
             temp = 2 : t2 = 2 * (S_VAlpha - 1)
         ElseIf S_VBeta > 0.0 And S_VBeta < 1.0 Then
             temp = (2 + (S_VAlpha - 2) * S_VBeta) : t2 = 2 * S_VAlpha - 2 + (2 - S_VAlpha) * S_VBeta
-        ElseIf S_VBeta > 1.0 Then
+        ElseIf S_VBeta >= 1.0 Then
             temp = S_VAlpha : t2 = S_VAlpha
         End If
         t3 = (d_va1 / d_vb1) ^ 2 - 1 - temp * PI / ZV_1
@@ -39,7 +39,7 @@ Partial Module BevelGearAdv_Cal
         Else
             t3 = 1
         End If
-        t4 = ((d_va2 / d_vb2) ^ 2) ^ 0.5 - 1 - t2 * PI / ZV_2
+        t4 = (d_va2 / d_vb2) ^ 2 - 1 - t2 * PI / ZV_2
         If t4 > 0 Then
             t4 = t4 ^ 0.5
         Else
@@ -81,7 +81,7 @@ L0:
                 f_t = P_et * Math.Cos(Beta_vb * (Math.PI / 180)) : f_m = 0.0
                 f_r = -(P_et * Math.Cos(Beta_vb * (Math.PI / 180)))
             End If
-            f_max = S_VGama * P_et * Math.Cos(S_VBeta)
+            f_max = S_VGama * P_et * Math.Cos(Beta_vb * (Math.PI / 180))
             ' The ratios below are raised to the power 1.5, and a negative base would give NaN.
             ' Only magnitudes are compared, so signs are dropped here.
             f_max = Math.Abs(f_max) : f_t = Math.Abs(f_t) : f_m = Math.Abs(f_m) : f_r = Math.Abs(f_r)
@@ -159,7 +159,7 @@ L0:
             'Step 21: ISO 10300 page 34 section C.3.1
             delta_fbm = GAlpha_n / 2 - P_mbn1  'C.16
             K1 = GAlpha_n ^ 2 * Math.Cos(Beta_mb * (Math.PI / 180)) ^ 4 'part of code Extract from Eq.C.7
-            K2 = b1 ^ 2 * Math.Sin(Beta_mb * (Math.PI / 180)) ^ 0.5 'part of code Extract from Eq.C.7
+            K2 = b1 ^ 2 * Math.Sin(Beta_mb * (Math.PI / 180)) ^ 2 'part of code Extract from Eq.C.7
             lq = (K1 + K2) ^ 0.5
 
             rho1 = (R_mpt1 * Math.Sin(Alpha_n * (Math.PI / 180))) / Math.Cos(Beta_mb * (Math.PI / 180)) ^ 2
@@ -191,7 +191,7 @@ L0:
                     Exit For
                 End If
 
-                K2 = ((K3 ^ 2 - K1) ^ 3) ^ 0.5 'part of code Extract from Eq.C.11
+                K2 = (K1 ^ 3) ^ 0.5 'part of code Extract from Eq.C.11
             Next
             For x As Short = 1 To 2
                 K1 = 4 * x * P_mbn1 * (x * P_mbn1 - 2 * delta_fbm) 'part of code Extract from Eq.C.12
@@ -249,9 +249,9 @@ L0:
         On Error GoTo L0
         If inputs.Stdchoosen = 1 Then
             K1 = GAlpha_n ^ 2 * Math.Cos(Beta_mb * (Math.PI / 180)) ^ 4
-            sinTerm = b1 ^ 2 * Math.Sin(Beta_mb * (Math.PI / 180)) ^ 0.5
+            sinTerm = b1 ^ 2 * Math.Sin(Beta_mb * (Math.PI / 180)) ^ 2
             K2 = (K1 + sinTerm) ^ 0.5
-            sinTerm = b2 ^ 2 * Math.Sin(Beta_mb * (Math.PI / 180)) ^ 0.5
+            sinTerm = b2 ^ 2 * Math.Sin(Beta_mb * (Math.PI / 180)) ^ 2
             K3 = (K1 + sinTerm) ^ 0.5
             'step 22:Calculate form factors YJ1 and YJ2 according to equations(D.1) to (D.81) for each tooth of the pair (i.e.defined at point Pe  --> subscript"e")
             If S_VGama <= 2 Then
@@ -475,13 +475,14 @@ L0:
             ' Each side length is turned into an angle with atan, then scaled by x17*cos(Beta_mb).
             ' The central part lbc1 is added unchanged.
             l_bm1 = ((x17 * Math.Cos(Beta_mb * (Math.PI / 180))) * (Math.Atan(lbd1 / x17) + Math.Atan(lbd2 / x17))) + lbc1
+            lbc2 = (b2 * GAlpha_n2 * A2 * (Math.Cos(Beta_mb * (Math.PI / 180))) ^ 2) / (K3 ^ 2)
             c3 = (b2 - lbc2) / (2 * Math.Cos(Beta_mb * (Math.PI / 180))) + K5 / Math.Cos(Beta_mb * (Math.PI / 180))
             c4 = (b2 - lbc2) / (2 * Math.Cos(Beta_mb * (Math.PI / 180))) - K5 / Math.Cos(Beta_mb * (Math.PI / 180))
 
             If c3 >= 0 And c4 >= 0 Then
                 lbd3 = c3
             ElseIf c3 >= 0 And c4 < 0 Then
-                lbd3 = (b2 - lbc1) / (Math.Cos(Beta_mb * (Math.PI / 180)))
+                lbd3 = (b2 - lbc2) / (Math.Cos(Beta_mb * (Math.PI / 180)))
             ElseIf c3 < 0 And c4 >= 0 Then
                 lbd3 = 0
             End If
@@ -489,12 +490,12 @@ L0:
             If c3 >= 0 And c4 >= 0 Then
                 lbd4 = c4
             ElseIf c4 >= 0 And c3 < 0 Then
-                lbd4 = (b2 - lbc1) / (Math.Cos(Beta_mb * (Math.PI / 180)))
+                lbd4 = (b2 - lbc2) / (Math.Cos(Beta_mb * (Math.PI / 180)))
             ElseIf c4 < 0 And c3 >= 0 Then
                 lbd4 = 0
             End If
 
-            l_bm2 = ((x18 * Math.Cos(Beta_mb * (Math.PI / 180))) * (Math.Atan(lbd3 / x18) + Math.Atan(lbd4 / x18))) + lbc1
+            l_bm2 = ((x18 * Math.Cos(Beta_mb * (Math.PI / 180))) * (Math.Atan(lbd3 / x18) + Math.Atan(lbd4 / x18))) + lbc2
 
 
             ' Scales YK by the lever x11 and the effective length l_bm1, and divides by the
