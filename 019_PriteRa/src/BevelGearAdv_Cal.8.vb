@@ -53,7 +53,7 @@ Partial Module BevelGearAdv_Cal
             If RootTerm >= 1 Then
                 RootTerm = R_e2 / (d_a2 / 2)
                 RootTerm_Rb = (-RootTerm * RootTerm + 1) ^ 0.5
-                Delta_a2 = (Math.Atan(-W1 / RootTerm_Rb) + 2 * Math.Atan(1)) * (180 / Math.PI)
+                Delta_a2 = (Math.Atan(-RootTerm / RootTerm_Rb) + 2 * Math.Atan(1)) * (180 / Math.PI)
             Else
                 RootTerm_Rb = (-RootTerm * RootTerm + 1) ^ 0.5
                 Delta_a2 = Math.Atan(RootTerm / RootTerm_Rb) * (180 / Math.PI)
@@ -123,7 +123,7 @@ Partial Module BevelGearAdv_Cal
             d_vb1 = d_v1 * Math.Cos(Alpha_vt * (Math.PI / 180))
             d_vb2 = d_v2 * Math.Cos(Alpha_vt * (Math.PI / 180))
             d_vf1 = d_v1 - 2 * h_fm1
-            d_vf2 = d_v2 - 2 * h_fm1
+            d_vf2 = d_v2 - 2 * h_fm2
 
             ' Example: M_et = 4 gives P_e ≈ 12.566. P_mbn1 scales it to the mean cone by R_m1 /
             ' R_e1 and to the normal base pitch by cos(Beta_m)·cos(Alpha_n).
@@ -137,7 +137,7 @@ Partial Module BevelGearAdv_Cal
             P2 = P_mn1 / (Math.Pow(Math.Cos(Beta_m * (Math.PI / 180)), 2) + Math.Pow(Math.Tan(Alpha_n * (Math.PI / 180)), 2))
 
             R_mpt1 = (d_e1 * R_m1) / (2 * Math.Cos(Delta_1 * (Math.PI / 180)) * R_e1)
-            R_mpt2 = (d_e1 * R_m1) / (2 * Math.Cos(Delta_2 * (Math.PI / 180)) * R_e2)
+            R_mpt2 = (d_e2 * R_m2) / (2 * Math.Cos(Delta_2 * (Math.PI / 180)) * R_e2)
 
             R_mpn1 = R_mpt1 / Math.Pow(Math.Cos(Beta_m * (Math.PI / 180)), 2)
             R_mpn2 = R_mpt2 / Math.Pow(Math.Cos(Beta_m * (Math.PI / 180)), 2)
@@ -191,7 +191,7 @@ Partial Module BevelGearAdv_Cal
             If RootTerm >= 1 Then
                 RootTerm = R_e2 / (d_a2 / 2)
                 RootTerm_Rb = (-RootTerm * RootTerm + 1) ^ 0.5
-                Delta_a2 = (Math.Atan(-W1 / RootTerm_Rb) + 2 * Math.Atan(1)) * (180 / Math.PI)
+                Delta_a2 = (Math.Atan(-RootTerm / RootTerm_Rb) + 2 * Math.Atan(1)) * (180 / Math.PI)
             Else
                 RootTerm_Rb = (-RootTerm * RootTerm + 1) ^ 0.5
                 Delta_a2 = Math.Atan(RootTerm / RootTerm_Rb) * (180 / Math.PI)
@@ -266,7 +266,7 @@ Partial Module BevelGearAdv_Cal
             d_vb1 = d_v1 * Math.Cos(Alpha_vt * (Math.PI / 180))
             d_vb2 = d_v2 * Math.Cos(Alpha_vt * (Math.PI / 180))
             d_vf1 = d_v1 - 2 * h_fm1
-            d_vf2 = d_v2 - 2 * h_fm1
+            d_vf2 = d_v2 - 2 * h_fm2
 
             RootTerm = (d_va1 ^ 2 - d_vb1 ^ 2) ^ 0.5
             RootTerm_Rb = (d_va2 ^ 2 - d_vb2 ^ 2) ^ 0.5
@@ -420,7 +420,7 @@ ErrorHandler:
         Dim Alpha_vn1, Alpha_vn2, term_x_sm1_1, term_x_sm1_2 As Double
         Dim inv_Alpha_an1 = (Math.Tan(Alpha_an1 * Math.PI / 180) - (Alpha_an1 * PI / 180))
 
-        term_a = PI / 2 + ((2 * ((Math.Tan(Alpha_n * Math.PI / 180)) * x_hm1)) + x_sm1) / ZV_n1
+        term_a = (PI / 2 + ((2 * ((Math.Tan(Alpha_n * Math.PI / 180)) * x_hm1)) + x_sm1)) / ZV_n1
         term_x_sm1_1 = term_a + inv_Alpha_n - inv_Alpha_an1
         Alpha_vn1 = Alpha_an1 - term_x_sm1_1
 
