@@ -75,7 +75,7 @@ Partial Module BevelGearAdv_Cal
         rado = dbObj.OpenConnection(inputs.Stdchoosen)
 
         If IsNothing(rado) Then
-            If rado.State = ConnectionState.Open Then rado.Close()
+            If rado IsNot Nothing AndAlso rado.State = ConnectionState.Open Then rado.Close()
             Return Nothing
         End If
 
@@ -127,10 +127,10 @@ err:
         b1 = inputs.FaceWidth
         M_et = inputs.TanModule
         Alpha_t = inputs.TanAng
-        Alpha_n = Alpha_t * Math.Cos(Beta_m * PI / 180)
+        Alpha_n = Math.Atan(Math.Tan(Alpha_t * PI / 180) * Math.Cos(Beta_m * PI / 180)) * 180 / PI
         TermA = Math.Tan(Alpha_t * PI / 180) / Math.Cos(Beta_m * PI / 180)
         Alpha_vt = Math.Atan(TermA) * 180 / PI
-        TermB = Math.Sin(Beta_m * PI / 180) / Math.Cos(Alpha_vt * PI / 180)
+        TermB = Math.Sin(Beta_m * PI / 180) * Math.Cos(Alpha_n * PI / 180)
         ' Atan(x / Sqrt(1 − x²)) is arcsin x. |TermB| must stay below 1, or the square root yields
         ' NaN.
         Beta_vb = Math.Atan(TermB / Math.Sqrt(-TermB * TermB + 1)) * 180 / PI
@@ -156,7 +156,7 @@ err:
         R_e1 = 0.5 * d_e1 / Math.Sin(Delta_1 * PI / 180)
         R_e2 = 0.5 * d_e2 / Math.Sin(Delta_2 * PI / 180)
         R_m1 = R_e1 - b1 / 2
-        R_m2 = R_e2 - b2 / 2
+        R_m2 = R_e2 - b1 / 2
 
 
 
@@ -174,7 +174,7 @@ err:
             b1 = inputs.FaceWidth
             b2 = inputs.FaceWidth
         End If
-        M_en = M_et * Math.Cos(Alpha_t * PI / 180) ' Normal Module at side e(Large end)
+        M_en = M_et * Math.Cos(Beta_m * PI / 180) ' Normal Module at side e(Large end)
         'Pressure Angle and Helix angle outside valve region
 
         'ToothHt_ExternalSpur
@@ -279,6 +279,7 @@ err:
         Exit Function
 
 err:
+        CalFlag = 1
     End Function
 
     Private Function EX_CG3_SC1(ByVal inputs As clsBevelGearC.Struct_BevelGearInputs) As clsBevelGearC.Struct_BevelGearOutPuts
@@ -324,10 +325,11 @@ err:
         ' Candidates come in the order the query returns them, since it has no ORDER BY. The loop
         ' stops at the first one for which the strength routine sets Str_flag. If none does, the
         ' fields hold the last candidate tried.
+        Dim FailureString_cone As String = FailureString
         For i = 0 To DataSet1.Tables(0).Rows.Count - 1
             ' Cleared for each candidate, so only the last module's failure codes survive. The
-            ' cone-angle code set above is cleared here as well.
-            FailureString = ""
+            ' cone-angle code set above is kept.
+            FailureString = FailureString_cone
             M_et = DataSet1.Tables(0).Rows(i)(0)
             ' Modules below 2 are skipped, although the query starts at 0.5.
             If M_et < 2 Then GoTo a1
@@ -338,9 +340,9 @@ err:
             d_b2 = d_e2 * Math.Cos(Alpha_t * PI / 180)
             R_e1 = 0.5 * d_e1 / Math.Sin(Delta_1 * PI / 180)
             R_e2 = 0.5 * d_e2 / Math.Sin(Delta_2 * PI / 180)
-            ' From the second candidate on, b1 is the width capped for the previous module.
-            R_m1 = R_e1 - b1 / 2
-            R_m2 = R_e2 - b2 / 2
+            ' Both members use the input face width here.
+            R_m1 = R_e1 - inputs.FaceWidth / 2
+            R_m2 = R_e2 - inputs.FaceWidth / 2
 
             ' A negative mid cone distance means half the face width exceeds the outer cone
             ' distance. Such modules are skipped.
