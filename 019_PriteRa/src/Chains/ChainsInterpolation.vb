@@ -130,7 +130,7 @@ Module ChainsInterpolation
         Dim ds1 As New DataSet
 
         'this should fetch ONLY top 1 row of x2y2
-        cmdstr = "Select [" & InputColName & "] , [" & ResultColName & "] from " & tblName & " where " & InputColName & " > " & InputValueText
+        cmdstr = "Select [" & InputColName & "] , [" & ResultColName & "] from " & tblName & " where " & InputColName & " > " & InputValueText & " order by [" & InputColName & "]"
 
         cmd.Connection = rado
 
@@ -139,8 +139,7 @@ Module ChainsInterpolation
         oda1.SelectCommand = cmd
         oda1.Fill(ds1)
 
-        ' There is no ORDER BY, so Rows(0) is the nearest key above only if rows come back in
-        ' ascending key order.
+        ' Rows come back in ascending key order, so Rows(0) is the nearest key above.
         If ds1.Tables(0).Rows.Count <> 0 Then
             GreaterX1 = ds1.Tables(0).Rows(0).Item(0)
             GreaterY1 = ds1.Tables(0).Rows(0).Item(1)
@@ -266,10 +265,14 @@ Module ChainsInterpolation
                     GetInterPolationResult = rowY2
                 Else
                     'calculating the rowY which then will be the colY1 value in each table
-                    FetchRecords(tblName, colX, FieldForRow, rowX1, True, mainFieldX1, mainFieldY2, mainFieldX2, mainFieldY1, rowY2, mainFieldY3)
-                    ' rowY2 holds the cell only when rowX1 is itself a key, so the fetch took the
-                    ' exact path.
-                    smX1 = rowY2
+                    If rowX1 = 0 Then
+                        smX1 = 0
+                    Else
+                        FetchRecords(tblName, colX, FieldForRow, rowX1, True, mainFieldX1, mainFieldY2, mainFieldX2, mainFieldY1, rowY2, mainFieldY3)
+                        ' rowY2 holds the cell only when rowX1 is itself a key, so the fetch took the
+                        ' exact path.
+                        smX1 = rowY2
+                    End If
                     FetchRecords(tblName, colX, FieldForRow, rowX2, True, mainFieldX1, mainFieldY2, mainFieldX2, mainFieldY1, rowY2, mainFieldY3)
                     smX2 = rowY2
                     mainFieldX1 = rowX1
@@ -312,15 +315,19 @@ Module ChainsInterpolation
                         ' Interpolate across columns at rowX1 and at rowX2, then across rows.
                         ' Example: keys 1000 and 2000, headers 100 and 150, cells 2, 3 and 4, 5.
                         ' Then spd 1500 and dia 120 give 2.4 and 4.4, then 3.4.
-                        If colX = 0 Then
+                        If colX = 0 Or rowX1 = 0 Then
                             smX1 = 0
                         Else
                             FetchRecords(tblName, colX, FieldForRow, rowX1, True, mainFieldX1, mainFieldY2, mainFieldX2, mainFieldY1, rowY2, mainFieldY3)
                             smX1 = rowY2
                         End If
 
-                        FetchRecords(tblName, colY, FieldForRow, rowX1, True, mainFieldX1, mainFieldY2, mainFieldX2, mainFieldY1, rowY2, mainFieldY3)
-                        smX2 = rowY2
+                        If rowX1 = 0 Then
+                            smX2 = 0
+                        Else
+                            FetchRecords(tblName, colY, FieldForRow, rowX1, True, mainFieldX1, mainFieldY2, mainFieldX2, mainFieldY1, rowY2, mainFieldY3)
+                            smX2 = rowY2
+                        End If
 
                         mainFieldX1 = colX
                         mainFieldX2 = colY
