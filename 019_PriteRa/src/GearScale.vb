@@ -13,12 +13,13 @@ Public NotInheritable Class GearScale
 
             Dim result As Dictionary(Of String, Double)
 
-            ' Any positive count, such as 20, gets the key-0 full-depth set. A count of zero or
-            ' less gets Nothing, so callers must check the result before reading from it.
-            If numberOfTeeth > 0 Then
-                result = mScaleMap.Item(0)
-            ElseIf numberOfTeeth > 5 Then
+            ' A count of 6 to 9 gets its 22-degree set; any other positive count, such as 20, gets
+            ' the key-0 full-depth set. A count of zero or less gets Nothing, so callers must check
+            ' the result before reading from it.
+            If numberOfTeeth > 5 AndAlso mScaleMap.ContainsKey(CInt(numberOfTeeth)) Then
                 result = mScaleMap.Item(CInt(numberOfTeeth))
+            ElseIf numberOfTeeth > 0 Then
+                result = mScaleMap.Item(0)
             Else
                 result = Nothing
             End If
