@@ -22,7 +22,7 @@ Partial Module SpurGearAdv_Cal
 		End If
 		' Atan(-W / Sqrt(1 - W^2)) + Pi/2 equals arccos(W) for W below 1, converted here to
 		' degrees.
-		Alpha_w = ((Atan(-1 * W1 / Sqrt((-1 * W1 * W1) + 1))) + (2 * Atan(1))) * (180 / PI)
+		Alpha_w = ((Atan(-1 * W1 / W1_root)) + (2 * Atan(1))) * (180 / PI)
 		V_1 = Tan(Alpha_n * (PI / 180)) / Cos(Beta * (PI / 180))
 		Alpha_t = Atan(V_1) * (180 / PI)
 		W1 = a / a_given * Cos(Alpha_t * (PI / 180))
@@ -186,7 +186,11 @@ ErrHand:
 			inv_Alpha_wt = Tan(Alpha_wt * (PI / 180)) - (Alpha_wt * (PI / 180))
 			inv_Alpha_t = Tan(Alpha_t * (PI / 180)) - (Alpha_t * (PI / 180))
 
-			TCO = (Z1 + Z2) * (inv_Alpha_wt - inv_Alpha_t) / (2 * Tan(Alpha_n * (PI / 180)))
+			If inputs.TG = 2 Then
+				TCO = (Z2 - Z1) * (inv_Alpha_wt - inv_Alpha_t) / (2 * Tan(Alpha_n * (PI / 180)))
+			Else
+				TCO = (Z1 + Z2) * (inv_Alpha_wt - inv_Alpha_t) / (2 * Tan(Alpha_n * (PI / 180)))
+			End If
 			TCO = regionalObj.FormatNumber(TCO, "0.0000")
 			Beta = Beta + 0.01
 		End While
@@ -283,7 +287,7 @@ ErrHand:
 		' function returns the default structure.
 		If Not (T_cor < -1) And Not (T_cor > 1.5) Then
 			outputs.cboTeeth1 = Z1
-			outputs.cboTeeth1 = Z2
+			outputs.cboTeeth2 = Z2
 			outputs.txtUnitCorrTot = T_cor
 			outputs.txtUnitCorr1 = x1
 			outputs.txtUnitCorr2 = x2
@@ -319,7 +323,7 @@ ErrHand:
 					If temp <= 600000 Then
 						ZNT1 = 1.6
 					ElseIf temp > 600000 And temp <= 10000000.0 Then
-						ZNT1 = 1.6
+						ZNT1 = 1.599
 						temp_ZNT1_low = 600000
 						temp_ZNT1_high = 10000000.0
 						temp_ZNT1 = 1.6
@@ -346,9 +350,9 @@ ErrHand:
 							ZNT1 = ZNT1 - 0.001
 						End While
 					ElseIf temp > 1000000000.0 And temp <= 10000000000.0 Then
-						ZNT1 = 1
-						temp_ZNT1_low = 10000000.0
-						temp_ZNT1_high = 1000000000.0
+						ZNT1 = 0.999
+						temp_ZNT1_low = 1000000000.0
+						temp_ZNT1_high = 10000000000.0
 						temp_ZNT1 = 1
 						temp_ZNT1_up = 0.85
 						delta_up = (temp_ZNT1_high - temp) / (temp - temp_ZNT1_low)
@@ -463,7 +467,7 @@ ErrHand:
 						ZNT2 = 1.6
 						Exit Function
 					ElseIf temp > 600000 And temp <= 10000000.0 Then
-						ZNT2 = 1.6
+						ZNT2 = 1.599
 						temp_ZNT1_low = 600000
 						temp_ZNT1_high = 10000000.0
 						temp_ZNT1 = 1.6
@@ -489,9 +493,9 @@ ErrHand:
 						End While
 						Exit Function
 					ElseIf temp > 1000000000.0 And temp <= 10000000000.0 Then
-						ZNT2 = 1
-						temp_ZNT1_low = 10000000.0
-						temp_ZNT1_high = 1000000000.0
+						ZNT2 = 0.999
+						temp_ZNT1_low = 1000000000.0
+						temp_ZNT1_high = 10000000000.0
 						temp_ZNT1 = 1
 						temp_ZNT1_up = 0.85
 						delta_up = (temp_ZNT1_high - temp) / (temp - temp_ZNT1_low)
