@@ -114,9 +114,8 @@ Partial Module SpurGearAdv_Cal
         ' Runs six passes (0 to 5 inclusive) and stores one x, y pair per pass in indices 0 to 11.
         Do While index_AlphaInv <= alpha5versusAlpha10Fact
             ' Ro is reassigned below on every pass, so this test sees the previous pass's radius.
-            ' On the second pass Ro equals Rb, so tan_a keeps the linear step a1 instead of the
-            ' involute of aa.
-            If (Ro > Rb) Then
+            ' On the second pass Ro equals Rb, and tan_a still takes the involute of aa.
+            If (Ro >= Rb) Then
                 tan_a = Math.Tan(aa * (PI / 180)) - aa * (PI / 180)
                 tan_a = tan_a * (180 / PI)
             End If
@@ -211,7 +210,7 @@ Partial Module SpurGearAdv_Cal
         I = (Math.Atan(-(X) / Math.Sqrt(-(X) * (X) + 1)) + 2 * Math.Atan(1)) * (180 / PI)
         ' Same six-pass sweep as the external routine, except that y has no 0.1 offset.
         Do While index_AlphaInv <= alpha5versusAlpha10Fact
-            If (Ro > Rb) Then
+            If (Ro >= Rb) Then
                 tan_a = Math.Tan(aa * (PI / 180)) - aa * (PI / 180)
                 tan_a = tan_a * (180 / PI)
             End If
