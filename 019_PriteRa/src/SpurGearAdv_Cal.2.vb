@@ -53,7 +53,7 @@ Partial Module SpurGearAdv_Cal
             FORM_X1X2.GRB3.Text = inputs.lblAC_SetX1
             FORM_X1X2.GRB4.Text = inputs.lblAC_Percentage
 
-            FORM_X1X2.lblAC_X1Eqlto0 = inputs.lblAC_X2
+            FORM_X1X2.lblAC_X1Eqlto0 = inputs.lblAC_X1Eqlto0
             FORM_X1X2.lblAC_ProportionatewithSizes = inputs.lblAC_ProportionatewithSizes
             FORM_X1X2.lblAC_X1Asinput = inputs.lblAC_X1asinput
             FORM_X1X2.lblAC_Percentage = inputs.lblAC_Percentage
@@ -534,7 +534,9 @@ Partial Module SpurGearAdv_Cal
 
         Exit Function
 errHnd:
-
+        retOutput.CrashFlag = 1
+        CalFlag = 1
+        Return retOutput
 
     End Function
 #End Region
@@ -592,7 +594,7 @@ errHnd:
             mt = mn / Cos(Beta * (PI / 180))
 
             If a = a_given Then
-                GoTo 207
+                GoTo 206
             ElseIf a < a_given Then
                 GetCorrection(inputs, a_given)
                 If Da1 < 0 Then
@@ -770,7 +772,7 @@ Skip:
                 Rho_ao2 = inputs.RootRad
             End If
             If inputs.SC = 1 Then
-                getBend_strength(inputs)
+                retOutput = getBend_strength(inputs)
             ElseIf inputs.SC = 3 Then
                 retOutput = getStrength_ISO_SC1_CG1(Beta, U, Z1, Z2, Beta_B, ret, inputs)
             End If
@@ -779,7 +781,9 @@ Skip:
 
         Exit Function
 errHnd:
-
+        retOutput.CrashFlag = 1
+        CalFlag = 1
+        Return retOutput
     End Function
 #End Region
 End Module
