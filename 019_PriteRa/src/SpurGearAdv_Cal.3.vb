@@ -110,7 +110,7 @@ Partial Module SpurGearAdv_Cal
         End If
         ' SC 1 runs the bending check and SC 3 the ISO check. Other values skip both.
         If inputs.SC = 1 Then
-            getBend_strength(inputs)
+            EX_CG3_SC1 = getBend_strength(inputs)
         ElseIf inputs.SC = 3 Then
             EX_CG3_SC1 = getStrength_ISO_SC1_CG1(Beta, U, Z1, Z2, Beta_B, View, inputs)
         End If
@@ -224,6 +224,11 @@ Do1:
             Create_set1(Z1_s + i, Z2_s, mt, a_given, inputs)
         Next
         Temp_Int_OutPuts = SelectBestSet(1, inputs)
+        If (retFromSelectBestSet = 0) Then
+            FailureNumber = 12 : FailureString = FailureString & CStr(FailureNumber) & "##" : CalFlag = 1
+            GetOutputs_All(inputs, CalFlag)
+            Return Temp_Int_OutPuts
+        End If
         Z1 = SS_1(retFromSelectBestSet).SS_Z1
         Z2 = SS_1(retFromSelectBestSet).SS_Z2
         ' U is recomputed from the chosen teeth, so the strength checks use the actual ratio.
@@ -234,7 +239,7 @@ Do1:
         ' Z1_s = 9, so a start at 25 allows 17 attempts before failure code 12.
         If T = 0 And mt < 50 Then
             getNext_mt(inputs)
-            mt = mn
+            mt = mn / Math.Cos(Beta * Math.PI / 180)
             If Z1_s >= 10 Then
                 Z1_s -= 1
                 GoTo Do1
@@ -243,7 +248,7 @@ Do1:
                 Temp_Int_OutPuts.CrashFlag = 1
                 CalFlag = 1
                 GetOutputs_All(inputs, CalFlag)
-                Exit Function
+                Return Temp_Int_OutPuts
             End If
         ElseIf T = 0 And mt >= 50 Then
             FailureNumber = 12 : FailureString = FailureString & CStr(FailureNumber) & "##"
@@ -251,7 +256,7 @@ Do1:
             Temp_Int_OutPuts.CrashFlag = 1
             CalFlag = 1
             GetOutputs_All(inputs, CalFlag)
-            Exit Function
+            Return Temp_Int_OutPuts
         End If
         CircularPitch = PI * mn
         BasePitch = CircularPitch * Math.Cos(Alpha_t * PI / 180)
@@ -396,7 +401,7 @@ nextEx:
             Temp_Int_OutPuts.CrashFlag = 1
             CalFlag = 1
             GetOutputs_All(inputs, CalFlag)
-            Exit Function
+            Return Temp_Int_OutPuts
         End If
         CircularPitch = PI * mn
         BasePitch = CircularPitch * Math.Cos(Alpha_t * PI / 180)
@@ -512,7 +517,7 @@ FunctionError:
             Rho_ao2 = inputs.RootRad
         End If
         If inputs.SC = 1 Then
-            getBend_strength(inputs)
+            Int_CG3_SC1 = getBend_strength(inputs)
         ElseIf inputs.SC = 3 Then
             Int_CG3_SC1 = getStrength_ISO_SC1_CG1(Beta, U, Z1, Z2, Beta_B, RootCrash, inputs)
         End If
