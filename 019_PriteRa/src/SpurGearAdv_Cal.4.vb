@@ -30,9 +30,9 @@ Partial Module SpurGearAdv_Cal
             Dr2 = D_2 - (2 * (1.25 - x2) * mn)
         ElseIf (inputs.TG = 2) Then 'For internal gear
             Da1 = d1 + (2 * mn) + (2 * x1 * mn)
-            Da2 = d2 - (2 * mn) + (2 * x1 * mn)
+            Da2 = d2 - (2 * mn) + (2 * x2 * mn)
             Dr1 = d1 - (2 * (1.25 - x1) * mn)
-            Dr2 = d2 + (2.5 * mn) + (2 * x1 * mn)
+            Dr2 = d2 + (2.5 * mn) + (2 * x2 * mn)
         End If
         ' Dw equals d when Alpha_wt equals Alpha_t.
         Dw1 = d1 * Cos(Alpha_t * (PI / 180)) / Cos(Alpha_wt * (PI / 180))
@@ -305,7 +305,7 @@ Partial Module SpurGearAdv_Cal
                 d2 = Z2 * mt
                 If (inputs.SC2 = 1) Then 'For first calculation and Code=BS366Rule  
                     'Main calculation start from here
-                    getBend_strength(inputs)
+                    getBend_strength_AdvanceCalculations(inputs)
                     ' The first set with both bending factors at or above 1 ends the search, and
                     ' its index is kept in retFromSelectBestSet.
                     If (FS_Pinbend >= 1 And FS_Gearbend >= 1) Then 'Checking Strength
@@ -562,5 +562,7 @@ Partial Module SpurGearAdv_Cal
             mn = CDbl(ds.Tables(0).Rows(0).Item(0))
         End If
 100:
+        If cmd IsNot Nothing Then cmd.Dispose()
+        If da IsNot Nothing Then da.Dispose()
     End Sub
 End Module
