@@ -270,7 +270,7 @@ DbErrorHandler:
         ' Example: 17.2 gives 18, and 17 stays 17. A result beyond the Short range raises an
         ' overflow and the function returns 0.
         cM = MyZ
-        TempStr = CStr(cM)
+        TempStr = cM.ToString(System.Globalization.CultureInfo.InvariantCulture)
         TempInt = CShort(InStr(TempStr, "."))
         If (TempInt > 0) Then
             Z1_cal = CDbl(Left(TempStr, TempInt - 1)) + 1
@@ -495,10 +495,10 @@ DbErrorHandler:
                 Czl2 = 1
             End If
             v50 = 30
-            ' With v50 = 30 the divisor is (1.2 * 80 / 30)^2 = 10.24. So Czl1 = 0.83 gives 0.83 +
-            ' 0.68 / 10.24 = 0.896.
-            Zlub1 = Czl1 + ((4 * (1 - Czl1)) / (1.2 * (80 / v50)) ^ 2)
-            Zlub2 = Czl2 + ((4 * (1 - Czl2)) / (1.2 * (80 / v50)) ^ 2)
+            ' With v50 = 30 the divisor is (1.2 + 80 / 30)^2 = 14.95. So Czl1 = 0.83 gives 0.83 +
+            ' 0.68 / 14.95 = 0.875.
+            Zlub1 = Czl1 + ((4 * (1 - Czl1)) / (1.2 + (80 / v50)) ^ 2)
+            Zlub2 = Czl2 + ((4 * (1 - Czl2)) / (1.2 + (80 / v50)) ^ 2)
         End If
 DbErrorHandler:
     End Sub
@@ -604,7 +604,7 @@ DbErrorHandler:
         Cal_LifeFactor_ZNT(inputs)
         Cal_ConRatioFactor_Zsigma(inputs)
         ' SAlpha comes from Cal_ConRatioFactor_Zsigma, so that call must stay above this line.
-        SAlpha_n = SAlpha / (Math.Cos(Beta_B)) ^ 2
+        SAlpha_n = SAlpha / (Math.Cos(Beta_B * PI / 180)) ^ 2
         C_Gama = Cal_C_Gama(inputs)
         Cal_DynamicFactor_KV(inputs)
         Cal_VelocityFactor_ZV(inputs)
@@ -625,7 +625,7 @@ DbErrorHandler:
             K_o = KA
             K_s1 = inputs.ZS1
             K_s2 = inputs.ZS2
-            Z_Geo = (Math.Sin(Alpha_n * PI / 180 * Math.Cos(Alpha_n * PI / 180))) / 2 * (U / (U + 1))
+            Z_Geo = (Math.Sin(Alpha_n * PI / 180) * Math.Cos(Alpha_n * PI / 180)) / 2 * (U / (U + 1))
             ' For standard 1 the life factors are fixed at 0.83, replacing those from
             ' Cal_LifeFactor_ZNT.
             ZNT1 = 0.83
