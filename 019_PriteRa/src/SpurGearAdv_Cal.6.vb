@@ -111,7 +111,7 @@ Partial Module SpurGearAdv_Cal
                 ' by the life, notch, roughness and size factors and by 0.6.
                 Sigma_FP1 = Sigma_F1 * FS_Pinbend
                 Sigma_Flim1 = Sigma_FP1 / (YNT_1 * Ydelta_1 * YR * YX1) / 0.6
-                Sigma_FO2 = Ft_gear * YFa2 * YSa2 * Y_sigma * Y_beta / ((b1 - mn) * mn)
+                Sigma_FO2 = Ft_gear * YFa2 * YSa2 * Y_sigma * Y_beta / (b2 * mn)
                 Sigma_F2 = Sigma_FO2 * KA * KV * KF_beta * KF_alpha
                 Sigma_FP2 = Sigma_F2 * FS_Gearbend
                 Sigma_Flim2 = Sigma_FP2 / (YNT_2 * Ydelta_2 * YR * YX2) / 0.6
@@ -179,7 +179,7 @@ L0:
             'assigned  values affects the gear accuracy
             GearAccuracy = inputs.cboSpecification
             RefDiaRange = Cal_RefDiaRange(d1)
-            FaceWidthRange = Cal_FaceWidthRange(mn)
+            FaceWidthRange = Cal_FaceWidthRange(b1)
             ' The accuracy grade becomes part of the column name, so SpurGearFHB needs a GA_
             ' column for every grade offered. If no row matches, FH_beta keeps its earlier value.
             Dim sqlstring As String = "select GA_" & GearAccuracy & " from SpurGearFHB " & "where RefDiaRange=" & RefDiaRange & " and FaceWidthRange=" & FaceWidthRange
@@ -221,6 +221,9 @@ L0:
         End If
         'For crowning use eq (9-50)
 L0:
+        If c IsNot Nothing Then c.Dispose()
+        If a IsNot Nothing Then a.Dispose()
+        If d IsNot Nothing Then d.Dispose()
     End Function
     Private Sub Cal_DynamicFactor_KV(inputs As Struct_SpurGearInputs)
         On Error GoTo L0
@@ -238,9 +241,9 @@ L0:
             CZ_alpha_K = (0.57 - 0.05 * Cont_ratio) / (Cont_ratio - 1.44)
             CZ_gamma_alpha = 0.12 / (Cont_ratio - 1.74)
         End If
-        If Cont_ratio > 1 And Cont_ratio >= 1.5 Then
+        If Cont_ratio > 1 And Cont_ratio <= 1.5 Then
             ev_alpha = 0.75
-        ElseIf Cont_ratio > 1.5 And Cont_ratio >= 2.5 Then
+        ElseIf Cont_ratio > 1.5 And Cont_ratio <= 2.5 Then
             ev_alpha = 0.125 * Math.Sin(PI * (Cont_ratio - 2)) + 0.8875
         End If
         Dim a As New SQLiteDataAdapter
@@ -259,6 +262,7 @@ L0:
                 fptP = d.Tables(0).Rows(0).Item(0)
             End If
             RefDiaRange = Cal_RefDiaRange(d2)
+            d.Clear()
             sqlstring = "select GA_" & GearAccuracy & " from SpurGearFPB " & "where RefDiaRange=" & RefDiaRange & " and ModuleRange=" & ModuleRange
             c.Connection = rado
             c.CommandText = sqlstring
@@ -308,7 +312,7 @@ L0:
                 Dim N_NES As Double = N1 / N_E1
                 'curve 1:Modulation is not known
                 Dim KV_prime_x1 As Double
-                If Ft_pin * KA / (100 * b1) < 100 Then
+                If Ft_pin * KA / b1 < 100 Then
                     KV_prime_x1 = 0.5 + 0.35 * (Ft_pin * KA / (100 * b1)) ^ 0.5
                 Else
                     KV_prime_x1 = 0.85
@@ -361,6 +365,9 @@ L0:
             If KV <= 1 Then KV = 1
         End If
 L0:
+        If c IsNot Nothing Then c.Dispose()
+        If a IsNot Nothing Then a.Dispose()
+        If d IsNot Nothing Then d.Dispose()
     End Sub
     ''' <summary>
     ''' Sets both C_dash and C_Gama. For standard 1, C_dash is left at its earlier value.
@@ -502,7 +509,7 @@ L0:
         Dim INV_alpha_an1 As Double = Math.Tan(Alpha_an1 * (Math.PI / 180)) - Alpha_an1 * (Math.PI / 180)
         X = ((Math.PI * 0.5) + 2 * Math.Tan(Alpha_n * (Math.PI / 180)) * x1) / ZV_P
         Dim L As Double = X + INV_alpha_n - INV_alpha_an1
-        Dim beta_p As Double = Alpha_an1 - L
+        Dim beta_p As Double = Alpha_an1 - L * (180 / Math.PI)
         X = Math.Cos(Phi1) * (ZV_P * ((Math.Cos(Phi1)) ^ 2) - (2 * h))
         Dim B_ As Double = (Rho_ao1 / mn) - (2 * (h ^ 2) / X)
         X = Math.Cos(Alpha_n * (Math.PI / 180)) / Math.Cos(beta_p * (Math.PI / 180))
@@ -520,8 +527,8 @@ L0:
             Dim INV_alpha_an2 As Double = Math.Tan(Alpha_an2 * (Math.PI / 180)) - Alpha_an2 * (Math.PI / 180)
             X = (Math.PI * 0.5 + 2 * Math.Tan(Alpha_n * (Math.PI / 180)) * x2) / ZV_G
             Dim INV_Gamma As Double = X + INV_alpha_n - INV_alpha_an2
-            Dim Beta_pg2 As Double = Alpha_an2 - INV_Gamma
-            X = Math.Cos(Phi1) * (ZV_G * ((Math.Cos(Phi1)) ^ 2) - (2 * k))
+            Dim Beta_pg2 As Double = Alpha_an2 - INV_Gamma * (180 / Math.PI)
+            X = Math.Cos(Phi2) * (ZV_G * ((Math.Cos(Phi2)) ^ 2) - (2 * k))
             Dim Ez1 As Double = (Rho_ao2 / mn) - (2 * (k ^ 2) / X)
             X = Math.Cos(Alpha_n * (Math.PI / 180)) / Math.Cos(Beta_pg2 * (Math.PI / 180))
             Y = Math.Cos((Math.PI / 3) - Phi2)
@@ -545,8 +552,8 @@ L0:
         X = Db2 * Math.Tan(Beta * (Math.PI / 180))
         Y = d2 * Math.Cos(Alpha_ta2 * (Math.PI / 180))
         Beta_a2 = Math.Atan(X / Y) * (180 / Math.PI)
-        Alpha_an1 = Math.Atan(Math.Tan(Alpha_ta1 * (Math.PI / 180))) * Math.Cos(Beta_a1 * (Math.PI / 180)) * (180 / Math.PI)
-        Alpha_an2 = Math.Atan(Math.Tan(Alpha_ta2 * (Math.PI / 180))) * Math.Cos(Beta_a2 * (Math.PI / 180)) * (180 / Math.PI)
+        Alpha_an1 = Math.Atan(Math.Tan(Alpha_ta1 * (Math.PI / 180)) * Math.Cos(Beta_a1 * (Math.PI / 180))) * (180 / Math.PI)
+        Alpha_an2 = Math.Atan(Math.Tan(Alpha_ta2 * (Math.PI / 180)) * Math.Cos(Beta_a2 * (Math.PI / 180))) * (180 / Math.PI)
         '
         X = 6 * hfa1_mn * Math.Cos(Alpha_an1 * (Math.PI / 180))
         Y = (SFn1_mn ^ 2) * Math.Cos(Alpha_n * (Math.PI / 180))
