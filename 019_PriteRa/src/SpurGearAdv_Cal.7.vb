@@ -24,9 +24,9 @@ Partial Module SpurGearAdv_Cal
                 ' = 1.0).
                 If mn <= 5 Then YX1 = 1 Else If mn > 5 And mn < 30 Then YX1 = 1.03 - 0.006 * mn Else If mn >= 30 Then YX1 = 0.85
             Case 27 To 29, 31 To 36
-                If mn <= 5 Then YX1 = 1 Else If mn > 5 And mn < 30 Then YX1 = 1.05 - 0.01 * mn Else If mn >= 30 Then YX1 = 0.8
+                If mn <= 5 Then YX1 = 1 Else If mn > 5 And mn < 25 Then YX1 = 1.05 - 0.01 * mn Else If mn >= 25 Then YX1 = 0.8
             Case 41 To 46
-                If mn <= 5 Then YX1 = 1 Else If mn > 5 And mn < 30 Then YX1 = 1.075 - 0.015 * mn Else If mn >= 30 Then YX1 = 0.7
+                If mn <= 5 Then YX1 = 1 Else If mn > 5 And mn < 25 Then YX1 = 1.075 - 0.015 * mn Else If mn >= 25 Then YX1 = 0.7
         End Select
 
         ' The gear uses the same mn as the pinion and only its own material code.
@@ -34,9 +34,9 @@ Partial Module SpurGearAdv_Cal
             Case 0 To 18, 21 To 26, 30
                 If mn <= 5 Then YX2 = 1 Else If mn > 5 And mn < 30 Then YX2 = 1.03 - 0.006 * mn Else If mn >= 30 Then YX2 = 0.85
             Case 27 To 29, 31 To 36
-                If mn <= 5 Then YX2 = 1 Else If mn > 5 And mn < 30 Then YX2 = 1.05 - 0.01 * mn Else If mn >= 30 Then YX2 = 0.8
+                If mn <= 5 Then YX2 = 1 Else If mn > 5 And mn < 25 Then YX2 = 1.05 - 0.01 * mn Else If mn >= 25 Then YX2 = 0.8
             Case 41 To 46
-                If mn <= 5 Then YX2 = 1 Else If mn > 5 And mn < 30 Then YX2 = 1.075 - 0.015 * mn Else If mn >= 30 Then YX2 = 0.7
+                If mn <= 5 Then YX2 = 1 Else If mn > 5 And mn < 25 Then YX2 = 1.075 - 0.015 * mn Else If mn >= 25 Then YX2 = 0.7
         End Select
 
 ErrHandler:
@@ -166,6 +166,8 @@ ErrHandler:
         ' The pair uses the mean of both gears' allowances. Example: 1.0 and 3.0 give 2.0.
         Y_alpha = (Y_alpha1 + Y_alpha2) / 2
 ErrHandler:
+        If Not co Is Nothing Then co.Dispose()
+        If Not ta Is Nothing Then ta.Dispose()
     End Sub
 
 #End Region
