@@ -934,19 +934,19 @@ Partial Module SpurGearAdv_Cal
 
         If inputs.TG = 1 Then
             ' The test uses the reference centre distance (Z1 + Z2)·mt/2, for example 20 and 50
-            ' teeth with mt = 2 give 70. The value written, however, is a_given.
+            ' teeth with mt = 2 give 70. The same value is written.
             If (Double.IsInfinity((Z1 + Z2) * mt / 2) Or Double.IsNaN((Z1 + Z2) * mt / 2)) Then
                 outputs.txtPrCentDist = 0
             Else
-                outputs.txtPrCentDist = regionalObj.FormatNumber(a_given, "0.00")
+                outputs.txtPrCentDist = regionalObj.FormatNumber((Z1 + Z2) * mt / 2, "0.00")
             End If
         ElseIf inputs.TG = 2 Then
             ' For internal gears the test uses (Z2 − Z1)·mt/2, which gives 30 for the same
-            ' example. The value written is again a_given.
+            ' example. The same value is written.
             If (Double.IsInfinity((Z2 - Z1) * mt / 2) Or Double.IsNaN((Z2 - Z1) * mt / 2)) Then
                 outputs.txtPrCentDist = 0
             Else
-                outputs.txtPrCentDist = regionalObj.FormatNumber(a_given, "0.00")
+                outputs.txtPrCentDist = regionalObj.FormatNumber((Z2 - Z1) * mt / 2, "0.00")
             End If
         End If
 
@@ -1033,13 +1033,11 @@ Partial Module SpurGearAdv_Cal
         End If
 
 
-        ' This overrides every txtStrCheck set above. The final value depends only on whether any
-        ' failure code has been appended.
+        ' Any appended failure code marks the check as failed; otherwise the txtStrCheck set
+        ' above is kept.
         outputs.FailureString = FailureString
         If (outputs.FailureString <> "") Then
             outputs.txtStrCheck = False
-        Else
-            outputs.txtStrCheck = True
         End If
 
 
@@ -1056,10 +1054,11 @@ Partial Module SpurGearAdv_Cal
         'If Gear geometric data is zero 
         'Failure Case
         For i = 1 To 2
-            ' Both gears are checked with the same NN and the same alphaT, which is the normal
-            ' pressure angle Alpha_n in radians.
+            ' Each gear is checked with its own tooth count in NN and the same alphaT, which is
+            ' the normal pressure angle Alpha_n in radians.
             If i = 1 Then
                 alphaT = Alpha_n * 0.017453292519943295
+                If inputs.cmdGear1 = True Or inputs.cmdGear2 = True Then NN = Z1
                 ' The geometry is read back from the output fields, so the values are already
                 ' rounded. Any infinity or NaN has already become 0, which the check below then
                 ' catches as a failure.
@@ -1070,6 +1069,7 @@ Partial Module SpurGearAdv_Cal
                 Rp = outputs.txtRootFillet1
             ElseIf i = 2 Then
                 alphaT = Alpha_n * 0.017453292519943295
+                If inputs.cmdGear1 = True Or inputs.cmdGear2 = True Then NN = Z2
                 PitchDia = outputs.lblPitchDia2
                 Da = outputs.lblOuterDia2
                 ra = outputs.lblRootDia2
@@ -1137,8 +1137,6 @@ Partial Module SpurGearAdv_Cal
             outputs.FailureString = FailureString
             If (outputs.FailureString <> "") Then
                 outputs.txtStrCheck = False
-            Else
-                outputs.txtStrCheck = True
             End If
         End If
 
