@@ -914,7 +914,7 @@ Partial Module SpurGearAdv_Cal
             If Double.IsInfinity(((Z1 + Z2) * mt) / 2) Or Double.IsNaN(((Z1 + Z2) * mt) / 2) Then
                 outputs.txtPrCentDist = 0
             Else
-                outputs.txtPrCentDist = regionalObj.FormatNumber(a_given, "0.00")
+                outputs.txtPrCentDist = regionalObj.FormatNumber(((Z1 + Z2) * mt) / 2, "0.00")
             End If
 
         ElseIf inputs.TG = 2 Then
@@ -922,7 +922,7 @@ Partial Module SpurGearAdv_Cal
             If Double.IsInfinity(((Z2 - Z1) * mt) / 2) Or Double.IsNaN(((Z2 - Z1) * mt) / 2) Then
                 outputs.txtPrCentDist = 0
             Else
-                outputs.txtPrCentDist = regionalObj.FormatNumber(a_given, "0.00")
+                outputs.txtPrCentDist = regionalObj.FormatNumber(((Z2 - Z1) * mt) / 2, "0.00")
             End If
 
         End If
@@ -1116,7 +1116,7 @@ Partial Module SpurGearAdv_Cal
 
         If outputs.FailureString <> "" Then
             outputs.txtStrCheck = False
-        Else
+        ElseIf inputs.SC <> 1 And inputs.SC <> 3 Then
             outputs.txtStrCheck = True
         End If
 
@@ -1147,6 +1147,7 @@ Partial Module SpurGearAdv_Cal
                 ' Alpha_n is converted from degrees to radians (0.017453292519943295 is PI/180)
                 ' before being passed on. Both gears share the same normal pressure angle.
                 alpha = Alpha_n * 0.017453292519943295
+                tempZ = Z1
                 dn = outputs.lblPitchDia1
                 Da = outputs.lblOuterDia1
                 Dr = outputs.lblRootDia1
@@ -1154,6 +1155,7 @@ Partial Module SpurGearAdv_Cal
                 rho = outputs.txtRootFillet1
             ElseIf j = 2 Then
                 alpha = Alpha_n * 0.017453292519943295
+                tempZ = Z2
                 dn = outputs.lblPitchDia2
                 Da = outputs.lblOuterDia2
                 Dr = outputs.lblRootDia2
@@ -1219,7 +1221,12 @@ Partial Module SpurGearAdv_Cal
         GetOutputs_All_AdvanceCalculations = outputs
 ErrorHandler:
         ' Clears the shared outputs after every call, whether it succeeded or failed. The result
-        ' therefore has to be taken from the return value, not from outputs.
+        ' therefore has to be taken from the return value, not from outputs. A runtime error
+        ' returns the outputs gathered so far, marked as a geometry failure.
+        If Err.Number <> 0 Then
+            outputs.IsGeometryFail = True
+            GetOutputs_All_AdvanceCalculations = outputs
+        End If
         outputs = New clsSpurGearC.Struct_SpurGearOutPuts()
     End Function
 End Module
