@@ -449,6 +449,7 @@ ErrHandler:
                 Beta = CDbl(oForm.TempHA)
                 Alpha_n = CDbl(oForm.TempPA)
                 TeethType = oForm.TeethType
+                oForm.Dispose()
 
                 U = Z2 / Z1
                 ' Writing the confirmed values back lets the advanced calculation and
@@ -540,6 +541,7 @@ ErrHandler:
                 Beta = CDbl(oForm.TempHA)
                 Alpha_n = CDbl(oForm.TempPA)
                 TeethType = oForm.Geartype
+                oForm.Dispose()
                 U = Z2 / Z1
                 inputs.cboDGearRatio = U
                 inputs.cboHelixAng = Beta
@@ -646,6 +648,7 @@ ErrHandler:
                     BacklashFlag = False
                 End If
             End If
+            oForm.Dispose()
 
             ' Reference diameter, e.g. Z1 = 20, mn = 4, beta = 0 gives d1 = 80.
             d1 = Z1 * mn / (System.Math.Cos(Beta * (PI / 180)))
@@ -754,9 +757,9 @@ ErrHandler:
             End If
 
             Cont_ratio = 0
-            ' a_given / a_given is 1 for any nonzero value, so Alpha_w comes out equal to Alpha_n.
-            ' With a_given = 0 it is NaN.
-            W1 = ((a_given / a_given) * Math.Cos(Alpha_n * 0.017453292519943295))
+            ' Ratio of the standard centre distance (d1 + d2) / 2 to the given one.
+            ' With a_given = 0 it is infinite.
+            W1 = ((((d1 + d2) / 2) / a_given) * Math.Cos(Alpha_n * 0.017453292519943295))
             ' The atan expression is the arccosine of W1, in degrees.
             Alpha_w = (Math.Atan(-W1 / Math.Sqrt(-W1 * W1 + 1)) + 2 * Math.Atan(1)) * (180 / System.Math.PI)
             ' Must stay after the radian uses of Alpha_wt above; everything below expects degrees.
