@@ -149,7 +149,7 @@ Module SyncBeltsC
             FailureString = ""
             FailureNumber = 0
             If IsNothing(rado) Then
-                If rado.State = ConnectionState.Open Then
+                If Not IsNothing(rado) AndAlso rado.State = ConnectionState.Open Then
                     rado.Close()
                 End If
 
@@ -217,7 +217,7 @@ Module SyncBeltsC
         Finally
             ' Runs on every path; the connection is closed and the helpers dropped, and the next
             ' call creates new ones at its top.
-            If rado.State = ConnectionState.Open Then
+            If Not IsNothing(rado) AndAlso rado.State = ConnectionState.Open Then
                 rado.Close()
             End If
             rado = Nothing
@@ -261,20 +261,19 @@ Module SyncBeltsC
             ' Power from speed and torque as 2π·n·T/60000, e.g. n 1000 and T 100 give 10.47.
             cPower = (2 * PI * cSpeed * cTorque) / 60000
             out_InputPower = cPower
-            ' Val(CStr(...)) round-trips through text. Val reads only '.' as a decimal separator,
-            ' so where the culture writes ',' the fraction is lost ("2,5" reads as 2).
-            out_DesignPower = Val(CStr(cPower * cServiceFactor))
+            ' Val on the Double returns it as is, with no round-trip through culture text.
+            out_DesignPower = Val(cPower * cServiceFactor)
         ElseIf cLoadFlag = 1 Then
             out_InputPower = cPower
             ' Double division, so a cSpeed of 0 gives Infinity here instead of raising an
             ' exception.
             cTorque = cPower * 60000 / (2 * PI * cSpeed)
-            out_DesignPower = Val(CStr(cPower * cServiceFactor))
+            out_DesignPower = Val(cPower * cServiceFactor)
         ElseIf cLoadFlag = 2 Then
             out_InputPower = cPower
             ' A cTorque of 0 gives an infinite speed; the velocity check below then appends 13.
             cSpeed = cPower * 60000 / (2 * PI * cTorque)
-            out_DesignPower = Val(CStr(cPower * cServiceFactor))
+            out_DesignPower = Val(cPower * cServiceFactor)
         End If
 
         ' Also sets BeltIndex, MaxBeltTeeth and the other section limits used further down.
@@ -348,6 +347,7 @@ Module SyncBeltsC
             out_PUnFlangedWidth = DataSet2.Tables(0).Rows(i)(9)
         Next i
 
+        Btanbeta = out_BTHeight * Math.Tan((out_BTAngle / 2) * (PI / 180))
         If cDCriteriaFlag = 0 And cDMethodFlag = 0 Then
             out_NoOfTeeth_P1 = cNoOfTeeth_P1
             out_NoOfTeeth_P2 = cTrRatio12
@@ -360,9 +360,9 @@ Module SyncBeltsC
 
             out_TrRatio_12 = out_PitchDiameter_P2 / out_PitchDiameter_P1
 
-            ' Minimum distance = 0.55 × (d1 + d2) + Btanbeta. Btanbeta is a local assigned only
-            ' further down, so it adds 0 at this point. Example: 32.34 + 64.68 = 97.02, and × 0.55
-            ' gives 53.36.
+            ' Minimum distance = 0.55 × (d1 + d2) + Btanbeta. Btanbeta is set above from the tooth
+            ' height and angle. Example: 32.34 + 64.68 = 97.02, and × 0.55 gives 53.36 before
+            ' Btanbeta is added.
             MinCD_12 = 0.55 * (out_PitchDiameter_P1 + out_PitchDiameter_P2) + Btanbeta
             ' Failure 1: the given distance is below the minimum. The run continues, so later
             ' codes can still be appended.
@@ -576,8 +576,14 @@ Module SyncBeltsC
         e = 0.5 * out_BTHeight * (out_BeltPitch - out_BTTopWidth - 2 * Btanbeta)
         Bltc = Val(((Y - e) * (10 ^ -6)))
 
-        ' Leaves before L0 would be 0. The force, rating and load fields then keep earlier values.
+        ' Leaves before L0 would be 0. The force, rating and load fields are cleared first.
         If out_NoOfBeltTeeth = 0 Then
+            out_TangentialForce = 0
+            out_CentrifugalForce = 0
+            out_TotalTensileForce = 0
+            out_PowerRating = 0
+            out_AllowableLoad = 0
+            out_CalculatedLoad = 0
             Exit Function
         End If
         L0 = out_NoOfBeltTeeth * out_BeltPitch * (10 ^ -3)
@@ -650,9 +656,10 @@ Module SyncBeltsC
 
             End If
 
-            ' The bands leave gaps (1.24–1.25, 1.74–1.75, 2.49–2.5, 3.49–3.5) and cover nothing
-            ' below 1. A ratio such as 1.245 or 0.5 leaves out_RatioFactor from the previous run.
-            If out_TrRatio_12 >= 1 And out_TrRatio_12 <= 1.24 Then
+            ' The bands leave gaps (1.24–1.25, 1.74–1.75, 2.49–2.5, 3.49–3.5), and a ratio below 1
+            ' takes the first band. A ratio such as 1.245 leaves out_RatioFactor from the previous
+            ' run.
+            If out_TrRatio_12 <= 1.24 Then
                 out_RatioFactor = 0
             ElseIf out_TrRatio_12 >= 1.25 And out_TrRatio_12 <= 1.74 Then
                 out_RatioFactor = 0.1
@@ -736,7 +743,7 @@ Module SyncBeltsC
 
             out_PowerRating = TransmissionCapacity * out_WidthFactor * out_TeethInMeshFactor
             ' This rating failure is appended as 13, the code also used above for a non-finite
-            ' force. The three-pulley routine appends 4 for the same comparison.
+            ' force.
             If out_DesignPower >= out_PowerRating Then
                 FailureNumber = 13
                 FailureString = FailureString & FailureNumber & "##"
@@ -1742,12 +1749,13 @@ Module SyncBeltsC
 
         If STOPFLAG = 1 Then
             ' Step-back: take the standard count just below CalBeltTeeth and shrink the flagged
-            ' distance by 0.1 while the recomputed length stays at or above out_NoOfBeltTeeth ×
-            ' pitch. out_stdBeltPitchLength is left holding that previous standard length.
+            ' distance by 0.1 while the recomputed length stays at or above that previous standard
+            ' length, starting from out_NoOfBeltTeeth × pitch. out_stdBeltPitchLength is left
+            ' holding the previous standard length.
             out_stdBeltPitchLength = getPreviousBTeeth(dStdchoosen, BeltIndex, CalBeltTeeth)
             out_stdBeltPitchLength = out_stdBeltPitchLength * out_BeltPitch
-            BeltPitchLen = out_NoOfBeltTeeth * out_BeltPitch
-            BeltPitchLenCal = out_stdBeltPitchLength
+            BeltPitchLen = out_stdBeltPitchLength
+            BeltPitchLenCal = out_NoOfBeltTeeth * out_BeltPitch
             ' Cleared so the adjusted distance is returned below even after a stop.
             STOPFLAG = 0
             Do While BeltPitchLenCal >= BeltPitchLen
@@ -2623,7 +2631,7 @@ Module SyncBeltsC
 
                 ' The corrected distance goes to out_CD13Corrected, while out_CenterDistance_13
                 ' keeps the input.
-                out_CD13Corrected = getCD_3(out_CenterDistance_12, out_CenterDistance_23, out_CenterDistance_13, out_PitchDiameter_P1, out_PitchDiameter_P2, out_PitchDiameter_P3, out_stdBeltPitchLength, t1CDFlag13, t1CDFlag23, t1StdChoosen, t1SectionID, MinCD_23, MinCD_13, out_BeltPitchLength, 1)
+                out_CD13Corrected = getCD_3(out_CenterDistance_12, out_CenterDistance_23, out_CenterDistance_13, out_PitchDiameter_P1, out_PitchDiameter_P2, out_PitchDiameter_P3, out_stdBeltPitchLength, t1CDFlag13, t1CDFlag23, t1StdChoosen, t1SectionID, MinCD_23, MinCD_13, out_CalBeltTeeth, 1)
                 FoulLength = getFoulLength(out_CenterDistance_12, out_CenterDistance_23, out_CD13Corrected)
                 If FoulLength <> -1 Then
                     If FoulLength = 0 Then
@@ -2640,7 +2648,7 @@ Module SyncBeltsC
             ElseIf t1CDFlag23 = 1 Then
                 out_CenterDistance_23 = out_CenterDistance_23
 
-                out_CD23Corrected = getCD_3(out_CenterDistance_12, out_CenterDistance_23, out_CenterDistance_13, out_PitchDiameter_P1, out_PitchDiameter_P2, out_PitchDiameter_P3, out_stdBeltPitchLength, t1CDFlag13, t1CDFlag23, t1StdChoosen, t1SectionID, MinCD_23, MinCD_13, out_BeltPitchLength, 1)
+                out_CD23Corrected = getCD_3(out_CenterDistance_12, out_CenterDistance_23, out_CenterDistance_13, out_PitchDiameter_P1, out_PitchDiameter_P2, out_PitchDiameter_P3, out_stdBeltPitchLength, t1CDFlag13, t1CDFlag23, t1StdChoosen, t1SectionID, MinCD_23, MinCD_13, out_CalBeltTeeth, 1)
                 FoulLength = getFoulLength(out_CenterDistance_12, out_CD23Corrected, out_CenterDistance_13)
                 If FoulLength <> -1 Then
                     If FoulLength = 0 Then
