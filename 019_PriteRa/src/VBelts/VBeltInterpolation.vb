@@ -121,7 +121,7 @@ Module VBeltInterpolation
         End If
 
         'this should fetch ONLY top 1 row of x2y2
-        cmdstr = "Select [" & InputColName & "] , [" & ResultColName & "] from " & tblName & " where " & InputColName & " > " & InputValueText
+        cmdstr = "Select [" & InputColName & "] , [" & ResultColName & "] from " & tblName & " where " & InputColName & " > " & InputValueText & " order by " & InputColName & " asc"
 
         cmd.Connection = rado
 
@@ -130,8 +130,7 @@ Module VBeltInterpolation
         oda.SelectCommand = cmd
         oda.Fill(ds)
 
-        ' There is no ORDER BY, so Rows(0) is the nearest key above only if rows come back in
-        ' ascending order.
+        ' Rows come back in ascending key order, so Rows(0) is the nearest key above.
         If ds.Tables(0).Rows.Count <> 0 Then
             GreaterX1 = ds.Tables(0).Rows(0).Item(0)
             GreaterY1 = ds.Tables(0).Rows(0).Item(1)
@@ -266,10 +265,15 @@ Module VBeltInterpolation
                     GetInterPolationResult = rowY2
                 Else
                     'calculating the rowY which then will be the colY1 value in each table
-                    FetchRecords(tblName, colX, FieldForRow, rowX1, True, mainFieldX1, mainFieldY2, mainFieldX2, mainFieldY1, rowY2, mainFieldY3)
-                    ' rowY2 is the cell only when rowX1 is a key, so the fetch took the exact
-                    ' path.
-                    smX1 = rowY2
+                    ' rowX1 = 0 means spd is below the first key, so the lower cell counts as 0.
+                    If rowX1 = 0 Then
+                        smX1 = 0
+                    Else
+                        FetchRecords(tblName, colX, FieldForRow, rowX1, True, mainFieldX1, mainFieldY2, mainFieldX2, mainFieldY1, rowY2, mainFieldY3)
+                        ' rowY2 is the cell only when rowX1 is a key, so the fetch took the exact
+                        ' path.
+                        smX1 = rowY2
+                    End If
                     FetchRecords(tblName, colX, FieldForRow, rowX2, True, mainFieldX1, mainFieldY2, mainFieldX2, mainFieldY1, rowY2, mainFieldY3)
                     smX2 = rowY2
                     mainFieldX1 = rowX1
@@ -311,15 +315,19 @@ Module VBeltInterpolation
                         ' Interpolate across columns at rowX1 and rowX2, then across rows.
                         ' Example: keys 1000 and 2000, headers 100 and 150, cells 2, 3 and 4, 5.
                         ' Then spd 1500 and dia 120 give 2.4 and 4.4, then 3.4.
-                        If colX = 0 Then
+                        If colX = 0 Or rowX1 = 0 Then
                             smX1 = 0
                         Else
                             FetchRecords(tblName, colX, FieldForRow, rowX1, True, mainFieldX1, mainFieldY2, mainFieldX2, mainFieldY1, rowY2, mainFieldY3)
                             smX1 = rowY2
                         End If
 
-                        FetchRecords(tblName, colY, FieldForRow, rowX1, True, mainFieldX1, mainFieldY2, mainFieldX2, mainFieldY1, rowY2, mainFieldY3)
-                        smX2 = rowY2
+                        If rowX1 = 0 Then
+                            smX2 = 0
+                        Else
+                            FetchRecords(tblName, colY, FieldForRow, rowX1, True, mainFieldX1, mainFieldY2, mainFieldX2, mainFieldY1, rowY2, mainFieldY3)
+                            smX2 = rowY2
+                        End If
 
                         mainFieldX1 = colX
                         mainFieldX2 = colY
