@@ -165,7 +165,7 @@ Partial Module VBelts_Cal
                     Case 3
                         Tempstr2 = "select [P20] from VBelts_BeltLenghts"
                     Case 4
-                        Tempstr2 = "select [P22] from VBelts_BeltLenghts"
+                        Tempstr2 = "select [P25] from VBelts_BeltLenghts"
                     Case 5
                         Tempstr2 = "select [P32] from VBelts_BeltLenghts"
                     Case 6
@@ -258,6 +258,7 @@ Partial Module VBelts_Cal
                 End If
                 higher = datasete.Tables(0).Rows(count).Item(0)
                 If (cOut_BeltPitchLength = lower Or cOut_BeltPitchLength = higher) Then
+                    out_stdBeltPitchLength = Val(cOut_BeltPitchLength)
                     datasete.Clear()
                     Exit For
 
@@ -330,7 +331,7 @@ Partial Module VBelts_Cal
                     Case 3
                         Tempstr2 = "select [P20] from VBelts_BeltLenghts"
                     Case 4
-                        Tempstr2 = "select [P22] from VBelts_BeltLenghts"
+                        Tempstr2 = "select [P25] from VBelts_BeltLenghts"
                     Case 5
                         Tempstr2 = "select [P32] from VBelts_BeltLenghts"
                     Case 6
@@ -450,7 +451,7 @@ Partial Module VBelts_Cal
                     Case 3
                         Tempstr2 = "select [P20] from VBelts_BeltLenghts"
                     Case 4
-                        Tempstr2 = "select [P22] from VBelts_BeltLenghts"
+                        Tempstr2 = "select [P25] from VBelts_BeltLenghts"
                     Case 5
                         Tempstr2 = "select [P32] from VBelts_BeltLenghts"
                     Case 6
@@ -507,9 +508,9 @@ Partial Module VBelts_Cal
         ' smaller, 0 is returned.
         For count As Integer = 0 To (datasetw.Tables(0).Rows.Count) - 1
             If (CType(datasetw.Tables(0).Rows(count).Item(0), Double) >= cOut_BeltPitchLength) Then
-                ' The calculated length must exceed the first stored length. Otherwise count - 1
-                ' is -1 and the row lookup throws.
-                out_stdBeltPitchLength = CType(datasetw.Tables(0).Rows(count - 1).Item(0), Double)
+                ' When the calculated length does not exceed the first stored length, there is no
+                ' previous row and 0 is returned.
+                If count > 0 Then out_stdBeltPitchLength = CType(datasetw.Tables(0).Rows(count - 1).Item(0), Double)
                 datasetw.Clear()
                 Exit For
             End If
