@@ -11,12 +11,12 @@ Partial Module VBelts_Cal
         MinCD_13 = 0.55 * (t2PitchDiameter_P1 + out_PitchDiameter_P3) + BT
         MinCD_23 = 0.55 * (out_PitchDiameter_P2 + out_PitchDiameter_P3) + BT
 
-        If Val(CStr(MinCD_12)) > Val(CStr(t2CenterDistance12)) Then
+        If MinCD_12 > t2CenterDistance12 Then
             ' Each code is appended with "##" as separator.
             FailureNumber = 6 : FailureString = FailureString & FailureNumber & "##"
         End If
 
-        If Val(CStr(MinCD_13)) > Val(CStr(t2CenterDistance13)) Then
+        If MinCD_13 > t2CenterDistance13 Then
             FailureNumber = 7 : FailureString = FailureString & FailureNumber & "##"
         End If
 
