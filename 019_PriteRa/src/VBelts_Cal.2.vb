@@ -115,12 +115,12 @@ Partial Module VBelts_Cal
                     ' the value whose length crossed. Equal lengths skip both loops and keep the
                     ' given center distance.
                     Do While (L_Exp >= R_Exp)
-                        R_Exp = (2 * out_CD12Corrected) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CenterDistance_12)))
+                        R_Exp = (2 * out_CD12Corrected) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CD12Corrected)))
                         out_CD12Corrected = out_CD12Corrected + 0.1
                     Loop
                 ElseIf L_Exp < R_Exp Then
                     Do While (R_Exp >= L_Exp)
-                        R_Exp = (2 * out_CD12Corrected) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CenterDistance_12)))
+                        R_Exp = (2 * out_CD12Corrected) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CD12Corrected)))
                         out_CD12Corrected = out_CD12Corrected - 0.1
                     Loop
                 End If
@@ -147,7 +147,7 @@ Partial Module VBelts_Cal
                 If L_Exp > R_Exp Then
                     Do While (L_Exp >= R_Exp)
                         'get calculated value at this point
-                        R_Exp = (2 * out_CD12Corrected) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CenterDistance_12)))
+                        R_Exp = (2 * out_CD12Corrected) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CD12Corrected)))
                         'get corrected center distance
                         out_CD12Corrected = out_CD12Corrected + 0.1
                     Loop
@@ -155,7 +155,7 @@ Partial Module VBelts_Cal
                 ElseIf L_Exp < R_Exp Then
                     Do While (R_Exp >= L_Exp)
                         'get calculated value at this point
-                        R_Exp = (2 * out_CD12Corrected) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CenterDistance_12)))
+                        R_Exp = (2 * out_CD12Corrected) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CD12Corrected)))
                         'get corrected center distance
                         out_CD12Corrected = out_CD12Corrected - 0.1
                     Loop
@@ -195,12 +195,12 @@ Partial Module VBelts_Cal
 
                 If L_Exp > R_Exp Then
                     Do While (L_Exp >= R_Exp)
-                        R_Exp = (2 * out_CD12Corrected) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CenterDistance_12)))
+                        R_Exp = (2 * out_CD12Corrected) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CD12Corrected)))
                         out_CD12Corrected = out_CD12Corrected + 0.1
                     Loop
                 ElseIf L_Exp < R_Exp Then
                     Do While (R_Exp >= L_Exp)
-                        R_Exp = (2 * out_CD12Corrected) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CenterDistance_12)))
+                        R_Exp = (2 * out_CD12Corrected) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CD12Corrected)))
                         out_CD12Corrected = out_CD12Corrected - 0.1
                     Loop
                 End If
@@ -228,7 +228,7 @@ Partial Module VBelts_Cal
             If L_Exp > R_Exp Then
                 Do While (L_Exp >= R_Exp)
                     'get calculated value at this point
-                    R_Exp = (2 * out_CD12Corrected) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CenterDistance_12)))
+                    R_Exp = (2 * out_CD12Corrected) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CD12Corrected)))
                     'get corrected center distance
                     out_CD12Corrected = out_CD12Corrected + 0.1
                 Loop
@@ -236,7 +236,7 @@ Partial Module VBelts_Cal
             ElseIf L_Exp < R_Exp Then
                 Do While (R_Exp >= L_Exp)
                     'get calculated value at this point
-                    R_Exp = (2 * out_CD12Corrected) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CenterDistance_12)))
+                    R_Exp = (2 * out_CD12Corrected) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CD12Corrected)))
                     'get corrected center distance
                     out_CD12Corrected = out_CD12Corrected - 0.1
                 Loop
@@ -349,7 +349,7 @@ Partial Module VBelts_Cal
 
             End If
         ElseIf out_Speed_P1 <= Max_SpeedLimit Then
-            Kb = Kb_cal(cTrRatio12)
+            Kb = Kb_cal(out_TrRatio_12)
             'reiterate belt constants"
             'e1
             E1 = A_var * Pow(out_circumferetialVelocity, -0.09)
@@ -416,7 +416,7 @@ Partial Module VBelts_Cal
             out_BLenCorrFactor = ExpRetrivedVal
             Records.Clear()
 
-        ElseIf (cDCriteriaFlag = 1 And cDMethodFlag = 0) Or (cDCriteriaFlag = 1 And cDMethodFlag = 0) Then
+        ElseIf (cDCriteriaFlag = 1 And cDMethodFlag = 0) Or (cDCriteriaFlag = 1 And cDMethodFlag = 1) Then
             ' GrooveFieldNo is only assigned in the criteria-0 branch, so here it is still 0 from
             ' the start of the function. Tempstr2 is not set in this function and keeps whatever
             ' the module holds.
@@ -487,6 +487,8 @@ Partial Module VBelts_Cal
         ' give 1400 N.
         out_BearingLoad = Val(CStr(Pow((Pow(out_TightSideTension, 2)) + (Pow(out_SlackSideTension, 2)) - (2 * out_TightSideTension * out_SlackSideTension * System.Math.Cos(out_ArcOfContact_P1 * (PI / 180))), 0.5)))
         '''Ending function aquired from Vbbelt section
+        Cmd.Dispose()
+        Adp.Dispose()
 
     End Function
 
