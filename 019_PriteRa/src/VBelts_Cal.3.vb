@@ -165,7 +165,7 @@ Partial Module VBelts_Cal
                 CPW = CPW + FieldValue
             End If
         ElseIf out_Speed_P1 < Max_SpeedLimit Then
-            Kb = Kb_cal(cTrRatio12)
+            Kb = Kb_cal(out_TrRatio_12)
             E1 = A_var * ((out_circumferetialVelocity) ^ (-0.09))
             E2 = B_var / (Kb * cPitchDiameter_P1)
             E3 = C_var * out_circumferetialVelocity ^ 2
@@ -228,6 +228,7 @@ Partial Module VBelts_Cal
             out_BLenCorrFactor = InterPolVal
 
             DS2.Clear()
+            DA2.Dispose()
         ElseIf (cDCriteriaFlag = 1 And cDMethodFlag = 0) Or (cDCriteriaFlag = 1 And cDMethodFlag = 1) Then
             CMD.Parameters.Clear()
             CMD.Connection = VBeltInterpolation.rado
@@ -304,6 +305,9 @@ Partial Module VBelts_Cal
 
         'Bearing Load:
         out_BearingLoad = Val(((out_TightSideTension ^ 2) + (out_SlackSideTension ^ 2) - (2 * out_TightSideTension * out_SlackSideTension * Math.Cos(out_ArcOfContact_P1 * (PI / 180)))) ^ 0.5)
+        DA.Dispose()
+        DA1.Dispose()
+        CMD.Dispose()
     End Function
 
     ''' <summary>
