@@ -390,11 +390,13 @@ Partial Module VBelts_Cal
 
             ' The step follows the length update, so on exit the distance is 0.1 past the one
             ' whose length ended the loop. CD13Flag wins when both flags are 1. With neither flag
-            ' set, nothing changes between passes and only the foul check can end the loop.
+            ' set, nothing would change between passes, so the loop ends after this pass.
             If CD13Flag = 1 Then
                 CD_13 = CD_13 + 0.1
             ElseIf CD23Flag = 1 Then
                 CD_23 = CD_23 + 0.1
+            Else
+                Exit While
             End If
         End While
 
