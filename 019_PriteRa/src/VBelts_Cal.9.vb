@@ -243,7 +243,7 @@ Partial Module VBelts_Cal
           End If
 
         Case 5
-          str1 = "select D from VBelts_PowerRatingDiameters"
+          str1 = "select E from VBelts_PowerRatingDiameters"
           str2 = "select *from VBelts_PowerRating_E"
           str3 = "select *from VBelts_PowerIncrement_E"
           Tempstr1 = "select *from VBelts_BeltLenghts"
