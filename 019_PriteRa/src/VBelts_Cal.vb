@@ -76,7 +76,7 @@ Partial Module VBelts_Cal
             FailureNumber = 0
 
             If IsNothing(rado) Then
-                If rado.State = ConnectionState.Open Then rado.Close()
+                If Not IsNothing(rado) AndAlso rado.State = ConnectionState.Open Then rado.Close()
                 Exit Function
             End If
             '--- Calculation Type conditions for two pulley (Design Method / Design criteria)  program
@@ -116,7 +116,8 @@ Partial Module VBelts_Cal
             ' that call has filled.
             Return GetOutputsAll(MountingHD_1, MountingHD_2, MountingHD_3, NoOfPulleys)
         Catch ex As Exception
-
+            ' A calculation that throws is reported as failure 4, "The inputs are not valid."
+            Calculate.Struct_FailureString = FailureString & 4 & "##"
         Finally
             ' Finally runs on both return and exception, and the connection is closed only when it
             ' exists and is still open.
