@@ -58,6 +58,7 @@ Module WormGearInterpolation
         Dim ds As New DataSet
         Dim cmd As New System.Data.SQLite.SQLiteCommand
         Dim RegionalValidator As New SEERCommon.SEERReginalSetttingsClass("DTSEERV19")
+        Try
 
 
         ' The value is pasted into the SQL, so its text must read as one number. Key matches are
@@ -149,6 +150,10 @@ Module WormGearInterpolation
         ' A stored cell of exactly 1 or -1 cannot be told apart from these codes.
         MiddleY1 = 1
 
+        Finally
+            oda.Dispose()
+            cmd.Dispose()
+        End Try
     End Sub
 
 
