@@ -195,7 +195,7 @@ Module WormGearCal
             ' With no connection the call ends here, and Calculate returns the default value of
             ' its result type.
             If (IsNothing(WormGearInterpolation.rado)) Then
-                If WormGearInterpolation.rado.State = ConnectionState.Open Then
+                If Not IsNothing(WormGearInterpolation.rado) AndAlso WormGearInterpolation.rado.State = ConnectionState.Open Then
                     WormGearInterpolation.rado.Close()
                 End If
                 Exit Function
@@ -351,9 +351,10 @@ Module WormGearCal
             SqlCommand.Parameters.Clear()
             SqlCommand.Parameters.AddWithValue("@q", str1)
             SqlCommand.Parameters.AddWithValue("@i", str2)
-            SqlCommand.Parameters.AddWithValue("@cd", CStr(out_CenterDistance))
+            SqlCommand.Parameters.AddWithValue("@cd", regionalObj.Convert_LocalisedDecimalNumToDecimalNum(out_CenterDistance))
             DataAdapter1.SelectCommand = SqlCommand
 
+            DataSet1.Clear()
             DataAdapter1.Fill(DataSet1)
 
             ' Only the last row's value is kept. With no rows, out_AxialModule keeps its earlier
@@ -628,8 +629,8 @@ Module WormGearCal
         out_AxialTooththickness = 1.57 * out_AxialModule
         out_NormalToothThickness = out_AxialTooththickness * (Math.Cos(((out_LeadAngleOfWorm * PI) / 180)))
 
-        ' 0 means the worm drives and 1 means the gear drives. In this path both cases are written
-        ' to out_EfficiencyWormDriving, and out_EfficiencywormGearDriving is not set.
+        ' 0 means the worm drives and 1 means the gear drives. Each case writes its own efficiency
+        ' field, and the other field keeps its earlier value.
         If (sDriverFlag = 0) Then
             Temp_V1 = (Math.Cos(((sPressureAngle * PI) / 180))) - (out_CoefficientOfFriction * (Math.Tan(((out_LeadAngleOfWorm * PI) / 180))))
             Temp_V2 = (Math.Cos(((sPressureAngle * PI) / 180))) + ((out_CoefficientOfFriction) / (Math.Tan(((out_LeadAngleOfWorm * PI) / 180))))
@@ -638,7 +639,7 @@ Module WormGearCal
         ElseIf (sDriverFlag = 1) Then
             Temp_V1 = (Math.Cos(((sPressureAngle * PI) / 180))) - ((out_CoefficientOfFriction) / (Math.Tan(((out_LeadAngleOfWorm * PI) / 180))))
             Temp_V2 = (Math.Cos(((sPressureAngle * PI) / 180))) + (out_CoefficientOfFriction * (Math.Tan(((out_LeadAngleOfWorm * PI) / 180))))
-            out_EfficiencyWormDriving = Temp_V1 / Temp_V2
+            out_EfficiencywormGearDriving = Temp_V1 / Temp_V2
         End If
 
     End Function
@@ -957,7 +958,7 @@ Module WormGearCal
             FailureString = FailureString & FailureNumber & "##"
         End If
 
-        Temp_V1 = Math.Pow(Math.Tan(((out_LeadAngleOfWorm * PI) / 180) + ((Math.Atan(out_CoefficientOfFriction)) * 180) / PI), 2)
+        Temp_V1 = Math.Pow(Math.Tan(((out_LeadAngleOfWorm * PI) / 180) + Math.Atan(out_CoefficientOfFriction)), 2)
         Temp_V2 = (Math.Pow(Math.Tan(((sPressureAngle * PI) / 180)), 2)) / (Math.Pow(Math.Cos(((out_LeadAngleOfWorm * PI) / 180)), 2))
         out_WormDeflection = 0.000032 * Math.Pow(sDistFromPitchPointSupport, 2) * Math.Pow((sBearingSpan - sDistFromPitchPointSupport), 2) * out_WormGearTangetialForce * (Math.Pow((Temp_V1 + Temp_V2), 0.5)) / (Math.Pow(out_WormPitchDiameter, 4) * sBearingSpan)
 
