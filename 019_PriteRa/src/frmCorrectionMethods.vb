@@ -179,8 +179,10 @@ Public Class frmCorrectionMethods
                     Fin_X2 = CDbl_Ex(txtOpt1_X2.Text)
 
                 Case 1
-                    txtOpt3_X2.Text = Math.Round(Tot_Corr + txtOpt3_X1.Text, 4)
-                    Fin_X1 = CDbl_Ex(txtOpt3_X1.Text)
+                    temp = 0
+                    Double.TryParse(txtOpt3_X1.Text, temp)
+                    txtOpt3_X2.Text = Math.Round(Tot_Corr + temp, 4)
+                    Fin_X1 = temp
                     Fin_X2 = CDbl_Ex(txtOpt3_X2.Text)
             End Select
         Else
@@ -201,8 +203,10 @@ Public Class frmCorrectionMethods
                     Fin_X2 = CDbl_Ex(txtOpt2_X2.Text)
 
                 Case 2
-                    txtOpt3_X2.Text = Math.Round(Tot_Corr - txtOpt3_X1.Text, 4)
-                    Fin_X1 = CDbl_Ex(txtOpt3_X1.Text)
+                    temp = 0
+                    Double.TryParse(txtOpt3_X1.Text, temp)
+                    txtOpt3_X2.Text = Math.Round(Tot_Corr - temp, 4)
+                    Fin_X1 = temp
                     Fin_X2 = CDbl_Ex(txtOpt3_X2.Text)
 
                 ' The slider and text handlers already keep the percentage values current, so only
@@ -224,7 +228,7 @@ Public Class frmCorrectionMethods
         Try
             If (Double.IsInfinity(Fin_X1) Or Double.IsNaN(Fin_X1) Or Double.IsInfinity(Fin_X2) Or Double.IsNaN(Fin_X2)) Then
                 Fin_X1 = 0
-                Fin_X1 = Tot_Corr
+                Fin_X2 = Tot_Corr
             End If
         Catch ex As Exception
         End Try
