@@ -430,6 +430,8 @@ Module modRackGearCal
                 GearAccuracy = CType(GearAccuracyIn, Short)
                 cTangentialForce = TangentialForceRackIn
 
+                ' The caller fills the four stress slots in the order bending 1, bending 2,
+                ' contact 1, contact 2, where 1 is the pinion and 2 the rack.
                 Sigma_Flim1 = cRackMatBendingStress
                 Sigma_Flim2 = cRackMatContactStress
                 Sigma_Hlim1 = cPinionMatBendingStress
@@ -1590,7 +1592,7 @@ QuitSub:
             K_s1 = 1
             K_s2 = 1
 
-            Z_Geo = (System.Math.Sin(OperatingPressureAngleOut * (PI / 180) * Cos(OperatingPressureAngleOut * (PI / 180)))) / 2 * (GearRatioOut / (GearRatioOut + 1))
+            Z_Geo = (System.Math.Sin(OperatingPressureAngleOut * (PI / 180)) * Cos(OperatingPressureAngleOut * (PI / 180))) / 2 * (GearRatioOut / (GearRatioOut + 1))
 
             ' Replaces whatever Cal_LifeFactor_ZNT set for the pinion and rack.
             ZNT1 = 0.83
@@ -1637,7 +1639,7 @@ QuitSub:
             ' KH_beta × KH_alpha). The permissible stress is the limit times the life, lubricant,
             ' roughness, size, velocity and hardening factors. The safety factor is permissible
             ' over actual, so values below 1 fail.
-            Sigma_HO1 = ZH * ZE * Z_sigma * Z_beta * (cTangentialForce * (GearRatioOut + 1) / (FaceWidthPinionOut * RootDiameterPinionOut * GearRatioOut)) ^ 0.5  '(DIN)
+            Sigma_HO1 = ZH * ZE * Z_sigma * Z_beta * (cTangentialForce * (GearRatioOut + 1) / (FaceWidthPinionOut * PitchDiameterPinionOut * GearRatioOut)) ^ 0.5  '(DIN)
             Sigma_H1 = Sigma_HO1 * (KA * KV * KH_beta * KH_alpha) ^ 0.5  '(DIN)
             sigma_HP1 = Sigma_Hlim1 * ZNT1 * Zlub1 * ZR1 * ZS1 * zv1 * ZW1 '(DIN)
             FS_PinPit = sigma_HP1 / Sigma_H1
@@ -2334,7 +2336,7 @@ QuitSub:
             Cb = 1
 
 
-            Cj = (1 + 0.5 * (1.2 - (f_sh / (ModuleOut * 1000)))) * (1 - 0.02 * (20 - (OperatingPressureAngleOut * 57.29577951308232)))
+            Cj = (1 + 0.5 * (1.2 - (f_sh / (ModuleOut * 1000)))) * (1 - 0.02 * (20 - OperatingPressureAngleOut))
 
 
             ' Below a load of 100 per unit width the stiffness is scaled down by the fourth root
@@ -2417,6 +2419,7 @@ QuitSub:
             selCmd.Connection = rado
             selCmd.CommandText = selectQuery
             cDA.SelectCommand = selCmd
+            ds.Clear()
             cDA.Fill(ds)
             If ds.Tables(0).Rows.Count <> 0 Then
                 fptG = CDbl(ds.Tables(0).Rows(0).Item(0))
@@ -2616,7 +2619,7 @@ QuitSub:
         ModuleRange = CShort(Cal_ModuleRange(ModuleOut))
         RefDiaRange = CShort(Cal_RefDiaRange(PitchDiameterPinionOut))
         Dim selectQuery As String = "select GA_" & CStr(GearAccuracy) & " from RackGear_FPB where RefDiaRange=" & RefDiaRange & " and ModuleRange=" & ModuleRange & ""
-        ' A failing first query shows a message box and the run continues. The second query is not
+        ' A failing first query is passed on and ends the run the same way. The second query is not
         ' wrapped, so its failure ends the run through the handler in Main_RackCalculations.
         Try
 
@@ -2625,7 +2628,7 @@ QuitSub:
             cDA.SelectCommand = selCmd
             cDA.Fill(ds)
         Catch ex As Exception
-            MsgBox(ex.Message)
+            Throw
         End Try
 
         If ds.Tables(0).Rows.Count <> 0 Then
@@ -2637,6 +2640,7 @@ QuitSub:
         selCmd.Connection = rado
         selCmd.CommandText = selectQuery
         cDA.SelectCommand = selCmd
+        ds.Clear()
         cDA.Fill(ds)
         If ds.Tables(0).Rows.Count <> 0 Then
             fptG = CDbl(ds.Tables(0).Rows(0).Item(0))
@@ -2718,20 +2722,20 @@ QuitSub:
         Select Case RackMaterial
             Case 0, 1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 21, 22, 23, 24, 25, 26, 27, 28, 29, 30, 31, 32, 33, 34, 35, 36
 
-                Y_alpha2 = 160.0 * fpbG / Sigma_Hlim1
+                Y_alpha2 = 160.0 * fpbG / Sigma_Hlim2
 
                 If v <= 5 Then
-                    Y_alpha2 = 160.0 * fpbG / Sigma_Hlim1
+                    Y_alpha2 = 160.0 * fpbG / Sigma_Hlim2
                 ElseIf v > 5 And v <= 10 Then
-                    If Y_alpha2 > (12800.0 / Sigma_Hlim1) Then
-                        Y_alpha2 = (12800.0 / Sigma_Hlim1)
+                    If Y_alpha2 > (12800.0 / Sigma_Hlim2) Then
+                        Y_alpha2 = (12800.0 / Sigma_Hlim2)
                     Else
                         Y_alpha2 = Y_alpha2
                     End If
 
                 ElseIf v > 10 Then
-                    If Y_alpha2 > (12800.0 / Sigma_Hlim1) Then
-                        Y_alpha2 = (6400.0 / Sigma_Hlim1)
+                    If Y_alpha2 > (12800.0 / Sigma_Hlim2) Then
+                        Y_alpha2 = (6400.0 / Sigma_Hlim2)
                     Else
                         Y_alpha2 = Y_alpha2
                     End If
@@ -2895,7 +2899,7 @@ QuitSub:
             LbyFbeta1 = (edp * (LF1 / FaceWidthPinionOut))
 
             RefDiaRange = CShort(Cal_RefDiaRange(PitchDiameterPinionOut))
-            FaceWidthRange = CShort(Cal_FaceWidthRange(ModuleOut))
+            FaceWidthRange = CShort(Cal_FaceWidthRange(FaceWidthPinionOut))
             Dim selectQuery As String = "select GA_" & CStr(GearAccuracy) & " from RackGear_FHB where RefDiaRange=" & RefDiaRange & " and FaceWidthRange=" & FaceWidthRange & ""
 
             selCmd.Connection = rado
@@ -2975,7 +2979,7 @@ QuitSub:
             FaceWidthRange = 9
         End If
 
-        Cal_FaceWidthRange = RefFaceWidth
+        Cal_FaceWidthRange = CDbl(FaceWidthRange)
 
     End Function
 
