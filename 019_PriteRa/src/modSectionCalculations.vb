@@ -232,7 +232,7 @@ Module modSectionCalculations
             ' 16 from the top, so the modulus is 6937.5. The divisor is zero when both widths sum
             ' to zero.
             momentOfInertia = ((6 * (Math.Pow(TopWidth, 2)) + 6 * TopWidth * AddOff + (Math.Pow(AddOff, 2))) / (36 * (2 * TopWidth + AddOff))) * (Math.Pow(Height, 3))
-            momentOfInertiaYY = ((6 * (Math.Pow(TopWidth, 2)) + 6 * TopWidth * AddOff + (Math.Pow(AddOff, 2))) / (36 * (2 * TopWidth + AddOff))) * (Math.Pow(BaseWidth, 3))
+            momentOfInertiaYY = Height * (BaseWidth + TopWidth) * (Math.Pow(BaseWidth, 2) + Math.Pow(TopWidth, 2)) / 48
             ' Distance from the top (narrow) edge to the centroid, with TopWidth as b and AddOff
             ' as a. When a is 0 this gives Height / 2, as for a rectangle, and when b is 0 it
             ' gives 2 * Height / 3, as for the triangle.
@@ -288,7 +288,7 @@ Module modSectionCalculations
             Ix3 = (Math.Pow(Height - (2 * FlangeThickness), 3) * WebThickness / 12) + ((Height - (2 * FlangeThickness)) * WebThickness * (Math.Pow((yBar - (FlangeThickness + ((Height - (2 * FlangeThickness)) / 2))), 2)))
             momentOfInertia = Ix1 + Ix2 + Ix3
             'About Y vertical divider line at middle of flanges
-            Iy1 = (FlangeThickness * Math.Pow(BottomFlangeWidth, 3) / 12) + (BottomFlangeWidth * FlangeThickness * (Math.Pow((CentreOfGravity_YY - (BottomFlangeWidth / 2)), 2)))
+            Iy1 = FlangeThickness * Math.Pow(BottomFlangeWidth, 3) / 12
             Iy2 = FlangeThickness * Math.Pow(TopFlangeWidth, 3) / 12
             Iy3 = (Height - (2 * FlangeThickness)) * Math.Pow(WebThickness, 3) / 12
             momentOfInertiaYY = Iy1 + Iy2 + Iy3
