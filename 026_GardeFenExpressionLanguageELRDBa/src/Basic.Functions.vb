@@ -164,7 +164,7 @@ Public Overloads Shared Function RectIntersectGetRect(ByVal Rect1() As Double, B
 
   <Description("Return a rectangle containing all points in a vector of 2D points"), Category("Math/Rectangle"), LicenseLevelAttribute(3)> _
   Public Overloads Shared Function RectBoundForPoints(ByVal pointsXY() As Double) As Double()
-    Dim Rect() As Double = NewRect(1000, 1000, -1000, -1000)
+    Dim Rect() As Double = NewRect(Double.MaxValue, Double.MaxValue, Double.MinValue, Double.MinValue)
     If pointsXY.Length = 0 Then Throw New Exception("point array is empty")
     ' Points are read as consecutive X,Y pairs, so an empty or odd-length array is rejected.
     If pointsXY.Length Mod 2 <> 0 Then Throw New Exception("point array must be in the format (X1,Y1,X2,Y2,....,Xn,Yn)")
