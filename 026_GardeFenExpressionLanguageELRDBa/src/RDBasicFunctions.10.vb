@@ -235,8 +235,6 @@ Partial Public Class RDBasicFunctions
 	<LicenseLevel(2)> _
 	Public Shared Function SchemaDB(connstring As String, query As String) As String()()
 		Dim result As New List(Of String())()
-		If Not query.Contains(" ") Then query = "SELECT TOP 1 * FROM [" & query & "]" ' generate dummy query
-		VBNetUtility.RD_DEBUG("RDBasic: SchemaDB: " & query, 2)
 		Dim con As System.Data.IDbConnection
 		Dim IsOracle As Boolean = False
 		Dim IsMsSql As Boolean = False
@@ -250,6 +248,14 @@ Partial Public Class RDBasicFunctions
 		End If
 		DBUtility.GetConnectionStringTypeFlags(connstring, IsOracle, IsMsSql, IsOdbc, IsExcel)
 		DBUtility.ClearExtraDbTags(connstring)
+		If Not query.Contains(" ") Then
+			If IsOracle OrElse IsOdbc Then
+				query = "SELECT * FROM " & query & " WHERE 1=0" ' generate dummy query
+			Else
+				query = "SELECT TOP 1 * FROM [" & query & "]" ' generate dummy query
+			End If
+		End If
+		VBNetUtility.RD_DEBUG("RDBasic: SchemaDB: " & query, 2)
 20:
 		Try
 			If IsOdbc Then
@@ -302,19 +308,22 @@ Partial Public Class RDBasicFunctions
 			Throw New Exception("(DB) Cannot execute query: " & ex.Message & vbCr & vbLf & "SQL: " & query & vbCr & vbLf)
 		End Try
 40:			If reader Is Nothing Then Throw New Exception("Unable to select data from DB")
-		reader.Read()
-		For i As Integer = 0 To reader.FieldCount - 1
-			Dim fieldname As String = reader.GetName(i)
-			Dim fieldtype As String = reader.GetDataTypeName(i)
-			result.Add(New String() {fieldname, fieldtype})
-		Next i
-		reader.Dispose()
-		reader = Nothing
-		cmd.Dispose()
-		cmd = Nothing
-		con.Close()
-		con.Dispose()
-		con = Nothing
+		Try
+			reader.Read()
+			For i As Integer = 0 To reader.FieldCount - 1
+				Dim fieldname As String = reader.GetName(i)
+				Dim fieldtype As String = reader.GetDataTypeName(i)
+				result.Add(New String() {fieldname, fieldtype})
+			Next i
+		Finally
+			reader.Dispose()
+			reader = Nothing
+			cmd.Dispose()
+			cmd = Nothing
+			con.Close()
+			con.Dispose()
+			con = Nothing
+		End Try
 
 		Return result.ToArray()
 	End Function
