@@ -411,10 +411,10 @@ Partial Public Class RDBasicFunctions
                 xmlns = ns.Split("="c)(0)
                 uri = RemoveQuote(ns.Split("="c)(1))
             Else
-                ' With no "=", the prefix is bound to the namespace of the navigator's first
-                ' child, the document element. The navigator then returns to the root.
+                ' With no "=", the prefix is bound to the namespace of the document element.
+                ' The navigator then returns to the root.
                 xmlns = ns
-                XPathNav.MoveToFirstChild()
+                XPathNav.MoveToFollowing(XPathNodeType.Element)
                 uri = XPathNav.NamespaceURI
                 XPathNav.MoveToRoot()
             End If
@@ -429,7 +429,6 @@ Partial Public Class RDBasicFunctions
 
             'bring all namespace definitions into XmlNamespaceManager
             While XPathNav.MoveToFollowing(XPathNodeType.Element)
-            End While
 
             Dim nsmgr As IDictionary = XPathNav.GetNamespacesInScope(System.Xml.XmlNamespaceScope.All)
             Dim namespaces As IDictionaryEnumerator = nsmgr.GetEnumerator()
@@ -450,6 +449,8 @@ Partial Public Class RDBasicFunctions
                 ' from the {xmlns:...} block.
                 xmlnsMngr.AddNamespace(xmlns.Key, xmlns.Value)
             End While
+            End While
+            XPathNav.MoveToRoot()
         End If
 
 
@@ -494,9 +495,8 @@ Partial Public Class RDBasicFunctions
                 uri = RemoveQuote(ns.Split("="c)(1))
             Else
                 xmlns = ns
-                ' With no "=", the prefix is bound to the namespace of the document's first
-                ' child node.
-                uri = xmlDocument.FirstChild.NamespaceURI
+                ' With no "=", the prefix is bound to the namespace of the document element.
+                uri = xmlDocument.DocumentElement.NamespaceURI
             End If
 
             ns_mngr.AddNamespace(xmlns, uri)
