@@ -85,9 +85,9 @@ Partial Public Class RDBasicFunctions
         Catch ex As XPathException
             Throw ex
         Catch ex As System.Exception
-            ' Every failure except XPathException ends here as an empty array, the same result
-            ' as no match. That covers malformed XML and the check thrown above.
-            Return New String() {}
+            ' Every failure is passed on to the caller, so malformed XML and the check thrown
+            ' above are told apart from no match.
+            Throw ex
         End Try
     End Function
 
@@ -120,9 +120,9 @@ Partial Public Class RDBasicFunctions
         Catch ex As XPathException
             Throw ex
         Catch ex As System.Exception
-            ' A malformed document, a non node-set XPath and a multiple match all end here as
-            ' an empty array. Only XPathException reaches the caller.
-            Return New String() {}
+            ' A malformed document, a non node-set XPath and a multiple match all reach the
+            ' caller as errors.
+            Throw ex
         End Try
     End Function
 
@@ -258,11 +258,15 @@ Partial Public Class RDBasicFunctions
             Dim nodeList As XmlNodeList = xmlDoc.SelectNodes(xpath, [nameSpace])
             If nodeList Is Nothing OrElse _
                 nodeList.Count = 0 Then Throw New Exception("xpath has not selected any entity: " + xpath)
-            For Each elementNode In nodeList
+            Dim nodes As New List(Of XmlNode)
+            For Each selectedNode As XmlNode In nodeList
+                nodes.Add(selectedNode)
+            Next
+            For Each elementNode In nodes
                 If elementNode.NodeType = XmlNodeType.Attribute Then
                     ' An attribute has no ParentNode, so it is removed through its owner
                     ' element instead.
-                    DirectCast(elementNode, XmlAttribute).OwnerElement.RemoveAttribute(elementNode.LocalName)
+                    DirectCast(elementNode, XmlAttribute).OwnerElement.RemoveAttributeNode(DirectCast(elementNode, XmlAttribute))
                 Else
                     parentNode = elementNode.ParentNode
                     If parentNode Is Nothing Then
@@ -581,7 +585,7 @@ Partial Public Class RDBasicFunctions
                 If VBNetUtility.IsFullPathName(xmldata) Then
                     ResolveFile(xmldata, env)
                     Dim xmllDoc As New XmlDocument
-20:                     xmllDoc.LoadXml(xmldata)
+20:                     xmllDoc.Load(xmldata)
 30:                     Return XmlUtility.IndentXml(xmllDoc.InnerXml, options)
                 End If
 40:                 Return XmlUtility.IndentXml(xmldata)
