@@ -718,7 +718,7 @@ Partial Friend Class frmSyncBelt
 
         SyncBelt.ToothAngleResult = ResultsSyncBelts.Struct_BTAngle * 0.017453292519943295 'Convert into Rad
         SyncBelt.ToothTopWidthResult = ResultsSyncBelts.Struct_BTTopWidth / 1000
-        SyncBelt.ToothRootFilletRadiusResult = ResultsSyncBelts.Struct_BTTopFilletRadius / 1000
+        SyncBelt.ToothRootFilletRadiusResult = ResultsSyncBelts.Struct_BTRootFilletRadius / 1000
         SyncBelt.ToothHeightResult = ResultsSyncBelts.Struct_BTHeight / 1000
         SyncBelt.TotalBeltHeightResult = ResultsSyncBelts.Struct_BTotalHeight / 1000
         SyncBelt.ToothTopFilletRadiusResult = ResultsSyncBelts.Struct_BTTopFilletRadius / 1000
