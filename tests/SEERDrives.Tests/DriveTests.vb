@@ -90,6 +90,28 @@ Public Class DriveTests
         Next
     End Sub
 
+    ' Timing belt XXH 200 kept from the last design (18 and 36 teeth): the groove's root radii are
+    ' 3.96 mm inside and 3.18 mm outside, the belt tooth's fillets 2.29 mm at the root and 1.52 mm at
+    ' the top, as in SyncBelt.sql.
+    <Fact>
+    Public Sub SyncBeltXxhDesignGivesEachRootAndTopRadiusItsOwnValue()
+        SyncBelt.modIOVariables.StdChoosen = 2
+        SyncBelt.modIOVariables.EditFlag = False
+        Dim inside, outside, root, top As Double
+        WithDialog(New SyncBelt.frmSyncBelt(), Sub(frm)
+                                                   Dim belt As Object = Field(frm, "SyncBelt")
+                                                   inside = belt.MaxInsideRootFilletRadiusResult * 1000
+                                                   outside = belt.MaxOutsideRootFilletRadiusResult * 1000
+                                                   root = belt.ToothRootFilletRadiusResult * 1000
+                                                   top = belt.ToothTopFilletRadiusResult * 1000
+                                               End Sub,
+                   Sub() Call New SEERCommon.SEERIOProperties().Save_LastCommand("SEERSB2#ER#20#ER#2#ER#1#ER#1000#ER#0.6#ER#104.72#ER#0.92#ER#0.1778#ER#1#ER#700#ER#18#ER#36#ER#30#ER#0.01#ER#0.02#ER#0.03#ER#0.5#ER#0.3#ER#0.25#ER#2#ER#2#ER#0#ER#0#ER#0#ER#1" & String.Concat(Enumerable.Repeat("#ER#", 13)) & "#ER#0", 9))
+        Assert.Equal(3.96, inside, 6)
+        Assert.Equal(3.18, outside, 6)
+        Assert.Equal(2.29, root, 6)
+        Assert.Equal(1.52, top, 6)
+    End Sub
+
     ' V-belt, default design (section Z, datum diameter 125 mm, ratio 1): the second pulley takes
     ' the same datum diameter, and the outside diameter is the datum diameter plus twice the height
     ' b = 2.0 mm of the Z groove above the datum line.
