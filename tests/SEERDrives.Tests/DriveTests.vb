@@ -112,6 +112,31 @@ Public Class DriveTests
         Assert.Equal(1.52, top, 6)
     End Sub
 
+    ' A timing belt designed by its belt pitch length hides the belt length results; the default
+    ' design opened after it (centre distance and transmission ratio) shows them again: calculated
+    ' pitch length, belt teeth and standard length designation.
+    <Fact>
+    Public Sub SyncBeltDesignByCentreDistanceAfterOneByBeltLengthShowsTheBeltLengthResults()
+        SyncBelt.modIOVariables.StdChoosen = 2
+        SyncBelt.modIOVariables.EditFlag = False
+        WithDialog(New SyncBelt.frmSyncBelt(), Sub(frm)
+                                               End Sub,
+                   Sub() Call New SEERCommon.SEERIOProperties().Save_LastCommand("SEERSB2#ER#11#ER#2#ER#1#ER#1000#ER#0.6#ER#104.72#ER#0.92#ER#0.3149#ER#1#ER#124#ER#10#ER#20#ER#30#ER#0.01#ER#0.02#ER#0.03#ER#0.2#ER#0.3#ER#0.25#ER#1#ER#2#ER#1#ER#1#ER#0#ER#1" & String.Concat(Enumerable.Repeat("#ER#", 13)) & "#ER#0", 9))
+        Dim shown As New List(Of String)
+        Dim expected As New List(Of String)
+        WithDialog(New SyncBelt.frmSyncBelt(), Sub(frm)
+                                                   For Each row As DataGridViewRow In CType(frm.Controls.Find("SELGeneralResults", True)(0).Controls(0), DataGridView).Rows
+                                                       shown.Add(CStr(row.Cells(0).Value))
+                                                   Next
+                                                   For Each name As String In {"SELGeneralResults_row3", "SELGeneralResults_row6", "SELGeneralResults_row7"}
+                                                       expected.Add(CStr(Field(frm, name)))
+                                                   Next
+                                               End Sub)
+        For Each text As String In expected
+            Assert.Contains(text, shown)
+        Next
+    End Sub
+
     ' V-belt, default design (section Z, datum diameter 125 mm, ratio 1): the second pulley takes
     ' the same datum diameter, and the outside diameter is the datum diameter plus twice the height
     ' b = 2.0 mm of the Z groove above the datum line.
