@@ -199,7 +199,7 @@ Namespace SyncBelt
 
             Try
 
-                Dim frm As New frmSyncBeltGuide
+                Using frm As New frmSyncBeltGuide
 
                 ' Preselects each option from the current Guide. An unmatched value leaves the
                 ' dialog's default choice.
@@ -288,6 +288,7 @@ Namespace SyncBelt
                     Me.Refresh()
 
                 End If
+                End Using
             Catch ex As Exception
                 MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
             Finally
