@@ -138,7 +138,8 @@ Namespace SyncBelt
                 End If
 
             Catch ex As Exception
-                ' The error message is shown only when Solid Edge alerts are enabled.
+                ' The error message is shown when Solid Edge could not be attached or its alerts
+                ' are enabled.
                 If app Is Nothing OrElse app.DisplayAlerts Then
                     MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
                 End If

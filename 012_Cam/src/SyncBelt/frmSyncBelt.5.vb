@@ -229,8 +229,8 @@ Partial Friend Class frmSyncBelt
             SELBeltDimensions.SetItem(lvitem, 1, state, 0, 0, CStr(doc.UnitsOfMeasure.FormatUnit(SolidEdgeConstants.UnitTypeConstants.igUnitDistance, Me.SyncBelt.TotalBeltHeightResult, Me.SyncBelt.UOM.LengthPrecision)), 0, 0, "", 0, 0, 0, 0, 7)
 
         Catch ex As Exception
-            ' The error box appears only when the application allows alerts, and at most once
-            ' while InfinityResultPresent stays set.
+            ' The error box appears only when the application allows alerts or could not be
+            ' reached, and at most once while InfinityResultPresent stays set.
             If objApplication Is Nothing OrElse objApplication.DisplayAlerts Then
                 If Not InfinityResultPresent Then
                     MsgBox(errGeneric, vbInformation, Me.Text)

@@ -153,8 +153,9 @@ Partial Friend Class frmSyncBelt
             ' Exit Sub inside Try still runs the Finally block.
             Exit Sub
         Catch
-            ' The generic message appears only when Solid Edge alerts are on. Otherwise the
-            ' failure is silent and the table keeps whatever rows were added before the error.
+            ' The generic message appears when Solid Edge alerts are on or the application could
+            ' not be reached. Otherwise the failure is silent and the table keeps whatever rows
+            ' were added before the error.
             If _Application Is Nothing OrElse _Application.DisplayAlerts = True Then
                 MsgBox(errGeneric, vbInformation, Me.Text)
             End If
