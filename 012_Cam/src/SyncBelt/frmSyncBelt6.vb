@@ -121,14 +121,19 @@ Partial Friend Class frmSyncBelt
                 .SetItem(Item, 1, i4, 0, 0, CStr(SyncBelt.Efficiency), 0, 0, "", 0, 0, 0, 0, 7)
                 If BeltDesignationFlag = 0 Then
                     Dim Arraybd As Integer
-                    ' The first match wins. With no match, i_array keeps whatever index the
-                    ' earlier rows left in it.
+                    ' The first match wins. With no match, the stored designation is appended
+                    ' to the list and selected.
                     For Arraybd = 0 To UBound(ArrayBeltDesignation)
                         If ArrayBeltDesignation(Arraybd) = SyncBelt.BeltDesignation Then
                             i_array = Arraybd
                             Exit For
                         End If
                     Next
+                    If Arraybd > UBound(ArrayBeltDesignation) Then
+                        ReDim Preserve ArrayBeltDesignation(Arraybd)
+                        ArrayBeltDesignation(Arraybd) = CStr(SyncBelt.BeltDesignation)
+                        i_array = Arraybd
+                    End If
                     ' The last SetItem argument stays tied to the field, not to position. This row
                     ' uses 10 although it is inserted before rows 8 and 9.
                     Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row10, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
