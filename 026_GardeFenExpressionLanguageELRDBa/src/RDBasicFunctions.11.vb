@@ -638,11 +638,10 @@ Partial Public Class RDBasicFunctions
 
 
         Catch xpe As XPath.XPathException
-            ' XPath errors propagate. Any other failure, such as malformed XML, gives an empty
-            ' array.
+            ' XPath errors propagate, and so does any other failure, such as malformed XML.
             Throw xpe
         Catch ex As Exception
-            Return New String() {}
+            Throw ex
         End Try
 
     End Function
