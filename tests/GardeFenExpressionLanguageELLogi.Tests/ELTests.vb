@@ -121,4 +121,16 @@ Public Class ELTests
         Assert.Equal({1, 18, 3}, items.Select(Function(v) v.Idx).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub XmlFunctionsWorkOnTheWholeDocument()
+        ' A prefixed path is read from the root, and a prefixed attribute is the one removed.
+        Assert.Equal("1", Eval("XmlValue(""<a xmlns:x=""""u""""><x:b>1</x:b><c>2</c></a>"", ""a/x:b"", ""none"")"))
+        Assert.Equal("<a xmlns:q=""u"" id=""2"" />", Eval("XmlRemove(""<a xmlns:q=""""u"""" q:id=""""1"""" id=""""2""""/>"", ""{xmlns:q=u}/a/@q:id"")"))
+    End Sub
+
+    <Fact>
+    Public Sub RectBoundForPointsFarFromTheOrigin()
+        Assert.Equal("VECTOR { 2000, 3000, 2500, 4000 }", Eval("RectBoundForPoints(NewListDbl(2000,3000,2500,4000))"))
+    End Sub
+
 End Class
