@@ -45,4 +45,19 @@ Public Class BLFMValuesTests
         Assert.Equal("S235", back.List.Item(1).Structure("value").Base.GetStr())
     End Sub
 
+    <Fact>
+    Public Sub JsonKeepsQuotesAndBackslashesAndSkipsNestedValues()
+        Dim pairs As FMValue = FMValue.EmptyListValue("string[][]", "string[]")
+        Dim pair As FMValue = FMValue.EmptyListValue("string[]", "string")
+        pair.List.Add(FMValue.NewString("file"))
+        pair.List.Add(FMValue.NewString("C:\parts\""big"".par"))
+        pairs.List.Add(pair)
+        Dim back As FMValue = BLFMValues.FromJSONHash(BLFMValues.ToJSONHash(pairs).ToString(), "(KEYVALUE)")
+        Assert.Equal("C:\parts\""big"".par", back.List.Item(0).Structure("value").Base.GetStr())
+
+        Dim json As String = "{""size"": {""w"": 1}, ""tags"": [""a""], ""name"": ""bolt""}"
+        Assert.Equal("bolt", BLFMValues.FromJSONHash(json, "(KEYVALUE)").List.Item(0).Structure("value").Base.GetStr())
+        Assert.Equal("bolt", BLFMValues.FromJSONHash(json, "(MATRIX)").List.Item(0).List.Item(1).Base.GetStr())
+    End Sub
+
 End Class

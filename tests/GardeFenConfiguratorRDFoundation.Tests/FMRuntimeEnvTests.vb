@@ -18,4 +18,18 @@ Public Class FMRuntimeEnvTests
         Assert.Equal(New String() {"shared", "outer"}, env.GetInScopeVarNames())
     End Sub
 
+    <Fact>
+    Public Sub VariablesListedWithSpacesAreDumpedAndLoadedUnderANewName()
+        Dim env As New FMRuntimeEnv()
+        env.AddVar("a", FMValue.NewInteger(1))
+        env.AddVar("b", FMValue.NewInteger(2))
+        Dim empty As Boolean
+        Dim dump As Xml.XmlNode = BLFMRuntimeEnv.GetVarsToXml("vars", env, "a, b", "", False, empty)
+        Assert.Equal(2, dump.ChildNodes.Count)
+
+        Dim target As New FMRuntimeEnv()
+        BLFMRuntimeEnv.SetVarsFromXml("vars", dump.OuterXml, New FMSemanticEnv(), target, "b", "(VARNAME=c)", empty)
+        Assert.Equal(2, target.GetVar("c").Base.GetInt())
+    End Sub
+
 End Class
