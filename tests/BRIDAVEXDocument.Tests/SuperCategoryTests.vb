@@ -64,4 +64,28 @@ Public Class SuperCategoryTests
         Assert.Equal("-", r2("11"))
         Assert.Equal(DataRowState.Unchanged, r2.RowState)
     End Sub
+
+    <Fact>
+    Public Sub FillRemovingEmptyColumnsNumbersTheRowsInOrder()
+        Dim sc As New SuperCategory(New Category)
+        sc.UseViewIndex = True
+        sc.Properties.Add(New SMAPProperty(10, "g10", "Length", PROP_CLASS.NUMERIC_VECTOR, UNIT_CLASS.LENGTH, UNIT.MM, ""))
+        sc.Properties.Add(New SMAPProperty(11, "g11", "Material", PROP_CLASS.STRING, UNIT_CLASS.TEXT, UNIT.None, ""))
+        sc.Add(Doc(1, "/std/m6.par", Val(10, 25, "25", PROP_CLASS.NUMERIC_VECTOR)))
+        sc.Add(Doc(2, "/std/m8.par", Val(10, 30, "30", PROP_CLASS.NUMERIC_VECTOR)))
+
+        Dim t As New DataTable
+        t.Columns.Add("id_doc", GetType(Integer))
+        t.Columns.Add("visible", GetType(Boolean))
+        t.PrimaryKey = New DataColumn() {t.Columns("id_doc")}
+        Dim pf As New PropertyIDList
+        pf.Add(10) : pf.Add(11)
+
+        sc.Fill(t, pf, New DocAttribList, False, False, True, 0)
+
+        ' No document has a material, so its column goes.
+        Assert.True(t.Columns.Contains("10"))
+        Assert.False(t.Columns.Contains("11"))
+        Assert.Equal({0, 1}, t.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("view_index"))))
+    End Sub
 End Class
