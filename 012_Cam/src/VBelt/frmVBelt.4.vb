@@ -102,6 +102,7 @@ Partial Friend Class frmVBelt
             If BeltPitchLengthFlag = 0 Then
                 ReDim tempBeltPitchLength(UBound(ArrayBeltPitchLength))
                 Dim vReqBeltPitchLength As Object = oDoc.UnitsOfMeasure.FormatUnit(1, VBelt.BeltPitchLength, VBelt.UOM.LengthPrecision)
+                Flag1C = 0
                 For I = 0 To UBound(ArrayBeltPitchLength)
                     tempBeltPitchLength(I) = oDoc.UnitsOfMeasure.FormatUnit(1, ArrayBeltPitchLength(I), VBelt.UOM.LengthPrecision)
                     ' Formatted strings are compared rather than numbers, so a stored length
@@ -112,7 +113,8 @@ Partial Friend Class frmVBelt
                     End If
                 Next I
                 ' The stored belt pitch length is replaced by the catalog value at the selected
-                ' index, so the model holds the exact catalog length rather than the entered one.
+                ' index (the first entry when none matches), so the model holds the exact catalog
+                ' length rather than the entered one.
                 VBelt.BeltPitchLength = ArrayBeltPitchLength(Flag1C)
                 InsertBeforeOrAfterIndex = SELCalculationParameters.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row5, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
                 ColData = 6149
@@ -234,6 +236,7 @@ Partial Friend Class frmVBelt
                 Dim found As Integer = 0
                 Dim requiredPitchDia As Object
                 requiredPitchDia = oDoc.UnitsOfMeasure.FormatUnit(1, VBelt.Item(Index2).PitchDiameter, VBelt.UOM.LengthPrecision)
+                ReDim tempPitchDiaArray(UBound(ArrayPitchDiameter))
                 For Index1 = 0 To UBound((ArrayPitchDiameter))
                     tempPitchDiaArray(Index1) = oDoc.UnitsOfMeasure.FormatUnit(1, ArrayPitchDiameter(Index1), VBelt.UOM.LengthPrecision)
                     ' Matching compares formatted text, so diameters that differ only below the
