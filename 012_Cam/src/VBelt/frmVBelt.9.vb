@@ -310,9 +310,8 @@ Partial Friend Class frmVBelt
     ''' distances. It relies on PartFileNames filled by CreatePart.
     ''' </summary>
     Private Sub CreateAssemblyRelations()
-        On Error Resume Next
-
         Dim vBeltModel As New SEERModel.clsVBeltsModel
+        Dim RelationsFailed As Boolean
 
         Dim Pulley1Diameter As Double
         Dim Pulley2Diameter As Double
@@ -337,9 +336,9 @@ Partial Friend Class frmVBelt
             ' New parts get relations placed. Edited parts have their existing relations changed
             ' instead.
             If EditFlag = False Then
-                vBeltModel.RSE_PlaceAssemblyRelationships_2Pulleys(PartFileNames, Pulley1Diameter, Pulley2Diameter, CD_1_2)
+                RelationsFailed = vBeltModel.RSE_PlaceAssemblyRelationships_2Pulleys(PartFileNames, Pulley1Diameter, Pulley2Diameter, CD_1_2)
             Else
-                vBeltModel.RSE_EditAssemblyRelationships_2Pulleys(PartFileNames, Pulley1Diameter, Pulley2Diameter, CD_1_2)
+                RelationsFailed = vBeltModel.RSE_EditAssemblyRelationships_2Pulleys(PartFileNames, Pulley1Diameter, Pulley2Diameter, CD_1_2)
             End If
         ElseIf VBelt.NumberOfPullys = 3 Then
             Dim CD_1_2, CD_1_3, CD_2_3 As Double
@@ -370,13 +369,16 @@ Partial Friend Class frmVBelt
             Pulley3Diameter = VBelt(2).PitchDiameterResult
 
             If EditFlag = False Then
-                vBeltModel.RSE_PlaceAssemblyRelationships_3Pulleys(PartFileNames, Pulley1Diameter, Pulley2Diameter, Pulley3Diameter, CD_1_2, CD_1_3, CD_2_3)
+                RelationsFailed = vBeltModel.RSE_PlaceAssemblyRelationships_3Pulleys(PartFileNames, Pulley1Diameter, Pulley2Diameter, Pulley3Diameter, CD_1_2, CD_1_3, CD_2_3)
             Else
-                vBeltModel.RSE_EditAssemblyRelationships_3Pulleys(PartFileNames, Pulley1Diameter, Pulley2Diameter, Pulley3Diameter, CD_1_2, CD_1_3, CD_2_3)
+                RelationsFailed = vBeltModel.RSE_EditAssemblyRelationships_3Pulleys(PartFileNames, Pulley1Diameter, Pulley2Diameter, Pulley3Diameter, CD_1_2, CD_1_3, CD_2_3)
             End If
         End If
 
         vBeltModel = Nothing
+        ' Relations that could not be placed or edited are passed to the caller, which reports
+        ' them.
+        If RelationsFailed Then Throw New Exception(errGeneric)
     End Sub
 #End Region
 
