@@ -258,7 +258,7 @@ Partial Class frmWormGear
 
     Private Sub DataGridView1_KeyDown(sender As Object, e As KeyEventArgs) Handles DataGridView1.KeyDown
         Dim strG As String
-        Dim rr As Integer
+        Dim rr As Integer = DataGridRowIndex
         On Error Resume Next
         If chkUser.Checked = False Then
             Select Case e.KeyCode
@@ -279,8 +279,8 @@ Partial Class frmWormGear
                 Case Else
                     Exit Sub
             End Select
-            ' rr keeps its default of 0 when the move would leave the grid, so row 0 is loaded in
-            ' that case. Keys other than Enter, Up and Down exit before any input changes.
+            ' rr stays on the current row when the move would leave the grid, so that row is loaded
+            ' in that case. Keys other than Enter, Up and Down exit before any input changes.
             If DataGridView1.Item(0, rr).Value < 0 Then
                 strG = DataGridView1.Item(0, rr).Value
                 strG = strG.Remove(0, 1)
