@@ -51,8 +51,6 @@ Partial Friend Class frmWormGear
             ' An empty first item means no material is assigned, and no subsection or rows are
             ' added.
             If oSEPropertieSets.Item(1).Value = "" Then
-                oPartDoc = Nothing
-                oAsmdoc = Nothing
                 oSolidEdgeDoc = Nothing
                 oSolidEdgeApplication = Nothing
                 Exit Try
@@ -174,6 +172,7 @@ Partial Friend Class frmWormGear
             If EditFlag Then
                 Focus()
                 oPartDoc.Close(False)
+                oPartDoc = Nothing
                 oAsmdoc.Activate()
             End If
 
@@ -183,7 +182,16 @@ Partial Friend Class frmWormGear
         Catch ex As Exception
             Throw
         Finally
-            ' Drops the COM references on every path, including the early exits and exceptions.
+            ' A part opened for editing and not yet closed is closed unsaved and the assembly is
+            ' active again. The COM references are dropped on every path, including the early
+            ' exits and exceptions.
+            If oPartDoc IsNot Nothing Then
+                Try
+                    oPartDoc.Close(False)
+                    oAsmdoc.Activate()
+                Catch
+                End Try
+            End If
             oPartDoc = Nothing
             oAsmdoc = Nothing
             oSolidEdgeDoc = Nothing
