@@ -159,7 +159,7 @@ Partial Friend Class frmWormGear
             If StdChoosen <> 1 And StdChoosen <> 3 Then AddWormRow(SEListCtrl7, SEListControl7_row2, U.FormatUnit(59, WormGear.MinPermissibleTorqueForWearOutput))
             If StdChoosen <> 1 Then AddWormRow(SEListCtrl7, SEListControl7_row3, U.FormatUnit(27, WormGear.WormGearContactStressOutput))
             If StdChoosen <> 1 Then AddWormRow(SEListCtrl7, SEListControl7_row4, U.FormatUnit(27, WormGear.AllowableWormGearContactStressOutput))
-            If StdChoosen <> 1 And StdChoosen <> 3 Then AddWormRow(SEListCtrl7, SEListControl7_row5, U.FormatUnit(27, WormGear.MinPermissibleTorqueForStrengthOutput))
+            If StdChoosen <> 1 And StdChoosen <> 3 Then AddWormRow(SEListCtrl7, SEListControl7_row5, U.FormatUnit(59, WormGear.MinPermissibleTorqueForStrengthOutput))
             AddWormRow(SEListCtrl7, SEListControl7_row6, U.FormatUnit(27, WormGear.WormBendingStressOutput))
             AddWormRow(SEListCtrl7, SEListControl7_row7, U.FormatUnit(27, WormGear.AllowableWormBendingStressOutput))
             AddWormRow(SEListCtrl7, SEListControl7_row8, U.FormatUnit(1, WormGear.WormDeflectionOutput))
