@@ -130,7 +130,7 @@ Partial Friend Class frmWormGear
         Catch ex As Exception
             ' When DisplayAlerts is off, the error is dropped without any message and the list
             ' keeps the rows added before the failure.
-            If objApp.DisplayAlerts = True Then
+            If objApp Is Nothing OrElse objApp.DisplayAlerts = True Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
             End If
         Finally
@@ -251,7 +251,7 @@ Partial Friend Class frmWormGear
             SEListCtrl2.SetItem(NewItem, 1, Attrib, 8, 0, Convert.ToString(objDoc.UnitsOfMeasure.FormatUnit(1, WormGear.MountingHoleDiameterInput, System.Reflection.Missing.Value)), 0, 0, "", 0, 0, 0, 0, 6)
 
         Catch ex As Exception
-            If objApp.DisplayAlerts = True Then
+            If objApp Is Nothing OrElse objApp.DisplayAlerts = True Then
                 MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
             End If
         Finally
