@@ -82,4 +82,21 @@ Public Class ResultsTests
         Assert.Equal(2.0, PartVariable("Part1.par", "NoOfTeeth"), 9)
     End Sub
 
+    ' A worm pair of lead direction 1 edited: Update rebuilds the wheel with the helix angle it was
+    ' created with.
+    <Fact>
+    Public Sub EditedWormWheelKeepsItsHelixHand()
+        WormGear.modIOVariables.StdChoosen = 2
+        WormGear.modIOVariables.EditFlag = False
+        Press(New WormGear.frmWormGear(), Sub(f) Field(f, "WormGear").LeadAngleDirectionInput = 1, "btnCalculate", "btnCreate")
+        Dim Created As Double = PartVariable("Part2.par", "HA")
+
+        Dim Assembly As Object = mHost.ActiveDocument
+        Assembly.SelectSet.Add(Assembly.Occurrences.Item(1))
+        WormGear.modIOVariables.EditFlag = True
+        mHost.DisplayAlerts = False
+        Press(New WormGear.frmWormGear(), Nothing, "btnCreate")
+        Assert.Equal(Created, PartVariable("Part2.par", "HA"), 9)
+    End Sub
+
 End Class
