@@ -21,6 +21,24 @@ Public Class PairsAndFactorTests
             End Sub)
     End Sub
 
+    ' The last pair clicked, then Down pressed where the selection cannot move on: the design keeps
+    ' the pair of that row.
+    <Fact>
+    Public Sub WormDownOnTheLastPairKeepsThatPair()
+        WormGear.modIOVariables.StdChoosen = 2
+        WormGear.modIOVariables.EditFlag = False
+        WithDialog(New WormGear.frmWormGear(),
+            Sub(f)
+                Dim Grid As DataGridView = CType(f.Controls.Find("DataGridView1", True)(0), DataGridView)
+                Dim Last As DataGridViewRow = Grid.Rows(Grid.RowCount - 1)
+                Grid.CurrentCell = Last.Cells(0)
+                Grid.GetType().GetMethod("OnCellClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Grid, {New DataGridViewCellEventArgs(0, Last.Index)})
+                Grid.GetType().GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Grid, {New KeyEventArgs(Keys.Down)})
+                Dim g As Object = Field(f, "WormGear")
+                Assert.Equal({CDbl(Last.Cells(0).Value), CDbl(Last.Cells(2).Value), CDbl(Last.Cells(3).Value)}, {CDbl(g.Col1Input), CDbl(g.Col3Input), CDbl(g.Col4Input)})
+            End Sub)
+    End Sub
+
     ' A click on the rack's application factor opens its service-factor dialog; the factor chosen
     ' there (heavy shocks on both sides: 2.25) is the rack's.
     <Fact>
