@@ -129,8 +129,8 @@ Module SyncBeltsC
     ''' the flags. With DMethodFlag 0, the P2 and P3 tooth counts travel in the ratio slots of the
     ''' prep routines. In three-pulley runs with DCriteriaFlag 1, BeltDesignation travels in the
     ''' CenterDistance23 slot. A NoOfPulleys other than 2 or 3 runs no calculation and only packs
-    ''' what the fields hold. Any exception is caught, and the function then ends without a Return,
-    ''' giving the default value of its result type.
+    ''' what the fields hold. Any exception is caught, and the function then returns the default
+    ''' value of its result type with failure 8 added to the codes already found.
     ''' </summary>
     Public Function Calculate(ByVal DCriteriaFlag As Int16, ByVal DMethodFlag As Int16,
                               ByVal LoadFlag As Int16, ByVal Power As Double, ByVal Torque As Double,
@@ -214,6 +214,8 @@ Module SyncBeltsC
             Return objStruct
 
         Catch ex As Exception
+            ' A calculation that throws is reported as failure 8, "The inputs are not valid."
+            Calculate.Struct_FailureString = FailureString & 8 & "##"
         Finally
             ' Runs on every path; the connection is closed and the helpers dropped, and the next
             ' call creates new ones at its top.
