@@ -1118,7 +1118,7 @@ Module SyncBeltsC
             out_PowerRating = TransmissionCapacity * out_WidthFactor * out_TeethInMeshFactor
 
             If out_DesignPower >= out_PowerRating Then
-                FailureNumber = 4
+                FailureNumber = 13
                 FailureString = FailureString & FailureNumber & "##"
 
             End If
