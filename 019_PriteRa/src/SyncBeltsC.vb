@@ -1038,7 +1038,7 @@ Module SyncBeltsC
 
             End If
 
-            If out_TrRatio_12 >= 1 And out_TrRatio_12 <= 1.24 Then
+            If out_TrRatio_12 <= 1.24 Then
                 out_RatioFactor = 0
             ElseIf out_TrRatio_12 >= 1.25 And out_TrRatio_12 <= 1.74 Then
                 out_RatioFactor = 0.1
