@@ -368,7 +368,7 @@ Module SyncBeltsC
             MinCD_12 = 0.55 * (out_PitchDiameter_P1 + out_PitchDiameter_P2) + Btanbeta
             ' Failure 1: the given distance is below the minimum. The run continues, so later
             ' codes can still be appended.
-            If Val(CStr(MinCD_12)) > Val(CStr(cCenterDistance12)) Then
+            If Val(MinCD_12) > Val(cCenterDistance12) Then
                 FailureNumber = 1
                 FailureString = FailureString & FailureNumber & "##"
             End If
@@ -467,7 +467,7 @@ Module SyncBeltsC
             out_CenterDistance_12 = cCenterDistance12
 
             MinCD_12 = 0.55 * (out_PitchDiameter_P1 + out_PitchDiameter_P2) + Btanbeta
-            If Val(CStr(MinCD_12)) > Val(CStr(cCenterDistance12)) Then
+            If Val(MinCD_12) > Val(cCenterDistance12) Then
                 FailureNumber = 1
                 FailureString = FailureString & FailureNumber & "##"
             End If
@@ -555,7 +555,7 @@ Module SyncBeltsC
         out_Speed_P1 = cSpeed
         ' P2 speed = P1 speed / diameter ratio. A ratio of 0 gives Infinity, which GetOutputsAll
         ' reports as 0.
-        out_Speed_P2 = Val(CStr(out_Speed_P1 / out_TrRatio_12))
+        out_Speed_P2 = Val(out_Speed_P1 / out_TrRatio_12)
 
         ' Torque uses cPower, which load flag 0 derived above. Power is the same at each pulley,
         ' so torque scales with the ratio.
@@ -785,15 +785,15 @@ Module SyncBeltsC
         If cLoadFlag = 0 Then
             cPower = 2 * PI * cSpeed * cTorque / 60000
             out_InputPower = cPower
-            out_DesignPower = Val(CStr(cPower * cServiceFactor))
+            out_DesignPower = Val(cPower * cServiceFactor)
         ElseIf cLoadFlag = 1 Then
             out_InputPower = cPower
             cTorque = cPower * 60000 / (2 * PI * cSpeed)
-            out_DesignPower = Val(CStr(cPower * cServiceFactor))
+            out_DesignPower = Val(cPower * cServiceFactor)
         ElseIf cLoadFlag = 2 Then
             out_InputPower = cPower
             cSpeed = cPower * 60000 / (2 * PI * cTorque)
-            out_DesignPower = Val(CStr(cPower * cServiceFactor))
+            out_DesignPower = Val(cPower * cServiceFactor)
         End If
 
         BeltType = getBeltType(StdChoosen, cSectionID)
@@ -957,8 +957,8 @@ Module SyncBeltsC
         End If
 
         out_Speed_P1 = cSpeed
-        out_Speed_P2 = Val(CStr(out_Speed_P1 / out_TrRatio_12))
-        out_Speed_P3 = Val(CStr(out_Speed_P1 / out_TrRatio_13))
+        out_Speed_P2 = Val(out_Speed_P1 / out_TrRatio_12)
+        out_Speed_P3 = Val(out_Speed_P1 / out_TrRatio_13)
 
         out_Torque_P1 = (cPower * 60000) / (2 * PI * out_Speed_P1)
         out_Torque_P2 = (cPower * 60000) / (2 * PI * out_Speed_P2)
@@ -1217,19 +1217,19 @@ Module SyncBeltsC
         Dim Alpha3 As Double
         Dim b As Double
         Dim FailureFlag As Integer = 0
-        b = Val(CStr((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13)))
+        b = Val((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13))
         If b > 1 Then
             FailureFlag = 1
         End If
         Alpha1 = (Math.Atan(-b / Math.Sqrt(-b * b + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
 
-        b = Val(CStr((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23)))
+        b = Val((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23))
         If b > 1 Then
             FailureFlag = 1
         End If
         Alpha2 = (Math.Atan(-b / Math.Sqrt(-b * b + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
 
-        b = Val(CStr((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13)))
+        b = Val((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13))
         If b > 1 Then
             FailureFlag = 1
         End If
@@ -1287,7 +1287,7 @@ Module SyncBeltsC
         Dim sumOfArcoficontact12 As Double
         Dim sumOfArcoficontact23 As Double
         Dim sumOfArcoficontact13 As Double
-        Dim w As Double = Val(CStr((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13)))
+        Dim w As Double = Val((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13))
         If w < 1 Then
             ' Atan(-w/√(1−w²)) + 2·Atan(1) is arccos w, and 57.2957… turns radians into degrees. A
             ' w of 1 or more sets the angle to 0.
@@ -1296,124 +1296,124 @@ Module SyncBeltsC
             BETA12 = 0
         End If
 
-        w = Val(CStr((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23)))
+        w = Val((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23))
         If w < 1 Then
             BETA13 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
         Else
             BETA13 = 0
         End If
 
-        w = Val(CStr((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13)))
+        w = Val((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13))
         If w < 1 Then
             ' No else here, so BETA23 stays 0 when w is 1 or more.
             BETA23 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
         End If
         If PitchDia_P2 >= PitchDia_P3 Then
-            m = Val(CStr((PitchDia_P2 - PitchDia_P3) / (2 * CD_23)))
+            m = Val((PitchDia_P2 - PitchDia_P3) / (2 * CD_23))
             ' Atan(m/√(1−m²)) is arcsin m, the tilt of the span between pulleys 2 and 3.
             Gamma23 = Math.Atan(m / Math.Sqrt(-m * m + 1)) * 57.29577951308232
 
             If PitchDia_P1 >= PitchDia_P2 Then
-                Ans = Val(CStr((PitchDia_P1 - PitchDia_P2) / (2 * CD_12)))
+                Ans = Val((PitchDia_P1 - PitchDia_P2) / (2 * CD_12))
                 Gamma12 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
                 If PitchDia_P3 >= PitchDia_P1 Then
-                    Ans = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                    Ans = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                     Gamma13 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 - Gamma23))
+                    out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                    out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 - Gamma23)
 
                 ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                    Ans = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                    Ans = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                     Gamma13 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 + Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 + Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 - Gamma23))
+                    out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 + Gamma13)
+                    out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 + Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 - Gamma23)
 
                 End If
             ElseIf PitchDia_P2 > PitchDia_P1 Then
-                Ans = Val(CStr((PitchDia_P2 - PitchDia_P1) / (2 * CD_12)))
+                Ans = Val((PitchDia_P2 - PitchDia_P1) / (2 * CD_12))
                 Gamma12 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
                 If PitchDia_P3 >= PitchDia_P1 Then
-                    Ans = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                    Ans = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                     Gamma13 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 - Gamma23))
+                    out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                    out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 - Gamma23)
 
 
                 ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                    Ans = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                    Ans = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                     Gamma13 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 + Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 - Gamma23))
+                    out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 + Gamma13)
+                    out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 - Gamma23)
 
                 End If
             End If
 
         ElseIf PitchDia_P2 < PitchDia_P3 Then
-            m = Val(CStr((PitchDia_P3 - PitchDia_P2) / (2 * CD_23)))
+            m = Val((PitchDia_P3 - PitchDia_P2) / (2 * CD_23))
             Gamma23 = Math.Atan(m / Math.Sqrt(-m * m + 1)) * 57.29577951308232
 
             If PitchDia_P1 >= PitchDia_P2 Then
-                Ans = Val(CStr((PitchDia_P1 - PitchDia_P2) / (2 * CD_12)))
+                Ans = Val((PitchDia_P1 - PitchDia_P2) / (2 * CD_12))
                 Gamma12 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
                 If PitchDia_P3 >= PitchDia_P1 Then
 
-                    Ans = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                    Ans = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                     Gamma13 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 - Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 - Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 + Gamma23))
+                    out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 - Gamma13)
+                    out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 - Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 + Gamma23)
 
                 ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                    Ans = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                    Ans = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                     Gamma13 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 + Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 - Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 + Gamma23))
+                    out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 + Gamma13)
+                    out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 - Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 + Gamma23)
 
                 End If
             ElseIf PitchDia_P2 > PitchDia_P1 Then
-                Ans = Val(CStr((PitchDia_P2 - PitchDia_P1) / (2 * CD_12)))
+                Ans = Val((PitchDia_P2 - PitchDia_P1) / (2 * CD_12))
                 Gamma12 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
                 ' P3 < P1 cannot occur here since P1 < P2 < P3, so there is no branch for it.
                 If PitchDia_P3 >= PitchDia_P1 Then
 
-                    Ans = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                    Ans = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                     Gamma13 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 - Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 + Gamma23))
+                    out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                    out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 - Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 + Gamma23)
 
                 End If
             End If
         End If
         ' Arc length = radius × arc in radians, e.g. diameter 50 at 120° gives 25 × 2.094 = 52.36.
-        Length11 = Val(CStr(PitchDia_P1 / 2 * ((out_ArcOfContact_P1) * (PI / 180))))
-        Length22 = Val(CStr(PitchDia_P2 / 2 * ((out_ArcOfContact_P2) * (PI / 180))))
-        Length33 = Val(CStr(PitchDia_P3 / 2 * ((out_ArcOfContact_P3) * (PI / 180))))
+        Length11 = Val(PitchDia_P1 / 2 * ((out_ArcOfContact_P1) * (PI / 180)))
+        Length22 = Val(PitchDia_P2 / 2 * ((out_ArcOfContact_P2) * (PI / 180)))
+        Length33 = Val(PitchDia_P3 / 2 * ((out_ArcOfContact_P3) * (PI / 180)))
 
-        sumOfArcoficontact12 = Val(CStr(CD_12 * Math.Cos(Gamma12 * (PI / 180))))
-        sumOfArcoficontact23 = Val(CStr(CD_23 * Math.Cos(Gamma23 * (PI / 180))))
-        sumOfArcoficontact13 = Val(CStr(CD_13 * Math.Cos(Gamma13 * (PI / 180))))
+        sumOfArcoficontact12 = Val(CD_12 * Math.Cos(Gamma12 * (PI / 180)))
+        sumOfArcoficontact23 = Val(CD_23 * Math.Cos(Gamma23 * (PI / 180)))
+        sumOfArcoficontact13 = Val(CD_13 * Math.Cos(Gamma13 * (PI / 180)))
 
-        getCBL_3 = Val(CStr(Length11 + Length22 + Length33 + sumOfArcoficontact12 + sumOfArcoficontact23 + sumOfArcoficontact13))
+        getCBL_3 = Val(Length11 + Length22 + Length33 + sumOfArcoficontact12 + sumOfArcoficontact23 + sumOfArcoficontact13)
 
     End Function
 
@@ -1443,7 +1443,7 @@ Module SyncBeltsC
 
         ' Initial length at the given distances, before any stepping; the same angle and span
         ' steps repeat inside both loops.
-        Dim w As Double = Val(CStr((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13)))
+        Dim w As Double = Val((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13))
 
         If w < 1 Then
             BETA12 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
@@ -1451,7 +1451,7 @@ Module SyncBeltsC
             BETA12 = 0
         End If
 
-        w = Val(CStr((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23)))
+        w = Val((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23))
 
         If w < 1 Then
             BETA13 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
@@ -1459,60 +1459,60 @@ Module SyncBeltsC
             BETA13 = 0
         End If
 
-        w = Val(CStr((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13)))
+        w = Val((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13))
 
         If w < 1 Then
             BETA23 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
         End If
 
         If PitchDia_P2 >= PitchDia_P3 Then
-            Dim D As Double = Val(CStr((PitchDia_P2 - PitchDia_P3) / (2 * CD_23)))
+            Dim D As Double = Val((PitchDia_P2 - PitchDia_P3) / (2 * CD_23))
             Gamma23 = Math.Atan(D / Math.Sqrt(-D * D + 1)) * 57.29577951308232
 
             If PitchDia_P1 >= PitchDia_P2 Then
-                Dim H As Double = Val(CStr((PitchDia_P1 - PitchDia_P2) / (2 * CD_12)))
+                Dim H As Double = Val((PitchDia_P1 - PitchDia_P2) / (2 * CD_12))
                 Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                 If PitchDia_P3 >= PitchDia_P1 Then
-                    Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                    Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                     Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 - Gamma23))
+                    out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                    out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 - Gamma23)
 
                 ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                    Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                    Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                     Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 + Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 + Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 - Gamma23))
+                    out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 + Gamma13)
+                    out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 + Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 - Gamma23)
 
 
                 End If
             ElseIf PitchDia_P2 > PitchDia_P1 Then
-                Dim H As Double = Val(CStr((PitchDia_P2 - PitchDia_P1) / (2 * CD_12)))
+                Dim H As Double = Val((PitchDia_P2 - PitchDia_P1) / (2 * CD_12))
                 Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                 If PitchDia_P3 >= PitchDia_P1 Then
-                    Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                    Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                     Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 - Gamma23))
+                    out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                    out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 - Gamma23)
 
 
                 ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                    Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                    Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                     Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 + Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 - Gamma23))
+                    out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 + Gamma13)
+                    out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 - Gamma23)
 
 
                 End If
@@ -1520,59 +1520,59 @@ Module SyncBeltsC
 
         ElseIf PitchDia_P2 < PitchDia_P3 Then
 
-            Dim D As Double = Val(CStr((PitchDia_P3 - PitchDia_P2) / (2 * CD_23)))
+            Dim D As Double = Val((PitchDia_P3 - PitchDia_P2) / (2 * CD_23))
             Gamma23 = Math.Atan(D / Math.Sqrt(-D * D + 1)) * 57.29577951308232
 
             If PitchDia_P1 >= PitchDia_P2 Then
-                Dim H As Double = Val(CStr((PitchDia_P1 - PitchDia_P2) / (2 * CD_12)))
+                Dim H As Double = Val((PitchDia_P1 - PitchDia_P2) / (2 * CD_12))
                 Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                 If PitchDia_P3 >= PitchDia_P1 Then
 
-                    Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                    Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                     Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 - Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 - Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 + Gamma23))
+                    out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 - Gamma13)
+                    out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 - Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 + Gamma23)
 
                 ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                    Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                    Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                     Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 + Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 - Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 + Gamma23))
+                    out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 + Gamma13)
+                    out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 - Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 + Gamma23)
 
 
                 End If
             ElseIf PitchDia_P2 > PitchDia_P1 Then
-                Dim H As Double = Val(CStr((PitchDia_P2 - PitchDia_P1) / (2 * CD_12)))
+                Dim H As Double = Val((PitchDia_P2 - PitchDia_P1) / (2 * CD_12))
                 Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                 If PitchDia_P3 >= PitchDia_P1 Then
 
-                    Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                    Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                     Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 - Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 + Gamma23))
+                    out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                    out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 - Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 + Gamma23)
 
                 End If
             End If
         End If
 
-        Gamma11 = Val(CStr(PitchDia_P1 / 2 * ((out_ArcOfContact_P1) * (PI / 180))))
-        Gamma22 = Val(CStr(PitchDia_P2 / 2 * ((out_ArcOfContact_P2) * (PI / 180))))
-        Gamma33 = Val(CStr(PitchDia_P3 / 2 * ((out_ArcOfContact_P3) * (PI / 180))))
+        Gamma11 = Val(PitchDia_P1 / 2 * ((out_ArcOfContact_P1) * (PI / 180)))
+        Gamma22 = Val(PitchDia_P2 / 2 * ((out_ArcOfContact_P2) * (PI / 180)))
+        Gamma33 = Val(PitchDia_P3 / 2 * ((out_ArcOfContact_P3) * (PI / 180)))
 
-        Dim d11 As Double = Val(CStr(CD_12 * Math.Cos(Gamma12 * (PI / 180))))
-        Dim d22 As Double = Val(CStr(CD_23 * Math.Cos(Gamma23 * (PI / 180))))
-        Dim d33 As Double = Val(CStr(CD_13 * Math.Cos(Gamma13 * (PI / 180))))
+        Dim d11 As Double = Val(CD_12 * Math.Cos(Gamma12 * (PI / 180)))
+        Dim d22 As Double = Val(CD_23 * Math.Cos(Gamma23 * (PI / 180)))
+        Dim d33 As Double = Val(CD_13 * Math.Cos(Gamma13 * (PI / 180)))
 
-        BeltPitchLenCal = Val(CStr(Gamma11 + Gamma22 + Gamma33 + d11 + d22 + d33))
+        BeltPitchLenCal = Val(Gamma11 + Gamma22 + Gamma33 + d11 + d22 + d33)
 
         If CriteriaFlag = 1 Then
             If BeltPitchLenCal > BeltPitchLen Then
@@ -1596,7 +1596,7 @@ Module SyncBeltsC
         ' step whose length ended the loop.
         Do While BeltPitchLen >= BeltPitchLenCal
 
-            w = Val(CStr((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13)))
+            w = Val((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13))
 
             If w < 1 Then
                 BETA12 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
@@ -1604,7 +1604,7 @@ Module SyncBeltsC
                 BETA12 = 0
             End If
 
-            w = Val(CStr((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23)))
+            w = Val((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23))
 
             If w < 1 Then
                 BETA13 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
@@ -1612,7 +1612,7 @@ Module SyncBeltsC
                 BETA13 = 0
             End If
 
-            w = Val(CStr((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13)))
+            w = Val((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13))
 
             If w < 1 Then
                 BETA23 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
@@ -1632,55 +1632,55 @@ Module SyncBeltsC
 
 
             If PitchDia_P2 >= PitchDia_P3 Then
-                Dim D As Double = Val(CStr((PitchDia_P2 - PitchDia_P3) / (2 * CD_23)))
+                Dim D As Double = Val((PitchDia_P2 - PitchDia_P3) / (2 * CD_23))
                 Gamma23 = Math.Atan(D / Math.Sqrt(-D * D + 1)) * 57.29577951308232
 
                 If PitchDia_P1 >= PitchDia_P2 Then
-                    Dim H As Double = Val(CStr((PitchDia_P1 - PitchDia_P2) / (2 * CD_12)))
+                    Dim H As Double = Val((PitchDia_P1 - PitchDia_P2) / (2 * CD_12))
                     Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                     If PitchDia_P3 >= PitchDia_P1 Then
-                        Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                        Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                         Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                        out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                        out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                        out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 - Gamma23))
+                        out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                        out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                        out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 - Gamma23)
 
                     ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                        Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                        Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                         Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                        out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 + Gamma13))
-                        out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 + Gamma23))
-                        out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 - Gamma23))
+                        out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 + Gamma13)
+                        out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 + Gamma23)
+                        out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 - Gamma23)
 
 
                     End If
 
 
                 ElseIf PitchDia_P2 > PitchDia_P1 Then
-                    Dim H As Double = Val(CStr((PitchDia_P2 - PitchDia_P1) / (2 * CD_12)))
+                    Dim H As Double = Val((PitchDia_P2 - PitchDia_P1) / (2 * CD_12))
                     Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                     If PitchDia_P3 >= PitchDia_P1 Then
-                        Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                        Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                         Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                        out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                        out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                        out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 - Gamma23))
+                        out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                        out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                        out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 - Gamma23)
 
 
                     ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                        Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                        Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                         Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                        out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 + Gamma13))
-                        out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                        out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 - Gamma23))
+                        out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 + Gamma13)
+                        out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                        out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 - Gamma23)
 
 
                     End If
@@ -1688,59 +1688,59 @@ Module SyncBeltsC
 
             ElseIf PitchDia_P2 < PitchDia_P3 Then
 
-                Dim D As Double = Val(CStr((PitchDia_P3 - PitchDia_P2) / (2 * CD_23)))
+                Dim D As Double = Val((PitchDia_P3 - PitchDia_P2) / (2 * CD_23))
                 Gamma23 = Math.Atan(D / Math.Sqrt(-D * D + 1)) * 57.29577951308232
 
                 If PitchDia_P1 >= PitchDia_P2 Then
-                    Dim H As Double = Val(CStr((PitchDia_P1 - PitchDia_P2) / (2 * CD_12)))
+                    Dim H As Double = Val((PitchDia_P1 - PitchDia_P2) / (2 * CD_12))
                     Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                     If PitchDia_P3 >= PitchDia_P1 Then
 
-                        Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                        Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                         Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                        out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 - Gamma13))
-                        out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 - Gamma23))
-                        out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 + Gamma23))
+                        out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 - Gamma13)
+                        out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 - Gamma23)
+                        out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 + Gamma23)
 
                     ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                        Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                        Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                         Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                        out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 + Gamma13))
-                        out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 - Gamma23))
-                        out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 + Gamma23))
+                        out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 + Gamma13)
+                        out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 - Gamma23)
+                        out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 + Gamma23)
 
 
                     End If
                 ElseIf PitchDia_P2 > PitchDia_P1 Then
-                    Dim H As Double = Val(CStr((PitchDia_P2 - PitchDia_P1) / (2 * CD_12)))
+                    Dim H As Double = Val((PitchDia_P2 - PitchDia_P1) / (2 * CD_12))
                     Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                     If PitchDia_P3 >= PitchDia_P1 Then
 
-                        Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                        Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                         Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                        out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                        out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 - Gamma23))
-                        out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 + Gamma23))
+                        out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                        out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 - Gamma23)
+                        out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 + Gamma23)
 
                     End If
                 End If
             End If
 
-            Gamma11 = Val(CStr(PitchDia_P1 / 2 * ((out_ArcOfContact_P1) * (PI / 180))))
-            Gamma22 = Val(CStr(PitchDia_P2 / 2 * ((out_ArcOfContact_P2) * (PI / 180))))
-            Gamma33 = Val(CStr(PitchDia_P3 / 2 * ((out_ArcOfContact_P3) * (PI / 180))))
+            Gamma11 = Val(PitchDia_P1 / 2 * ((out_ArcOfContact_P1) * (PI / 180)))
+            Gamma22 = Val(PitchDia_P2 / 2 * ((out_ArcOfContact_P2) * (PI / 180)))
+            Gamma33 = Val(PitchDia_P3 / 2 * ((out_ArcOfContact_P3) * (PI / 180)))
 
-            d11 = Val(CStr(CD_12 * Math.Cos(Gamma12 * (PI / 180))))
-            d22 = Val(CStr(CD_23 * Math.Cos(Gamma23 * (PI / 180))))
-            d33 = Val(CStr(CD_13 * Math.Cos(Gamma13 * (PI / 180))))
+            d11 = Val(CD_12 * Math.Cos(Gamma12 * (PI / 180)))
+            d22 = Val(CD_23 * Math.Cos(Gamma23 * (PI / 180)))
+            d33 = Val(CD_13 * Math.Cos(Gamma13 * (PI / 180)))
 
-            BeltPitchLenCal = Val(CStr(Gamma11 + Gamma22 + Gamma33 + d11 + d22 + d33))
+            BeltPitchLenCal = Val(Gamma11 + Gamma22 + Gamma33 + d11 + d22 + d33)
 
             If CD13Flag = 1 Then
                 CD_13 = CD_13 + 0.1
@@ -1761,7 +1761,7 @@ Module SyncBeltsC
             ' Cleared so the adjusted distance is returned below even after a stop.
             STOPFLAG = 0
             Do While BeltPitchLenCal >= BeltPitchLen
-                w = Val(CStr((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13)))
+                w = Val((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13))
 
                 If w < 1 Then
                     BETA12 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
@@ -1769,7 +1769,7 @@ Module SyncBeltsC
                     BETA12 = 0
                 End If
 
-                w = Val(CStr((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23)))
+                w = Val((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23))
 
                 If w < 1 Then
                     BETA13 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
@@ -1777,117 +1777,117 @@ Module SyncBeltsC
                     BETA13 = 0
                 End If
 
-                w = Val(CStr((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13)))
+                w = Val((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13))
 
                 If w < 1 Then
                     BETA23 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
                 End If
 
                 If PitchDia_P2 >= PitchDia_P3 Then
-                    Dim D As Double = Val(CStr((PitchDia_P2 - PitchDia_P3) / (2 * CD_23)))
+                    Dim D As Double = Val((PitchDia_P2 - PitchDia_P3) / (2 * CD_23))
                     Gamma23 = Math.Atan(D / Math.Sqrt(-D * D + 1)) * 57.29577951308232
 
                     If PitchDia_P1 >= PitchDia_P2 Then
-                        Dim H As Double = Val(CStr((PitchDia_P1 - PitchDia_P2) / (2 * CD_12)))
+                        Dim H As Double = Val((PitchDia_P1 - PitchDia_P2) / (2 * CD_12))
                         Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                         If PitchDia_P3 >= PitchDia_P1 Then
-                            Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                            Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                             Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                            out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                            out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                            out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 - Gamma23))
+                            out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                            out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                            out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 - Gamma23)
 
                         ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                            Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                            Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                             Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                            out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 + Gamma13))
-                            out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 + Gamma23))
-                            out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 - Gamma23))
+                            out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 + Gamma13)
+                            out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 + Gamma23)
+                            out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 - Gamma23)
 
 
                         End If
                     ElseIf PitchDia_P2 > PitchDia_P1 Then
-                        Dim H As Double = Val(CStr((PitchDia_P2 - PitchDia_P1) / (2 * CD_12)))
+                        Dim H As Double = Val((PitchDia_P2 - PitchDia_P1) / (2 * CD_12))
                         Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                         If PitchDia_P3 >= PitchDia_P1 Then
-                            Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                            Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                             Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                            out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                            out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                            out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 - Gamma23))
+                            out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                            out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                            out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 - Gamma23)
 
                         ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                            Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                            Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                             Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                            out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 + Gamma13))
-                            out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                            out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 - Gamma23))
+                            out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 + Gamma13)
+                            out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                            out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 - Gamma23)
 
                         End If
                     End If
 
                 ElseIf PitchDia_P2 < PitchDia_P3 Then
 
-                    Dim D As Double = Val(CStr((PitchDia_P3 - PitchDia_P2) / (2 * CD_23)))
+                    Dim D As Double = Val((PitchDia_P3 - PitchDia_P2) / (2 * CD_23))
                     Gamma23 = Math.Atan(D / Math.Sqrt(-D * D + 1)) * 57.29577951308232
 
                     If PitchDia_P1 >= PitchDia_P2 Then
-                        Dim H As Double = Val(CStr((PitchDia_P1 - PitchDia_P2) / (2 * CD_12)))
+                        Dim H As Double = Val((PitchDia_P1 - PitchDia_P2) / (2 * CD_12))
                         Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                         If PitchDia_P3 >= PitchDia_P1 Then
 
-                            Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                            Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                             Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                            out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 - Gamma13))
-                            out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 - Gamma23))
-                            out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 + Gamma23))
+                            out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 - Gamma13)
+                            out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 - Gamma23)
+                            out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 + Gamma23)
 
                         ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                            Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                            Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                             Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                            out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 + Gamma13))
-                            out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 - Gamma23))
-                            out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 + Gamma23))
+                            out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 + Gamma13)
+                            out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 - Gamma23)
+                            out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 + Gamma23)
 
                         End If
                     ElseIf PitchDia_P2 > PitchDia_P1 Then
-                        Dim H As Double = Val(CStr((PitchDia_P2 - PitchDia_P1) / (2 * CD_12)))
+                        Dim H As Double = Val((PitchDia_P2 - PitchDia_P1) / (2 * CD_12))
                         Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                         If PitchDia_P3 >= PitchDia_P1 Then
 
-                            Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                            Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                             Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                            out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                            out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 - Gamma23))
-                            out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 + Gamma23))
+                            out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                            out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 - Gamma23)
+                            out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 + Gamma23)
 
                         End If
                     End If
                 End If
 
-                Gamma11 = Val(CStr(PitchDia_P1 / 2 * ((out_ArcOfContact_P1) * (PI / 180))))
-                Gamma22 = Val(CStr(PitchDia_P2 / 2 * ((out_ArcOfContact_P2) * (PI / 180))))
-                Gamma33 = Val(CStr(PitchDia_P3 / 2 * ((out_ArcOfContact_P3) * (PI / 180))))
+                Gamma11 = Val(PitchDia_P1 / 2 * ((out_ArcOfContact_P1) * (PI / 180)))
+                Gamma22 = Val(PitchDia_P2 / 2 * ((out_ArcOfContact_P2) * (PI / 180)))
+                Gamma33 = Val(PitchDia_P3 / 2 * ((out_ArcOfContact_P3) * (PI / 180)))
 
-                d11 = Val(CStr(CD_12 * Math.Cos(Gamma12 * (PI / 180))))
-                d22 = Val(CStr(CD_23 * Math.Cos(Gamma23 * (PI / 180))))
-                d33 = Val(CStr(CD_13 * Math.Cos(Gamma13 * (PI / 180))))
+                d11 = Val(CD_12 * Math.Cos(Gamma12 * (PI / 180)))
+                d22 = Val(CD_23 * Math.Cos(Gamma23 * (PI / 180)))
+                d33 = Val(CD_13 * Math.Cos(Gamma13 * (PI / 180)))
 
-                BeltPitchLenCal = Val(CStr(Gamma11 + Gamma22 + Gamma33 + d11 + d22 + d33))
+                BeltPitchLenCal = Val(Gamma11 + Gamma22 + Gamma33 + d11 + d22 + d33)
 
                 If CD13Flag = 1 Then
                     CD_13 = CD_13 - 0.1
@@ -2568,15 +2568,15 @@ Module SyncBeltsC
         MinCD_13 = 0.55 * (t1PitchDiameter_P1 + out_PitchDiameter_P3) + t1BeltThkabovePCD
         MinCD_23 = 0.55 * (out_PitchDiameter_P2 + out_PitchDiameter_P3) + t1BeltThkabovePCD
 
-        If Val(CStr(MinCD_12)) > Val(CStr(t1CenterDistance12)) Then
+        If Val(MinCD_12) > Val(t1CenterDistance12) Then
             FailureNumber = 5
             FailureString = FailureString & FailureNumber & "##"
         End If
-        If Val(CStr(MinCD_13)) > Val(CStr(t1CenterDistance13)) Then
+        If Val(MinCD_13) > Val(t1CenterDistance13) Then
             FailureNumber = 6
             FailureString = FailureString & FailureNumber & "##"
         End If
-        If Val(CStr(MinCD_23)) > Val(CStr(t1CenterDistance23)) Then
+        If Val(MinCD_23) > Val(t1CenterDistance23) Then
             FailureNumber = 7
             FailureString = FailureString & FailureNumber & "##"
         End If
@@ -2687,11 +2687,11 @@ Module SyncBeltsC
         MinCD_13 = 0.55 * (t2PitchDiameter_P1 + out_PitchDiameter_P3) + t2BeltThkabovePCD
         MinCD_23 = 0.55 * (out_PitchDiameter_P2 + out_PitchDiameter_P3) + t2BeltThkabovePCD
 
-        If Val(CStr(MinCD_12)) > Val(CStr(t2CenterDistance12)) Then
+        If Val(MinCD_12) > Val(t2CenterDistance12) Then
             FailureNumber = 5
             FailureString = FailureString & FailureNumber & "##"
         End If
-        If Val(CStr(MinCD_13)) > Val(CStr(t2CenterDistance13)) Then
+        If Val(MinCD_13) > Val(t2CenterDistance13) Then
             FailureNumber = 6
             FailureString = FailureString & FailureNumber & "##"
         End If

@@ -61,13 +61,13 @@ Partial Module VBelts_Cal
             ' Power in kW from rpm and N·m. Example: 1450 rpm and 100 N·m give about 15.18 kW. The
             ' parameters are ByVal, so the derived value lives only inside this call.
             cPower = 2 * PI * cSpeed * cTorque / 60000
-            out_DesignPower = Val(CStr(cPower * cServiceFactor))
+            out_DesignPower = Val(cPower * cServiceFactor)
         ElseIf cLoadFlag = 1 Then
             cTorque = (cPower * 60000) / (2 * PI * cSpeed)
-            out_DesignPower = Val(CStr(cPower * cServiceFactor))
+            out_DesignPower = Val(cPower * cServiceFactor)
         ElseIf cLoadFlag = 2 Then
             cSpeed = (cPower * 60000) / (2 * PI * cTorque)
-            out_DesignPower = Val(CStr(cPower * cServiceFactor))
+            out_DesignPower = Val(cPower * cServiceFactor)
         End If
         '*********************************************************************
         '****************************CENTER DISTANCE APPROACH*********************
@@ -82,7 +82,7 @@ Partial Module VBelts_Cal
             ' BT is module state not set here. Example: d1 = 100, d2 = 300, BT = 10 give a minimum
             ' of 230.
             MinCD_12 = 0.55 * (cPitchDiameter_P1 + out_PitchDiameter_P2) + BT
-            If Val(CStr(MinCD_12)) > Val(CStr(cCenterDistance12)) Then
+            If Val(MinCD_12) > Val(cCenterDistance12) Then
                 'failure='FAILURE,WANT A GREATER CENTER DISTANCE, UNDER SIZED DRIVE'
                 FailureNumber = 1
                 ' FailureString is only appended to in this function and never reset, so codes
@@ -166,12 +166,12 @@ Partial Module VBelts_Cal
             'SELECTED P1 AND P2  DIA WITH TR-RATIO CONTRIDG***********************
         ElseIf cDCriteriaFlag = 0 And cDMethodFlag = 1 Then
             out_PitchDiameter_P1 = cPitchDiameter_P1
-            out_PitchDiameter_P2 = Val(CStr(cPitchDiameter_P1 * cTrRatio12))
+            out_PitchDiameter_P2 = Val(cPitchDiameter_P1 * cTrRatio12)
             out_TrRatio_12 = cTrRatio12 'we are declaring this after calculating the pitch dia2 by multiplying dia1 with trRatio
             out_CenterDistance_12 = cCenterDistance12
             'get minimum center distance
             MinCD_12 = 0.55 * (cPitchDiameter_P1 + out_PitchDiameter_P2) + BT
-            If Val(CStr(MinCD_12)) > Val(CStr(cCenterDistance12)) Then
+            If Val(MinCD_12) > Val(cCenterDistance12) Then
                 'failure='FAILURE,WANT A GREATER CENTER DISTANCE, UNDER SIZED DRIVE'
                 FailureNumber = 1
                 FailureString = FailureString & FailureNumber & "##"
@@ -209,7 +209,7 @@ Partial Module VBelts_Cal
             'get center distance
         ElseIf cDCriteriaFlag = 1 And cDMethodFlag = 1 Then
             out_PitchDiameter_P1 = cPitchDiameter_P1
-            out_PitchDiameter_P2 = Val(CStr(cPitchDiameter_P1 * cTrRatio12))
+            out_PitchDiameter_P2 = Val(cPitchDiameter_P1 * cTrRatio12)
             out_TrRatio_12 = cTrRatio12
             out_CenterDistance_12 = 0.55 * (cPitchDiameter_P1 + out_PitchDiameter_P2) + BT
             R_Exp = (2 * out_CenterDistance_12) + (1.57 * (cPitchDiameter_P1 + out_PitchDiameter_P2)) + ((Pow(out_PitchDiameter_P2 - cPitchDiameter_P1, 2) / (4 * out_CenterDistance_12)))
@@ -274,7 +274,7 @@ Partial Module VBelts_Cal
         End If
         out_Speed_P1 = cSpeed
         ' Example: a ratio of 3 at 1450 rpm gives about 483.3 rpm.
-        out_Speed_P2 = Val(CStr(out_Speed_P1 / out_TrRatio_12))
+        out_Speed_P2 = Val(out_Speed_P1 / out_TrRatio_12)
         ' Pitch line velocity in m/s from a diameter in mm and rpm. Example: 100 mm at 1450 rpm
         ' gives about 7.59 m/s.
         out_circumferetialVelocity = (PI * cPitchDiameter_P1 * out_Speed_P1) / 60000 ''including constant
@@ -451,7 +451,7 @@ Partial Module VBelts_Cal
         'begin highlight
         'get pwr r
         out_PowerRating = CPW * out_BLenCorrFactor * out_ContCorrFactor_P1 * out_BeltNoFactor * cBeltNo 'PowerRating p1
-        out_PowerRating = Val(CStr(out_PowerRating * cEfficiency))
+        out_PowerRating = Val(out_PowerRating * cEfficiency)
         out_AllowableLoad = (60000000 * out_PowerRating) / (PI * out_Speed_P1 * out_PitchDiameter_P1)
         out_CalculatedLoad = (60000000 * cPower * cServiceFactor) / (PI * out_Speed_P1 * out_PitchDiameter_P1)
         'if 6
@@ -473,19 +473,19 @@ Partial Module VBelts_Cal
             out_SheaveWidth = 2 * out_FaceDistance
             out_SheaveWidth = out_SheaveWidth + ((cBeltNo - 1) * out_GroovePitch)
         End If 'end of if 7
-        out_TangentialForce = Val(CStr(1000 * cPower / out_circumferetialVelocity))
+        out_TangentialForce = Val(1000 * cPower / out_circumferetialVelocity)
         ''begin highlight
-        out_CentrifugalForce = Val(CStr(B_density * B_CsArea * Pow(out_circumferetialVelocity, 2) * 0.000001))
+        out_CentrifugalForce = Val(B_density * B_CsArea * Pow(out_circumferetialVelocity, 2) * 0.000001)
         ''end highlight
         Mu = 0.17
-        E_x = Val(CStr(Pow(2.718, Mu * (out_ArcOfContact_P1 * (PI / 180)) / Math.Sin(out_GrooveAngle_P1 * (PI / 180))))) ''coz of 2 values out_GrooveAngle_P1 or out_GrooveAngleP2
+        E_x = Val(Pow(2.718, Mu * (out_ArcOfContact_P1 * (PI / 180)) / Math.Sin(out_GrooveAngle_P1 * (PI / 180)))) ''coz of 2 values out_GrooveAngle_P1 or out_GrooveAngleP2
         ' An arc of 0 makes E_x equal 1, so this denominator becomes zero.
-        out_TightSideTension = Val(CStr((E_x * (out_TangentialForce + out_CentrifugalForce) + out_CentrifugalForce) / (E_x - 1)))
-        out_SlackSideTension = Val(CStr(out_TightSideTension - out_TangentialForce))
-        out_MinOperatingTension = Val(CStr((out_TightSideTension + out_SlackSideTension) / 2))
+        out_TightSideTension = Val((E_x * (out_TangentialForce + out_CentrifugalForce) + out_CentrifugalForce) / (E_x - 1))
+        out_SlackSideTension = Val(out_TightSideTension - out_TangentialForce)
+        out_MinOperatingTension = Val((out_TightSideTension + out_SlackSideTension) / 2)
         ' Law of cosines on the two strand tensions. Example: 1000 N and 400 N at an arc of 180°
         ' give 1400 N.
-        out_BearingLoad = Val(CStr(Pow((Pow(out_TightSideTension, 2)) + (Pow(out_SlackSideTension, 2)) - (2 * out_TightSideTension * out_SlackSideTension * System.Math.Cos(out_ArcOfContact_P1 * (PI / 180))), 0.5)))
+        out_BearingLoad = Val(Pow((Pow(out_TightSideTension, 2)) + (Pow(out_SlackSideTension, 2)) - (2 * out_TightSideTension * out_SlackSideTension * System.Math.Cos(out_ArcOfContact_P1 * (PI / 180))), 0.5))
         '''Ending function aquired from Vbbelt section
         Cmd.Dispose()
         Adp.Dispose()

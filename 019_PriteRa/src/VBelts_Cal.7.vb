@@ -51,22 +51,21 @@ Partial Module VBelts_Cal
                     ' 2800, 1600 and 1100 for B to E.
                     Max_SpeedLimit = 5000
 
-                    ' Val reads the text only up to the first character it cannot parse and
-                    ' accepts only a period as decimal point. The threshold is inclusive, so an
-                    ' outside diameter of exactly 60 takes 32 and 61 takes 36.
-                    If Val(CStr(out_OutsideDiameter_P1)) <= 60 Then
+                    ' The threshold is inclusive, so an outside diameter of exactly 60 takes 32
+                    ' and 60.5 takes 36.
+                    If Val(out_OutsideDiameter_P1) <= 60 Then
                         out_GrooveAngle_P1 = 32
                     Else
                         out_GrooveAngle_P1 = 36
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P2)) <= 60 Then
+                    If Val(out_OutsideDiameter_P2) <= 60 Then
                         out_GrooveAngle_P2 = 32
                     Else
                         out_GrooveAngle_P2 = 36
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P3)) <= 60 Then
+                    If Val(out_OutsideDiameter_P3) <= 60 Then
                         out_GrooveAngle_P3 = 32
                     Else
                         out_GrooveAngle_P3 = 36
@@ -96,19 +95,19 @@ Partial Module VBelts_Cal
 
                     ' Z uses 34 and 38 with an 80 threshold. A to C keep 34 and 38 with thresholds
                     ' 118, 190 and 315, while D and E switch to 36 and 38.
-                    If Val(CStr(out_OutsideDiameter_P1)) <= 80 Then
+                    If Val(out_OutsideDiameter_P1) <= 80 Then
                         out_GrooveAngle_P1 = 34
                     Else
                         out_GrooveAngle_P1 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P2)) <= 80 Then
+                    If Val(out_OutsideDiameter_P2) <= 80 Then
                         out_GrooveAngle_P2 = 34
                     Else
                         out_GrooveAngle_P2 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P3)) <= 80 Then
+                    If Val(out_OutsideDiameter_P3) <= 80 Then
                         out_GrooveAngle_P3 = 34
                     Else
                         out_GrooveAngle_P3 = 38
@@ -136,19 +135,19 @@ Partial Module VBelts_Cal
                     C_var = 0.000104
                     Max_SpeedLimit = 5000
 
-                    If Val(CStr(out_OutsideDiameter_P1)) <= 118 Then
+                    If Val(out_OutsideDiameter_P1) <= 118 Then
                         out_GrooveAngle_P1 = 34
                     Else
                         out_GrooveAngle_P1 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P2)) <= 118 Then
+                    If Val(out_OutsideDiameter_P2) <= 118 Then
                         out_GrooveAngle_P2 = 34
                     Else
                         out_GrooveAngle_P2 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P3)) <= 118 Then
+                    If Val(out_OutsideDiameter_P3) <= 118 Then
                         out_GrooveAngle_P3 = 34
                     Else
                         out_GrooveAngle_P3 = 38
@@ -176,19 +175,19 @@ Partial Module VBelts_Cal
                     C_var = 0.000178
                     Max_SpeedLimit = 4500
 
-                    If Val(CStr(out_OutsideDiameter_P1)) <= 190 Then
+                    If Val(out_OutsideDiameter_P1) <= 190 Then
                         out_GrooveAngle_P1 = 34
                     Else
                         out_GrooveAngle_P1 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P2)) <= 190 Then
+                    If Val(out_OutsideDiameter_P2) <= 190 Then
                         out_GrooveAngle_P2 = 34
                     Else
                         out_GrooveAngle_P2 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P3)) <= 190 Then
+                    If Val(out_OutsideDiameter_P3) <= 190 Then
                         out_GrooveAngle_P3 = 34
                     Else
                         out_GrooveAngle_P3 = 38
@@ -216,19 +215,19 @@ Partial Module VBelts_Cal
                     C_var = 0.000318
                     Max_SpeedLimit = 2800
 
-                    If Val(CStr(out_OutsideDiameter_P1)) <= 315 Then
+                    If Val(out_OutsideDiameter_P1) <= 315 Then
                         out_GrooveAngle_P1 = 34
                     Else
                         out_GrooveAngle_P1 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P2)) <= 315 Then
+                    If Val(out_OutsideDiameter_P2) <= 315 Then
                         out_GrooveAngle_P2 = 34
                     Else
                         out_GrooveAngle_P2 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P3)) <= 315 Then
+                    If Val(out_OutsideDiameter_P3) <= 315 Then
                         out_GrooveAngle_P3 = 34
                     Else
                         out_GrooveAngle_P3 = 38
@@ -256,19 +255,19 @@ Partial Module VBelts_Cal
                     C_var = 0.000648
                     Max_SpeedLimit = 1600
 
-                    If Val(CStr(out_OutsideDiameter_P1)) <= 475 Then
+                    If Val(out_OutsideDiameter_P1) <= 475 Then
                         out_GrooveAngle_P1 = 36
                     Else
                         out_GrooveAngle_P1 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P2)) <= 475 Then
+                    If Val(out_OutsideDiameter_P2) <= 475 Then
                         out_GrooveAngle_P2 = 36
                     Else
                         out_GrooveAngle_P2 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P3)) <= 475 Then
+                    If Val(out_OutsideDiameter_P3) <= 475 Then
                         out_GrooveAngle_P3 = 36
                     Else
                         out_GrooveAngle_P3 = 38
@@ -296,19 +295,19 @@ Partial Module VBelts_Cal
                     C_var = 0.000959
                     Max_SpeedLimit = 1100
 
-                    If Val(CStr(out_OutsideDiameter_P1)) <= 600 Then
+                    If Val(out_OutsideDiameter_P1) <= 600 Then
                         out_GrooveAngle_P1 = 36
                     Else
                         out_GrooveAngle_P1 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P2)) <= 600 Then
+                    If Val(out_OutsideDiameter_P2) <= 600 Then
                         out_GrooveAngle_P2 = 36
                     Else
                         out_GrooveAngle_P2 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P3)) <= 600 Then
+                    If Val(out_OutsideDiameter_P3) <= 600 Then
                         out_GrooveAngle_P3 = 36
                     Else
                         out_GrooveAngle_P3 = 38
@@ -396,19 +395,19 @@ Partial Module VBelts_Cal
                     ' SPZ and SPA share the 5000 speed limit. SPB and SPC drop to 3500 and 2500.
                     Max_SpeedLimit = 5000
 
-                    If Val(CStr(out_OutsideDiameter_P1)) <= 80 Then
+                    If Val(out_OutsideDiameter_P1) <= 80 Then
                         out_GrooveAngle_P1 = 34
                     Else
                         out_GrooveAngle_P1 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P2)) <= 80 Then
+                    If Val(out_OutsideDiameter_P2) <= 80 Then
                         out_GrooveAngle_P2 = 34
                     Else
                         out_GrooveAngle_P2 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P3)) <= 80 Then
+                    If Val(out_OutsideDiameter_P3) <= 80 Then
                         out_GrooveAngle_P3 = 34
                     Else
                         out_GrooveAngle_P3 = 38
@@ -436,19 +435,19 @@ Partial Module VBelts_Cal
                     C_var = 0.00037
                     Max_SpeedLimit = 5000
 
-                    If Val(CStr(out_OutsideDiameter_P1)) <= 118 Then
+                    If Val(out_OutsideDiameter_P1) <= 118 Then
                         out_GrooveAngle_P1 = 34
                     Else
                         out_GrooveAngle_P1 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P2)) <= 118 Then
+                    If Val(out_OutsideDiameter_P2) <= 118 Then
                         out_GrooveAngle_P2 = 34
                     Else
                         out_GrooveAngle_P2 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P3)) <= 118 Then
+                    If Val(out_OutsideDiameter_P3) <= 118 Then
                         out_GrooveAngle_P3 = 34
                     Else
                         out_GrooveAngle_P3 = 38
@@ -476,19 +475,19 @@ Partial Module VBelts_Cal
                     C_var = 0.00027
                     Max_SpeedLimit = 3500
 
-                    If Val(CStr(out_OutsideDiameter_P1)) <= 190 Then
+                    If Val(out_OutsideDiameter_P1) <= 190 Then
                         out_GrooveAngle_P1 = 34
                     Else
                         out_GrooveAngle_P1 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P2)) <= 190 Then
+                    If Val(out_OutsideDiameter_P2) <= 190 Then
                         out_GrooveAngle_P2 = 34
                     Else
                         out_GrooveAngle_P2 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P3)) <= 190 Then
+                    If Val(out_OutsideDiameter_P3) <= 190 Then
                         out_GrooveAngle_P3 = 34
                     Else
                         out_GrooveAngle_P3 = 38
@@ -516,19 +515,19 @@ Partial Module VBelts_Cal
                     C_var = 0.00029
                     Max_SpeedLimit = 2500
 
-                    If Val(CStr(out_OutsideDiameter_P1)) <= 315 Then
+                    If Val(out_OutsideDiameter_P1) <= 315 Then
                         out_GrooveAngle_P1 = 34
                     Else
                         out_GrooveAngle_P1 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P2)) <= 315 Then
+                    If Val(out_OutsideDiameter_P2) <= 315 Then
                         out_GrooveAngle_P2 = 34
                     Else
                         out_GrooveAngle_P2 = 38
                     End If
 
-                    If Val(CStr(out_OutsideDiameter_P3)) <= 315 Then
+                    If Val(out_OutsideDiameter_P3) <= 315 Then
                         out_GrooveAngle_P3 = 34
                     Else
                         out_GrooveAngle_P3 = 38

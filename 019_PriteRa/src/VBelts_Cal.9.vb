@@ -51,23 +51,23 @@ Partial Module VBelts_Cal
           ' the current outside diameters before the call. For M, a diameter up to 71 gives 34,
           ' above 71 up to 90 gives 36, and above 90 gives 38. For example, 71 gives 34, 90 gives
           ' 36 and 90.5 gives 38.
-          If Val(CStr(out_OutsideDiameter_P1)) <= 71 Then
+          If Val(out_OutsideDiameter_P1) <= 71 Then
             out_GrooveAngle_P1 = 34
-          ElseIf Val(CStr(out_OutsideDiameter_P1)) > 71 And Val(CStr(out_OutsideDiameter_P1)) <= 90 Then
+          ElseIf Val(out_OutsideDiameter_P1) > 71 And Val(out_OutsideDiameter_P1) <= 90 Then
             out_GrooveAngle_P1 = 36
           Else
             out_GrooveAngle_P1 = 38
           End If
-          If Val(CStr(out_OutsideDiameter_P2)) <= 71 Then
+          If Val(out_OutsideDiameter_P2) <= 71 Then
             out_GrooveAngle_P2 = 34
-          ElseIf Val(CStr(out_OutsideDiameter_P2)) > 71 And Val(CStr(out_OutsideDiameter_P2)) <= 90 Then
+          ElseIf Val(out_OutsideDiameter_P2) > 71 And Val(out_OutsideDiameter_P2) <= 90 Then
             out_GrooveAngle_P2 = 36
           Else
             out_GrooveAngle_P2 = 38
           End If
-          If Val(CStr(out_OutsideDiameter_P3)) <= 71 Then
+          If Val(out_OutsideDiameter_P3) <= 71 Then
             out_GrooveAngle_P3 = 34
-          ElseIf Val(CStr(out_OutsideDiameter_P3)) > 71 And Val(CStr(out_OutsideDiameter_P3)) <= 90 Then
+          ElseIf Val(out_OutsideDiameter_P3) > 71 And Val(out_OutsideDiameter_P3) <= 90 Then
             out_GrooveAngle_P3 = 36
           Else
             out_GrooveAngle_P3 = 38
@@ -94,23 +94,23 @@ Partial Module VBelts_Cal
           B_var = 26.68
           C_var = 0.000104
           Max_SpeedLimit = 5000
-          If Val(CStr(out_OutsideDiameter_P1)) <= 100 Then
+          If Val(out_OutsideDiameter_P1) <= 100 Then
             out_GrooveAngle_P1 = 34
-          ElseIf Val(CStr(out_OutsideDiameter_P1)) > 100 And Val(CStr(out_OutsideDiameter_P1)) <= 125 Then
+          ElseIf Val(out_OutsideDiameter_P1) > 100 And Val(out_OutsideDiameter_P1) <= 125 Then
             out_GrooveAngle_P1 = 36
           Else
             out_GrooveAngle_P1 = 38
           End If
-          If Val(CStr(out_OutsideDiameter_P2)) <= 100 Then
+          If Val(out_OutsideDiameter_P2) <= 100 Then
             out_GrooveAngle_P2 = 34
-          ElseIf Val(CStr(out_OutsideDiameter_P2)) > 100 And Val(CStr(out_OutsideDiameter_P2)) <= 125 Then
+          ElseIf Val(out_OutsideDiameter_P2) > 100 And Val(out_OutsideDiameter_P2) <= 125 Then
             out_GrooveAngle_P2 = 36
           Else
             out_GrooveAngle_P2 = 38
           End If
-          If Val(CStr(out_OutsideDiameter_P3)) <= 100 Then
+          If Val(out_OutsideDiameter_P3) <= 100 Then
             out_GrooveAngle_P3 = 34
-          ElseIf Val(CStr(out_OutsideDiameter_P3)) > 100 And Val(CStr(out_OutsideDiameter_P3)) <= 125 Then
+          ElseIf Val(out_OutsideDiameter_P3) > 100 And Val(out_OutsideDiameter_P3) <= 125 Then
             out_GrooveAngle_P3 = 36
           Else
             out_GrooveAngle_P3 = 38
@@ -139,23 +139,23 @@ Partial Module VBelts_Cal
           ' Section B drops Max_SpeedLimit to 4500, the first section below the M and A value of
           ' 5000.
           Max_SpeedLimit = 4500
-          If Val(CStr(out_OutsideDiameter_P1)) <= 160 Then
+          If Val(out_OutsideDiameter_P1) <= 160 Then
             out_GrooveAngle_P1 = 34
-          ElseIf Val(CStr(out_OutsideDiameter_P1)) > 160 And Val(CStr(out_OutsideDiameter_P1)) <= 200 Then
+          ElseIf Val(out_OutsideDiameter_P1) > 160 And Val(out_OutsideDiameter_P1) <= 200 Then
             out_GrooveAngle_P1 = 36
           Else
             out_GrooveAngle_P1 = 38
           End If
-          If Val(CStr(out_OutsideDiameter_P2)) <= 160 Then
+          If Val(out_OutsideDiameter_P2) <= 160 Then
             out_GrooveAngle_P2 = 34
-          ElseIf Val(CStr(out_OutsideDiameter_P2)) > 160 And Val(CStr(out_OutsideDiameter_P2)) <= 200 Then
+          ElseIf Val(out_OutsideDiameter_P2) > 160 And Val(out_OutsideDiameter_P2) <= 200 Then
             out_GrooveAngle_P2 = 36
           Else
             out_GrooveAngle_P2 = 38
           End If
-          If Val(CStr(out_OutsideDiameter_P3)) <= 160 Then
+          If Val(out_OutsideDiameter_P3) <= 160 Then
             out_GrooveAngle_P3 = 34
-          ElseIf Val(CStr(out_OutsideDiameter_P3)) > 160 And Val(CStr(out_OutsideDiameter_P3)) <= 200 Then
+          ElseIf Val(out_OutsideDiameter_P3) > 160 And Val(out_OutsideDiameter_P3) <= 200 Then
             out_GrooveAngle_P3 = 36
           Else
             out_GrooveAngle_P3 = 38
@@ -182,23 +182,23 @@ Partial Module VBelts_Cal
           B_var = 194.8
           C_var = 0.000318
           Max_SpeedLimit = 2800
-          If Val(CStr(out_OutsideDiameter_P1)) <= 250 Then
+          If Val(out_OutsideDiameter_P1) <= 250 Then
             out_GrooveAngle_P1 = 34
-          ElseIf Val(CStr(out_OutsideDiameter_P1)) > 250 And Val(CStr(out_OutsideDiameter_P1)) <= 315 Then
+          ElseIf Val(out_OutsideDiameter_P1) > 250 And Val(out_OutsideDiameter_P1) <= 315 Then
             out_GrooveAngle_P1 = 36
           Else
             out_GrooveAngle_P1 = 38
           End If
-          If Val(CStr(out_OutsideDiameter_P2)) <= 250 Then
+          If Val(out_OutsideDiameter_P2) <= 250 Then
             out_GrooveAngle_P2 = 34
-          ElseIf Val(CStr(out_OutsideDiameter_P2)) > 250 And Val(CStr(out_OutsideDiameter_P2)) <= 315 Then
+          ElseIf Val(out_OutsideDiameter_P2) > 250 And Val(out_OutsideDiameter_P2) <= 315 Then
             out_GrooveAngle_P2 = 36
           Else
             out_GrooveAngle_P2 = 38
           End If
-          If Val(CStr(out_OutsideDiameter_P3)) <= 250 Then
+          If Val(out_OutsideDiameter_P3) <= 250 Then
             out_GrooveAngle_P3 = 34
-          ElseIf Val(CStr(out_OutsideDiameter_P3)) > 250 And Val(CStr(out_OutsideDiameter_P3)) <= 315 Then
+          ElseIf Val(out_OutsideDiameter_P3) > 250 And Val(out_OutsideDiameter_P3) <= 315 Then
             out_GrooveAngle_P3 = 36
           Else
             out_GrooveAngle_P3 = 38
@@ -226,17 +226,17 @@ Partial Module VBelts_Cal
           C_var = 0.000648
           Max_SpeedLimit = 1600
           ' Sections D and E have only two groove-angle bands and never use 34 degrees.
-          If Val(CStr(out_OutsideDiameter_P1)) <= 450 Then
+          If Val(out_OutsideDiameter_P1) <= 450 Then
             out_GrooveAngle_P1 = 36
           Else
             out_GrooveAngle_P1 = 38
           End If
-          If Val(CStr(out_OutsideDiameter_P2)) <= 450 Then
+          If Val(out_OutsideDiameter_P2) <= 450 Then
             out_GrooveAngle_P2 = 36
           Else
             out_GrooveAngle_P2 = 38
           End If
-          If Val(CStr(out_OutsideDiameter_P3)) <= 450 Then
+          If Val(out_OutsideDiameter_P3) <= 450 Then
             out_GrooveAngle_P3 = 36
           Else
             out_GrooveAngle_P3 = 38
@@ -263,17 +263,17 @@ Partial Module VBelts_Cal
           B_var = 1294
           C_var = 0.000959
           Max_SpeedLimit = 1100
-          If Val(CStr(out_OutsideDiameter_P1)) <= 630 Then
+          If Val(out_OutsideDiameter_P1) <= 630 Then
             out_GrooveAngle_P1 = 36
           Else
             out_GrooveAngle_P1 = 38
           End If
-          If Val(CStr(out_OutsideDiameter_P2)) <= 630 Then
+          If Val(out_OutsideDiameter_P2) <= 630 Then
             out_GrooveAngle_P2 = 36
           Else
             out_GrooveAngle_P2 = 38
           End If
-          If Val(CStr(out_OutsideDiameter_P3)) <= 630 Then
+          If Val(out_OutsideDiameter_P3) <= 630 Then
             out_GrooveAngle_P3 = 36
           Else
             out_GrooveAngle_P3 = 38
@@ -365,29 +365,29 @@ Partial Module VBelts_Cal
           Max_SpeedLimit = 5000
           ' The 3V grooves use four bands from 36 to 42 degrees, with boundaries at 90, 150 and
           ' 300.
-          If Val(CStr(out_OutsideDiameter_P1)) <= 90 Then
+          If Val(out_OutsideDiameter_P1) <= 90 Then
             out_GrooveAngle_P1 = 36
-          ElseIf Val(CStr(out_OutsideDiameter_P1)) > 90 And Val(CStr(out_OutsideDiameter_P1)) <= 150 Then
+          ElseIf Val(out_OutsideDiameter_P1) > 90 And Val(out_OutsideDiameter_P1) <= 150 Then
             out_GrooveAngle_P1 = 38
-          ElseIf Val(CStr(out_OutsideDiameter_P1)) > 150 And Val(CStr(out_OutsideDiameter_P1)) <= 300 Then
+          ElseIf Val(out_OutsideDiameter_P1) > 150 And Val(out_OutsideDiameter_P1) <= 300 Then
             out_GrooveAngle_P1 = 40
           Else
             out_GrooveAngle_P1 = 42
           End If
-          If Val(CStr(out_OutsideDiameter_P2)) <= 90 Then
+          If Val(out_OutsideDiameter_P2) <= 90 Then
             out_GrooveAngle_P2 = 36
-          ElseIf Val(CStr(out_OutsideDiameter_P2)) > 90 And Val(CStr(out_OutsideDiameter_P2)) <= 150 Then
+          ElseIf Val(out_OutsideDiameter_P2) > 90 And Val(out_OutsideDiameter_P2) <= 150 Then
             out_GrooveAngle_P2 = 38
-          ElseIf Val(CStr(out_OutsideDiameter_P2)) > 150 And Val(CStr(out_OutsideDiameter_P2)) <= 300 Then
+          ElseIf Val(out_OutsideDiameter_P2) > 150 And Val(out_OutsideDiameter_P2) <= 300 Then
             out_GrooveAngle_P2 = 40
           Else
             out_GrooveAngle_P2 = 42
           End If
-          If Val(CStr(out_OutsideDiameter_P3)) <= 90 Then
+          If Val(out_OutsideDiameter_P3) <= 90 Then
             out_GrooveAngle_P3 = 36
-          ElseIf Val(CStr(out_OutsideDiameter_P3)) > 90 And Val(CStr(out_OutsideDiameter_P3)) <= 150 Then
+          ElseIf Val(out_OutsideDiameter_P3) > 90 And Val(out_OutsideDiameter_P3) <= 150 Then
             out_GrooveAngle_P3 = 38
-          ElseIf Val(CStr(out_OutsideDiameter_P3)) > 150 And Val(CStr(out_OutsideDiameter_P3)) <= 300 Then
+          ElseIf Val(out_OutsideDiameter_P3) > 150 And Val(out_OutsideDiameter_P3) <= 300 Then
             out_GrooveAngle_P3 = 40
           Else
             out_GrooveAngle_P3 = 42
@@ -415,23 +415,23 @@ Partial Module VBelts_Cal
           C_var = 0.00027
           Max_SpeedLimit = 3500
           ' The 5V and 8V grooves start at 38 degrees and have three bands.
-          If Val(CStr(out_OutsideDiameter_P1)) <= 250 Then
+          If Val(out_OutsideDiameter_P1) <= 250 Then
             out_GrooveAngle_P1 = 38
-          ElseIf Val(CStr(out_OutsideDiameter_P1)) > 250 And Val(CStr(out_OutsideDiameter_P1)) <= 400 Then
+          ElseIf Val(out_OutsideDiameter_P1) > 250 And Val(out_OutsideDiameter_P1) <= 400 Then
             out_GrooveAngle_P1 = 40
           Else
             out_GrooveAngle_P1 = 42
           End If
-          If Val(CStr(out_OutsideDiameter_P2)) <= 250 Then
+          If Val(out_OutsideDiameter_P2) <= 250 Then
             out_GrooveAngle_P2 = 38
-          ElseIf Val(CStr(out_OutsideDiameter_P2)) > 250 And Val(CStr(out_OutsideDiameter_P2)) <= 400 Then
+          ElseIf Val(out_OutsideDiameter_P2) > 250 And Val(out_OutsideDiameter_P2) <= 400 Then
             out_GrooveAngle_P2 = 40
           Else
             out_GrooveAngle_P2 = 42
           End If
-          If Val(CStr(out_OutsideDiameter_P3)) <= 250 Then
+          If Val(out_OutsideDiameter_P3) <= 250 Then
             out_GrooveAngle_P3 = 38
-          ElseIf Val(CStr(out_OutsideDiameter_P3)) > 250 And Val(CStr(out_OutsideDiameter_P3)) <= 400 Then
+          ElseIf Val(out_OutsideDiameter_P3) > 250 And Val(out_OutsideDiameter_P3) <= 400 Then
             out_GrooveAngle_P3 = 40
           Else
             out_GrooveAngle_P3 = 42
@@ -458,23 +458,23 @@ Partial Module VBelts_Cal
           B_var = 598
           C_var = 0.00029
           Max_SpeedLimit = 2500
-          If Val(CStr(out_OutsideDiameter_P1)) <= 400 Then
+          If Val(out_OutsideDiameter_P1) <= 400 Then
             out_GrooveAngle_P1 = 38
-          ElseIf Val(CStr(out_OutsideDiameter_P1)) > 400 And Val(CStr(out_OutsideDiameter_P1)) <= 560 Then
+          ElseIf Val(out_OutsideDiameter_P1) > 400 And Val(out_OutsideDiameter_P1) <= 560 Then
             out_GrooveAngle_P1 = 40
           Else
             out_GrooveAngle_P1 = 42
           End If
-          If Val(CStr(out_OutsideDiameter_P2)) <= 400 Then
+          If Val(out_OutsideDiameter_P2) <= 400 Then
             out_GrooveAngle_P2 = 38
-          ElseIf Val(CStr(out_OutsideDiameter_P2)) > 400 And Val(CStr(out_OutsideDiameter_P2)) <= 560 Then
+          ElseIf Val(out_OutsideDiameter_P2) > 400 And Val(out_OutsideDiameter_P2) <= 560 Then
             out_GrooveAngle_P2 = 40
           Else
             out_GrooveAngle_P2 = 42
           End If
-          If Val(CStr(out_OutsideDiameter_P3)) <= 400 Then
+          If Val(out_OutsideDiameter_P3) <= 400 Then
             out_GrooveAngle_P3 = 38
-          ElseIf Val(CStr(out_OutsideDiameter_P3)) > 400 And Val(CStr(out_OutsideDiameter_P3)) <= 560 Then
+          ElseIf Val(out_OutsideDiameter_P3) > 400 And Val(out_OutsideDiameter_P3) <= 560 Then
             out_GrooveAngle_P3 = 40
           Else
             out_GrooveAngle_P3 = 42
