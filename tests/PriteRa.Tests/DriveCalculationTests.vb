@@ -17,4 +17,18 @@ Public Class DriveCalculationTests
         Assert.Equal(lAt100 / 2, VBelt(50).Struct_PowerRating, 9)
     End Sub
 
+    ' A two-pulley timing belt of 20 and 40 teeth at 200 mm, 2.2 kW at 1000 rev/min, service
+    ' factor 1.4: the design power is 3.08 kW also where the decimal sign is a comma.
+    <Fact>
+    Public Sub TimingBeltDesignPowerKeepsItsFractionUnderADecimalComma()
+        Dim lCulture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim lOut As clsSyncBeltsC.Struct_SyncBeltsOutputs = New clsSyncBeltsC().A_CALCULATE(0, 0, 1, 2.2, 0, 1000, 1, 1.4, 1, 0, 0, 20, 40, 0, 200, 0, 0, 2, 2, 0, 0, 0, 0, 0, 0)
+            Assert.Equal(3.08, lOut.Struct_DesignPower, 9)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = lCulture
+        End Try
+    End Sub
+
 End Class
