@@ -31,4 +31,18 @@ Public Class ColumnCalculationTests
         Assert.Equal("1##4##5##6", lOver.FailureString)
     End Sub
 
+    ' Inertia about the vertical axis of symmetry. Trapezoid base 40, top 20, height 100:
+    ' h (a + b)(a^2 + b^2)/48 = 250000, below its I_XX, so it is the least. I section with a
+    ' bottom flange 100 x 10, a top flange 120 x 10, height 200 and web 6: each piece is centred
+    ' on the axis, so I_YY = 10 (100^3 + 120^3)/12 + 180 x 6^3/12 = 2276573.33.
+    <Fact>
+    Public Sub SectionInertiaAboutTheVerticalAxis()
+        Dim lColumn As New clsColumnsCal()
+        Dim lTrapezoid As clsColumnsCal.Struct_ColumnsOutputs = lColumn.Start_ColumnCalculations(1, 10000, 1, 2, "Steel", 250, 210000, 0.3, 7.85, 5, 1000, Width:=40, TopWidth:=20, Height:=100)
+        Assert.Equal(250000, lTrapezoid.MomentOfInertia_YY, 6)
+        Assert.Equal(250000, lTrapezoid.LeastMomentOfInertia, 6)
+        Dim lI As clsColumnsCal.Struct_ColumnsOutputs = lColumn.Start_ColumnCalculations(1, 10000, 1, 2, "Steel", 250, 210000, 0.3, 7.85, 6, 1000, Width:=100, TopWidth:=120, Height:=200, FlangeThickness:=10, WebThickness:=6)
+        Assert.Equal(10 * (100 ^ 3 + 120 ^ 3) / 12 + 180 * 6 ^ 3 / 12, lI.MomentOfInertia_YY, 6)
+    End Sub
+
 End Class
