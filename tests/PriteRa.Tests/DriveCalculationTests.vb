@@ -31,4 +31,15 @@ Public Class DriveCalculationTests
         End Try
     End Sub
 
+    ' A DIN worm pair of axial module 4, q 10, z1 2 and z2 40 (tan lead = 2 x 4 / 40 = 0.2) on a
+    ' 200 mm bearing span with the pitch point 90 mm from a support. Deflection =
+    ' 3.2e-5 x 90^2 x 110^2 x Ft x sqrt(tan^2(lead + atan(mu)) + tan^2 20 / cos^2 lead) / (40^4 x 200).
+    <Fact>
+    Public Sub WormDeflectionAddsTheFrictionAngleToTheLeadAngle()
+        Dim lOut As clsWormGearC.Struct_WormGearOutputs = New clsWormGearC().A_CALCULATE(3, 1, 0, 0, 0, 0, 0, 0, 0, 10, 20, 4, 20, 2, 40, 0, 20, 1, 1, 1000, 9.54, 0.92, 0, 20, 12000, 1, 200, 90, 270, 30, 15.2, 9.2, 173, 70, "1B", 1, 1, 1, 150622, 520, 100, False)
+        Dim lLead As Double = Math.Atan(0.2)
+        Dim lRoot As Double = Math.Sqrt(Math.Tan(lLead + Math.Atan(lOut.Struct_CoefficientOfFriction)) ^ 2 + Math.Tan(20 * Math.PI / 180) ^ 2 / Math.Cos(lLead) ^ 2)
+        Assert.Equal(0.000032 * 90 ^ 2 * 110 ^ 2 * lOut.Struct_TangetialForce * lRoot / (40 ^ 4 * 200), lOut.Struct_WormDeflection, 9)
+    End Sub
+
 End Class
