@@ -447,7 +447,7 @@ Module WormGearCal
             SqlCommand.Parameters.Clear()
             SqlCommand.Parameters.AddWithValue("@q", str1)
             SqlCommand.Parameters.AddWithValue("@i", str2)
-            SqlCommand.Parameters.AddWithValue("@m", CStr(out_AxialModule))
+            SqlCommand.Parameters.AddWithValue("@m", regionalObj.Convert_LocalisedDecimalNumToDecimalNum(out_AxialModule))
             DataAdapter1.SelectCommand = SqlCommand
 
             DataAdapter1.Fill(DataSet1)
