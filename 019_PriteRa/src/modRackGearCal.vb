@@ -1852,10 +1852,10 @@ QuitSub:
 
         v50 = 30  '50 µm for P 1-500 cSt Lubricant (Page 195, fig 8.1/TL70
 
-        ' With v50 at 30 the divisor is (1.2 × 80 / 30)² = 10.24, so Czl 0.83 gives 0.83 + 0.68 /
-        ' 10.24 = 0.896.
-        Zlub1 = Czl1 + (4 * (1 - Czl1) / ((1.2 * (80 / v50)) ^ 2))
-        Zlub2 = Czl2 + (4 * (1 - Czl2) / ((1.2 * (80 / v50)) ^ 2))
+        ' With v50 at 30 the divisor is (1.2 + 80 / 30)² = 14.95, so Czl 0.83 gives 0.83 + 0.68 /
+        ' 14.95 = 0.875.
+        Zlub1 = Czl1 + (4 * (1 - Czl1) / ((1.2 + (80 / v50)) ^ 2))
+        Zlub2 = Czl2 + (4 * (1 - Czl2) / ((1.2 + (80 / v50)) ^ 2))
 
 
     End Sub
@@ -2384,11 +2384,13 @@ QuitSub:
         Dim C As Double
         Dim Cz As Double
 
-        ' As written, Cz is 0.75 for any contact ratio of 1.5 or more and stays 0 below 1.5.
-        If ContactRatioOut > 1 And ContactRatioOut >= 1.5 Then
+        ' Cz is 0.75 up to a contact ratio of 1.5, rises to 1 at 2.5 and stays 1 above.
+        If ContactRatioOut > 1 And ContactRatioOut <= 1.5 Then
             Cz = 0.75
-        ElseIf ContactRatioOut > 1.5 And ContactRatioOut >= 2.5 Then
-            Cz = 0.125 * Sin(PI * (ContactRatioOut - 2)) + 0.8875
+        ElseIf ContactRatioOut > 1.5 And ContactRatioOut <= 2.5 Then
+            Cz = 0.125 * Sin(PI * (ContactRatioOut - 2)) + 0.875
+        ElseIf ContactRatioOut > 2.5 Then
+            Cz = 1.0
         End If
 
         ' These objects are local, so each call builds fresh query objects on the shared
@@ -2658,8 +2660,8 @@ QuitSub:
         Select Case PinionMaterial
             Case 0, 1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 21, 22, 23, 24, 25, 26, 27, 28, 29, 30, 31, 32, 33, 34, 35, 36
                 ' For steel groups the value is 160 × fpb / σHlim. Between 5 and 10 m/s it is
-                ' capped at 12800 / σHlim; above 10 m/s a value over that cap becomes 6400 /
-                ' σHlim. At every speed it is capped at 16.
+                ' capped at 12800 / σHlim and above 10 m/s at 6400 / σHlim. At every speed it is
+                ' capped at 16.
                 Y_alpha1 = 160.0 * fpbP / Sigma_Hlim1
                 If v <= 5 Then
                     Y_alpha1 = 160.0 * fpbP / Sigma_Hlim1
@@ -2672,7 +2674,7 @@ QuitSub:
                     End If
 
                 ElseIf v > 10 Then
-                    If Y_alpha1 > (12800.0 / Sigma_Hlim1) Then
+                    If Y_alpha1 > (6400.0 / Sigma_Hlim1) Then
                         Y_alpha1 = (6400.0 / Sigma_Hlim1)
                     Else
                         Y_alpha1 = Y_alpha1
@@ -2734,7 +2736,7 @@ QuitSub:
                     End If
 
                 ElseIf v > 10 Then
-                    If Y_alpha2 > (12800.0 / Sigma_Hlim2) Then
+                    If Y_alpha2 > (6400.0 / Sigma_Hlim2) Then
                         Y_alpha2 = (6400.0 / Sigma_Hlim2)
                     Else
                         Y_alpha2 = Y_alpha2
