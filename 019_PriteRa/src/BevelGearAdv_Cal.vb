@@ -299,10 +299,10 @@ err:
         Sigma = inputs.ShaftAngle
         b1 = inputs.FaceWidth
         Alpha_t = inputs.TanAng
-        Alpha_n = Alpha_t * Math.Cos(Beta_m * PI / 180)
+        Alpha_n = Math.Atan(Math.Tan(Alpha_t * PI / 180) * Math.Cos(Beta_m * PI / 180)) * 180 / PI
         TermA = Math.Tan(Alpha_t * PI / 180) / Math.Cos(Beta_m * PI / 180)
         Alpha_vt = Math.Atan(TermA) * 180 / PI
-        TermB = Math.Sin(Beta_m * PI / 180) / Math.Cos(Alpha_t * PI / 180)
+        TermB = Math.Sin(Beta_m * PI / 180) * Math.Cos(Alpha_n * PI / 180)
         Beta_vb = Math.Atan(TermB / Math.Sqrt(-TermB * TermB + 1)) * 180 / PI
 
         TermA = Math.Sin(Sigma * PI / 180) / (Math.Cos(Sigma * PI / 180) + u)      'delta1
@@ -359,7 +359,7 @@ err:
                 b2 = inputs.FaceWidth
             End If
 
-            M_en = M_et * Math.Cos(Alpha_t * PI / 180) ' Normal Module at side e(Large end)
+            M_en = M_et * Math.Cos(Beta_m * PI / 180) ' Normal Module at side e(Large end)
 
             'Pressure Angle and Helix angle outside valve region
             h_fo1 = 1.25 * M_en
@@ -400,7 +400,7 @@ err:
 
             x_sm1 = inputs.ToothThkModCoeff
             x_sm2 = -x_sm1
-            M_en = M_et * Math.Cos(Alpha_n * PI / 180)
+            M_en = M_et * Math.Cos(Beta_m * PI / 180)
             Sa_mn1 = M_en * ((PI / 2) + (2 * x_hm1 * Math.Tan(Alpha_n * PI / 180)) + x_sm1)
             Sa_mn2 = M_en * ((PI / 2) + (2 * x_hm2 * Math.Tan(Alpha_n * PI / 180)) + x_sm2)
 
@@ -453,5 +453,6 @@ a1:
         Next i
         Exit Function
 err:
+        CalFlag = 1
     End Function
 End Module
