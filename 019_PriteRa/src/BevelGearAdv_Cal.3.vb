@@ -279,18 +279,18 @@ ErrHandler:
 
                 If M_mn <= 5 Then
                     Yx1 = 1
-                ElseIf M_mn > 5 And M_mn < 30 Then
+                ElseIf M_mn > 5 And M_mn < 25 Then
                     Yx1 = 1.05 - 0.01 * M_mn
-                ElseIf M_mn >= 30 Then
+                ElseIf M_mn >= 25 Then
                     Yx1 = 0.8
                 End If
 
             Case 41, 42, 43, 44, 45, 46
                 If M_mn <= 5 Then
                     Yx1 = 1
-                ElseIf M_mn > 5 And M_mn < 30 Then
+                ElseIf M_mn > 5 And M_mn < 25 Then
                     Yx1 = 1.075 - 0.015 * M_mn
-                ElseIf M_mn >= 30 Then
+                ElseIf M_mn >= 25 Then
                     Yx1 = 0.7
                 End If
         End Select
@@ -312,9 +312,9 @@ ErrHandler:
 
                 If M_mn <= 5 Then
                     Yx2 = 1
-                ElseIf M_mn > 5 And M_mn < 30 Then
+                ElseIf M_mn > 5 And M_mn < 25 Then
                     Yx2 = 1.05 - 0.01 * M_mn
-                ElseIf M_mn >= 30 Then
+                ElseIf M_mn >= 25 Then
                     Yx2 = 0.8
                 End If
 
@@ -322,9 +322,9 @@ ErrHandler:
 
                 If M_mn <= 5 Then
                     Yx2 = 1
-                ElseIf M_mn > 5 And M_mn < 30 Then
+                ElseIf M_mn > 5 And M_mn < 25 Then
                     Yx2 = 1.075 - 0.015 * M_mn
-                ElseIf M_mn >= 30 Then
+                ElseIf M_mn >= 25 Then
                     Yx2 = 0.7
                 End If
 
