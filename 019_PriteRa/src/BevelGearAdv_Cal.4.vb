@@ -116,25 +116,25 @@ Partial Module BevelGearAdv_Cal
 
         End Select
 
-        ' The gear follows the same rules with fpbG, sharing vmt_1 and Sigma_Hlim1 with the
-        ' pinion.
+        ' The gear follows the same rules with fpbG and its own Sigma_Hlim2, sharing vmt_1 with
+        ' the pinion.
         Select Case inputs.Mat2
             Case "0", "1", "2", "3", "4", "5", "6", "7", "8", "9", "10", "11", "12", "13", "14", "15", "16", "17", "18", _
                  "21", "22", "23", "24", "25", "26", "27", "28", "29", "30", "31", "32", "33", "34", "35", "36"
 
-                Y_alpha2 = 160 * fpbG / Sigma_Hlim1
+                Y_alpha2 = 160 * fpbG / Sigma_Hlim2
 
                 If vmt_1 <= 5 Then                                         'Gear Two !!
-                    Y_alpha2 = 160 * fpbG / Sigma_Hlim1
+                    Y_alpha2 = 160 * fpbG / Sigma_Hlim2
                 ElseIf vmt_1 > 5 And vmt_1 <= 10 Then
-                    If Y_alpha2 > (12800 / Sigma_Hlim1) Then
-                        Y_alpha2 = 12800 / Sigma_Hlim1
+                    If Y_alpha2 > (12800 / Sigma_Hlim2) Then
+                        Y_alpha2 = 12800 / Sigma_Hlim2
                     Else
                         Y_alpha2 = Y_alpha2
                     End If
                 ElseIf vmt_1 > 10 Then
-                    If Y_alpha2 > (6400 / Sigma_Hlim1) Then
-                        Y_alpha2 = 6400 / Sigma_Hlim1
+                    If Y_alpha2 > (6400 / Sigma_Hlim2) Then
+                        Y_alpha2 = 6400 / Sigma_Hlim2
                     Else
                         Y_alpha2 = Y_alpha2
                     End If
