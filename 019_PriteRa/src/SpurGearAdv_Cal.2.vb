@@ -106,6 +106,7 @@ Partial Module SpurGearAdv_Cal
                 End If
 
             End If
+            FORM_X1X2.Dispose()
 
 
             ' ***** Calculate Pitch Dia *****
@@ -225,9 +226,9 @@ Partial Module SpurGearAdv_Cal
 
 
             Cont_ratio = 0
-            W1 = (a_given / a_given) * (Cos(Alpha_n * (PI / 180)))
-            ' Atan(−x/√(1 − x²)) + π/2 is arccos x. With a_given/a_given equal to 1 for non-zero
-            ' a_given, Alpha_w equals Alpha_n in degrees.
+            W1 = (((d2 - d1) / 2) / a_given) * (Cos(Alpha_n * (PI / 180)))
+            ' Atan(−x/√(1 − x²)) + π/2 is arccos x, with x the ratio of the standard centre
+            ' distance (d2 − d1) / 2 to the given one times cos Alpha_n.
             Alpha_w = (Atan(-W1 / Sqrt(-W1 * W1 + 1)) + 2 * Atan(1)) * (180 / PI)
             ' From here on Alpha_wt is in degrees, the unit the strength checks receive. Any
             ' radian use of it moved below this line would give a different result.
