@@ -244,7 +244,9 @@ L0:
         If Cont_ratio > 1 And Cont_ratio <= 1.5 Then
             ev_alpha = 0.75
         ElseIf Cont_ratio > 1.5 And Cont_ratio <= 2.5 Then
-            ev_alpha = 0.125 * Math.Sin(PI * (Cont_ratio - 2)) + 0.8875
+            ev_alpha = 0.125 * Math.Sin(PI * (Cont_ratio - 2)) + 0.875
+        ElseIf Cont_ratio > 2.5 Then
+            ev_alpha = 1.0
         End If
         Dim a As New SQLiteDataAdapter
         Dim d As New DataSet
