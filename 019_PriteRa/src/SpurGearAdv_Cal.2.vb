@@ -53,7 +53,7 @@ Partial Module SpurGearAdv_Cal
             FORM_X1X2.GRB3.Text = inputs.lblAC_SetX1
             FORM_X1X2.GRB4.Text = inputs.lblAC_Percentage
 
-            FORM_X1X2.lblAC_X1Eqlto0 = inputs.lblAC_X2
+            FORM_X1X2.lblAC_X1Eqlto0 = inputs.lblAC_X1Eqlto0
             FORM_X1X2.lblAC_ProportionatewithSizes = inputs.lblAC_ProportionatewithSizes
             FORM_X1X2.lblAC_X1Asinput = inputs.lblAC_X1asinput
             FORM_X1X2.lblAC_Percentage = inputs.lblAC_Percentage
@@ -106,6 +106,7 @@ Partial Module SpurGearAdv_Cal
                 End If
 
             End If
+            FORM_X1X2.Dispose()
 
 
             ' ***** Calculate Pitch Dia *****
@@ -225,9 +226,9 @@ Partial Module SpurGearAdv_Cal
 
 
             Cont_ratio = 0
-            W1 = (a_given / a_given) * (Cos(Alpha_n * (PI / 180)))
-            ' Atan(−x/√(1 − x²)) + π/2 is arccos x. With a_given/a_given equal to 1 for non-zero
-            ' a_given, Alpha_w equals Alpha_n in degrees.
+            W1 = (((d2 - d1) / 2) / a_given) * (Cos(Alpha_n * (PI / 180)))
+            ' Atan(−x/√(1 − x²)) + π/2 is arccos x, with x the ratio of the standard centre
+            ' distance (d2 − d1) / 2 to the given one times cos Alpha_n.
             Alpha_w = (Atan(-W1 / Sqrt(-W1 * W1 + 1)) + 2 * Atan(1)) * (180 / PI)
             ' From here on Alpha_wt is in degrees, the unit the strength checks receive. Any
             ' radian use of it moved below this line would give a different result.
@@ -534,7 +535,9 @@ Partial Module SpurGearAdv_Cal
 
         Exit Function
 errHnd:
-
+        retOutput.CrashFlag = 1
+        CalFlag = 1
+        Return retOutput
 
     End Function
 #End Region
@@ -592,7 +595,7 @@ errHnd:
             mt = mn / Cos(Beta * (PI / 180))
 
             If a = a_given Then
-                GoTo 207
+                GoTo 206
             ElseIf a < a_given Then
                 GetCorrection(inputs, a_given)
                 If Da1 < 0 Then
@@ -770,7 +773,7 @@ Skip:
                 Rho_ao2 = inputs.RootRad
             End If
             If inputs.SC = 1 Then
-                getBend_strength(inputs)
+                retOutput = getBend_strength(inputs)
             ElseIf inputs.SC = 3 Then
                 retOutput = getStrength_ISO_SC1_CG1(Beta, U, Z1, Z2, Beta_B, ret, inputs)
             End If
@@ -779,7 +782,9 @@ Skip:
 
         Exit Function
 errHnd:
-
+        retOutput.CrashFlag = 1
+        CalFlag = 1
+        Return retOutput
     End Function
 #End Region
 End Module

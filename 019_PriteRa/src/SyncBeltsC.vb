@@ -129,8 +129,8 @@ Module SyncBeltsC
     ''' the flags. With DMethodFlag 0, the P2 and P3 tooth counts travel in the ratio slots of the
     ''' prep routines. In three-pulley runs with DCriteriaFlag 1, BeltDesignation travels in the
     ''' CenterDistance23 slot. A NoOfPulleys other than 2 or 3 runs no calculation and only packs
-    ''' what the fields hold. Any exception is caught, and the function then ends without a Return,
-    ''' giving the default value of its result type.
+    ''' what the fields hold. Any exception is caught, and the function then returns the default
+    ''' value of its result type with failure 8 added to the codes already found.
     ''' </summary>
     Public Function Calculate(ByVal DCriteriaFlag As Int16, ByVal DMethodFlag As Int16,
                               ByVal LoadFlag As Int16, ByVal Power As Double, ByVal Torque As Double,
@@ -149,7 +149,7 @@ Module SyncBeltsC
             FailureString = ""
             FailureNumber = 0
             If IsNothing(rado) Then
-                If rado.State = ConnectionState.Open Then
+                If Not IsNothing(rado) AndAlso rado.State = ConnectionState.Open Then
                     rado.Close()
                 End If
 
@@ -214,10 +214,12 @@ Module SyncBeltsC
             Return objStruct
 
         Catch ex As Exception
+            ' A calculation that throws is reported as failure 8, "The inputs are not valid."
+            Calculate.Struct_FailureString = FailureString & 8 & "##"
         Finally
             ' Runs on every path; the connection is closed and the helpers dropped, and the next
             ' call creates new ones at its top.
-            If rado.State = ConnectionState.Open Then
+            If Not IsNothing(rado) AndAlso rado.State = ConnectionState.Open Then
                 rado.Close()
             End If
             rado = Nothing
@@ -261,20 +263,19 @@ Module SyncBeltsC
             ' Power from speed and torque as 2π·n·T/60000, e.g. n 1000 and T 100 give 10.47.
             cPower = (2 * PI * cSpeed * cTorque) / 60000
             out_InputPower = cPower
-            ' Val(CStr(...)) round-trips through text. Val reads only '.' as a decimal separator,
-            ' so where the culture writes ',' the fraction is lost ("2,5" reads as 2).
-            out_DesignPower = Val(CStr(cPower * cServiceFactor))
+            ' Val on the Double returns it as is, with no round-trip through culture text.
+            out_DesignPower = Val(cPower * cServiceFactor)
         ElseIf cLoadFlag = 1 Then
             out_InputPower = cPower
             ' Double division, so a cSpeed of 0 gives Infinity here instead of raising an
             ' exception.
             cTorque = cPower * 60000 / (2 * PI * cSpeed)
-            out_DesignPower = Val(CStr(cPower * cServiceFactor))
+            out_DesignPower = Val(cPower * cServiceFactor)
         ElseIf cLoadFlag = 2 Then
             out_InputPower = cPower
             ' A cTorque of 0 gives an infinite speed; the velocity check below then appends 13.
             cSpeed = cPower * 60000 / (2 * PI * cTorque)
-            out_DesignPower = Val(CStr(cPower * cServiceFactor))
+            out_DesignPower = Val(cPower * cServiceFactor)
         End If
 
         ' Also sets BeltIndex, MaxBeltTeeth and the other section limits used further down.
@@ -348,6 +349,7 @@ Module SyncBeltsC
             out_PUnFlangedWidth = DataSet2.Tables(0).Rows(i)(9)
         Next i
 
+        Btanbeta = out_BTHeight * Math.Tan((out_BTAngle / 2) * (PI / 180))
         If cDCriteriaFlag = 0 And cDMethodFlag = 0 Then
             out_NoOfTeeth_P1 = cNoOfTeeth_P1
             out_NoOfTeeth_P2 = cTrRatio12
@@ -360,13 +362,13 @@ Module SyncBeltsC
 
             out_TrRatio_12 = out_PitchDiameter_P2 / out_PitchDiameter_P1
 
-            ' Minimum distance = 0.55 × (d1 + d2) + Btanbeta. Btanbeta is a local assigned only
-            ' further down, so it adds 0 at this point. Example: 32.34 + 64.68 = 97.02, and × 0.55
-            ' gives 53.36.
+            ' Minimum distance = 0.55 × (d1 + d2) + Btanbeta. Btanbeta is set above from the tooth
+            ' height and angle. Example: 32.34 + 64.68 = 97.02, and × 0.55 gives 53.36 before
+            ' Btanbeta is added.
             MinCD_12 = 0.55 * (out_PitchDiameter_P1 + out_PitchDiameter_P2) + Btanbeta
             ' Failure 1: the given distance is below the minimum. The run continues, so later
             ' codes can still be appended.
-            If Val(CStr(MinCD_12)) > Val(CStr(cCenterDistance12)) Then
+            If Val(MinCD_12) > Val(cCenterDistance12) Then
                 FailureNumber = 1
                 FailureString = FailureString & FailureNumber & "##"
             End If
@@ -465,7 +467,7 @@ Module SyncBeltsC
             out_CenterDistance_12 = cCenterDistance12
 
             MinCD_12 = 0.55 * (out_PitchDiameter_P1 + out_PitchDiameter_P2) + Btanbeta
-            If Val(CStr(MinCD_12)) > Val(CStr(cCenterDistance12)) Then
+            If Val(MinCD_12) > Val(cCenterDistance12) Then
                 FailureNumber = 1
                 FailureString = FailureString & FailureNumber & "##"
             End If
@@ -553,7 +555,7 @@ Module SyncBeltsC
         out_Speed_P1 = cSpeed
         ' P2 speed = P1 speed / diameter ratio. A ratio of 0 gives Infinity, which GetOutputsAll
         ' reports as 0.
-        out_Speed_P2 = Val(CStr(out_Speed_P1 / out_TrRatio_12))
+        out_Speed_P2 = Val(out_Speed_P1 / out_TrRatio_12)
 
         ' Torque uses cPower, which load flag 0 derived above. Power is the same at each pulley,
         ' so torque scales with the ratio.
@@ -576,8 +578,14 @@ Module SyncBeltsC
         e = 0.5 * out_BTHeight * (out_BeltPitch - out_BTTopWidth - 2 * Btanbeta)
         Bltc = Val(((Y - e) * (10 ^ -6)))
 
-        ' Leaves before L0 would be 0. The force, rating and load fields then keep earlier values.
+        ' Leaves before L0 would be 0. The force, rating and load fields are cleared first.
         If out_NoOfBeltTeeth = 0 Then
+            out_TangentialForce = 0
+            out_CentrifugalForce = 0
+            out_TotalTensileForce = 0
+            out_PowerRating = 0
+            out_AllowableLoad = 0
+            out_CalculatedLoad = 0
             Exit Function
         End If
         L0 = out_NoOfBeltTeeth * out_BeltPitch * (10 ^ -3)
@@ -650,9 +658,10 @@ Module SyncBeltsC
 
             End If
 
-            ' The bands leave gaps (1.24–1.25, 1.74–1.75, 2.49–2.5, 3.49–3.5) and cover nothing
-            ' below 1. A ratio such as 1.245 or 0.5 leaves out_RatioFactor from the previous run.
-            If out_TrRatio_12 >= 1 And out_TrRatio_12 <= 1.24 Then
+            ' The bands leave gaps (1.24–1.25, 1.74–1.75, 2.49–2.5, 3.49–3.5), and a ratio below 1
+            ' takes the first band. A ratio such as 1.245 leaves out_RatioFactor from the previous
+            ' run.
+            If out_TrRatio_12 <= 1.24 Then
                 out_RatioFactor = 0
             ElseIf out_TrRatio_12 >= 1.25 And out_TrRatio_12 <= 1.74 Then
                 out_RatioFactor = 0.1
@@ -736,7 +745,7 @@ Module SyncBeltsC
 
             out_PowerRating = TransmissionCapacity * out_WidthFactor * out_TeethInMeshFactor
             ' This rating failure is appended as 13, the code also used above for a non-finite
-            ' force. The three-pulley routine appends 4 for the same comparison.
+            ' force.
             If out_DesignPower >= out_PowerRating Then
                 FailureNumber = 13
                 FailureString = FailureString & FailureNumber & "##"
@@ -776,15 +785,15 @@ Module SyncBeltsC
         If cLoadFlag = 0 Then
             cPower = 2 * PI * cSpeed * cTorque / 60000
             out_InputPower = cPower
-            out_DesignPower = Val(CStr(cPower * cServiceFactor))
+            out_DesignPower = Val(cPower * cServiceFactor)
         ElseIf cLoadFlag = 1 Then
             out_InputPower = cPower
             cTorque = cPower * 60000 / (2 * PI * cSpeed)
-            out_DesignPower = Val(CStr(cPower * cServiceFactor))
+            out_DesignPower = Val(cPower * cServiceFactor)
         ElseIf cLoadFlag = 2 Then
             out_InputPower = cPower
             cSpeed = cPower * 60000 / (2 * PI * cTorque)
-            out_DesignPower = Val(CStr(cPower * cServiceFactor))
+            out_DesignPower = Val(cPower * cServiceFactor)
         End If
 
         BeltType = getBeltType(StdChoosen, cSectionID)
@@ -948,8 +957,8 @@ Module SyncBeltsC
         End If
 
         out_Speed_P1 = cSpeed
-        out_Speed_P2 = Val(CStr(out_Speed_P1 / out_TrRatio_12))
-        out_Speed_P3 = Val(CStr(out_Speed_P1 / out_TrRatio_13))
+        out_Speed_P2 = Val(out_Speed_P1 / out_TrRatio_12)
+        out_Speed_P3 = Val(out_Speed_P1 / out_TrRatio_13)
 
         out_Torque_P1 = (cPower * 60000) / (2 * PI * out_Speed_P1)
         out_Torque_P2 = (cPower * 60000) / (2 * PI * out_Speed_P2)
@@ -1029,7 +1038,7 @@ Module SyncBeltsC
 
             End If
 
-            If out_TrRatio_12 >= 1 And out_TrRatio_12 <= 1.24 Then
+            If out_TrRatio_12 <= 1.24 Then
                 out_RatioFactor = 0
             ElseIf out_TrRatio_12 >= 1.25 And out_TrRatio_12 <= 1.74 Then
                 out_RatioFactor = 0.1
@@ -1109,7 +1118,7 @@ Module SyncBeltsC
             out_PowerRating = TransmissionCapacity * out_WidthFactor * out_TeethInMeshFactor
 
             If out_DesignPower >= out_PowerRating Then
-                FailureNumber = 4
+                FailureNumber = 13
                 FailureString = FailureString & FailureNumber & "##"
 
             End If
@@ -1208,19 +1217,19 @@ Module SyncBeltsC
         Dim Alpha3 As Double
         Dim b As Double
         Dim FailureFlag As Integer = 0
-        b = Val(CStr((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13)))
+        b = Val((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13))
         If b > 1 Then
             FailureFlag = 1
         End If
         Alpha1 = (Math.Atan(-b / Math.Sqrt(-b * b + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
 
-        b = Val(CStr((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23)))
+        b = Val((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23))
         If b > 1 Then
             FailureFlag = 1
         End If
         Alpha2 = (Math.Atan(-b / Math.Sqrt(-b * b + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
 
-        b = Val(CStr((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13)))
+        b = Val((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13))
         If b > 1 Then
             FailureFlag = 1
         End If
@@ -1278,7 +1287,7 @@ Module SyncBeltsC
         Dim sumOfArcoficontact12 As Double
         Dim sumOfArcoficontact23 As Double
         Dim sumOfArcoficontact13 As Double
-        Dim w As Double = Val(CStr((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13)))
+        Dim w As Double = Val((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13))
         If w < 1 Then
             ' Atan(-w/√(1−w²)) + 2·Atan(1) is arccos w, and 57.2957… turns radians into degrees. A
             ' w of 1 or more sets the angle to 0.
@@ -1287,124 +1296,124 @@ Module SyncBeltsC
             BETA12 = 0
         End If
 
-        w = Val(CStr((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23)))
+        w = Val((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23))
         If w < 1 Then
             BETA13 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
         Else
             BETA13 = 0
         End If
 
-        w = Val(CStr((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13)))
+        w = Val((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13))
         If w < 1 Then
             ' No else here, so BETA23 stays 0 when w is 1 or more.
             BETA23 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
         End If
         If PitchDia_P2 >= PitchDia_P3 Then
-            m = Val(CStr((PitchDia_P2 - PitchDia_P3) / (2 * CD_23)))
+            m = Val((PitchDia_P2 - PitchDia_P3) / (2 * CD_23))
             ' Atan(m/√(1−m²)) is arcsin m, the tilt of the span between pulleys 2 and 3.
             Gamma23 = Math.Atan(m / Math.Sqrt(-m * m + 1)) * 57.29577951308232
 
             If PitchDia_P1 >= PitchDia_P2 Then
-                Ans = Val(CStr((PitchDia_P1 - PitchDia_P2) / (2 * CD_12)))
+                Ans = Val((PitchDia_P1 - PitchDia_P2) / (2 * CD_12))
                 Gamma12 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
                 If PitchDia_P3 >= PitchDia_P1 Then
-                    Ans = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                    Ans = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                     Gamma13 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 - Gamma23))
+                    out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                    out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 - Gamma23)
 
                 ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                    Ans = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                    Ans = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                     Gamma13 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 + Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 + Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 - Gamma23))
+                    out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 + Gamma13)
+                    out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 + Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 - Gamma23)
 
                 End If
             ElseIf PitchDia_P2 > PitchDia_P1 Then
-                Ans = Val(CStr((PitchDia_P2 - PitchDia_P1) / (2 * CD_12)))
+                Ans = Val((PitchDia_P2 - PitchDia_P1) / (2 * CD_12))
                 Gamma12 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
                 If PitchDia_P3 >= PitchDia_P1 Then
-                    Ans = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                    Ans = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                     Gamma13 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 - Gamma23))
+                    out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                    out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 - Gamma23)
 
 
                 ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                    Ans = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                    Ans = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                     Gamma13 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 + Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 - Gamma23))
+                    out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 + Gamma13)
+                    out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 - Gamma23)
 
                 End If
             End If
 
         ElseIf PitchDia_P2 < PitchDia_P3 Then
-            m = Val(CStr((PitchDia_P3 - PitchDia_P2) / (2 * CD_23)))
+            m = Val((PitchDia_P3 - PitchDia_P2) / (2 * CD_23))
             Gamma23 = Math.Atan(m / Math.Sqrt(-m * m + 1)) * 57.29577951308232
 
             If PitchDia_P1 >= PitchDia_P2 Then
-                Ans = Val(CStr((PitchDia_P1 - PitchDia_P2) / (2 * CD_12)))
+                Ans = Val((PitchDia_P1 - PitchDia_P2) / (2 * CD_12))
                 Gamma12 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
                 If PitchDia_P3 >= PitchDia_P1 Then
 
-                    Ans = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                    Ans = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                     Gamma13 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 - Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 - Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 + Gamma23))
+                    out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 - Gamma13)
+                    out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 - Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 + Gamma23)
 
                 ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                    Ans = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                    Ans = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                     Gamma13 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 + Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 - Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 + Gamma23))
+                    out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 + Gamma13)
+                    out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 - Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 + Gamma23)
 
                 End If
             ElseIf PitchDia_P2 > PitchDia_P1 Then
-                Ans = Val(CStr((PitchDia_P2 - PitchDia_P1) / (2 * CD_12)))
+                Ans = Val((PitchDia_P2 - PitchDia_P1) / (2 * CD_12))
                 Gamma12 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
                 ' P3 < P1 cannot occur here since P1 < P2 < P3, so there is no branch for it.
                 If PitchDia_P3 >= PitchDia_P1 Then
 
-                    Ans = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                    Ans = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                     Gamma13 = Math.Atan(Ans / Math.Sqrt(-Ans * Ans + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 - Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 + Gamma23))
+                    out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                    out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 - Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 + Gamma23)
 
                 End If
             End If
         End If
         ' Arc length = radius × arc in radians, e.g. diameter 50 at 120° gives 25 × 2.094 = 52.36.
-        Length11 = Val(CStr(PitchDia_P1 / 2 * ((out_ArcOfContact_P1) * (PI / 180))))
-        Length22 = Val(CStr(PitchDia_P2 / 2 * ((out_ArcOfContact_P2) * (PI / 180))))
-        Length33 = Val(CStr(PitchDia_P3 / 2 * ((out_ArcOfContact_P3) * (PI / 180))))
+        Length11 = Val(PitchDia_P1 / 2 * ((out_ArcOfContact_P1) * (PI / 180)))
+        Length22 = Val(PitchDia_P2 / 2 * ((out_ArcOfContact_P2) * (PI / 180)))
+        Length33 = Val(PitchDia_P3 / 2 * ((out_ArcOfContact_P3) * (PI / 180)))
 
-        sumOfArcoficontact12 = Val(CStr(CD_12 * Math.Cos(Gamma12 * (PI / 180))))
-        sumOfArcoficontact23 = Val(CStr(CD_23 * Math.Cos(Gamma23 * (PI / 180))))
-        sumOfArcoficontact13 = Val(CStr(CD_13 * Math.Cos(Gamma13 * (PI / 180))))
+        sumOfArcoficontact12 = Val(CD_12 * Math.Cos(Gamma12 * (PI / 180)))
+        sumOfArcoficontact23 = Val(CD_23 * Math.Cos(Gamma23 * (PI / 180)))
+        sumOfArcoficontact13 = Val(CD_13 * Math.Cos(Gamma13 * (PI / 180)))
 
-        getCBL_3 = Val(CStr(Length11 + Length22 + Length33 + sumOfArcoficontact12 + sumOfArcoficontact23 + sumOfArcoficontact13))
+        getCBL_3 = Val(Length11 + Length22 + Length33 + sumOfArcoficontact12 + sumOfArcoficontact23 + sumOfArcoficontact13)
 
     End Function
 
@@ -1434,7 +1443,7 @@ Module SyncBeltsC
 
         ' Initial length at the given distances, before any stepping; the same angle and span
         ' steps repeat inside both loops.
-        Dim w As Double = Val(CStr((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13)))
+        Dim w As Double = Val((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13))
 
         If w < 1 Then
             BETA12 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
@@ -1442,7 +1451,7 @@ Module SyncBeltsC
             BETA12 = 0
         End If
 
-        w = Val(CStr((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23)))
+        w = Val((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23))
 
         If w < 1 Then
             BETA13 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
@@ -1450,60 +1459,60 @@ Module SyncBeltsC
             BETA13 = 0
         End If
 
-        w = Val(CStr((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13)))
+        w = Val((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13))
 
         If w < 1 Then
             BETA23 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
         End If
 
         If PitchDia_P2 >= PitchDia_P3 Then
-            Dim D As Double = Val(CStr((PitchDia_P2 - PitchDia_P3) / (2 * CD_23)))
+            Dim D As Double = Val((PitchDia_P2 - PitchDia_P3) / (2 * CD_23))
             Gamma23 = Math.Atan(D / Math.Sqrt(-D * D + 1)) * 57.29577951308232
 
             If PitchDia_P1 >= PitchDia_P2 Then
-                Dim H As Double = Val(CStr((PitchDia_P1 - PitchDia_P2) / (2 * CD_12)))
+                Dim H As Double = Val((PitchDia_P1 - PitchDia_P2) / (2 * CD_12))
                 Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                 If PitchDia_P3 >= PitchDia_P1 Then
-                    Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                    Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                     Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 - Gamma23))
+                    out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                    out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 - Gamma23)
 
                 ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                    Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                    Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                     Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 + Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 + Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 - Gamma23))
+                    out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 + Gamma13)
+                    out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 + Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 - Gamma23)
 
 
                 End If
             ElseIf PitchDia_P2 > PitchDia_P1 Then
-                Dim H As Double = Val(CStr((PitchDia_P2 - PitchDia_P1) / (2 * CD_12)))
+                Dim H As Double = Val((PitchDia_P2 - PitchDia_P1) / (2 * CD_12))
                 Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                 If PitchDia_P3 >= PitchDia_P1 Then
-                    Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                    Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                     Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 - Gamma23))
+                    out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                    out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 - Gamma23)
 
 
                 ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                    Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                    Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                     Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 + Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 - Gamma23))
+                    out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 + Gamma13)
+                    out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 - Gamma23)
 
 
                 End If
@@ -1511,59 +1520,59 @@ Module SyncBeltsC
 
         ElseIf PitchDia_P2 < PitchDia_P3 Then
 
-            Dim D As Double = Val(CStr((PitchDia_P3 - PitchDia_P2) / (2 * CD_23)))
+            Dim D As Double = Val((PitchDia_P3 - PitchDia_P2) / (2 * CD_23))
             Gamma23 = Math.Atan(D / Math.Sqrt(-D * D + 1)) * 57.29577951308232
 
             If PitchDia_P1 >= PitchDia_P2 Then
-                Dim H As Double = Val(CStr((PitchDia_P1 - PitchDia_P2) / (2 * CD_12)))
+                Dim H As Double = Val((PitchDia_P1 - PitchDia_P2) / (2 * CD_12))
                 Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                 If PitchDia_P3 >= PitchDia_P1 Then
 
-                    Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                    Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                     Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 - Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 - Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 + Gamma23))
+                    out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 - Gamma13)
+                    out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 - Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 + Gamma23)
 
                 ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                    Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                    Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                     Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 + Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 - Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 + Gamma23))
+                    out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 + Gamma13)
+                    out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 - Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 + Gamma23)
 
 
                 End If
             ElseIf PitchDia_P2 > PitchDia_P1 Then
-                Dim H As Double = Val(CStr((PitchDia_P2 - PitchDia_P1) / (2 * CD_12)))
+                Dim H As Double = Val((PitchDia_P2 - PitchDia_P1) / (2 * CD_12))
                 Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                 If PitchDia_P3 >= PitchDia_P1 Then
 
-                    Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                    Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                     Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                    out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                    out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 - Gamma23))
-                    out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 + Gamma23))
+                    out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                    out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 - Gamma23)
+                    out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 + Gamma23)
 
                 End If
             End If
         End If
 
-        Gamma11 = Val(CStr(PitchDia_P1 / 2 * ((out_ArcOfContact_P1) * (PI / 180))))
-        Gamma22 = Val(CStr(PitchDia_P2 / 2 * ((out_ArcOfContact_P2) * (PI / 180))))
-        Gamma33 = Val(CStr(PitchDia_P3 / 2 * ((out_ArcOfContact_P3) * (PI / 180))))
+        Gamma11 = Val(PitchDia_P1 / 2 * ((out_ArcOfContact_P1) * (PI / 180)))
+        Gamma22 = Val(PitchDia_P2 / 2 * ((out_ArcOfContact_P2) * (PI / 180)))
+        Gamma33 = Val(PitchDia_P3 / 2 * ((out_ArcOfContact_P3) * (PI / 180)))
 
-        Dim d11 As Double = Val(CStr(CD_12 * Math.Cos(Gamma12 * (PI / 180))))
-        Dim d22 As Double = Val(CStr(CD_23 * Math.Cos(Gamma23 * (PI / 180))))
-        Dim d33 As Double = Val(CStr(CD_13 * Math.Cos(Gamma13 * (PI / 180))))
+        Dim d11 As Double = Val(CD_12 * Math.Cos(Gamma12 * (PI / 180)))
+        Dim d22 As Double = Val(CD_23 * Math.Cos(Gamma23 * (PI / 180)))
+        Dim d33 As Double = Val(CD_13 * Math.Cos(Gamma13 * (PI / 180)))
 
-        BeltPitchLenCal = Val(CStr(Gamma11 + Gamma22 + Gamma33 + d11 + d22 + d33))
+        BeltPitchLenCal = Val(Gamma11 + Gamma22 + Gamma33 + d11 + d22 + d33)
 
         If CriteriaFlag = 1 Then
             If BeltPitchLenCal > BeltPitchLen Then
@@ -1587,7 +1596,7 @@ Module SyncBeltsC
         ' step whose length ended the loop.
         Do While BeltPitchLen >= BeltPitchLenCal
 
-            w = Val(CStr((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13)))
+            w = Val((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13))
 
             If w < 1 Then
                 BETA12 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
@@ -1595,7 +1604,7 @@ Module SyncBeltsC
                 BETA12 = 0
             End If
 
-            w = Val(CStr((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23)))
+            w = Val((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23))
 
             If w < 1 Then
                 BETA13 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
@@ -1603,7 +1612,7 @@ Module SyncBeltsC
                 BETA13 = 0
             End If
 
-            w = Val(CStr((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13)))
+            w = Val((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13))
 
             If w < 1 Then
                 BETA23 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
@@ -1623,55 +1632,55 @@ Module SyncBeltsC
 
 
             If PitchDia_P2 >= PitchDia_P3 Then
-                Dim D As Double = Val(CStr((PitchDia_P2 - PitchDia_P3) / (2 * CD_23)))
+                Dim D As Double = Val((PitchDia_P2 - PitchDia_P3) / (2 * CD_23))
                 Gamma23 = Math.Atan(D / Math.Sqrt(-D * D + 1)) * 57.29577951308232
 
                 If PitchDia_P1 >= PitchDia_P2 Then
-                    Dim H As Double = Val(CStr((PitchDia_P1 - PitchDia_P2) / (2 * CD_12)))
+                    Dim H As Double = Val((PitchDia_P1 - PitchDia_P2) / (2 * CD_12))
                     Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                     If PitchDia_P3 >= PitchDia_P1 Then
-                        Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                        Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                         Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                        out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                        out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                        out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 - Gamma23))
+                        out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                        out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                        out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 - Gamma23)
 
                     ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                        Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                        Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                         Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                        out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 + Gamma13))
-                        out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 + Gamma23))
-                        out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 - Gamma23))
+                        out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 + Gamma13)
+                        out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 + Gamma23)
+                        out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 - Gamma23)
 
 
                     End If
 
 
                 ElseIf PitchDia_P2 > PitchDia_P1 Then
-                    Dim H As Double = Val(CStr((PitchDia_P2 - PitchDia_P1) / (2 * CD_12)))
+                    Dim H As Double = Val((PitchDia_P2 - PitchDia_P1) / (2 * CD_12))
                     Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                     If PitchDia_P3 >= PitchDia_P1 Then
-                        Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                        Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                         Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                        out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                        out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                        out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 - Gamma23))
+                        out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                        out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                        out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 - Gamma23)
 
 
                     ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                        Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                        Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                         Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                        out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 + Gamma13))
-                        out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                        out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 - Gamma23))
+                        out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 + Gamma13)
+                        out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                        out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 - Gamma23)
 
 
                     End If
@@ -1679,59 +1688,59 @@ Module SyncBeltsC
 
             ElseIf PitchDia_P2 < PitchDia_P3 Then
 
-                Dim D As Double = Val(CStr((PitchDia_P3 - PitchDia_P2) / (2 * CD_23)))
+                Dim D As Double = Val((PitchDia_P3 - PitchDia_P2) / (2 * CD_23))
                 Gamma23 = Math.Atan(D / Math.Sqrt(-D * D + 1)) * 57.29577951308232
 
                 If PitchDia_P1 >= PitchDia_P2 Then
-                    Dim H As Double = Val(CStr((PitchDia_P1 - PitchDia_P2) / (2 * CD_12)))
+                    Dim H As Double = Val((PitchDia_P1 - PitchDia_P2) / (2 * CD_12))
                     Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                     If PitchDia_P3 >= PitchDia_P1 Then
 
-                        Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                        Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                         Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                        out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 - Gamma13))
-                        out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 - Gamma23))
-                        out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 + Gamma23))
+                        out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 - Gamma13)
+                        out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 - Gamma23)
+                        out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 + Gamma23)
 
                     ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                        Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                        Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                         Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                        out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 + Gamma13))
-                        out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 - Gamma23))
-                        out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 + Gamma23))
+                        out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 + Gamma13)
+                        out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 - Gamma23)
+                        out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 + Gamma23)
 
 
                     End If
                 ElseIf PitchDia_P2 > PitchDia_P1 Then
-                    Dim H As Double = Val(CStr((PitchDia_P2 - PitchDia_P1) / (2 * CD_12)))
+                    Dim H As Double = Val((PitchDia_P2 - PitchDia_P1) / (2 * CD_12))
                     Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                     If PitchDia_P3 >= PitchDia_P1 Then
 
-                        Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                        Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                         Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                        out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                        out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 - Gamma23))
-                        out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 + Gamma23))
+                        out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                        out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 - Gamma23)
+                        out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 + Gamma23)
 
                     End If
                 End If
             End If
 
-            Gamma11 = Val(CStr(PitchDia_P1 / 2 * ((out_ArcOfContact_P1) * (PI / 180))))
-            Gamma22 = Val(CStr(PitchDia_P2 / 2 * ((out_ArcOfContact_P2) * (PI / 180))))
-            Gamma33 = Val(CStr(PitchDia_P3 / 2 * ((out_ArcOfContact_P3) * (PI / 180))))
+            Gamma11 = Val(PitchDia_P1 / 2 * ((out_ArcOfContact_P1) * (PI / 180)))
+            Gamma22 = Val(PitchDia_P2 / 2 * ((out_ArcOfContact_P2) * (PI / 180)))
+            Gamma33 = Val(PitchDia_P3 / 2 * ((out_ArcOfContact_P3) * (PI / 180)))
 
-            d11 = Val(CStr(CD_12 * Math.Cos(Gamma12 * (PI / 180))))
-            d22 = Val(CStr(CD_23 * Math.Cos(Gamma23 * (PI / 180))))
-            d33 = Val(CStr(CD_13 * Math.Cos(Gamma13 * (PI / 180))))
+            d11 = Val(CD_12 * Math.Cos(Gamma12 * (PI / 180)))
+            d22 = Val(CD_23 * Math.Cos(Gamma23 * (PI / 180)))
+            d33 = Val(CD_13 * Math.Cos(Gamma13 * (PI / 180)))
 
-            BeltPitchLenCal = Val(CStr(Gamma11 + Gamma22 + Gamma33 + d11 + d22 + d33))
+            BeltPitchLenCal = Val(Gamma11 + Gamma22 + Gamma33 + d11 + d22 + d33)
 
             If CD13Flag = 1 Then
                 CD_13 = CD_13 + 0.1
@@ -1742,16 +1751,17 @@ Module SyncBeltsC
 
         If STOPFLAG = 1 Then
             ' Step-back: take the standard count just below CalBeltTeeth and shrink the flagged
-            ' distance by 0.1 while the recomputed length stays at or above out_NoOfBeltTeeth ×
-            ' pitch. out_stdBeltPitchLength is left holding that previous standard length.
+            ' distance by 0.1 while the recomputed length stays at or above that previous standard
+            ' length, starting from out_NoOfBeltTeeth × pitch. out_stdBeltPitchLength is left
+            ' holding the previous standard length.
             out_stdBeltPitchLength = getPreviousBTeeth(dStdchoosen, BeltIndex, CalBeltTeeth)
             out_stdBeltPitchLength = out_stdBeltPitchLength * out_BeltPitch
-            BeltPitchLen = out_NoOfBeltTeeth * out_BeltPitch
-            BeltPitchLenCal = out_stdBeltPitchLength
+            BeltPitchLen = out_stdBeltPitchLength
+            BeltPitchLenCal = out_NoOfBeltTeeth * out_BeltPitch
             ' Cleared so the adjusted distance is returned below even after a stop.
             STOPFLAG = 0
             Do While BeltPitchLenCal >= BeltPitchLen
-                w = Val(CStr((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13)))
+                w = Val((CD_12 ^ 2 + CD_13 ^ 2 - CD_23 ^ 2) / (2 * CD_12 * CD_13))
 
                 If w < 1 Then
                     BETA12 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
@@ -1759,7 +1769,7 @@ Module SyncBeltsC
                     BETA12 = 0
                 End If
 
-                w = Val(CStr((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23)))
+                w = Val((CD_12 ^ 2 + CD_23 ^ 2 - CD_13 ^ 2) / (2 * CD_12 * CD_23))
 
                 If w < 1 Then
                     BETA13 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
@@ -1767,117 +1777,117 @@ Module SyncBeltsC
                     BETA13 = 0
                 End If
 
-                w = Val(CStr((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13)))
+                w = Val((CD_23 ^ 2 + CD_13 ^ 2 - CD_12 ^ 2) / (2 * CD_23 * CD_13))
 
                 If w < 1 Then
                     BETA23 = (Math.Atan(-w / Math.Sqrt(-w * w + 1)) + 2 * Math.Atan(1)) * 57.29577951308232
                 End If
 
                 If PitchDia_P2 >= PitchDia_P3 Then
-                    Dim D As Double = Val(CStr((PitchDia_P2 - PitchDia_P3) / (2 * CD_23)))
+                    Dim D As Double = Val((PitchDia_P2 - PitchDia_P3) / (2 * CD_23))
                     Gamma23 = Math.Atan(D / Math.Sqrt(-D * D + 1)) * 57.29577951308232
 
                     If PitchDia_P1 >= PitchDia_P2 Then
-                        Dim H As Double = Val(CStr((PitchDia_P1 - PitchDia_P2) / (2 * CD_12)))
+                        Dim H As Double = Val((PitchDia_P1 - PitchDia_P2) / (2 * CD_12))
                         Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                         If PitchDia_P3 >= PitchDia_P1 Then
-                            Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                            Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                             Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                            out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                            out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                            out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 - Gamma23))
+                            out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                            out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                            out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 - Gamma23)
 
                         ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                            Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                            Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                             Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                            out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 + Gamma13))
-                            out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 + Gamma23))
-                            out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 - Gamma23))
+                            out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 + Gamma13)
+                            out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 + Gamma23)
+                            out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 - Gamma23)
 
 
                         End If
                     ElseIf PitchDia_P2 > PitchDia_P1 Then
-                        Dim H As Double = Val(CStr((PitchDia_P2 - PitchDia_P1) / (2 * CD_12)))
+                        Dim H As Double = Val((PitchDia_P2 - PitchDia_P1) / (2 * CD_12))
                         Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                         If PitchDia_P3 >= PitchDia_P1 Then
-                            Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                            Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                             Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                            out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                            out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                            out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 - Gamma23))
+                            out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                            out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                            out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 - Gamma23)
 
                         ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                            Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                            Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                             Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                            out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 + Gamma13))
-                            out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 + Gamma23))
-                            out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 - Gamma23))
+                            out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 + Gamma13)
+                            out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 + Gamma23)
+                            out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 - Gamma23)
 
                         End If
                     End If
 
                 ElseIf PitchDia_P2 < PitchDia_P3 Then
 
-                    Dim D As Double = Val(CStr((PitchDia_P3 - PitchDia_P2) / (2 * CD_23)))
+                    Dim D As Double = Val((PitchDia_P3 - PitchDia_P2) / (2 * CD_23))
                     Gamma23 = Math.Atan(D / Math.Sqrt(-D * D + 1)) * 57.29577951308232
 
                     If PitchDia_P1 >= PitchDia_P2 Then
-                        Dim H As Double = Val(CStr((PitchDia_P1 - PitchDia_P2) / (2 * CD_12)))
+                        Dim H As Double = Val((PitchDia_P1 - PitchDia_P2) / (2 * CD_12))
                         Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                         If PitchDia_P3 >= PitchDia_P1 Then
 
-                            Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                            Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                             Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                            out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 - Gamma13))
-                            out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 - Gamma23))
-                            out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 + Gamma23))
+                            out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 - Gamma13)
+                            out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 - Gamma23)
+                            out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 + Gamma23)
 
                         ElseIf PitchDia_P3 < PitchDia_P1 Then
 
-                            Dim K As Double = Val(CStr((PitchDia_P1 - PitchDia_P3) / (2 * CD_13)))
+                            Dim K As Double = Val((PitchDia_P1 - PitchDia_P3) / (2 * CD_13))
                             Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                            out_ArcOfContact_P1 = Val(CStr(180 + Gamma12 - BETA12 + Gamma13))
-                            out_ArcOfContact_P2 = Val(CStr(180 - Gamma12 - BETA13 - Gamma23))
-                            out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 - Gamma13 + Gamma23))
+                            out_ArcOfContact_P1 = Val(180 + Gamma12 - BETA12 + Gamma13)
+                            out_ArcOfContact_P2 = Val(180 - Gamma12 - BETA13 - Gamma23)
+                            out_ArcOfContact_P3 = Val(BETA12 + BETA13 - Gamma13 + Gamma23)
 
                         End If
                     ElseIf PitchDia_P2 > PitchDia_P1 Then
-                        Dim H As Double = Val(CStr((PitchDia_P2 - PitchDia_P1) / (2 * CD_12)))
+                        Dim H As Double = Val((PitchDia_P2 - PitchDia_P1) / (2 * CD_12))
                         Gamma12 = Math.Atan(H / Math.Sqrt(-H * H + 1)) * 57.29577951308232
 
                         If PitchDia_P3 >= PitchDia_P1 Then
 
-                            Dim K As Double = Val(CStr((PitchDia_P3 - PitchDia_P1) / (2 * CD_13)))
+                            Dim K As Double = Val((PitchDia_P3 - PitchDia_P1) / (2 * CD_13))
                             Gamma13 = Math.Atan(K / Math.Sqrt(-K * K + 1)) * 57.29577951308232
 
-                            out_ArcOfContact_P1 = Val(CStr(180 - Gamma12 - BETA12 - Gamma13))
-                            out_ArcOfContact_P2 = Val(CStr(180 + Gamma12 - BETA13 - Gamma23))
-                            out_ArcOfContact_P3 = Val(CStr(BETA12 + BETA13 + Gamma13 + Gamma23))
+                            out_ArcOfContact_P1 = Val(180 - Gamma12 - BETA12 - Gamma13)
+                            out_ArcOfContact_P2 = Val(180 + Gamma12 - BETA13 - Gamma23)
+                            out_ArcOfContact_P3 = Val(BETA12 + BETA13 + Gamma13 + Gamma23)
 
                         End If
                     End If
                 End If
 
-                Gamma11 = Val(CStr(PitchDia_P1 / 2 * ((out_ArcOfContact_P1) * (PI / 180))))
-                Gamma22 = Val(CStr(PitchDia_P2 / 2 * ((out_ArcOfContact_P2) * (PI / 180))))
-                Gamma33 = Val(CStr(PitchDia_P3 / 2 * ((out_ArcOfContact_P3) * (PI / 180))))
+                Gamma11 = Val(PitchDia_P1 / 2 * ((out_ArcOfContact_P1) * (PI / 180)))
+                Gamma22 = Val(PitchDia_P2 / 2 * ((out_ArcOfContact_P2) * (PI / 180)))
+                Gamma33 = Val(PitchDia_P3 / 2 * ((out_ArcOfContact_P3) * (PI / 180)))
 
-                d11 = Val(CStr(CD_12 * Math.Cos(Gamma12 * (PI / 180))))
-                d22 = Val(CStr(CD_23 * Math.Cos(Gamma23 * (PI / 180))))
-                d33 = Val(CStr(CD_13 * Math.Cos(Gamma13 * (PI / 180))))
+                d11 = Val(CD_12 * Math.Cos(Gamma12 * (PI / 180)))
+                d22 = Val(CD_23 * Math.Cos(Gamma23 * (PI / 180)))
+                d33 = Val(CD_13 * Math.Cos(Gamma13 * (PI / 180)))
 
-                BeltPitchLenCal = Val(CStr(Gamma11 + Gamma22 + Gamma33 + d11 + d22 + d33))
+                BeltPitchLenCal = Val(Gamma11 + Gamma22 + Gamma33 + d11 + d22 + d33)
 
                 If CD13Flag = 1 Then
                     CD_13 = CD_13 - 0.1
@@ -2558,15 +2568,15 @@ Module SyncBeltsC
         MinCD_13 = 0.55 * (t1PitchDiameter_P1 + out_PitchDiameter_P3) + t1BeltThkabovePCD
         MinCD_23 = 0.55 * (out_PitchDiameter_P2 + out_PitchDiameter_P3) + t1BeltThkabovePCD
 
-        If Val(CStr(MinCD_12)) > Val(CStr(t1CenterDistance12)) Then
+        If Val(MinCD_12) > Val(t1CenterDistance12) Then
             FailureNumber = 5
             FailureString = FailureString & FailureNumber & "##"
         End If
-        If Val(CStr(MinCD_13)) > Val(CStr(t1CenterDistance13)) Then
+        If Val(MinCD_13) > Val(t1CenterDistance13) Then
             FailureNumber = 6
             FailureString = FailureString & FailureNumber & "##"
         End If
-        If Val(CStr(MinCD_23)) > Val(CStr(t1CenterDistance23)) Then
+        If Val(MinCD_23) > Val(t1CenterDistance23) Then
             FailureNumber = 7
             FailureString = FailureString & FailureNumber & "##"
         End If
@@ -2623,7 +2633,7 @@ Module SyncBeltsC
 
                 ' The corrected distance goes to out_CD13Corrected, while out_CenterDistance_13
                 ' keeps the input.
-                out_CD13Corrected = getCD_3(out_CenterDistance_12, out_CenterDistance_23, out_CenterDistance_13, out_PitchDiameter_P1, out_PitchDiameter_P2, out_PitchDiameter_P3, out_stdBeltPitchLength, t1CDFlag13, t1CDFlag23, t1StdChoosen, t1SectionID, MinCD_23, MinCD_13, out_BeltPitchLength, 1)
+                out_CD13Corrected = getCD_3(out_CenterDistance_12, out_CenterDistance_23, out_CenterDistance_13, out_PitchDiameter_P1, out_PitchDiameter_P2, out_PitchDiameter_P3, out_stdBeltPitchLength, t1CDFlag13, t1CDFlag23, t1StdChoosen, t1SectionID, MinCD_23, MinCD_13, out_CalBeltTeeth, 1)
                 FoulLength = getFoulLength(out_CenterDistance_12, out_CenterDistance_23, out_CD13Corrected)
                 If FoulLength <> -1 Then
                     If FoulLength = 0 Then
@@ -2640,7 +2650,7 @@ Module SyncBeltsC
             ElseIf t1CDFlag23 = 1 Then
                 out_CenterDistance_23 = out_CenterDistance_23
 
-                out_CD23Corrected = getCD_3(out_CenterDistance_12, out_CenterDistance_23, out_CenterDistance_13, out_PitchDiameter_P1, out_PitchDiameter_P2, out_PitchDiameter_P3, out_stdBeltPitchLength, t1CDFlag13, t1CDFlag23, t1StdChoosen, t1SectionID, MinCD_23, MinCD_13, out_BeltPitchLength, 1)
+                out_CD23Corrected = getCD_3(out_CenterDistance_12, out_CenterDistance_23, out_CenterDistance_13, out_PitchDiameter_P1, out_PitchDiameter_P2, out_PitchDiameter_P3, out_stdBeltPitchLength, t1CDFlag13, t1CDFlag23, t1StdChoosen, t1SectionID, MinCD_23, MinCD_13, out_CalBeltTeeth, 1)
                 FoulLength = getFoulLength(out_CenterDistance_12, out_CD23Corrected, out_CenterDistance_13)
                 If FoulLength <> -1 Then
                     If FoulLength = 0 Then
@@ -2677,11 +2687,11 @@ Module SyncBeltsC
         MinCD_13 = 0.55 * (t2PitchDiameter_P1 + out_PitchDiameter_P3) + t2BeltThkabovePCD
         MinCD_23 = 0.55 * (out_PitchDiameter_P2 + out_PitchDiameter_P3) + t2BeltThkabovePCD
 
-        If Val(CStr(MinCD_12)) > Val(CStr(t2CenterDistance12)) Then
+        If Val(MinCD_12) > Val(t2CenterDistance12) Then
             FailureNumber = 5
             FailureString = FailureString & FailureNumber & "##"
         End If
-        If Val(CStr(MinCD_13)) > Val(CStr(t2CenterDistance13)) Then
+        If Val(MinCD_13) > Val(t2CenterDistance13) Then
             FailureNumber = 6
             FailureString = FailureString & FailureNumber & "##"
         End If

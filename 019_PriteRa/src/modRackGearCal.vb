@@ -430,6 +430,8 @@ Module modRackGearCal
                 GearAccuracy = CType(GearAccuracyIn, Short)
                 cTangentialForce = TangentialForceRackIn
 
+                ' The caller fills the four stress slots in the order bending 1, bending 2,
+                ' contact 1, contact 2, where 1 is the pinion and 2 the rack.
                 Sigma_Flim1 = cRackMatBendingStress
                 Sigma_Flim2 = cRackMatContactStress
                 Sigma_Hlim1 = cPinionMatBendingStress
@@ -1590,7 +1592,7 @@ QuitSub:
             K_s1 = 1
             K_s2 = 1
 
-            Z_Geo = (System.Math.Sin(OperatingPressureAngleOut * (PI / 180) * Cos(OperatingPressureAngleOut * (PI / 180)))) / 2 * (GearRatioOut / (GearRatioOut + 1))
+            Z_Geo = (System.Math.Sin(OperatingPressureAngleOut * (PI / 180)) * Cos(OperatingPressureAngleOut * (PI / 180))) / 2 * (GearRatioOut / (GearRatioOut + 1))
 
             ' Replaces whatever Cal_LifeFactor_ZNT set for the pinion and rack.
             ZNT1 = 0.83
@@ -1637,7 +1639,7 @@ QuitSub:
             ' KH_beta × KH_alpha). The permissible stress is the limit times the life, lubricant,
             ' roughness, size, velocity and hardening factors. The safety factor is permissible
             ' over actual, so values below 1 fail.
-            Sigma_HO1 = ZH * ZE * Z_sigma * Z_beta * (cTangentialForce * (GearRatioOut + 1) / (FaceWidthPinionOut * RootDiameterPinionOut * GearRatioOut)) ^ 0.5  '(DIN)
+            Sigma_HO1 = ZH * ZE * Z_sigma * Z_beta * (cTangentialForce * (GearRatioOut + 1) / (FaceWidthPinionOut * PitchDiameterPinionOut * GearRatioOut)) ^ 0.5  '(DIN)
             Sigma_H1 = Sigma_HO1 * (KA * KV * KH_beta * KH_alpha) ^ 0.5  '(DIN)
             sigma_HP1 = Sigma_Hlim1 * ZNT1 * Zlub1 * ZR1 * ZS1 * zv1 * ZW1 '(DIN)
             FS_PinPit = sigma_HP1 / Sigma_H1
@@ -1850,10 +1852,10 @@ QuitSub:
 
         v50 = 30  '50 µm for P 1-500 cSt Lubricant (Page 195, fig 8.1/TL70
 
-        ' With v50 at 30 the divisor is (1.2 × 80 / 30)² = 10.24, so Czl 0.83 gives 0.83 + 0.68 /
-        ' 10.24 = 0.896.
-        Zlub1 = Czl1 + (4 * (1 - Czl1) / ((1.2 * (80 / v50)) ^ 2))
-        Zlub2 = Czl2 + (4 * (1 - Czl2) / ((1.2 * (80 / v50)) ^ 2))
+        ' With v50 at 30 the divisor is (1.2 + 80 / 30)² = 14.95, so Czl 0.83 gives 0.83 + 0.68 /
+        ' 14.95 = 0.875.
+        Zlub1 = Czl1 + (4 * (1 - Czl1) / ((1.2 + (80 / v50)) ^ 2))
+        Zlub2 = Czl2 + (4 * (1 - Czl2) / ((1.2 + (80 / v50)) ^ 2))
 
 
     End Sub
@@ -2334,7 +2336,7 @@ QuitSub:
             Cb = 1
 
 
-            Cj = (1 + 0.5 * (1.2 - (f_sh / (ModuleOut * 1000)))) * (1 - 0.02 * (20 - (OperatingPressureAngleOut * 57.29577951308232)))
+            Cj = (1 + 0.5 * (1.2 - (f_sh / (ModuleOut * 1000)))) * (1 - 0.02 * (20 - OperatingPressureAngleOut))
 
 
             ' Below a load of 100 per unit width the stiffness is scaled down by the fourth root
@@ -2382,11 +2384,13 @@ QuitSub:
         Dim C As Double
         Dim Cz As Double
 
-        ' As written, Cz is 0.75 for any contact ratio of 1.5 or more and stays 0 below 1.5.
-        If ContactRatioOut > 1 And ContactRatioOut >= 1.5 Then
+        ' Cz is 0.75 up to a contact ratio of 1.5, rises to 1 at 2.5 and stays 1 above.
+        If ContactRatioOut > 1 And ContactRatioOut <= 1.5 Then
             Cz = 0.75
-        ElseIf ContactRatioOut > 1.5 And ContactRatioOut >= 2.5 Then
-            Cz = 0.125 * Sin(PI * (ContactRatioOut - 2)) + 0.8875
+        ElseIf ContactRatioOut > 1.5 And ContactRatioOut <= 2.5 Then
+            Cz = 0.125 * Sin(PI * (ContactRatioOut - 2)) + 0.875
+        ElseIf ContactRatioOut > 2.5 Then
+            Cz = 1.0
         End If
 
         ' These objects are local, so each call builds fresh query objects on the shared
@@ -2417,6 +2421,7 @@ QuitSub:
             selCmd.Connection = rado
             selCmd.CommandText = selectQuery
             cDA.SelectCommand = selCmd
+            ds.Clear()
             cDA.Fill(ds)
             If ds.Tables(0).Rows.Count <> 0 Then
                 fptG = CDbl(ds.Tables(0).Rows(0).Item(0))
@@ -2616,7 +2621,7 @@ QuitSub:
         ModuleRange = CShort(Cal_ModuleRange(ModuleOut))
         RefDiaRange = CShort(Cal_RefDiaRange(PitchDiameterPinionOut))
         Dim selectQuery As String = "select GA_" & CStr(GearAccuracy) & " from RackGear_FPB where RefDiaRange=" & RefDiaRange & " and ModuleRange=" & ModuleRange & ""
-        ' A failing first query shows a message box and the run continues. The second query is not
+        ' A failing first query is passed on and ends the run the same way. The second query is not
         ' wrapped, so its failure ends the run through the handler in Main_RackCalculations.
         Try
 
@@ -2625,7 +2630,7 @@ QuitSub:
             cDA.SelectCommand = selCmd
             cDA.Fill(ds)
         Catch ex As Exception
-            MsgBox(ex.Message)
+            Throw
         End Try
 
         If ds.Tables(0).Rows.Count <> 0 Then
@@ -2637,6 +2642,7 @@ QuitSub:
         selCmd.Connection = rado
         selCmd.CommandText = selectQuery
         cDA.SelectCommand = selCmd
+        ds.Clear()
         cDA.Fill(ds)
         If ds.Tables(0).Rows.Count <> 0 Then
             fptG = CDbl(ds.Tables(0).Rows(0).Item(0))
@@ -2654,8 +2660,8 @@ QuitSub:
         Select Case PinionMaterial
             Case 0, 1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 21, 22, 23, 24, 25, 26, 27, 28, 29, 30, 31, 32, 33, 34, 35, 36
                 ' For steel groups the value is 160 × fpb / σHlim. Between 5 and 10 m/s it is
-                ' capped at 12800 / σHlim; above 10 m/s a value over that cap becomes 6400 /
-                ' σHlim. At every speed it is capped at 16.
+                ' capped at 12800 / σHlim and above 10 m/s at 6400 / σHlim. At every speed it is
+                ' capped at 16.
                 Y_alpha1 = 160.0 * fpbP / Sigma_Hlim1
                 If v <= 5 Then
                     Y_alpha1 = 160.0 * fpbP / Sigma_Hlim1
@@ -2668,7 +2674,7 @@ QuitSub:
                     End If
 
                 ElseIf v > 10 Then
-                    If Y_alpha1 > (12800.0 / Sigma_Hlim1) Then
+                    If Y_alpha1 > (6400.0 / Sigma_Hlim1) Then
                         Y_alpha1 = (6400.0 / Sigma_Hlim1)
                     Else
                         Y_alpha1 = Y_alpha1
@@ -2718,20 +2724,20 @@ QuitSub:
         Select Case RackMaterial
             Case 0, 1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 11, 12, 13, 14, 15, 16, 17, 18, 21, 22, 23, 24, 25, 26, 27, 28, 29, 30, 31, 32, 33, 34, 35, 36
 
-                Y_alpha2 = 160.0 * fpbG / Sigma_Hlim1
+                Y_alpha2 = 160.0 * fpbG / Sigma_Hlim2
 
                 If v <= 5 Then
-                    Y_alpha2 = 160.0 * fpbG / Sigma_Hlim1
+                    Y_alpha2 = 160.0 * fpbG / Sigma_Hlim2
                 ElseIf v > 5 And v <= 10 Then
-                    If Y_alpha2 > (12800.0 / Sigma_Hlim1) Then
-                        Y_alpha2 = (12800.0 / Sigma_Hlim1)
+                    If Y_alpha2 > (12800.0 / Sigma_Hlim2) Then
+                        Y_alpha2 = (12800.0 / Sigma_Hlim2)
                     Else
                         Y_alpha2 = Y_alpha2
                     End If
 
                 ElseIf v > 10 Then
-                    If Y_alpha2 > (12800.0 / Sigma_Hlim1) Then
-                        Y_alpha2 = (6400.0 / Sigma_Hlim1)
+                    If Y_alpha2 > (6400.0 / Sigma_Hlim2) Then
+                        Y_alpha2 = (6400.0 / Sigma_Hlim2)
                     Else
                         Y_alpha2 = Y_alpha2
                     End If
@@ -2895,7 +2901,7 @@ QuitSub:
             LbyFbeta1 = (edp * (LF1 / FaceWidthPinionOut))
 
             RefDiaRange = CShort(Cal_RefDiaRange(PitchDiameterPinionOut))
-            FaceWidthRange = CShort(Cal_FaceWidthRange(ModuleOut))
+            FaceWidthRange = CShort(Cal_FaceWidthRange(FaceWidthPinionOut))
             Dim selectQuery As String = "select GA_" & CStr(GearAccuracy) & " from RackGear_FHB where RefDiaRange=" & RefDiaRange & " and FaceWidthRange=" & FaceWidthRange & ""
 
             selCmd.Connection = rado
@@ -2975,7 +2981,7 @@ QuitSub:
             FaceWidthRange = 9
         End If
 
-        Cal_FaceWidthRange = RefFaceWidth
+        Cal_FaceWidthRange = CDbl(FaceWidthRange)
 
     End Function
 

@@ -138,7 +138,8 @@ Namespace SyncBelt
                 End If
 
             Catch ex As Exception
-                ' The error message is shown only when Solid Edge alerts are enabled.
+                ' The error message is shown when Solid Edge could not be attached or its alerts
+                ' are enabled.
                 If app Is Nothing OrElse app.DisplayAlerts Then
                     MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
                 End If
@@ -199,7 +200,7 @@ Namespace SyncBelt
 
             Try
 
-                Dim frm As New frmSyncBeltGuide
+                Using frm As New frmSyncBeltGuide
 
                 ' Preselects each option from the current Guide. An unmatched value leaves the
                 ' dialog's default choice.
@@ -288,6 +289,7 @@ Namespace SyncBelt
                     Me.Refresh()
 
                 End If
+                End Using
             Catch ex As Exception
                 MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
             Finally

@@ -718,7 +718,7 @@ Partial Friend Class frmSyncBelt
 
         SyncBelt.ToothAngleResult = ResultsSyncBelts.Struct_BTAngle * 0.017453292519943295 'Convert into Rad
         SyncBelt.ToothTopWidthResult = ResultsSyncBelts.Struct_BTTopWidth / 1000
-        SyncBelt.ToothRootFilletRadiusResult = ResultsSyncBelts.Struct_BTTopFilletRadius / 1000
+        SyncBelt.ToothRootFilletRadiusResult = ResultsSyncBelts.Struct_BTRootFilletRadius / 1000
         SyncBelt.ToothHeightResult = ResultsSyncBelts.Struct_BTHeight / 1000
         SyncBelt.TotalBeltHeightResult = ResultsSyncBelts.Struct_BTotalHeight / 1000
         SyncBelt.ToothTopFilletRadiusResult = ResultsSyncBelts.Struct_BTTopFilletRadius / 1000
@@ -737,7 +737,7 @@ Partial Friend Class frmSyncBelt
         SyncBelt.GrooveDepthResult = ResultsSyncBelts.Struct_PTGrooveDepth / 1000
         SyncBelt.GrooveAngleResult = ResultsSyncBelts.Struct_PTGrooveAngle * 0.017453292519943295 'Convert into Rad
         SyncBelt.MaxInsideRootFilletRadiusResult = ResultsSyncBelts.Struct_PTInsideRootRadius / 1000
-        SyncBelt.MaxOutsideRootFilletRadiusResult = ResultsSyncBelts.Struct_PTInsideRootRadius / 1000
+        SyncBelt.MaxOutsideRootFilletRadiusResult = ResultsSyncBelts.Struct_PTOutsideRoothRadius / 1000
         SyncBelt.NominalPulleyWidthResult = ResultsSyncBelts.Struct_PNomWidth / 1000
         SyncBelt.FlangedPulleyWidthResult = ResultsSyncBelts.Struct_PFlangedWidth / 1000
         SyncBelt.UnflangedPulleyWidthResult = ResultsSyncBelts.Struct_PUnFlangedWidth / 1000
