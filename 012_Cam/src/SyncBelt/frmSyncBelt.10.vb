@@ -381,7 +381,6 @@ Partial Friend Class frmSyncBelt
         Dim lSummaryInfo As SolidEdge.Framework.Interop.SummaryInfo
         Dim lPartDoc As SolidEdge.Part.Interop.PartDocument
         Dim lComponentPath As String
-        Dim lOpenedDoc As Object = Nothing
         Try
             lReportHeader.StrengthValidation = txtStrengthCheck.Text
             ' The date text follows the current culture's format.
@@ -400,22 +399,22 @@ Partial Friend Class frmSyncBelt
                 lComponentPath = (CType(lAsmDoc.SelectSet.Item(1), SolidEdge.Assembly.Interop.Occurrence).OccurrenceFileName)
 
                 ' The part is opened only to read its SummaryInfo. It is closed again without
-                ' saving.
-                lOpenedDoc = lApp.Documents.Open(lComponentPath)
-                lPartDoc = lOpenedDoc
-                lSummaryInfo = lPartDoc.SummaryInfo
+                ' saving, also when reading fails.
+                lPartDoc = lApp.Documents.Open(lComponentPath)
+                Try
+                    lSummaryInfo = lPartDoc.SummaryInfo
 
-                lReportHeader.FileName = lComponentPath
-                lReportHeader.Author = lSummaryInfo.Author
-                lReportHeader.Title = lSummaryInfo.Title
-                lReportHeader.DocumentNumber = lSummaryInfo.DocumentNumber
-                lReportHeader.RevisionNumber = lSummaryInfo.RevisionNumber
-                lReportHeader.ProjectName = lSummaryInfo.ProjectName
+                    lReportHeader.FileName = lComponentPath
+                    lReportHeader.Author = lSummaryInfo.Author
+                    lReportHeader.Title = lSummaryInfo.Title
+                    lReportHeader.DocumentNumber = lSummaryInfo.DocumentNumber
+                    lReportHeader.RevisionNumber = lSummaryInfo.RevisionNumber
+                    lReportHeader.ProjectName = lSummaryInfo.ProjectName
 
-                Focus()
-
-                lPartDoc.Close(False)
-                lOpenedDoc = Nothing
+                    Focus()
+                Finally
+                    lPartDoc.Close(False)
+                End Try
                 ' Makes the assembly the active document again after the part was opened.
                 lAsmDoc.Activate()
 
@@ -434,13 +433,6 @@ Partial Friend Class frmSyncBelt
 
         Finally
             ' Drops the COM references whether or not reading the header failed.
-            If lOpenedDoc IsNot Nothing Then
-                Try
-                    lOpenedDoc.Close(False)
-                Catch
-                End Try
-                lOpenedDoc = Nothing
-            End If
             lSummaryInfo = Nothing
             lApp = Nothing
         End Try
