@@ -15,16 +15,14 @@ Partial Friend Class frmWormGear
 
     'For Infinity Result
 
-    Private calculationFailed As Boolean
-
-    Private Sub Calculate_Results()
+    ''' <summary>Calculates and shows the results; False when the calculation threw.</summary>
+    Private Function Calculate_Results() As Boolean
 
         Dim ResultStructure As PriteRa.clsWormGearC.Struct_WormGearOutputs
         Dim UserOrStandardFlag As Boolean
 
         ' An exception in here is reported and Create is disabled. Fields already assigned keep
         ' their new values, and the strength text and lists are not updated.
-        calculationFailed = False
         Try
             Dim objCalculation As PriteRa.clsWormGearC
 
@@ -191,14 +189,15 @@ Partial Friend Class frmWormGear
             Call BuildSEList6()
             Call BuildSEList7()
             Call BuildSEList8()
+            Return True
 
         Catch ex As Exception
-            calculationFailed = True
             btnCreate.Enabled = False
             MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            Return False
         End Try
 
-    End Sub
+    End Function
     Private Sub btnCalculate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCalculate.Click
 
         ' For standard 1 the advanced dialog has no factors to show. The handler only opens
@@ -207,10 +206,8 @@ Partial Friend Class frmWormGear
             btnAdvanced.Enabled = False
         End If
 
-        Call Calculate_Results()
-
         ' The results tab is selected only when the calculation completed.
-        If Not calculationFailed Then
+        If Calculate_Results() Then
             TabControl1.SelectTab(1)
         End If
 
