@@ -149,11 +149,7 @@ ErrHand:
 				inv_Alpha_wt = Tan(Alpha_wt * (PI / 180)) - (Alpha_wt * (PI / 180))
 				inv_Alpha_t = Tan(Alpha_t * (PI / 180)) - (Alpha_t * (PI / 180))
 
-				If inputs.TG = 2 Then
-					TCO = (Z2 - Z1) * (inv_Alpha_wt - inv_Alpha_t) / (2 * Tan(Alpha_n * (PI / 180)))
-				Else
-					TCO = (Z1 + Z2) * (inv_Alpha_wt - inv_Alpha_t) / (2 * Tan(Alpha_n * (PI / 180)))
-				End If
+				TCO = If(inputs.TG = 2, Z2 - Z1, Z1 + Z2) * (inv_Alpha_wt - inv_Alpha_t) / (2 * Tan(Alpha_n * (PI / 180)))
 				TCO = regionalObj.FormatNumber(TCO, "0.0000")
 				Z2 = Z2 - 1
 			End While
@@ -190,11 +186,7 @@ ErrHand:
 			inv_Alpha_wt = Tan(Alpha_wt * (PI / 180)) - (Alpha_wt * (PI / 180))
 			inv_Alpha_t = Tan(Alpha_t * (PI / 180)) - (Alpha_t * (PI / 180))
 
-			If inputs.TG = 2 Then
-				TCO = (Z2 - Z1) * (inv_Alpha_wt - inv_Alpha_t) / (2 * Tan(Alpha_n * (PI / 180)))
-			Else
-				TCO = (Z1 + Z2) * (inv_Alpha_wt - inv_Alpha_t) / (2 * Tan(Alpha_n * (PI / 180)))
-			End If
+			TCO = If(inputs.TG = 2, Z2 - Z1, Z1 + Z2) * (inv_Alpha_wt - inv_Alpha_t) / (2 * Tan(Alpha_n * (PI / 180)))
 			TCO = regionalObj.FormatNumber(TCO, "0.0000")
 			Beta = Beta + 0.01
 		End While
