@@ -147,7 +147,7 @@ Partial Public Class RDBasicFunctions
                         End If
 
                             ' Subelement have attributes ?
-                        If subElement.Attributes.Count > 0 Then
+                        If subElement.Attributes IsNot Nothing AndAlso subElement.Attributes.Count > 0 Then
                             For Each attrib As XmlAttribute In subElement.Attributes
                                 fieldNames.Add(subElement.Name & "_" & attrib.Name)
                                 fieldValues.Add(FMValue.NewString(attrib.Value))
@@ -217,7 +217,7 @@ Partial Public Class RDBasicFunctions
 
         ' Get Cell Address
         '---------------------------------------------------------------------------------
-        Dim match As Match = Regex.Match(cell, "[$]?(?<col>[A-Z]+)[$]?(?<row>\d+)")
+        Dim match As Match = Regex.Match(cell, "[$]?(?<col>[A-Z]+)[$]?(?<row>\d+)", RegexOptions.IgnoreCase)
 
         Dim rowindex As Integer
         Dim column As String
@@ -286,7 +286,7 @@ Partial Public Class RDBasicFunctions
                     rowUsed = rowUsed + 1
 
                     ' Column Ref. is out of range
-                    If excelReader.FieldCount < colI Then
+                    If excelReader.FieldCount <= colI Then
                         Throw New ArgumentException("ExcelValue: Column reference is out of range: " & column)
                     End If
 
@@ -409,10 +409,10 @@ Partial Public Class RDBasicFunctions
                     rowUsed = rowUsed + 1
 
                     ' Column Ref. is out of range
-                    If excelReader.FieldCount < colI1 Then
+                    If excelReader.FieldCount <= colI1 Then
                         Throw New ArgumentException("ExcelValue: Column start reference is out of range: " & column1)
                     End If
-                    If excelReader.FieldCount < colI2 Then
+                    If excelReader.FieldCount <= colI2 Then
                         Throw New ArgumentException("ExcelValue: Column end reference is out of range: " & column2)
                     End If
 
@@ -625,13 +625,14 @@ Partial Public Class RDBasicFunctions
         Try
             ' GetProcessById throws when no process has this id. That lands in the catch and
             ' reports False.
-            Dim prc As Process = Process.GetProcessById(PID)
-            If prc Is Nothing Then Return False
-            ' Reading HasExited can throw for a process the caller may not access. Such a process
-            ' is then reported as not running.
-            If prc.HasExited = False Then
-                Return True
-            End If
+            Using prc As Process = Process.GetProcessById(PID)
+                If prc Is Nothing Then Return False
+                ' Reading HasExited can throw for a process the caller may not access. Such a process
+                ' is then reported as not running.
+                If prc.HasExited = False Then
+                    Return True
+                End If
+            End Using
         Catch ex As Exception
             ' Any error means no process
         End Try
