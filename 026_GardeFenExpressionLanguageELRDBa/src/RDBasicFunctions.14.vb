@@ -43,11 +43,11 @@ Partial Public Class RDBasicFunctions
                 Case "HKCR"
                     kcu = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(keypath, False)
                 Case Else
-                    Throw New Exception("Valid values for hive parameter are: HKCU, HKCU64, HKCU32, HKLM, HKLM64, HKLM32, HKCR")
+                    Throw New ArgumentOutOfRangeException("hive", "Valid values for hive parameter are: HKCU, HKCU64, HKCU32, HKLM, HKLM64, HKLM32, HKCR")
             End Select
             If kcu Is Nothing Then Return defvalue
             Return CStr(kcu.GetValue(keyname, defvalue))
-        Catch ex As Exception
+        Catch ex As Exception When Not TypeOf ex Is ArgumentOutOfRangeException
             Return defvalue
         Finally
             If kcu IsNot Nothing Then kcu.Close()
@@ -68,6 +68,8 @@ Partial Public Class RDBasicFunctions
         If errMessage <> "" Then Throw New System.Exception(errMessage)
         Return result.ToString
     End Function
+
+    Private Shared ReadOnly EvalVBNetCache As New Dictionary(Of String, MethodInfo)
 
     <Description("Evaluate a generic VBNet expression as string"),
      Category("System"),
@@ -110,9 +112,19 @@ Partial Public Class RDBasicFunctions
                                "End Class" & System.Environment.NewLine &
                                "End Namespace"
 
-        Dim compilerResults As CompilerResults = provider.CompileAssemblyFromSource(compilerparams, Helper)
-        If compilerResults.Errors.Count > 0 Then Throw New System.Exception("Invalid VBNetExpression: " & compilerResults.Errors(0).ErrorText)
-        Dim theMethodInfo As MethodInfo = compilerResults.CompiledAssembly.GetType("ns.class1").GetMethod("Evaluate")
+        Dim theMethodInfo As MethodInfo = Nothing
+        Try
+            SyncLock EvalVBNetCache
+                If Not EvalVBNetCache.TryGetValue(Helper, theMethodInfo) Then
+                    Dim compilerResults As CompilerResults = provider.CompileAssemblyFromSource(compilerparams, Helper)
+                    If compilerResults.Errors.Count > 0 Then Throw New System.Exception("Invalid VBNetExpression: " & compilerResults.Errors(0).ErrorText)
+                    theMethodInfo = compilerResults.CompiledAssembly.GetType("ns.class1").GetMethod("Evaluate")
+                    EvalVBNetCache.Add(Helper, theMethodInfo)
+                End If
+            End SyncLock
+        Finally
+            provider.Dispose()
+        End Try
         Dim paramValues(Param.Count - 1) As Object
         For i As Integer = 0 To Param.Count - 1
             paramValues(i) = FMValue.ToDotNetObject(Param(i), GetType(Object))
@@ -198,10 +210,16 @@ Partial Public Class RDBasicFunctions
         Return System.Math.PI
     End Function
 
+    ' The generator behind Rnd keeps its state per thread, so each thread seeds it once.
+    <ThreadStatic> Private Shared RndSeeded As Boolean
+
     <Description("Generate a random decimal number from 0 to 1"),
      Category("Misc")>
     Public Shared Function Rnd() As Double
-        Randomize()
+        If Not RndSeeded Then
+            Randomize()
+            RndSeeded = True
+        End If
         Return Microsoft.VisualBasic.Rnd
     End Function
 
