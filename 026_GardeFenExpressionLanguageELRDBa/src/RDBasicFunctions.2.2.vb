@@ -125,7 +125,7 @@ Partial Public Class RDBasicFunctions
                 Next
 
                 'parsing terminated: I'll get the numbers on on array cells
-                oneLine = inputStr.Split("§".ToCharArray, 20)
+                oneLine = inputStr.Split("§".ToCharArray)
                 'resize the line array
                 n = oneLine.Length
                 ReDim Preserve ret(iLine - 1)(n - 1)
@@ -201,7 +201,7 @@ Partial Public Class RDBasicFunctions
                 Next
 
                 'parsing terminated: I'll get the numbers on on array cells
-                oneLine = inputStr.Split("§".ToCharArray, 20)
+                oneLine = inputStr.Split("§".ToCharArray)
                 'resize the line array
                 n = oneLine.Length
                 ReDim Preserve ret(iLine - 1)(n - 1)
