@@ -575,9 +575,9 @@ Partial Public Class RDBasicFunctions
         Dim AxisMx As Double()() = Mx3RotByAxis(uAxisVector, Angle)
         Dim Mx3Rot As Double()() = MxMultiply(Mx3, AxisMx)
         Dim Mx4Rot As Double()()
-        ' Point3D is subtracted from the origin before the rotation.
+        ' Point3D is subtracted from the origin before the rotation and added back after it.
         Dim V() As Double = GetMx4OriginVec(Mx4) : V = VectorSub(V, Point3D)
-        Dim Vrot() As Double = VecMatrixMultiply(V, AxisMx)
+        Dim Vrot() As Double = VectorAdd(VecMatrixMultiply(V, AxisMx), Point3D)
         Mx4Rot = Mx3ToMx4(Mx3Rot, Vrot)
         Return Mx4Rot
     End Function
