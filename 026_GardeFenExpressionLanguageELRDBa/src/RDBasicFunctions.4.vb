@@ -130,8 +130,8 @@ Partial Public Class RDBasicFunctions
         Value = Value.Replace("ss", span.Seconds.ToString("00"))
         ' "ff" must be replaced before "f", or each f of "ff" would be replaced on its own.
         ' Example: 500 ms gives "50" for "ff" and "5" for "f".
-        Value = Value.Replace("ff", span.Milliseconds.ToString("00").Substring(0, 2))
-        Value = Value.Replace("f", span.Milliseconds.ToString("0").Substring(0, 1))
+        Value = Value.Replace("ff", span.Milliseconds.ToString("000").Substring(0, 2))
+        Value = Value.Replace("f", span.Milliseconds.ToString("000").Substring(0, 1))
         Return Value
     End Function
 
