@@ -191,7 +191,7 @@ Partial Public Class RDBasicFunctions
         If (ifrom < 0) Then
             Throw New System.Exception("Source string does not contain [" + fromTag + "] start delimiter.")
         End If
-        Dim ito As Integer = str.IndexOf(toTag)
+        Dim ito As Integer = str.IndexOf(toTag, ifrom + fromTag.Length)
         If (ito < 0) Then
             Throw New System.Exception("Source string does not contain [" + toTag + "] end delimiter.")
         End If
