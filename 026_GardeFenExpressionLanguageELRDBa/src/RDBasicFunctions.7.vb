@@ -45,6 +45,7 @@ Partial Public Class RDBasicFunctions
             If sRow.Length > 0 AndAlso sRow.Substring(0, 1) <> ";" Then iCurRow += 1
         Loop
         oStream.Close()
+        If sRow Is Nothing Then Throw New Exception("Row " & iRow & " not found in " & TxtFileName)
 
         'Parse sRow into fields
         sRow = sRow.Trim
@@ -101,82 +102,85 @@ Partial Public Class RDBasicFunctions
         Dim cc As Char
         Dim aVals() As String = Nothing
 
-        Do
-            sRow = oStream.ReadLine   'Read a row
-            If sRow Is Nothing Then Exit Do
-            sRow = sRow.Trim
+        Try
+            Do
+                sRow = oStream.ReadLine   'Read a row
+                If sRow Is Nothing Then Exit Do
+                sRow = sRow.Trim
 
-            ' Lines are trimmed first, so an indented ";" still marks a comment here.
-            If sRow.StartsWith(";") Then Continue Do
+                ' Lines are trimmed first, so an indented ";" still marks a comment here.
+                If sRow.StartsWith(";") Then Continue Do
 
-            ' This is only a case-insensitive substring filter. The exact match against the
-            ' first field happens below, so a line holding the key elsewhere is parsed and
-            ' then skipped.
-            If sRow.IndexOf(Key, StringComparison.InvariantCultureIgnoreCase) < 0 Then Continue Do
+                ' This is only a case-insensitive substring filter. The exact match against the
+                ' first field happens below, so a line holding the key elsewhere is parsed and
+                ' then skipped.
+                If sRow.IndexOf(Key, StringComparison.InvariantCultureIgnoreCase) < 0 Then Continue Do
 
-            'Change all separators to §
-            Dim s1 As String = ""
-            Dim mute As Boolean = False
-            ' A quote character toggles a quoted span and is itself dropped. Separators inside
-            ' a quoted span are kept as they are. Example: KEY "a b";c becomes KEY§a b§c.
-            For i = 0 To sRow.Length - 1
-                cc = sRow.Chars(i)
-                'Parse quotes to avoid replacement inside a string
-                If cc = """"c Then
-                    mute = Not mute
-                Else
-                    'Convert to § only if not in a string
-                    If mute Then
-                        s1 &= CStr(cc)
+                'Change all separators to §
+                Dim s1 As String = ""
+                Dim mute As Boolean = False
+                ' A quote character toggles a quoted span and is itself dropped. Separators inside
+                ' a quoted span are kept as they are. Example: KEY "a b";c becomes KEY§a b§c.
+                For i = 0 To sRow.Length - 1
+                    cc = sRow.Chars(i)
+                    'Parse quotes to avoid replacement inside a string
+                    If cc = """"c Then
+                        mute = Not mute
                     Else
-                        If sSeps.Contains(CStr(cc)) Then
-                            s1 &= "§"
-                        Else
+                        'Convert to § only if not in a string
+                        If mute Then
                             s1 &= CStr(cc)
+                        Else
+                            If sSeps.Contains(CStr(cc)) Then
+                                s1 &= "§"
+                            Else
+                                s1 &= CStr(cc)
+                            End If
                         End If
                     End If
-                End If
-            Next
+                Next
 
-            sRow = s1
+                sRow = s1
 
-            'Replace multiple sep with single sep
-            Do
-                sPrev = sRow
-                sRow = sRow.Replace("§§", "§")
-            Loop Until sPrev = sRow
+                'Replace multiple sep with single sep
+                Do
+                    sPrev = sRow
+                    sRow = sRow.Replace("§§", "§")
+                Loop Until sPrev = sRow
 
-            aVals = Nothing
+                aVals = Nothing
 
-            ' An Integer parameter defaulted to Nothing holds 0, so this branch also runs when
-            ' 0 is passed. The split is capped at 2 so the whole rest of the line stays in
-            ' aVals(1), with its separators still turned into § and its quote marks already
-            ' removed.
-            If iCol = Nothing Then
-                aVals = sRow.Split("§".ToCharArray, 2)
-            Else
-                aVals = sRow.Split("§".ToCharArray)
-            End If
-
-            ' A line with no separator cannot hold a value. The key must equal the whole first
-            ' field, ignoring case. The first such line wins and ends the loop, and "" is
-            ' returned when no line matches.
-            If aVals.Length < 2 Then Continue Do 'Discard lines with no separator
-
-            'Compare first parts
-            If String.Compare(Key, aVals(0), True) = 0 Then
-                'Get the right part
+                ' An Integer parameter defaulted to Nothing holds 0, so this branch also runs when
+                ' 0 is passed. The split is capped at 2 so the whole rest of the line stays in
+                ' aVals(1), with its separators still turned into § and its quote marks already
+                ' removed.
                 If iCol = Nothing Then
-                    sVal = aVals(1)
+                    aVals = sRow.Split("§".ToCharArray, 2)
                 Else
-                    ' aVals(0) is the key itself, so iCol counts the fields after the key
-                    ' starting at 1.
-                    sVal = aVals(iCol)
+                    aVals = sRow.Split("§".ToCharArray)
                 End If
-                Exit Do
-            End If
-        Loop
-        oStream.Close()
+
+                ' A line with no separator cannot hold a value. The key must equal the whole first
+                ' field, ignoring case. The first such line wins and ends the loop, and "" is
+                ' returned when no line matches.
+                If aVals.Length < 2 Then Continue Do 'Discard lines with no separator
+
+                'Compare first parts
+                If String.Compare(Key, aVals(0), True) = 0 Then
+                    'Get the right part
+                    If iCol = Nothing Then
+                        sVal = aVals(1)
+                    Else
+                        ' aVals(0) is the key itself, so iCol counts the fields after the key
+                        ' starting at 1.
+                        sVal = aVals(iCol)
+                    End If
+                    Exit Do
+                End If
+            Loop
+        Finally
+            oStream.Close()
+        End Try
         Return sVal
     End Function
 
@@ -307,15 +311,18 @@ Partial Public Class RDBasicFunctions
                 Dim sTempFile As String = System.IO.Path.GetTempFileName()
                 ' The data is written through deflateStringToFile into the temporary file,
                 ' then read back and passed to UnzipString. GetTempFileName creates that file,
-                ' so it is deleted once DestFile has been written.
-                ZipUtility.deflateStringToFile(sData, sTempFile)
-                Dim sXMLContent As String = UnzipString(ReadTextFile(sTempFile, env))
-                System.IO.File.WriteAllText(DestFile, sXMLContent, Encoding.UTF8)
-                System.IO.File.Delete(sTempFile)
+                ' so it is deleted afterwards, whether or not DestFile was written.
+                Try
+                    ZipUtility.deflateStringToFile(sData, sTempFile)
+                    Dim sXMLContent As String = UnzipString(ReadTextFile(sTempFile, env))
+                    System.IO.File.WriteAllText(DestFile, sXMLContent, Encoding.UTF8)
+                Finally
+                    System.IO.File.Delete(sTempFile)
+                End Try
                 Return FileSize(DestFile)
             Case "BASE64-TO-BINARY"
                 Dim barr() As Byte = ZipUtility.DecodeBase64ToByteArray(sData)
-                Dim fs As FileStream = File.OpenWrite(DestFile)
+                Dim fs As FileStream = File.Create(DestFile)
                 fs.Write(barr, 0, barr.Length)
                 fs.Close()
                 Return FileSize(DestFile)
@@ -426,10 +433,10 @@ Partial Public Class RDBasicFunctions
 
         Try
             If FileExist(FileName) Then
-                ' Half the timeout is spent before the single open attempt and the other half
-                ' only after a failure. Example: 1000 ms gives 20 tests, so 10 sleeps of 50 ms
-                ' before opening and 10 more if it fails. A missing file skips both and
-                ' returns False.
+                ' Half the timeout is spent before the first open attempt and the other half
+                ' retrying after a failure. Example: 1000 ms gives 20 tests, so 10 sleeps of
+                ' 50 ms before opening and 10 more, each followed by a retry, if it fails. A
+                ' missing file skips both and returns False.
                 NumTests = TimeOutMSec \ 50
                 For i = 1 To NumTests \ 2
                     'Sleeps for TimeOutMSec maximum
@@ -437,8 +444,7 @@ Partial Public Class RDBasicFunctions
                 Next i
                 ' File.Open with only a mode asks for read-write access with no sharing. Any
                 ' other open handle, or a failure for another reason such as denied access,
-                ' lands in the Catch and is reported as locked. Only one open attempt is made;
-                ' the sleeps only delay it.
+                ' lands in the Catch and is reported as locked once every retry has failed.
                 Dim Stream As FileStream = File.Open(FileName, FileMode.Open)
                 Stream.Close()
                 Is_Locked = False
@@ -447,6 +453,7 @@ Partial Public Class RDBasicFunctions
             For i = 1 To NumTests \ 2
                 'Sleeps for TimeOutMSec maximum
                 System.Threading.Thread.Sleep(50)
+                If Not IsFileLocked(FileName, 0) Then Return False
             Next i
             Is_Locked = True
         End Try
@@ -743,7 +750,7 @@ Partial Public Class RDBasicFunctions
         ' CInt rounds to the nearest integer, so the count can exceed what fits in the range.
         ' Example: 0 to 1 step 0.4 gives 1 / 0.4 + 1 = 3.5, rounded to 4 slots. The loop then
         ' stops after 0, 0.4 and 0.8.
-        items = CInt((Abs(StopRng - StartRng) / StepIncr) + 1)
+        items = CInt((Abs(StopRng - StartRng) / Abs(StepIncr)) + 1)
         'Check if step is compatible with range
         If Not Sign(StopRng - StartRng) = Sign(StepIncr) Then Throw New Exception("Step in violating given range")
 
@@ -752,7 +759,7 @@ Partial Public Class RDBasicFunctions
         For i = 1 To items
             RetSingleton(i - 1) = v
             v = v + StepIncr
-            If v > StopRng Then Exit For
+            If (StepIncr > 0 AndAlso v > StopRng) OrElse (StepIncr < 0 AndAlso v < StopRng) Then Exit For
         Next
         ' After Exit For, i equals the number of values written, so this trims the unused
         ' slots. In the example above the array is cut from 4 to 3.
