@@ -86,6 +86,7 @@ Partial Public Class RDBasicFunctions
    Public Shared Function StrArrayToListOfStructs(list As FMValue, ByVal [field] As String, ByVal values As String()) As FMValue
 
       If Not list.SubType = Enumerate.TypeRD.E_SUBTYPE.List Then Throw New Exception("Only list values are accepted")
+      If list.List.Count = 0 Then Return list
       Dim vfirst As FMValue = list.List.Item(0)
       If vfirst.IsStructureType = False Then Throw New Exception("Only list of structured types are accepted")
       If vfirst.Structure.Contains([field]) = False Then Throw New Exception("Field " & [field] & " is unknown")
@@ -206,9 +207,9 @@ Partial Public Class RDBasicFunctions
    Public Shared Function SafeListItem(list As FMValue, index As Integer, defvalue As FMValue) As FMValue
       If Not list.SubType = Enumerate.TypeRD.E_SUBTYPE.List Then Throw New Exception("Only list values are accepted")
       ' A missing or empty-string default is replaced by an empty structure that has the first
-      ' item's field names.
+      ' item's field names, or no field names when the list is empty.
       If defvalue Is Nothing OrElse defvalue.IsEmptyStringValue Then
-         defvalue = FMValue.EmptyStructureValue(list.List.ItemListTypeName, list.List.Item(0).Structure.FieldNameArray)
+         defvalue = FMValue.EmptyStructureValue(list.List.ItemListTypeName, If(list.List.Count = 0, New String() {}, list.List.Item(0).Structure.FieldNameArray))
       End If
 
       ' Any index that is negative or at least Count returns the default instead of throwing.
@@ -225,7 +226,7 @@ Partial Public Class RDBasicFunctions
    Public Shared Function SafeListItemFieldValue(list As FMValue, index As Integer, ByVal [field] As String, defvalue As FMValue) As FMValue
       If Not list.SubType = Enumerate.TypeRD.E_SUBTYPE.List Then Throw New Exception("Only list values are accepted")
       If defvalue Is Nothing OrElse defvalue.IsEmptyStringValue Then
-         defvalue = FMValue.EmptyStructureValue(list.List.ItemListTypeName, list.List.Item(0).Structure.FieldNameArray)
+         defvalue = FMValue.EmptyStructureValue(list.List.ItemListTypeName, If(list.List.Count = 0, New String() {}, list.List.Item(0).Structure.FieldNameArray))
       End If
 
       ' When the index is out of range, the whole default value is returned, not a field taken
