@@ -283,6 +283,8 @@ Partial Public Class RDBasicFunctions
                 size1 = graph.MeasureString(text, myFontStyle)
             End Using
         End Using
+        myFontStyle.Dispose()
+        myFont.Dispose()
         ' CInt rounds the fractional width to the nearest integer, with halves going to the
         ' even number.
         Return CInt(size1.Width)
@@ -402,8 +404,10 @@ Partial Public Class RDBasicFunctions
         Dim calendar As System.Globalization.Calendar = currentCulture.Calendar
         Dim value As New DateTime(year, 1, 1, calendar)
         ' Depending on the culture's CalendarWeekRule, Jan 1 can be numbered week 1 or the
-        ' last week of the previous year. The requested week is taken relative to that number.
+        ' last week of the previous year, which is counted as week 0. The requested week is
+        ' taken relative to that number.
         Dim firstWeek As Integer = calendar.GetWeekOfYear(value, currentCulture.DateTimeFormat.CalendarWeekRule, currentCulture.DateTimeFormat.FirstDayOfWeek)
+        If firstWeek > 1 Then firstWeek = 0
         weekNumber -= firstWeek
 
         Dim first As DateTime = calendar.AddWeeks(value, weekNumber)
