@@ -67,6 +67,9 @@ Namespace Generating
                             ' An upload error flagged abort ends the whole run. Any other error is
                             ' reported and the next document follows.
                             If wuex.abort Then
+                                Try
+                                    Cat.Dispose()
+                                Catch : End Try
                                 Return
                             End If
                         Catch ex As Exception
