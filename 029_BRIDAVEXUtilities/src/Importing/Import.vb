@@ -649,6 +649,9 @@ Namespace Importing
                         Try
                             c.Synchronize(_AbortReg) 'EVENT = MAINCAtocount chagne SUBCOUNTCHANGE
                         Catch ex As Exception
+                            OnErrorOccurred(sPath, ex.Message)
+                            _Logger.Log(sPath, ex.Message, True)
+                            log = False
                         End Try
 
                         If log Then
@@ -748,6 +751,9 @@ Namespace Importing
                             ' Synchronize receives the GUID table of the multipar.
                             c.Synchronize(_AbortReg, Guids) 'EVENT = MAINCAtocount chagne SUBCOUNTCHANGE
                         Catch ex As Exception
+                            OnErrorOccurred(sPath, ex.Message)
+                            _Logger.Log(sPath, ex.Message, True)
+                            log = False
                         End Try
 
                         If log Then
@@ -1115,7 +1121,7 @@ Namespace Importing
                     _Logger.Log(path, sRes, True)
 
                 Else
-                    DB.Administrative.Add_Path(unc, True)
+                    DB.Administrative.Add_Path(unc, Not (mode = ImportMode.USER Or mode = ImportMode.EXUSER))
 
                 End If
             Else
