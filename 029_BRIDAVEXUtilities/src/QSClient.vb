@@ -46,11 +46,16 @@ Public Class QSClient
 		' The connection is opened first because LoadDBProps may fall back to ExecuteScalar,
 		' which needs an open connection.
 		myConn.Open()
-		LoadDBProps(adapt)
+		Try
+			LoadDBProps(adapt)
 
-		' load data into in memory database
-		adapt.SelectCommand.CommandText = String.Format(SELECT_ALL, QSList.Rule.TableName)
-		adapt.Fill(QSList.Rule)
+			' load data into in memory database
+			adapt.SelectCommand.CommandText = String.Format(SELECT_ALL, QSList.Rule.TableName)
+			adapt.Fill(QSList.Rule)
+		Catch
+			myConn.Dispose()
+			Throw
+		End Try
 
 		' initialize version of in memory database
 		Select Case DBVersion
@@ -119,7 +124,7 @@ Public Class QSClient
 				Dim cpd As BRIDAVEX.Document.CatPropDict = BRIDAVEX.Document.DBCache.CatProp()
 				Dim prop As I_SMAPProperty = cpd(doc.ID_Cat, pvt.Id_prop)
 				Dim charValue As BRIDAVEX.Base.CharValue = New BRIDAVEX.Base.CharValue(prop.GUIDProp)
-				charValue.Value = IIf(AlleVia.Common.Streams.UnitMan.UnitClassVarType(prop.UnitClass) = AlleVia.Common.Streams.VAR_TYPE.Str, pvt.numVal(0), pvt.strVal)
+				charValue.Value = IIf(AlleVia.Common.Streams.UnitMan.UnitClassVarType(prop.UnitClass) = AlleVia.Common.Streams.VAR_TYPE.Str, pvt.strVal, pvt.numVal(0))
 				docInfo.Add(charValue)
 			End If
 		Next
