@@ -43,10 +43,10 @@ Public Class RegisterStandardOptions
         Try
 
             Dim s As New XmlSerializer(GetType(RegisterStandardOptions))
-            Dim reader As New StreamReader(xml)
-            Dim rso As RegisterStandardOptions = CType(s.Deserialize(reader), RegisterStandardOptions)
-            reader.Close()
-            Return rso
+            Using reader As New StreamReader(xml)
+                Dim rso As RegisterStandardOptions = CType(s.Deserialize(reader), RegisterStandardOptions)
+                Return rso
+            End Using
 
         Catch ex As Exception
             Return New RegisterStandardOptions
