@@ -18,6 +18,7 @@ Public Class SMAPAgent
                 ' HKLM\SOFTWARE is opened for writing only as a rights check: if this throws, the
                 ' method returns before any shortcut or registry entry is touched.
                 Dim registrySoftware As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE", True)
+                If registrySoftware IsNot Nothing Then registrySoftware.Close()
             Catch ex As Exception
                 Exit Sub
             End Try
@@ -27,15 +28,12 @@ Public Class SMAPAgent
             End If
             Try
                 Dim registrySoftware As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE", True)
+                If registrySoftware IsNot Nothing Then registrySoftware.Close()
             Catch ex As Exception
                 MsgBox(Singleton(Of LRS).Instance("strAdminOnly", "#<strAdminOnly>"), vbExclamation + vbOKOnly, "SMAPAgent")
                 Exit Sub
             End Try
         End If
-        ' ChangeLNK reads HideAdminToolsInSTART, which ReadAddtoolSets sets further down, so
-        ' moving this call changes which value it sees.
-        ChangeLNK()
-
         ' Settings are loaded only when the caller supplied none; a filled collection is used as
         ' is, and UseSmap and HideAdminToolsInSTART then keep their current values.
         If AddToolSettings Is Nothing Then
@@ -43,6 +41,9 @@ Public Class SMAPAgent
         ElseIf AddToolSettings.Count = 0 Then
             ReadAddtoolSets()
         End If
+        ' ChangeLNK reads HideAdminToolsInSTART, which ReadAddtoolSets sets above, so
+        ' moving this call changes which value it sees.
+        ChangeLNK()
         ' With no settings nothing is written to the registry and no COM registration runs.
         If AddToolSettings Is Nothing OrElse AddToolSettings.Count = 0 Then
         Else
@@ -197,13 +198,12 @@ Public Class SMAPAgent
 
     ''' <summary>
     ''' AddToolSettings is a 1-based flat list of name/value pairs: item i is the value name and
-    ''' item i + 1 its data. An odd count makes the last i + 1 index past the end, and the
-    ''' Collection throws.
+    ''' item i + 1 its data. With an odd count the last, unpaired item is skipped.
     ''' </summary>
     Private Sub WriteAddtool()
         Dim i As Integer
         Dim RefreshSM As Boolean
-        For i = 1 To AddToolSettings.Count Step 2
+        For i = 1 To AddToolSettings.Count - 1 Step 2
             RegServer.SaveMachineSetting("AddTool", AddToolSettings(i), AddToolSettings(i + 1))
             ' InStr matches substrings, so "18" matches "8" and "110" matches "10". RefreshSM is
             ' True if any value matches.
@@ -256,11 +256,12 @@ Public Class SMAPAgent
         If UseSmap Then
             regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\RenvoLia.NET\SMAP", True)
             If regKey Is Nothing Then
-                Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\RenvoLia.NET\SMAP")
+                Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\RenvoLia.NET\SMAP").Close()
                 regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\RenvoLia.NET\SMAP", True)
             End If
 
             regKey.SetValue("UseBRIDAVEX", True)
+            regKey.Close()
         Else
             regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\RenvoLia.NET\SMAP", True)
             ' A missing key is skipped, and DeleteValue throws on a missing value, which is
@@ -270,6 +271,7 @@ Public Class SMAPAgent
                     regKey.DeleteValue("UseBRIDAVEX")
                 Catch ex As Exception
                 End Try
+                regKey.Close()
             End If
         End If
     End Sub
