@@ -137,7 +137,7 @@ Public Class frmProgress
         Static myResult As DialogResult
         If myResult = DialogResult.Cancel Then Exit Sub
         Application.DoEvents()
-        myResult = MessageBox.Show(ermsg, _LogText, MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button3)
+        myResult = MessageBox.Show(ermsg, _LogText, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Information, MessageBoxDefaultButton.Button3)
         Application.DoEvents()
         ' No stops the current operation through Abort and also marks the whole form as
         ' aborted.
@@ -208,14 +208,17 @@ Public Class frmProgress
                 Case PrgState.GENER
                     If FileServer.mfm IsNot Nothing Then FileServer.mfm.Init()
                     Dim cm As New Cad.CADClient : cm.CAD_Create_Object(False)
-                    ' _Cats is only set by Generate_Cats, so Nothing means a document
-                    ' generation.
-                    If _Cats Is Nothing Then
-                        m_gener.Generate(_Docs, cm)
-                    Else
-                        m_gener.GenerateCats(_Cats, cm)
-                    End If
-                    cm.Quit()
+                    Try
+                        ' _Cats is only set by Generate_Cats, so Nothing means a document
+                        ' generation.
+                        If _Cats Is Nothing Then
+                            m_gener.Generate(_Docs, cm)
+                        Else
+                            m_gener.GenerateCats(_Cats, cm)
+                        End If
+                    Finally
+                        cm.Quit()
+                    End Try
                 Case PrgState.SMART
                     SmartInstallerResultOK = m_Importer.Import_Smart(_objs, True, "SmartInstaller")
             End Select
@@ -340,7 +343,7 @@ Public Class frmProgress
     End Function
     Public Function Register_STD(ByVal regOpts As RegisterStandardOptions) As DialogResult
         ' Because an importer already exists, the inner call keeps this one.
-        m_Importer = New Import(IIf(bLog And regOpts.Log, sLogPath, ""), False)
+        m_Importer = New Import(IIf(bLog And regOpts.Log, sLogPath, ""), regOpts.Update)
         Return Register_STD(New CountableWrapStringDict(regOpts.Files), regOpts.CheckVer, regOpts.Scanlinks, regOpts.Log, regOpts.Update, regOpts.MultiPart, regOpts.FileStart)
     End Function
     'Use Register_STD(stg as Stringcollection, .....) if you have to add a group of Genericfiles (may be located in different folders) to 
