@@ -334,7 +334,7 @@ Partial Public Class RDBasicFunctions
 
         ' Get Cell Address
         '---------------------------------------------------------------------------------
-        Dim match As Match = Regex.Match(range, "[$]?(?<col1>[A-Z]+)[$]?(?<row1>\d+):[$]?(?<col2>[A-Z]+)[$]?(?<row2>\d+)")
+        Dim match As Match = Regex.Match(range, "[$]?(?<col1>[A-Z]+)[$]?(?<row1>\d+):[$]?(?<col2>[A-Z]+)[$]?(?<row2>\d+)", RegexOptions.IgnoreCase)
 
         Dim rowindex1 As Integer
         Dim column1 As String
