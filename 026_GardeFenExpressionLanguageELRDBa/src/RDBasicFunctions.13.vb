@@ -664,6 +664,7 @@ err_label:
         Dim processes As Process() = Process.GetProcessesByName(ProcessName)
         For Each prc As Process In processes
             pidList.Add(prc.Id)
+            prc.Dispose()
         Next
         Return pidList.ToArray
     End Function
