@@ -120,6 +120,7 @@ Partial Public Class RDBasicFunctions
    Public Shared Function DblArrayToListOfStructs(list As FMValue, ByVal [field] As String, ByVal values As Double()) As FMValue
 
       If Not list.SubType = Enumerate.TypeRD.E_SUBTYPE.List Then Throw New Exception("Only list values are accepted")
+      If list.List.Count = 0 Then Return list
       Dim vfirst As FMValue = list.List.Item(0)
       If vfirst.IsStructureType = False Then Throw New Exception("Only list of structured types are accepted")
       If vfirst.Structure.Contains([field]) = False Then Throw New Exception("Field " & [field] & " is unknown")
@@ -151,6 +152,7 @@ Partial Public Class RDBasicFunctions
    Public Shared Function IntArrayToListOfStructs(list As FMValue, ByVal [field] As String, ByVal values As Integer()) As FMValue
 
       If Not list.SubType = Enumerate.TypeRD.E_SUBTYPE.List Then Throw New Exception("Only list values are accepted")
+      If list.List.Count = 0 Then Return list
       Dim vfirst As FMValue = list.List.Item(0)
       If vfirst.IsStructureType = False Then Throw New Exception("Only list of structured types are accepted")
       If vfirst.Structure.Contains([field]) = False Then Throw New Exception("Field " & [field] & " is unknown")
