@@ -3205,9 +3205,10 @@ L0:
             If Not FileExist(fileName) Then Return False
 
             ' A file that no longer exists was already reported as not locked; an existing one
-            ' waits the second half before True.
+            ' is tried again after each sleep of the second half and is True if it stays locked.
             For i As Integer = 1 To ContinueIn \ 2
                 Thread.Sleep(50)
+                If Not IsFileLocked(fileName, 0) Then Return False
             Next
             Return True
         End Try
