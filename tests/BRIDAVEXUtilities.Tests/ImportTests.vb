@@ -48,4 +48,33 @@ Public Class ImportTests
             Directory.Delete(dir, True)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ImportStdReportsACategoryThatCannotBeWritten()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "imp_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim oldServer As String = Settings.DBServer, oldName As String = Settings.DBName, oldStd As String = Settings.StandardFolder
+        Try
+            ' The product database named in the settings does not exist.
+            Settings.DBServer = dir
+            Settings.DBName = "missing"
+            Settings.StandardFolder = dir
+            Dim smp As String = Path.Combine(dir, "screws.smp")
+            File.WriteAllText(smp,
+                "<smap type=""PART"" partGuid=""{P1}"" partVersion=""1"">" &
+                "<category guid=""{C1}"" version=""1"" branch=""Screws"" norm=""1"" catalog=""1"" specification=""Hex screw"">" &
+                "<doc file=""m6.par"" guid=""{G6}"" version=""1"" name=""M6""/>" &
+                "</category></smap>")
+
+            Dim errors As New List(Of String)
+            Dim imp As New Import(False)
+            AddHandler imp.ErrorOccurred, Sub(f As String, m As String) errors.Add(f)
+            imp.Import_STD(New CountableWrapStringDict(New String() {smp}), True, False, "register", False)
+
+            Assert.Equal(New String() {smp}, errors.ToArray())
+        Finally
+            Settings.DBServer = oldServer : Settings.DBName = oldName : Settings.StandardFolder = oldStd
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
 End Class
