@@ -26,6 +26,9 @@ Public Class RegisterStandardOptionsTests
             ' A file that can't be read gives the defaults.
             File.WriteAllText(xml, "not xml")
             Assert.Equal(1, RegisterStandardOptions.Read(xml).FileStart)
+            ' The failed read leaves the file closed, so the options can be written over it.
+            o.Write(xml)
+            Assert.Equal(2, RegisterStandardOptions.Read(xml).FileStart)
         Finally
             File.Delete(xml)
         End Try
