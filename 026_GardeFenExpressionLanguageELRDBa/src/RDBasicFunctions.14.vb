@@ -77,7 +77,6 @@ Partial Public Class RDBasicFunctions
     Public Shared Function EvalVBNet(command As String, ParamArray Param As FMValue()) As String
         Dim providerOptions As New Dictionary(Of String, String) From {
             {"CompilerVersion", "v3.5"}}
-        Dim provider As New Microsoft.VisualBasic.VBCodeProvider(providerOptions)
         Dim compilerparams As New CompilerParameters() With {
             .GenerateExecutable = False,
             .GenerateInMemory = True
@@ -113,18 +112,16 @@ Partial Public Class RDBasicFunctions
                                "End Namespace"
 
         Dim theMethodInfo As MethodInfo = Nothing
-        Try
-            SyncLock EvalVBNetCache
-                If Not EvalVBNetCache.TryGetValue(Helper, theMethodInfo) Then
+        SyncLock EvalVBNetCache
+            If Not EvalVBNetCache.TryGetValue(Helper, theMethodInfo) Then
+                Using provider As New Microsoft.VisualBasic.VBCodeProvider(providerOptions)
                     Dim compilerResults As CompilerResults = provider.CompileAssemblyFromSource(compilerparams, Helper)
                     If compilerResults.Errors.Count > 0 Then Throw New System.Exception("Invalid VBNetExpression: " & compilerResults.Errors(0).ErrorText)
                     theMethodInfo = compilerResults.CompiledAssembly.GetType("ns.class1").GetMethod("Evaluate")
-                    EvalVBNetCache.Add(Helper, theMethodInfo)
-                End If
-            End SyncLock
-        Finally
-            provider.Dispose()
-        End Try
+                End Using
+                EvalVBNetCache.Add(Helper, theMethodInfo)
+            End If
+        End SyncLock
         Dim paramValues(Param.Count - 1) As Object
         For i As Integer = 0 To Param.Count - 1
             paramValues(i) = FMValue.ToDotNetObject(Param(i), GetType(Object))
