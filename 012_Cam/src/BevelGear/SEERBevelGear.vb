@@ -323,7 +323,7 @@ Namespace BevelGear
 			Set(ByVal Val As Double)
 				' Evaluated at compile time from degrees, giving about 0.1745 for the 10 used
 				' here.
-				Const cMin As Double = 10 / 180 * CDbl(Math.PI)
+				Const cMin As Double = 10 / 180 * Math.PI
 				Const cMax As Double = 0.523598950131224
 				' The lower bound is inclusive and the upper bound exclusive. cMin is built in
 				' radians from degrees, like the defaults in Init, so cMax must be given in
@@ -338,7 +338,7 @@ Namespace BevelGear
 				SpiralAngle = mSpiralAngle
 			End Get
 			Set(ByVal Val As Double)
-				Const cMin As Double = 0 / 180 * CDbl(Math.PI)
+				Const cMin As Double = 0 / 180 * Math.PI
 				Const cMax As Double = 0.6108654127309405
 				' Zero is accepted, which permits a straight-tooth setting, and cMax itself is
 				' rejected. The default of 0 set in Init sits on the inclusive lower edge.
@@ -1379,7 +1379,7 @@ Namespace BevelGear
 			Set(ByVal Val As Double)
 				' Built in radians from degrees, like the other angle bounds, so cMax is in
 				' radians as well.
-				Const cMin As Double = 44 / 180 * CDbl(Math.PI)
+				Const cMin As Double = 44 / 180 * Math.PI
 				Const cMax As Double = 2.0943952769261207
 				' The bounds here are the reverse of PressureAngle and SpiralAngle. The lower
 				' bound is exclusive and the upper bound inclusive, so a value exactly equal to

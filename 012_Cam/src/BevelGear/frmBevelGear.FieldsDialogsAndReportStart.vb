@@ -58,25 +58,25 @@ Partial Friend Class frmBevelGear
 
             ' The current guide settings are copied into the option buttons so the dialog opens
             ' showing them.
-            If CType(BevelGear.Guide.StrengthCalculation, SEERBevelGuide.BevelStrengthCalulation) = SEERBevelGuide.BevelStrengthCalulation.Simple Then
+            If BevelGear.Guide.StrengthCalculation = SEERBevelGuide.BevelStrengthCalulation.Simple Then
                 Formopt.optionStrengthCal_0.Checked = True
             Else
                 Formopt.optionStrengthCal_1.Checked = True
             End If
-            If CType(BevelGear.Guide.StrengthCalculation2, SEERBevelGuide.BevelStrengthCalculation2) = SEERBevelGuide.BevelStrengthCalculation2.StrengthCheck Then
+            If BevelGear.Guide.StrengthCalculation2 = SEERBevelGuide.BevelStrengthCalculation2.StrengthCheck Then
                 Formopt.optionStrengthCal2_0.Checked = True
             ElseIf BevelGear.Guide.StrengthCalculation2 = SEERBevelGuide.BevelStrengthCalculation2.MaterialValues Then
                 Formopt.optionStrengthCal2_1.Checked = True
             ElseIf BevelGear.Guide.StrengthCalculation2 = SEERBevelGuide.BevelStrengthCalculation2.GeometryDesign Then
                 Formopt.optionStrengthCal2_2.Checked = True
             End If
-            If CType(BevelGear.Guide.DistributionCorrection, SEERBevelGuide.BevelDistributionCorrection) = SEERBevelGuide.BevelDistributionCorrection.User Then
+            If BevelGear.Guide.DistributionCorrection = SEERBevelGuide.BevelDistributionCorrection.User Then
                 Formopt.optionDistributionCorrection_0.Checked = True
             Else
                 Formopt.optionDistributionCorrection_1.Checked = True
             End If
 
-            If CType(BevelGear.Guide.LaodCalculation, SEERBevelGuide.BevelLoadCalculation) = SEERBevelGuide.BevelLoadCalculation.FindTorque Then
+            If BevelGear.Guide.LaodCalculation = SEERBevelGuide.BevelLoadCalculation.FindTorque Then
                 Formopt.optionLoadCal_0.Checked = True
             ElseIf BevelGear.Guide.LaodCalculation = SEERBevelGuide.BevelLoadCalculation.FindPower Then
                 Formopt.optionLoadCal_1.Checked = True
@@ -119,7 +119,7 @@ Partial Friend Class frmBevelGear
 
                 ' Advanced factors only matter for the advanced strength calculation, so the
                 ' button follows that choice.
-                If CType(BevelGear.Guide.StrengthCalculation, SEERBevelGuide.BevelStrengthCalulation) = SEERBevelGuide.BevelStrengthCalulation.Simple Then
+                If BevelGear.Guide.StrengthCalculation = SEERBevelGuide.BevelStrengthCalulation.Simple Then
                     Me.btnAdvanced.Enabled = False
                 Else
                     Me.btnAdvanced.Enabled = True
