@@ -328,7 +328,7 @@ Partial Friend Class frmBevelGear
 
             Focus = 0
 
-            SEList1.GetItem(ItemX, 1, 4109, Focus, Nothing, var2, Nothing, GlobalID, Nothing, Nothing, Nothing, Nothing, Nothing, var3)
+            SEList1.GetItem(ItemX, 1, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtCellItemType, Focus, Nothing, var2, Nothing, GlobalID, Nothing, Nothing, Nothing, Nothing, Nothing, var3)
 
             'Finding Item focus
             str_item = Convert.ToInt32(Convert.ToString(GlobalID))

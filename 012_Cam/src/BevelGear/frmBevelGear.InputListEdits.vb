@@ -34,7 +34,7 @@ Partial Friend Class frmBevelGear
 
         Try
 
-            SEList1.GetItem(hitemS, 1, 4109, stritem, Nothing, strvalue,
+            SEList1.GetItem(hitemS, 1, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtCellItemType, stritem, Nothing, strvalue,
                             Nothing, stricon, Nothing, Nothing, Nothing,
                             Nothing, Nothing, strvalue_unit)
         Catch ex As Exception
@@ -195,7 +195,7 @@ Partial Friend Class frmBevelGear
 
         ' Column 0 has already returned, so hColumn here selects the P or G cell of the edited
         ' row.
-        SEList2.GetItem(hitemS, CInt(hColumn), 4109, stritem, Nothing, strvalue,
+        SEList2.GetItem(hitemS, CInt(hColumn), SELISTCTRLXLib.SELVColFmtMask.SELVColFmtCellItemType, stritem, Nothing, strvalue,
                         Nothing, stricon, Nothing, Nothing, Nothing,
                         Nothing, Nothing, strvalue_unit)
 

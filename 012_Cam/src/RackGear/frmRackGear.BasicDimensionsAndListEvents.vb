@@ -173,7 +173,7 @@ Partial Class frmRackGear
 
         Me.Cursor = Cursors.WaitCursor
         Dim FormType As Object, item_text As Object
-        SELGearingParameters.GetItem(e.hItem, e.hColumn, 4109, iImage, Nothing, hCode, Nothing, FormType, Nothing, Nothing, Nothing, Nothing, Nothing, hString)
+        SELGearingParameters.GetItem(e.hItem, e.hColumn, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtCellItemType, iImage, Nothing, hCode, Nothing, FormType, Nothing, Nothing, Nothing, Nothing, Nothing, hString)
         Dim iButton1 As Integer
 
         iButton1 = CInt(Convert.ToString(iImage))

@@ -27,7 +27,7 @@ Partial Friend Class frmRackGear
         objdoc = objApp.ActiveDocument
         ' The value is read from column 1 whatever hColumn is; hColumn is used only when writing
         ' back.
-        SELGearingParameters.GetItem(hItem, 1, 4109, resultColItem, Nothing, selectedText, Nothing, itemNo, Nothing, Nothing, Nothing, Nothing, Nothing, iColHandle)
+        SELGearingParameters.GetItem(hItem, 1, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtCellItemType, resultColItem, Nothing, selectedText, Nothing, itemNo, Nothing, Nothing, Nothing, Nothing, Nothing, iColHandle)
         Select Case Convert.ToInt32(Convert.ToString(itemNo))
             Case 1
                 ' Unitless entries go through the regional helpers instead of UnitsOfMeasure, so
@@ -85,7 +85,7 @@ Partial Friend Class frmRackGear
         objApp = GetObject(, "SolidEdge.Application")
         objdoc = objApp.ActiveDocument
         ' Unlike the gearing list, the value is read from the column that was edited.
-        SELCalculationParameters.GetItem(hItem, hColumn, 4109, resultColItem, Nothing, selectedText, Nothing, itemNo, Nothing, Nothing, Nothing, Nothing, Nothing, iColHandle)
+        SELCalculationParameters.GetItem(hItem, hColumn, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtCellItemType, resultColItem, Nothing, selectedText, Nothing, itemNo, Nothing, Nothing, Nothing, Nothing, Nothing, iColHandle)
         Select Case Convert.ToInt32(Convert.ToString(itemNo))
             Case 1
                 ' Column 1 holds the rack value and column 2 the pinion value, and each has its

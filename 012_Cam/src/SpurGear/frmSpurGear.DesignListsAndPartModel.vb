@@ -177,7 +177,7 @@ Partial Friend Class frmSpurGear
         Dim item_type As Object = Nothing
 
         If CInt(hColumn) = 0 Then Exit Sub
-        SEList1.GetItem(hItem, hColumn, 4109, hitem1, Nothing, item_Text, Nothing, item_type, Nothing, Nothing, Nothing, Nothing, Nothing, Flags1)
+        SEList1.GetItem(hItem, hColumn, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtCellItemType, hitem1, Nothing, item_Text, Nothing, item_type, Nothing, Nothing, Nothing, Nothing, Nothing, Flags1)
         Dim Text As String = CStr(item_Text)
         Dim RowNumber As Integer = Convert.ToInt32(Convert.ToString(item_type))
 

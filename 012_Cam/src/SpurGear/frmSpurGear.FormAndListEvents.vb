@@ -235,7 +235,7 @@ Partial Friend Class frmSpurGear
         Dim retFontUnderline As Object = Nothing
         Dim retFontColor As Object = Nothing
         Dim retTooltipText As Object = Nothing
-        Call SEList1.GetItem(hItemClicked, 1, 4109, hColumnData, retTextLen, userData, retImage, retPropertyID, retFontBold, retFontItalic, retFontUnderline, retFontColor, retTooltipText, hItemData)
+        Call SEList1.GetItem(hItemClicked, 1, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtCellItemType, hColumnData, retTextLen, userData, retImage, retPropertyID, retFontBold, retFontItalic, retFontUnderline, retFontColor, retTooltipText, hItemData)
         ' The property ID stored on the clicked row decides the action. 10 opens the service
         ' factor dialog, 11 opens the shaft mounting dialog, and any other row does nothing.
         Select Case Convert.ToInt32(Convert.ToString(retPropertyID))

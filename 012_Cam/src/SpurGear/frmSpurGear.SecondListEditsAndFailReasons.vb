@@ -35,7 +35,7 @@ Partial Friend Class frmSpurGear
 			Exit Sub
 		End If
 
-		SEList2.GetItem(hItem, hColumn, 4109, hitem1, Nothing, item_Text, Nothing, item_type, Nothing, (Nothing), (Nothing), (Nothing), (Nothing), Flags1)
+		SEList2.GetItem(hItem, hColumn, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtCellItemType, hitem1, Nothing, item_Text, Nothing, item_type, Nothing, (Nothing), (Nothing), (Nothing), (Nothing), Flags1)
 
 		Select Case Convert.ToInt32(Convert.ToString(item_type))
 

@@ -328,7 +328,7 @@ Partial Friend Class frmWormGear
 
         ' lData receives the data value stored with the clicked row, and that value chooses the
         ' action below.
-        SEListCtrl1.GetItem(e.hItem, 1, 4109, hItem2, Nothing, lType, Nothing, lData, Nothing, Nothing, Nothing, Nothing, Nothing, 0)
+        SEListCtrl1.GetItem(e.hItem, 1, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtCellItemType, hItem2, Nothing, lType, Nothing, lData, Nothing, Nothing, Nothing, Nothing, Nothing, 0)
 
         Select Case System.Convert.ToInt32(System.Convert.ToString(lData))
 

@@ -21,7 +21,7 @@ Partial Friend Class frmWormGear
         Dim app As SolidEdge.Framework.Interop.Application = GetObject(, "SolidEdge.Application")
         Dim doc As SolidEdge.Framework.Interop.SolidEdgeDocument = app.ActiveDocument
 
-        SEListCtrl1.GetItem(hItem, hColumn, 4109, varItemValue,
+        SEListCtrl1.GetItem(hItem, hColumn, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtCellItemType, varItemValue,
                        Nothing, varDispValue, Nothing, lngType, Nothing, Nothing,
                        Nothing, Nothing, Nothing, varTypeDescrip)
 
@@ -89,7 +89,7 @@ Partial Friend Class frmWormGear
         Dim app As SolidEdge.Framework.Interop.Application = GetObject(, "SolidEdge.Application")
         Dim doc As SolidEdge.Framework.Interop.SolidEdgeDocument = app.ActiveDocument
 
-        SEListCtrl2.GetItem(hItem, hColumn, 4109, varItemValue,
+        SEListCtrl2.GetItem(hItem, hColumn, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtCellItemType, varItemValue,
                        Nothing, varDispValue, Nothing, lngType, Nothing, Nothing,
                        Nothing, Nothing, Nothing, varTypeDescrip)
 
