@@ -448,10 +448,10 @@ Partial Friend Class frmRackGear
         p = RackGear.CircularPitchPinionResult * 1000   'Circular_pitch
         phi = (Math.Tan(cPressureAngle / 180 * Math.PI) - (cPressureAngle / 180 * Math.PI))
 
-        Dim Temp_Var_0 As Double
-        Temp_Var_0 = (cBaseDiameter * ((p / 2.0 / cPitchDiameter) + phi)) + (2 * cToothRootRadius)
+        Dim BaseThicknessWithFillets As Double
+        BaseThicknessWithFillets = (cBaseDiameter * ((p / 2.0 / cPitchDiameter) + phi)) + (2 * cToothRootRadius)
 
-        If Temp_Var_0 > RackGear.BaseCircularPitchResult * 1000 Then
+        If BaseThicknessWithFillets > RackGear.BaseCircularPitchResult * 1000 Then
             Root_Flag = 1
         End If
 
