@@ -15,7 +15,7 @@ Partial Friend Class frmRackGear
 
     ''' <summary>Inserts a row with its caption and gives back its handle.</summary>
     Private Function AddResultRow(ByVal Grid As AxSELISTCTRLXLib.AxSEListCtrlX, ByVal Caption As String) As Object
-        Return Grid.InsertItem(0, CType(-65534, SELVInsertAfter), 1, Caption, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
+        Return Grid.InsertItem(0, SELVInsertAfter.SELVInsertLast, 1, Caption, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
     End Function
 
     ''' <summary>Sets a read-only value cell of a row.</summary>

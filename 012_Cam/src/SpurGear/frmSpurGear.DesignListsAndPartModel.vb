@@ -15,7 +15,7 @@ Partial Friend Class frmSpurGear
     ' values are those of the report (InitializeReportFor_Inputs and _Results); the last argument
     ' of SetItem is the row number, which CollectSEList1/2 and SEList1_OnItemClicked read back.
 
-    Private Const InsertLast As SELVInsertAfter = CType(-65534, SELVInsertAfter)
+    Private Const InsertLast As SELVInsertAfter = SELVInsertAfter.SELVInsertLast
 
     Private Function AddSpurRow(ByVal List As AxSELISTCTRLXLib.AxSEListCtrlX, ByVal Caption As String) As Object
         Return List.InsertItem(0, InsertLast, 1, Caption, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)

@@ -81,7 +81,7 @@ Partial Friend Class frmWormGear
 
     ''' <summary>Adds a read-only row: its caption and one value per further column.</summary>
     Private Sub AddWormRow(ByVal List As AxSELISTCTRLXLib.AxSEListCtrlX, ByVal Caption As String, ByVal ParamArray Values() As String)
-        Dim Row As Object = List.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, Caption, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
+        Dim Row As Object = List.InsertItem(0, SELISTCTRLXLib.SELVInsertAfter.SELVInsertLast, 1, Caption, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
         For c As Integer = 0 To Values.Length - 1
             List.SetItem(Row, c + 1, 5, 0, 0, Values(c), 0, 0, "", 0, 0, 0, 0, 0)
         Next
