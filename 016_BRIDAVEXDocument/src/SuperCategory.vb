@@ -94,22 +94,22 @@ Public Class SuperCategory : Inherits Category
                         colCaption = "DOC_" & da.ToString
                         Select Case da
                             Case DOCATTRIB.DISPLAY_PATH
-                                row(colCaption) = CType(doc, DBDocument).DisplayPathText
+                                row(colCaption) = doc.DisplayPathText
                             Case DOCATTRIB.PART_NAME
-                                row(colCaption) = CType(doc, DBDocument).PartName
+                                row(colCaption) = doc.PartName
                             Case DOCATTRIB.DOC_VERNUM
-                                row(colCaption) = CType(doc, DBDocument).DisplayVersion
+                                row(colCaption) = doc.DisplayVersion
                             Case DOCATTRIB.DOC_REVNUM
-                                row(colCaption) = CType(doc, DBDocument).DisplayRevision
+                                row(colCaption) = doc.DisplayRevision
                             Case DOCATTRIB.DOC_STN
                                 row(colCaption) = doc.DisplayStatus
                                 ' The SORT column holds the numeric status id, so sorting follows
                                 ' status order, not the display text.
-                                row("SORT" & colCaption) = CType(doc, DBDocument).StatusID
+                                row("SORT" & colCaption) = doc.StatusID
                             Case DOCATTRIB.DOC_PRT
-                                row(colCaption) = CType(doc, DBDocument).DisplayPriority
+                                row(colCaption) = doc.DisplayPriority
                             Case DOCATTRIB.DOC_EXT
-                                row(colCaption) = CType(doc, FileDocument).DisplayExtension.ToUpper
+                                row(colCaption) = doc.DisplayExtension.ToUpper
                             Case Else
                                 row(colCaption) = doc.Val(da)
                         End Select
