@@ -82,7 +82,7 @@ Public Class QSClient
 
 	' local copy of a server file
 	Protected Shared Function getLocalFile(srvFile As String) As String
-		Dim localFile As String = BuildPath(tmpDir, GetFileName(CStr(srvFile)))
+		Dim localFile As String = BuildPath(tmpDir, GetFileName(srvFile))
 		If Not FileExists(localFile) Then
 			' The local name carries the version number, so a newer server version gets a new
 			' name. Older local copies of the same kind are removed only after the copy
