@@ -221,7 +221,7 @@ Public Class QSClient
 	Protected Shared Function GetCatList(rowCat As QSListSet.CatElementRow) As BRIDAVEX.Base.CatList
 		' -1 means the element applies to every version of the category, so only the GUID is
 		' matched.
-		If rowCat.OutCatVer = -1 Then
+		If rowCat.OutCatVer = VERSION_ALL Then
 			Dim catList As New BRIDAVEX.Base.CatListGUID
 			catList.Add(rowCat.OutCatGUID)
 			Return catList
@@ -268,7 +268,7 @@ Public Class QSClient
        ' for all versions.
        Return String.Format(SELECT_STR_NUM2VAL_STR, QSList.CatElement.TableName, _
 	QSList.CatElement.InCatGUIDColumn.ColumnName, docInfo.CategoryGUIDVer.GUID, _
-	QSList.CatElement.InCatVerColumn.ColumnName, docInfo.CategoryGUIDVer.Version.ToInteger, -1, _
+	QSList.CatElement.InCatVerColumn.ColumnName, docInfo.CategoryGUIDVer.Version.ToInteger, VERSION_ALL, _
 	QSList.CatElement.CoordinateColumn.ColumnName, Replace(CSName, "'", "''"))
 		End Function
 	End Class
