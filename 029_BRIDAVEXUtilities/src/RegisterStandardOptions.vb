@@ -44,8 +44,7 @@ Public Class RegisterStandardOptions
 
             Dim s As New XmlSerializer(GetType(RegisterStandardOptions))
             Using reader As New StreamReader(xml)
-                Dim rso As RegisterStandardOptions = CType(s.Deserialize(reader), RegisterStandardOptions)
-                Return rso
+                Return CType(s.Deserialize(reader), RegisterStandardOptions)
             End Using
 
         Catch ex As Exception

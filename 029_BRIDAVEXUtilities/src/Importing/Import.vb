@@ -499,9 +499,7 @@ Namespace Importing
                     Dim D As New StdDocument(sPath)
                     Try
 
-                        Dim specDOc As DOCATTRIB()
-                        specDOc = Core.DocAll
-                        DB.DBDoc.GetDoc(sPath, D, specDOc)
+                        DB.DBDoc.GetDoc(sPath, D, Core.DocAll)
 
                     Catch ex As FileDocument.NCFCannotResolveException
                         _Logger.Log(ex.Message)
