@@ -829,7 +829,7 @@ Namespace Importing
                 If _Update Then
                     Dim id As Integer = DB.DBDoc.Get_DocID_By_FilePath(sPath)
                     If id > 0 Then
-                        DB.DBDoc.UpdateStatus(id, 255)
+                        DB.DBDoc.UpdateStatus(id, STATUS.MISSING)
                     End If
                     Return id
                 Else
@@ -950,7 +950,7 @@ Namespace Importing
                 If _Update Then
                     Dim id As Integer = DB.DBDoc.Get_DocID_By_FilePath(p)
                     If id > 0 Then
-                        DB.DBDoc.UpdateStatus(id, 255)
+                        DB.DBDoc.UpdateStatus(id, STATUS.MISSING)
                     End If
                 Else
                     Exit Sub
