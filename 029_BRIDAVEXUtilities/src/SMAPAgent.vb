@@ -213,11 +213,9 @@ Public Class SMAPAgent
         Next
         ' Both values get a fresh GUID on every run, so each differs from the one written last
         ' time.
-        Dim guid1 As Guid = System.Guid.NewGuid()
-        RegServer.SaveMachineSetting("AddTool", "refresh", guid1.ToString())
+        RegServer.SaveMachineSetting("AddTool", "refresh", System.Guid.NewGuid().ToString())
 
-        Dim guid2 As Guid = System.Guid.NewGuid()
-        RegServer.SaveMachineSetting("AddTool", "RefreshSM", guid2.ToString())
+        RegServer.SaveMachineSetting("AddTool", "RefreshSM", System.Guid.NewGuid().ToString())
 
         ' RefreshSM decides whether the SmartWork add-in is registered (IniReg) or unregistered
         ' (DeleteReg).
