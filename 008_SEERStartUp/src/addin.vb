@@ -84,7 +84,6 @@ Public Class addin
     '                   This argument can be used with Advise/Unadvise to 
     '                   connect an add-in specific event handler to the add-in.
     '
-    ' Step 6: Add method to set up main AddIn options.
 
     Private pAddin As SolidEdge.Framework.Interop.AddIn
     Private pApplication As SolidEdge.Framework.Interop.Application

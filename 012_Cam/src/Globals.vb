@@ -13,7 +13,7 @@ Module Globals
     Public Sub SetWindowTheme(hWnd As IntPtr, pszSubAppName As String, pszSubIdList As String)
     End Sub
 
-    'Changed to make all buttons in the application FlatStyle
+    'Makes every button under the passed control FlatStyle.System
     Public Sub SetFlatStyleForAllButtons(parent As Control)
         ' Recurses through the whole control tree, so buttons inside panels, group boxes and tab
         ' pages are restyled too.
@@ -27,7 +27,7 @@ Module Globals
         Next
     End Sub
 
-    'Changed to make all textboxes in the application BackColor
+    'Gives every text box under the passed control the SystemColors.Window back colour
     Public Sub SetBackColorForAllTextBoxes(parent As Control)
         Dim argb As Integer
 

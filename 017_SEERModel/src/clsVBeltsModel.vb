@@ -38,15 +38,12 @@ Public Class clsVBeltsModel
     Dim i As Short
     Dim lngStatus As Integer
 
-    'Codes added on 8 July 2004
     Dim objFinRevCut As SolidEdge.Part.Interop.RevolvedCutout
     Dim objRPAxisLine As SolidEdge.FrameworkSupport.Interop.Line2d
     Dim objRPProfile As SolidEdge.Part.Interop.Profile
     Dim objRPRAxis As SolidEdge.Part.Interop.RefAxis
-    'codes added on 14 Feb 2008
     Private objRefPlane(2) As SolidEdge.Part.Interop.RefPlane
     Private objWindow As SolidEdge.Framework.Interop.Window
-    'End.
     Dim j As Integer
 
     Dim objFirstPart As Object

@@ -54,7 +54,6 @@ Public Class clsWormGearsModel
     'Relations Declaration
     Dim objRelns As SolidEdge.FrameworkSupport.Interop.Relations2d
 
-    'Codes added on 14 July 2004
     Dim objHelixCuts As SolidEdge.Part.Interop.HelixCutouts
     Dim objHelixCut As SolidEdge.Part.Interop.HelixCutout
     Dim objExtCut1 As SolidEdge.Part.Interop.ExtrudedCutout
@@ -79,10 +78,8 @@ Public Class clsWormGearsModel
     Dim lngStatus As Integer
     Dim objRPAngular As SolidEdge.Part.Interop.RefPlane
 
-    'codes added on 14 Feb 2008
     Private objRefPlane(2) As SolidEdge.Part.Interop.RefPlane
     Private objWindow As SolidEdge.Framework.Interop.Window
-    'End.
     Public Structure SystemNames
         Dim ToothFeatureName As String
         Dim ToothPatternName As String

@@ -1741,7 +1741,7 @@ Module Chains_Cal
         ' The required coefficients are looked up by chain speed and by sprocket speed, each for
         ' this pitch. 0 or -1 means no value was found.
         d_sta = GetInterPolationResult(eCircumVelocity, Out_ChainPitch, "Chain_StaticCoefficient", "Velocity")
-        d_dyn = GetInterPolationResult(eSpeed, Out_ChainPitch, "Chain_DynamicCoefficient", "RPM")   ' code modified for displaying M/L messages
+        d_dyn = GetInterPolationResult(eSpeed, Out_ChainPitch, "Chain_DynamicCoefficient", "RPM")
         ' Joint pressure is total force / (pin diameter × inner link width × strands). For example
         ' 860 N, 4.45 mm, 11.18 mm and one strand give 17.29 N/mm².
         Out_CalJointPressure = (eTotalForce) / (Out_BearingPinDiameter * Out_WidthInnerLink * eNoOfStrands)
@@ -1822,7 +1822,7 @@ Module Chains_Cal
         Dim stemp As String
         Dim d_sta, d_dyn As Double
         d_sta = GetInterPolationResult(eCircumVelocity, Out_ChainPitch, "Chain_StaticCoefficient", "Velocity")
-        d_dyn = GetInterPolationResult(eSpeed, Out_ChainPitch, "Chain_DynamicCoefficient", "RPM")   ' code modified for displaying M/L messages
+        d_dyn = GetInterPolationResult(eSpeed, Out_ChainPitch, "Chain_DynamicCoefficient", "RPM")
         If d_sta = 0 Or d_sta = -1 Then
             FailureNumber = 17
             FailureString = FailureString + CStr(FailureNumber) + "##"

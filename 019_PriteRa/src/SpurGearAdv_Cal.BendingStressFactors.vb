@@ -193,7 +193,7 @@ L0:
             Dim del_sub_alpha_dash_ybetalim As Double
             ' The running-in limit is the larger of half FH_beta and 0.005 times the load per face
             ' width.
-            If (0.5 * FH_beta) > (0.005 * (Wm_tmp / b1)) Then 'change in  28/03/2022 based on sir inputs
+            If (0.5 * FH_beta) > (0.005 * (Wm_tmp / b1)) Then
                 del_sub_alpha_dash_ybetalim = (0.5 * FH_beta)
             Else
                 del_sub_alpha_dash_ybetalim = 0.005 * (Wm_tmp / b1)

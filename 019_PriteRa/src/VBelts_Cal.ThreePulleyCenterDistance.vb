@@ -1,6 +1,5 @@
 Partial Module VBelts_Cal
 
-    ' Added for CD_3
     Function getCD_3(ByVal CD_12 As Double, ByVal CD_23 As Double, ByVal CD_13 As Double, _
                      ByVal PitchDia_P1 As Double, ByVal PitchDia_P2 As Double, ByVal PitchDia_P3 As Double, _
                      ByVal BeltPitchLen As Double, ByVal CD13Flag As Integer, ByVal CD23Flag As Integer, _
