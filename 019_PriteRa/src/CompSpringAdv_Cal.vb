@@ -2639,17 +2639,17 @@ L0:
         Dim bOutputs As clsCompSpringC.Struct_CompSpgOutPuts
 
         If CalIndex = 1 Or CalIndex = 2 Then
-            If Double.IsInfinity(CDbl(FullLength)) Or Double.IsNaN(CDbl(FullLength)) Then
+            If Double.IsInfinity(FullLength) Or Double.IsNaN(FullLength) Then
                 bOutputs.txtfulllength_1 = 0
             Else
                 bOutputs.txtfulllength_1 = FullLength
             End If
-            If Double.IsInfinity(CDbl(PreLength)) Or Double.IsNaN(CDbl(PreLength)) Then
+            If Double.IsInfinity(PreLength) Or Double.IsNaN(PreLength) Then
                 bOutputs.txtprelength_1 = 0
             Else
                 bOutputs.txtprelength_1 = PreLength
             End If
-            If Double.IsInfinity(CDbl(St)) Or Double.IsNaN(CDbl(St)) Then
+            If Double.IsInfinity(St) Or Double.IsNaN(St) Then
                 bOutputs.txtcompression_1 = 0
             Else
                 bOutputs.txtcompression_1 = St
@@ -2658,22 +2658,22 @@ L0:
 
 
         If CalIndex = 3 Then
-            If Double.IsInfinity(CDbl(lFL - DFmin)) Or Double.IsNaN(CDbl(lFL - DFmin)) Then
+            If Double.IsInfinity(lFL - DFmin) Or Double.IsNaN(lFL - DFmin) Then
                 bOutputs.txtprelength_1 = 0
             Else
                 bOutputs.txtprelength_1 = lFL - DFmin
             End If
-            If Double.IsInfinity(CDbl(FullLength)) Or Double.IsNaN(CDbl(FullLength)) Then
+            If Double.IsInfinity(FullLength) Or Double.IsNaN(FullLength) Then
                 bOutputs.txtfulllength_1 = 0
             Else
                 bOutputs.txtfulllength_1 = FullLength
             End If
-            If Double.IsInfinity(CDbl(St)) Or Double.IsNaN(CDbl(St)) Then
+            If Double.IsInfinity(St) Or Double.IsNaN(St) Then
                 bOutputs.txtcompression_1 = 0
             Else
                 bOutputs.txtcompression_1 = St
             End If
-            If Double.IsInfinity(CDbl(Math.Round((LN - 2), 0))) Or Double.IsNaN(CDbl(Math.Round((LN - 2), 0))) Then
+            If Double.IsInfinity(Math.Round((LN - 2), 0)) Or Double.IsNaN(Math.Round((LN - 2), 0)) Then
                 bOutputs.txtcoils = 0
             Else
                 bOutputs.txtcoils = Math.Round((LN - 2), 0)
@@ -2681,22 +2681,22 @@ L0:
         End If
 
         If CalIndex = 4 Then
-            If Double.IsInfinity(CDbl(lFL - DFmin)) Or Double.IsNaN(CDbl(lFL - DFmin)) Then
+            If Double.IsInfinity(lFL - DFmin) Or Double.IsNaN(lFL - DFmin) Then
                 bOutputs.txtprelength_1 = 0
             Else
                 bOutputs.txtprelength_1 = lFL - DFmin
             End If
-            If Double.IsInfinity(CDbl(FullLength)) Or Double.IsNaN(CDbl(FullLength)) Then
+            If Double.IsInfinity(FullLength) Or Double.IsNaN(FullLength) Then
                 bOutputs.txtfulllength_1 = 0
             Else
                 bOutputs.txtfulllength_1 = FullLength
             End If
-            If Double.IsInfinity(CDbl(St)) Or Double.IsNaN(CDbl(St)) Then
+            If Double.IsInfinity(St) Or Double.IsNaN(St) Then
                 bOutputs.txtcompression_1 = 0
             Else
                 bOutputs.txtcompression_1 = St
             End If
-            If Double.IsInfinity(CDbl(Math.Round((LN - 2), 0))) Or Double.IsNaN(CDbl(Math.Round((LN - 2), 0))) Then
+            If Double.IsInfinity(Math.Round((LN - 2), 0)) Or Double.IsNaN(Math.Round((LN - 2), 0)) Then
                 bOutputs.txtcoils = 0
             Else
                 bOutputs.txtcoils = Math.Round((LN - 2), 0)
@@ -2705,19 +2705,19 @@ L0:
 
 
         If CalIndex = 5 Or CalIndex = 6 Then
-            If Double.IsInfinity(CDbl(lFL - DFmin)) Or Double.IsNaN(CDbl(lFL - DFmin)) Then
+            If Double.IsInfinity(lFL - DFmin) Or Double.IsNaN(lFL - DFmin) Then
                 bOutputs.txtprelength_1 = 0
             Else
                 bOutputs.txtprelength_1 = lFL - DFmin
             End If
             ' In the check paths, the full length is derived as pre length minus stroke rather
             ' than taken from the input.
-            If Double.IsInfinity(CDbl(bOutputs.txtprelength_1 - St)) Or Double.IsNaN(CDbl(bOutputs.txtprelength_1 - St)) Then
+            If Double.IsInfinity(bOutputs.txtprelength_1 - St) Or Double.IsNaN(bOutputs.txtprelength_1 - St) Then
                 bOutputs.txtfulllength_1 = 0
             Else
                 bOutputs.txtfulllength_1 = bOutputs.txtprelength_1 - St
             End If
-            If Double.IsInfinity(CDbl(St)) Or Double.IsNaN(CDbl(St)) Then
+            If Double.IsInfinity(St) Or Double.IsNaN(St) Then
                 bOutputs.txtcompression_1 = 0
             Else
                 bOutputs.txtcompression_1 = St
@@ -2727,27 +2727,27 @@ L0:
 
 
         If CalIndex = 7 Or CalIndex = 8 Then
-            If Double.IsInfinity(CDbl(lFL - DFmin)) Or Double.IsNaN(CDbl(lFL - DFmin)) Then
+            If Double.IsInfinity(lFL - DFmin) Or Double.IsNaN(lFL - DFmin) Then
                 bOutputs.txtprelength_1 = 0
             Else
                 bOutputs.txtprelength_1 = lFL - DFmin
             End If
-            If Double.IsInfinity(CDbl(bOutputs.txtprelength_1 - St)) Or Double.IsNaN(CDbl(bOutputs.txtprelength_1 - St)) Then
+            If Double.IsInfinity(bOutputs.txtprelength_1 - St) Or Double.IsNaN(bOutputs.txtprelength_1 - St) Then
                 bOutputs.txtfulllength_1 = 0
             Else
                 bOutputs.txtfulllength_1 = bOutputs.txtprelength_1 - St
             End If
-            If Double.IsInfinity(CDbl(St)) Or Double.IsNaN(CDbl(St)) Then
+            If Double.IsInfinity(St) Or Double.IsNaN(St) Then
                 bOutputs.txtcompression_1 = 0
             Else
                 bOutputs.txtcompression_1 = St
             End If
-            If Double.IsInfinity(CDbl(Fmin)) Or Double.IsNaN(CDbl(Fmin)) Then
+            If Double.IsInfinity(Fmin) Or Double.IsNaN(Fmin) Then
                 bOutputs.txtminimumforce = 0
             Else
                 bOutputs.txtminimumforce = Fmin
             End If
-            If Double.IsInfinity(CDbl(FMax)) Or Double.IsNaN(CDbl(FMax)) Then
+            If Double.IsInfinity(FMax) Or Double.IsNaN(FMax) Then
                 bOutputs.txtmaximumforce = 0
             Else
                 bOutputs.txtmaximumforce = FMax
@@ -2755,73 +2755,73 @@ L0:
 
         End If
 
-        If Double.IsInfinity(CDbl(lFL)) Or Double.IsNaN(CDbl(lFL)) Then
+        If Double.IsInfinity(lFL) Or Double.IsNaN(lFL) Then
             bOutputs.txtfreelength = 0
         Else
             bOutputs.txtfreelength = lFL
         End If
 
-        If Double.IsInfinity(CDbl(Math.Round((LN - 2), 0))) Or Double.IsNaN(CDbl(Math.Round((LN - 2), 0))) Then
+        If Double.IsInfinity(Math.Round((LN - 2), 0)) Or Double.IsNaN(Math.Round((LN - 2), 0)) Then
             bOutputs.lblactivecoils = 0
         Else
             bOutputs.lblactivecoils = Math.Round((LN - 2), 0)
         End If
 
-        If Double.IsInfinity(CDbl(SDL)) Or Double.IsNaN(CDbl(SDL)) Then
+        If Double.IsInfinity(SDL) Or Double.IsNaN(SDL) Then
             bOutputs.lblsolidlength = 0
         Else
             bOutputs.lblsolidlength = SDL
         End If
 
-        If Double.IsInfinity(CDbl(lwd)) Or Double.IsNaN(CDbl(lwd)) Then
+        If Double.IsInfinity(lwd) Or Double.IsNaN(lwd) Then
             bOutputs.cbowiredia = 0
         Else
             bOutputs.cbowiredia = lwd
         End If
 
-        If Double.IsInfinity(CDbl(lsd)) Or Double.IsNaN(CDbl(lsd)) Then
+        If Double.IsInfinity(lsd) Or Double.IsNaN(lsd) Then
             bOutputs.txtmd = 0
         Else
             bOutputs.txtmd = lsd
         End If
 
-        If Double.IsInfinity(CDbl(lsd + lwd)) Or Double.IsNaN(CDbl(lsd + lwd)) Then
+        If Double.IsInfinity(lsd + lwd) Or Double.IsNaN(lsd + lwd) Then
             bOutputs.txtod = 0
         Else
             bOutputs.txtod = lsd + lwd
         End If
 
-        If Double.IsInfinity(CDbl(lsd - lwd)) Or Double.IsNaN(CDbl(lsd - lwd)) Then
+        If Double.IsInfinity(lsd - lwd) Or Double.IsNaN(lsd - lwd) Then
             bOutputs.txtid = 0
         Else
             bOutputs.txtid = lsd - lwd
         End If
 
-        If Double.IsInfinity(CDbl(SI)) Or Double.IsNaN(CDbl(SI)) Then
+        If Double.IsInfinity(SI) Or Double.IsNaN(SI) Then
             bOutputs.txtspringIndex = 0
         Else
             bOutputs.txtspringIndex = SI
         End If
 
-        If Double.IsInfinity(CDbl(Pitch)) Or Double.IsNaN(CDbl(Pitch)) Then
+        If Double.IsInfinity(Pitch) Or Double.IsNaN(Pitch) Then
             bOutputs.lblpitch = 0
         Else
             bOutputs.lblpitch = Pitch
 
         End If
 
-        If Double.IsInfinity(CDbl(Pitch - lwd)) Or Double.IsNaN(CDbl(Pitch - lwd)) Then
+        If Double.IsInfinity(Pitch - lwd) Or Double.IsNaN(Pitch - lwd) Then
             bOutputs.lblcoilspace = 0
         Else
             bOutputs.lblcoilspace = Pitch - lwd
         End If
 
-        If Double.IsInfinity(CDbl(DFmin)) Or Double.IsNaN(CDbl(DFmin)) Then
+        If Double.IsInfinity(DFmin) Or Double.IsNaN(DFmin) Then
             bOutputs.lblpredeflection = 0
         Else
             bOutputs.lblpredeflection = DFmin
         End If
-        If Double.IsInfinity(CDbl(DFmax)) Or Double.IsNaN(CDbl(DFmax)) Then
+        If Double.IsInfinity(DFmax) Or Double.IsNaN(DFmax) Then
             bOutputs.lbltotaldeflection = 0
         Else
             bOutputs.lbltotaldeflection = DFmax
@@ -2852,14 +2852,14 @@ L0:
         ' Spring rate is FMax / DFmax, e.g. 300 / 30 = 10. With DFmax 0, the field keeps its
         ' default.
         If DFmax <> 0 Then
-            If Double.IsInfinity(CDbl(FMax / DFmax)) Or Double.IsNaN(CDbl(FMax / DFmax)) Then
+            If Double.IsInfinity(FMax / DFmax) Or Double.IsNaN(FMax / DFmax) Then
                 bOutputs.lblspringconstant = 0
             Else
                 bOutputs.lblspringconstant = FMax / DFmax
             End If
         End If
 
-        If Double.IsInfinity(CDbl(WF)) Or Double.IsNaN(CDbl(WF)) Then
+        If Double.IsInfinity(WF) Or Double.IsNaN(WF) Then
             bOutputs.lblwahlsfactor = 0
         Else
             bOutputs.lblwahlsfactor = WF
@@ -2884,24 +2884,24 @@ L0:
             ' the pre stress and FMax for the full stress.
             Ast = (8 * SI * FMax * WF) / (PI * (lwd ^ 2))
 
-            If Double.IsInfinity(CDbl(8 * SI * Fmin * WF) / (PI * (lwd ^ 2))) Or Double.IsNaN(CDbl(8 * SI * Fmin * WF) / (PI * (lwd ^ 2))) Then
+            If Double.IsInfinity((8 * SI * Fmin * WF) / (PI * (lwd ^ 2))) Or Double.IsNaN((8 * SI * Fmin * WF) / (PI * (lwd ^ 2))) Then
                 bOutputs.lblprestress = 0
             Else
                 bOutputs.lblprestress = (8 * SI * Fmin * WF) / (PI * (lwd ^ 2))
             End If
 
-            If Double.IsInfinity(CDbl(8 * SI * FMax * WF) / (PI * (lwd ^ 2))) Or Double.IsNaN(CDbl(8 * SI * FMax * WF) / (PI * (lwd ^ 2))) Then
+            If Double.IsInfinity((8 * SI * FMax * WF) / (PI * (lwd ^ 2))) Or Double.IsNaN((8 * SI * FMax * WF) / (PI * (lwd ^ 2))) Then
                 bOutputs.lblfullstress = 0
             Else
                 bOutputs.lblfullstress = (8 * SI * FMax * WF) / (PI * (lwd ^ 2))
             End If
         End If
-        If Double.IsInfinity(CDbl(Uts)) Or Double.IsNaN(CDbl(Uts)) Then
+        If Double.IsInfinity(Uts) Or Double.IsNaN(Uts) Then
             bOutputs.lbltensilestrength = 0
         Else
             bOutputs.lbltensilestrength = Uts
         End If
-        If Double.IsInfinity(CDbl(Pst)) Or Double.IsNaN(CDbl(Pst)) Then
+        If Double.IsInfinity(Pst) Or Double.IsNaN(Pst) Then
             bOutputs.lblshearstress = 0
         Else
             bOutputs.lblshearstress = Pst

@@ -46,7 +46,7 @@ Partial Module VBelts_Cal
             out_CenterDistance_23 = getCD_3(out_CenterDistance_12, out_CenterDistance_23, out_CenterDistance_13, out_PitchDiameter_P1, out_PitchDiameter_P2, out_PitchDiameter_P3, out_BeltPitchLength, t2CDFlag13, t2CDFlag23, t2StdChoosen, t2SectionID, t2GrooveProfile, MinCD_23, MinCD_13, out_BeltPitchLength, 2)
             FoulLength = getFoulLength(out_CenterDistance_12, out_CenterDistance_23, out_CenterDistance_13)
             ' A result of -1 skips both fouling codes; 0 gives code 11.
-            If Not CDbl(FoulLength) = -1 Then
+            If Not FoulLength = -1 Then
                 If FoulLength = 0 Then
                     FailureNumber = 11 : FailureString = FailureString & FailureNumber & "##"
                 ElseIf Not FoulLength = 0 Then
