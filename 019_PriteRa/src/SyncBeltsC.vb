@@ -2622,8 +2622,7 @@ Module SyncBeltsC
                 out_BeltDesignation = Math.Round(out_stdBeltPitchLength / (2.54))
 
             Catch ex As Exception
-                Dim message As String = ex.Message
-                MsgBox(message)
+                MsgBox(ex.Message)
             End Try
         End If
 
