@@ -50,7 +50,7 @@ namespace DrawingCompare
                 // never an issue since 32bpp rows are always four-byte aligned.
                 int length = differenceBmp.Width * differenceBmp.Height;
 
-                сompare(origBits.Scan0, originalDocColor.ToArgb(), modifBits.Scan0,
+                compare(origBits.Scan0, originalDocColor.ToArgb(), modifBits.Scan0,
                     modifiedDocColor.ToArgb(), resultBits.Scan0, backgroundColor, length, differenceBackgroundColor.ToArgb(), out differentPixelsPercent);
             }
             finally
@@ -90,7 +90,7 @@ namespace DrawingCompare
         /// <param name="backgroundColor">Background color.</param>
         /// <param name="length">Length of the bitmaps (width x height).</param>
         /// <param name="differenceBackgroundColor">Background color of the difference image.</param>
-        private static unsafe void сompare(IntPtr originalArrayPtr, int originalColor,
+        private static unsafe void compare(IntPtr originalArrayPtr, int originalColor,
             IntPtr modifiedArrayPtr, int modifiedColor, IntPtr resultArrayPtr, int backgroundColor,
             int length, int differenceBackgroundColor, out float differentPixelsPercent)
         {
