@@ -290,7 +290,7 @@ namespace DrawingCompare
 
         private int getSolidEdgeLocale()
         {
-            bool bResourceLoaded = false;
+            bool bLocaleReadFailed = false;
 
             // Stays 1033 (en-US) if the host leaves the value unchanged.
             object currentLocale = 1033; // en-US
@@ -302,10 +302,10 @@ namespace DrawingCompare
             }
             catch (System.Runtime.InteropServices.COMException)
             {
-                bResourceLoaded = true;
+                bLocaleReadFailed = true;
             }
 
-            if (bResourceLoaded)
+            if (bLocaleReadFailed)
             {
                 int neutralLocale = 1033;
 
