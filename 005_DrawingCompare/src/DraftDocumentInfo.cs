@@ -82,9 +82,7 @@ namespace DrawingCompare
                 Enumerable.Reverse(
                     BitConverter.GetBytes(backDrop.CustomSheetColor << 8)
                         .ToArray());
-            var colVal = BitConverter.ToInt32(createAlphaFormat.ToArray(), 0);
-            BackgroundColor =
-                colVal;
+            BackgroundColor = BitConverter.ToInt32(createAlphaFormat.ToArray(), 0);
 
             SheetGroups sg = DraftDocument.SheetGroups;
             /// actual sheets
@@ -128,9 +126,8 @@ namespace DrawingCompare
             }
             catch (OutOfMemoryException)
             {
-                var error = new DrawingCompareException(
+                throw new DrawingCompareException(
                     $"{Properties.Resources.notEnoughMemoryError} {FileIndex}.");
-                throw error;
             }
 
             // Loading from a memory copy leaves the temp file unlocked, so it can be deleted
