@@ -464,8 +464,7 @@ namespace MtlConversion
                 else
                 {
                     double result = Convert.ToDouble(cedmtl.m_densMassDensity, CultureInfo.InvariantCulture) * 1000000;
-                    string temp = result.ToString("f20", CultureInfo.InvariantCulture);
-                    xmlPropElement.SetAttribute("Value", temp);
+                    xmlPropElement.SetAttribute("Value", result.ToString("f20", CultureInfo.InvariantCulture));
                 }
                 xmlMatElement.AppendChild(xmlPropElement);
             }
