@@ -563,7 +563,7 @@ namespace MtlConversion
                         materialData.m_b = Convert.ToSingle(materialValue[17], CultureInfo.InvariantCulture);
                         materialData.m_reflactance = Convert.ToSingle(materialValue[9], CultureInfo.InvariantCulture);
                         materialData.m_transparency = Convert.ToSingle(materialValue[11], CultureInfo.InvariantCulture);
-                        materialData.m_faceStyleName = cedmtl.m_faceStyleName;//new assigning FaceStyle Value to Material Data
+                        materialData.m_faceStyleName = cedmtl.m_faceStyleName;//assigning FaceStyle Value to Material Data
                         m_allMaterials.Add(materialData);
                         writeMaterialDataToFile(ref xmlMaterial, ref cedmtl, ref xmlDoc);
                         xmlMaterials.AppendChild(xmlMaterial);
