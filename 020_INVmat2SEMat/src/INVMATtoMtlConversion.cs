@@ -681,11 +681,10 @@ namespace INVmat2SEMat
                     matProperty.SetAttribute("Index", (qq + 20).ToString());
                     matProperty.SetAttribute("Name", strXmlProperty[qq]);
 
-                    var name = invmat.materialArrayNameValue[qq];
                     // "f20" gives 20 decimal places. Commas are turned into dots so that output
                     // from a comma-decimal culture still parses, for example "0,3" becomes
                     // "0.30000000000000000000".
-                    matProperty.SetAttribute("Value", name.ToString("f20").Replace(",", "."));
+                    matProperty.SetAttribute("Value", invmat.materialArrayNameValue[qq].ToString("f20").Replace(",", "."));
 
                     xmlMatElement.AppendChild(matProperty);
                 }
