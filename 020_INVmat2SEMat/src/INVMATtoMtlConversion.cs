@@ -959,7 +959,7 @@ namespace INVmat2SEMat
             }
             else
             {
-                sInvMaterialFilePath = (string)Environment.GetFolderPath(Environment.SpecialFolder.Personal);
+                sInvMaterialFilePath = Environment.GetFolderPath(Environment.SpecialFolder.Personal);
             }
 
             INVOpenFileDialogBox.Title = Resource1.strOpenFile;
@@ -987,7 +987,7 @@ namespace INVmat2SEMat
             }
             else
             {
-                sSEFilePath = (string)Environment.GetFolderPath(Environment.SpecialFolder.Personal);
+                sSEFilePath = Environment.GetFolderPath(Environment.SpecialFolder.Personal);
             }
 
             var dlg = new VistaStyleFolderBrowser.FolderSelectDialog();
