@@ -35,10 +35,8 @@ namespace PartCompare
             }
 
             var requestType = request.GetType();
-            var wrapper = (RequestHandlerWrapper<TResponse>)Activator.CreateInstance(
+            return (RequestHandlerWrapper<TResponse>)Activator.CreateInstance(
                 typeof(RequestHandlerWrapperImpl<,>).MakeGenericType(requestType, typeof(TResponse)));
-
-            return wrapper;
         }
     }
 }
