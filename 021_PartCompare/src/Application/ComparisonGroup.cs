@@ -46,9 +46,9 @@ namespace PartCompare.Application
 
                 // A duplicate property name makes ToDictionary throw before anything is added, and
                 // the catch below then leaves Items empty.
-                var refProperties = ((IEnumerable<DocumentProperty>) referenceModelProperties).Where(x => x.Group == id && x.IsValid)
+                var refProperties = referenceModelProperties.Where(x => x.Group == id && x.IsValid)
                     .ToDictionary(x => x.Name, x => x.Value);
-                var modProperties = ((IEnumerable<DocumentProperty>) modifiedModelProperties).Where(x => x.Group == id && x.IsValid)
+                var modProperties = modifiedModelProperties.Where(x => x.Group == id && x.IsValid)
                     .ToDictionary(x => x.Name, x => x.Value);
 
                 // Names from either model are included, modified-model names first. A name missing
