@@ -526,7 +526,7 @@ namespace SERecordAndPublish
                     }
                     else if (m_lVidSize != 0)
                     {
-                        m_nUploadProgress = ((long)(progress.BytesSent) / (m_lVidSize / 100));
+                        m_nUploadProgress = (progress.BytesSent / (m_lVidSize / 100));
                     }
                     else
                     {
