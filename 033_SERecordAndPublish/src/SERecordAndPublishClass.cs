@@ -1837,8 +1837,7 @@ namespace SERecordAndPublish
 
                     // converts to dictionary
                     Dictionary<string, string> tokenEndpointDecoded = JsonConvert.DeserializeObject<Dictionary<string, string>>(responseText);
-                    string access_token = tokenEndpointDecoded["access_token"];
-                    m_accToken = access_token;
+                    m_accToken = tokenEndpointDecoded["access_token"];
 
                     m_refToken = tokenEndpointDecoded["refresh_token"];
                     try
