@@ -85,8 +85,8 @@ namespace ViewerControl3d
 
         private void Viewer3dUserControl_Resize(object sender, EventArgs e)
         {
-            var a = ((Control)sender);
-            _viewerControl3dCli.Resize(a.Size.Width, a.Size.Height);
+            var control = ((Control)sender);
+            _viewerControl3dCli.Resize(control.Size.Width, control.Size.Height);
         }
 
         public void Viewer3dUserControl_MouseDown(object sender, MouseEventArgs e)
