@@ -184,8 +184,7 @@ namespace SERecordAndPublish
                 m_pipeInstance = 0;
                 m_pipeName = "SERecordAndPublish" + Process.GetCurrentProcess().Id;
 
-                AppDomain currentDomain = AppDomain.CurrentDomain;                
-                currentDomain.AssemblyResolve += SERecordAndPublishResolveEventHandler;
+                AppDomain.CurrentDomain.AssemblyResolve += SERecordAndPublishResolveEventHandler;
 
             }
             catch
