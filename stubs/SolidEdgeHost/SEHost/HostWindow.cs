@@ -184,7 +184,7 @@ namespace SolidEdgeHost
                 var units = (UnitsOfMeasure)doc.UnitsOfMeasure;
                 foreach (var v in ((Variables)doc.Variables).List)
                 {
-                    string shown = v.UnitsType == 1 || v.UnitsType == 2 ? Convert.ToString(units.FormatUnit(v.UnitsType, v.Value)) : v.Value.ToString(CultureInfo.CurrentCulture);
+                    string shown = v.UnitsType == (int)SEF.UnitTypeConstants.igUnitDistance || v.UnitsType == (int)SEF.UnitTypeConstants.igUnitAngle ? Convert.ToString(units.FormatUnit(v.UnitsType, v.Value)) : v.Value.ToString(CultureInfo.CurrentCulture);
                     Add("Variable", v.Name, shown, v.Formula, v);
                 }
                 foreach (var set in ((PropertySets)doc.Properties).List)
