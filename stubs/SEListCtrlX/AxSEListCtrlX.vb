@@ -422,7 +422,7 @@ Namespace AxSELISTCTRLXLib
             If IsDisposed OrElse Cell.DataGridView IsNot mGrid OrElse Cell.RowIndex < 0 Then Return
             ' A check box the user toggled reads state 7 when now checked, 3 when now cleared.
             If TypeOf Cell Is DataGridViewCheckBoxCell Then InfoOf(Cell).State = If(CBool(Cell.Value), 7, 3)
-            If mDirtyFontType = 1 Then Cell.Style.Font = New Drawing.Font(mGrid.Font, Drawing.FontStyle.Italic)
+            If mDirtyFontType = SELISTCTRLXLib.SEDDirtyFontType.SedDirtyFontItalic Then Cell.Style.Font = New Drawing.Font(mGrid.Font, Drawing.FontStyle.Italic)
             RaiseEvent DataChanged(Me, New _DSEListCtrlXEvents_DataChangedEvent(CInt(Cell.OwningRow.Tag), Cell.ColumnIndex))
         End Sub
 
