@@ -822,9 +822,9 @@ namespace SERecordAndPublish
 
             YouTubeService youtubeService = GetYouTubeService();
             CommentThreadListResponse commentsListResponse = null;
-            CommentThreadsResource.ListRequest PageToken;
-            PageToken = youtubeService.CommentThreads.List("id,snippet,replies");
-            PageToken.VideoId = strVidID;
+            CommentThreadsResource.ListRequest commentThreadsRequest;
+            commentThreadsRequest = youtubeService.CommentThreads.List("id,snippet,replies");
+            commentThreadsRequest.VideoId = strVidID;
 
             ArrayList commenets = new ArrayList();
 
@@ -833,7 +833,7 @@ namespace SERecordAndPublish
                 if (bRefresh == false)
                 {
                     commentsListResponse = m_mapVidIDToComments[strVidID];
-                    PageToken.PageToken = (commentsListResponse.NextPageToken);
+                    commentThreadsRequest.PageToken = (commentsListResponse.NextPageToken);
                     commentsListResponse = null;
                 }
             }
@@ -843,7 +843,7 @@ namespace SERecordAndPublish
             }
             if (commentsListResponse == null)
             {
-                commentsListResponse = PageToken.Execute();
+                commentsListResponse = commentThreadsRequest.Execute();
                 try
                 {
                     m_mapVidIDToComments[strVidID] = commentsListResponse;
