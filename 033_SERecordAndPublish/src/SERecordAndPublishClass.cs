@@ -1098,12 +1098,12 @@ namespace SERecordAndPublish
             YouTubeService youtubeService;
             youtubeService = GetYouTubeService();
 
-            PlaylistItemsResource.ListRequest Itemsrsltptions = youtubeService.PlaylistItems.List("snippet");
-            if (Itemsrsltptions != null)
+            PlaylistItemsResource.ListRequest playlistItemsRequest = youtubeService.PlaylistItems.List("snippet");
+            if (playlistItemsRequest != null)
             {
-                Itemsrsltptions.PlaylistId = "PL1m1vu8_quoA-xP7685EbdBRgEbZio_wm";
+                playlistItemsRequest.PlaylistId = "PL1m1vu8_quoA-xP7685EbdBRgEbZio_wm";
 
-                PlaylistItemListResponse listResponse = Itemsrsltptions.Execute();
+                PlaylistItemListResponse listResponse = playlistItemsRequest.Execute();
 
                 if (listResponse != null)
                 {
