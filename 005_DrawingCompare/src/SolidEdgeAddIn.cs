@@ -256,12 +256,12 @@ namespace DrawingCompare
         private void HookEvents(object eventSource, Guid eventGuid)
         {
             // Throws InvalidCastException if the source does not support connection points.
-            var compilerServicesCPC = (IConnectionPointContainer)eventSource;
+            var connectionPointContainer = (IConnectionPointContainer)eventSource;
 
             IConnectionPoint connectionPoint = null;
             int dwCookie = 0;
 
-            compilerServicesCPC.FindConnectionPoint(ref eventGuid, out connectionPoint);
+            connectionPointContainer.FindConnectionPoint(ref eventGuid, out connectionPoint);
 
             if (connectionPoint != null)
             {
