@@ -106,34 +106,28 @@ Namespace Chain
                         'This will only delete the first cutouts it matches
                         If EditSprocketNumber = 1 Then
                             If smExtrudedCutout.SystemName = EditToothFeatureName_for1 Then
-                                'edit#01
                                 smExtrudedCutout.Delete()
                                 ' Exit For after a delete matters twice over. Only the first match
                                 ' is removed. The For bound was fixed when the loop began, and the
                                 ' collection is now one shorter, so going on would index past its
                                 ' end.
                                 Exit For
-                                'edit#01
 
                             End If
                         End If
 
                         If EditSprocketNumber = 2 Then
                             If smExtrudedCutout.SystemName = EditToothFeatureName_for2 Then
-                                'edit#01
                                 smExtrudedCutout.Delete()
                                 Exit For
-                                'edit#01
 
                             End If
                         End If
 
                         If EditSprocketNumber = 3 Then
                             If smExtrudedCutout.SystemName = EditToothFeatureName_for3 Then
-                                'edit#01
                                 smExtrudedCutout.Delete()
                                 Exit For
-                                'edit#01
 
                             End If
 
@@ -151,30 +145,24 @@ Namespace Chain
                         'This will only delete the first cutouts it matches
                         If EditSprocketNumber = 1 Then
                             If smExtrudedCutout.SystemName = EditHoleFeatureName_for1 Then
-                                'edit#01
                                 smExtrudedCutout.Delete()
                                 Exit For
-                                'edit#01
 
                             End If
                         End If
 
                         If EditSprocketNumber = 2 Then
                             If smExtrudedCutout.SystemName = EditHoleFeatureName_for2 Then
-                                'edit#01
                                 smExtrudedCutout.Delete()
                                 Exit For
-                                'edit#01
 
                             End If
                         End If
 
                         If EditSprocketNumber = 3 Then
                             If smExtrudedCutout.SystemName = EditHoleFeatureName_for3 Then
-                                'edit#01
                                 smExtrudedCutout.Delete()
                                 Exit For
-                                'edit#01
 
                             End If
                         End If

@@ -134,7 +134,7 @@ Partial Friend Class frmChains
     ''' <summary>
     ''' Both flags start False for every new instance of the form.
     ''' </summary>
-    Dim ThreadSuspendFlag As Boolean = False 'Added for threading
+    Dim ThreadSuspendFlag As Boolean = False
     Dim InfinityResultPresent As Boolean = False
     Dim tempData As Object
 
