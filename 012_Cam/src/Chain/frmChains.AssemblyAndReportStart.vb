@@ -36,7 +36,6 @@ Namespace Chain
             Dim errCode As Short
             Dim AssemblyDoc As Boolean
             Dim arrayFileNames(2) As String
-            Dim strFullName As String
             Dim arrayIndex As Short
             Dim boolPart As Boolean
 
@@ -142,8 +141,7 @@ Namespace Chain
 
                 'modifications for full file names in assembly manager
                 System.Windows.Forms.Application.DoEvents()
-                strFullName = oChildDocument.FullName
-                arrayFileNames(arrayIndex) = strFullName
+                arrayFileNames(arrayIndex) = oChildDocument.FullName
 
                 oChildDocument.Close(False)
                 System.Windows.Forms.Application.DoEvents()

@@ -144,7 +144,7 @@ Partial Friend Class frmChains
                             Case 5 : If IsMax Then Cell = docDocument.UnitsOfMeasure.FormatUnit(1, .AbsMaxShroudDiaResult, Chains.UOM.LengthPrecision)
                         End Select
                     End With
-                    SeListControl9.SetItem(lNewIndex, iCol + 1, IIf(Cell = " - ", 9, 5), IIf(Cell = " - ", 8, 0), 0, Convert.ToString(Cell), 0, 0, "", 0, 0, 0, 0, RowInfo(iRow))
+                    SeListControl9.SetItem(lNewIndex, iCol + 1, IIf(Cell = " - ", 9, 5), IIf(Cell = " - ", 8, 0), 0, Cell, 0, 0, "", 0, 0, 0, 0, RowInfo(iRow))
                 Next
             Next
 

@@ -34,7 +34,6 @@ Partial Friend Class frmVBelt
         Dim FilePath As String
         Dim OkFlag As Boolean
         Dim ActiveDocFound As Boolean
-        Dim FinalPath As String
 
         Dim CalrotorProperties As New SEERCommon.SEERIOProperties
 
@@ -117,8 +116,7 @@ Partial Friend Class frmVBelt
                 Exit For
             Else
                 System.Windows.Forms.Application.DoEvents()
-                FinalPath = CStr(SolidEdgePartDocument.FullName)
-                FullFileName(pulley) = FinalPath
+                FullFileName(pulley) = SolidEdgePartDocument.FullName
                 SolidEdgePartDocument.Close(False)
                 System.Windows.Forms.Application.DoEvents()
                 OkFlag = True

@@ -29,7 +29,7 @@ Partial Friend Class frmVBelt
                 'visible the model is not merinagging 
                 Dim seApp As SolidEdge.Framework.Interop.Application = CType(GetObject(Nothing, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
                 Dim SEApplicaDoc As SolidEdge.Part.Interop.PartDocument = CType(seApp.ActiveDocument, SolidEdge.Part.Interop.PartDocument)
-                Dim SesegmentModels As SolidEdge.Part.Interop.Models = CType(SEApplicaDoc.Models, SolidEdge.Part.Interop.Models)
+                Dim SesegmentModels As SolidEdge.Part.Interop.Models = SEApplicaDoc.Models
                 Dim seLetset As SolidEdge.Part.Interop.Model = Nothing
                 Dim Idx, Count As Short
                 Dim ManualGroovePattern As SolidEdge.Part.Interop.Pattern
