@@ -391,7 +391,7 @@ Partial Friend Class frmChains
         SeDocument = SEAppObject.ActiveDocument
 
 
-        SEListControl1.GetItem(e.hItem, 1, 4109, pnMask, Nothing, pnItemData, Nothing, pnType, Nothing, Nothing, Nothing, Nothing, Nothing, pnItemDataEx)
+        SEListControl1.GetItem(e.hItem, 1, SELVColFmtMask.SELVColFmtCellItemType, pnMask, Nothing, pnItemData, Nothing, pnType, Nothing, Nothing, Nothing, Nothing, Nothing, pnItemDataEx)
         nType = Convert.ToInt32(Convert.ToString(pnType))
 
         ' Only rows of type 8 open the service factor dialog; clicks on any other row do nothing

@@ -107,7 +107,7 @@ Partial Friend Class frmChains
         Application = CType(GetObject(Nothing, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
         SolidEdgeDocument = CType(Application.ActiveDocument, SolidEdge.Framework.Interop.SolidEdgeDocument)
 
-        SEListControl1.GetItem(hItem, hColumn, 4109, Item, Nothing, ColumnText, Nothing, Rowinfo, Nothing, Nothing, Nothing, Nothing, Nothing, ColumnData)
+        SEListControl1.GetItem(hItem, hColumn, SELVColFmtMask.SELVColFmtCellItemType, Item, Nothing, ColumnText, Nothing, Rowinfo, Nothing, Nothing, Nothing, Nothing, Nothing, ColumnData)
 
         ' Under On Error Resume Next, a failed parse skips only its assignment. The following
         ' SetItem then writes the previous value back into the cell, so bad input reverts instead
@@ -218,7 +218,7 @@ Partial Friend Class frmChains
         Application = CType(GetObject(Nothing, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
         SolidEdgeDocument = CType(Application.ActiveDocument, SolidEdge.Framework.Interop.SolidEdgeDocument)
 
-        SEListControl2.GetItem(hItem, hColumn, 4109, Item, Nothing, ColumnText, Nothing, Rowinfo, Nothing, Nothing, Nothing, Nothing, Nothing, ColumnData)
+        SEListControl2.GetItem(hItem, hColumn, SELVColFmtMask.SELVColFmtCellItemType, Item, Nothing, ColumnText, Nothing, Rowinfo, Nothing, Nothing, Nothing, Nothing, Nothing, ColumnData)
 
         Select Case Convert.ToInt32(Convert.ToString(Rowinfo))
 
@@ -281,7 +281,7 @@ Partial Friend Class frmChains
         Application = CType(GetObject(Nothing, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
         SolidEdgeDocument = CType(Application.ActiveDocument, SolidEdge.Framework.Interop.SolidEdgeDocument)
 
-        SEListControl3.GetItem(hItem, hColumn, 4109, Item, Nothing, ColumnText, Nothing, Rowinfo, Nothing, Nothing, Nothing, Nothing, Nothing, ColumnData)
+        SEListControl3.GetItem(hItem, hColumn, SELVColFmtMask.SELVColFmtCellItemType, Item, Nothing, ColumnText, Nothing, Rowinfo, Nothing, Nothing, Nothing, Nothing, Nothing, ColumnData)
 
         Select Case Convert.ToInt32(Convert.ToString(Rowinfo))
             Case 1

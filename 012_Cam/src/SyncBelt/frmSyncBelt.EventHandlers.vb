@@ -62,7 +62,7 @@ Namespace SyncBelt
             On Error Resume Next
             Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
             Dim kgm2, DesignNum, lnghItemData, iImageType As Object
-            Call SELCalculationParameters.GetItem(e.hItem, e.hColumn, 4109, iImageType, Nothing, DesignNum, Nothing, lnghItemData, Nothing, Nothing, Nothing, Nothing, Nothing, kgm2)
+            Call SELCalculationParameters.GetItem(e.hItem, e.hColumn, SELVColFmtMask.SELVColFmtCellItemType, iImageType, Nothing, DesignNum, Nothing, lnghItemData, Nothing, Nothing, Nothing, Nothing, Nothing, kgm2)
             Dim iItemData As Integer = Convert.ToInt32(Convert.ToString(lnghItemData))
             ' Only the row tagged with item data 9 opens the service-factor dialog; clicks on
             ' other rows do nothing.

@@ -122,7 +122,7 @@ Partial Friend Class frmSyncBelt
         Dim SEPDoc As SolidEdge.Framework.Interop.SolidEdgeDocument = SEApp.ActiveDocument
 
         SELCalculationParameters.GetItem(hItem, hColumn, _
-         4109, lItemdata, Nothing, v, Nothing, _
+         SELVColFmtMask.SELVColFmtCellItemType, lItemdata, Nothing, v, Nothing, _
          valueType, Nothing, Nothing, Nothing, Nothing, Nothing, newValue)
 
         ' valueType is the row code stored with each row; it arrives as an Object, so it goes
@@ -220,7 +220,7 @@ Partial Friend Class frmSyncBelt
         Dim SEPDoc As SolidEdge.Framework.Interop.SolidEdgeDocument = SEApp.ActiveDocument
 
         SELPulleyDimensions1.GetItem(hItem, hColumn, _
-         4109, lItemdata, Nothing, v, Nothing, _
+         SELVColFmtMask.SELVColFmtCellItemType, lItemdata, Nothing, v, Nothing, _
          valueType, Nothing, Nothing, Nothing, Nothing, Nothing, newValue)
 
         Select Case CInt(CStr(valueType))

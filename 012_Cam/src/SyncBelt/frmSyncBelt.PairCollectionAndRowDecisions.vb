@@ -49,7 +49,7 @@ Partial Friend Class frmSyncBelt
         SELPulleyDimensions2.SingleRowSelection = True
 
         '-------- Get the item that is selected ----------------
-        SELPulleyDimensions2.GetItem(hItem, hColumn, 4109, _
+        SELPulleyDimensions2.GetItem(hItem, hColumn, SELVColFmtMask.SELVColFmtCellItemType, _
                                      lParam, Nothing, ValueArray, Nothing, GroupValue, Nothing, Nothing, _
                                      Nothing, Nothing, Nothing, _
                                      ColArray)

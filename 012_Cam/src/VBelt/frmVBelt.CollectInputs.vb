@@ -22,7 +22,7 @@ Partial Friend Class frmVBelt
 		seApp = CType(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
 		seDoc = CType(seApp.ActiveDocument, SolidEdge.Framework.Interop.SolidEdgeDocument)
 
-		SELCalculationParameters.GetItem(hItem, hColumn, 4109, temp_Item, , temp_Val, , temp_ItemType, , , , , , temp_Index)
+		SELCalculationParameters.GetItem(hItem, hColumn, SELVColFmtMask.SELVColFmtCellItemType, temp_Item, , temp_Val, , temp_ItemType, , , , , , temp_Index)
 		' Any failing statement in this handler is skipped because of On Error Resume Next. A bad
 		' entry therefore leaves the old model value in place, and the FormatUnit and SetItem
 		' steps below write that old value back into the cell.
@@ -165,7 +165,7 @@ Partial Friend Class frmVBelt
 		seApp = CType(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
 		seDoc = CType(seApp.ActiveDocument, SolidEdge.Framework.Interop.SolidEdgeDocument)
 
-		SELPulleyDimensions1.GetItem(hItem, hColumn, 4109, temp_Item, , temp_Val, , temp_ItemType, , , , , , temp_UOM)
+		SELPulleyDimensions1.GetItem(hItem, hColumn, SELVColFmtMask.SELVColFmtCellItemType, temp_Item, , temp_Val, , temp_ItemType, , , , , , temp_UOM)
 
 		Select Case CInt(CStr(temp_ItemType))
 			Case 1
@@ -251,7 +251,7 @@ Partial Friend Class frmVBelt
 		seApp = CType(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
 		seDoc = CType(seApp.ActiveDocument, SolidEdge.Framework.Interop.SolidEdgeDocument)
 
-		SELPulleyDimensions2.GetItem(hItem, hColumn, 4109, temp_Item, , temp_Text, , temp_ItemType, , , , , , temp_Index)
+		SELPulleyDimensions2.GetItem(hItem, hColumn, SELVColFmtMask.SELVColFmtCellItemType, temp_Item, , temp_Text, , temp_ItemType, , , , , , temp_Index)
 
 		Select Case CInt(CStr(temp_ItemType))
 			Case 1

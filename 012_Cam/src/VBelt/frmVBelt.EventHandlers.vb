@@ -451,7 +451,7 @@ Partial Friend Class frmVBelt
         Dim szList As Object = Nothing
         Dim vList As Object = Nothing
 
-        Me.SELCalculationParameters.GetItem(e.hItem, e.hColumn, 4109, vItemData, dwState, _
+        Me.SELCalculationParameters.GetItem(e.hItem, e.hColumn, SELVColFmtMask.SELVColFmtCellItemType, vItemData, dwState, _
             vStyle, szImageRes, vDataType, szPri, szCap, szLook, szList, vList, vReserved)
 
         ' Only data type 11, the service factor item, opens a dialog; clicks on other items do
