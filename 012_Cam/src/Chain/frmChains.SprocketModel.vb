@@ -310,13 +310,13 @@ Namespace Chain
                             Dim test As Integer
                             test = smSimplyfiedModel.Features.Count
                             Dim j As Integer
-                            Dim test3 As Integer
-                            test3 = smSimplyfiedModel.ExtrudedProtrusions.Count
-                            If Not 0 = test3 Then
+                            Dim ProtrusionCount As Integer
+                            ProtrusionCount = smSimplyfiedModel.ExtrudedProtrusions.Count
+                            If Not 0 = ProtrusionCount Then
                                 ' Exit For here leaves only this simplified model's protrusion
                                 ' loop. The cutout search and the remaining simplified models
                                 ' still run.
-                                For j = 1 To test3
+                                For j = 1 To ProtrusionCount
                                     smExtrudedProtrusion = smSimplyfiedModel.ExtrudedProtrusions.Item(j)
                                     If EditSprocketNumber = 1 Then
                                         If smExtrudedProtrusion.SystemName = EditSimplyProtFeatureName_for1 Then
@@ -341,12 +341,12 @@ Namespace Chain
                                 Next
                             End If
 
-                            Dim test2 As Integer
+                            Dim CutoutCount As Integer
                             Dim jc As Integer
-                            test2 = smSimplyfiedModel.ExtrudedCutouts.Count
+                            CutoutCount = smSimplyfiedModel.ExtrudedCutouts.Count
 
-                            If Not 0 = test2 Then
-                                For jc = 1 To test2
+                            If Not 0 = CutoutCount Then
+                                For jc = 1 To CutoutCount
                                     smExtrudedCutout = smSimplyfiedModel.ExtrudedCutouts.Item(jc)
                                     If EditSprocketNumber = 1 Then
                                         If smExtrudedCutout.SystemName = EditSimplyCutFeatureName_for1 Then

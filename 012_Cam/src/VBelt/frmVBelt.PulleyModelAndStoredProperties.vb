@@ -29,14 +29,14 @@ Partial Friend Class frmVBelt
                 'visible the model is not merinagging 
                 Dim seApp As SolidEdge.Framework.Interop.Application = CType(GetObject(Nothing, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
                 Dim SEApplicaDoc As SolidEdge.Part.Interop.PartDocument = CType(seApp.ActiveDocument, SolidEdge.Part.Interop.PartDocument)
-                Dim SesegmentModels As SolidEdge.Part.Interop.Models = SEApplicaDoc.Models
-                Dim seLetset As SolidEdge.Part.Interop.Model = Nothing
+                Dim seModels As SolidEdge.Part.Interop.Models = SEApplicaDoc.Models
+                Dim seModel As SolidEdge.Part.Interop.Model = Nothing
                 Dim Idx, Count As Short
                 Dim ManualGroovePattern As SolidEdge.Part.Interop.Pattern
                 Dim ManualGrooveFeature As SolidEdge.Part.Interop.RevolvedCutout
 
-                For Idx = 1 To SesegmentModels.Count
-                    seLetset = CType(SesegmentModels.Item(Idx), SolidEdge.Part.Interop.Model)
+                For Idx = 1 To seModels.Count
+                    seModel = CType(seModels.Item(Idx), SolidEdge.Part.Interop.Model)
                 Next Idx
 
                 Dim iCount As Integer
@@ -44,12 +44,12 @@ Partial Friend Class frmVBelt
 
                 'delete groove pattern
                 iCount = 1
-                iPatternCount = seLetset.Patterns.Count
+                iPatternCount = seModel.Patterns.Count
                 Application.DoEvents()
                 ' Only the first pattern with the stored SystemName is deleted, and Exit For stops
                 ' before the loop runs past the removed item.
                 For iCount = 1 To iPatternCount
-                    ManualGroovePattern = seLetset.Patterns.Item(iCount)
+                    ManualGroovePattern = seModel.Patterns.Item(iCount)
                     If EditPulleyNumber = 1 Then
                         If ManualGroovePattern.SystemName = EditGroovePatternName1 Then
                             ManualGroovePattern.Delete()
@@ -73,8 +73,8 @@ Partial Friend Class frmVBelt
                 ' The loop bound is taken once at loop start. Exit For right after Delete keeps
                 ' the loop from indexing the shrunk collection. Only the first cutout whose
                 ' SystemName matches is removed.
-                For iCount = 1 To seLetset.RevolvedCutouts.Count
-                    ManualGrooveFeature = seLetset.RevolvedCutouts.Item(iCount)
+                For iCount = 1 To seModel.RevolvedCutouts.Count
+                    ManualGrooveFeature = seModel.RevolvedCutouts.Item(iCount)
                     If EditPulleyNumber = 1 Then
                         If ManualGrooveFeature.SystemName = EditGrooveFeatureName1 Then
                             ManualGrooveFeature.Delete()
