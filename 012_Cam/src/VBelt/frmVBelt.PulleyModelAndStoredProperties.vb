@@ -36,7 +36,7 @@ Partial Friend Class frmVBelt
                 Dim ManualGrooveFeature As SolidEdge.Part.Interop.RevolvedCutout
 
                 For Idx = 1 To seModels.Count
-                    seModel = CType(seModels.Item(Idx), SolidEdge.Part.Interop.Model)
+                    seModel = seModels.Item(Idx)
                 Next Idx
 
                 Dim iCount As Integer
