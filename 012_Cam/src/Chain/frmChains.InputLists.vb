@@ -104,7 +104,7 @@ Partial Friend Class frmChains
 
 				'--------------------------------- Übergeordnete Zeilenauswahl --------------------------------------------
 
-				If PowerInputRow = 0 Then
+				If PowerInputRow = rowDecision.Add Then
 					lListIterator = SEListControl1.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SEListControl1_row2, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
 					mask = 5
 					' Text is produced by the active document's UnitsOfMeasure. With no document
@@ -128,7 +128,7 @@ Partial Friend Class frmChains
 					mask = 6149
 				End If
 				SEListControl1.SetItem(lListIterator, 1, mask, 8, 0, varChoiceList, 0, 0, "", 0, 0, 2, GroupIndex, 3)
-				If AdjustCenterDistanceRow = 0 Then
+				If AdjustCenterDistanceRow = rowDecision.Add Then
 					' The two choice texts are copied from the row captions on every build. If a
 					' caption changes, the choices change with it.
 					ArrayAdjustCenterDistance(0) = SEListControl1_row10
@@ -150,17 +150,17 @@ Partial Friend Class frmChains
 				lListIterator = SEListControl1.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SEListControl1_row4, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
 				mask = 6149
 				SEListControl1.SetItem(lListIterator, 1, mask, 0, 0, socketCountList, 0, 0, "", 0, 0, 2, GroupIndex, 4)
-				If SpeedInputRow = 0 Then
+				If SpeedInputRow = rowDecision.Add Then
 					lListIterator = SEListControl1.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SEListControl1_row5, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
 					mask = 5
 					SEListControl1.SetItem(lListIterator, 1, mask, 0, 0, Convert.ToString(doc.UnitsOfMeasure.FormatUnit(12, Chains.SpeedInput)), 0, 0, "", 0, 0, 0, 0, 5)
 				End If
-				If TorqueInputRow = 0 Then
+				If TorqueInputRow = rowDecision.Add Then
 					lListIterator = SEListControl1.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SEListControl1_row6, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
 					mask = 5
 					SEListControl1.SetItem(lListIterator, 1, mask, 0, 0, doc.UnitsOfMeasure.FormatUnit(59, Chains.TorqueInput, Chains.UOM.TorquePrecision), 0, 0, "", 0, 0, 0, 0, 6)
 				End If
-				If NumOfLinksInputRow = 0 Then
+				If NumOfLinksInputRow = rowDecision.Add Then
 					lListIterator = SEListControl1.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SEListControl1_row7, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
 					mask = 5
 					' The link count is formatted through the regional settings, not through

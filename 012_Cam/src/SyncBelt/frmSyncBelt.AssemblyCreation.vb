@@ -343,12 +343,12 @@ Partial Friend Class frmSyncBelt
         If SyncBelt.NumberOfPullys = 2 Then
             'Then take into account which center distance was added or not
             ' Check to see if corrected CD was calculated
-            If CorrectedCenterDistanceResultFlag_1_2 = 0 Then
+            If CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.Add Then
                 C1D = SyncBelt.CorrectedCenterDistanceResult_1_2
             Else
                 ' Corrected CD was not calculated, so check to see which CD the
                 ' user chose to add to the sketch
-                If CenterDistanceFlag_1_2 = 0 Then
+                If CenterDistanceFlag_1_2 = AddAsPerGuide.Add Then
                     C1D = SyncBelt.CenterDistance_1_2
                 ElseIf CenterDistanceFlag_1_2 = AddAsPerGuide.DoNotAdd Then
                     C1D = SyncBelt.CenterDistanceResult_1_2
@@ -366,12 +366,12 @@ Partial Friend Class frmSyncBelt
             End If
         ElseIf SyncBelt.NumberOfPullys = 3 Then
             'set Center distance for 1 & 2
-            If CorrectedCenterDistanceResultFlag_1_2 = 0 Then
+            If CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.Add Then
                 C1D = SyncBelt.CorrectedCenterDistanceResult_1_2
             Else
                 ' Corrected CD was not calculated, so check to see which CD the
                 ' user chose to add to the sketch
-                If CenterDistanceFlag_1_2 = 0 Then
+                If CenterDistanceFlag_1_2 = AddAsPerGuide.Add Then
                     C1D = SyncBelt.CenterDistance_1_2
                 ElseIf CenterDistanceFlag_1_2 = AddAsPerGuide.DoNotAdd Then
                     C1D = SyncBelt.CenterDistanceResult_1_2
@@ -379,12 +379,12 @@ Partial Friend Class frmSyncBelt
             End If
 
             'set Center distance for 1 & 3
-            If CorrectedCenterDistanceResultFlag_1_3 = 0 Then
+            If CorrectedCenterDistanceResultFlag_1_3 = AddAsPerGuide.Add Then
                 C2D = SyncBelt.CorrectedCenterDistanceResult_1_3
             Else
                 ' Corrected CD was not calculated, so check to see which CD the
                 ' user chose to add to the sketch
-                If CenterDistanceFlag_1_3 = 0 Then
+                If CenterDistanceFlag_1_3 = AddAsPerGuide.Add Then
                     C2D = SyncBelt.CenterDistance_1_3
                 ElseIf CenterDistanceFlag_1_3 = AddAsPerGuide.DoNotAdd Then
                     C2D = SyncBelt.CenterDistanceResult_1_3
@@ -392,12 +392,12 @@ Partial Friend Class frmSyncBelt
             End If
 
             'set Center distance for 2 & 3
-            If CorrectedCenterDistanceResultFlag_2_3 = 0 Then
+            If CorrectedCenterDistanceResultFlag_2_3 = AddAsPerGuide.Add Then
                 C3D = SyncBelt.CorrectedCenterDistanceResult_2_3
             Else
                 ' Corrected CD was not calculated, so check to see which CD the
                 ' user chose to add to the sketch
-                If CenterDistanceFlag_2_3 = 0 Then
+                If CenterDistanceFlag_2_3 = AddAsPerGuide.Add Then
                     C3D = SyncBelt.CenterDistance_2_3
                 ElseIf CenterDistanceFlag_2_3 = AddAsPerGuide.DoNotAdd Then
                     C3D = SyncBelt.CenterDistanceResult_2_3

@@ -86,7 +86,7 @@ Partial Friend Class frmSyncBelt
                     .SetItem(Item, 1, i4, 0, 0, ArrayNumOfPullys, 0, 0, "", 0, 0, 2, i_array, 2)
                 End If
 
-                If AdjustCenterDistanceFlag = 0 Then
+                If AdjustCenterDistanceFlag = AddAsPerGuide.Add Then
                     ' The stored value is used directly as the index into
                     ' ArrayAdjustCenterDistance, so it must lie within that array's bounds.
                     i_array = SyncBelt.AdjustCenterDistance
@@ -97,7 +97,7 @@ Partial Friend Class frmSyncBelt
 
                 End If
 
-                If PowerFlag = 0 Then
+                If PowerFlag = AddAsPerGuide.Add Then
                     Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row4, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
                     i4 = 5
                     ' Rows formatted through UnitsOfMeasure need an active document. Without one,
@@ -105,13 +105,13 @@ Partial Friend Class frmSyncBelt
                     .SetItem(Item, 1, i4, 0, 0, CStr(oSEDoc.UnitsOfMeasure.FormatUnit(48, SyncBelt.Power)), 0, 0, "", 0, 0, 0, 0, 4)
                 End If
 
-                If SpeedFlag = 0 Then
+                If SpeedFlag = AddAsPerGuide.Add Then
                     Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row5, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
                     i4 = 5
                     .SetItem(Item, 1, i4, 0, 0, CStr(oSEDoc.UnitsOfMeasure.FormatUnit(12, SyncBelt.Speed)), 0, 0, "", 0, 0, 0, 0, 5)
 
                 End If
-                If TorqueFlag = 0 Then
+                If TorqueFlag = AddAsPerGuide.Add Then
                     Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row6, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
                     i4 = 5
                     .SetItem(Item, 1, i4, 0, 0, CStr(oSEDoc.UnitsOfMeasure.FormatUnit(59, SyncBelt.Torque)), 0, 0, "", 0, 0, 0, 0, 6)
@@ -119,7 +119,7 @@ Partial Friend Class frmSyncBelt
                 Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row7, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
                 i4 = 5
                 .SetItem(Item, 1, i4, 0, 0, CStr(SyncBelt.Efficiency), 0, 0, "", 0, 0, 0, 0, 7)
-                If BeltDesignationFlag = 0 Then
+                If BeltDesignationFlag = AddAsPerGuide.Add Then
                     Dim Arraybd As Integer
                     ' The first match wins. With no match, the stored designation is appended
                     ' to the list and selected.
@@ -140,7 +140,7 @@ Partial Friend Class frmSyncBelt
                     i4 = 6149
                     .SetItem(Item, 1, i4, 0, 0, ArrayBeltDesignation, 0, 0, "", 0, 0, 2, i_array, 10)
                 End If
-                If BeltPitchLengthFlag = 0 Then
+                If BeltPitchLengthFlag = AddAsPerGuide.Add Then
                     ' This overwrites the stored pitch length on every rebuild while
                     ' BeltPitchLengthFlag is 0. Example: designation 600 gives 600 * 2.54 / 1000 =
                     ' 1.524.

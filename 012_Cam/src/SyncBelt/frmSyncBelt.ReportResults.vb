@@ -423,10 +423,10 @@ Partial Friend Class frmSyncBelt
             If Me.SyncBelt.NumberOfPullys = 2 Then
                 ' A flag value of 0 writes the computed corrected distance. The same test feeds
                 ' flag, so both conditions follow one comparison.
-                If CorrectedCenterDistanceResultFlag_1_2 = 0 Then
+                If CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.Add Then
                     flag = True
                 End If
-                If CorrectedCenterDistanceResultFlag_1_2 = 0 Then
+                If CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.Add Then
                     calcResRowCount = calcResRowCount + 1
                     lRows(calcResRowCount).SubSectionType = lSubSection(index).SubSectionType
                     lRows(calcResRowCount).RowText = Me.SELPullyParameters2_row3 & " 1 " & Me.SELPullyParameters2_header2 & " 2"
@@ -453,7 +453,7 @@ Partial Friend Class frmSyncBelt
                     flag = True
                 End If
 
-                If CorrectedCenterDistanceResultFlag_1_2 = 0 Then
+                If CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.Add Then
                     calcResRowCount = calcResRowCount + 1
                     lRows(calcResRowCount).SubSectionType = lSubSection(index).SubSectionType
                     lRows(calcResRowCount).RowText = Me.SELPullyParameters2_row3 & " 1 " & Me.SELPullyParameters2_header2 & " 2"
@@ -467,7 +467,7 @@ Partial Friend Class frmSyncBelt
                     ReDim Preserve lRows(UBound(lRows, 1) + 1)
                 End If
 
-                If CorrectedCenterDistanceResultFlag_1_3 = 0 Then
+                If CorrectedCenterDistanceResultFlag_1_3 = AddAsPerGuide.Add Then
                     calcResRowCount = calcResRowCount + 1
                     lRows(calcResRowCount).SubSectionType = lSubSection(index).SubSectionType
                     lRows(calcResRowCount).RowText = Me.SELPullyParameters2_row3 & " 1 " & Me.SELPullyParameters2_header2 & " 3"
@@ -481,7 +481,7 @@ Partial Friend Class frmSyncBelt
                     ReDim Preserve lRows(UBound(lRows, 1) + 1)
                 End If
 
-                If CorrectedCenterDistanceResultFlag_2_3 = 0 Then
+                If CorrectedCenterDistanceResultFlag_2_3 = AddAsPerGuide.Add Then
                     calcResRowCount = calcResRowCount + 1
                     lRows(calcResRowCount).SubSectionType = lSubSection(index).SubSectionType
                     lRows(calcResRowCount).RowText = Me.SELPullyParameters2_row3 & " 2 " & Me.SELPullyParameters2_header2 & " 3"
@@ -523,7 +523,7 @@ Partial Friend Class frmSyncBelt
 
             ' A flag value of 0 writes this row. The standard length and the length designation
             ' each have their own flag, so they can appear on their own.
-            If CalculatedBeltPitchLengthResultFlag = 0 Then
+            If CalculatedBeltPitchLengthResultFlag = AddAsPerGuide.Add Then
                 calcResRowCount = calcResRowCount + 1
                 lRows(calcResRowCount).SubSectionType = lSubSection(index).SubSectionType
                 lRows(calcResRowCount).RowText = SELGeneralResults_row3
@@ -531,7 +531,7 @@ Partial Friend Class frmSyncBelt
                 ReDim Preserve lRows(UBound(lRows, 1) + 1)
             End If
 
-            If StandardBeltPitchLengthResultFlag = 0 Then
+            If StandardBeltPitchLengthResultFlag = AddAsPerGuide.Add Then
                 calcResRowCount = calcResRowCount + 1
                 lRows(calcResRowCount).SubSectionType = lSubSection(index).SubSectionType
                 lRows(calcResRowCount).RowText = Me.SELGeneralResults_row4
@@ -548,7 +548,7 @@ Partial Friend Class frmSyncBelt
 
             ' The belt tooth-count row uses the same flag as the calculated pitch length row. The
             ' two rows therefore appear or vanish together.
-            If CalculatedBeltPitchLengthResultFlag = 0 Then
+            If CalculatedBeltPitchLengthResultFlag = AddAsPerGuide.Add Then
                 calcResRowCount = calcResRowCount + 1
                 lRows(calcResRowCount).SubSectionType = lSubSection(index).SubSectionType
                 lRows(calcResRowCount).RowText = Me.SELGeneralResults_row6
@@ -556,7 +556,7 @@ Partial Friend Class frmSyncBelt
                 ReDim Preserve lRows(UBound(lRows, 1) + 1)
             End If
 
-            If StandardBeltLengthDesignationResultFlag = 0 Then
+            If StandardBeltLengthDesignationResultFlag = AddAsPerGuide.Add Then
                 calcResRowCount = calcResRowCount + 1
                 lRows(calcResRowCount).SubSectionType = lSubSection(index).SubSectionType
                 lRows(calcResRowCount).RowText = Me.SELGeneralResults_row7

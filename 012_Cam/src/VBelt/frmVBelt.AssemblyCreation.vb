@@ -324,9 +324,9 @@ Partial Friend Class frmVBelt
             ' The centre distance is chosen in this order: the corrected result if its flag is 0,
             ' else the entered distance if its flag is 0, else the computed result if its flag is
             ' DoNotAdd. If none of these match, it stays 0.
-            If CorrectedCenterDistanceResultFlag_1_2 = 0 Then
+            If CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.Add Then
                 CD_1_2 = VBelt.CorrectedCenterDistanceResult_1_2
-            ElseIf CenterDistanceFlag_1_2 = 0 Then
+            ElseIf CenterDistanceFlag_1_2 = AddAsPerGuide.Add Then
                 CD_1_2 = VBelt.CenterDistance_1_2
             ElseIf CenterDistanceFlag_1_2 = AddAsPerGuide.DoNotAdd Then
                 CD_1_2 = VBelt.CenterDistanceResult_1_2
@@ -340,23 +340,23 @@ Partial Friend Class frmVBelt
             End If
         ElseIf VBelt.NumberOfPullys = 3 Then
             Dim CD_1_2, CD_1_3, CD_2_3 As Double
-            If CorrectedCenterDistanceResultFlag_1_2 = 0 Then
+            If CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.Add Then
                 CD_1_2 = VBelt.CorrectedCenterDistanceResult_1_2
-            ElseIf CenterDistanceFlag_1_2 = 0 Then
+            ElseIf CenterDistanceFlag_1_2 = AddAsPerGuide.Add Then
                 CD_1_2 = VBelt.CenterDistance_1_2
             ElseIf CenterDistanceFlag_1_2 = AddAsPerGuide.DoNotAdd Then
                 CD_1_2 = VBelt.CenterDistanceResult_1_2
             End If
-            If CorrectedCenterDistanceResultFlag_1_3 = 0 Then
+            If CorrectedCenterDistanceResultFlag_1_3 = AddAsPerGuide.Add Then
                 CD_1_3 = VBelt.CorrectedCenterDistanceResult_1_3
-            ElseIf CenterDistanceFlag_1_3 = 0 Then
+            ElseIf CenterDistanceFlag_1_3 = AddAsPerGuide.Add Then
                 CD_1_3 = VBelt.CenterDistance_1_3
             ElseIf CenterDistanceFlag_1_3 = AddAsPerGuide.DoNotAdd Then
                 CD_1_3 = VBelt.CenterDistanceResult_1_3
             End If
-            If CorrectedCenterDistanceResultFlag_2_3 = 0 Then
+            If CorrectedCenterDistanceResultFlag_2_3 = AddAsPerGuide.Add Then
                 CD_2_3 = VBelt.CorrectedCenterDistanceResult_2_3
-            ElseIf CenterDistanceFlag_2_3 = 0 Then
+            ElseIf CenterDistanceFlag_2_3 = AddAsPerGuide.Add Then
                 CD_2_3 = VBelt.CenterDistance_2_3
             ElseIf CenterDistanceFlag_2_3 = AddAsPerGuide.DoNotAdd Then
                 CD_2_3 = VBelt.CenterDistanceResult_2_3

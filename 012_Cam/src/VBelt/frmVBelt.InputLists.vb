@@ -80,7 +80,7 @@ Partial Friend Class frmVBelt
 
 
             'Row 12 Adjust Center Distance
-            If AdjustCenterDistanceFlag = 0 Then
+            If AdjustCenterDistanceFlag = AddAsPerGuide.Add Then
                 Flag1C = VBelt.AdjustCenterDistance
                 InsertBeforeOrAfterIndex = SELCalculationParameters.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row12, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
                 ColData = 6149
@@ -99,7 +99,7 @@ Partial Friend Class frmVBelt
             SELCalculationParameters.SetItem(InsertBeforeOrAfterIndex, 1, ColData, Nothing, Nothing, ArrayNumOfBelts, Nothing, Nothing, "", 0, 0, 2, Flag1C, 4)
 
             'Row 5 Belt Pitch Length
-            If BeltPitchLengthFlag = 0 Then
+            If BeltPitchLengthFlag = AddAsPerGuide.Add Then
                 ReDim tempBeltPitchLength(UBound(ArrayBeltPitchLength))
                 Dim vReqBeltPitchLength As Object = oDoc.UnitsOfMeasure.FormatUnit(1, VBelt.BeltPitchLength, VBelt.UOM.LengthPrecision)
                 Flag1C = 0
@@ -124,7 +124,7 @@ Partial Friend Class frmVBelt
 
 
             'Row 6 Power
-            If PowerFlag = 0 Then
+            If PowerFlag = AddAsPerGuide.Add Then
                 InsertBeforeOrAfterIndex = SELCalculationParameters.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row6, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
                 ColData = 5
                 ' Power, torque and speed are shown in document units without an explicit
@@ -133,14 +133,14 @@ Partial Friend Class frmVBelt
             End If
 
             'Row 7 Torque
-            If TorqueFlag = 0 Then
+            If TorqueFlag = AddAsPerGuide.Add Then
                 InsertBeforeOrAfterIndex = SELCalculationParameters.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row7, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
                 ColData = 5
                 SELCalculationParameters.SetItem(InsertBeforeOrAfterIndex, 1, ColData, Nothing, Nothing, CStr(oDoc.UnitsOfMeasure.FormatUnit(59, VBelt.Torque)), Nothing, Nothing, "", 0, 0, 0, 0, 7)
             End If
 
             'Row 8 Speed
-            If SpeedFlag = 0 Then
+            If SpeedFlag = AddAsPerGuide.Add Then
                 InsertBeforeOrAfterIndex = SELCalculationParameters.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row8, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
                 ColData = 5
                 SELCalculationParameters.SetItem(InsertBeforeOrAfterIndex, 1, ColData, Nothing, Nothing, CStr(oDoc.UnitsOfMeasure.FormatUnit(12, (VBelt.Speed))), Nothing, Nothing, "", 0, 0, 0, 0, 8)

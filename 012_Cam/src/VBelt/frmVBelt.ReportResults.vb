@@ -423,10 +423,10 @@ Partial Friend Class frmVBelt
             If Me.VBelt.NumberOfPullys = 2 Then
                 ' The corrected centre distance row is written with its value when this flag
                 ' equals 0.
-                If CorrectedCenterDistanceResultFlag_1_2 = 0 Then
+                If CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.Add Then
                     lIsParameterNotSelected = True
                 End If
-                If CorrectedCenterDistanceResultFlag_1_2 = 0 Then
+                If CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.Add Then
                     lRowsIndex = lRowsIndex + 1
                     lRows(lRowsIndex).SubSectionType = lSubSection(lSubSectionLastIndex).SubSectionType
                     lRows(lRowsIndex).RowText = SELPullyParameters2_row3 & " 1 " & SELPullyParameters2_header2 & " 2"
@@ -451,7 +451,7 @@ Partial Friend Class frmVBelt
                     lIsParameterNotSelected = True
                 End If
 
-                If CorrectedCenterDistanceResultFlag_1_2 = 0 Then
+                If CorrectedCenterDistanceResultFlag_1_2 = AddAsPerGuide.Add Then
                     lRowsIndex = lRowsIndex + 1
                     lRows(lRowsIndex).SubSectionType = lSubSection(lSubSectionLastIndex).SubSectionType
                     lRows(lRowsIndex).RowText = SELPullyParameters2_row3 & " 1 " & SELPullyParameters2_header2 & " 2"
@@ -465,7 +465,7 @@ Partial Friend Class frmVBelt
                     ReDim Preserve lRows(UBound(lRows) + 1)
                 End If
 
-                If CorrectedCenterDistanceResultFlag_1_3 = 0 Then
+                If CorrectedCenterDistanceResultFlag_1_3 = AddAsPerGuide.Add Then
                     lRowsIndex = lRowsIndex + 1
                     lRows(lRowsIndex).SubSectionType = lSubSection(lSubSectionLastIndex).SubSectionType
                     lRows(lRowsIndex).RowText = SELPullyParameters2_row3 & " 1 " & SELPullyParameters2_header2 & " 3"
@@ -479,7 +479,7 @@ Partial Friend Class frmVBelt
                     ReDim Preserve lRows(UBound(lRows) + 1)
                 End If
 
-                If CorrectedCenterDistanceResultFlag_2_3 = 0 Then
+                If CorrectedCenterDistanceResultFlag_2_3 = AddAsPerGuide.Add Then
                     lRowsIndex = lRowsIndex + 1
                     lRows(lRowsIndex).SubSectionType = lSubSection(lSubSectionLastIndex).SubSectionType
                     lRows(lRowsIndex).RowText = SELPullyParameters2_row3 & " 2 " & SELPullyParameters2_header2 & " 3"
