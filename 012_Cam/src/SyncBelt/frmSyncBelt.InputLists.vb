@@ -16,7 +16,7 @@ Partial Friend Class frmSyncBelt
     Private Sub buildSELCalculationParameters()
         Dim Item As Object
         Dim MaskEnum As Integer
-        Dim i4 As Integer
+        Dim mask As Integer
         Dim ColumnItem As Object
         Dim _Application As SolidEdge.Framework.Interop.Application
         '---------------------------------------------------------------------------------------------------
@@ -47,11 +47,11 @@ Partial Friend Class frmSyncBelt
                 'Setup columns
                 '-----------------------------------------------------------------------------------------------------------------------------
                 MaskEnum = 8
-                i4 = 8198
-                .InsertColumn(0, SELCalculationParameters_header1, i4, SELCalculationParameters_Header1_width, 0, 0, 0, MaskEnum, ColumnItem)
+                mask = 8198
+                .InsertColumn(0, SELCalculationParameters_header1, mask, SELCalculationParameters_Header1_width, 0, 0, 0, MaskEnum, ColumnItem)
                 MaskEnum = 0
-                i4 = 8198
-                .InsertColumn(1, SELCalculationParameters_header2, i4, SELCalculationParameters_Header2_width, 0, 0, 0, MaskEnum, ColumnItem)
+                mask = 8198
+                .InsertColumn(1, SELCalculationParameters_header2, mask, SELCalculationParameters_Header2_width, 0, 0, 0, MaskEnum, ColumnItem)
                 .DeleteAllItems()
                 '------------------------------------------------------------------------------------------------------------------------------------------------
                 'Populate columns
@@ -62,8 +62,8 @@ Partial Friend Class frmSyncBelt
                 i_array = SyncBelt.Section
 
                 Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row1, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
-                i4 = 6149
-                .SetItem(Item, 1, i4, 0, 0, ArraySection, 0, 0, "", 0, 0, 2, i_array, 1)
+                mask = 6149
+                .SetItem(Item, 1, mask, 0, 0, ArraySection, 0, 0, "", 0, 0, 2, i_array, 1)
 
                 Dim jj As Integer
 
@@ -77,13 +77,13 @@ Partial Friend Class frmSyncBelt
                 Next
 
                 Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row2, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
-                i4 = 6157
+                mask = 6157
                 ' The two calls differ only in two flag arguments, depending on whether the form
                 ' is in edit mode.
                 If EditFlag = True Then
-                    .SetItem(Item, 1, i4, 8, 0, ArrayNumOfPullys, 0, 0, "", 0, 0, 0, i_array, 2)
+                    .SetItem(Item, 1, mask, 8, 0, ArrayNumOfPullys, 0, 0, "", 0, 0, 0, i_array, 2)
                 Else
-                    .SetItem(Item, 1, i4, 0, 0, ArrayNumOfPullys, 0, 0, "", 0, 0, 2, i_array, 2)
+                    .SetItem(Item, 1, mask, 0, 0, ArrayNumOfPullys, 0, 0, "", 0, 0, 2, i_array, 2)
                 End If
 
                 If AdjustCenterDistanceFlag = AddAsPerGuide.Add Then
@@ -92,33 +92,33 @@ Partial Friend Class frmSyncBelt
                     i_array = SyncBelt.AdjustCenterDistance
 
                     Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row3, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
-                    i4 = 6149
-                    .SetItem(Item, 1, i4, 0, 0, ArrayAdjustCenterDistance, 0, 0, "", 0, 0, 2, i_array, 3)
+                    mask = 6149
+                    .SetItem(Item, 1, mask, 0, 0, ArrayAdjustCenterDistance, 0, 0, "", 0, 0, 2, i_array, 3)
 
                 End If
 
                 If PowerFlag = AddAsPerGuide.Add Then
                     Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row4, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
-                    i4 = 5
+                    mask = 5
                     ' Rows formatted through UnitsOfMeasure need an active document. Without one,
                     ' this call fails and the Catch block handles it.
-                    .SetItem(Item, 1, i4, 0, 0, CStr(oSEDoc.UnitsOfMeasure.FormatUnit(48, SyncBelt.Power)), 0, 0, "", 0, 0, 0, 0, 4)
+                    .SetItem(Item, 1, mask, 0, 0, CStr(oSEDoc.UnitsOfMeasure.FormatUnit(48, SyncBelt.Power)), 0, 0, "", 0, 0, 0, 0, 4)
                 End If
 
                 If SpeedFlag = AddAsPerGuide.Add Then
                     Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row5, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
-                    i4 = 5
-                    .SetItem(Item, 1, i4, 0, 0, CStr(oSEDoc.UnitsOfMeasure.FormatUnit(12, SyncBelt.Speed)), 0, 0, "", 0, 0, 0, 0, 5)
+                    mask = 5
+                    .SetItem(Item, 1, mask, 0, 0, CStr(oSEDoc.UnitsOfMeasure.FormatUnit(12, SyncBelt.Speed)), 0, 0, "", 0, 0, 0, 0, 5)
 
                 End If
                 If TorqueFlag = AddAsPerGuide.Add Then
                     Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row6, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
-                    i4 = 5
-                    .SetItem(Item, 1, i4, 0, 0, CStr(oSEDoc.UnitsOfMeasure.FormatUnit(59, SyncBelt.Torque)), 0, 0, "", 0, 0, 0, 0, 6)
+                    mask = 5
+                    .SetItem(Item, 1, mask, 0, 0, CStr(oSEDoc.UnitsOfMeasure.FormatUnit(59, SyncBelt.Torque)), 0, 0, "", 0, 0, 0, 0, 6)
                 End If
                 Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row7, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
-                i4 = 5
-                .SetItem(Item, 1, i4, 0, 0, CStr(SyncBelt.Efficiency), 0, 0, "", 0, 0, 0, 0, 7)
+                mask = 5
+                .SetItem(Item, 1, mask, 0, 0, CStr(SyncBelt.Efficiency), 0, 0, "", 0, 0, 0, 0, 7)
                 If BeltDesignationFlag = AddAsPerGuide.Add Then
                     Dim Arraybd As Integer
                     ' The first match wins. With no match, the stored designation is appended
@@ -137,8 +137,8 @@ Partial Friend Class frmSyncBelt
                     ' The last SetItem argument stays tied to the field, not to position. This row
                     ' uses 10 although it is inserted before rows 8 and 9.
                     Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row10, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
-                    i4 = 6149
-                    .SetItem(Item, 1, i4, 0, 0, ArrayBeltDesignation, 0, 0, "", 0, 0, 2, i_array, 10)
+                    mask = 6149
+                    .SetItem(Item, 1, mask, 0, 0, ArrayBeltDesignation, 0, 0, "", 0, 0, 2, i_array, 10)
                 End If
                 If BeltPitchLengthFlag = AddAsPerGuide.Add Then
                     ' This overwrites the stored pitch length on every rebuild while
@@ -146,13 +146,13 @@ Partial Friend Class frmSyncBelt
                     ' 1.524.
                     SyncBelt.BeltPitchLength = SyncBelt.BeltDesignation * 2.54 / 1000
                     Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row8, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
-                    i4 = 13
-                    .SetItem(Item, 1, i4, 8, 0, CStr(oSEDoc.UnitsOfMeasure.FormatUnit(1, SyncBelt.BeltPitchLength, SyncBelt.UOM.LengthPrecision)), 0, 0, "", 0, 0, 0, 0, 8)
+                    mask = 13
+                    .SetItem(Item, 1, mask, 8, 0, CStr(oSEDoc.UnitsOfMeasure.FormatUnit(1, SyncBelt.BeltPitchLength, SyncBelt.UOM.LengthPrecision)), 0, 0, "", 0, 0, 0, 0, 8)
                 End If
 
                 Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELCalculationParameters_row9, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
-                i4 = 13
-                .SetItem(Item, 1, i4, 8, 0, CStr(SyncBelt.ServiceFactor), 0, 0, "", 0, 0, 0, 0, 9)
+                mask = 13
+                .SetItem(Item, 1, mask, 8, 0, CStr(SyncBelt.ServiceFactor), 0, 0, "", 0, 0, 0, 0, 9)
 
             End With
             ' Exit Sub inside Try still runs the Finally block.
@@ -184,7 +184,7 @@ Partial Friend Class frmSyncBelt
     Private Sub BuildPulleyDimensions1()
         Dim Item As Object
         Dim MaskEnum As Integer
-        Dim i4 As Integer
+        Dim mask As Integer
         Dim ColumnItem As Object
         Dim index As Integer
         Dim _Application As SolidEdge.Framework.Interop.Application
@@ -213,26 +213,26 @@ Partial Friend Class frmSyncBelt
                 'Setup columns
                 '-----------------------------------------------------------------------------------------------------------------------------
                 MaskEnum = 8
-                i4 = 8198
-                .InsertColumn(0, SELPulleyDimensions1_header1, i4, SELPulleyDimensions1_Header1_width, 0, 0, 0, MaskEnum, ColumnItem)
+                mask = 8198
+                .InsertColumn(0, SELPulleyDimensions1_header1, mask, SELPulleyDimensions1_Header1_width, 0, 0, 0, MaskEnum, ColumnItem)
 
                 ' One column per pulley, headed by the header text, a space and the 1-based pulley
                 ' number. A count of 0 gives only the label column.
                 For i = 1 To SyncBelt.NumberOfPullys
                     MaskEnum = 0
-                    i4 = 8198
-                    .InsertColumn(i, SELPulleyDimensions1_header2 & " " & i, i4, SELPulleyDimensions1_Header2_width, 0, 0, 0, MaskEnum, ColumnItem)
+                    mask = 8198
+                    .InsertColumn(i, SELPulleyDimensions1_header2 & " " & i, mask, SELPulleyDimensions1_Header2_width, 0, 0, 0, MaskEnum, ColumnItem)
                 Next
                 .DeleteAllItems()
                 '------------------------------------------------------------------------------------------------------------------------------------------------
                 'Populate columns
                 '------------------------------------------------------------------------------------------------------------------------------------------------
                 Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELPulleyDimensions1_row1, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
-                i4 = 6157
+                mask = 6157
                 ' Every pulley cell first gets an empty value. Pulleys that get no tooth list
                 ' below keep this blank cell.
                 For i = 0 To SyncBelt.NumberOfPullys - 1
-                    .SetItem(Item, CShort(i + 1), i4, 8, 0, "", 0, 0, "", 0, 0, 0, 0, 1)
+                    .SetItem(Item, CShort(i + 1), mask, 8, 0, "", 0, 0, "", 0, 0, 0, 0, 1)
                 Next
                 'Populate columns
                 '------------------------------------------------------------------------------------------------------------------------------------------------
@@ -266,14 +266,14 @@ Partial Friend Class frmSyncBelt
                     ' Only pulleys 1 to 3 can get a tooth list, each only when its own flag is
                     ' Add.
                     If NoOfTeethOnPulleyFlag_1 = AddAsPerGuide.Add And i = 0 Then
-                        .SetItem(Item, CShort(i + 1), i4, 0, 0, ArrayNoOfTeeths, 0, 0, "", 0, 0, 3, index, 1)
+                        .SetItem(Item, CShort(i + 1), mask, 0, 0, ArrayNoOfTeeths, 0, 0, "", 0, 0, 3, index, 1)
                     End If
                     If NoOfTeethOnPulleyFlag_2 = AddAsPerGuide.Add And i = 1 Then
-                        .SetItem(Item, CShort(i + 1), i4, 0, 0, ArrayNoOfTeeths, 0, 0, "", 0, 0, 3, index, 1)
+                        .SetItem(Item, CShort(i + 1), mask, 0, 0, ArrayNoOfTeeths, 0, 0, "", 0, 0, 3, index, 1)
                     End If
 
                     If NoOfTeethOnPulleyFlag_3 = AddAsPerGuide.Add And i = 2 Then
-                        .SetItem(Item, CShort(i + 1), i4, 0, 0, ArrayNoOfTeeths, 0, 0, "", 0, 0, 3, index, 1)
+                        .SetItem(Item, CShort(i + 1), mask, 0, 0, ArrayNoOfTeeths, 0, 0, "", 0, 0, 3, index, 1)
                     End If
                 Next
 
@@ -282,11 +282,11 @@ Partial Friend Class frmSyncBelt
                 'Now add stuff that is user defined
                 '--------------------------------------------
                 Item = .InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELPulleyDimensions1_row2, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
-                i4 = 13
+                mask = 13
                 ' Mounting hole diameters are formatted as lengths with the drive's length
                 ' precision. This row is added after the tooth row.
                 For i = 0 To SyncBelt.NumberOfPullys - 1
-                    .SetItem(Item, CShort(i + 1), i4, 0, 0, CStr(oSEDoc.UnitsOfMeasure.FormatUnit(1, SyncBelt.Item(CShort(i)).MountingHoleDia, SyncBelt.UOM.LengthPrecision)), 0, 0, "", 0, 0, 0, 0, 2)
+                    .SetItem(Item, CShort(i + 1), mask, 0, 0, CStr(oSEDoc.UnitsOfMeasure.FormatUnit(1, SyncBelt.Item(CShort(i)).MountingHoleDia, SyncBelt.UOM.LengthPrecision)), 0, 0, "", 0, 0, 0, 0, 2)
                 Next
 
             End With
