@@ -966,7 +966,7 @@ namespace GardeFen.DesignConfigAddin
             if (cmb.SelectedItem is ComboItem<Enum>)
             {
                 var item = cmb.SelectedItem as ComboItem<Enum>;
-                res = (Enum)item.Value;
+                res = item.Value;
             }
 
             return res;
@@ -999,7 +999,7 @@ namespace GardeFen.DesignConfigAddin
             if (cmb.SelectedItem is ComboItem<Enum>)
             {
                 var item = cmb.SelectedItem as ComboItem<Enum>;
-                res = (Enum)item.Value;
+                res = item.Value;
             }
 
             return res == null ? default(T) : (T)res;
@@ -2134,7 +2134,7 @@ namespace GardeFen.DesignConfigAddin
                 {
                     // One guide line is drawn for each full indent step contained in the left cell
                     // padding. For example, padding 40 with indent size 16 gives 2 lines.
-                    int numSegments = (int)pad.Value / (_indentSize);
+                    int numSegments = pad.Value / (_indentSize);
                     for (int i = 0; i < numSegments; i++)
                         using (var pen = new Pen(Brushes.Gray))
                         {

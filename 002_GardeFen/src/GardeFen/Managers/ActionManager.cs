@@ -92,7 +92,7 @@ namespace GardeFen.Managers
             {
                 if (model == null) return false;
 
-                object omodel = SolidEdgeUtil.GetMainDocOrOccurrenceFromBase64Key(Main.KeyContext, ((ModelInfo)model).Refkey, ((ModelInfo)model).Name);
+                object omodel = SolidEdgeUtil.GetMainDocOrOccurrenceFromBase64Key(Main.KeyContext, model.Refkey, model.Name);
                 if (omodel == null) { return false; }
 
                 // wenn ein Occurrence (Referenzmodell) oder ein Fremddokument übergeben wird

@@ -69,7 +69,7 @@ namespace GardeFen.Managers
 
         public void EnableAll(bool enabled)
         {
-            _UCPages.ForEach((Action<IWizardPage<T>>)((uc) => { AsControl(uc).Enabled = enabled; }));
+            _UCPages.ForEach((uc) => { AsControl(uc).Enabled = enabled; });
         }
 
         public Control AsControl(IWizardPage<T> page)
@@ -332,24 +332,24 @@ namespace GardeFen.Managers
         /// </summary>
         public void BeforeSave()
         {
-            _UCPages.ForEach((Action<IWizardPage<T>>)((uc) => {
+            _UCPages.ForEach((uc) => {
                 if (_UCPagesInitialized.Contains(uc))
                     uc.OnBeforeSave();
-            }));
+            });
         }
         public void TranslatePages()
         {
-            _UCPages.ForEach((Action<IWizardPage<T>>)((uc) => { 
+            _UCPages.ForEach((uc) => { 
                 if (_UCPagesInitialized.Contains(uc))
                     uc.OnTranslatePage();
-            }));
+            });
         }
         public void ThemeChange()
         {
-            _UCPages.ForEach((Action<IWizardPage<T>>)((uc) => {
+            _UCPages.ForEach((uc) => {
                 if (_UCPagesInitialized.Contains(uc)) 
                     uc.OnThemeChange();
-            }));
+            });
         }
 
         /// <summary>
@@ -394,7 +394,7 @@ namespace GardeFen.Managers
         /// </summary>
         private void DisposeWizardManager()
         {
-            _UCPages.ForEach((Action<IWizardPage<T>>)((uc) => { try { AsControl(uc).Dispose(); } catch { } }));
+            _UCPages.ForEach((uc) => { try { AsControl(uc).Dispose(); } catch { } });
             _CurrPageIdx = 0;
 
             _State = null;

@@ -434,7 +434,7 @@ namespace GardeFen.DesignConfigAddin.Actions
                                 {
                                     if (exprFMValue.Structure.get_Contains("Key"))
                                     {
-                                        string exprStrKey = (string)exprFMValue.Structure.get_FieldValueAsString("Key");
+                                        string exprStrKey = exprFMValue.Structure.get_FieldValueAsString("Key");
                                         SolidEdgeActions.SetSelection(Main.KeyContext, $"KEY:{exprStrKey}", out erreval);
                                     }
                                     else

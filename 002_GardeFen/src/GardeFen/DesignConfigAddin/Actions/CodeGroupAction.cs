@@ -153,7 +153,7 @@ namespace GardeFen.DesignConfigAddin.Actions
 			if (!string.IsNullOrEmpty(errEval)) 
 			{ 
 				// The failure carries no link to the action, unlike the loop steps.
-				res = CompilerResult.Fail("Group", errEval, (string)null);
+				res = CompilerResult.Fail("Group", errEval, null);
 			}
 
 			if (res.Failed)

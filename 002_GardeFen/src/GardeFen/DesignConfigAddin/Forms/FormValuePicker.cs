@@ -112,7 +112,7 @@ namespace GardeFen.DesignConfigAddin.Forms
 			{
 				form.listViewValues.SelectionChanged += (sender, e) =>
 				{
-					var val = (T)(object)form.listViewValues.SelectedObject;
+					var val = (T)form.listViewValues.SelectedObject;
 					OnSelectionChanged(val);
 				};
 			}
@@ -121,7 +121,7 @@ namespace GardeFen.DesignConfigAddin.Forms
 			{
 				form.listViewValues.MouseDoubleClick += (sender, e) =>
 				{
-					var val = (T)(object)form.listViewValues.SelectedObject;
+					var val = (T)form.listViewValues.SelectedObject;
 					var close = OnDoubleClick(val);
 					// When OnDoubleClick returns true, the current selection is accepted as if OK
 					// were pressed.
@@ -138,7 +138,7 @@ namespace GardeFen.DesignConfigAddin.Forms
 			selected = default(T);
 			if (result == DialogResult.OK)
 			{
-				selected = (T)(object)form.listViewValues.SelectedObject;
+				selected = (T)form.listViewValues.SelectedObject;
 			}
 			form.Dispose();
 			return selected;
@@ -243,7 +243,7 @@ namespace GardeFen.DesignConfigAddin.Forms
 			{
 				form.listViewValues.SelectionChanged += (sender, e) =>
 				{
-					var val = (T)(object)form.listViewValues.SelectedObject;
+					var val = (T)form.listViewValues.SelectedObject;
 					OnSelectionChanged(val);
 				};
 			}
@@ -252,7 +252,7 @@ namespace GardeFen.DesignConfigAddin.Forms
 			{
 				form.listViewValues.MouseDoubleClick += (sender, e) =>
 				{
-					var val = (T)(object)form.listViewValues.SelectedObject;
+					var val = (T)form.listViewValues.SelectedObject;
 					var close = OnDoubleClick(val);
 					if (close) form.OK();
 				};
@@ -371,7 +371,7 @@ namespace GardeFen.DesignConfigAddin.Forms
 			{
 				form.listViewValues.SelectionChanged += (sender, e) =>
 				{
-					var val = (T)(object)form.listViewValues.SelectedObject;
+					var val = (T)form.listViewValues.SelectedObject;
 					OnSelectionChanged(val);
 				};
 			}
@@ -380,7 +380,7 @@ namespace GardeFen.DesignConfigAddin.Forms
 			{
 				form.listViewValues.MouseDoubleClick += (sender, e) =>
 				{
-					var val = (T)(object)form.listViewValues.SelectedObject;
+					var val = (T)form.listViewValues.SelectedObject;
 					var close = OnDoubleClick(val);
 					if (close) form.OK();
 				};

@@ -593,11 +593,11 @@ namespace GardeFen.DesignConfigAddin.Panels
 
         // This method runs on a worker thread, so refilling the list and showing the dialog must
         // go through the UI thread.
-        this.InvokeIfRequired((MethodInvoker)(() =>
+        this.InvokeIfRequired(() =>
         {
           this.FillConditions();
           UIUtil.ShowInfoDialog(this, LanguageManager.LNG("pnlTruthNodeTable_TruthTableUpdated", "Truthtable reimported successfully."));
-        }));
+        });
       }
       catch (Exception ex)
       {

@@ -1529,8 +1529,8 @@ namespace GardeFen.DesignConfigAddin.WizardPages
                         break;
                     case 2:
                         // get measured value in current UOM
-                        object o1 = (object)PickedObjects[0];
-                        object o2 = (object)PickedObjects[1];
+                        object o1 = PickedObjects[0];
+                        object o2 = PickedObjects[1];
 
                         if (o1 == null || o2 == null) return;
 
