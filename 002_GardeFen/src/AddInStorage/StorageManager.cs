@@ -349,8 +349,7 @@ namespace AddInStorage
                 Formatting = Formatting.Indented
             };
 
-            T Data = (T)JsonConvert.DeserializeObject(jsonString, typeof(T), SerSet);
-            return Data;
+            return (T)JsonConvert.DeserializeObject(jsonString, typeof(T), SerSet);
         }
         #endregion
     }

@@ -1581,15 +1581,13 @@ namespace GardeFen.DesignConfigAddin
 		public static string SerializeStructureFields(List<FieldType> structFields)
 		{
 			if (structFields == null || structFields.Count == 0) return string.Empty;
-			string resultatJson = JsonConvert.SerializeObject(structFields, Formatting.None);
-			return resultatJson;
+			return JsonConvert.SerializeObject(structFields, Formatting.None);
 		}
 
 		public static List<FieldType> DeserializeStructureFields(this string structFields)
 		{
 			if (String.IsNullOrEmpty(structFields)) return new List<FieldType>();
-			List<FieldType> listeRecuperee = JsonConvert.DeserializeObject<List<FieldType>>(structFields);
-			return listeRecuperee;
+			return JsonConvert.DeserializeObject<List<FieldType>>(structFields);
 		}
 
 		/// <summary>

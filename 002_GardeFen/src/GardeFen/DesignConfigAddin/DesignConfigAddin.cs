@@ -829,8 +829,7 @@ namespace GardeFen.DesignConfigAddin
         {
             var assembly = Assembly.GetExecutingAssembly();
             var version = assembly.GetName().Version;
-            var versionString = version.ToString();
-            return versionString;
+            return version.ToString();
         }
 
         /// <summary>
@@ -1246,8 +1245,7 @@ namespace GardeFen.DesignConfigAddin
             if (myControl == null)
                 throw new ApplicationException("Cannot retrieve EdgeBarControl for active document.");
 
-            var busy = myControl.IsWebPageRendering;
-            return busy;
+            return myControl.IsWebPageRendering;
         }
 
         public bool DesignConfigDataExists()
@@ -1271,8 +1269,7 @@ namespace GardeFen.DesignConfigAddin
 
         public bool IsLastExecutionFailed()
         {
-            bool result = _RunnerState.State == RunnerState.ERunnerState.failed;
-            return result;
+            return _RunnerState.State == RunnerState.ERunnerState.failed;
         }
 
         public bool PackAndGo(string Target, string Options)

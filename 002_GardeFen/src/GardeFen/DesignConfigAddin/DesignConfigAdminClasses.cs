@@ -597,8 +597,7 @@ namespace GardeFen.DesignConfigAddin
         }
         public static List<TagDescriptor> GetActionExtraTags(ActionManager Actions, ModelInfo model, ModelAction action, int tierLevel0Based)
         {
-            var tags = Actions.Get(action.Type)?.GetActionExtraTags(model, action, tierLevel0Based) ?? new List<ActionInfoUtil.TagDescriptor>();
-            return tags;
+            return Actions.Get(action.Type)?.GetActionExtraTags(model, action, tierLevel0Based) ?? new List<ActionInfoUtil.TagDescriptor>();
         }
         public static bool HasExtraTag(ModelAction mdlAction, string tag)
         {

@@ -41,8 +41,7 @@ namespace GardeFen.DesignConfigAddin
                 // lengths this uses lUnitDef and for angles aUnitDef, so the result depends on
                 // those definitions at call time.
                 double dResult = (double)result;
-                double val = UOMUtil.Value_Database_To_Unit(dResult, uType, lUnitDef, aUnitDef);
-                return val;
+                return UOMUtil.Value_Database_To_Unit(dResult, uType, lUnitDef, aUnitDef);
             }
             catch (Exception)
             {

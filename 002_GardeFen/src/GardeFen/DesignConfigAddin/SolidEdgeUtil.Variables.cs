@@ -410,8 +410,7 @@ namespace GardeFen.DesignConfigAddin
         public static object GetVarOrDimObject(SolidEdgeDocument doc, string varName)
         {
             var vars = (Variables)doc.Variables;
-            var vorMorP = vars.Translate(varName);
-            return vorMorP;
+            return vars.Translate(varName);
         }
 
 

@@ -472,8 +472,7 @@ namespace GardeFen.DesignConfigAddin.Forms
                     docDesc = CommonStrings.DftDocs;
                     break;
             }
-            string result = $"{docDesc} (*.{ext})|*.{ext}";
-            return result;
+            return $"{docDesc} (*.{ext})|*.{ext}";
         }
 
         /// <summary>

@@ -697,8 +697,7 @@ namespace GardeFen.DesignConfigAddin.Panels
                 {
                     var varItem = outLstItems.FirstOrDefault();
                     // System variables are referenced by their SystemName, others by Name.
-                    var varName = varItem.IsSystem ? varItem.SystemName : varItem.Name;
-                    return varName;
+                    return varItem.IsSystem ? varItem.SystemName : varItem.Name;
                 }
             }
             catch (Exception ex)

@@ -448,8 +448,7 @@ namespace GardeFen.Widgets.CSControls.ConnectionStringWizard {
 					//retrieve servers
 					tbl = System.Data.Sql.SqlDataSourceEnumerator.Instance.GetDataSources();
 					//fill in the sources
-					var _with1 = tbl;
-					foreach (System.Data.DataRow r in _with1.Rows)
+					foreach (System.Data.DataRow r in tbl.Rows)
 					{
 						// A default instance has an empty InstanceName; a named one is listed as
 						// "Server\Instance".
