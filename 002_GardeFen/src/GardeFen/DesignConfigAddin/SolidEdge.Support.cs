@@ -906,7 +906,7 @@ namespace GardeFen.DesignConfigAddin
                         StructuralFrame structFrame = parentasm.StructuralFrames.GetStructuralFrameByOccurrence(occ);
                         structFrame.GlobalDocument = replaceFile;
                         System.Threading.Thread.Sleep(100);
-                        StartCommand(context.asmDoc, 45000);
+                        StartCommand(context.asmDoc, (int)SolidEdge.Constant.Interop.SolidEdgeCommandConstants.seAssemblySelectCommand);
                         StartCommand(context.asmDoc, 10231);
                         return true;
                     }
