@@ -112,11 +112,10 @@ namespace GardeFen.DesignConfigAddin
                 var cultureEnUS = System.Globalization.CultureInfo.GetCultureInfo(1033);
                 settings.Titles.Add(cultureEnUS, "Design Configurator Addin");
                 settings.Summaries.Add(cultureEnUS, "Design Configurator Addin for SolidEdge");
-                // LCID 1040 is Italian, despite the variable name. The summary text matches that
-                // culture.
-                var cultureHu = System.Globalization.CultureInfo.GetCultureInfo(1040);
-                settings.Titles.Add(cultureHu, "Design Configurator AddIn");
-                settings.Summaries.Add(cultureHu, "Design Configurator Addin per SolidEdge");
+                // LCID 1040 is Italian, the language of the summary text.
+                var cultureIt = System.Globalization.CultureInfo.GetCultureInfo(1040);
+                settings.Titles.Add(cultureIt, "Design Configurator AddIn");
+                settings.Summaries.Add(cultureIt, "Design Configurator Addin per SolidEdge");
                 Register(settings);
 
                 //fast fix of guid registration
