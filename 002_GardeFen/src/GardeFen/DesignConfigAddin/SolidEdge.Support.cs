@@ -35,7 +35,7 @@ namespace GardeFen.DesignConfigAddin
             bool result = false;
             Occurrence occ = null;
             SubOccurrence subocc = null;
-            List<Occurrence> knom = null; //w0$[000]:component
+            List<Occurrence> childOccs = null; //w0$[000]:component
             try
             {
                 var key = model.RefKey;
@@ -49,7 +49,7 @@ namespace GardeFen.DesignConfigAddin
                             return result;
                         }
 
-                        knom = SolidEdgeUtil.GetChildrenOccList(model.context.asmDoc);
+                        childOccs = SolidEdgeUtil.GetChildrenOccList(model.context.asmDoc);
 
                         break;
                     default:
@@ -107,7 +107,7 @@ namespace GardeFen.DesignConfigAddin
                     }
                     else
                     {
-                        knom.ForEach(occ =>
+                        childOccs.ForEach(occ =>
                         {
                             OccsToVisit.Add(CreateOccurrenceTuple(occ, null));
                         });
