@@ -1423,7 +1423,7 @@ Public Class ucRTB
 
             iKind = 50
             ' Color is a structure, so Nothing passes Color.Empty.
-            FormatText(CType(Me, AdvRichTextBox), absPos, oError.ErrLength, Nothing, MyBase.Font, True)
+            FormatText(Me, absPos, oError.ErrLength, Nothing, MyBase.Font, True)
 
         Catch ex As Exception
             ErrHandlerRaise(ex, "")

@@ -191,7 +191,7 @@ Partial Public Class RDBasicFunctions
       If noEmpty Then
          ' Under Option Compare Text this comparison is textual, and it drops only zero-length
          ' tokens. Without TRIM, "  " is kept.
-         ls = (From x In ls Where CStr(x) <> "").ToArray
+         ls = (From x In ls Where x <> "").ToArray
       End If
 
       If ladder Then

@@ -142,7 +142,7 @@ Partial Public Class RDBasicFunctions
         fdlg.BrowseFor = DirectoryDialog.BrowseForTypes.BIF_BROWSEINCLUDEFILES
         fdlg.Title = title
         If fdlg.ShowDialog(FormUtility.GetTopForegroundWin32Window) = DialogResult.OK Then
-            Return CStr(fdlg.Selected)
+            Return fdlg.Selected
         Else
             Return ""
         End If
