@@ -193,8 +193,7 @@ Public Class LimitedSizeStack(Of T)
         If (Me.Count() <= 0) Then
             Return Nothing
         End If
-        Dim res As T = Me.First.Value
-        Return res
+        Return Me.First.Value
     End Function
 
     ''' <summary>

@@ -788,8 +788,7 @@ Public Class DBUtility
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Shared Function GetConnectionStringParam(ByVal connString As String, ByVal Param As String) As String
-        Dim paramValue As String = VBNetUtility.ExtractStrPropertyValue(connString, Param, ";)")
-        Return paramValue
+        Return VBNetUtility.ExtractStrPropertyValue(connString, Param, ";)")
     End Function
 
     ''' <summary>

@@ -271,8 +271,7 @@ Public Module StringsUtil
     <Extension()>
     Public Function ConcatWithSep(items As IEnumerable(Of String),
                                   sep As String) As String
-        Dim s As String = If(items.SafeAny, String.Join(sep, items), "")
-        Return s
+        Return If(items.SafeAny, String.Join(sep, items), "")
     End Function
 
     <Extension()>

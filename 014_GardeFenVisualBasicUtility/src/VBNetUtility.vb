@@ -2314,8 +2314,7 @@ Public Module VBNetUtility
     Public Function ReplaceCaseInsensitive(ByVal input As String, ByVal search As String, ByVal replacement As String) As String
         ' "$" in the replacement is doubled so that "$1" is inserted literally instead of as a
         ' group reference.
-        Dim result As String = Regex.Replace(input, Regex.Escape(search), replacement.Replace("$", "$$"), RegexOptions.IgnoreCase)
-        Return result
+        Return Regex.Replace(input, Regex.Escape(search), replacement.Replace("$", "$$"), RegexOptions.IgnoreCase)
     End Function
 
     ''' <summary>
@@ -3628,8 +3627,7 @@ L0:
             Order = Order + 1
             If (Order >= sizes.Length - 1) Then Exit While
         End While
-        Dim value As String = Result.ToString + " " + sizes(Order)
-        Return value
+        Return Result.ToString + " " + sizes(Order)
     End Function
 
     Public Function Path2Dir(ByVal s As String) As String

@@ -24,8 +24,7 @@ Partial Public Class RDBasicFunctions
     If Rect.Length <> 4 Then
       Throw New Exception("Rect parameter must be a vector of 4 elements")
     End If
-    Dim Width As Double = Abs(Rect(2) - Rect(0))
-    Return Width
+    Return Abs(Rect(2) - Rect(0))
   End Function
 
   <Description("Calculate the area of a rectangle element"), Category("Math/Rectangle"), LicenseLevelAttribute(3)> _

@@ -101,8 +101,7 @@ Partial Public Class RDBasicFunctions
     <LicenseLevel(2)>
     Public Shared Function UnicodeToChar(ByVal value As Integer) As String
         ' Convert.ToChar throws OverflowException for values outside 0..65535.
-        Dim c As Char = Convert.ToChar(value)
-        Return c
+        Return Convert.ToChar(value)
     End Function
 
     <Description("Convert a char to Unicode value")>

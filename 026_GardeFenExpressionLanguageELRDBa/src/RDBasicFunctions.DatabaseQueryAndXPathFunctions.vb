@@ -557,8 +557,7 @@ Partial Public Class RDBasicFunctions
                             objXpNI.MoveNext()
                             ' InnerXml returns the markup inside an element. Selecting a in
                             ' <a><b>x</b></a> gives "<b>x</b>", not "x".
-                            Dim res As String = (objXpNI.Current.InnerXml)
-                            Return res
+                            Return objXpNI.Current.InnerXml
                         Case Else
                             ' Several nodes are joined with no separator. Two nodes holding
                             ' "x" and "y" give "xy".

@@ -396,8 +396,7 @@ Repeat2:
             value = value.TrimStart("'").TrimEnd("'")
         End If
         Dim clean As String = StrSql(value)
-        Dim qvalue As String = "'" + clean + "'"
-        Return qvalue
+        Return "'" + clean + "'"
     End Function
 
     <Description("Format a field and string value pair for the WHERE sql syntax ( field='value' )"), Category("String/SQL"), LicenseLevel(LicenseLevelType.Editor)> _

@@ -267,8 +267,7 @@ Partial Public Class RDBasicFunctions
         Dim xang As Double = 0 : If anglesXYZ.Length > 0 Then xang = anglesXYZ(0)
         Dim yang As Double = 0 : If anglesXYZ.Length > 1 Then yang = anglesXYZ(1)
         Dim zang As Double = 0 : If anglesXYZ.Length > 2 Then zang = anglesXYZ(2)
-        Dim NewMx As Double()() = Mx4AbsolutePos(originXYZ, xang, yang, zang)
-        Return NewMx
+        Return Mx4AbsolutePos(originXYZ, xang, yang, zang)
     End Function
 
     <Description("Multiply 2 square matrix")>
@@ -463,8 +462,7 @@ Partial Public Class RDBasicFunctions
     <Category("Math/Matrix")>
     Private Shared Function Mx4AbsolutePos(ByVal OriginVec() As Double, ByVal AngleX As Double, ByVal AngleY As Double, ByVal AngleZ As Double) As Double()()
         Dim Mx3 As Double()() = Mx3RotXYZ(AngleX, AngleY, AngleZ)
-        Dim Mx4 As Double()() = Mx3ToMx4(Mx3, OriginVec)
-        Return Mx4
+        Return Mx3ToMx4(Mx3, OriginVec)
     End Function
 
     <Description("*Create a new 3x3 rotation matrix for X,Y,Z axis (Angles are degree)")>
@@ -586,8 +584,7 @@ Partial Public Class RDBasicFunctions
     <Category("Math/Matrix")>
     Private Shared Function RotateMx3ByAxis(ByVal Mx3()() As Double, ByVal uAxisVector() As Double, ByVal Angle As Double) As Double()()
         Dim AxisMx As Double()() = Mx3RotByAxis(uAxisVector, Angle)
-        Dim Mx3Rot As Double()() = MxMultiply(Mx3, AxisMx)
-        Return Mx3Rot
+        Return MxMultiply(Mx3, AxisMx)
     End Function
 #End Region
 
@@ -628,8 +625,7 @@ Partial Public Class RDBasicFunctions
     Public Shared Function RectHeight(ByVal Rect() As Double) As Double
         If Rect.Length <> 4 Then Throw New Exception("Rect parameter must be a vector of 4 elements")
         ' Abs keeps the height positive when Ymin and Ymax are swapped.
-        Dim rRect As Double = Abs(Rect(3) - Rect(1))
-        Return rRect
+        Return Abs(Rect(3) - Rect(1))
     End Function
 #End Region
 

@@ -219,8 +219,7 @@ Namespace Enumerate
       Try
         ' The Hashtable indexer gives Nothing for a missing key, so an uncached type returns
         ' Nothing, not an exception.
-        Dim oDic As IDictionary = CType(m_enum_to_des_cache(enumType.Name), IDictionary)
-        Return oDic
+        Return CType(m_enum_to_des_cache(enumType.Name), IDictionary)
       Catch ex As Exception
         VBNetUtility.ErrHandlerRaise(ex, "")
       End Try
@@ -228,8 +227,7 @@ Namespace Enumerate
     End Function
     Private Shared Function GetDesToEnumCacheDictionary(ByVal enumType As Type) As IDictionary
       Try
-        Dim oDic As IDictionary = CType(m_des_to_enum_cache(enumType.Name), IDictionary)
-        Return oDic
+        Return CType(m_des_to_enum_cache(enumType.Name), IDictionary)
       Catch ex As Exception
         VBNetUtility.ErrHandlerRaise(ex, "")
       End Try
