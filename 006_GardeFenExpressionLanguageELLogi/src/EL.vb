@@ -52,8 +52,8 @@ Public Class EL
 #Region "Count Referenced variable"
 
     ''' <summary>
-    ''' Returns type 29 tokens in source order, keeping duplicates. A type 29 token followed by
-    ''' type 30 is skipped. The sequence 29 "A", 33, 29 "B" becomes one item named "A.B" at A's
+    ''' Returns ID tokens in source order, keeping duplicates. An ID token followed by
+    ''' LPAREN is skipped. The sequence ID "A", DOT, ID "B" becomes one item named "A.B" at A's
     ''' column. An empty expression gives an empty list.
     ''' </summary>
     Public Function GetReferencedVariables(ByVal expr As String) As List(Of VariableItem)
@@ -69,20 +69,20 @@ Public Class EL
             If cTk.Type = RDBasicLexerTokenTypes.Eof Then
                 Continue For
             End If
-            If cTk.Type = 29 Then
+            If cTk.Type = RDBasicLexerTokenTypes.ID Then
                 'Probable High Level Variable
                 If ith < iTokenCount Then
                     Dim cNext As antlr.Token = lsTokens.Item(ith + 1)
-                    If cNext.Type = 30 Then
+                    If cNext.Type = RDBasicLexerTokenTypes.LPAREN Then
                         'Is an access to collection
                         Continue For
-                    ElseIf cNext.Type = 33 AndAlso ith + 1 < iTokenCount Then
+                    ElseIf cNext.Type = RDBasicLexerTokenTypes.DOT AndAlso ith + 1 < iTokenCount Then
                         'High Level Variable
                         Dim cProp As antlr.Token = lsTokens.Item(ith + 2)
                         ' Index ith + 2 exists because ith + 1 < iTokenCount was tested. If
-                        ' this token is not type 29, control falls through and the first token
+                        ' this token is not an ID, control falls through and the first token
                         ' is added alone.
-                        If cProp.Type = 29 Then
+                        If cProp.Type = RDBasicLexerTokenTypes.ID Then
                             lRet.Add(New VariableItem(cTk, cTk.getText & "." & cProp.getText))
                             ' Skips the separator and the property token. With the loop's
                             ' Next, scanning resumes after the property.
