@@ -441,7 +441,7 @@ Partial Public Class RDBasicFunctions
                         If fieldValueStr = "" Then
                             ' IsEmpty = True serializes the element in short form, as <name
                             ' />.
-                            DirectCast(fieldElement, XmlElement).IsEmpty = True
+                            fieldElement.IsEmpty = True
                         Else
                             fieldElement.InnerText = fieldValueStr
                         End If
