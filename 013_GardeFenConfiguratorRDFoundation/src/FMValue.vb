@@ -29,7 +29,7 @@ Public Class FMValue
     Public ReadOnly Property IsVariant() As Boolean
         Get
             ' Only a base value of type T_VARIANT counts; lists and structures never do.
-            If SubType = 0 Then
+            If SubType = E_SUBTYPE.SUBT_BASE Then
                 If CType(Base.BaseType, TypeRD.E_BASETYPE) = TypeRD.E_BASETYPE.T_VARIANT Then
                     Return True
                 End If
@@ -62,7 +62,7 @@ Public Class FMValue
     '**************************************************************************
     Public ReadOnly Property IsEmptyStringValue() As Boolean
         Get
-            If SubType <> 0 Then Return False
+            If SubType <> E_SUBTYPE.SUBT_BASE Then Return False
             Return Base.IsEmptyString
         End Get
     End Property
@@ -449,7 +449,7 @@ Public Class FMValue
 
     Public ReadOnly Property IsBaseType(ByVal eBaseType As TypeRD.E_BASETYPE) As Boolean
         Get
-            If m_eSubType <> 0 Then Return False
+            If m_eSubType <> E_SUBTYPE.SUBT_BASE Then Return False
             If Me.Base.BaseType <> eBaseType Then Return False
             Return True
         End Get
@@ -491,8 +491,8 @@ Public Class FMValue
 
     Public ReadOnly Property IsStringType() As Boolean
         Get
-            If m_eSubType <> 0 Then Return False
-            If Base.BaseType <> 0 Then Return False
+            If m_eSubType <> E_SUBTYPE.SUBT_BASE Then Return False
+            If Base.BaseType <> TypeRD.E_BASETYPE.T_STRING Then Return False
             Return True
         End Get
     End Property
@@ -523,14 +523,14 @@ Public Class FMValue
 
     Public ReadOnly Property IsNumericType() As Boolean
         Get
-            If m_eSubType <> 0 Then Return False
+            If m_eSubType <> E_SUBTYPE.SUBT_BASE Then Return False
             Return Base.IsNumericType
         End Get
     End Property
 
     Public ReadOnly Property IsDateType() As Boolean
         Get
-            If m_eSubType <> 0 Then Return False
+            If m_eSubType <> E_SUBTYPE.SUBT_BASE Then Return False
             Return Base.IsDateType
         End Get
     End Property
@@ -2369,7 +2369,7 @@ Public Class FMValue
                         lval = m_listValues(ix)
                         ' The scan ends with -1 at the first item that is not a base value,
                         ' even if a later item would match.
-                        If (lval.SubType <> 0) Then Return -1
+                        If (lval.SubType <> E_SUBTYPE.SUBT_BASE) Then Return -1
                         If (lval.Base.EqualTo(value.Base)) Then Return ix
                     Next
                     Return -1
@@ -2385,11 +2385,11 @@ Public Class FMValue
                     Return -1
                 Case Else
                     ' E_SUBTYPE.SUBT_NULL (untyped NOTHING)
-                    If (value.SubType <> 0) Then Return -1
+                    If (value.SubType <> E_SUBTYPE.SUBT_BASE) Then Return -1
                     Dim ix As Integer
                     For ix = 0 To m_listValues.Count - 1
                         lval = m_listValues(ix)
-                        If (lval.SubType <> 0) Then Return -1
+                        If (lval.SubType <> E_SUBTYPE.SUBT_BASE) Then Return -1
                         If (lval.Base.EqualTo(value.Base)) Then Return ix
                     Next
                     Return -1
