@@ -9,7 +9,6 @@ Partial Friend Class frmCams32
 
 #Region "REPORT GENERATION"
 
-    'CADS-1057
     'Need to keep these variables which will be representing labels and hearders of maxvalue results and segmnet settings
     'coz we are now using same control to get these values for all the activeX (seer/valve)
 

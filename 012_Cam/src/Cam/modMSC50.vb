@@ -256,7 +256,7 @@ Module modMSC50
                 Dim velocity1 As Double
                 Dim acceleration1 As Double
                 Dim newAcceleration As Double
-                Dim DeltaTime As Double ' Bug Id : 12311 
+                Dim DeltaTime As Double
                 Displacement = 0
                 Displacement = modIOVariables.actualDisplacement
                 velocity1 = modIOVariables.actualVelocity
@@ -268,8 +268,7 @@ Module modMSC50
                 newRadius = modIOVariables.segmentRadius
                 className = Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) * modIOVariables.actualVelocity
                 newAcceleration = Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) ^ 2 * modIOVariables.Actualacceleration
-                ' Bug Id : 12311 
-                ' Modified the value of NewAngle to (cEndAngle - cStartinAngle) instead of cEndAngle to fix the RoC wrong calculation.
+                ' NewAngle is the angle the segment spans (cEndAngle - cStartinAngle), not its end angle.
                 NewAngle = (cEndAngle - cStartinAngle)
                 ' The time for this segment is the cycle time times the fraction of a turn it
                 ' spans. For example, 0.6 s over 90 degrees gives 0.15 s. The graph values below
@@ -333,7 +332,6 @@ Module modMSC50
                 modIOVariables.jerkCounter = modIOVariables.jerkCounter + 1
                 modIOVariables.angleCounter = modIOVariables.angleCounter + 1
                 modIOVariables.displacementCounter = modIOVariables.displacementCounter + 1
-                '28 MAR 2007 BUG ID 8651
                 modIOVariables.Picsegdisplacementfactor = modIOVariables.Picsegdisplacementfactor + modIOVariables.Picdisplacementfactor1
             Loop
             ' Marks the last displacement point, so the next segment builds its Y values on this

@@ -518,7 +518,7 @@ Partial Friend Class frmCompressionSpring32
                 ' Without a database connection the dialog cannot work, so it closes.
                 MsgBox(errDatabase, MsgBoxStyle.Critical, Me.Text)
                 Dispose(True)
-                Exit Sub 'SEERDEV-40340
+                Exit Sub
             End If
 
             'Fill the Safty factor
@@ -661,7 +661,7 @@ Partial Friend Class frmCompressionSpring32
             buildSELGeneralParameters()
             ' Any change of constraint option disables Create; this handler never turns it back
             ' on.
-            btnCreate.Enabled = False 'SEERDEV-34671
+            btnCreate.Enabled = False
         Catch ex As Exception
             MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text())
         End Try
@@ -675,7 +675,7 @@ Partial Friend Class frmCompressionSpring32
 
             'General parameters
             buildSELGeneralParameters()
-            btnCreate.Enabled = False 'SEERDEV-34671
+            btnCreate.Enabled = False
         Catch ex As Exception
             MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text())
         End Try
