@@ -336,7 +336,7 @@ SomeErrorOccured:
                 CreatePart = ""
                 newPartFile.Close(False)                'close active windows , if any
                 System.Windows.Forms.Application.DoEvents()
-                'changes added for no failure message box when modeling none compatible/ other version file
+                ' Every reference is released, so a file of another, not compatible version raises no failure message box.
                 TempOccurence = Nothing
                 TempSelected = Nothing
                 DocObject = Nothing
