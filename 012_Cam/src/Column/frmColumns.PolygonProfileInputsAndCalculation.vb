@@ -25,16 +25,16 @@ Partial Friend Class frmColumns
                 ' the check returns is stored; the cell is then refilled from the stored value,
                 ' not from the typed text.
                 mColumns.Sections.Width = CheckWidth_RS(mColumns.Sections.Width, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.Width))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.Width)
             Case 42
                 mColumns.Sections.Height = CheckHeight_RS(mColumns.Sections.Height, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.Height))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.Height)
             Case 44
                 mColumns.Sections.SlotWidth = CheckCutoutWidth_RS(mColumns.Sections.SlotWidth, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.SlotWidth))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.SlotWidth)
             Case 45
                 mColumns.Sections.SlotHeight = CheckCutoutHeight_RS(mColumns.Sections.SlotHeight, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.SlotHeight))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.SlotHeight)
         End Select
 
         Dim LCol As Integer = 5
@@ -60,10 +60,10 @@ Partial Friend Class frmColumns
             Case 51
                 ' Triangular values are stored exactly as parsed, with no range check.
                 mColumns.Sections.Width = pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.Width))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.Width)
             Case 52
                 mColumns.Sections.Height = pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.Height))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.Height)
         End Select
 
         Dim LCol As Integer = 5
@@ -87,13 +87,13 @@ Partial Friend Class frmColumns
             Case 61
                 ' Trapezoidal values are stored exactly as parsed, with no range check.
                 mColumns.Sections.Width = pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.Width))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.Width)
             Case 62
                 mColumns.Sections.TopWidth = pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.TopWidth))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.TopWidth)
             Case 63
                 mColumns.Sections.Height = pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.Height))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.Height)
         End Select
 
         Dim LCol As Integer = 5
@@ -118,19 +118,19 @@ Partial Friend Class frmColumns
         Select Case lParam
             Case 71
                 mColumns.Sections.Width = CheckFlangeWidth(mColumns.Sections.Width, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.Width))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.Width)
             Case 72
                 mColumns.Sections.Height = CheckHeight(mColumns.Sections.Height, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.Height))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.Height)
             Case 73
                 mColumns.Sections.TopWidth = CheckFlangeWidth(mColumns.Sections.TopWidth, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.TopWidth))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.TopWidth)
             Case 74
                 mColumns.Sections.FlangeThickness = CheckFlangeThickness(mColumns.Sections.FlangeThickness, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.FlangeThickness))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.FlangeThickness)
             Case 75
                 mColumns.Sections.WebThickness = CheckWebThickness(mColumns.Sections.WebThickness, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.WebThickness))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.WebThickness)
         End Select
 
         Dim LCol As Integer = 5
@@ -155,16 +155,16 @@ Partial Friend Class frmColumns
             ' mapping LetCChannelParameters uses.
             Case 71
                 mColumns.Sections.Width = CheckFlangeWidth(mColumns.Sections.Width, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.Width))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.Width)
             Case 72
                 mColumns.Sections.Height = CheckHeight(mColumns.Sections.Height, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.Height))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.Height)
             Case 73
                 mColumns.Sections.FlangeThickness = CheckFlangeThickness(mColumns.Sections.FlangeThickness, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.FlangeThickness))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.FlangeThickness)
             Case 74
                 mColumns.Sections.WebThickness = CheckWebThickness(mColumns.Sections.WebThickness, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.WebThickness))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.WebThickness)
         End Select
 
         Dim LCol As Integer = 5
@@ -187,16 +187,16 @@ Partial Friend Class frmColumns
         Select Case lParam
             Case 71
                 mColumns.Sections.Width = CheckFlangeWidth(mColumns.Sections.Width, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.Width))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.Width)
             Case 72
                 mColumns.Sections.Height = CheckHeight(mColumns.Sections.Height, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.Height))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.Height)
             Case 73
                 mColumns.Sections.FlangeThickness = CheckFlangeThickness(mColumns.Sections.FlangeThickness, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.FlangeThickness))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.FlangeThickness)
             Case 74
                 mColumns.Sections.WebThickness = CheckWebThickness(mColumns.Sections.WebThickness, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.WebThickness))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.WebThickness)
         End Select
 
         Dim LCol As Integer = 5
@@ -342,8 +342,8 @@ Partial Friend Class frmColumns
 
         Try
 
-            dMaximumAxialForce = CDbl(mColumns.MaximumAxialForce)
-            dCoefficientOfEndCondition = CDbl(mColumns.CoefficientOfEndCondition)
+            dMaximumAxialForce = mColumns.MaximumAxialForce
+            dCoefficientOfEndCondition = mColumns.CoefficientOfEndCondition
             dSafetyFactor = mColumns.SafetyFactor
 
             ' The section type enum value is carried as a Double for the calculator call.

@@ -23,10 +23,10 @@ Partial Friend Class frmColumns
         Select Case lParam
             Case 11
                 mColumns.Sections.OutsideDiameter = CheckOutsideDiameter(mColumns.Sections.OutsideDiameter, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.OutsideDiameter))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.OutsideDiameter)
             Case 13
                 mColumns.Sections.InsideDiameter = CheckInsideDiameter(mColumns.Sections.InsideDiameter, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.InsideDiameter))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.InsideDiameter)
         End Select
 
         Dim LCol As Integer = 5
@@ -49,7 +49,7 @@ Partial Friend Class frmColumns
         Select Case lParam
             Case 21
                 mColumns.Sections.Height = pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.Height))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.Height)
         End Select
 
         Dim LCol As Integer = 5
@@ -72,10 +72,10 @@ Partial Friend Class frmColumns
         Select Case lParam
             Case 31
                 mColumns.Sections.Width = CheckWidth_RS(mColumns.Sections.Width, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.Width))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.Width)
             Case 33
                 mColumns.Sections.SlotWidth = CheckCutoutWidth_RS(mColumns.Sections.SlotWidth, pDoc.UnitsOfMeasure.ParseUnit(1, CStr(strCell)))
-                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, CDbl(mColumns.Sections.SlotWidth))
+                strNewCell = pDoc.UnitsOfMeasure.FormatUnit(1, mColumns.Sections.SlotWidth)
         End Select
 
         Dim LCol As Integer = 5

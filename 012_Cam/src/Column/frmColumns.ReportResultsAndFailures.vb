@@ -104,7 +104,7 @@ Partial Friend Class frmColumns
             lRows(lRowsIndex).RowText = SELStrengthValidation_Row5
             ' The safety factor has no unit, so it goes through regionalObj rather than the
             ' document's units.
-            lRows(lRowsIndex).RowValue = CStr(regionalObj.FormatNumber(mColumns.CalculatedSafetyFacor, ""))
+            lRows(lRowsIndex).RowValue = regionalObj.FormatNumber(mColumns.CalculatedSafetyFacor, "")
             'REDIM PRESERVE the RowsList
             ReDim Preserve lRows(UBound(lRows) + 1)
 
@@ -148,7 +148,7 @@ Partial Friend Class frmColumns
             lRows(lRowsIndex).RowText = SELSectionalProperties_Row3
             ' Formatted as a bare number with the unit text set separately in RowUnit, unlike the
             ' FormatUnit rows.
-            lRows(lRowsIndex).RowValue = CStr(regionalObj.FormatNumber(mColumns.LeastMomentOfInertia, ""))
+            lRows(lRowsIndex).RowValue = regionalObj.FormatNumber(mColumns.LeastMomentOfInertia, "")
             lRows(lRowsIndex).RowUnit = strUnitMomentOfInertia
             'REDIM PRESERVE the RowsList
             ReDim Preserve lRows(UBound(lRows) + 1)
@@ -169,7 +169,7 @@ Partial Friend Class frmColumns
             lRows(lRowsIndex).SubSectionType = lSubSection(lSubSectionIndex).SubSectionType
             lRows(lRowsIndex).RowText = SELSectionalProperties_Row5
             ' The slenderness ratio is dimensionless, so it has no unit code.
-            lRows(lRowsIndex).RowValue = CStr(regionalObj.FormatNumber(mColumns.SlendernessRatio, ""))
+            lRows(lRowsIndex).RowValue = regionalObj.FormatNumber(mColumns.SlendernessRatio, "")
             'REDIM PRESERVE the RowsList
             ReDim Preserve lRows(UBound(lRows) + 1)
 

@@ -111,7 +111,7 @@ Partial Friend Class frmShaft
             If swApp.ActiveDocumentType = SolidEdge.Framework.Interop.DocumentTypeConstants.igAssemblyDocument Then
                 Exit Sub
             End If
-            swUOM = CType(swDoc.UnitsOfMeasure, SolidEdge.Framework.Interop.UnitsOfMeasure)
+            swUOM = swDoc.UnitsOfMeasure
             ' Rows below read items 1 to 12 of this property set in fixed order. Their names
             ' become the row captions.
             swProp = CType(swDoc.Properties.Item(7), SolidEdge.Framework.Interop.Properties)

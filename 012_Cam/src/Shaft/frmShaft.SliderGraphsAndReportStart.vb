@@ -106,15 +106,15 @@ Partial Friend Class frmShaft
             DeflectionValue = arrDeflection_XY(CInt(XCoordinate)) / 1000   'for millimetre to meter
             ' FormatUnit with type 1 takes metres, the same length type that ParseUnit returned
             ' above.
-            txtValue.Text = CStr(oSEDoc.UnitsOfMeasure.FormatUnit(1, CDbl(DeflectionValue)))
+            txtValue.Text = CStr(oSEDoc.UnitsOfMeasure.FormatUnit(1, DeflectionValue))
           Case 2
             DrawDeflectionGraph(arrDeflection_XZ)
             DeflectionValue = arrDeflection_XZ(CInt(XCoordinate)) / 1000   'for millimetre to meter
-            txtValue.Text = CStr(oSEDoc.UnitsOfMeasure.FormatUnit(1, CDbl(DeflectionValue)))
+            txtValue.Text = CStr(oSEDoc.UnitsOfMeasure.FormatUnit(1, DeflectionValue))
           Case 3
             DrawDeflectionGraph(arrDeflection_Sum)
             DeflectionValue = arrDeflection_Sum(CInt(XCoordinate)) / 1000   'for millimetre to meter
-            txtValue.Text = CStr(oSEDoc.UnitsOfMeasure.FormatUnit(1, CDbl(DeflectionValue)))
+            txtValue.Text = CStr(oSEDoc.UnitsOfMeasure.FormatUnit(1, DeflectionValue))
         End Select
 
       Case 5 'Moment in N-mm
