@@ -369,7 +369,7 @@ Friend Class SEERCam
         End Get
         Set(ByVal Value As Short)
             ' Any Short is stored without a range check.
-            mMatID1 = CShort(Value)
+            mMatID1 = Value
         End Set
     End Property
 
@@ -400,7 +400,7 @@ Friend Class SEERCam
             MatID2 = mMatID2
         End Get
         Set(ByVal Value As Short)
-            mMatID2 = CShort(Value)
+            mMatID2 = Value
         End Set
     End Property
 

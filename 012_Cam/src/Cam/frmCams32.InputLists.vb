@@ -71,7 +71,7 @@ Partial Friend Class frmCams32
             mRowInsertIndex = SELCamParameters.InsertItem(0, SELISTCTRLXLib.SELVInsertAfter.SELVInsertFirst, 1, SELCamParameters_row7, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
             ' Speed has no FormatUnit unit type here, so the number is formatted by regionalObj
             ' and SELCamParameters_row7_unit is appended after a space.
-            SELCamParameters.SetItem(mRowInsertIndex, 1, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtCellItemType, 8, 0, CStr(regionalObj.FormatNumber(Cam.CycleSpeed, "")) & " " & SELCamParameters_row7_unit, 0, 0, "", 0, 0, 0, 0, 7)
+            SELCamParameters.SetItem(mRowInsertIndex, 1, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtCellItemType, 8, 0, regionalObj.FormatNumber(Cam.CycleSpeed, "") & " " & SELCamParameters_row7_unit, 0, 0, "", 0, 0, 0, 0, 7)
 
         Catch ex As Exception
             ' Rows added before the failure stay in the grid. The message appears only when an
@@ -121,7 +121,7 @@ Partial Friend Class frmCams32
             mRowInsertIndex = SELCamLoads.InsertItem(0, SELISTCTRLXLib.SELVInsertAfter.SELVInsertFirst, 1, SELCamLoads_row3, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
             ' Like cycle speed, spring rating is formatted by regionalObj with a fixed unit label
             ' (SELCamLoads_row3_unit) instead of FormatUnit.
-            SELCamLoads.SetItem(mRowInsertIndex, 1, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtDisplayString, 0, 0, CStr(regionalObj.FormatNumber(Cam.SpringRating, "")) & " " & SELCamLoads_row3_unit, 0, 0, "", 0, 0, 0, 0, 3)
+            SELCamLoads.SetItem(mRowInsertIndex, 1, SELISTCTRLXLib.SELVColFmtMask.SELVColFmtDisplayString, 0, 0, regionalObj.FormatNumber(Cam.SpringRating, "") & " " & SELCamLoads_row3_unit, 0, 0, "", 0, 0, 0, 0, 3)
 
         Catch ex As Exception
             If swApp IsNot Nothing AndAlso swApp.DisplayAlerts Then MsgBox(errCheckInput, MsgBoxStyle.Information, Me.Text)

@@ -18,7 +18,7 @@ Partial Friend Class frmCams32
         lfrmMaterial.txtModOfElasticity2.Text = regionalObj.FormatNumber(Cam.ModOfElasticity2, "")
         lfrmMaterial.txtPoisRatio1.Text = regionalObj.FormatNumber(Cam.PoissonsRatio1, "")
         lfrmMaterial.txtPoisRatio2.Text = regionalObj.FormatNumber(Cam.PoissonsRatio2, "")
-        lfrmMaterial.txtAllSpecficPressure.Text = CStr(regionalObj.FormatNumber(Cam.AllSpecficPressure, "")) / 1000000
+        lfrmMaterial.txtAllSpecficPressure.Text = regionalObj.FormatNumber(Cam.AllSpecficPressure, "") / 1000000
 
         Call lfrmMaterial.comboMaterial1.Items.Clear()
         Call lfrmMaterial.comboMaterial2.Items.Clear()
@@ -30,8 +30,8 @@ Partial Friend Class frmCams32
         lfrmMaterial.comboMaterial1.SelectedIndex = 0
         lfrmMaterial.comboMaterial2.SelectedIndex = 0
 
-        modOfElasticityP = CDbl(CStr(regionalObj.FormatNumber(20600#, "")))
-        modOfElasticityG = CDbl(CStr(regionalObj.FormatNumber(20600#, "")))
+        modOfElasticityP = CDbl(regionalObj.FormatNumber(20600#, ""))
+        modOfElasticityG = CDbl(regionalObj.FormatNumber(20600#, ""))
 
         ' MatID1 and MatID2 must be within the list's range, or setting SelectedIndex throws.
         lfrmMaterial.comboMaterial1.SelectedIndex = Cam.MatID1

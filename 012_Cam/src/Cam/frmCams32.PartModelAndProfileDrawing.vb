@@ -359,7 +359,7 @@ err_trap:
                 tempRectWP = tempGraphicsObject.ClipBounds
 
                 'THIS CODE RIGHT HERE DETERMINES SCALE
-                tempGraphicsObject.ScaleTransform(CSng(graphicsWidth / (rightX - leftX)), CSng(graphicsHeight / (bottomY - topY)))
+                tempGraphicsObject.ScaleTransform(graphicsWidth / (rightX - leftX), graphicsHeight / (bottomY - topY))
                 tempGraphicsObject.TranslateTransform(tempSingle, 0)
 
             Catch ex As Exception
@@ -557,9 +557,9 @@ err_trap:
 
             ' These radial lines from the centre mark the ends of segment 1, segment 2 and the
             ' last point. CInt rounds them to whole units.
-            Me.objGraphicsCamProfile.DrawLine(System.Drawing.Pens.Red, CInt(0), CInt(0), CInt(-(pointArray(Seg1_LastPoint)).X_Coordinate), CInt(pointArray(Seg1_LastPoint).Y_Coordinate))
-            Me.objGraphicsCamProfile.DrawLine(System.Drawing.Pens.Red, CInt(0), CInt(0), CInt(-(pointArray(Seg2_LastPoint)).X_Coordinate), CInt(pointArray(Seg2_LastPoint).Y_Coordinate))
-            Me.objGraphicsCamProfile.DrawLine(System.Drawing.Pens.Red, CInt(0), CInt(0), CInt(-(pointArray(pointArrayCounter - 1)).X_Coordinate), CInt(pointArray(pointArrayCounter - 1).Y_Coordinate))
+            Me.objGraphicsCamProfile.DrawLine(System.Drawing.Pens.Red, 0, 0, CInt(-(pointArray(Seg1_LastPoint)).X_Coordinate), CInt(pointArray(Seg1_LastPoint).Y_Coordinate))
+            Me.objGraphicsCamProfile.DrawLine(System.Drawing.Pens.Red, 0, 0, CInt(-(pointArray(Seg2_LastPoint)).X_Coordinate), CInt(pointArray(Seg2_LastPoint).Y_Coordinate))
+            Me.objGraphicsCamProfile.DrawLine(System.Drawing.Pens.Red, 0, 0, CInt(-(pointArray(pointArrayCounter - 1)).X_Coordinate), CInt(pointArray(pointArrayCounter - 1).Y_Coordinate))
 
             Me.lblStartAngle.Text = 0
 

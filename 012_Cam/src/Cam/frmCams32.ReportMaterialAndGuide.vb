@@ -41,7 +41,7 @@ Partial Friend Class frmCams32
             ' The pressure is formatted with regional settings, parsed back with CDbl, then scaled
             ' down by one million, so rounding from FormatNumber happens before scaling. For
             ' example, 250000000 is shown as 250.
-            lRows(RowCounter).RowValue = CStr(CDbl(CStr(regionalObj.FormatNumber(Cam.AllSpecficPressure, ""))) / 1000000)
+            lRows(RowCounter).RowValue = CStr(CDbl(regionalObj.FormatNumber(Cam.AllSpecficPressure, "")) / 1000000)
 
             ReDim Preserve lRows(UBound(lRows) + 1)
             'add Mat per line -------------------------------------------

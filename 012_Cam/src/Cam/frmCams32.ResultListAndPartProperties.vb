@@ -47,13 +47,13 @@ Namespace Cam
                 iSub_index = SELMaxValResults.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELMaxValResults_row3, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
                 ' Acceleration and pulse are formatted as plain numbers with a unit string added
                 ' here, not through FormatUnit like the other rows.
-                SELMaxValResults.SetItem(iSub_index, 1, 5, 0, 0, CStr(regionalObj.FormatNumber(Cam(mSegmentIndex).MaxAcceleration, "")) & " " & SELMaxValResults_row3_unit, 0, 0, "", 0, 0, 0, 0, 3) 'Max Acceleration (+)
+                SELMaxValResults.SetItem(iSub_index, 1, 5, 0, 0, regionalObj.FormatNumber(Cam(mSegmentIndex).MaxAcceleration, "") & " " & SELMaxValResults_row3_unit, 0, 0, "", 0, 0, 0, 0, 3) 'Max Acceleration (+)
                 ' Negative values also go through Convert_LocalisedNegativeSignToMinus, so the
                 ' minus sign looks the same as in other locales.
                 SELMaxValResults.SetItem(iSub_index, 2, 5, 0, 0, regionalObj.Convert_LocalisedNegativeSignToMinus(regionalObj.FormatNumber(Cam(mSegmentIndex).MaxAccelerationN, "")) & " " & SELMaxValResults_row3_unit, 0, 0, "", 0, 0, 0, 0, 3) 'Max Acceleration (-)
 
                 iSub_index = SELMaxValResults.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELMaxValResults_row4, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)
-                SELMaxValResults.SetItem(iSub_index, 1, 5, 0, 0, CStr(regionalObj.FormatNumber(Cam(mSegmentIndex).MaxPulse, "")) & " " & SELMaxValResults_row4_unit, 0, 0, "", 0, 0, 0, 0, 4) 'Max Pulse (+)
+                SELMaxValResults.SetItem(iSub_index, 1, 5, 0, 0, regionalObj.FormatNumber(Cam(mSegmentIndex).MaxPulse, "") & " " & SELMaxValResults_row4_unit, 0, 0, "", 0, 0, 0, 0, 4) 'Max Pulse (+)
                 SELMaxValResults.SetItem(iSub_index, 2, 5, 0, 0, regionalObj.Convert_LocalisedNegativeSignToMinus(regionalObj.FormatNumber(Cam(mSegmentIndex).MaxPulseN, "")) & " " & SELMaxValResults_row4_unit, 0, 0, "", 0, 0, 0, 0, 4) 'Max Pulse (-)
 
                 iSub_index = SELMaxValResults.InsertItem(0, CType(-65534, SELISTCTRLXLib.SELVInsertAfter), 1, SELMaxValResults_row5, 0, 0, 0, 0, "", 0, 0, 0, 0, 0)

@@ -89,8 +89,8 @@ Friend Class frmMaterial
                 ' If no row has this ID, the fields keep their previous text but are still made
                 ' read-only below.
                 If sqlTransmissionSet.Tables(0).Rows.Count <> 0 Then
-                    txtModOfElasticity1.Text = CStr(regionalObj.FormatNumber(sqlTransmissionSet.Tables(0).Rows(0).Item("E"), ""))
-                    txtPoisRatio1.Text = CStr(regionalObj.FormatNumber(sqlTransmissionSet.Tables(0).Rows(0).Item("Nu"), ""))
+                    txtModOfElasticity1.Text = regionalObj.FormatNumber(sqlTransmissionSet.Tables(0).Rows(0).Item("E"), "")
+                    txtPoisRatio1.Text = regionalObj.FormatNumber(sqlTransmissionSet.Tables(0).Rows(0).Item("Nu"), "")
                 End If
 
                 ' Database values are locked and shown in the frame color, so they can't be typed
@@ -127,8 +127,8 @@ Friend Class frmMaterial
                 sqlTransmissionAdap.SelectCommand = sqlTransmissionComm
                 sqlTransmissionAdap.Fill(sqlTransmissionSet)
                 If sqlTransmissionSet.Tables(0).Rows.Count <> 0 Then
-                    txtModOfElasticity2.Text = CStr(regionalObj.FormatNumber(sqlTransmissionSet.Tables(0).Rows(0).Item("E"), ""))
-                    txtPoisRatio2.Text = CStr(regionalObj.FormatNumber(sqlTransmissionSet.Tables(0).Rows(0).Item("Nu"), ""))
+                    txtModOfElasticity2.Text = regionalObj.FormatNumber(sqlTransmissionSet.Tables(0).Rows(0).Item("E"), "")
+                    txtPoisRatio2.Text = regionalObj.FormatNumber(sqlTransmissionSet.Tables(0).Rows(0).Item("Nu"), "")
                 End If
 
                 txtModOfElasticity2.ReadOnly = True

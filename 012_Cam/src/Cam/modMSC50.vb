@@ -61,29 +61,29 @@ Module modMSC50
                 ' values from the previous step are used again.
                 If modIOVariables.segmentLength >= 0 And modIOVariables.segmentLength <= 1.0# / 16 Then
 
-                    modIOVariables.segmentPoint = CDbl(8 * modIOVariables.formatedSegmentPoint2)
-                    modIOVariables.displacementFactor = CDbl((2 * modIOVariables.formatedSegmentPoint2 - 0.25 * (Math.Sin(modIOVariables.segmentPoint))) / denominator)
-                    modIOVariables.actualDisplacement = CDbl(2 * modIOVariables.segmentCamLift * modIOVariables.displacementFactor)
-                    modIOVariables.actualVelocity = CDbl(2 * Math.PI * (1 - Math.Cos(modIOVariables.segmentPoint)) / denominator)
-                    modIOVariables.Actualacceleration = CDbl(16 * Math.PI ^ 2 * Math.Sin(modIOVariables.segmentPoint) / denominator)
-                    modIOVariables.actualJerk = CDbl(128 * Math.PI ^ 3 * Math.Cos(modIOVariables.segmentPoint) / denominator)
+                    modIOVariables.segmentPoint = 8 * modIOVariables.formatedSegmentPoint2
+                    modIOVariables.displacementFactor = (2 * modIOVariables.formatedSegmentPoint2 - 0.25 * (Math.Sin(modIOVariables.segmentPoint))) / denominator
+                    modIOVariables.actualDisplacement = 2 * modIOVariables.segmentCamLift * modIOVariables.displacementFactor
+                    modIOVariables.actualVelocity = 2 * Math.PI * (1 - Math.Cos(modIOVariables.segmentPoint)) / denominator
+                    modIOVariables.Actualacceleration = 16 * Math.PI ^ 2 * Math.Sin(modIOVariables.segmentPoint) / denominator
+                    modIOVariables.actualJerk = 128 * Math.PI ^ 3 * Math.Cos(modIOVariables.segmentPoint) / denominator
                 End If
                 If modIOVariables.segmentLength > 1.0# / 16 And modIOVariables.segmentLength <= 1.0# / 4 Then
 
-                    modIOVariables.segmentPoint = CDbl(8 * Math.PI * (modIOVariables.segmentLength - 1.0# / 16) / 3)
-                    modIOVariables.displacementFactor = CDbl((2 * modIOVariables.formatedSegmentPoint2 + 2 - 2.25 * (Math.Cos(modIOVariables.segmentPoint))) / denominator)
-                    modIOVariables.actualDisplacement = CDbl(2 * modIOVariables.segmentCamLift * modIOVariables.displacementFactor)
-                    modIOVariables.actualVelocity = CDbl((2 * Math.PI + 6 * Math.PI * Math.Sin(modIOVariables.segmentPoint)) / denominator)
-                    modIOVariables.Actualacceleration = CDbl(16 * Math.PI ^ 2 * Math.Cos(modIOVariables.segmentPoint) / denominator)
-                    modIOVariables.actualJerk = CDbl(-128 * Math.PI ^ 3 / 3 * Math.Sin(modIOVariables.segmentPoint) / denominator)
+                    modIOVariables.segmentPoint = 8 * Math.PI * (modIOVariables.segmentLength - 1.0# / 16) / 3
+                    modIOVariables.displacementFactor = (2 * modIOVariables.formatedSegmentPoint2 + 2 - 2.25 * (Math.Cos(modIOVariables.segmentPoint))) / denominator
+                    modIOVariables.actualDisplacement = 2 * modIOVariables.segmentCamLift * modIOVariables.displacementFactor
+                    modIOVariables.actualVelocity = (2 * Math.PI + 6 * Math.PI * Math.Sin(modIOVariables.segmentPoint)) / denominator
+                    modIOVariables.Actualacceleration = 16 * Math.PI ^ 2 * Math.Cos(modIOVariables.segmentPoint) / denominator
+                    modIOVariables.actualJerk = -128 * Math.PI ^ 3 / 3 * Math.Sin(modIOVariables.segmentPoint) / denominator
                 End If
                 ' Middle half: velocity is constant at 8π/denominator, and acceleration and jerk
                 ' are zero.
                 If modIOVariables.segmentLength > 1.0# / 4 And modIOVariables.segmentLength <= 3.0# / 4 Then
 
-                    modIOVariables.displacementFactor = CDbl((8 * modIOVariables.formatedSegmentPoint2 + 2 - 3 * 2 * Math.PI / 4) / denominator)
-                    modIOVariables.actualDisplacement = CDbl(2 * modIOVariables.segmentCamLift * modIOVariables.displacementFactor)
-                    modIOVariables.actualVelocity = CDbl((2 * Math.PI + 6 * Math.PI) / denominator)
+                    modIOVariables.displacementFactor = (8 * modIOVariables.formatedSegmentPoint2 + 2 - 3 * 2 * Math.PI / 4) / denominator
+                    modIOVariables.actualDisplacement = 2 * modIOVariables.segmentCamLift * modIOVariables.displacementFactor
+                    modIOVariables.actualVelocity = (2 * Math.PI + 6 * Math.PI) / denominator
                     modIOVariables.Actualacceleration = CDbl(0)
                     modIOVariables.actualJerk = CDbl(0)
 
@@ -92,13 +92,13 @@ Module modMSC50
                 ' segmentPoint falls from π/2 at 3/4 to 0 at 15/16, and acceleration changes sign.
                 If modIOVariables.segmentLength > 3.0# / 4 And modIOVariables.segmentLength <= 15.0# / 16 Then
 
-                    modIOVariables.segmentPoint = CDbl(8 * Math.PI * (1 - modIOVariables.segmentLength - 1.0# / 16) / 3)
+                    modIOVariables.segmentPoint = 8 * Math.PI * (1 - modIOVariables.segmentLength - 1.0# / 16) / 3
                     denominator = 19.707963267948966
-                    modIOVariables.displacementFactor = CDbl(1 - CDbl((2 * Math.PI * (1 - modIOVariables.segmentLength) + 2 - 2.25 * (Math.Cos((modIOVariables.segmentPoint)))) / denominator))
-                    modIOVariables.actualDisplacement = CDbl(2 * modIOVariables.segmentCamLift * modIOVariables.displacementFactor)
-                    modIOVariables.actualVelocity = CDbl((2 * Math.PI + 6 * Math.PI * Math.Sin(modIOVariables.segmentPoint)) / denominator)
-                    modIOVariables.Actualacceleration = -CDbl(16 * Math.PI ^ 2 * Math.Cos(modIOVariables.segmentPoint) / denominator)
-                    modIOVariables.actualJerk = CDbl(-128 * Math.PI ^ 3 / 3 * Math.Sin(modIOVariables.segmentPoint) / denominator)
+                    modIOVariables.displacementFactor = 1 - ((2 * Math.PI * (1 - modIOVariables.segmentLength) + 2 - 2.25 * (Math.Cos((modIOVariables.segmentPoint)))) / denominator)
+                    modIOVariables.actualDisplacement = 2 * modIOVariables.segmentCamLift * modIOVariables.displacementFactor
+                    modIOVariables.actualVelocity = (2 * Math.PI + 6 * Math.PI * Math.Sin(modIOVariables.segmentPoint)) / denominator
+                    modIOVariables.Actualacceleration = -(16 * Math.PI ^ 2 * Math.Cos(modIOVariables.segmentPoint) / denominator)
+                    modIOVariables.actualJerk = -128 * Math.PI ^ 3 / 3 * Math.Sin(modIOVariables.segmentPoint) / denominator
                 End If
                 If modIOVariables.segmentLength > 15.0# / 16 And modIOVariables.segmentLength <= 1.1 Then
 
@@ -109,13 +109,13 @@ Module modMSC50
                     modIOVariables.formatedSegmentPoint2 = modIOVariables.regionalObj.FormatNumber(modIOVariables.formatedSegmentPoint1, "0.00000")
 
                     denominator = 19.707963267948966
-                    modIOVariables.segmentPoint = CDbl(8 * modIOVariables.formatedSegmentPoint2)
-                    modIOVariables.displacementFactor = CDbl(1 - CDbl((2 * modIOVariables.formatedSegmentPoint2 - 0.25 * (Math.Sin(modIOVariables.segmentPoint))) / denominator))
-                    modIOVariables.actualDisplacement = CDbl(2 * modIOVariables.segmentCamLift * modIOVariables.displacementFactor)
+                    modIOVariables.segmentPoint = 8 * modIOVariables.formatedSegmentPoint2
+                    modIOVariables.displacementFactor = 1 - ((2 * modIOVariables.formatedSegmentPoint2 - 0.25 * (Math.Sin(modIOVariables.segmentPoint))) / denominator)
+                    modIOVariables.actualDisplacement = 2 * modIOVariables.segmentCamLift * modIOVariables.displacementFactor
 
-                    modIOVariables.actualVelocity = CDbl(2 * Math.PI * (1 - Math.Cos(modIOVariables.segmentPoint)) / denominator)
-                    modIOVariables.Actualacceleration = -CDbl(16 * Math.PI ^ 2 * Math.Sin(modIOVariables.segmentPoint) / denominator)
-                    modIOVariables.actualJerk = CDbl(128 * Math.PI ^ 3 * Math.Cos(modIOVariables.segmentPoint) / denominator)
+                    modIOVariables.actualVelocity = 2 * Math.PI * (1 - Math.Cos(modIOVariables.segmentPoint)) / denominator
+                    modIOVariables.Actualacceleration = -(16 * Math.PI ^ 2 * Math.Sin(modIOVariables.segmentPoint) / denominator)
+                    modIOVariables.actualJerk = 128 * Math.PI ^ 3 * Math.Cos(modIOVariables.segmentPoint) / denominator
                 End If
                 ' These are stored before the fall sign flip, so they hold the rise shape in both
                 ' directions. With segmentCamLift 0 this is 0/0 and stores NaN.
@@ -157,10 +157,10 @@ Module modMSC50
                 ' run the same code, so a change must go into all of them.
                 If (modIOVariables.tempAngle3 > 0.0) And (modIOVariables.tempAngle3 < 180.0) Then
                     '0 < ANGLE < 180
-                    modIOVariables.xPoint111 = CDbl(System.Math.Sin(modIOVariables.tempAngle2 * (System.Math.PI / 180))) * modIOVariables.segmentRadius
+                    modIOVariables.xPoint111 = System.Math.Sin(modIOVariables.tempAngle2 * (System.Math.PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.xPoint111 = modIOVariables.xPoint111 'x coordinate and y coordinate of points on the circle
                     modIOVariables.xPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius - modIOVariables.xPoint111)
-                    modIOVariables.yPoint111 = CDbl(System.Math.Cos(modIOVariables.tempAngle2 * (System.Math.PI / 180))) * modIOVariables.segmentRadius
+                    modIOVariables.yPoint111 = System.Math.Cos(modIOVariables.tempAngle2 * (System.Math.PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.yPoint111 = modIOVariables.yPoint111
                     modIOVariables.yPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius + modIOVariables.yPoint111)
 
@@ -179,11 +179,11 @@ Module modMSC50
 
                 If (modIOVariables.tempAngle3 >= 180.0) And (modIOVariables.tempAngle3 < 180.0001) Then
                     '180 <= ANGLE < 180.0001
-                    modIOVariables.xPoint111 = CDbl(System.Math.Sin(modIOVariables.tempAngle2 * (System.Math.PI / 180))) * modIOVariables.segmentRadius
+                    modIOVariables.xPoint111 = System.Math.Sin(modIOVariables.tempAngle2 * (System.Math.PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.xPoint111 = modIOVariables.xPoint111 'x coordinate and y coordinate of points on the circle
 
                     modIOVariables.xPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius - modIOVariables.xPoint111)
-                    modIOVariables.yPoint111 = CDbl(System.Math.Cos(modIOVariables.tempAngle2 * (System.Math.PI / 180))) * modIOVariables.segmentRadius
+                    modIOVariables.yPoint111 = System.Math.Cos(modIOVariables.tempAngle2 * (System.Math.PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.yPoint111 = modIOVariables.yPoint111
                     modIOVariables.yPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius + modIOVariables.yPoint111)
 
@@ -200,11 +200,11 @@ Module modMSC50
 
                 If (modIOVariables.tempAngle3 > 180.0001) And (modIOVariables.tempAngle3 < 360.0) Then
                     '180.0001 < ANGLE < 360
-                    modIOVariables.xPoint111 = CDbl(System.Math.Sin(modIOVariables.tempAngle2 * (System.Math.PI / 180))) * modIOVariables.segmentRadius
+                    modIOVariables.xPoint111 = System.Math.Sin(modIOVariables.tempAngle2 * (System.Math.PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.xPoint111 = modIOVariables.xPoint111 'x coordinate and y coordinate of points on the circle
 
                     modIOVariables.xPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius - modIOVariables.xPoint111)
-                    modIOVariables.yPoint111 = CDbl(System.Math.Cos(modIOVariables.tempAngle2 * (System.Math.PI / 180))) * modIOVariables.segmentRadius
+                    modIOVariables.yPoint111 = System.Math.Cos(modIOVariables.tempAngle2 * (System.Math.PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.yPoint111 = modIOVariables.yPoint111
                     modIOVariables.yPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius + modIOVariables.yPoint111)
 

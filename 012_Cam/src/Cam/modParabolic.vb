@@ -113,8 +113,8 @@ Module modParabolic
                     modIOVariables.segmentStartRadius = ((cBaseRadius / 2 - cFollowerRadius) ^ 2 + cEccentricity ^ 2) ^ 0.5
                     modIOVariables.segmentRadius = modIOVariables.segmentStartRadius
                     modIOVariables.segmentRadius = modIOVariables.regionalObj.FormatNumber(modIOVariables.segmentRadius, "0.00")
-                    modIOVariables.xPoint11 = CDbl(cMaximumLift) + modIOVariables.segmentStartRadius
-                    modIOVariables.yPoint11 = CDbl(cMaximumLift) + 2 * modIOVariables.segmentStartRadius
+                    modIOVariables.xPoint11 = cMaximumLift + modIOVariables.segmentStartRadius
+                    modIOVariables.yPoint11 = cMaximumLift + 2 * modIOVariables.segmentStartRadius
                     'This code will insert the value of segment radius for tempAngle3=0
                     modIOVariables.DSArray(modIOVariables.displacementCounter) = modIOVariables.segmentRadius
                     modIOVariables.VLArray(modIOVariables.velocityCounter) = (2 * modIOVariables.segmentCamLift * modIOVariables.actualVelocity) / cCycleTime
@@ -135,10 +135,10 @@ Module modParabolic
                 If (modIOVariables.tempAngle3 > 0 And modIOVariables.tempAngle3 < 180) Then
                     modIOVariables.xPoint111 = Sin(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.xPoint111 = modIOVariables.xPoint111
-                    modIOVariables.xPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius - modIOVariables.xPoint111))
+                    modIOVariables.xPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius - modIOVariables.xPoint111)
                     modIOVariables.yPoint111 = Cos(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.yPoint111 = modIOVariables.yPoint111
-                    modIOVariables.yPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius + modIOVariables.yPoint111))
+                    modIOVariables.yPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius + modIOVariables.yPoint111)
 
                     modProfileDrawing.pointArray(modProfileDrawing.pointArrayCounter).X_Coordinate = modIOVariables.xPoint111
                     modProfileDrawing.pointArray(modProfileDrawing.pointArrayCounter).Y_Coordinate = modIOVariables.yPoint111
@@ -171,10 +171,10 @@ Module modParabolic
                 If (modIOVariables.tempAngle3 >= 180 And modIOVariables.tempAngle3 < 180.0001) Then
                     modIOVariables.xPoint111 = Sin(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.xPoint111 = modIOVariables.xPoint111
-                    modIOVariables.xPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius - modIOVariables.xPoint111))
+                    modIOVariables.xPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius - modIOVariables.xPoint111)
                     modIOVariables.yPoint111 = Cos(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.yPoint111 = modIOVariables.yPoint111
-                    modIOVariables.yPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius + modIOVariables.yPoint111))
+                    modIOVariables.yPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius + modIOVariables.yPoint111)
 
                     modProfileDrawing.pointArray(modProfileDrawing.pointArrayCounter).X_Coordinate = modIOVariables.xPoint111
                     modProfileDrawing.pointArray(modProfileDrawing.pointArrayCounter).Y_Coordinate = modIOVariables.yPoint111
@@ -202,10 +202,10 @@ Module modParabolic
                 If (modIOVariables.tempAngle3 > 180.0001 And modIOVariables.tempAngle3 < 360) Then
                     modIOVariables.xPoint111 = Sin(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.xPoint111 = modIOVariables.xPoint111
-                    modIOVariables.xPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius - modIOVariables.xPoint111))
+                    modIOVariables.xPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius - modIOVariables.xPoint111)
                     modIOVariables.yPoint111 = Cos(modIOVariables.tempAngle2 * (PI / 180)) * modIOVariables.segmentRadius
                     modIOVariables.yPoint111 = modIOVariables.yPoint111
-                    modIOVariables.yPoint11 = CDbl(cMaximumLift) + CDbl((modIOVariables.CamBaseRadius + modIOVariables.yPoint111))
+                    modIOVariables.yPoint11 = cMaximumLift + (modIOVariables.CamBaseRadius + modIOVariables.yPoint111)
 
                     modProfileDrawing.pointArray(modProfileDrawing.pointArrayCounter).X_Coordinate = modIOVariables.xPoint111
                     modProfileDrawing.pointArray(modProfileDrawing.pointArrayCounter).Y_Coordinate = modIOVariables.yPoint111
@@ -233,8 +233,8 @@ Module modParabolic
                 ' point equals the first. Example: lift 20 and radius 50 give (70, 120) both
                 ' times.
                 If Math.Round(modIOVariables.tempAngle3, 4) = 360 Then
-                    modIOVariables.xPoint11 = CDbl(cMaximumLift) + CDbl(modIOVariables.CamBaseRadius)
-                    modIOVariables.yPoint11 = CDbl(cMaximumLift) + 2 * modIOVariables.CamBaseRadius
+                    modIOVariables.xPoint11 = cMaximumLift + modIOVariables.CamBaseRadius
+                    modIOVariables.yPoint11 = cMaximumLift + 2 * modIOVariables.CamBaseRadius
                     If cInitialLift < cFinalLift Then
                         modIOVariables.DSArray(modIOVariables.displacementCounter) = modIOVariables.segmentRadius
                         modIOVariables.VLArray(modIOVariables.velocityCounter) = (2 * modIOVariables.segmentCamLift * modIOVariables.actualVelocity) / cCycleTime

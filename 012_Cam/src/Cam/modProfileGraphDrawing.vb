@@ -82,10 +82,10 @@ Module modProfileGraphDrawing
                 For i = 0 To ArrayDisplacementCounter - 1 Step 1
                     'find maximum on X and store in variable
                     If tmpPointD < ArrayDisplacement(i).X_Coordinate Then
-                        tmpPointD = CSng(ArrayDisplacement(i).X_Coordinate)
+                        tmpPointD = ArrayDisplacement(i).X_Coordinate
                     End If
                     'find maximum on Y and store in variable
-                    If tmpMaxYD < ArrayDisplacement(i).Y_Coordinate Then tmpMaxYD = CSng(ArrayDisplacement(i).Y_Coordinate)
+                    If tmpMaxYD < ArrayDisplacement(i).Y_Coordinate Then tmpMaxYD = ArrayDisplacement(i).Y_Coordinate
                 Next i
             End If
 
@@ -97,7 +97,7 @@ Module modProfileGraphDrawing
                         tmpPointA = ArrayAcceleration(i).X_Coordinate
                     End If
                     'find maximum on Y and store in variable
-                    If tmpMaxYA < ArrayAcceleration(i).Y_Coordinate Then tmpMaxYA = CSng(ArrayAcceleration(i).Y_Coordinate)
+                    If tmpMaxYA < ArrayAcceleration(i).Y_Coordinate Then tmpMaxYA = ArrayAcceleration(i).Y_Coordinate
                 Next i
             End If
 
@@ -106,10 +106,10 @@ Module modProfileGraphDrawing
                 For i = 0 To ArrayVelocityCounter - 1 Step 1
                     'find maximum on X and store in variable
                     If tmpPointV < ArrayVelocity(i).X_Coordinate Then
-                        tmpPointV = CSng(ArrayVelocity(i).X_Coordinate)
+                        tmpPointV = ArrayVelocity(i).X_Coordinate
                     End If
                     'find maximum on Y and store in variable
-                    If tmpMaxYV < ArrayVelocity(i).Y_Coordinate Then tmpMaxYV = CSng(ArrayVelocity(i).Y_Coordinate)
+                    If tmpMaxYV < ArrayVelocity(i).Y_Coordinate Then tmpMaxYV = ArrayVelocity(i).Y_Coordinate
                 Next i
             End If
 
@@ -118,10 +118,10 @@ Module modProfileGraphDrawing
                 For i = 0 To ArrayJerkCounter - 1 Step 1
                     'find maximum on X and store in variable
                     If tmpPointJ < ArrayJerk(i).X_Coordinate Then
-                        tmpPointJ = CSng(ArrayJerk(i).X_Coordinate)
+                        tmpPointJ = ArrayJerk(i).X_Coordinate
                     End If
                     'find maximum on Y and store in variable
-                    If tmpMaxYJ < ArrayJerk(i).Y_Coordinate Then tmpMaxYJ = CSng(ArrayJerk(i).Y_Coordinate)
+                    If tmpMaxYJ < ArrayJerk(i).Y_Coordinate Then tmpMaxYJ = ArrayJerk(i).Y_Coordinate
                 Next i
             End If
 
@@ -154,7 +154,7 @@ Module modProfileGraphDrawing
             tmpMaxYP = CSng(0)
             If DrawDisplacement Then
                 If tmpMaxYD > tmpMaxYP Then
-                    tmpMaxYP = CSng(tmpMaxYD)
+                    tmpMaxYP = tmpMaxYD
                 End If
             End If
             If DrawAcceleration Then
@@ -224,10 +224,10 @@ Module modProfileGraphDrawing
                 For i = 0 To ArrayDisplacementCounter - 1 Step 1
                     'find minimum on X and store in variable
                     If tmpPointD > ArrayDisplacement(i).X_Coordinate Then
-                        tmpPointD = CSng(ArrayDisplacement(i).X_Coordinate)
+                        tmpPointD = ArrayDisplacement(i).X_Coordinate
                     End If
                     'find minimum on Y and store in variable
-                    If tmpMaxYD > ArrayDisplacement(i).Y_Coordinate Then tmpMaxYD = CSng(ArrayDisplacement(i).Y_Coordinate)
+                    If tmpMaxYD > ArrayDisplacement(i).Y_Coordinate Then tmpMaxYD = ArrayDisplacement(i).Y_Coordinate
                 Next i
             End If
 
@@ -236,10 +236,10 @@ Module modProfileGraphDrawing
                 For i = 0 To ArrayAccelerationCounter - 1 Step 1
                     'find minimum on X and store in variable
                     If tmpPointA > ArrayAcceleration(i).X_Coordinate Then
-                        tmpPointA = CSng(ArrayAcceleration(i).X_Coordinate)
+                        tmpPointA = ArrayAcceleration(i).X_Coordinate
                     End If
                     'find minimum on Y and store in variable
-                    If tmpMaxYA > ArrayAcceleration(i).Y_Coordinate Then tmpMaxYA = CSng(ArrayAcceleration(i).Y_Coordinate)
+                    If tmpMaxYA > ArrayAcceleration(i).Y_Coordinate Then tmpMaxYA = ArrayAcceleration(i).Y_Coordinate
                 Next i
             End If
 
@@ -248,10 +248,10 @@ Module modProfileGraphDrawing
                 For i = 0 To ArrayVelocityCounter - 1 Step 1
                     'find minimum on X and store in variable
                     If tmpPointV > ArrayVelocity(i).X_Coordinate Then
-                        tmpPointV = CSng(ArrayVelocity(i).X_Coordinate)
+                        tmpPointV = ArrayVelocity(i).X_Coordinate
                     End If
                     'find minimum on Y and store in variable
-                    If tmpMaxYV > ArrayVelocity(i).Y_Coordinate Then tmpMaxYV = CSng(ArrayVelocity(i).Y_Coordinate)
+                    If tmpMaxYV > ArrayVelocity(i).Y_Coordinate Then tmpMaxYV = ArrayVelocity(i).Y_Coordinate
                 Next i
             End If
 
@@ -260,10 +260,10 @@ Module modProfileGraphDrawing
                 For i = 0 To ArrayJerkCounter - 1 Step 1
                     'find minimum on X and store in variable
                     If tmpPointJ > ArrayJerk(i).X_Coordinate Then
-                        tmpPointJ = CSng(ArrayJerk(i).X_Coordinate)
+                        tmpPointJ = ArrayJerk(i).X_Coordinate
                     End If
                     'find minimum on Y and store in variable
-                    If tmpMaxYJ > ArrayJerk(i).Y_Coordinate Then tmpMaxYJ = CSng(ArrayJerk(i).Y_Coordinate)
+                    If tmpMaxYJ > ArrayJerk(i).Y_Coordinate Then tmpMaxYJ = ArrayJerk(i).Y_Coordinate
                 Next i
             End If
 

@@ -24,9 +24,9 @@ Friend Class frmCompressionMaterial
 
     Private Sub frmCompressionMaterial_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            txtModulusOfElasticity.Text = CStr(regionalObj.FormatNumber(mModulusOfElasticity, ""))
-            txtDensity.Text = CStr(regionalObj.FormatNumber(mDensity, ""))
-            txtTensileStrength.Text = CStr(regionalObj.FormatNumber(mTensileStrength, ""))
+            txtModulusOfElasticity.Text = regionalObj.FormatNumber(mModulusOfElasticity, "")
+            txtDensity.Text = regionalObj.FormatNumber(mDensity, "")
+            txtTensileStrength.Text = regionalObj.FormatNumber(mTensileStrength, "")
 
             ' Setting SelectedIndex raises SelectedIndexChanged. Because it equals mMaterial, that
             ' handler skips the wire diameter refill and only sets which fields are editable.
@@ -98,9 +98,9 @@ Friend Class frmCompressionMaterial
         If cboSelectMaterial.SelectedIndex = 0 Then
             If Convert.ToDouble(txtDensity.Text) > 0 Then
                 mDensity = regionalObj.Get_ValidLocalValue(CStr(mDensity), txtDensity.Text, "")
-                txtDensity.Text = CStr(regionalObj.FormatNumber(mDensity, ""))
+                txtDensity.Text = regionalObj.FormatNumber(mDensity, "")
             Else
-                txtDensity.Text = CStr(regionalObj.FormatNumber(mDensity, ""))
+                txtDensity.Text = regionalObj.FormatNumber(mDensity, "")
             End If
         End If
     End Sub
@@ -110,9 +110,9 @@ Friend Class frmCompressionMaterial
         If cboSelectMaterial.SelectedIndex = 0 Then
             If Convert.ToDouble(txtModulusOfElasticity.Text) > 0 Then
                 mModulusOfElasticity = regionalObj.Get_ValidLocalValue(CStr(mModulusOfElasticity), txtModulusOfElasticity.Text, "")
-                txtModulusOfElasticity.Text = CStr(regionalObj.FormatNumber(mModulusOfElasticity, ""))
+                txtModulusOfElasticity.Text = regionalObj.FormatNumber(mModulusOfElasticity, "")
             Else
-                txtModulusOfElasticity.Text = CStr(regionalObj.FormatNumber(mModulusOfElasticity, ""))
+                txtModulusOfElasticity.Text = regionalObj.FormatNumber(mModulusOfElasticity, "")
             End If
         End If
     End Sub
@@ -122,9 +122,9 @@ Friend Class frmCompressionMaterial
         If cboSelectMaterial.SelectedIndex = 0 Then
             If Convert.ToDouble(txtTensileStrength.Text) > 0 Then
                 mTensileStrength = regionalObj.Get_ValidLocalValue(CStr(mTensileStrength), txtTensileStrength.Text, "")
-                txtTensileStrength.Text = CStr(regionalObj.FormatNumber(mTensileStrength, ""))
+                txtTensileStrength.Text = regionalObj.FormatNumber(mTensileStrength, "")
             Else
-                txtTensileStrength.Text = CStr(regionalObj.FormatNumber(mTensileStrength, ""))
+                txtTensileStrength.Text = regionalObj.FormatNumber(mTensileStrength, "")
             End If
         End If
     End Sub

@@ -73,10 +73,10 @@ Partial Class frmCompressionSpring32
                 ' Unitless values go through regionalObj instead of the document units. The
                 ' current value is passed along with the typed text.
                 Me.CompressionSpring.SpringIndex = regionalObj.Get_ValidLocalValue(CStr(Me.CompressionSpring.SpringIndex), Convert.ToString(passItem), "")
-                Me.SELInputs.SetItem(hItem, 1, 5, 0, 0, CStr(regionalObj.FormatNumber(Me.CompressionSpring.SpringIndex, "")), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, index)
+                Me.SELInputs.SetItem(hItem, 1, 5, 0, 0, regionalObj.FormatNumber(Me.CompressionSpring.SpringIndex, ""), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, index)
             Case 3 'Active Coils in SEL
                 Me.CompressionSpring.ActiveCoils = regionalObj.Get_ValidLocalValue(CStr(Me.CompressionSpring.ActiveCoils), Convert.ToString(passItem), "")
-                Me.SELInputs.SetItem(hItem, 1, 5, 0, 0, CStr(regionalObj.FormatNumber(Me.CompressionSpring.ActiveCoils, "")), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, index)
+                Me.SELInputs.SetItem(hItem, 1, 5, 0, 0, regionalObj.FormatNumber(Me.CompressionSpring.ActiveCoils, ""), 0, 0, "", Convert.ToUInt32(0), Convert.ToUInt32(0), 0, 0, index)
             Case 4 'Outside Diameter in SEL
                 Me.CompressionSpring.OutsideDiameter = objDoc.UnitsOfMeasure.ParseUnit(1, Convert.ToString(passItem))
                 dblTemp = objDoc.UnitsOfMeasure.FormatUnit(1, Me.CompressionSpring.OutsideDiameter, Me.CompressionSpring.UOM.LengthPrecision)

@@ -81,11 +81,11 @@ Partial Friend Class frmCompressionSpring32
 
             If SpringIndexFlag = 0 Then
                 newItem = SELInputs.InsertItem(0, SELISTCTRLXLib.SELVInsertAfter.SELVIA_SORTASCENDING, 1, SELInputs_row2)
-                SELInputs.SetItem(newItem, 1, 5, 0, 0, CStr(regionalObj.FormatNumber(CompressionSpring.SpringIndex, "")), 0, 0, "", 0, 0, 0, 0, 2)
+                SELInputs.SetItem(newItem, 1, 5, 0, 0, regionalObj.FormatNumber(CompressionSpring.SpringIndex, ""), 0, 0, "", 0, 0, 0, 0, 2)
             End If
             If ActiveCoilFlag = 0 Then
                 newItem = SELInputs.InsertItem(0, SELISTCTRLXLib.SELVInsertAfter.SELVIA_SORTASCENDING, 1, SELInputs_row3)
-                SELInputs.SetItem(newItem, 1, 5, 0, 0, CStr(regionalObj.FormatNumber(CompressionSpring.ActiveCoils, "")), 0, 0, "", 0, 0, 0, 0, 3)
+                SELInputs.SetItem(newItem, 1, 5, 0, 0, regionalObj.FormatNumber(CompressionSpring.ActiveCoils, ""), 0, 0, "", 0, 0, 0, 0, 3)
             End If
             If OutsideDiameterFlag = 0 Then
                 newItem = SELInputs.InsertItem(0, SELISTCTRLXLib.SELVInsertAfter.SELVIA_SORTASCENDING, 1, SELInputs_row4)

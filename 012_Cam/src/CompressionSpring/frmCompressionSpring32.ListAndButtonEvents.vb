@@ -269,11 +269,11 @@ Partial Friend Class frmCompressionSpring32
             Next
 
             'get form data from current row
-            objForm.mModulusOfElasticity = CDbl(CStr(regionalObj.FormatNumber(CompressionSpring.ModulusOfElasticity, "")))
+            objForm.mModulusOfElasticity = CDbl(regionalObj.FormatNumber(CompressionSpring.ModulusOfElasticity, ""))
             ' CDbl parses with the current culture. The text from regionalObj.FormatNumber has to
             ' use that culture's separators, or the value is misread or the conversion fails.
-            objForm.mDensity = CDbl(CStr(regionalObj.FormatNumber(CompressionSpring.Density, "")))
-            objForm.mTensileStrength = CDbl(CStr(regionalObj.FormatNumber(CompressionSpring.MaterialTensileStrength, "")))
+            objForm.mDensity = CDbl(regionalObj.FormatNumber(CompressionSpring.Density, ""))
+            objForm.mTensileStrength = CDbl(regionalObj.FormatNumber(CompressionSpring.MaterialTensileStrength, ""))
             objForm.mMaterial = CompressionSpring.Material
 
             'show form

@@ -238,11 +238,11 @@ Partial Friend Class frmExtensionSpring
             ' Each value is formatted regionally and then parsed back with CDbl under the current
             ' culture. A format the culture cannot parse throws and is reported as the generic
             ' error.
-            f.mModulusOfElasticity = CDbl(CStr(regionalObj.FormatNumber(ExtensionSpring.ModulusOfElasticity, "")))
-            f.mDensity = CDbl(CStr(regionalObj.FormatNumber(ExtensionSpring.Density, "")))
+            f.mModulusOfElasticity = CDbl(regionalObj.FormatNumber(ExtensionSpring.ModulusOfElasticity, ""))
+            f.mDensity = CDbl(regionalObj.FormatNumber(ExtensionSpring.Density, ""))
             ' The dialog's tensile strength field carries MaterialTorsionalStress both in and back
             ' out.
-            f.mTensileStrength = CDbl(CStr(regionalObj.FormatNumber(ExtensionSpring.MaterialTorsionalStress, "")))
+            f.mTensileStrength = CDbl(regionalObj.FormatNumber(ExtensionSpring.MaterialTorsionalStress, ""))
             f.mMaterial = ExtensionSpring.Material
 
             If f.ShowDialog = Windows.Forms.DialogResult.OK Then

@@ -48,7 +48,7 @@ Partial Friend Class frmExtensionSpring
                 End If
             End If
             AddInputRow(FreelengthFlag, SELInputDimensions_row2, SwDocument.UnitsOfMeasure.FormatUnit(1, ExtensionSpring.Freelength, ExtensionSpring.UOM.LengthPrecision), 2)
-            AddInputRow(SpringIndexFlag, SELInputDimensions_row3, CStr(regionalObj.FormatNumber(ExtensionSpring.SpringIndex, "")), 3)
+            AddInputRow(SpringIndexFlag, SELInputDimensions_row3, regionalObj.FormatNumber(ExtensionSpring.SpringIndex, ""), 3)
             AddInputRow(OutsideDiameterFlag, SELInputDimensions_row4, SwDocument.UnitsOfMeasure.FormatUnit(1, ExtensionSpring.OutsideDiameter, ExtensionSpring.UOM.LengthPrecision), 4)
             AddInputRow(MeanDiameterFlag, SELInputDimensions_row5, SwDocument.UnitsOfMeasure.FormatUnit(1, ExtensionSpring.MeanDiameter, ExtensionSpring.UOM.LengthPrecision), 5)
             AddInputRow(InsideDiameterFlag, SELInputDimensions_row6, SwDocument.UnitsOfMeasure.FormatUnit(1, ExtensionSpring.InsideDiameter, ExtensionSpring.UOM.LengthPrecision), 6)
@@ -57,7 +57,7 @@ Partial Friend Class frmExtensionSpring
             AddInputRow(WorkingDeflectionFlag, SELInputDimensions_row9, SwDocument.UnitsOfMeasure.FormatUnit(1, ExtensionSpring.WorkingDeflection, ExtensionSpring.UOM.LengthPrecision), 9)
             AddInputRow(MinimumForceFlag, SELInputDimensions_row10, SwDocument.UnitsOfMeasure.FormatUnit(26, ExtensionSpring.MinimumForce), 10)
             AddInputRow(MaximumForceFlag, SELInputDimensions_row11, SwDocument.UnitsOfMeasure.FormatUnit(26, ExtensionSpring.MaximumForce), 11)
-            AddInputRow(TotalCoilsFlag, SELInputDimensions_row12, CStr(regionalObj.FormatNumber(ExtensionSpring.TotalCoils, "")), 12)
+            AddInputRow(TotalCoilsFlag, SELInputDimensions_row12, regionalObj.FormatNumber(ExtensionSpring.TotalCoils, ""), 12)
 
         Catch ex As Exception
             If SolidEdgeFrameworkSupport_definst Is Nothing OrElse SolidEdgeFrameworkSupport_definst.DisplayAlerts = True Then

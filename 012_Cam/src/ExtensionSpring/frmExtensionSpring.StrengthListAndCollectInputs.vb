@@ -184,7 +184,7 @@ Partial Friend Class frmExtensionSpring
 				' The current SpringIndex is passed along with the text. It is a plain number read
 				' in the local regional format.
 				ExtensionSpring.SpringIndex = modIOVariables.regionalObj.Get_ValidLocalValue(ExtensionSpring.SpringIndex, Convert.ToString(TextIDSave))
-				SELInputDimensions.SetItem(hItem, 1, 5, 0, 0, CStr(modIOVariables.regionalObj.FormatNumber(ExtensionSpring.SpringIndex)), 0, 0, "", 0, 0, 0, 0, ColIDSave)
+				SELInputDimensions.SetItem(hItem, 1, 5, 0, 0, modIOVariables.regionalObj.FormatNumber(ExtensionSpring.SpringIndex), 0, 0, "", 0, 0, 0, 0, ColIDSave)
 			Case 4
 				ExtensionSpring.OutsideDiameter = r_active_document.UnitsOfMeasure.ParseUnit(1, Convert.ToString(TextIDSave))
 				hTextItem = r_active_document.UnitsOfMeasure.FormatUnit(1, ExtensionSpring.OutsideDiameter, ExtensionSpring.UOM.LengthPrecision)
@@ -219,7 +219,7 @@ Partial Friend Class frmExtensionSpring
 				SELInputDimensions.SetItem(hItem, 1, 5, 0, 0, hTextItem, 0, 0, "", 0, 0, 0, 0, ColIDSave)
 			Case 12
 				ExtensionSpring.TotalCoils = modIOVariables.regionalObj.Get_ValidLocalValue(ExtensionSpring.TotalCoils, Convert.ToString(TextIDSave))
-				SELInputDimensions.SetItem(hItem, 1, 5, 0, 0, CStr(modIOVariables.regionalObj.FormatNumber(ExtensionSpring.TotalCoils)), 0, 0, "", 0, 0, 0, 0, ColIDSave)
+				SELInputDimensions.SetItem(hItem, 1, 5, 0, 0, modIOVariables.regionalObj.FormatNumber(ExtensionSpring.TotalCoils), 0, 0, "", 0, 0, 0, 0, ColIDSave)
 		End Select
 		
 		' The COM references are dropped at the end. Under Resume Next this is reached even after
