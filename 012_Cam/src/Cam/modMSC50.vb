@@ -250,7 +250,7 @@ Module modMSC50
                 'CALCULATION OF CAM SHAPE
                 Dim radiusofcurvature As Double
                 Dim Displacement As Double
-                Dim className As Double
+                Dim newVelocity As Double
                 Dim NewAngle As Double
                 Dim newRadius As Double
                 Dim velocity1 As Double
@@ -262,11 +262,11 @@ Module modMSC50
                 velocity1 = modIOVariables.actualVelocity
                 acceleration1 = modIOVariables.Actualacceleration
 
-                ' className and newAcceleration scale the unit-free velocity and acceleration by
+                ' newVelocity and newAcceleration scale the unit-free velocity and acceleration by
                 ' the lift change over the segment angle in radians, once and twice. Equal start
                 ' and end angles divide by zero.
                 newRadius = modIOVariables.segmentRadius
-                className = Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) * modIOVariables.actualVelocity
+                newVelocity = Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) * modIOVariables.actualVelocity
                 newAcceleration = Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) ^ 2 * modIOVariables.Actualacceleration
                 ' NewAngle is the angle the segment spans (cEndAngle - cStartinAngle), not its end angle.
                 NewAngle = (cEndAngle - cStartinAngle)
@@ -275,8 +275,8 @@ Module modMSC50
                 ' divide by its first, second and third power.
                 DeltaTime = cCycleTime * (NewAngle / 360)
 
-                radiusofcurvature = ((newRadius ^ 2 + className ^ 2 + (cEccentricity ^ 2 - 2 * cEccentricity * className)) ^ 1.5) / (newRadius ^ 2 + 2 * className ^ 2 - newRadius * _
-                newAcceleration + (cEccentricity ^ 2 - 3 * cEccentricity * className))
+                radiusofcurvature = ((newRadius ^ 2 + newVelocity ^ 2 + (cEccentricity ^ 2 - 2 * cEccentricity * newVelocity)) ^ 1.5) / (newRadius ^ 2 + 2 * newVelocity ^ 2 - newRadius * _
+                newAcceleration + (cEccentricity ^ 2 - 3 * cEccentricity * newVelocity))
 
 
                 ' The point with J = 0 stores 0 instead of the computed value.
