@@ -172,16 +172,12 @@ Module modCamCycloidal
                     actualVelocity = -actualVelocity
                     actualJerk = -actualJerk
                 End If
-                Dim volt As Double = 0
-                volt = actualDisplacement
-                Dim volt1 As Double = actualVelocity
-                Dim volt2 As Double = Actualacceleration
 
                 Dim rttheta As Double = segmentRadius
                 ' The derivatives are taken over the segment angle in radians. For example, a lift
                 ' of 20 over 90° gives 20 / 1.5708 = 12.73 times the velocity coefficient.
-                Dim rprimetheta As Double = (Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180))) * volt1
-                Dim rdbprimetheta As Double = (Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) ^ 2) * volt2
+                Dim rprimetheta As Double = (Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180))) * actualVelocity
+                Dim rdbprimetheta As Double = (Math.Abs(cFinalLift - cInitialLift) / ((cEndAngle - cStartinAngle) * (Math.PI / 180)) ^ 2) * Actualacceleration
                 Dim phi As Double = cEndAngle - cStartinAngle
                 ' This is the time for the segment: a 2 s cycle over 90° gives 0.5 s.
                 Dim t As Double = cCycleTime * (phi / 360)
