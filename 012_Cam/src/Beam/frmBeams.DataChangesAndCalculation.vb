@@ -24,7 +24,7 @@ Partial Friend Class frmBeams
 
         Dim oSEDoc As SolidEdge.Framework.Interop.SolidEdgeDocument = oApp.ActiveDocument
 
-        SELBeamParameters.GetItem(e.hItem, e.hColumn, 4109, Style, Nothing, Value, Nothing, Name, Nothing, Nothing, Nothing, Nothing, Nothing, Condition)
+        SELBeamParameters.GetItem(e.hItem, e.hColumn, SELVColFmtMask.SELVColFmtCellItemType, Style, Nothing, Value, Nothing, Name, Nothing, Nothing, Nothing, Nothing, Nothing, Condition)
 
 
         ' Name identifies which parameter row changed. Row 1 is the section type, row 2 the

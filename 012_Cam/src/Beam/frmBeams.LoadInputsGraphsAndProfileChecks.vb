@@ -35,7 +35,7 @@ Partial Friend Class frmBeams
 
         Dim nListItemValue As Object
 
-        SELLoads.GetItem(hItem, hColumn, 4109, nItem, Nothing, strValue, Nothing, nValue, Nothing, Nothing, Nothing, Nothing, Nothing, nItemData)
+        SELLoads.GetItem(hItem, hColumn, SELVColFmtMask.SELVColFmtCellItemType, nItem, Nothing, strValue, Nothing, nValue, Nothing, Nothing, Nothing, Nothing, Nothing, nItemData)
         Select Case Convert.ToInt32(Convert.ToString(nValue))
             Case 1      'Load Number
                 'enter load number

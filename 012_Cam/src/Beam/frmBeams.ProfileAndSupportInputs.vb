@@ -187,7 +187,7 @@ Partial Friend Class frmBeams
         Dim strNew As Object ' The edited value user has entered
         Dim hItem2 As Object
 
-        SELSupports.GetItem(hItem, hColumn, 4109, ARestraint, Nothing, strCell, _
+        SELSupports.GetItem(hItem, hColumn, SELVColFmtMask.SELVColFmtCellItemType, ARestraint, Nothing, strCell, _
             Nothing, CellData, Nothing, Nothing, Nothing, Nothing, Nothing, strCellNum)
 
         ' CellData carries the column number. Column 1 picks the active support, column 2 edits

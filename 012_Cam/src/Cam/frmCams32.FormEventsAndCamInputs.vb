@@ -317,7 +317,7 @@ Partial Friend Class frmCams32
 		MyStartDoc = CType(handleSETest.ActiveDocument, SolidEdge.Framework.Interop.SolidEdgeDocument)
 		SELCamLoads.SingleRowSelection = True
 		' row data object
-		Call SELCamLoads.GetItem(hItem, hColumn, 4109, varHItem, Nothing, varData, Nothing, varRowDat, Nothing, Nothing, Nothing, Nothing, Nothing, varColDat)
+		Call SELCamLoads.GetItem(hItem, hColumn, SELVColFmtMask.SELVColFmtCellItemType, varHItem, Nothing, varData, Nothing, varRowDat, Nothing, Nothing, Nothing, Nothing, Nothing, varColDat)
 		' Row data is compared as a whole-number string. Row 7 has no case, so edits to it change
 		' no Cam value here.
 		Select Case CStr(CInt(varRowDat))
@@ -360,7 +360,7 @@ Partial Friend Class frmCams32
 		MyStartDoc = CType(handleSETest.ActiveDocument, SolidEdge.Framework.Interop.SolidEdgeDocument)
 		SELCamParameters.SingleRowSelection = True
 		' row data object
-		Call SELCamParameters.GetItem(hItem, hColumn, 4109, varHItem, Nothing, varData, Nothing, varRowDat, Nothing, Nothing, Nothing, Nothing, Nothing, varColDat)
+		Call SELCamParameters.GetItem(hItem, hColumn, SELVColFmtMask.SELVColFmtCellItemType, varHItem, Nothing, varData, Nothing, varRowDat, Nothing, Nothing, Nothing, Nothing, Nothing, varColDat)
 		Select Case CStr(CInt(varRowDat))
 			Case CStr(1)
 				Cam.PitchRadius = MyStartDoc.UnitsOfMeasure.ParseUnit(1, Convert.ToString(varData))

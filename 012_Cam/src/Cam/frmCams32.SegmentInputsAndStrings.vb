@@ -29,7 +29,7 @@ On Error Resume Next
         app = GetObject(, "SolidEdge.Application")        'Get the Solid Edge application object
         objDoc = app.ActiveDocument
         SELSegmentSettings.SingleRowSelection = True
-        SELSegmentSettings.GetItem(hItem, hColumn, 4109, localRegionalValue, , regionalValue, , interactionType, , , , , , localValue)
+        SELSegmentSettings.GetItem(hItem, hColumn, SELVColFmtMask.SELVColFmtCellItemType, localRegionalValue, , regionalValue, , interactionType, , , , , , localValue)
         ' The interaction type names the edited row: 1 profile, 2 start angle, 3 end angle, 4
         ' initial lift, 5 final lift, 6 maximum lift, 7 step. SetItem passes the same number back
         ' as its last argument.

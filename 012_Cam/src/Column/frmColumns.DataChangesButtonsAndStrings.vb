@@ -47,7 +47,7 @@ Partial Friend Class frmColumns
         ' was last enabled.
         btnCreate.Enabled = False
 
-        Call SELColumnParameters.GetItem(e.hItem, e.hColumn, 4109, ColumnType, vbNullString, CellValue, vbNullString, ColumnIndex, vbNullString, vbNullString, vbNullString, vbNullString, vbNullString, NewCellValue)
+        Call SELColumnParameters.GetItem(e.hItem, e.hColumn, SELVColFmtMask.SELVColFmtCellItemType, ColumnType, vbNullString, CellValue, vbNullString, ColumnIndex, vbNullString, vbNullString, vbNullString, vbNullString, vbNullString, NewCellValue)
 
         Select Case CInt(CStr(ColumnIndex))
 
@@ -160,7 +160,7 @@ Partial Friend Class frmColumns
 
         btnCreate.Enabled = False
 
-        SELLoads.GetItem(e.hItem, e.hColumn, 4109, ColumnType, vbNullString, CellValue, vbNullString, ColumnIndex, vbNullString, vbNullString, vbNullString, vbNullString, vbNullString, NewCellValue)
+        SELLoads.GetItem(e.hItem, e.hColumn, SELVColFmtMask.SELVColFmtCellItemType, ColumnType, vbNullString, CellValue, vbNullString, ColumnIndex, vbNullString, vbNullString, vbNullString, vbNullString, vbNullString, NewCellValue)
 
         DataType = 5
 

@@ -27,7 +27,7 @@ Partial Class frmCompressionSpring32
         Me.SELInputs.SingleRowSelection = True
         ' GetItem fills passItem with the cell's text (or a list for wire diameter), index with
         ' the row's number, which selects the case below, and itemData with the chosen entry.
-        Me.SELInputs.GetItem(hItem, 1, 4109, passIndex, Nothing, passItem, Nothing, index, Nothing, Nothing, Nothing, Nothing, Nothing, itemData)
+        Me.SELInputs.GetItem(hItem, 1, SELVColFmtMask.SELVColFmtCellItemType, passIndex, Nothing, passItem, Nothing, index, Nothing, Nothing, Nothing, Nothing, Nothing, itemData)
         Select Case Convert.ToInt32(Convert.ToString(index))
             Case 1   'Wire Diameter in SEL
                 ' Wire diameter is a list cell, so the typed or picked text is passItem(itemData).
@@ -142,7 +142,7 @@ Partial Class frmCompressionSpring32
         objApp = CType(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
         objDoc = CType(objApp.ActiveDocument, SolidEdge.Framework.Interop.SolidEdgeDocument)
         Me.SELGeneralParameters.SingleRowSelection = True
-        Me.SELGeneralParameters.GetItem(hItem, 1, 4109, tIndex, Nothing, tdata, Nothing, tflag, Nothing, Nothing, Nothing, Nothing, Nothing, itemData)
+        Me.SELGeneralParameters.GetItem(hItem, 1, SELVColFmtMask.SELVColFmtCellItemType, tIndex, Nothing, tdata, Nothing, tflag, Nothing, Nothing, Nothing, Nothing, Nothing, itemData)
         Select Case Convert.ToInt32(Convert.ToString(tflag))
             Case 1
                 Me.CompressionSpring.MinInsideDiameter = objDoc.UnitsOfMeasure.ParseUnit(1, Convert.ToString(tdata))

@@ -51,7 +51,7 @@ Partial Friend Class frmExtensionSpring
 
         SELGeneralParameters.SingleRowSelection = True
 
-        SELGeneralParameters.GetItem(hItem, hColumn, 4109, DataType, Nothing, ColumnString1, Nothing, ColumnValue, Nothing, Nothing, Nothing, Nothing, Nothing, Index)
+        SELGeneralParameters.GetItem(hItem, hColumn, SELVColFmtMask.SELVColFmtCellItemType, DataType, Nothing, ColumnString1, Nothing, ColumnValue, Nothing, Nothing, Nothing, Nothing, Nothing, Index)
 
         ' The row number stored in the edited item picks which general parameter is updated.
         Select Case Convert.ToInt32(Convert.ToString(ColumnValue))

@@ -182,7 +182,7 @@ Namespace ExtensionSpring
 
             Me.Cursor = Cursors.WaitCursor
 
-            SELGeneralParameters.GetItem(e.hItem, e.hColumn, 4109, strID, Nothing, Text, Nothing, ItemType, Nothing, Nothing, Nothing, Nothing, Nothing, Data)
+            SELGeneralParameters.GetItem(e.hItem, e.hColumn, SELVColFmtMask.SELVColFmtCellItemType, strID, Nothing, Text, Nothing, ItemType, Nothing, Nothing, Nothing, Nothing, Nothing, Data)
 
             ' ItemType comes back as an Object, and only type 9 opens the hook picker.
             j = Convert.ToInt32(Convert.ToString(ItemType))

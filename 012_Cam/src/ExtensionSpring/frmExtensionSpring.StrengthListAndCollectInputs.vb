@@ -130,7 +130,7 @@ Partial Friend Class frmExtensionSpring
 		
 		' TextIDSave receives the cell text and ColIDSave the column ID that selects the case
 		' below. For the combo cell, col_loc is the chosen entry.
-		SELInputDimensions.GetItem(hItem, 1, 4109, tmp, psrw, TextIDSave, psrb, ColIDSave, psrwx, lsv, Nothing, Nothing, Nothing, col_loc)
+		SELInputDimensions.GetItem(hItem, 1, SELVColFmtMask.SELVColFmtCellItemType, tmp, psrw, TextIDSave, psrb, ColIDSave, psrwx, lsv, Nothing, Nothing, Nothing, col_loc)
 		
 		' These case numbers must match the IDs given to the input rows when the grid was filled.
 		Select Case Convert.ToInt32(Convert.ToString(ColIDSave))

@@ -115,7 +115,7 @@ Partial Friend Class frmShaft
         oDoc = CType(oApp.ActiveDocument, SolidEdge.Framework.Interop.SolidEdgeDocument)
 
         Dim valueSet, symbolSet, type, order As Object
-        SELSupports.GetItem(hItem, hColumn, 4109, valueSet, Nothing, symbolSet, Nothing, type, Nothing, Nothing, Nothing, Nothing, Nothing, order)
+        SELSupports.GetItem(hItem, hColumn, SELVColFmtMask.SELVColFmtCellItemType, valueSet, Nothing, symbolSet, Nothing, type, Nothing, Nothing, Nothing, Nothing, Nothing, order)
 
         Select Case CInt(type)
             Case 1
@@ -163,7 +163,7 @@ ErrHandler:
 
         Dim valueSet, symbolSet, type, order As Object
         ' Item details are always read from column 1 here, whatever hColumn is passed.
-        SELLoads.GetItem(hItem, 1, 4109, valueSet, Nothing, symbolSet, Nothing, type, Nothing, Nothing, Nothing, Nothing, Nothing, order)
+        SELLoads.GetItem(hItem, 1, SELVColFmtMask.SELVColFmtCellItemType, valueSet, Nothing, symbolSet, Nothing, type, Nothing, Nothing, Nothing, Nothing, Nothing, order)
 
         Select Case CInt(type)
             Case 1

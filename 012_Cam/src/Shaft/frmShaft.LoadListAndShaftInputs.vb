@@ -213,7 +213,7 @@ Partial Friend Class frmShaft
 
         ' Val yields 0 when the combo text does not start with a number.
         sSection = CShort(Val(cboSection.Text))
-        SELShaftParameters.GetItem(hItem, hColumn, 4109, SECellStyle, , strCell, , hImage, , , , , , hValue)
+        SELShaftParameters.GetItem(hItem, hColumn, SELVColFmtMask.SELVColFmtCellItemType, SECellStyle, , strCell, , hImage, , , , , , hValue)
 
         ' hImage tells which parameter row was edited: 1 is section type, 2 diameter and 3 length.
         ' Other rows depend on the section type.
