@@ -162,8 +162,6 @@ Module modCam345Poly
 
                 Dim cPinPosition, cVelocity, cAcceleration As Double
 
-                Dim cDisplacement As Double = 0
-                cDisplacement = actualDisplacement
                 cVelocity = actualVelocity
                 cAcceleration = Actualacceleration
                 cPinPosition = segmentRadius

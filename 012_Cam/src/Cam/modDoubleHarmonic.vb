@@ -214,8 +214,6 @@ Module modDoubleHarmonic
                 'Velocity Calculation'
                 Dim X, Y, Z, R, Rc As Double
 
-                Dim NDisp As Double = 0
-                NDisp = actualDisplacement
                 'velocity'
                 Dim NVeloc As Double = actualVelocity
                 'Acceleration'
