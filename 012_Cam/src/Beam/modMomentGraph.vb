@@ -127,7 +127,7 @@ Module modMomentGraph
 
 			' Self-weight spread as a uniform load per unit length, included only in this plane. A
 			' weight of 50 over 2000 gives 50 × 9.81 / 2000 = 0.245 per unit.
-			ValueForWeight = GetBeamWeight() * 9.81 / SectionLength 'Renamed from EWeight and replaced modulus with density
+			ValueForWeight = GetBeamWeight() * 9.81 / SectionLength
 			'initialize the required variables
 			TotalMomentOfLoadsToTheLeft = 0
 
