@@ -656,7 +656,7 @@ Module modMaxvalues
             ' scaled by the peak torque coefficient and by 0.88.
             lTorque = (lInputTorqueCoefficient * (lTotalForce * (lstroke / 1000) / (langle * ((2 * [PI]) / 360))))
 
-            'Added mechanical efficiency factor for Torque
+            'Mechanical efficiency factor for the torque
             lTorque = 0.88 * lTorque
 
             GetTorque = lTorque

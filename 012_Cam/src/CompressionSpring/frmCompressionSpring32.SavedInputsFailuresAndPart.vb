@@ -51,7 +51,7 @@ Partial Friend Class frmCompressionSpring32
         sConcatData = sConcatData & sSeperator & LocaliseObj.Convert_LocalisedDecimalNumToDecimalNum(CompressionSpring.ModulusOfElasticity)
         sConcatData = sConcatData & sSeperator & LocaliseObj.Convert_LocalisedDecimalNumToDecimalNum(CompressionSpring.Density)
         sConcatData = sConcatData & sSeperator & LocaliseObj.Convert_LocalisedDecimalNumToDecimalNum(CompressionSpring.MaterialTensileStrength)
-        'Added for the CS Design Guide Details
+        'The design guide's choices
         sConcatData = sConcatData & sSeperator & LocaliseObj.Convert_LocalisedDecimalNumToDecimalNum(CompressionSpring.Guide.CompressionBuckleCheck)
         sConcatData = sConcatData & sSeperator & LocaliseObj.Convert_LocalisedDecimalNumToDecimalNum(CompressionSpring.Guide.CompressionLoading)
         sConcatData = sConcatData & sSeperator & LocaliseObj.Convert_LocalisedDecimalNumToDecimalNum(CompressionSpring.Guide.CompressionDesignCriteria)
@@ -166,7 +166,7 @@ Partial Friend Class frmCompressionSpring32
                 ' Each failure number is used directly as an index into ArrayFailReasons.
                 sourceArray(ctr) = ArrayFailReasons(CInt(sortedArray(ctr)))
             Next ctr
-            'Changed for no failure message box when modeling none compat version
+            'The failure form is shown only when ShowForm is True
             If ShowForm Then
                 DisplayFail.DisplayFailReasons(Font_Name, Font_Size, DisplayFailureFormCaption, DisplayFailureFormListBoxHeading, sourceArray, ButtonClose)
             End If

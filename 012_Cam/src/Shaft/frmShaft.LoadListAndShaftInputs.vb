@@ -66,7 +66,7 @@ Partial Friend Class frmShaft
             SELLoads.SetItem(hItem, hCol(2), SECellType, 0, 0, loadNumberArray, 0, 0, "", 0, 0, 2, CInt(lLoadIndex), 1)
 
 
-            'Added the element number for each load
+            'The element number for each load
             lLoadIndex = 0
             If lTagForLoad = 1 Then
                 lLoadIndex = mShaft.LoadElementIndex
