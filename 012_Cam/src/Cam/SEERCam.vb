@@ -133,15 +133,15 @@ Friend Class SEERCam
             PitchRadius = mPitchRadius
         End Get
         Set(ByVal Value As Double)
-            Dim Min_Renamed As Double
+            Dim minPitchRadius As Double
 
             ' The pitch radius must clear the shaft radius plus the follower radius; with the
             ' defaults that is 0.025 / 2 + 0.01 = 0.0225. PitchRadius, FollowerRadius and
             ' ShaftDiameter each check against the others' current values, so the order of
             ' assignment decides what is accepted. For example, a shaft wider than 0.13 needs a
             ' larger pitch radius first.
-            Min_Renamed = mShaftDiameter / 2 + mFollowerRadius
-            If Value >= Min_Renamed Then
+            minPitchRadius = mShaftDiameter / 2 + mFollowerRadius
+            If Value >= minPitchRadius Then
                 mPitchRadius = Value
             End If
 
@@ -174,12 +174,12 @@ Friend Class SEERCam
             FollowerRadius = mFollowerRadius
         End Get
         Set(ByVal Value As Double)
-            Dim Max_Renamed As Double
+            Dim minPitchRadius As Double
 
             ' Same relation as PitchRadius, checked with the new follower radius.
-            Max_Renamed = mShaftDiameter / 2 + Value
+            minPitchRadius = mShaftDiameter / 2 + Value
 
-            If mPitchRadius >= Max_Renamed Then
+            If mPitchRadius >= minPitchRadius Then
                 If Value > 0 Then
 
                     mFollowerRadius = Value
