@@ -681,11 +681,10 @@ namespace INVmat2SEMat
                     matProperty.SetAttribute("Index", (qq + 20).ToString());
                     matProperty.SetAttribute("Name", strXmlProperty[qq]);
 
-                    var name = invmat.materialArrayNameValue[qq];
                     // "f20" gives 20 decimal places. Commas are turned into dots so that output
                     // from a comma-decimal culture still parses, for example "0,3" becomes
                     // "0.30000000000000000000".
-                    matProperty.SetAttribute("Value", name.ToString("f20").Replace(",", "."));
+                    matProperty.SetAttribute("Value", invmat.materialArrayNameValue[qq].ToString("f20").Replace(",", "."));
 
                     xmlMatElement.AppendChild(matProperty);
                 }
@@ -960,7 +959,7 @@ namespace INVmat2SEMat
             }
             else
             {
-                sInvMaterialFilePath = (string)Environment.GetFolderPath(Environment.SpecialFolder.Personal);
+                sInvMaterialFilePath = Environment.GetFolderPath(Environment.SpecialFolder.Personal);
             }
 
             INVOpenFileDialogBox.Title = Resource1.strOpenFile;
@@ -988,7 +987,7 @@ namespace INVmat2SEMat
             }
             else
             {
-                sSEFilePath = (string)Environment.GetFolderPath(Environment.SpecialFolder.Personal);
+                sSEFilePath = Environment.GetFolderPath(Environment.SpecialFolder.Personal);
             }
 
             var dlg = new VistaStyleFolderBrowser.FolderSelectDialog();

@@ -184,8 +184,7 @@ namespace SERecordAndPublish
                 m_pipeInstance = 0;
                 m_pipeName = "SERecordAndPublish" + Process.GetCurrentProcess().Id;
 
-                AppDomain currentDomain = AppDomain.CurrentDomain;                
-                currentDomain.AssemblyResolve += SERecordAndPublishResolveEventHandler;
+                AppDomain.CurrentDomain.AssemblyResolve += SERecordAndPublishResolveEventHandler;
 
             }
             catch
@@ -526,7 +525,7 @@ namespace SERecordAndPublish
                     }
                     else if (m_lVidSize != 0)
                     {
-                        m_nUploadProgress = ((long)(progress.BytesSent) / (m_lVidSize / 100));
+                        m_nUploadProgress = (progress.BytesSent / (m_lVidSize / 100));
                     }
                     else
                     {
@@ -823,9 +822,9 @@ namespace SERecordAndPublish
 
             YouTubeService youtubeService = GetYouTubeService();
             CommentThreadListResponse commentsListResponse = null;
-            CommentThreadsResource.ListRequest PageToken;
-            PageToken = youtubeService.CommentThreads.List("id,snippet,replies");
-            PageToken.VideoId = strVidID;
+            CommentThreadsResource.ListRequest commentThreadsRequest;
+            commentThreadsRequest = youtubeService.CommentThreads.List("id,snippet,replies");
+            commentThreadsRequest.VideoId = strVidID;
 
             ArrayList commenets = new ArrayList();
 
@@ -834,7 +833,7 @@ namespace SERecordAndPublish
                 if (bRefresh == false)
                 {
                     commentsListResponse = m_mapVidIDToComments[strVidID];
-                    PageToken.PageToken = (commentsListResponse.NextPageToken);
+                    commentThreadsRequest.PageToken = (commentsListResponse.NextPageToken);
                     commentsListResponse = null;
                 }
             }
@@ -844,7 +843,7 @@ namespace SERecordAndPublish
             }
             if (commentsListResponse == null)
             {
-                commentsListResponse = PageToken.Execute();
+                commentsListResponse = commentThreadsRequest.Execute();
                 try
                 {
                     m_mapVidIDToComments[strVidID] = commentsListResponse;
@@ -1099,12 +1098,12 @@ namespace SERecordAndPublish
             YouTubeService youtubeService;
             youtubeService = GetYouTubeService();
 
-            PlaylistItemsResource.ListRequest Itemsrsltptions = youtubeService.PlaylistItems.List("snippet");
-            if (Itemsrsltptions != null)
+            PlaylistItemsResource.ListRequest playlistItemsRequest = youtubeService.PlaylistItems.List("snippet");
+            if (playlistItemsRequest != null)
             {
-                Itemsrsltptions.PlaylistId = "PL1m1vu8_quoA-xP7685EbdBRgEbZio_wm";
+                playlistItemsRequest.PlaylistId = "PL1m1vu8_quoA-xP7685EbdBRgEbZio_wm";
 
-                PlaylistItemListResponse listResponse = Itemsrsltptions.Execute();
+                PlaylistItemListResponse listResponse = playlistItemsRequest.Execute();
 
                 if (listResponse != null)
                 {
@@ -1837,8 +1836,7 @@ namespace SERecordAndPublish
 
                     // converts to dictionary
                     Dictionary<string, string> tokenEndpointDecoded = JsonConvert.DeserializeObject<Dictionary<string, string>>(responseText);
-                    string access_token = tokenEndpointDecoded["access_token"];
-                    m_accToken = access_token;
+                    m_accToken = tokenEndpointDecoded["access_token"];
 
                     m_refToken = tokenEndpointDecoded["refresh_token"];
                     try

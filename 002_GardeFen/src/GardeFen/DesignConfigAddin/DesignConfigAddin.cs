@@ -112,11 +112,10 @@ namespace GardeFen.DesignConfigAddin
                 var cultureEnUS = System.Globalization.CultureInfo.GetCultureInfo(1033);
                 settings.Titles.Add(cultureEnUS, "Design Configurator Addin");
                 settings.Summaries.Add(cultureEnUS, "Design Configurator Addin for SolidEdge");
-                // LCID 1040 is Italian, despite the variable name. The summary text matches that
-                // culture.
-                var cultureHu = System.Globalization.CultureInfo.GetCultureInfo(1040);
-                settings.Titles.Add(cultureHu, "Design Configurator AddIn");
-                settings.Summaries.Add(cultureHu, "Design Configurator Addin per SolidEdge");
+                // LCID 1040 is Italian, the language of the summary text.
+                var cultureIt = System.Globalization.CultureInfo.GetCultureInfo(1040);
+                settings.Titles.Add(cultureIt, "Design Configurator AddIn");
+                settings.Summaries.Add(cultureIt, "Design Configurator Addin per SolidEdge");
                 Register(settings);
 
                 //fast fix of guid registration
@@ -829,8 +828,7 @@ namespace GardeFen.DesignConfigAddin
         {
             var assembly = Assembly.GetExecutingAssembly();
             var version = assembly.GetName().Version;
-            var versionString = version.ToString();
-            return versionString;
+            return version.ToString();
         }
 
         /// <summary>
@@ -1246,8 +1244,7 @@ namespace GardeFen.DesignConfigAddin
             if (myControl == null)
                 throw new ApplicationException("Cannot retrieve EdgeBarControl for active document.");
 
-            var busy = myControl.IsWebPageRendering;
-            return busy;
+            return myControl.IsWebPageRendering;
         }
 
         public bool DesignConfigDataExists()
@@ -1271,8 +1268,7 @@ namespace GardeFen.DesignConfigAddin
 
         public bool IsLastExecutionFailed()
         {
-            bool result = _RunnerState.State == RunnerState.ERunnerState.failed;
-            return result;
+            return _RunnerState.State == RunnerState.ERunnerState.failed;
         }
 
         public bool PackAndGo(string Target, string Options)
