@@ -69,6 +69,26 @@ Public Class HandCalcTests
         Assert.Equal({"Groove angle", "38.00 °"}, pulleys.Last())
     End Sub
 
+    ' V-belt, three pulleys designed by a belt pitch length of 1400 mm: no corrected centre distance
+    ' is a result, so the pair results hold the ratios and the 2-3 centre distance the engine
+    ' computed (222.2 mm), and no corrected row.
+    <Fact>
+    Public Sub VBeltThreePulleysByBeltLengthShowNoCorrectedCentreDistance()
+        VBelt.modIOVariables.StdChoosen = 2
+        VBelt.modIOVariables.EditFlag = False
+        Dim distance23 As Double
+        Dim pairs As List(Of String()) = Nothing
+        DriveTests.WithDialog(New VBelt.frmVBelt(), Sub(frm)
+                                                        distance23 = DriveTests.Field(frm, "VBelt").CenterDistanceResult_2_3 * 1000
+                                                        Dim lGrid As DataGridView = CType(frm.Controls.Find("SELPulleyParameters2", True)(0).Controls(0), DataGridView)
+                                                        pairs = lGrid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) New String() {CStr(r.Cells(0).Value), CStr(r.Cells(3).Value)}).ToList()
+                                                    End Sub,
+                   Sub() Call New SEERCommon.SEERIOProperties().Save_LastCommand("SEERVB2#ER#0#ER#1#ER#3#ER#1#ER#1.4#ER#1000#ER#0.6#ER#104.71975511966#ER#0.92#ER#5#ER#1#ER#1#ER#0.125#ER#0.224#ER#0.18#ER#0.01#ER#0.02#ER#0.03#ER#1#ER#2#ER#0.2#ER#0.3#ER#0.25#ER#1#ER#0#ER#0#ER#2#ER#Pattern_1#ER#RevolvedCutout_1#ER#Pattern_1#ER#RevolvedCutout_1#ER##ER##ER##ER##ER#0", 10))
+        Assert.Equal(222.2, distance23, 1)
+        Assert.Equal({"Transmission ratio", "Center distance"}, pairs.Select(Function(p) p(0)))
+        Assert.Equal("222.20 mm", pairs.Last()(1))
+    End Sub
+
     ' V-belt arc-of-contact factor 1.25 (1 - 5^(-b/180)): 1 for both pulleys of the default design
     ' (b 180 degrees); at ratio 2 (d2 250 mm, C 200 mm) the small pulley's arc is
     ' 2 acos(125/400) = 144 degrees, factor 0.905 (table 0.91), the large one's 216 degrees, 1.
