@@ -202,6 +202,32 @@ namespace DesignConfigAddinTests
             Assert.Equal(other, Path.GetFullPath(Path.Combine(dir, action.RefEntity)));
         }
 
+        [Fact]
+        public void CancellingTheRenameOfADraftWithASuffixLeavesItsFile()
+        {
+            string draft = Path.Combine(dir, "Frame_front.dft");
+            File.WriteAllText(draft, "");
+            var asmPage = Page<ucPageAssembly>("PAGE_ASM");
+            Field<ToolStripButton>(asmPage, "tsbMode").PerformClick();
+            var tree = Field<TreeView>(asmPage, "treeViewAsm");
+            tree.SelectedNode = tree.Nodes.Cast<TreeNode>().Single(n => (string)n.Tag == "$MAINASMKEY$").Nodes.Cast<TreeNode>().Single(n => n.Text == "Frame_front.dft");
+            PagesSample.Call(asmPage, "CtxMenuModels_Opening", asmPage, new System.ComponentModel.CancelEventArgs());
+            // The user presses Cancel in the input box that asks for the new suffix.
+            var timer = new System.Windows.Forms.Timer { Interval = 200 };
+            timer.Tick += (s, e) =>
+            {
+                var box = System.Windows.Forms.Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Visible && f != host);
+                if (box == null) return;
+                timer.Dispose();
+                box.CancelButton.PerformClick();
+            };
+            timer.Start();
+            Field<ToolStripMenuItem>(asmPage, "tsiRenameDrawing").PerformClick();
+
+            Assert.True(File.Exists(draft));
+            Assert.False(File.Exists(Path.Combine(dir, "Frame.dft")));
+        }
+
         /// <summary>When <paramref name="dialog"/> opens, types <paramref name="file"/> into its name box and presses its Save/Open button, as the user does.</summary>
         private static void Answer(FileDialog dialog, string file)
         {

@@ -2557,7 +2557,7 @@ namespace GardeFen.DesignConfigAddin.WizardPages
 
         /// <summary>
         /// Renames a draft on disk to "base_suffix.dft", where base is the part of the name before
-        /// the first underscore. A blank suffix gives "base.dft". The new name must not match,
+        /// the first underscore. A suffix of spaces gives "base.dft". The new name must not match,
         /// ignoring case, any other draft in the data. The data entry and the node label are then
         /// updated.
         /// </summary>
@@ -2605,9 +2605,9 @@ namespace GardeFen.DesignConfigAddin.WizardPages
             }
             try
             {
-                // An unchanged suffix, including cancelling the input box, which returns the
-                // default unchanged, does nothing.
-                if (newName == lastName) return;
+                // An unchanged suffix, or the empty text of a cancelled input box, does nothing; a
+                // space gives the base name.
+                if (newName == lastName || newName.Length == 0) return;
 
                 string nextFile = fileBase;
                 if (!string.IsNullOrWhiteSpace(newName)) nextFile += "_" + newName;
