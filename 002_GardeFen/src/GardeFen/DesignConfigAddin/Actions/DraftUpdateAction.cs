@@ -186,10 +186,10 @@ namespace GardeFen.DesignConfigAddin.Actions
 			// Tags only adjust these defaults; with no tags present the draft helper runs with its
 			// default view mode and without closing or saving.
 			var drOptions = SolidEdgeActions.DraftUpdateOptions.Default;
-			// Both the KEEPSIZE and the AUTOSCALE tag select AutoScale here, so either one in the
-			// tag string gives the same view mode.
+			// KEEPSIZE keeps the default view mode, where views are not rescaled; AUTOSCALE, when
+			// also present, wins.
 			if (TagsUtil.IsTagInString(action.Tag, "(VIEWS=KEEPSIZE)"))
-				drOptions.ViewMode = SolidEdgeActions.DraftUpdateOptions.E_ViewMode.AutoScale;
+				drOptions.ViewMode = SolidEdgeActions.DraftUpdateOptions.E_ViewMode.Default;
 			if (TagsUtil.IsTagInString(action.Tag, "(VIEWS=AUTOSCALE)"))
 				drOptions.ViewMode = SolidEdgeActions.DraftUpdateOptions.E_ViewMode.AutoScale;
 			if (TagsUtil.IsTagInString(action.Tag, "(CLOSEWITHSAVE)"))
