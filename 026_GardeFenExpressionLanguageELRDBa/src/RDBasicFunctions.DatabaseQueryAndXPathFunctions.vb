@@ -18,7 +18,7 @@ Partial Public Class RDBasicFunctions
     <Description("Execute a database query returning a 2D table of string values")>
     <Category("Query/Database")>
     <LicenseLevel(LicLvlCodes.LicLevelProfiComm)>
-    Public Shared Function TableFromDBQuery(connstring As String, query As String) As String()()
+    Public Shared Function TableFromDBQuery(connstring As String, query As String, ParamArray parameters As String()) As String()()
 
         RD_DEBUG("RDBasic: TableFromDBQuery: " & query, 2)
 
@@ -92,6 +92,8 @@ Partial Public Class RDBasicFunctions
                     End If
                 End If
             End If
+            ' The values of a query template (ValDBTpl, ListDBTpl, TableDBTpl) go in as parameters.
+            BindTemplateValues(myCommand, parameters)
             myReader = myCommand.ExecuteReader()
         Catch ex2 As OracleClient.OracleException
             ' The reading Try below has not started, so its Finally cannot close the
@@ -174,7 +176,7 @@ Partial Public Class RDBasicFunctions
     <Description("Execute a database query returning a list of string values")>
     <Category("Query/Database")>
     <LicenseLevel(LicLvlCodes.LicLevelProfiComm)>
-    Public Shared Function ListFromDBQuery(connstring As String, query As String) As String()
+    Public Shared Function ListFromDBQuery(connstring As String, query As String, ParamArray parameters As String()) As String()
 
         RD_DEBUG("RDBasic: ListFromDBQuery: " & query, 2)
 
@@ -240,6 +242,8 @@ Partial Public Class RDBasicFunctions
                     End If
                 End If
             End If
+            ' The values of a query template (ValDBTpl, ListDBTpl, TableDBTpl) go in as parameters.
+            BindTemplateValues(myCommand, parameters)
             myReader = myCommand.ExecuteReader()
         Catch ex2 As OracleClient.OracleException
             myConnection.Close()

@@ -204,7 +204,9 @@ Partial Public Class RDBasicFunctions
 	<Description("Execute a database query using a select template having {1} .. {N} parameters"), Category("Query/Database")> _
 	<LicenseLevel(2)> _
 	Public Shared Function ValDBTpl(connstring As String, querytemplate As String, ParamArray parameters As String()) As String
-		Return ValFromDBQuery(connstring, Printf(querytemplate, parameters), "")
+		Dim accv() As String = ListFromDBQuery(connstring, querytemplate, parameters)
+		If accv.Length <= 0 Then Return ""
+		Return accv(0)
 	End Function
 
 	<Description("Execute a database query returning a list of string values (Alias of ListFromDBQuery)"), Category("Query/Database")> _
@@ -216,7 +218,7 @@ Partial Public Class RDBasicFunctions
 	<Description("Execute a database query using a select template having {1} .. {N} parameters"), Category("Query/Database")> _
 	<LicenseLevel(2)> _
 	Public Shared Function ListDBTpl(connstring As String, querytemplate As String, ParamArray parameters As String()) As String()
-		Return ListFromDBQuery(connstring, Printf(querytemplate, parameters))
+		Return ListFromDBQuery(connstring, querytemplate, parameters)
 	End Function
 
 	<Description("Execute a database query returning a 2D table of string values (Alias of TableFromDBQuery)"), Category("Query/Database")> _
@@ -228,8 +230,39 @@ Partial Public Class RDBasicFunctions
 	<Description("Execute a database query using a select template having {1} .. {N} parameter"), Category("Query/Database")> _
 	<LicenseLevel(2)> _
 	Public Shared Function TableDBTpl(connstring As String, querytemplate As String, ParamArray parameters As String()) As String()()
-		Return TableFromDBQuery(connstring, Printf(querytemplate, parameters))
+		Return TableFromDBQuery(connstring, querytemplate, parameters)
 	End Function
+
+	''' <summary>
+	''' Turns the {1} .. {N} placeholders of the command's text into parameters holding the N values, in the
+	''' order they stand: a placeholder becomes a parameter marker, and a quoted text holding placeholders
+	''' becomes one parameter holding that text with the values put in. Other placeholders stay as written.
+	''' </summary>
+	Private Shared Sub BindTemplateValues(cmd As IDbCommand, values As String())
+		If values.Length = 0 Then Return
+		Dim placeholder As New System.Text.RegularExpressions.Regex("\{([1-9]\d{0,8})\}")
+		cmd.CommandText = System.Text.RegularExpressions.Regex.Replace(cmd.CommandText, "'(?:[^']|'')*'|\{[1-9]\d{0,8}\}", _
+			Function(m) As String
+				Dim text As String = m.Value
+				If text.StartsWith("'") Then text = text.Substring(1, text.Length - 2).Replace("''", "'")
+				Dim found As Boolean = False
+				text = placeholder.Replace(text, _
+					Function(p) As String
+						Dim i As Integer = CInt(p.Groups(1).Value)
+						If i > values.Length Then Return p.Value
+						found = True
+						Return values(i - 1)
+					End Function)
+				If Not found Then Return m.Value
+				Dim par As IDbDataParameter = cmd.CreateParameter()
+				par.ParameterName = "p" & (cmd.Parameters.Count + 1)
+				par.Value = text
+				cmd.Parameters.Add(par)
+				If TypeOf cmd Is System.Data.SqlClient.SqlCommand Then Return "@" & par.ParameterName
+				If TypeOf cmd Is System.Data.OracleClient.OracleCommand Then Return ":" & par.ParameterName
+				Return "?"
+			End Function)
+	End Sub
 
 	<Description("Extract schema from a database query with fields name and type, you can use a table name as query"), Category("Query/Database")> _
 	<LicenseLevel(2)> _

@@ -30,7 +30,8 @@ Public Class OdbcDatabaseTests
             Dim cs As String = "Driver={MariaDB Unicode};Server=localhost;Socket=" & dir & "/sock;Uid=root;Database=parts;"
             Using root As New Odbc.OdbcConnection(cs.Replace("Database=parts;", ""))
                 root.Open()
-                For Each sql As String In {"CREATE DATABASE parts", "CREATE TABLE parts.bolts (size VARCHAR(8) PRIMARY KEY, pitch DECIMAL(4,2))", "CREATE VIEW parts.sizes AS SELECT size FROM parts.bolts"}
+                For Each sql As String In {"CREATE DATABASE parts", "CREATE TABLE parts.bolts (size VARCHAR(8) PRIMARY KEY, pitch DECIMAL(4,2))", "CREATE VIEW parts.sizes AS SELECT size FROM parts.bolts",
+                                          "CREATE DATABASE suppliers", "CREATE TABLE suppliers.makers (name VARCHAR(20), city VARCHAR(20))", "INSERT INTO suppliers.makers VALUES ('O''Brien', 'Cork'), ('Smith', 'Leeds')"}
                     Call New Odbc.OdbcCommand(sql, root).ExecuteNonQuery()
                 Next
                 For Each row As Object() In {New Object() {"M6", 1D}, New Object() {"M8", 1.25D}, New Object() {"M10", 1.5D}}
@@ -45,6 +46,10 @@ Public Class OdbcDatabaseTests
             Dim sem As New FMSemanticEnv(), run As New FMRuntimeEnv()
             Assert.Equal("1.50", EL.EvalDirect("ValDB(""" & cs & """, ""SELECT MAX(pitch) FROM bolts"")", sem, run).ToString())
             Assert.Equal("LIST { ""M6"", ""M8"", ""M10"" }", EL.EvalDirect("ListDB(""" & cs & """, ""SELECT size FROM bolts ORDER BY pitch"")", sem, run).ToString())
+            ' The template functions take their values as parameters: a quote in a value is part of the value, and the template's text stays as written.
+            Assert.Equal("Cork", EL.EvalDirect("ValDBTpl(""" & cs & """, ""SELECT city FROM suppliers.makers WHERE name = '{1}'"", ""O'Brien"")", sem, run).ToString())
+            Assert.Equal("LIST { ""M8"", ""M10"" }", EL.EvalDirect("ListDBTpl(""" & cs & """, ""SELECT size FROM bolts WHERE size LIKE '{1}%' AND pitch > {2} ORDER BY pitch"", ""M"", ""1"")", sem, run).ToString())
+            Assert.Equal("M10", EL.EvalDirect("TableDBTpl(""" & cs & """, ""SELECT size, pitch FROM bolts WHERE size <> '{1}' ORDER BY pitch"", ""M8"")[1][0]", sem, run).ToString())
 
             ' The wizard: the tables, then the views, then the chosen table's columns and keys; its query names them without brackets.
             Dim useOdbc, useMsOra, useMsSql As Boolean
