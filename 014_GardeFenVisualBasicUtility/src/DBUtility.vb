@@ -202,9 +202,9 @@ Public Class DBUtility
 
             Case "date"
                 If value = "" Then
-                    whereParm &= "NULL"
+                    whereParm &= sChrIn & name & sChrOut & " IS NULL"
                 Else
-                    whereParm &= DateToSQLString(connString, Date.Parse(value))
+                    whereParm &= sChrIn & name & sChrOut & " " & oper & " " & DateToSQLString(connString, Date.Parse(value))
                 End If
                 If allowNull Then whereParm = "(" & whereParm & " OR " & sChrIn & name & sChrOut & " IS NULL" & ")"
 

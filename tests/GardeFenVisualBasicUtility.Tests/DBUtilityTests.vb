@@ -10,4 +10,10 @@ Public Class DBUtilityTests
         Assert.Equal("", DBUtility.GetConnectionStringParam("Data Source=srv01", DBUtility.CONN_STRING_PARAM.INITIAL_CATALOG))
     End Sub
 
+    <Fact>
+    Public Sub ADateFieldIsFilteredByItsColumn()
+        Dim conn As String = "Provider=SQLOLEDB;Data Source=srv01;Initial Catalog=Parts"
+        Assert.Equal("SELECT * FROM [Orders] WHERE [Shipped] = '20240305' AND [Qty] = 4", DBUtility.ComposeSimpleSelectQuery(conn, "Orders", "Shipped,Qty", "2024-03-05,4", "date,integer"))
+    End Sub
+
 End Class
