@@ -69,13 +69,13 @@ Public Module API_SpecialFolders
        ''' pszPath must already hold enough characters, because the path is written in place and
        ''' ends at the first null.
        ''' </summary>
-       Friend Declare Function SHGetPathFromIDList Lib "shell32" Alias "SHGetPathFromIDListA" (ByVal pidl As Integer, ByVal pszPath As String) As Integer
+       Friend Declare Function SHGetPathFromIDList Lib "shell32" Alias "SHGetPathFromIDListA" (ByVal pidl As IntPtr, ByVal pszPath As String) As Integer
        ''' <summary>
        ''' Returns S_OK on success. The pidl is allocated by the shell and must be freed with
        ''' CoTaskMemFree after SHGetPathFromIDList has read it.
        ''' </summary>
-       Friend Declare Function SHGetSpecialFolderLocation Lib "shell32" (ByVal hwndOwner As Integer, ByVal nFolder As Integer, ByRef pidl As Integer) As Integer
+       Friend Declare Function SHGetSpecialFolderLocation Lib "shell32" (ByVal hwndOwner As Integer, ByVal nFolder As Integer, ByRef pidl As IntPtr) As Integer
 
        ' Purpose : Frees IMalloc objects
-       Friend Declare Sub CoTaskMemFree Lib "ole32" (ByVal pv As Integer)
+       Friend Declare Sub CoTaskMemFree Lib "ole32" (ByVal pv As IntPtr)
    End Module
