@@ -62,7 +62,7 @@ Public Module API_SpecialFolders
        Friend Const SHGFP_TYPE_CURRENT As Short = 0
        Friend Const SHGFP_TYPE_DEFAULT As Short = 1
 
-       Friend Const MAX_PATH As Integer = &H102
+       Friend Const MAX_PATH As Integer = &H104
        Friend Const S_OK As Short = 0
 
        ''' <summary>
