@@ -215,6 +215,24 @@ Public Class CalculatorTests
         Assert.Equal(0.08, lDialog.Cam.PitchRadius, 9)
     End Sub
 
+    ' The drawn profile holds every point of the modelled one but its first (0 degrees) and its
+    ' closing point (360 degrees), and its extents take in the last of them.
+    <Fact>
+    Public Sub TheDrawnCamProfileKeepsEveryPointOfTheModelledOne()
+        Cam.modIOVariables.StdChoosen = 1
+        Cam.modIOVariables.EditFlag = False
+        Dim lDialog As New Cam.frmCams32()
+        lDialog.Show()
+        Application.DoEvents()
+        Press(lDialog, "btnCalculate")
+
+        Dim lCount As Integer = Cam.modProfileDrawing.pointArrayCounter
+        Assert.Equal(Cam.modIOVariables.modelCounter \ 2 - 2, lCount)
+        Dim lLast As Cam.modProfileDrawing.pointStructure = Cam.modProfileDrawing.pointArray(lCount - 1)
+        Assert.InRange(lLast.X_Coordinate, Cam.modProfileDrawing.maxNX, Cam.modProfileDrawing.maxPX)
+        Assert.InRange(lLast.Y_Coordinate, Cam.modProfileDrawing.maxNY, Cam.modProfileDrawing.maxPY)
+    End Sub
+
     <Fact>
     Public Sub ACompressionSpringRefusesANegativeOrEmptyCoilCountAndKeepsItsValue()
         CompressionSpring.modIOVariables.stdChoosen = 1

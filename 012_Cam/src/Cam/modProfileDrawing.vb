@@ -17,9 +17,6 @@ Module modProfileDrawing
         For i = 0 To pointArrayCounter - 1
             pointArray(i).Y_Coordinate = -(pointArray(i).Y_Coordinate)
         Next
-        ' After flipping Y the count drops by one, so the extent searches skip the last stored
-        ' point. A second call flips Y back and drops another point.
-        pointArrayCounter = pointArrayCounter - 1
     End Sub
     Private Sub findMaxP()
         Dim i As Short
