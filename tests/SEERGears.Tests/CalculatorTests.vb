@@ -48,6 +48,27 @@ Public Class CalculatorTests
             End Sub)
     End Sub
 
+    ' The largest bore of the default pinion stands on its root cone: outer cone distance Re = 90 /
+    ' (2 sin 45) mm, root angle (pitch angle less the dedendum angle) with sine df / (2 Re), and the
+    ' bore df - 2 b sin(root angle) - 2 m cos(90 / 2). A bore 0.1 mm under it is accepted.
+    <Fact>
+    Public Sub BevelGearBoreJustInsideTheRootConeIsAccepted()
+        BevelGear.modIOVariables.stdChoosen = 2
+        BevelGear.modIOVariables.EditFlag = False
+        WithDialog(New BevelGear.frmBevelGear(),
+            Sub(f)
+                Dim g As Object = Field(f, "BevelGear")
+                Dim Re As Double = 90 / (2 * Math.Sin(Math.PI / 4))
+                Dim df As Double = CDbl(g.RootDiameterP) * 1000
+                Dim Bore As Double = df - 2 * CDbl(g.FaceWidthP) * 1000 * df / (2 * Re) - 2 * 3 * Math.Cos(Math.PI / 4)
+                Assert.Equal(Bore, CDbl(Field(f, "CriticalHoleDiaP")), 2)
+                g.MountingHoleDiameterP = (Bore - 0.1) / 1000
+                Button(f, "btnCalculate").PerformClick()
+                Assert.DoesNotContain("##7", BevelGear.modIOVariables.FailureReasonNumbers)
+                Assert.True(Button(f, "btnCreate").Enabled)
+            End Sub)
+    End Sub
+
     ' Spur pair of the default design (straight teeth): d1 = m z1, d2 = m z2 and the centre
     ' distance m (z1 + z2) / 2.
     <Fact>

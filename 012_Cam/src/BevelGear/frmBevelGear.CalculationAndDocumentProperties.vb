@@ -211,8 +211,8 @@ Partial Friend Class frmBevelGear
                 PitchAngleG = Outputs.txtPitchAngleG
                 AddendumAngleP = Outputs.txtAddendumAngleP
                 AddendumAngleG = Outputs.txtaddendumAngleG
-                DedendumAngleP = Outputs.txtAddendumAngleP
-                DedendumAngleG = Outputs.txtaddendumAngleG
+                DedendumAngleP = Outputs.txtDedendumAngleP
+                DedendumAngleG = Outputs.txtDedendumAngleG
                 ToothHeightP = Outputs.ToothHeightP
                 ToothHeightG = Outputs.ToothHeightG
 
