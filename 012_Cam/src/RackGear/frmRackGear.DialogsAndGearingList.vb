@@ -195,8 +195,8 @@ Partial Friend Class frmRackGear
 
         ' Both values are set to the same number each time the dialog opens, whatever materials
         ' are selected.
-        modOfElasticityP = CDbl(CStr(regionalObj.FormatNumber(20600, "")))
-        modOfElasticityG = CDbl(CStr(regionalObj.FormatNumber(20600, "")))
+        modOfElasticityP = CDbl(CStr(regionalObj.FormatNumber(206000, "")))
+        modOfElasticityG = CDbl(CStr(regionalObj.FormatNumber(206000, "")))
 
         ' Must come after the combos are filled. An index outside the list raises an exception.
         f.comboSelectMaterial.SelectedIndex = mat1ID
