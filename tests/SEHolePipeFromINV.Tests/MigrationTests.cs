@@ -179,4 +179,32 @@ public class MigrationTests
             Directory.Delete(target, true);
         }
     }
+
+    [Fact]
+    public void AClearanceSheetNamedAsAThreadSheetIsMigratedToo()
+    {
+        string target = NewFolder();
+        try
+        {
+            // The clearance sheet "ANSI Inch" is named "ANSI Unified Screw Threads", as a sheet of thread.xls is.
+            string inventor = Path.Combine(target, "Inventor");
+            Directory.CreateDirectory(inventor);
+            File.Copy(Path.Combine(Samples, "Inventor", "thread.xls"), Path.Combine(inventor, "thread.xls"));
+            IWorkbook clearance = Open(Path.Combine(Samples, "Inventor", "clearance.xls"));
+            clearance.SetSheetName(clearance.GetSheetIndex("ANSI Inch"), "ANSI Unified Screw Threads");
+            using (var stream = File.Create(Path.Combine(inventor, "clearance.xls"))) clearance.Write(stream);
+            string output = Path.Combine(target, "out");
+            Directory.CreateDirectory(output);
+
+            string log = Run(inventor, output, Path.Combine(Samples, "ANSI Inch.xlsx"), Path.Combine(Samples, "ISO Metric.xlsx"));
+
+            Assert.Contains("Hole Data is successfully Migrated", log);
+            Assert.Equal(6, Rows(Open(Path.Combine(output, "INV_ANSI Inch.xlsx")), 3, 1).Length);
+            Assert.Equal(6, Rows(Open(Path.Combine(output, "INV_ISO Metric.xlsx")), 3, 1).Length);
+        }
+        finally
+        {
+            Directory.Delete(target, true);
+        }
+    }
 }

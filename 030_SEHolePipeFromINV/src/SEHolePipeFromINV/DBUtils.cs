@@ -279,8 +279,8 @@ namespace SEHolePipeFromINV
                 {
                     if (units == UnitSystem.Imperial)
                     {
-                        // Dictionary.Add throws when the key is already there, so each worksheet
-                        // name may be mapped only once across both source workbooks.
+                        // Each worksheet name is mapped once across both source workbooks: the
+                        // clearance pass leaves a name mapped here as it is.
                         mapDataBaseNames.Add(ws.Name,  sheetName + " Inch");
                         // The UI passes folders without a trailing backslash, so one is inserted
                         // here. The console path already ends in one because of addTrailingSlash.
@@ -377,8 +377,9 @@ namespace SEHolePipeFromINV
                     if (units == UnitSystem.Imperial)
                     {
                         // In UI mode these two sheets are left out of the name map but are still
-                        // migrated. This also keeps their names from being added a second time.
-                        if (!ws.Name.Contains("Unified Screw Threads") && !ws.Name.Contains("Metric M Profile"))
+                        // migrated. A sheet named as one of thread.xls keeps the mapping the thread
+                        // pass gave it, as a name can be added only once.
+                        if (!ws.Name.Contains("Unified Screw Threads") && !ws.Name.Contains("Metric M Profile") && !mapDataBaseNames.ContainsKey(ws.Name))
                         {
                             mapDataBaseNames.Add(ws.Name, sheetName + " Inch");
                         }
@@ -387,7 +388,7 @@ namespace SEHolePipeFromINV
                     }
                     else
                     {
-                        if (!ws.Name.Contains("Unified Screw Threads") && !ws.Name.Contains("Metric M Profile"))
+                        if (!ws.Name.Contains("Unified Screw Threads") && !ws.Name.Contains("Metric M Profile") && !mapDataBaseNames.ContainsKey(ws.Name))
                         {
                             mapDataBaseNames.Add(ws.Name, sheetName + " Metric");
                         }
@@ -400,13 +401,15 @@ namespace SEHolePipeFromINV
                 {
                     if (units == UnitSystem.Imperial)
                     {
-                        mapDataBaseNames.Add(ws.Name, sheetName + " Inch");
+                        if (!mapDataBaseNames.ContainsKey(ws.Name))
+                            mapDataBaseNames.Add(ws.Name, sheetName + " Inch");
                         XLfileName = SolidEdgeFilesFolder + sheetName + " Inch.xlsx";
                         XLtempFile = inchTemplateName;
                     }
                     else
                     {
-                        mapDataBaseNames.Add(ws.Name, sheetName + " Metric");
+                        if (!mapDataBaseNames.ContainsKey(ws.Name))
+                            mapDataBaseNames.Add(ws.Name, sheetName + " Metric");
                         XLfileName = SolidEdgeFilesFolder + sheetName + " Metric.xlsx";
                         XLtempFile = mmTemplateName;
                     }
