@@ -251,6 +251,8 @@ Public Class QSServer
             For Each param As QSListSet.ParameterRow In rule.GetParameterRows
                 QSList.Parameter.RemoveParameterRow(param)
             Next
+            ' With no parameters left the chain has no tail, so the first new one heads it.
+            rule.LastParamName = ""
             ' This returns the last parameter added, or Nothing for an empty array.
             Return AddRuleParamUnsafe(rule, parameters)
         End If

@@ -76,4 +76,27 @@ Public Class QSCoreTests
             Directory.Delete(dir, True)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub EditedRuleParametersStartANewChain()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "qs_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Try
+            Dim srv As New QSServer(dir)
+            Dim rule As QSListSet.RuleRow = srv.AddRule(New QSServer.Name_Type("Sum", QSCore.CharType.T_DOUBLE), "Return a + b",
+                New QSServer.Name_Type() {New QSServer.Name_Type("a", QSCore.CharType.T_DOUBLE), New QSServer.Name_Type("b", QSCore.CharType.T_DOUBLE)})
+            ' The new parameters replace the old ones: x <- y, x heading the chain.
+            srv.EditRuleParameters(rule, New QSServer.Name_Type() {New QSServer.Name_Type("x", QSCore.CharType.T_DOUBLE), New QSServer.Name_Type("y", QSCore.CharType.T_DOUBLE)})
+            Dim qs As QSListSet = srv.QSSet
+            Assert.Equal(2, rule.GetParameterRows.Length)
+            Assert.Equal("y", rule.LastParamName)
+            Assert.Equal("x", qs.Parameter.FindByNameIDRule("y", rule.ID).PrevName)
+            Assert.Equal("", qs.Parameter.FindByNameIDRule("x", rule.ID).PrevName)
+            ' No parameters leave no tail.
+            srv.EditRuleParameters(rule, New QSServer.Name_Type() {})
+            Assert.Equal("", rule.LastParamName)
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
 End Class
