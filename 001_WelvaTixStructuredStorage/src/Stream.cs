@@ -343,6 +343,7 @@ namespace WelvaTix.StructuredStorage
         {
             if (disposing)
             {
+                Close();
                 NativeCrt.delete(strAddInStorage);
             }
         }

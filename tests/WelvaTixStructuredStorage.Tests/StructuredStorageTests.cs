@@ -69,6 +69,16 @@ public class StructuredStorageTests : IDisposable
         Assert.Equal(WelvaTix.StructuredStorage.Stream.STATUS_CLOSED, stream.GetStatus());
         // STG_E_FILENOTFOUND maps to 9
         Assert.Equal(9, stream.Open(file, "AddIns/Missing", true));
+
+        // A read-write open makes a missing stream; disposing the object, without Close, writes it to the file.
+        using (var notes = new WelvaTix.StructuredStorage.Stream())
+        {
+            Assert.Equal(0, notes.Open(file, "AddIns/Notes", false));
+        }
+        using (RootStorage root = RootStorage.OpenRead(file, StorageModeFlags.None))
+        {
+            Assert.Contains("Notes", root.OpenStorage("AddIns").EnumerateEntries().Select(e => e.Name));
+        }
     }
 
     [Fact]
