@@ -30,8 +30,8 @@ Partial Friend Class frmCams32
         lfrmMaterial.comboMaterial1.SelectedIndex = 0
         lfrmMaterial.comboMaterial2.SelectedIndex = 0
 
-        modOfElasticityP = CDbl(regionalObj.FormatNumber(20600#, ""))
-        modOfElasticityG = CDbl(regionalObj.FormatNumber(20600#, ""))
+        modOfElasticityP = CDbl(regionalObj.FormatNumber(206000#, ""))
+        modOfElasticityG = CDbl(regionalObj.FormatNumber(206000#, ""))
 
         ' MatID1 and MatID2 must be within the list's range, or setting SelectedIndex throws.
         lfrmMaterial.comboMaterial1.SelectedIndex = Cam.MatID1

@@ -22,8 +22,8 @@ Partial Friend Class frmSpurGear
 		Next i
 		' Both moduli are reset to the same fixed value every time the dialog opens. CDbl parses
 		' the regionally formatted text with the current culture.
-		modOfElasticityP = CDbl(CStr(regionalObj.FormatNumber(20600.0#, "")))
-		modOfElasticityG = CDbl(CStr(regionalObj.FormatNumber(20600.0#, "")))
+		modOfElasticityP = CDbl(CStr(regionalObj.FormatNumber(206000.0#, "")))
+		modOfElasticityG = CDbl(CStr(regionalObj.FormatNumber(206000.0#, "")))
 		' The combos are filled first, so the stored indexes must lie within the material list, or
 		' be -1 for no selection.
 		frm.comboSelectMaterial.SelectedIndex = mat1ID

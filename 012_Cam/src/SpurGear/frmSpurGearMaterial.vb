@@ -214,8 +214,8 @@ Err_Renamed:
         Next indexCount
         comboSelectMaterial.SelectedIndex = 0
         comboSelectMaterial2.SelectedIndex = 0
-        modOfElasticityP = CStr(regionalObj.FormatNumber(20600, ""))
-        modOfElasticityG = CStr(regionalObj.FormatNumber(20600, ""))
+        modOfElasticityP = CStr(regionalObj.FormatNumber(206000, ""))
+        modOfElasticityG = CStr(regionalObj.FormatNumber(206000, ""))
     End Sub
 
     Private Sub txtBendingStress1_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBendingStress1.Leave
