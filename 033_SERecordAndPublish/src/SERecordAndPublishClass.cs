@@ -1164,7 +1164,7 @@ namespace SERecordAndPublish
                 }
                 if (bViewCount == true)
                 {
-                    m_SearchListRequest.Order = SearchResource.ListRequest.OrderEnum.VideoCount;
+                    m_SearchListRequest.Order = SearchResource.ListRequest.OrderEnum.ViewCount;
                 }
                 DateTime timenow = DateTime.Today;
                 if (bUpldMonth == true)

@@ -319,7 +319,8 @@ namespace Google.Apis.YouTube.v3
             public enum OrderEnum
             {
                 Rating,
-                VideoCount
+                /// <summary>Accepted; the stand-in counts no views, so the results keep their date order.</summary>
+                ViewCount
             }
 
             public enum VideoDefinitionEnum
