@@ -944,6 +944,7 @@ L0:
                     End If
                 End If
             Next
+            If W_Cnt >= nd Then Exit While Else W_Cnt = W_Cnt + 1
         End While
 L1:
         GoTo L4
@@ -1488,6 +1489,7 @@ L0:
                     End If
                 End If
             Next
+            If W_Cnt >= nd Then Exit While Else W_Cnt = W_Cnt + 1
         End While
 L1:
         ' Called once before the search, because lsd is already fixed for the chosen wire.
