@@ -1235,6 +1235,7 @@ L0:
                     End If
                 End If
             Next
+            If W_Cnt >= nd Then Exit While Else W_Cnt = W_Cnt + 1
         End While
 L1:
         If inputs.G_IAD = 1 Then
@@ -1787,6 +1788,7 @@ L0:
                     End If
                 End If
             Next
+            If W_Cnt >= nd Then Exit While Else W_Cnt = W_Cnt + 1
         End While
 L1:
         Call getHookType(inputs)

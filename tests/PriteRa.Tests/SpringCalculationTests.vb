@@ -24,7 +24,9 @@ Public Class SpringCalculationTests
     ' (code 2) among the reasons.
     <Theory>
     <InlineData(3S, 1S)>
+    <InlineData(3S, 0S)>
     <InlineData(4S, 1S)>
+    <InlineData(4S, 0S)>
     Public Sub AnExtensionSpringWithNoUsableWireEndsAsFailed(ByVal Method As Short, ByVal Constrained As Short)
         Dim lOut As clsTensSpringC.Struct_TensSpgOutputs = HotCoiledExtension(Method, Constrained)
         Assert.False(lOut.lblSprChkRes)
