@@ -258,7 +258,7 @@ Module Chains_Cal
                 ' copies them and then appends the mounting failure codes.
                 Calculate = GetOutputsAll(MountingHD_1, MountingHD_2, MountingHD_3, NoOfSprockets)
             Else
-                If rado.State = ConnectionState.Open Then
+                If rado IsNot Nothing AndAlso rado.State = ConnectionState.Open Then
                     rado.Close()
                 End If
             End If
@@ -266,7 +266,7 @@ Module Chains_Cal
         Finally
             ' rado is module-level and shared by every lookup. It is closed here on every path,
             ' and the shared objects are dropped before the next call creates them again.
-            If rado.State = ConnectionState.Open Then
+            If rado IsNot Nothing AndAlso rado.State = ConnectionState.Open Then
                 rado.Close()
             End If
             rado = Nothing

@@ -42,4 +42,12 @@ Public Class DriveCalculationTests
         Assert.Equal(0.000032 * 90 ^ 2 * 110 ^ 2 * lOut.Struct_TangetialForce * lRoot / (40 ^ 4 * 200), lOut.Struct_WormDeflection, 9)
     End Sub
 
+    ' A roller chain asked for in a standard that has no database (0) gives the empty result: the
+    ' connection that was never opened is not closed.
+    <Fact>
+    Public Sub AChainInAStandardWithoutDatabaseGivesTheEmptyResult()
+        Dim lOut As clsChainsC.Struct_ChainsOutputs = New clsChainsC().A_CALCULATE(0, 0, 0, 1, 0, 0, 1, 0, 1000, 1, 1, 1, 1, 0, 0, 0, 19, 38, 0, 1, 500, 0, 0, 2, 0, 0, 0, 0, 0)
+        Assert.Equal(0.0, lOut.Struct_Speed_S1)
+    End Sub
+
 End Class
