@@ -2470,7 +2470,7 @@ L0:
     End Function
     ''' <summary>
     ''' Must run before SetVar and before any path, since every value is a module field. Without it,
-    ''' FailureString would keep the codes from the previous call.
+    ''' FailureString would keep the codes, and DataSet1 the wire rows, of the previous call.
     ''' </summary>
     Private Sub CLEAR_ALL_VAR()
         'variables
@@ -2527,6 +2527,7 @@ L0:
         Str1 = ""
         FailureNumber = 0
         FailureString = ""
+        DataSet1 = New DataSet
 
     End Sub
     ''' <summary>

@@ -33,4 +33,32 @@ Public Class SpringCalculationTests
         Assert.Contains("2##", lOut.FailureString)
     End Sub
 
+    ' An ANSI compression spring of 300 to 900 N. Design
+    ' criteria 1 finds the wire (9 mm stroke, 77.19 mm at the applied load); criteria 2 checks
+    ' the given spring: wire 6 mm, outside diameter 37.5 mm, 6 active coils, free length FreeLength.
+    Private Shared Function Compression(ByVal Criteria As Short, ByVal Material As Double, ByVal FreeLength As Double) As clsCompSpringC.Struct_CompSpgOutPuts
+        Dim i As New clsCompSpringC.Struct_CompSpgInputs With {.stdChoosen = 1, .LOADING = 1, .DESIGN_CRITERIA = Criteria, .DESIGN_METHOD = 1,
+            .startDia = 0.5, .endDia = 10, .txtminimumforce = 300, .txtmaximumforce = 900, .txtmodulus = 77200, .txtfulllength_1 = 77.19,
+            .txtprelength_1 = 80, .txtcompression_1 = 9, .txtmaterial = Material, .cbomaterial = Material, .txtMaterialStrength = 1100,
+            .txtmindia = 20, .txtmaxdia = 40, .txtmindfelction = 9, .txtmaxdeflection = 20, .chkbuckle = 1, .cbosafety = 1,
+            .optspringdia = 1, .optspringindex = True, .txtspringIndex = 4, .txtfreelength = FreeLength, .cbowiredia = 6, .txtcoils = 6,
+            .txtod = 37.5, .txtmd = 30, .txtid = 22.5}
+        Return New clsCompSpringC().Advanced_Calculate(i)
+    End Function
+
+    ' A new design in chrome vanadium (material 11) after one in oil-tempered wire (3) searches
+    ' the chrome vanadium wires alone: the strength it reports is that table's value for the wire
+    ' it chose.
+    <Fact>
+    Public Sub ACompressionSpringDesignAfterAnotherMaterialUsesItsOwnWires()
+        Compression(1, 3, 0)
+        Dim lOut As clsCompSpringC.Struct_CompSpgOutPuts = Compression(1, 11, 0)
+        Assert.True(lOut.cbowiredia > 0)
+        Using lDb As Data.SQLite.SQLiteConnection = New SEERCommon.SEERDataBaseClass("DTSEERV19").OpenConnection(1)
+            Dim lCmd As New Data.SQLite.SQLiteCommand("select UTS_1 from SpringStainlessSteel_5 where abs(wire_dia - @d) < 0.0001", lDb)
+            lCmd.Parameters.AddWithValue("@d", lOut.cbowiredia)
+            Assert.Equal(CDbl(lCmd.ExecuteScalar()), lOut.lbltensilestrength)
+        End Using
+    End Sub
+
 End Class
