@@ -31,6 +31,7 @@ Friend Module CompSpringAdv_Cal
     Dim FailureString As String
     Dim dbObj As SEERDataBaseClass
     Dim RegionalObj As SEERReginalSetttingsClass
+    Dim BuckleInputs As clsCompSpringC.Struct_CompSpgInputs
 
     Public Function A_CALCULATE(Inputs As clsCompSpringC.Struct_CompSpgInputs) As clsCompSpringC.Struct_CompSpgOutPuts
         On Error GoTo L0
@@ -38,6 +39,7 @@ Friend Module CompSpringAdv_Cal
         ' SetVar only assigns the limits its branch needs, so anything it leaves out must already
         ' be 0 from the reset.
         CLEAR_ALL_VAR()
+        BuckleInputs = Inputs
 
         dbObj = New SEERDataBaseClass("DTSEERV19")
         RegionalObj = New SEERReginalSetttingsClass("DTSEERV19")
@@ -2833,7 +2835,7 @@ L0:
         ElseIf Check_flag = 0 Then
             bOutputs.lblstrengthcheck = True
         End If
-        Dim BuckleInputs As clsCompSpringC.Struct_CompSpgInputs
+        ' The buckling check was asked for in the inputs A_CALCULATE was given.
         If BuckleInputs.chkbuckle = 1 Then
             If Bukl <= 2.6 Then
                 If Double.IsInfinity(CDbl(0)) Or Double.IsNaN(CDbl(0)) Then

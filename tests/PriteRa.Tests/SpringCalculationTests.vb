@@ -33,7 +33,7 @@ Public Class SpringCalculationTests
         Assert.Contains("2##", lOut.FailureString)
     End Sub
 
-    ' An ANSI compression spring of 300 to 900 N. Design
+    ' An ANSI compression spring of 300 to 900 N with the buckling check asked for. Design
     ' criteria 1 finds the wire (9 mm stroke, 77.19 mm at the applied load); criteria 2 checks
     ' the given spring: wire 6 mm, outside diameter 37.5 mm, 6 active coils, free length FreeLength.
     Private Shared Function Compression(ByVal Criteria As Short, ByVal Material As Double, ByVal FreeLength As Double) As clsCompSpringC.Struct_CompSpgOutPuts
@@ -45,6 +45,13 @@ Public Class SpringCalculationTests
             .txtod = 37.5, .txtmd = 30, .txtid = 22.5}
         Return New clsCompSpringC().Advanced_Calculate(i)
     End Function
+
+    ' A free length of 100 mm on a mean diameter of 31.5 mm is a slenderness of 3.2, over the 2.6
+    ' the check allows: the result says so.
+    <Fact>
+    Public Sub ASlenderCompressionSpringIsReportedByTheBucklingCheck()
+        Assert.True(Compression(2, 1, 100).lblbuckleratio)
+    End Sub
 
     ' A new design in chrome vanadium (material 11) after one in oil-tempered wire (3) searches
     ' the chrome vanadium wires alone: the strength it reports is that table's value for the wire
