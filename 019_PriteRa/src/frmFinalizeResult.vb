@@ -20,30 +20,31 @@ Public Class frmFinalizeResult
     Public lblAC_StubbedGear As String
     Public lblAC_LongGear As String
     ''' <summary>
-    ''' Releases the Solid Edge references before closing.
+    ''' Closes the dialog; FormClosed takes the values and releases the Solid Edge references.
     ''' </summary>
     Private Sub btn_Ok_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_Apply.Click
-        lApp = Nothing
-        lDoc = Nothing
         Me.Close()
     End Sub
 
 
     ''' <summary>
-    ''' Copies the displayed text back into the Temp fields without unit conversion. A failed
-    ''' conversion leaves that field and every later one unchanged.
+    ''' Copies the displayed text back into the Temp fields, the lengths and angles converted from
+    ''' the document's units to millimeters and degrees as LostFocus1 does. A failed conversion
+    ''' leaves that field and every later one unchanged.
     ''' </summary>
     Private Sub frmFinalizeResult_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Try
             TempZ1 = CInt(txt_Z1.Text)
             TempZ2 = CInt(txt_Z2.Text)
-            TempMn = CDbl(txt_Mn.Text)
-            TempCD = CDbl(txt_CD.Text)
-            TempHA = CDbl(txt_HelixAngle.Text)
-            TempPA = CDbl(txt_PressureAngle.Text)
+            TempMn = lDoc.UnitsOfMeasure.ParseUnit(1, txt_Mn.Text) * 1000
+            TempCD = lDoc.UnitsOfMeasure.ParseUnit(1, txt_CD.Text) * 1000
+            TempHA = lDoc.UnitsOfMeasure.ParseUnit(2, txt_HelixAngle.Text) * 180 / Math.PI
+            TempPA = lDoc.UnitsOfMeasure.ParseUnit(2, txt_PressureAngle.Text) * 180 / Math.PI
         Catch ex As Exception
 
         End Try
+        lApp = Nothing
+        lDoc = Nothing
     End Sub
     Private Sub frmFinalizeResult_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim llResId As Long
