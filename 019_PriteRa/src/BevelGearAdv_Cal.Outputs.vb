@@ -105,8 +105,8 @@ Partial Module BevelGearAdv_Cal
 
         ElseIf inputs.SC = 2 Then
 
-            ' Str_flag is only set in the SC = 1 path. Here it is read without being set, so it
-            ' holds whatever value it had before this call.
+            ' Str_flag comes from getStrength_ISO_SC1_CG1 (for SC2 = 3, of the last module
+            ' tried): 0 when a pitting or bending check failed.
             If Str_flag = 0 Then
                 outputs.txtStrCheck = False
             Else
@@ -176,8 +176,8 @@ Partial Module BevelGearAdv_Cal
                 If Double.IsInfinity(FS_gearPit) Or Double.IsNaN(FS_gearPit) Then outputs.txtFactRpitting2 = 0 Else outputs.txtFactRpitting2 = Module1.regionalObj.FormatNumber(FS_gearPit, "0.00")
 
             ElseIf inputs.SC2 = 2 Then
-                ' This runs after the Str_flag test, so with an empty FailureString it sets the
-                ' check back to True even when Str_flag is 0.
+                ' SC2 = 2 checks nothing: the strength routine fixes the safety factors and
+                ' leaves Str_flag at 1, so only a failure code can fail the check here.
                 If FailureString = "" Then outputs.txtStrCheck = True
                 If Double.IsInfinity(Sigma_FP1) Or Double.IsNaN(Sigma_FP1) Then outputs.txtAllLoad1 = 0 Else outputs.txtAllLoad1 = Module1.regionalObj.FormatNumber(Sigma_FP1, "0.00")
                 If Double.IsInfinity(Sigma_FP2) Or Double.IsNaN(Sigma_FP2) Then outputs.txtAllLoad2 = 0 Else outputs.txtAllLoad2 = Module1.regionalObj.FormatNumber(Sigma_FP2, "0.00")
