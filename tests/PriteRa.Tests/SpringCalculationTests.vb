@@ -1,0 +1,71 @@
+Imports System.Threading.Tasks
+Imports PriteRa
+Imports Xunit
+
+' The spring engines called as the spring calculators call them.
+Public Class SpringCalculationTests
+
+    ' An ANSI extension spring of music wire (the table's wires are 0.7 to 6.5 mm), hot coiled,
+    ' which takes only wires of 8 mm and more: no wire of the table can be used. Outside diameter
+    ' 20 mm, 100 to 300 N, working stroke 20 mm, full length 100 mm; G_DT 3 and 4 are the
+    ' deflection methods 3 and 4, G_DAD 1 with the deflection constraint, 0 without it.
+    Private Shared Function HotCoiledExtension(ByVal Method As Short, ByVal Constrained As Short) As clsTensSpringC.Struct_TensSpgOutputs
+        Dim i As New clsTensSpringC.Struct_TensSpgInputs With {.stdChoosen = 1, .G_SSC = 1, .G_DT = Method, .G_DAD = Constrained,
+            .G_DSD = If(Constrained = 1, 2S, 1S), .G_SI = 1, .G_ST = 1, .G_IAD = 1, .G_SL = 1, .G_DI = 1, .startDia = 0.7, .endDia = 6.5,
+            .txtminimumforce = 100, .txtmaximumforce = 300, .txtmodulus = 81700, .cbosafety = 1, .txtmaterial = 1, .cbomaterial = 1,
+            .cbocoilprocess_1 = 1, .txtod = 20, .txtWorkStrk = 20, .txtfulllength = 100, .txtprelength = 80,
+            .txtminDeflection = 5, .txtmaxDeflection = 50}
+        Dim lRun As Task(Of clsTensSpringC.Struct_TensSpgOutputs) = Task.Run(Function() New clsTensSpringC().Advanced_Calculate(i))
+        Assert.True(lRun.Wait(TimeSpan.FromSeconds(120)), "The calculation did not end.")
+        Return lRun.Result
+    End Function
+
+    ' With no usable wire the calculation ends and reports the spring as failed, "no wire found"
+    ' (code 2) among the reasons.
+    <Theory>
+    <InlineData(3S, 1S)>
+    <InlineData(3S, 0S)>
+    <InlineData(4S, 1S)>
+    <InlineData(4S, 0S)>
+    Public Sub AnExtensionSpringWithNoUsableWireEndsAsFailed(ByVal Method As Short, ByVal Constrained As Short)
+        Dim lOut As clsTensSpringC.Struct_TensSpgOutputs = HotCoiledExtension(Method, Constrained)
+        Assert.False(lOut.lblSprChkRes)
+        Assert.Contains("2##", lOut.FailureString)
+    End Sub
+
+    ' An ANSI compression spring of 300 to 900 N with the buckling check asked for. Design
+    ' criteria 1 finds the wire (9 mm stroke, 77.19 mm at the applied load); criteria 2 checks
+    ' the given spring: wire 6 mm, outside diameter 37.5 mm, 6 active coils, free length FreeLength.
+    Private Shared Function Compression(ByVal Criteria As Short, ByVal Material As Double, ByVal FreeLength As Double) As clsCompSpringC.Struct_CompSpgOutPuts
+        Dim i As New clsCompSpringC.Struct_CompSpgInputs With {.stdChoosen = 1, .LOADING = 1, .DESIGN_CRITERIA = Criteria, .DESIGN_METHOD = 1,
+            .startDia = 0.5, .endDia = 10, .txtminimumforce = 300, .txtmaximumforce = 900, .txtmodulus = 77200, .txtfulllength_1 = 77.19,
+            .txtprelength_1 = 80, .txtcompression_1 = 9, .txtmaterial = Material, .cbomaterial = Material, .txtMaterialStrength = 1100,
+            .txtmindia = 20, .txtmaxdia = 40, .txtmindfelction = 9, .txtmaxdeflection = 20, .chkbuckle = 1, .cbosafety = 1,
+            .optspringdia = 1, .optspringindex = True, .txtspringIndex = 4, .txtfreelength = FreeLength, .cbowiredia = 6, .txtcoils = 6,
+            .txtod = 37.5, .txtmd = 30, .txtid = 22.5}
+        Return New clsCompSpringC().Advanced_Calculate(i)
+    End Function
+
+    ' A free length of 100 mm on a mean diameter of 31.5 mm is a slenderness of 3.2, over the 2.6
+    ' the check allows: the result says so.
+    <Fact>
+    Public Sub ASlenderCompressionSpringIsReportedByTheBucklingCheck()
+        Assert.True(Compression(2, 1, 100).lblbuckleratio)
+    End Sub
+
+    ' A new design in chrome vanadium (material 11) after one in oil-tempered wire (3) searches
+    ' the chrome vanadium wires alone: the strength it reports is that table's value for the wire
+    ' it chose.
+    <Fact>
+    Public Sub ACompressionSpringDesignAfterAnotherMaterialUsesItsOwnWires()
+        Compression(1, 3, 0)
+        Dim lOut As clsCompSpringC.Struct_CompSpgOutPuts = Compression(1, 11, 0)
+        Assert.True(lOut.cbowiredia > 0)
+        Using lDb As Data.SQLite.SQLiteConnection = New SEERCommon.SEERDataBaseClass("DTSEERV19").OpenConnection(1)
+            Dim lCmd As New Data.SQLite.SQLiteCommand("select UTS_1 from SpringStainlessSteel_5 where abs(wire_dia - @d) < 0.0001", lDb)
+            lCmd.Parameters.AddWithValue("@d", lOut.cbowiredia)
+            Assert.Equal(CDbl(lCmd.ExecuteScalar()), lOut.lbltensilestrength)
+        End Using
+    End Sub
+
+End Class
