@@ -244,8 +244,7 @@ Partial Module SpurGearAdv_Cal
 
             FORM_X1X2 = Nothing
         Catch ex As Exception
-
-
+            Throw
         End Try
 
     End Function

@@ -620,7 +620,7 @@ ErrHandler:
             oForm.btn_Apply.Text = inputs.lblAC_Apply
             Dim oDoc As SolidEdge.Framework.Interop.SolidEdgeDocument
             ' GetObject needs a running Solid Edge instance; otherwise it raises, and the Catch
-            ' ends the method with nothing computed.
+            ' passes the error on to EX_Calculate_1, which then returns no result.
             oDoc = CType(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application).ActiveDocument
 
             If (inputs.LastCommandLoad = True) Then
@@ -784,7 +784,7 @@ ErrHandler:
 
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 

@@ -25,9 +25,9 @@ Public Class GearCalculationTests
 
     ' Spur pair of 30 and 30 teeth, module 3 mm, face width 30 mm, given teeth and module (CG 3),
     ' ISO strength check (SC 3) in standard 2, accuracy grade 1, materials of the first group.
-    Private Shared Function Spur(ByVal Cycles As Double) As clsSpurGearC.Struct_SpurGearOutPuts
+    Private Shared Function Spur(ByVal Cycles As Double, Optional ByVal AC As Short = 2) As clsSpurGearC.Struct_SpurGearOutPuts
         Dim i As New clsSpurGearC.Struct_SpurGearInputs With {.stdChoosen = 2, .TG = 1, .CG = 3, .LC = 1, .SC = 3, .SC2 = 1,
-            .FV_Renamed = 1, .AC = 2, .txtPower1 = 1, .txtPower = 1, .txtSpeed1 = 1000, .cboSpecification = 1,
+            .FV_Renamed = 1, .AC = AC, .LastCommandLoad = True, .txtPower1 = 1, .txtPower = 1, .txtSpeed1 = 1000, .cboSpecification = 1,
             .cboDGearRatio = 1, .cboTeeth1 = 30, .cboTeeth2 = 30, .cboTanAng = 20, .cboModule = 3, .cboCentDist = 90,
             .txtFaceW1 = 30, .txtFaceW2 = 30, .txtContFatLimt1 = 1140, .txtContFatLimt2 = 1140, .txtBendFatLimt1 = 605,
             .txtBendFatLimt2 = 390, .Mat1 = 1, .Mat2 = 1, .txtModElasticityP = 206000, .txtModElasticityG = 206000,
@@ -53,6 +53,14 @@ Public Class GearCalculationTests
         Dim Long_ As clsSpurGearC.Struct_SpurGearOutPuts = Spur(5000000000.0)
         Assert.InRange(Long_.txtFactCLife1, 0.91, 0.94)
         Assert.InRange(Long_.txtFactCLife2, 0.91, 0.94)
+    End Sub
+
+    ' The advanced calculation (AC 1, values of the last command) reads the document's units from
+    ' the running host; with none running it fails, and the pair is not reported as passing.
+    <Fact>
+    Public Sub SpurAdvancedCalculationWithoutTheHostDoesNotPass()
+        Assert.True(Spur(10000).txtStrCheck)
+        Assert.False(Spur(10000, 1).txtStrCheck)
     End Sub
 
 End Class
