@@ -30,10 +30,12 @@ Public Class frmFinalizeResult
     ''' <summary>
     ''' Copies the displayed text back into the Temp fields, the lengths and angles converted from
     ''' the document's units to millimeters and degrees as LostFocus1 does. A failed conversion
-    ''' leaves that field and every later one unchanged.
+    ''' leaves that field and every later one unchanged; a Load that did not reach the document
+    ''' leaves all of them unchanged.
     ''' </summary>
     Private Sub frmFinalizeResult_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Try
+            If IsNothing(lDoc) Then Throw New Exception
             TempZ1 = CInt(txt_Z1.Text)
             TempZ2 = CInt(txt_Z2.Text)
             TempMn = lDoc.UnitsOfMeasure.ParseUnit(1, txt_Mn.Text) * 1000

@@ -30,4 +30,16 @@ Public Class FinalizeResultTests
         End Try
     End Sub
 
+    ' With no host running the dialog cannot show the values in the document's units; closing it
+    ' leaves the values it was given.
+    <Fact>
+    Public Sub WithoutTheHostClosingKeepsTheGivenValues()
+        Using lForm As New frmFinalizeResult With {.TempZ1 = "20", .TempZ2 = "40", .TempMn = "2", .TempCD = "60", .TempHA = "0", .TempPA = "20"}
+            lForm.Show()
+            Application.DoEvents()
+            lForm.Close()
+            Assert.Equal({"20", "40", "2", "60"}, {lForm.TempZ1, lForm.TempZ2, lForm.TempMn, lForm.TempCD})
+        End Using
+    End Sub
+
 End Class
