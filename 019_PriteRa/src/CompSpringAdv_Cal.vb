@@ -1857,6 +1857,7 @@ L4:
         Else
             Uts = WireRowStrength(DataSet1.Tables(0), Temp_UTS, lwd)
         End If
+        SSE = 0.21 * Uts
 
         If Inputs.stdChoosen = 1 Or Inputs.stdChoosen = 2 Then '' The Selected Standard is ANSI)
             Pst = 0.5 * Uts / fs
@@ -2131,6 +2132,7 @@ L0:
         Else
             Uts = WireRowStrength(DataSet1.Tables(0), Temp_UTS, lwd)
         End If
+        SSE = 0.21 * Uts
 
 
         If Inputs.stdChoosen = 1 Or Inputs.stdChoosen = 2 Then '' The Selected Standard is ANSI)

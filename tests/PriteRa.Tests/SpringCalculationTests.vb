@@ -37,13 +37,16 @@ Public Class SpringCalculationTests
     ' criteria 1 finds the wire (9 mm stroke, 77.19 mm at the applied load); criteria 2 checks
     ' the given spring: wire 6 mm, outside diameter 37.5 mm, 6 active coils, free length FreeLength.
     Private Shared Function Compression(ByVal Criteria As Short, ByVal Material As Double, ByVal FreeLength As Double) As clsCompSpringC.Struct_CompSpgOutPuts
-        Dim i As New clsCompSpringC.Struct_CompSpgInputs With {.stdChoosen = 1, .LOADING = 1, .DESIGN_CRITERIA = Criteria, .DESIGN_METHOD = 1,
+        Return New clsCompSpringC().Advanced_Calculate(CompressionInputs(Criteria, Material, FreeLength))
+    End Function
+
+    Private Shared Function CompressionInputs(ByVal Criteria As Short, ByVal Material As Double, ByVal FreeLength As Double) As clsCompSpringC.Struct_CompSpgInputs
+        Return New clsCompSpringC.Struct_CompSpgInputs With {.stdChoosen = 1, .LOADING = 1, .DESIGN_CRITERIA = Criteria, .DESIGN_METHOD = 1,
             .startDia = 0.5, .endDia = 10, .txtminimumforce = 300, .txtmaximumforce = 900, .txtmodulus = 77200, .txtfulllength_1 = 77.19,
             .txtprelength_1 = 80, .txtcompression_1 = 9, .txtmaterial = Material, .cbomaterial = Material, .txtMaterialStrength = 1100,
             .txtmindia = 20, .txtmaxdia = 40, .txtmindfelction = 9, .txtmaxdeflection = 20, .chkbuckle = 1, .cbosafety = 1,
             .optspringdia = 1, .optspringindex = True, .txtspringIndex = 4, .txtfreelength = FreeLength, .cbowiredia = 6, .txtcoils = 6,
             .txtod = 37.5, .txtmd = 30, .txtid = 22.5}
-        Return New clsCompSpringC().Advanced_Calculate(i)
     End Function
 
     ' A free length of 100 mm on a mean diameter of 31.5 mm is a slenderness of 3.2, over the 2.6
@@ -51,6 +54,19 @@ Public Class SpringCalculationTests
     <Fact>
     Public Sub ASlenderCompressionSpringIsReportedByTheBucklingCheck()
         Assert.True(Compression(2, 1, 100).lblbuckleratio)
+    End Sub
+
+    ' Under fatigue loading the given spring of a user material of 1100 N/mm² strength, at 50 to
+    ' 1050 N (criteria 2) or over a stroke of 15 mm to a full length of 78 mm (criteria 3), has a
+    ' stress range of about 490 N/mm² after the endurance share, under the 504 or 513 of the
+    ' force: the check fails it (code 9).
+    <Theory>
+    <InlineData(2S)>
+    <InlineData(3S)>
+    Public Sub ACompressionSpringUnderFatigueIsCheckedWithTheEnduranceShare(ByVal Criteria As Short)
+        Dim i As clsCompSpringC.Struct_CompSpgInputs = CompressionInputs(Criteria, 0, 94)
+        i.LOADING = 2 : i.cboFatigue_1 = 1 : i.txtminimumforce = 50 : i.txtmaximumforce = 1050 : i.txtfulllength_1 = 78 : i.txtcompression_1 = 15
+        Assert.Contains("9##", New clsCompSpringC().Advanced_Calculate(i).FailureString)
     End Sub
 
     ' A new design in chrome vanadium (material 11) after one in oil-tempered wire (3) searches
