@@ -2457,7 +2457,7 @@ L0:
         On Error GoTo L0
         If lwd < 1 Then
             WD = 1
-        ElseIf lwd > 1 Then
+        ElseIf lwd >= 1 Then
             WD = lwd
         End If
         If SI <= 5 Then

@@ -69,6 +69,15 @@ Public Class SpringCalculationTests
         Assert.Contains("9##", New clsCompSpringC().Advanced_Calculate(i).FailureString)
     End Sub
 
+    ' A wire of 1 mm at index 5.25 and 6 active coils: solid length 9 × 1 + 1 × 5.25 × 6 / 50 =
+    ' 9.63 mm, the gaps of the coils counted.
+    <Fact>
+    Public Sub TheSolidLengthOfA1mmWireCountsTheCoilGaps()
+        Dim i As clsCompSpringC.Struct_CompSpgInputs = CompressionInputs(2, 1, 100)
+        i.cbowiredia = 1 : i.txtod = 6.25
+        Assert.Equal(9.63, New clsCompSpringC().Advanced_Calculate(i).lblsolidlength, 2)
+    End Sub
+
     ' A new design in chrome vanadium (material 11) after one in oil-tempered wire (3) searches
     ' the chrome vanadium wires alone: the strength it reports is that table's value for the wire
     ' it chose.
