@@ -198,11 +198,19 @@ namespace GardeFen.DesignConfigAddin
                                         // Any other mode on a suppressed match unsuppresses it.
                                         // With wildcards every matching suppressed component is
                                         // unsuppressed, and the live matches collected above are
-                                        // then processed.
+                                        // then processed. In delete mode the component, live
+                                        // again, is deleted with them.
+                                        var scName = sc.Name;
                                         sc.UnSuppress();
+                                        if (!options.MakeSuppressedMode)
+                                            occsToRemove.Add(CreateOccurrenceTuple(SolidEdgeUtil.LocateOccurrence(adoc, scName, false, out SubOccurrence _), null));
 
                                         if(options.UseWillcards == false)
+                                        {
+                                            if (!options.MakeSuppressedMode)
+                                                break;
                                             return true;
+                                        }
 
                                     }
                                 }
