@@ -89,5 +89,11 @@ namespace DesignConfigAddinTests
 
             Assert.Equal("Table width", field.Label);
         }
+
+        [Theory]
+        [InlineData("$MISSINGFILEKEY$")]
+        [InlineData("$DRAFTFILEKEY$")]
+        public void AMissingFileOrDraftMarkerKeyIsNoValidOccurrenceKey(string key) =>
+            Assert.False(SolidEdgeUtil.IsBase64RefKeyValid(ctl.KeyContext, key));
     }
 }

@@ -513,6 +513,10 @@ namespace GardeFen.DesignConfigAddin
 
         public static bool IsBase64RefKeyValid(SolidEdgeContext context, string key)
         {
+            if (key == "$MISSINGFILEKEY$")
+                return false;
+            if (key == "$DRAFTFILEKEY$")
+                return false;
             if (key == "$MAINASMKEY$")
                 return context.asmDoc != null;
             if (key == "$MAINOCCKEY$")
