@@ -167,9 +167,9 @@ namespace GardeFen.Managers {
                 return false;
 
             csv = File.ReadAllText(csvFile);
-            // Splitting on both CR and LF and dropping empties accepts either line ending, but a
-            // quoted cell with an embedded newline becomes two rows.
-            var buffer = csv.Split(Environment.NewLine.ToCharArray(), StringSplitOptions.RemoveEmptyEntries); // could be CRLF or LF
+            // Splitting on both CR and LF outside quoted cells accepts either line ending and keeps
+            // a quoted cell's line breaks; the empty pieces are skipped below.
+            var buffer = SplitOutsideQuotes(csv, Environment.NewLine, Environment.NewLine + "\t;" + options.CsvSeparator); // could be CRLF or LF
             data.Clear();
             foreach ( var item in buffer ) {
                 if ( string.IsNullOrWhiteSpace(item) )
@@ -179,29 +179,54 @@ namespace GardeFen.Managers {
 
                 string[] items = new string[0];
                 // A tab beats the configured separator, so a row holding both is split on tabs
-                // alone. Quoting is never handled, so a separator inside a cell always splits it.
+                // alone. A separator inside a quoted cell does not split it.
                 if ( item.Contains("\t") ) {
-                    items = item.Split("\t".ToCharArray());  // tab character was inserted?
+                    items = SplitOutsideQuotes(item, "\t", "\t");  // tab character was inserted?
                 }
                 else {
                     if ( item.Contains(options.CsvSeparator) ) {
-                        items = item.Split(options.CsvSeparator.ToCharArray());
+                        items = SplitOutsideQuotes(item, options.CsvSeparator, options.CsvSeparator);
                     }
                     else {
                         // A line with neither tab nor separator falls back to semicolon; a
                         // single-cell line still becomes one item.
-                        items = item.Split(';'); // check for old standard (for Western European customers)
+                        items = SplitOutsideQuotes(item, ";", ";"); // check for old standard (for Western European customers)
                     }
                 }
 
-                data.Add(items);
+                data.Add(items.Select(cell => cell.Length > 1 ? SafeUtil.RemoveQuoteEx(cell) : cell).ToArray()); // a quoted cell without its quotes
             }
 
             return true;
         }
 
         private static string GetCsvRow(string[] cells, ExcelOptions options) {
-            return string.Join(options.CsvSeparator, cells);
+            // A cell holding the separator, a quote or a line break is written in quotes with its
+            // quotes doubled, so that it reads back as one cell.
+            return string.Join(options.CsvSeparator, cells.Select(cell => cell != null && (cell.Contains(options.CsvSeparator) || cell.IndexOfAny("\"\r\n".ToCharArray()) >= 0) ? "\"" + cell.Replace("\"", "\"\"") + "\"" : cell));
+        }
+
+        /// <summary>
+        /// Splits text at each of the separator characters that is not inside a quoted cell. A cell
+        /// is quoted when it starts with a quote (at the start of the text or after one of the
+        /// field separators); a doubled quote inside it stands for one. The quotes stay in the parts.
+        /// </summary>
+        private static string[] SplitOutsideQuotes(string text, string separators, string fieldSeparators) {
+            var parts = new List<string>();
+            int start = 0, closedAt = -2;
+            bool quoted = false;
+            for ( int i = 0; i < text.Length; i++ ) {
+                if ( text[i] == '"' ) {
+                    if ( quoted ) { quoted = false; closedAt = i; }
+                    else if ( i == 0 || closedAt == i - 1 || fieldSeparators.IndexOf(text[i - 1]) >= 0 ) quoted = true;
+                }
+                else if ( !quoted && separators.IndexOf(text[i]) >= 0 ) {
+                    parts.Add(text.Substring(start, i - start));
+                    start = i + 1;
+                }
+            }
+            parts.Add(text.Substring(start));
+            return parts.ToArray();
         }
     }
 }
