@@ -19,11 +19,9 @@ Partial Friend Class frmExtensionSpring
 #Region "Creating Part File"
     ''' <summary>
     ''' Returns the full path of the saved part, or an empty string when the save left no path. On
-    ''' both save outcomes the form closes itself. On Error Resume Next lets later steps run after a
-    ''' failed call.
+    ''' both save outcomes the form closes itself. A failed call is passed on to the caller.
     ''' </summary>
     Public Function CreatePart() As String
-        On Error Resume Next
         Dim MyApplication As SolidEdge.Framework.Interop.Application
         Dim NewDocument As SolidEdge.Part.Interop.PartDocument
         Dim objAssmdoc As SolidEdge.Assembly.Interop.AssemblyDocument
@@ -177,7 +175,10 @@ Partial Friend Class frmExtensionSpring
             If (partSaveStatus = True) Then
                 CreatePart = prtFileFullName
                 System.Windows.Forms.Application.DoEvents()
-                NewDocument.Close(False)
+                Try
+                    NewDocument.Close(False)
+                Catch
+                End Try
                 ' Refreshes the assembly so the occurrence shows the regenerated part.
                 If (EditFlag = True) Then
                     objDoc.UpdateDocument()

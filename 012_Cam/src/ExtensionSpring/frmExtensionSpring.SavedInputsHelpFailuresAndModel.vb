@@ -276,9 +276,7 @@ Partial Friend Class frmExtensionSpring
 
     Private Sub CreateModel()
 
-        ' Every Solid Edge call below continues past errors without reporting them. A failure here
-        ' leaves the part unplaced and gives no message.
-        On Error Resume Next
+        ' A failing Solid Edge call below is passed on to the caller, which shows the message.
 
         '----------------------------------------------
         ' SEER doesn't need to use the form now that it
