@@ -14,8 +14,8 @@ Partial Class frmExtensionSpring
     ''' Appends the material subsection and its rows to the caller's arrays. On entry, the last
     ''' element of lSubSection is the slot to fill, and lRowsStartIndex should be the last index of
     ''' lRows. On success both arrays end with one empty trailing slot for the next section.
-    ''' lRowsLastIndex is set only on success; if any step fails or exits early, it keeps the
-    ''' caller's value.
+    ''' lRowsLastIndex is set only on success; on an early exit it keeps the caller's value, and an
+    ''' error is passed on to the caller.
     ''' </summary>
     Private Sub InitializeReportFor_MaterialSE(ByRef lSubSection() As SEERReportClass.SubSectionStructure, ByRef lRows() As SEERReportClass.RowStructure, ByVal lRowsStartIndex As Integer, ByRef lRowsLastIndex As Integer)
 
@@ -30,8 +30,8 @@ Partial Class frmExtensionSpring
         Dim SE_PartDocument As SolidEdge.Part.Interop.PartDocument
 
         Try
-            ' This attaches to a running Solid Edge instance. If none is running it throws, the
-            ' Catch swallows the error, and no material section is added.
+            ' This attaches to a running Solid Edge instance. If none is running it throws, and the
+            ' error is passed on to the caller.
             SE_APP = GetObject(, "SolidEdge.Application")
 
             ' In edit mode the part behind the first selected occurrence is opened, so that the
@@ -112,8 +112,7 @@ Partial Class frmExtensionSpring
             RowsIndex += 1
             lRows(RowsIndex).SubSectionType = lSubSection(SubSectionIndex).SubSectionType
             ' Density comes from a document variable, not the property set. A missing variable or
-            ' a non-numeric value throws here, leaving the earlier rows written but lRowsLastIndex
-            ' not updated.
+            ' a non-numeric value throws here, and the error is passed on to the caller.
             lRows(RowsIndex).RowText = DensityCaption
             lRows(RowsIndex).RowValue = Convert.ToString(UnitsOfMeasure.FormatUnit(16, _
                                         Convert.ToDouble(SE_Document.Variables("PhysicalProperties_Density").Value)))
@@ -198,7 +197,7 @@ Partial Class frmExtensionSpring
             lRowsLastIndex = RowsIndex
 
         Catch ex As Exception
-
+            Throw
         Finally
             ' A part opened for editing and not yet closed is closed without saving, and the
             ' assembly becomes active again.
@@ -210,8 +209,8 @@ Partial Class frmExtensionSpring
                 End Try
             End If
 
-            ' The references are released on every path, including the early exits and the
-            ' swallowed exception.
+            ' The references are released on every path, including the early exits and an
+            ' exception.
             SE_PartDocument = Nothing
             SE_AssemblyDocument = Nothing
             SE_Document = Nothing
@@ -223,9 +222,9 @@ Partial Class frmExtensionSpring
 
 
     ''' <summary>
-    ''' Appends the guide subsection using the same array contract as the material section. Unlike
-    ''' the material section it has no Try, so exceptions from a Nothing ExtensionSpring or an empty
-    ''' ArrayYesNo reach the caller.
+    ''' Appends the guide subsection using the same array contract as the material section. Like the
+    ''' material section it passes exceptions, from a Nothing ExtensionSpring or an empty ArrayYesNo,
+    ''' on to the caller.
     ''' </summary>
     Private Sub InitializeReportFor_Guide(ByRef lSubSection() As SEERReportClass.SubSectionStructure, ByRef lRows() As SEERReportClass.RowStructure, ByVal lRowsStartIndex As Integer, ByRef lRowsLastIndex As Integer)
 
