@@ -142,4 +142,19 @@ Public Class ShaftTests
         Assert.Contains("Reaction at support 2", html)
     End Sub
 
+    ' Calculate with the host gone passes its error on to the button, which shows it.
+    <Fact>
+    Public Sub CalculateWithoutTheHostPassesItsErrorOn()
+        Dim failure As Exception = Nothing
+        WithShaftDialog(Sub(frm)
+                            GetObject(, "SolidEdge.Application").Quit()
+                            Try
+                                GetType(Shaft.frmShaft).GetMethod("Calculations", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(frm, New Object() {True})
+                            Catch ex As TargetInvocationException
+                                failure = ex.InnerException
+                            End Try
+                        End Sub, Nothing)
+        Assert.NotNull(failure)
+    End Sub
+
 End Class

@@ -327,8 +327,8 @@ Partial Friend Class frmShaft
                             MomentRotationDeflectionGraph()
 
                             ' This attaches to a running Solid Edge instance. If the call fails,
-                            ' control jumps to the empty Catch and the rest of the method is
-                            ' skipped.
+                            ' the rest of the method is skipped and the error is passed on to the
+                            ' caller.
                             objIAppXLS = GetObject(, "SolidEdge.Application")
                             objIDocXLS = objIAppXLS.ActiveDocument
 
@@ -407,6 +407,8 @@ Partial Friend Class frmShaft
             objLinePen.Dispose()
 
         Catch ex As Exception
+            System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+            Throw
         End Try
 
     End Sub
