@@ -7,9 +7,7 @@ Module modCreateModel
     Private frm As New frmColumns
 #Region "Creating a In Solid Edge"
     Friend Function CreatePart() As String
-        ' With this in force, any failing COM call simply moves on to the next statement, so
-        ' CreatePart never raises an error to its caller.
-        On Error Resume Next
+        ' A failing COM call is passed on to the caller, which shows it when alerts are on.
         Dim mApp As SolidEdge.Framework.Interop.Application
         Dim mPartModDoc As SolidEdge.Part.Interop.PartDocument
         Dim mModifyMode As Boolean
@@ -118,7 +116,10 @@ Module modCreateModel
             End If
             If mModifyMode = True Then
                 CreatePart = RetName
-                mPartModDoc.Close(False)
+                Try
+                    mPartModDoc.Close(False)
+                Catch
+                End Try
                 ' Only in edit mode is macDoc the assembly holding the edited occurrence. Updating
                 ' it makes the assembly pick up the saved part.
                 If EditFlag = True Then
