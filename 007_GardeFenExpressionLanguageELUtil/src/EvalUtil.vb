@@ -366,7 +366,7 @@ End Function
 Public Shared Function EvalLogicalNot(env As FMRuntimeEnv, a As FMValue) As FMValue
   a = a.UnwrapVariant()
   If a.IsBaseType(E_BASETYPE.T_INTE) Then
-    Return FMValue.NewInteger(a.Base.GetInt() Xor &HFFFF)
+    Return FMValue.NewInteger(Not a.Base.GetInt())
   Else
     Dim r As Boolean = Not (a.Base.GetBool())
     Return FMValue.NewBoolean(r)

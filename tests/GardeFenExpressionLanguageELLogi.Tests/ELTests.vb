@@ -81,6 +81,12 @@ Public Class ELTests
     End Sub
 
     <Fact>
+    Public Sub NotOfAnIntegerIsItsComplement()
+        Assert.Equal("-1", Eval("Not NewList(0)[0]"))
+        Assert.Equal("5", Eval("Not NewList(-6)[0]"))
+    End Sub
+
+    <Fact>
     Public Sub TypeErrorIsReportedWithItsPosition()
         Dim e As ELError = CheckError("r + Foo(1)")
         Assert.Equal(ELError.E_ERR_TYPE.SemanticException, e.Err)
