@@ -673,12 +673,12 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
           s = ""
           Try
             env.UseThreadMeValue = True
-            System.Threading.Tasks.Parallel.For(
+            Dim loopResult = System.Threading.Tasks.Parallel.For(
               i, maxIdx,
               Sub(index, state)
-                ' Iterations that start after a Stop return at once. Iterations already
-                ' running check again after evaluating, so a late result is discarded.
-                If state.IsStopped Then Return
+                ' Iterations above the lowest index that called Break return at once. Iterations
+                ' already running check again after evaluating, so a later result is discarded.
+                If state.ShouldExitCurrentIteration Then Return
                 Dim value As FMValue = listValue.List(index)
                 Dim s1 As String = ""
                 Dim res1 As FMValue = Nothing
@@ -686,28 +686,29 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
                 env.AddIndexVar(FMValue.NewInteger(index))
                 res1 = env.EvalDirect(sExp, s1)
 
-                If state.IsStopped Then
+                If state.ShouldExitCurrentIteration Then
                   Return
                 End If
                 If s1 <> "" Then
                   s = "IndexOfByExp-Parallel(): Expression matching failed: " + s1
-                  state.Stop()
+                  state.Break()
                 Else
                   If Not res1.IsBaseType(E_BASETYPE.T_BOOL) Then
                     s = "IndexOfByExp-Parallel(): Expression matching must return a boolean value"
-                    state.Stop()
+                    state.Break()
                   Else
                     If res1.Base.GetBool Then
-                      state.Stop()
-                      ' Holds the index of the iteration that called Stop. It stays -1 when no
-                      ' item matches.
-                      firstExp = index
+                      ' Break still runs the lower indices, so the loop's lowest break is the
+                      ' first match.
+                      state.Break()
                     End If
                   End If
                 End If
 
               End Sub)
             If s <> "" Then Throw New Exception(s)
+            ' Stays -1 when no item matches.
+            If loopResult.LowestBreakIteration.HasValue Then firstExp = CInt(loopResult.LowestBreakIteration.Value)
           Catch ex As Exception
             Throw ex
           Finally

@@ -87,6 +87,13 @@ Public Class ELTests
     End Sub
 
     <Fact>
+    Public Sub ParallelIndexOfByExpGivesTheFirstMatch()
+        Dim items As String = String.Join(",", Enumerable.Repeat("1", 400))
+        Assert.Equal("0", Eval("IndexOfByExp(NewListInt(" & items & "),""Me=1"",-1)"))
+        Assert.Equal("1", Eval("IndexOfByExp(NewListInt(5,1,7,1),""Me=1"",-1)"))
+    End Sub
+
+    <Fact>
     Public Sub TypeErrorIsReportedWithItsPosition()
         Dim e As ELError = CheckError("r + Foo(1)")
         Assert.Equal(ELError.E_ERR_TYPE.SemanticException, e.Err)
