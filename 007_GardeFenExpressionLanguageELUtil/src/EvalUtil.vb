@@ -683,7 +683,7 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
                 Dim s1 As String = ""
                 Dim res1 As FMValue = Nothing
                 env.AddMeVar(value, True)
-                env.AddIndexVar(FMValue.NewInteger(index))
+                env.AddIndexVar(FMValue.NewInteger(index), True)
                 res1 = env.EvalDirect(sExp, s1)
 
                 If state.ShouldExitCurrentIteration Then
@@ -728,7 +728,7 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
             For i = i To listValue.List.AllValues.Count - 1
               x = listValue.List(i)
               env.AddMeVar(x, True)
-              env.AddIndexVar(FMValue.NewInteger(i))
+              env.AddIndexVar(FMValue.NewInteger(i), True)
               res = env.EvalDirect(sExp, s)
               If Not s = "" Then Throw New Exception("IndexOfByExp(): Expression matching failed: " + s)
               ' The Boolean type check is done only on the first evaluated item. Later results
@@ -807,7 +807,7 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
                 Dim s1 As String = ""
                 Dim res1 As FMValue = Nothing
                 env.AddMeVar(value, True)
-                env.AddIndexVar(FMValue.NewInteger(index))
+                env.AddIndexVar(FMValue.NewInteger(index), True)
                 res1 = env.EvalDirect(sExp, s1)
                 If s1 <> "" Then
                   s = "IndexesOfByExp-Parallel(): Expression matching failed: " + s1
@@ -845,7 +845,7 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
               Dim value As FMValue = listValue.List(i)
 
               env.AddMeVar(value, True)
-              env.AddIndexVar(FMValue.NewInteger(i))
+              env.AddIndexVar(FMValue.NewInteger(i), True)
               res = env.EvalDirect(sExp, s)
               If Not s = "" Then Throw New Exception("IndexesOfByExp(): Expression matching failed: " + s)
               If bFirst Then
@@ -999,7 +999,7 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
               End If
               Dim value As FMValue = listValue.List(i)
               env.AddMeVar(value, True)
-              env.AddIndexVar(FMValue.NewInteger(i))
+              env.AddIndexVar(FMValue.NewInteger(i), True)
               s = ""
               lst2 = env.Eval(sExp, s)
               If Not s = "" Then

@@ -94,6 +94,11 @@ Public Class ELTests
     End Sub
 
     <Fact>
+    Public Sub ByExpLoopsSetTheIndexMeIdxReads()
+        Assert.Equal("2", Eval("IndexOfByExp(NewListInt(5,6,7),""Me_Idx=2"",0)"))
+    End Sub
+
+    <Fact>
     Public Sub TypeErrorIsReportedWithItsPosition()
         Dim e As ELError = CheckError("r + Foo(1)")
         Assert.Equal(ELError.E_ERR_TYPE.SemanticException, e.Err)
