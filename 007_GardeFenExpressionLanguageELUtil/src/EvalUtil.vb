@@ -820,7 +820,11 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
                     ' In parallel mode indexes are appended as each iteration finishes, so
                     ' their order may differ from list order. The sequential branch appends
                     ' them in ascending order.
-                    If res1.Base.GetBool() Then fms.List.Add(FMValue.NewInteger(index))
+                    If res1.Base.GetBool() Then
+                      SyncLock fms
+                        fms.List.Add(FMValue.NewInteger(index))
+                      End SyncLock
+                    End If
                   End If
                 End If
               End Sub)
@@ -963,14 +967,18 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
                   If bSqlLike Then
                     ' In ITEMBYEXP mode the value is added without a Boolean check, so any
                     ' result type is accepted.
-                    ths.List.Add(res1)
+                    SyncLock ths
+                      ths.List.Add(res1)
+                    End SyncLock
                   Else
                     If Not res1.IsBaseType(E_BASETYPE.T_BOOL) Then
                       s = "FilterByExp-Parallel(): Expression matching must return a boolean value"
                       state.Stop()
                     Else
                       If res1.Base.GetBool() Then
-                        ths.List.Add(value)
+                        SyncLock ths
+                          ths.List.Add(value)
+                        End SyncLock
                       End If
                     End If
                   End If

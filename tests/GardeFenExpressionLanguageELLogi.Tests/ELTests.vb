@@ -94,6 +94,13 @@ Public Class ELTests
     End Sub
 
     <Fact>
+    Public Sub ParallelByExpListsKeepEveryMatch()
+        Dim items As String = "NewListInt(" & String.Join(",", Enumerable.Range(1, 2000)) & ")"
+        Assert.Equal("2000", Eval("Count(IndexesOfByExp(" & items & ",""Me>0"",-1))"))
+        Assert.Equal("2000", Eval("Count(FilterByExp(" & items & ",""Me>0"",""(PARALLEL)""))"))
+    End Sub
+
+    <Fact>
     Public Sub ByExpLoopsSetTheIndexMeIdxReads()
         Assert.Equal("2", Eval("IndexOfByExp(NewListInt(5,6,7),""Me_Idx=2"",0)"))
     End Sub
