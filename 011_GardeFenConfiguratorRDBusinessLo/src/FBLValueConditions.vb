@@ -34,12 +34,12 @@ Public Class FBLValueConditions
 30:
       For Each oCndition As FMValueCondition In oConditions
 
-        bEmpty = False
-
 40:
-        ' Conditions with value TVA are skipped but still clear bEmpty, so a list holding only
-        ' such conditions ends with no OR and no AND entries and returns False.
+        ' Conditions with value TVA are skipped and do not count, so a list holding only such
+        ' conditions passes as an empty list.
         If oCndition.ValueCond = E_THREESTATE_VALUE.TVA Then Continue For
+
+        bEmpty = False
 
         Select Case oCndition.Operator
           Case E_CONDITION_OPER.OR

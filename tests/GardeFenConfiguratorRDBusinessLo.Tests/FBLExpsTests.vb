@@ -28,6 +28,14 @@ Public Class FBLExpsTests
     End Function
 
     <Fact>
+    Public Sub ConditionListOfOnlyDontCareConditionsPasses()
+        Dim ri As ResultItem = Nothing
+        Dim c As New FMValueCondition(SFMExp.NewExpression("n > 5"), GlobalsRD.Enumerate.E_THREESTATE_VALUE.TVA, GlobalsRD.Enumerate.E_CONDITION_OPER.AND)
+        Assert.True(FBLValueConditions.EvalList({c}, m_Sem, m_Run, ri))
+        Assert.False(ri.IsFail)
+    End Sub
+
+    <Fact>
     Public Sub TaggedTemplateEvaluatesEachTag()
         Dim ri As ResultItem = Nothing
         Dim v As FMValue = Eval("T$Size ${r*2} mm, ${n+1} holes", Nothing, ri)
