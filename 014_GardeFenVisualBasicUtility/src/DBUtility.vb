@@ -1040,6 +1040,8 @@ Public Class DBUtility
                 Dim odbcDbDR As Odbc.OdbcDataReader = odbcDbCmd.ExecuteReader(CommandBehavior.KeyInfo Or CommandBehavior.SchemaOnly)
                 'Just take COLUMNS DESCRIPTION
                 dtSchema = odbcDbDR.GetSchemaTable()
+                odbcDbDR.Close()
+                odbcDbCmd.Dispose()
 
                 'Extract primary key info
                 If (Not dtSchema Is Nothing) Then
