@@ -1059,6 +1059,8 @@ Public Class DBUtility
                 Dim msSqlDbDR As SqlClient.SqlDataReader = msSqlDbCmd.ExecuteReader(CommandBehavior.KeyInfo Or CommandBehavior.SchemaOnly)
                 'Just take COLUMNS DESCRIPTION
                 dtSchema = msSqlDbDR.GetSchemaTable()
+                msSqlDbDR.Close()
+                msSqlDbCmd.Dispose()
 
                 'Extract primary key info
                 If (Not dtSchema Is Nothing) Then
