@@ -66,8 +66,8 @@ Public Class QSServer
         Store()
         Compile()
         ' The version goes up only after Store and Compile both return, because NextFileSource and
-        ' NextFileDll are built from thisVer + 1. If Compile throws, the next attempt writes the
-        ' same version's files again.
+        ' NextFileDll are built from thisVer + 1. If Store or Compile throws, the next attempt
+        ' writes the same version's files again.
         thisVer += 1
     End Sub
 
@@ -94,9 +94,9 @@ Public Class QSServer
                 Next
             Next
         Catch ex As Exception
-            ' Any failure ends storing without an exception, so Store_Compile carries on to
-            ' Compile.
-            Return
+            ' Any failure ends storing and is passed on, so Store_Compile neither compiles nor
+            ' counts the version.
+            Throw
         Finally
             cn.Close()
             cn.Dispose()
