@@ -12,10 +12,6 @@ Partial Friend Class frmSyncBelt
 #End Region
 
     Private Sub CreatePart()
-        ' Any failing call here is skipped and the next line runs, so later steps can run with
-        ' documents that never opened or were never saved.
-        On Error Resume Next
-
         Dim SolidEdgeApplication As SolidEdge.Framework.Interop.Application
 
         Dim NewSolidEdgeDocument As SolidEdge.Part.Interop.PartDocument = Nothing
