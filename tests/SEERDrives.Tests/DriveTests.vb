@@ -158,6 +158,36 @@ Public Class DriveTests
         Next
     End Sub
 
+    ' Update of a timing belt and of a V-belt with no pulley selected: the part step stops at the
+    ' empty selection and throws to Create's handler, which reports it.
+    <Fact>
+    Public Sub BeltUpdateWithNothingSelectedFails()
+        SyncBelt.modIOVariables.StdChoosen = 2
+        VBelt.modIOVariables.StdChoosen = 2
+        ' A message box the part step may show is closed.
+        Dim timer As New Timer() With {.Interval = 300}
+        AddHandler timer.Tick, Sub()
+                                   For Each open As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                       open.Close()
+                                   Next
+                               End Sub
+        Dim update As Action(Of Form) = Sub(frm)
+                                            SyncBelt.modIOVariables.EditFlag = True
+                                            VBelt.modIOVariables.EditFlag = True
+                                            timer.Start()
+                                            Try
+                                                Assert.Throws(Of TargetInvocationException)(Function() frm.GetType().GetMethod("CreatePart", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, Nothing))
+                                            Finally
+                                                timer.Stop()
+                                                SyncBelt.modIOVariables.EditFlag = False
+                                                VBelt.modIOVariables.EditFlag = False
+                                            End Try
+                                        End Sub
+        WithDialog(New SyncBelt.frmSyncBelt(), update)
+        WithDialog(New VBelt.frmVBelt(), update)
+        timer.Dispose()
+    End Sub
+
     ' The last inputs kept when a chain was made in DIN are not handed to the chain opened in ISO
     ' (its load rejected them and the dialog closed): it opens with its default design and calculates.
     <Fact>

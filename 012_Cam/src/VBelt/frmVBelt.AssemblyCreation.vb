@@ -13,10 +13,6 @@ Partial Friend Class frmVBelt
 
 #Region "Create Part Block"
     Private Sub CreatePart()
-        ' Errors do not stop this routine: each failing statement is skipped and the next one
-        ' runs, so every later step must tolerate objects left as Nothing.
-        On Error Resume Next
-
         Dim SolidEdgeApplication As SolidEdge.Framework.Interop.Application
         Dim SolidEdgePulleyBlockDocument As SolidEdge.Part.Interop.PartDocument = Nothing
         Dim SolidEdgePartDocument As SolidEdge.Part.Interop.PartDocument
