@@ -73,6 +73,31 @@ Public Class ResultsTests
         Assert.Equal({"48.00 mm", "45.00 mm"}, Rows.Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
     End Sub
 
+    ' Update of a bevel pair with no gear selected: the part step stops at the empty selection and
+    ' throws to Create's handler, which reports it.
+    <Fact>
+    Public Sub BevelGearUpdateWithNothingSelectedFails()
+        BevelGear.modIOVariables.stdChoosen = 2
+        BevelGear.modIOVariables.EditFlag = False
+        ' A message box the part step may show is closed.
+        Dim Clock As Timer = Answering(Function(Open)
+                                           If Open.GetType().Name <> "MessageBoxForm" Then Return False
+                                           Open.Close()
+                                           Return True
+                                       End Function)
+        WithDialog(New BevelGear.frmBevelGear(),
+            Sub(f)
+                BevelGear.modIOVariables.EditFlag = True
+                Clock.Start()
+                Try
+                    Assert.ThrowsAny(Of Exception)(Sub() CType(f, Object).CreatePart(New String(1) {}))
+                Finally
+                    Clock.Dispose()
+                    BevelGear.modIOVariables.EditFlag = False
+                End Try
+            End Sub)
+    End Sub
+
     ' The default worm pair has a two-start worm (z1 = 2): the worm part gets two thread starts.
     <Fact>
     Public Sub TwoStartWormGivesATwoStartPart()

@@ -13,10 +13,6 @@ Partial Friend Class frmBevelGear
 #Region "Create Part"
     Public Function CreatePart(ByRef strFiles() As String) As String
 
-        ' Every failing call below is skipped and execution moves on. Failures show only through
-        ' state such as an empty Path or GoodProLenCalc, never as an exception.
-        On Error Resume Next
-
         Dim oApp As SolidEdge.Framework.Interop.Application
 
         Dim oPartDoc As SolidEdge.Part.Interop.PartDocument
