@@ -98,6 +98,20 @@ Public Class ResultsTests
             End Sub)
     End Sub
 
+    ' The bevel report's results asked for with no document open: the error goes to the report's
+    ' caller instead of leaving the rows half written and the last row index unchanged.
+    <Fact>
+    Public Sub BevelGearReportResultsWithNoDocumentFail()
+        BevelGear.modIOVariables.stdChoosen = 2
+        BevelGear.modIOVariables.EditFlag = False
+        WithDialog(New BevelGear.frmBevelGear(),
+            Sub(f)
+                mHost.ActiveDocument.Close()
+                Dim Args() As Object = {New SEERCommon.SEERReportClass.SubSectionStructure(0) {}, New SEERCommon.SEERReportClass.RowStructure(0) {}, 0, -1}
+                Assert.Throws(Of Reflection.TargetInvocationException)(Function() f.GetType().GetMethod("InitializeReportFor_Results", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(f, Args))
+            End Sub)
+    End Sub
+
     ' The default worm pair has a two-start worm (z1 = 2): the worm part gets two thread starts.
     <Fact>
     Public Sub TwoStartWormGivesATwoStartPart()

@@ -25,9 +25,7 @@ Partial Friend Class frmBevelGear
 		Dim swDoc As SolidEdgeDocument
 		Try
 			' GetObject with an empty path argument attaches to an already running Solid Edge
-			' instance and raises an error when none is running. That error reaches the empty
-			' Catch before any row is written, so both arrays and lRowsLastIndex come back
-			' unchanged.
+			' instance and raises an error when none is running, which goes to the caller.
 			swApp = CType(GetObject(, "SolidEdge.Application"), SolidEdge.Framework.Interop.Application)
 			' Every FormatUnit call below formats in the units of the document that is active at
 			' this point.
@@ -809,11 +807,11 @@ Partial Friend Class frmBevelGear
 			End If
 
 			' Stores the index of the last row filled, not UBound(lRows); the element after it is
-			' the spare one left by the final ReDim. If any step above throws, the empty Catch
-			' skips this line. lRowsLastIndex then keeps the value the caller passed in, while the
-			' rows already written stay in the array.
+			' the spare one left by the final ReDim. An error of any step above goes to the
+			' caller, which writes no report.
 			lRowsLastIndex = iCount
 		Catch ex As Exception
+			Throw
 		Finally
 			' Runs both on success and after an error is caught, and releases only the document
 			' reference.
