@@ -247,11 +247,12 @@ Partial Friend Class frmSyncBelt
                     End If
                 Next itr
                 dataitem = 6149
-                'if the value entered by the user is not in the page lookup table, then the matched value will be appended
+                'if the value entered by the user is not in the page lookup table, then it is appended
+                'after the last entry (itr is UBound + 1 when the search found nothing)
                 If flag = 0 Then
-                    ReDim Preserve ArrayNoOfTeeths(newValue)
-                    ArrayNoOfTeeths(newValue) = CDbl(v(newValue))
-                    deletedrow = newValue
+                    ReDim Preserve ArrayNoOfTeeths(itr)
+                    ArrayNoOfTeeths(itr) = CStr(SyncBelt(tmppagerow - 1).NumberOfTeeth)
+                    deletedrow = itr
                 End If
                 SELPulleyDimensions1.SetItem(hItem, hColumn, dataitem, 0, 0, ArrayNoOfTeeths, _
                                                         0, 0, "", CUInt(0), CUInt(0), 3, deletedrow, valueType)
