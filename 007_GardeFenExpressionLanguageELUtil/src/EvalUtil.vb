@@ -366,7 +366,7 @@ End Function
 Public Shared Function EvalLogicalNot(env As FMRuntimeEnv, a As FMValue) As FMValue
   a = a.UnwrapVariant()
   If a.IsBaseType(E_BASETYPE.T_INTE) Then
-    Return FMValue.NewInteger(a.Base.GetInt() Xor &HFFFF)
+    Return FMValue.NewInteger(Not a.Base.GetInt())
   Else
     Dim r As Boolean = Not (a.Base.GetBool())
     Return FMValue.NewBoolean(r)
@@ -673,41 +673,42 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
           s = ""
           Try
             env.UseThreadMeValue = True
-            System.Threading.Tasks.Parallel.For(
+            Dim loopResult = System.Threading.Tasks.Parallel.For(
               i, maxIdx,
               Sub(index, state)
-                ' Iterations that start after a Stop return at once. Iterations already
-                ' running check again after evaluating, so a late result is discarded.
-                If state.IsStopped Then Return
+                ' Iterations above the lowest index that called Break return at once. Iterations
+                ' already running check again after evaluating, so a later result is discarded.
+                If state.ShouldExitCurrentIteration Then Return
                 Dim value As FMValue = listValue.List(index)
                 Dim s1 As String = ""
                 Dim res1 As FMValue = Nothing
                 env.AddMeVar(value, True)
-                env.AddIndexVar(FMValue.NewInteger(index))
+                env.AddIndexVar(FMValue.NewInteger(index), True)
                 res1 = env.EvalDirect(sExp, s1)
 
-                If state.IsStopped Then
+                If state.ShouldExitCurrentIteration Then
                   Return
                 End If
                 If s1 <> "" Then
                   s = "IndexOfByExp-Parallel(): Expression matching failed: " + s1
-                  state.Stop()
+                  state.Break()
                 Else
                   If Not res1.IsBaseType(E_BASETYPE.T_BOOL) Then
                     s = "IndexOfByExp-Parallel(): Expression matching must return a boolean value"
-                    state.Stop()
+                    state.Break()
                   Else
                     If res1.Base.GetBool Then
-                      state.Stop()
-                      ' Holds the index of the iteration that called Stop. It stays -1 when no
-                      ' item matches.
-                      firstExp = index
+                      ' Break still runs the lower indices, so the loop's lowest break is the
+                      ' first match.
+                      state.Break()
                     End If
                   End If
                 End If
 
               End Sub)
             If s <> "" Then Throw New Exception(s)
+            ' Stays -1 when no item matches.
+            If loopResult.LowestBreakIteration.HasValue Then firstExp = CInt(loopResult.LowestBreakIteration.Value)
           Catch ex As Exception
             Throw ex
           Finally
@@ -727,7 +728,7 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
             For i = i To listValue.List.AllValues.Count - 1
               x = listValue.List(i)
               env.AddMeVar(x, True)
-              env.AddIndexVar(FMValue.NewInteger(i))
+              env.AddIndexVar(FMValue.NewInteger(i), True)
               res = env.EvalDirect(sExp, s)
               If Not s = "" Then Throw New Exception("IndexOfByExp(): Expression matching failed: " + s)
               ' The Boolean type check is done only on the first evaluated item. Later results
@@ -806,7 +807,7 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
                 Dim s1 As String = ""
                 Dim res1 As FMValue = Nothing
                 env.AddMeVar(value, True)
-                env.AddIndexVar(FMValue.NewInteger(index))
+                env.AddIndexVar(FMValue.NewInteger(index), True)
                 res1 = env.EvalDirect(sExp, s1)
                 If s1 <> "" Then
                   s = "IndexesOfByExp-Parallel(): Expression matching failed: " + s1
@@ -819,7 +820,11 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
                     ' In parallel mode indexes are appended as each iteration finishes, so
                     ' their order may differ from list order. The sequential branch appends
                     ' them in ascending order.
-                    If res1.Base.GetBool() Then fms.List.Add(FMValue.NewInteger(index))
+                    If res1.Base.GetBool() Then
+                      SyncLock fms
+                        fms.List.Add(FMValue.NewInteger(index))
+                      End SyncLock
+                    End If
                   End If
                 End If
               End Sub)
@@ -844,7 +849,7 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
               Dim value As FMValue = listValue.List(i)
 
               env.AddMeVar(value, True)
-              env.AddIndexVar(FMValue.NewInteger(i))
+              env.AddIndexVar(FMValue.NewInteger(i), True)
               res = env.EvalDirect(sExp, s)
               If Not s = "" Then Throw New Exception("IndexesOfByExp(): Expression matching failed: " + s)
               If bFirst Then
@@ -962,14 +967,18 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
                   If bSqlLike Then
                     ' In ITEMBYEXP mode the value is added without a Boolean check, so any
                     ' result type is accepted.
-                    ths.List.Add(res1)
+                    SyncLock ths
+                      ths.List.Add(res1)
+                    End SyncLock
                   Else
                     If Not res1.IsBaseType(E_BASETYPE.T_BOOL) Then
                       s = "FilterByExp-Parallel(): Expression matching must return a boolean value"
                       state.Stop()
                     Else
                       If res1.Base.GetBool() Then
-                        ths.List.Add(value)
+                        SyncLock ths
+                          ths.List.Add(value)
+                        End SyncLock
                       End If
                     End If
                   End If
@@ -998,7 +1007,7 @@ Public Shared Function EvalFunc(env As FMRuntimeEnv, funcName As String, argsVal
               End If
               Dim value As FMValue = listValue.List(i)
               env.AddMeVar(value, True)
-              env.AddIndexVar(FMValue.NewInteger(i))
+              env.AddIndexVar(FMValue.NewInteger(i), True)
               s = ""
               lst2 = env.Eval(sExp, s)
               If Not s = "" Then

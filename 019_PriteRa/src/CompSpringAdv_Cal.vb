@@ -1857,6 +1857,7 @@ L4:
         Else
             Uts = WireRowStrength(DataSet1.Tables(0), Temp_UTS, lwd)
         End If
+        SSE = 0.21 * Uts
 
         If Inputs.stdChoosen = 1 Or Inputs.stdChoosen = 2 Then '' The Selected Standard is ANSI)
             Pst = 0.5 * Uts / fs
@@ -2131,6 +2132,7 @@ L0:
         Else
             Uts = WireRowStrength(DataSet1.Tables(0), Temp_UTS, lwd)
         End If
+        SSE = 0.21 * Uts
 
 
         If Inputs.stdChoosen = 1 Or Inputs.stdChoosen = 2 Then '' The Selected Standard is ANSI)
@@ -2455,7 +2457,7 @@ L0:
         On Error GoTo L0
         If lwd < 1 Then
             WD = 1
-        ElseIf lwd > 1 Then
+        ElseIf lwd >= 1 Then
             WD = lwd
         End If
         If SI <= 5 Then

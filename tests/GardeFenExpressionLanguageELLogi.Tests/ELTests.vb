@@ -81,6 +81,31 @@ Public Class ELTests
     End Sub
 
     <Fact>
+    Public Sub NotOfAnIntegerIsItsComplement()
+        Assert.Equal("-1", Eval("Not NewList(0)[0]"))
+        Assert.Equal("5", Eval("Not NewList(-6)[0]"))
+    End Sub
+
+    <Fact>
+    Public Sub ParallelIndexOfByExpGivesTheFirstMatch()
+        Dim items As String = String.Join(",", Enumerable.Repeat("1", 400))
+        Assert.Equal("0", Eval("IndexOfByExp(NewListInt(" & items & "),""Me=1"",-1)"))
+        Assert.Equal("1", Eval("IndexOfByExp(NewListInt(5,1,7,1),""Me=1"",-1)"))
+    End Sub
+
+    <Fact>
+    Public Sub ParallelByExpListsKeepEveryMatch()
+        Dim items As String = "NewListInt(" & String.Join(",", Enumerable.Range(1, 2000)) & ")"
+        Assert.Equal("2000", Eval("Count(IndexesOfByExp(" & items & ",""Me>0"",-1))"))
+        Assert.Equal("2000", Eval("Count(FilterByExp(" & items & ",""Me>0"",""(PARALLEL)""))"))
+    End Sub
+
+    <Fact>
+    Public Sub ByExpLoopsSetTheIndexMeIdxReads()
+        Assert.Equal("2", Eval("IndexOfByExp(NewListInt(5,6,7),""Me_Idx=2"",0)"))
+    End Sub
+
+    <Fact>
     Public Sub TypeErrorIsReportedWithItsPosition()
         Dim e As ELError = CheckError("r + Foo(1)")
         Assert.Equal(ELError.E_ERR_TYPE.SemanticException, e.Err)
