@@ -510,6 +510,12 @@ namespace INVmat2SEMat
 
                 if (File.Exists(mtlFilePath))
                 {
+                    // In command-line mode there is no prompt: an existing library stops the run
+                    // with its own message, and nothing is imported into it.
+                    if (!bIsUIApplication)
+                    {
+                        return ErrorCode.SEMatFilePresent;
+                    }
                     Console.WriteLine("The file '{0}' already exists! Provide a different name.", mtlFilePath);
                     if (bIsUIApplication)
                     {
@@ -517,8 +523,7 @@ namespace INVmat2SEMat
                     }
                 }
                 // A new library is created when no file exists, or when the user agreed to
-                // overwrite. In command-line mode no prompt is shown, so an existing file leads to
-                // neither branch.
+                // overwrite.
                 if (!File.Exists(mtlFilePath) || askUserPromptToOverwriteMat == DialogResult.Yes)
                 {
                     if (askUserPromptToOverwriteMat == DialogResult.Yes)

@@ -1,4 +1,5 @@
 using System;
+using System.Diagnostics;
 using System.Globalization;
 using System.IO;
 using System.Linq;
@@ -50,6 +51,50 @@ public class MigrationTests
             // Plastic names no physical asset: the values of the stand-in's generic asset PhysicalGen_103
             // (stubs/InventorApi/Libraries/Generic.adsklib), with the same factors.
             AssertClose(new[] { 1000, 10e-6, 50, 500, 100000, 0.3, 200, 300, 0 }, names.Select(n => Prop("Plastic", n)).ToArray());
+        }
+        finally
+        {
+            File.Delete(lib);
+            File.Delete(mtl);
+        }
+    }
+
+    [Fact]
+    public void ACommandLineRunIntoAnExistingLibraryStopsWithItsMessageAndImportsNothing()
+    {
+        string name = "inv_" + Guid.NewGuid().ToString("N");
+        string lib = Path.Combine(Path.GetTempPath(), name + ".adsklib");
+        string mtl = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Materials", name + ".mtl");
+        // As its own process: the message of an existing file waits for a key, which a closed input answers at once.
+        string Run()
+        {
+            var start = new ProcessStartInfo(Process.GetCurrentProcess().MainModule.FileName, "\"" + typeof(INVMATtoMtlConversion).Assembly.Location + "\" \"" + lib + "\"")
+            {
+                UseShellExecute = false,
+                RedirectStandardInput = true,
+                RedirectStandardOutput = true,
+            };
+            start.EnvironmentVariables["MONO_IOMAP"] = "all";
+            using (var p = Process.Start(start))
+            {
+                p.StandardInput.Close();
+                string output = p.StandardOutput.ReadToEnd();
+                Assert.True(p.WaitForExit(120000), "the migration did not end");
+                return output;
+            }
+        }
+        try
+        {
+            File.WriteAllLines(lib, new[] { "library\tOne\tONE-LIB", "material\tSteel\tMetal\t" });
+            Assert.Contains("successfully created", Run());
+            string before = File.ReadAllText(mtl);
+            File.WriteAllLines(lib, new[] { "library\tOne\tONE-LIB", "material\tPlastic\tPlastic\t" });
+
+            string output = Run();
+
+            Assert.Contains("already exists", output);
+            Assert.DoesNotContain("successfully created", output);
+            Assert.Equal(before, File.ReadAllText(mtl));
         }
         finally
         {
