@@ -1212,6 +1212,8 @@ namespace SERecordAndPublish
                 catch (Exception ex)
                 {
                     System.Windows.Forms.MessageBox.Show(ex.Message);
+                    log.EndLog("SearchVideos");
+                    return (Error_GenericError);
                 }
 
                 ArrayList Videos = new ArrayList();

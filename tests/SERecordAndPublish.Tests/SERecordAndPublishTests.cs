@@ -205,6 +205,28 @@ namespace SERecordAndPublish.Tests
         }
 
         [Fact]
+        public void SearchVideos_WhoseRequestFails_ReturnsAnError()
+        {
+            ISEPublishAndSearchVideos publisher = NewComponent();
+            // A video the service cannot read makes its search fail, as a service error would.
+            Directory.CreateDirectory(Path.Combine(m_dir, "youtube", "videos"));
+            File.WriteAllText(Path.Combine(m_dir, "youtube", "videos", "broken.json"), "{");
+            object[] videos = null;
+            bool hasMore = false;
+            int result;
+            // OK on the message that shows the error.
+            using (var timer = new System.Windows.Forms.Timer { Interval = 100 })
+            {
+                timer.Tick += (s, e) => { foreach (System.Windows.Forms.Form box in System.Windows.Forms.Application.OpenForms.Cast<System.Windows.Forms.Form>().ToArray()) box.Close(); };
+                timer.Start();
+                result = publisher.SearchVideos("gusset", ref videos, ref hasMore, "", false, false, false, false, false, false, false);
+            }
+
+            Assert.Equal(1, result);
+            Assert.Null(videos);
+        }
+
+        [Fact]
         public void AddLike_IsCountedInTheSearchResult_AndFlagAsInappropriate_FilesAReport()
         {
             ISEPublishAndSearchVideos publisher = NewComponent();
