@@ -510,16 +510,15 @@ namespace INVmat2SEMat
 
                 if (File.Exists(mtlFilePath))
                 {
-                    // In command-line mode there is no prompt: an existing library stops the run
-                    // with its own message, and nothing is imported into it.
-                    if (!bIsUIApplication)
-                    {
-                        return ErrorCode.SEMatFilePresent;
-                    }
                     Console.WriteLine("The file '{0}' already exists! Provide a different name.", mtlFilePath);
                     if (bIsUIApplication)
                     {
                         askUserPromptToOverwriteMat = MessageBox.Show(Resource1.strINVFileOverwrite, Resource1.strMessageTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Warning);
+                    }
+                    // In command-line mode there is no prompt: the run stops and nothing is imported.
+                    else
+                    {
+                        return ErrorCode.SEMatFilePresent;
                     }
                 }
                 // A new library is created when no file exists, or when the user agreed to
