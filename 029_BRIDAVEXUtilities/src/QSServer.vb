@@ -40,8 +40,7 @@ Public Class QSServer
     End Property
 
     Protected Sub Load()
-        ' The set is cleared first. On a failure Load returns quietly, keeping whatever tables
-        ' were filled before it.
+        ' The set is cleared first. A failure is passed on to the constructor's caller.
         QSList.Clear()
         Dim cn As New SqlClient.SqlConnection("Data Source=(LocalDB)\v11.0;Initial Catalog=" & LocalDbSupport.GetNormalizedNameFromPath(FileSource) & ";Integrated Security=True")
         Dim ad As New SqlClient.SqlDataAdapter(New SqlClient.SqlCommand())
@@ -57,7 +56,7 @@ Public Class QSServer
             Next
 
         Catch ex As Exception
-            Return
+            Throw
         Finally
             cn.Close()
         End Try

@@ -99,4 +99,17 @@ Public Class QSCoreTests
             Directory.Delete(dir, True)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub ASavedQuickSelectWhoseDatabaseCannotBeOpenedFailsToLoad()
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "qs_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Try
+            File.WriteAllText(Path.Combine(dir, "QuickSelect.1.qs"), "")
+            File.WriteAllText(Path.Combine(dir, "QuickSelect.1.dll"), "")
+            Assert.ThrowsAny(Of Exception)(Function() New QSServer(dir))
+        Finally
+            Directory.Delete(dir, True)
+        End Try
+    End Sub
 End Class
