@@ -295,7 +295,9 @@ Public Class QSServer
                     If charMap.param.RuleRow IsNot rule Then Throw New QSException("Param rule doesn't match.")
                     QSList.InCharOrder.AddInCharOrderRow(outChar, charMap.inCharGUID, charMap.param)
                 Catch ex As Exception
+                    ' The half-mapped output characteristic is taken out and the error passed on.
                     RemoveQSElement(outChar)
+                    Throw
                 End Try
             Next
 

@@ -67,6 +67,10 @@ Public Class QSCoreTests
             Assert.Equal("a", qs.Parameter.FindByNameIDRule("c", r2.ID).PrevName)
             srv.RemoveRuleParameter(qs.Parameter.FindByNameIDRule("c", r2.ID))
             Assert.Equal("a", r2.LastParamName)
+            ' A parameter of another rule fails the mapping, and the new output characteristic is taken out again.
+            Assert.Throws(Of QSException)(Function() srv.Add_EditQSElement("{IN}", 3, New QSServer.Param_InChar() {New QSServer.Param_InChar(pd, "{D}"), New QSServer.Param_InChar(px, "{X}"),
+                New QSServer.Param_InChar(qs.Parameter.FindByNameIDRule("a", r2.ID), "{A}")}, "{OUT}", -1, "{OC2}", rule, Comparation.le, "CS'1"))
+            Assert.Equal(1, qs.OutCharElement.Rows.Count)
 
             ' Removing the last output characteristic removes its step with it.
             srv.RemoveQSElement(oc)
