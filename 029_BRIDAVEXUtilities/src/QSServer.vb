@@ -108,10 +108,15 @@ Public Class QSServer
         code = ""
         AddCodeLine("Public Class QuickFunctions")
         For Each rule As QSListSet.RuleRow In QSList.Rule
-            Dim head As String = "Public Shared Function " & rule.Name & "("
-            For Each param As QSListSet.ParameterRow In rule.GetParameterRows
-                head &= "ByVal " & param.Name & " As " & types(param.Type) & ", "
-            Next
+            Dim head As String = ""
+            ' The parameters follow their chain, from LastParamName back through PrevName, which
+            ' is the order QSClient passes the arguments in.
+            Dim param As QSListSet.ParameterRow = QSList.Parameter.FindByNameIDRule(rule.LastParamName, rule.ID)
+            While param IsNot Nothing
+                head = "ByVal " & param.Name & " As " & types(param.Type) & ", " & head
+                param = QSList.Parameter.FindByNameIDRule(param.PrevName, rule.ID)
+            End While
+            head = "Public Shared Function " & rule.Name & "(" & head
             ' This drops the trailing separator. Parameters a and b give "F(ByVal a As T1, ByVal b
             ' As T2) As T". With no parameters it stays "F(", which becomes "F() As T".
             If head.EndsWith(", ") Then head = head.Substring(0, head.Length - ", ".Length)

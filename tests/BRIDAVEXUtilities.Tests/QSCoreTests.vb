@@ -20,13 +20,30 @@ Public Class QSFilterProbe
     End Function
 End Class
 
+''' <summary>Builds the source that Store_Compile compiles; Mono here has no vbnc, so the compile step itself fails.</summary>
+Public Class QSCompileProbe
+    Inherits QSServer
+
+    Public Sub New(ByVal dir As String)
+        MyBase.New(dir)
+    End Sub
+
+    Public Function Source() As String
+        Try
+            Compile()
+        Catch ex As Exception
+        End Try
+        Return code
+    End Function
+End Class
+
 Public Class QSCoreTests
     <Fact>
     Public Sub RuleParametersAndFilterOfAQuickSelectStep()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "qs_" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
         Try
-            Dim srv As New QSServer(dir)
+            Dim srv As New QSCompileProbe(dir)
             Dim rule As QSListSet.RuleRow = srv.AddRule(New QSServer.Name_Type("Half", QSCore.CharType.T_DOUBLE), "Return d / 2",
                 New QSServer.Name_Type() {New QSServer.Name_Type("d", QSCore.CharType.T_DOUBLE), New QSServer.Name_Type("k", QSCore.CharType.T_STRING)})
             Dim qs As QSListSet = srv.QSSet
@@ -40,6 +57,8 @@ Public Class QSCoreTests
             Dim px As QSListSet.ParameterRow = srv.AddRuleParameter(rule, New QSServer.Name_Type("x", QSCore.CharType.T_DOUBLE), pk)
             Assert.Equal("d", px.PrevName)
             Assert.Equal("x", pk.PrevName)
+            ' The compiled function takes its arguments in the chain's order.
+            Assert.Contains("Half(ByVal d As Double, ByVal x As Double, ByVal k As String) As Double", srv.Source())
             Assert.Throws(Of QSException)(Function() srv.AddRule(New QSServer.Name_Type("Half", QSCore.CharType.T_DOUBLE), ""))
 
             ' Every parameter needs its input characteristic.
