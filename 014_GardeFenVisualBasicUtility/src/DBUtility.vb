@@ -944,7 +944,8 @@ Public Class DBUtility
             ElseIf UseMsOra Then            'Try to read specific ORACLE TABLES
                 Return CType(dbConn, OracleClient.OracleConnection).GetSchema("tables")
             ElseIf UseMsSql Then            'Try to read specific SQL-SERVER TABLES
-                Return CType(dbConn, SqlClient.SqlConnection).GetSchema("tables")
+                ' The fourth restriction is TABLE_TYPE: the views are listed by GetDBViewsDataTable.
+                Return CType(dbConn, SqlClient.SqlConnection).GetSchema("tables", New String() {Nothing, Nothing, Nothing, "BASE TABLE"})
             Else                            'Try to read generic OLEDB TABLES
                 ' The fourth restriction is TABLE_TYPE, so views and system tables are excluded
                 ' from the result.
@@ -975,13 +976,19 @@ Public Class DBUtility
             'Create Datatable listing views
             If UseOdbc Then                 'Try to read specific ODBC VIEWS
 10:
-                ' Only an ODBC connection takes this branch. Every other connection, including
-                ' Oracle and SqlClient, is cast to OleDbConnection below.
+                ' Each provider reads its own connection, as in GetDBTablesDataTable.
                 Try
                     Return CType(dbConn, Odbc.OdbcConnection).GetSchema("views")
                 Catch ex As ArgumentNullException
                     Return GetOdbcInformationSchemaTables(CType(dbConn, Odbc.OdbcConnection), "VIEW")
                 End Try
+            ElseIf UseMsOra Then            'Try to read specific ORACLE VIEWS
+                ' The Oracle client names a view in VIEW_NAME; callers read TABLE_NAME, as for tables.
+                Dim dtViews As DataTable = CType(dbConn, OracleClient.OracleConnection).GetSchema("views")
+                dtViews.Columns("VIEW_NAME").ColumnName = "TABLE_NAME"
+                Return dtViews
+            ElseIf UseMsSql Then            'Try to read specific SQL-SERVER VIEWS
+                Return CType(dbConn, SqlClient.SqlConnection).GetSchema("views")
             Else                            'Try to read generic OLEDB views
 20:
                 ' Uses the same Tables schema as GetDBTablesDataTable, filtered on TABLE_TYPE
