@@ -312,7 +312,8 @@ Public Class DBUtility
         ' Exactly one flag ends up True. Explicit (USE...) tags take precedence over content
         ' detection. The content checks run in the order OleDb, ODBC, Oracle, SQL Server, Access
         ' file, Provider=, so a string containing "OleDb" is classed OleDb even if it also names
-        ' Oracle.
+        ' Oracle. A string for the Microsoft OLE DB provider for Oracle (MSDAORA) is classed OleDb
+        ' by its Provider=, since the Oracle client takes no Provider keyword.
         If VBNetUtility.IsTagInString(connstr, "(USEMSORA)") Then
             UseMsOra = True
         ElseIf VBNetUtility.IsTagInString(connstr, "(USEMSSQL)") Then
@@ -327,7 +328,7 @@ Public Class DBUtility
             UseOleDb = True
         ElseIf DBUtility.IsOdbcConnectionString(connstr) Then
             UseOdbc = True
-        ElseIf DBUtility.IsOracleConnString(connstr) Then
+        ElseIf DBUtility.IsOracleConnString(connstr) AndAlso Not DBUtility.IsOracleMSConnString(connstr) Then
             UseMsOra = True
         ElseIf DBUtility.IsSqlServerConnString(connstr) Then
             UseMsSql = True

@@ -16,4 +16,13 @@ Public Class DBUtilityTests
         Assert.Equal("SELECT * FROM [Orders] WHERE [Shipped] = '20240305' AND [Qty] = 4", DBUtility.ComposeSimpleSelectQuery(conn, "Orders", "Shipped,Qty", "2024-03-05,4", "date,integer"))
     End Sub
 
+    <Fact>
+    Public Sub AStringForTheMicrosoftOleDbProviderForOracleIsOpenedThroughOleDb()
+        Dim useMsOra, useMsSql, useOdbc, useOleDb As Boolean
+        DBUtility.GetConnectionStringTypeFlags("Provider=MSDAORA;Data Source=orcl;User ID=cad;Password=x1", useMsOra, useMsSql, useOdbc, useOleDb)
+        Assert.Equal({False, False, False, True}, {useMsOra, useMsSql, useOdbc, useOleDb})
+        DBUtility.GetConnectionStringTypeFlags("Data Source=orcl;User ID=cad;Password=x1;(USEMSORA)", useMsOra, useMsSql, useOdbc, useOleDb)
+        Assert.True(useMsOra)
+    End Sub
+
 End Class
