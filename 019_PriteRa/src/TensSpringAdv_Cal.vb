@@ -900,7 +900,7 @@ L0:
                         PST = 0.45 * UTS / FS
                         If inputs.cbocoilprocess_1 = 1 Then
                             If PST > 600 Then
-                                GoTo L3
+                                Continue For
                             End If
                         End If
                     ElseIf inputs.stdChoosen = 4 Then
@@ -1195,7 +1195,7 @@ L0:
                         PST = 0.45 * UTS / FS
                         If inputs.cbocoilprocess_1 = 1 Then
                             If PST > 600 Then
-                                GoTo L2
+                                Continue For
                             End If
                         End If
                     ElseIf inputs.stdChoosen = 4 Then
@@ -1450,7 +1450,7 @@ L0:
                         PST = 0.45 * UTS / FS
                         If inputs.cbocoilprocess_1 = 1 Then
                             If PST > 600 Then
-                                GoTo L3
+                                Continue For
                             End If
                         End If
                     ElseIf inputs.stdChoosen = 4 Then
@@ -1748,7 +1748,7 @@ L0:
                         PST = 0.45 * UTS / FS
                         If inputs.cbocoilprocess_1 = 1 Then
                             If PST > 600 Then
-                                GoTo L3
+                                Continue For
                             End If
                         End If
                     ElseIf inputs.stdChoosen = 4 Then

@@ -33,6 +33,22 @@ Public Class SpringCalculationTests
         Assert.Contains("2##", lOut.FailureString)
     End Sub
 
+    ' A DIN hot-coiled extension spring of patented wire SH (material 4), outside diameter 100 mm,
+    ' 1000 to 3000 N: the wires of 8 to 12 mm, allowed 0.45 × strength over 600 N/mm², are passed
+    ' over and the 13 mm wire is taken.
+    <Theory>
+    <InlineData(3S, 1S)>
+    <InlineData(3S, 0S)>
+    <InlineData(4S, 1S)>
+    <InlineData(4S, 0S)>
+    Public Sub AHotCoiledExtensionSpringPassesOverTheWiresAllowedOver600(ByVal Method As Short, ByVal Constrained As Short)
+        Dim i As New clsTensSpringC.Struct_TensSpgInputs With {.stdChoosen = 3, .G_SSC = 1, .G_DT = Method, .G_DAD = Constrained,
+            .G_DSD = If(Constrained = 1, 2S, 1S), .G_ST = 1, .G_IAD = 1, .G_DI = 1, .txtminimumforce = 1000, .txtmaximumforce = 3000,
+            .txtmodulus = 81500, .cbosafety = 1, .txtmaterial = 4, .cbomaterial = 4, .cbocoilprocess_1 = 1, .txtod = 100,
+            .txtWorkStrk = 50, .txtfulllength = 500, .txtminDeflection = 20, .txtmaxDeflection = 100, .endDia = 20}
+        Assert.Equal(13.0, New clsTensSpringC().Advanced_Calculate(i).cbowiredia)
+    End Sub
+
     ' An ANSI compression spring of 300 to 900 N with the buckling check asked for. Design
     ' criteria 1 finds the wire (9 mm stroke, 77.19 mm at the applied load); criteria 2 checks
     ' the given spring: wire 6 mm, outside diameter 37.5 mm, 6 active coils, free length FreeLength.
