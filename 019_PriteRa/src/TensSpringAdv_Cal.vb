@@ -2386,7 +2386,7 @@ L0:
                             PL = RegionalObj1.FormatNumber(FL - ST, "0")
                         ElseIf inputs.G_ST = 2 Then
                             PITCH = 0.35 * lsd
-                            CL = 1.03 * (ln + 1) * lwd
+                            CL = (PITCH * ln) + lwd
                             DFmax = (Fmax * ln * 8 * lsd ^ 3) / (lwd ^ 4 * G)
                             ST = (DFmax * (Fmax - Fmin)) / Fmax
                             DFmin = DFmax - ST

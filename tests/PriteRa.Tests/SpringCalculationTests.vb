@@ -49,6 +49,16 @@ Public Class SpringCalculationTests
         Assert.Equal(13.0, New clsTensSpringC().Advanced_Calculate(i).cbowiredia)
     End Sub
 
+    ' A given wire of 2 mm, outside diameter 18 mm and 8 coils, at a pitch of 0.35 × 16 mm, with
+    ' both lengths given: the coiled part is 7 pitches and a wire, 41.2 mm.
+    <Fact>
+    Public Sub APitchedExtensionSpringOfGivenLengthsIsCoiledAtItsPitch()
+        Dim i As New clsTensSpringC.Struct_TensSpgInputs With {.stdChoosen = 1, .G_SSC = 2, .G_SI = 1, .G_DI = 1, .G_ST = 2, .G_SL = 3,
+            .cbowiredia = 2, .txtod = 18, .txtTotCoils = 8, .txtfreelength = 60, .txtminimumforce = 50, .txtmaximumforce = 100,
+            .txtmodulus = 81700, .cbosafety = 1, .txtmaterial = 1, .cbomaterial = 1, .endDia = 6.5}
+        Assert.Equal(41.2, New clsTensSpringC().Advanced_Calculate(i).lblLenCoiledPart, 2)
+    End Sub
+
     ' An ANSI compression spring of 300 to 900 N with the buckling check asked for. Design
     ' criteria 1 finds the wire (9 mm stroke, 77.19 mm at the applied load); criteria 2 checks
     ' the given spring: wire 6 mm, outside diameter 37.5 mm, 6 active coils, free length FreeLength.
