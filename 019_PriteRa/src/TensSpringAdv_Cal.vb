@@ -2735,6 +2735,8 @@ L0:
                     Fmax = (DFmax * lwd ^ 4 * G) / (ln * 8 * lsd ^ 3)
                     Fmin = (DFmin * Fmax) / (ST + DFmin)
                 End If
+                ' Full-load stress of the derived Fmax, for the stress check (failure 1) below.
+                AST = (8 * SI * Fmax * WF) / (PI * lwd ^ 2)
             End If
 L1:
             SC = (Fmax - Fmin) / ST

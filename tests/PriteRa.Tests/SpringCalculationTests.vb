@@ -59,6 +59,19 @@ Public Class SpringCalculationTests
         Assert.Equal(41.2, New clsTensSpringC().Advanced_Calculate(i).lblLenCoiledPart, 2)
     End Sub
 
+    ' A given spring of 2 mm music wire, outside diameter 18 mm, 60 mm free with hooks of 10 mm,
+    ' drawn to 140 and 160 mm: the 216 N this takes stress the wire to about 1300 N/mm², over the
+    ' 1000 allowed, and the check fails it (code 1).
+    <Fact>
+    Public Sub AnOverdrawnExtensionSpringOfGivenLengthsFailsTheStressCheck()
+        Dim i As New clsTensSpringC.Struct_TensSpgInputs With {.stdChoosen = 1, .G_SSC = 3, .G_SI = 1, .G_DI = 1, .G_ST = 1, .G_SL = 2,
+            .G_IAD = 1, .cbowiredia = 2, .txtod = 18, .txtfreelength = 60, .txtHookH = 10, .txtfulllength = 160, .txtWorkStrk = 20,
+            .txtmodulus = 81700, .cbosafety = 1, .txtmaterial = 1, .cbomaterial = 1, .endDia = 6.5}
+        Dim lOut As clsTensSpringC.Struct_TensSpgOutputs = New clsTensSpringC().Advanced_Calculate(i)
+        Assert.False(lOut.lblSprChkRes)
+        Assert.Contains("1", lOut.FailureString.Split({"##"}, StringSplitOptions.RemoveEmptyEntries))
+    End Sub
+
     ' An ANSI compression spring of 300 to 900 N with the buckling check asked for. Design
     ' criteria 1 finds the wire (9 mm stroke, 77.19 mm at the applied load); criteria 2 checks
     ' the given spring: wire 6 mm, outside diameter 37.5 mm, 6 active coils, free length FreeLength.
