@@ -2383,14 +2383,14 @@ L0:
                             DFmax = (Fmax * ln * 8 * lsd ^ 3) / (lwd ^ 4 * G)
                             ST = (DFmax * (Fmax - Fmin)) / Fmax
                             DFmin = DFmax - ST
-                            PL = RegionalObj1.FormatNumber(FL - ST, "0")
+                            PL = RegionalObj1.FormatNumber(FL + DFmin, "0")
                         ElseIf inputs.G_ST = 2 Then
                             PITCH = 0.35 * lsd
                             CL = (PITCH * ln) + lwd
                             DFmax = (Fmax * ln * 8 * lsd ^ 3) / (lwd ^ 4 * G)
                             ST = (DFmax * (Fmax - Fmin)) / Fmax
                             DFmin = DFmax - ST
-                            PL = RegionalObj1.FormatNumber(FL - ST, "0")
+                            PL = RegionalObj1.FormatNumber(FL + DFmin, "0")
                         End If
                         Lval = RegionalObj1.FormatNumber(1.6 * (lsd - lwd), "0.00")
                         Uval = RegionalObj1.FormatNumber(2.2 * (lsd - lwd), "0.00")

@@ -59,6 +59,17 @@ Public Class SpringCalculationTests
         Assert.Equal(41.2, New clsTensSpringC().Advanced_Calculate(i).lblLenCoiledPart, 2)
     End Sub
 
+    ' A given wire of 2 mm, outside diameter 18 mm, 8 close-wound coils and a free length of 37 mm,
+    ' at 50 to 100 N: the preload length is the free length and the preload deflection of about
+    ' 8.8 mm, rounded to whole millimetres, and the free length is the given one.
+    <Fact>
+    Public Sub AnExtensionSpringOfGivenCoilsAndFreeLengthKeepsItsFreeLength()
+        Dim i As New clsTensSpringC.Struct_TensSpgInputs With {.stdChoosen = 1, .G_SSC = 2, .G_SI = 1, .G_DI = 1, .G_ST = 1, .G_SL = 3,
+            .cbowiredia = 2, .txtod = 18, .txtTotCoils = 8, .txtfreelength = 37, .txtminimumforce = 50, .txtmaximumforce = 100,
+            .txtmodulus = 81700, .cbosafety = 1, .txtmaterial = 1, .cbomaterial = 1, .endDia = 6.5}
+        Assert.Equal(37, New clsTensSpringC().Advanced_Calculate(i).txtfreelength, 0)
+    End Sub
+
     ' A given spring of 2 mm music wire, outside diameter 18 mm, 60 mm free with hooks of 10 mm,
     ' drawn to 140 and 160 mm: the 216 N this takes stress the wire to about 1300 N/mm², over the
     ' 1000 allowed, and the check fails it (code 1).
