@@ -2643,8 +2643,8 @@ L0:
                     Select Case inputs.cboHookTypeListIndex
                         Case 5 '"Closed Loop 1/2"
                             FL = CL + 2 * HT_given
-                            ' The free length must be below the preload length. Otherwise Flag_1
-                            ' is set and the forces are not derived.
+                            ' The free length must be below the preload length. Otherwise the
+                            ' spring is marked failed and the forces are not derived.
                             If FL < PL Then
                                 DFmin = RegionalObj1.FormatNumber(PL - CL - 2 * HT_given, "")
                                 DFmax = DFmin + ST
@@ -2655,7 +2655,7 @@ L0:
                                 Fmax = (DFmax * lwd ^ 4 * G) / (ln * 8 * lsd ^ 3)
                                 Fmin = (DFmin * Fmax) / (ST + DFmin)
                             Else
-                                Flag_1 = 1
+                                Flag_check = 1
                             End If
                         Case Else
                             If HT_given >= Lval / 2 And HT_given <= Uval / 2 Then
@@ -2666,10 +2666,10 @@ L0:
                                     Fmax = (DFmax * lwd ^ 4 * G) / (ln * 8 * lsd ^ 3)
                                     Fmin = (DFmin * Fmax) / (ST + DFmin)
                                 Else
-                                    Flag_1 = 1
+                                    Flag_check = 1
                                 End If
                             Else
-                                Flag_1 = 1
+                                Flag_check = 1
                             End If
                     End Select
                 ElseIf inputs.G_SL = 2 Then

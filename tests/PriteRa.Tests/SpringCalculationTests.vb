@@ -83,6 +83,17 @@ Public Class SpringCalculationTests
         Assert.Contains("1", lOut.FailureString.Split({"##"}, StringSplitOptions.RemoveEmptyEntries))
     End Sub
 
+    ' A given spring of 2 mm music wire, outside diameter 18 mm and 8 coils, drawn to 80 and 100 mm,
+    ' with full-loop hooks of 3 mm, under the 7.7 mm at least that their window allows: no forces
+    ' are derived, and the spring fails the check.
+    <Fact>
+    Public Sub AnExtensionSpringOfGivenHooksOutsideTheirWindowFails()
+        Dim i As New clsTensSpringC.Struct_TensSpgInputs With {.stdChoosen = 1, .G_SSC = 3, .G_SI = 1, .G_DI = 1, .G_ST = 1, .G_SL = 1,
+            .G_IAD = 1, .cbowiredia = 2, .txtod = 18, .txtTotCoils = 8, .txtHookH = 3, .txtfulllength = 100, .txtWorkStrk = 20,
+            .txtmodulus = 81700, .cbosafety = 1, .txtmaterial = 1, .cbomaterial = 1, .endDia = 6.5}
+        Assert.False(New clsTensSpringC().Advanced_Calculate(i).lblSprChkRes)
+    End Sub
+
     ' An ANSI compression spring of 300 to 900 N with the buckling check asked for. Design
     ' criteria 1 finds the wire (9 mm stroke, 77.19 mm at the applied load); criteria 2 checks
     ' the given spring: wire 6 mm, outside diameter 37.5 mm, 6 active coils, free length FreeLength.
