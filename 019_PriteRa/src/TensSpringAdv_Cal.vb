@@ -1562,7 +1562,7 @@ L2:
                     End If
                     If ln >= 4.5 Then
                         Select Case HK
-                            Case 0, 1, 2, 3
+                            Case 0, 1, 2, 3, 5
                                 PL = (CL + DFmin) + (2 * HT)
                                 mHookHeight = HT
                                 GoTo L5
@@ -2095,7 +2095,7 @@ L0:
                     ' The coil threshold here is 2.
                     If ln >= 2 Then
                         Select Case HK
-                            Case 0, 1, 2, 3
+                            Case 0, 1, 2, 3, 5
                                 PL_cal = CL + DFmin + 2 * HT
                                 If PL_cal >= PL Then
                                     Exit Do

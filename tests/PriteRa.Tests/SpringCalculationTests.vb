@@ -33,6 +33,20 @@ Public Class SpringCalculationTests
         Assert.Contains("2##", lOut.FailureString)
     End Sub
 
+    ' An ANSI extension spring of music wire with closed half loops (hook 5), outside diameter
+    ' 20 mm, 50 to 150 N, 20 mm stroke to 100 mm: method 4 under a maximum deflection finds its
+    ' preload length, and method 5 its minimum force, as for the other hooks, and the spring passes.
+    <Theory>
+    <InlineData(4S, 1S, 3S)>
+    <InlineData(5S, 0S, 1S)>
+    Public Sub AnExtensionSpringWithClosedHalfLoopsIsFound(ByVal Method As Short, ByVal Constrained As Short, ByVal Constraint As Short)
+        Dim i As New clsTensSpringC.Struct_TensSpgInputs With {.stdChoosen = 1, .G_SSC = 1, .G_DT = Method, .G_DAD = Constrained,
+            .G_DSD = Constraint, .G_ST = 1, .G_IAD = 1, .G_DI = 1, .cboHookTypeListIndex = 5, .startDia = 0.7, .endDia = 6.5,
+            .txtminimumforce = 50, .txtmaximumforce = 150, .txtmodulus = 81700, .cbosafety = 1, .txtmaterial = 1, .cbomaterial = 1,
+            .txtod = 20, .txtWorkStrk = 20, .txtfulllength = 100, .txtprelength = 80, .txtminDeflection = 5, .txtmaxDeflection = 50}
+        Assert.True(New clsTensSpringC().Advanced_Calculate(i).lblSprChkRes)
+    End Sub
+
     ' A DIN hot-coiled extension spring of patented wire SH (material 4), outside diameter 100 mm,
     ' 1000 to 3000 N: the wires of 8 to 12 mm, allowed 0.45 × strength over 600 N/mm², are passed
     ' over and the 13 mm wire is taken.
