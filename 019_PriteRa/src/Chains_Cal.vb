@@ -1217,6 +1217,8 @@ Module Chains_Cal
         Dim Loop_j As Int32
         Dim ratio, ratio13 As Double
         Dim Rnd As Integer
+        ' As in the two-sprocket routine, this must run before any Out_ field is written.
+        ClearAllVariables()
         ' Code 12 follows the same rules per standard as in the two-sprocket routine.
         If StdChoosen = 1 Then
             If cNoOfStrands > 1 Then

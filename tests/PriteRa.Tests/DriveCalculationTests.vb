@@ -50,4 +50,19 @@ Public Class DriveCalculationTests
         Assert.Equal(0.0, lOut.Struct_Speed_S1)
     End Sub
 
+    ' An ISO 08A roller chain, one strand, 1 kW at 1000 rev/min, centre distance 500 mm.
+    Private Function Chain(ByVal Teeth1 As Double, ByVal Teeth2 As Double) As clsChainsC.Struct_ChainsOutputs
+        Return New clsChainsC().A_CALCULATE(2, 0, 0, 0, 0, 0, 1, 0, 1000, 1, 1, 1, 0, 0, 0, 0, Teeth1, Teeth2, 0, 1, 500, 0, 0, 2, 0, 0, 10, 10, 10)
+    End Function
+
+    ' Three sprockets of 19 teeth on 300 mm sides after a two-sprocket run: the 1-2 corrected
+    ' distance, which only the two-sprocket routine gives, is 0 and not the earlier run's.
+    <Fact>
+    Public Sub AThreeSprocketChainCarriesNoResultOfAnEarlierRun()
+        Assert.True(Chain(19, 38).Struct_CD12Corrected > 0)
+        Dim lOut As clsChainsC.Struct_ChainsOutputs = New clsChainsC().A_CALCULATE(2, 0, 0, 0, 0, 0, 1, 0, 1000, 1, 1, 1, 0, 0, 0, 0, 19, 19, 19, 1, 300, 300, 300, 3, 0, 0, 10, 10, 10)
+        Assert.Equal(120.0, lOut.Struct_ArcOfContact_S1)
+        Assert.Equal(0.0, lOut.Struct_CD12Corrected)
+    End Sub
+
 End Class
