@@ -1152,15 +1152,18 @@ Module Chains_Cal
                 X = (Out_PitchDiameter_S1 - Out_PitchDiameter_S2) / (2 * Out_CenterDistance_12)
             End If
 
-            ' atan(-X/√(1 - X²)) + π/2 is arccos X, and X must stay below 1 for the root. Because
-            ' the difference is absolute, S1 always gets 2·arccos X ≤ 180° and S2 gets the
-            ' remainder. S1 is formatted to whole degrees first, so the pair always adds to 360°.
-            ' For example d1 = 77.16, d2 = 153.79 and a = 500 give X = 0.0766, hence 171° and
-            ' 189°.
+            ' atan(-X/√(1 - X²)) + π/2 is arccos X, and X must stay below 1 for the root. The
+            ' smaller sprocket gets 2·arccos X ≤ 180° and the larger one the remainder. The arc
+            ' is formatted to whole degrees first, so the pair always adds to 360°. For example
+            ' d1 = 77.16, d2 = 153.79 and a = 500 give X = 0.0766, hence 171° and 189°.
             If (X < 1) Then
                 Out_ArcOfContact_S1 = 2 * ((Math.Atan(-X / Math.Sqrt(-X * X + 1)) + 2 * Math.Atan(1)) * (180 / PI))
                 Out_ArcOfContact_S1 = regionalObj.FormatNumber(Out_ArcOfContact_S1, "0")
                 Out_ArcOfContact_S2 = 360 - Out_ArcOfContact_S1
+                If Out_PitchDiameter_S1 > Out_PitchDiameter_S2 Then
+                    Out_ArcOfContact_S2 = Out_ArcOfContact_S1
+                    Out_ArcOfContact_S1 = 360 - Out_ArcOfContact_S2
+                End If
             Else
                 Out_ArcOfContact_S1 = 0
                 Out_ArcOfContact_S2 = 0

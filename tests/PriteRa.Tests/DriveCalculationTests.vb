@@ -55,6 +55,13 @@ Public Class DriveCalculationTests
         Return New clsChainsC().A_CALCULATE(2, 0, 0, 0, 0, 0, 1, 0, 1000, 1, 1, 1, 0, 0, 0, 0, Teeth1, Teeth2, 0, 1, 500, 0, 0, 2, 0, 0, 10, 10, 10)
     End Function
 
+    ' 38 teeth driving 19: the larger sprocket 1 takes the arc over 180 degrees (189), sprocket 2 the rest.
+    <Fact>
+    Public Sub ASpeedIncreasingChainGivesTheLargerSprocketTheLargerArc()
+        Dim lOut As clsChainsC.Struct_ChainsOutputs = Chain(38, 19)
+        Assert.Equal({189.0, 171.0}, {lOut.Struct_ArcOfContact_S1, lOut.Struct_ArcOfContact_S2})
+    End Sub
+
     ' Three sprockets of 19 teeth on 300 mm sides after a two-sprocket run: the 1-2 corrected
     ' distance, which only the two-sprocket routine gives, is 0 and not the earlier run's.
     <Fact>
