@@ -1965,9 +1965,9 @@ Module Chains_Cal
         Dim temp_NoOfTeeth_S1 As Double
 
         tempcpower = bChainPowerRating
-        ' The tooth factor is (19/z)^1.08: 1 at 19 teeth, 0.74 at 25 and 1.29 at 15. A zero tooth
-        ' count makes it infinite.
-        dChainPowerRating = (19 / aNoOfTeeth_S1) ^ 1.08
+        ' The tooth factor is (z/19)^1.08, as in the ANSI tooth factor table: 1 at 19 teeth, 1.35
+        ' at 25 and 0.77 at 15.
+        dChainPowerRating = (aNoOfTeeth_S1 / 19) ^ 1.08
         Out_ToothCorrectionFactor = dChainPowerRating
         If aNoOfStrands = 1 Then
             Out_MultipleStrandFactor = 1

@@ -62,6 +62,15 @@ Public Class DriveCalculationTests
         Assert.Equal({189.0, 171.0}, {lOut.Struct_ArcOfContact_S1, lOut.Struct_ArcOfContact_S2})
     End Sub
 
+    ' The tooth factor (z1/19)^1.08 raises the rating of a small sprocket of more than 19 teeth.
+    <Fact>
+    Public Sub AnIsoChainRatingRisesWithTheTeethOfTheSmallSprocket()
+        Dim lAt19 As Double = Chain(19, 38).Struct_CalCorrectedPower
+        Dim lOut As clsChainsC.Struct_ChainsOutputs = Chain(25, 50)
+        Assert.Equal((25 / 19) ^ 1.08, lOut.Struct_ToothCorrectionFactor, 9)
+        Assert.Equal(lAt19 * (25 / 19) ^ 1.08, lOut.Struct_CalCorrectedPower, 6)
+    End Sub
+
     ' Three sprockets of 19 teeth on 300 mm sides after a two-sprocket run: the 1-2 corrected
     ' distance, which only the two-sprocket routine gives, is 0 and not the earlier run's.
     <Fact>

@@ -45,7 +45,7 @@ Public Class DriveTests
     ' Chain, default design (16A, 25 teeth, 1000 rev/min, transmission ratio 2): the first sprocket's
     ' pitch circle diameter is p / sin(180 deg / z1), the second sprocket has twice its teeth; the
     ' corrected power is the 16A rating in hp at 1000 rev/min (linear between 43.8462 at 900 and
-    ' 33.8694 at 1200) times the tooth factor (19 / 25)^1.08 and 0.746 kW/hp.
+    ' 33.8694 at 1200) times the tooth factor (25 / 19)^1.08 and 0.746 kW/hp.
     <Fact>
     Public Sub ChainDefaultDesignGivesThePitchCircleOfEachSprocket()
         Chain.modIOVariables.StdChoosen = 2
@@ -63,7 +63,7 @@ Public Class DriveTests
         Assert.True(pitch > 0 AndAlso teeth1 > 0 AndAlso teeth2 > 0)
         Assert.Equal(pitch / Math.Sin(Math.PI / teeth1), pcd1, 4)
         Assert.Equal(2 * teeth1, teeth2)
-        Assert.Equal((43.8462 + (33.8694 - 43.8462) * 100 / 300) * (19 / 25) ^ 1.08 * 0.746, corrected / 1000, 2)
+        Assert.Equal((43.8462 + (33.8694 - 43.8462) * 100 / 300) * (25 / 19) ^ 1.08 * 0.746, corrected / 1000, 2)
     End Sub
 
     ' Timing belt, default design (L belt, 9.525 mm pitch, 10 teeth, ratio 1): both pulleys get
