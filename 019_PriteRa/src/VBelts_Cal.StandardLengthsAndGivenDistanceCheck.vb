@@ -654,12 +654,12 @@ Partial Module VBelts_Cal
         Else
             Try
                 ' BL_max must be set before this call, because getStdCBL stops scanning at that
-                ' length. Any exception from the lookup is swallowed, and out_stdBeltPitchLength
-                ' keeps what getStdCBL last assigned to it.
+                ' length. An exception from the lookup goes on to Calculate, which reports it as
+                ' failure 4 as it does for the two-pulley lookup.
                 out_stdBeltPitchLength = getStdCBL(t1StdChoosen, t1GrooveProfile, t1SectionID, out_BeltPitchLength, BL_max)
 
             Catch ex As Exception
-
+                Throw
             End Try
         End If
         ' Correction runs only when FailureString is empty. Codes left over from earlier calls
