@@ -181,9 +181,9 @@ Partial Module VBelts_Cal
             Dim DA2 As New SQLiteDataAdapter
             Dim DS2 As New DataSet
             CMD.Connection = VBeltInterpolation.rado
-            ' Tempstr1 and its @BeltType parameter are reused here. The parameter stays on CMD
-            ' until the Clear before Tempstr2, so this fill returns the same groove rows as the
-            ' first query.
+            ' Tempstr1 is reused here. The pulley parameter routine above has set it to the
+            ' belt length table (tblName3), so this fill returns the length rows; the unused
+            ' @BeltType parameter stays on CMD until the Clear before Tempstr2.
             CMD.CommandText = Tempstr1
             DA2.SelectCommand = CMD
             DA2.Fill(DS2)

@@ -391,7 +391,8 @@ Partial Module VBelts_Cal
                     GrooveFieldNo = 13 + 2 * cSectionID
                 End If
             End If
-            ' Rows(0) requires the groove query to have returned at least one row. Code 5 is
+            ' Tempstr1 is the belt length table here, set by the pulley parameter routine above,
+            ' and row 0 holds the shortest standard length of the section. Code 5 is
             ' raised when the value in that column exceeds the computed pitch length.
             If CDbl(Records.Tables(0).Rows(0).Item(GrooveFieldNo)) > out_BeltPitchLength Then
                 FailureNumber = 5
