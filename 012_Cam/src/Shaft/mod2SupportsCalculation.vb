@@ -58,9 +58,7 @@ Module mod2SupportsCalculation
     '' This routine will call other individual calculations routine to perform all defined calculations
 
     Public Sub calculationForTwoSupports()
-        ' Each step has its own empty error handler, so a failing step returns quietly and the
-        ' next step runs with whatever it left behind. An error raised here just ends the run.
-        On Error GoTo err_Handler
+        ' An error in any step ends the run and goes on to the caller.
 
         ' Defaults apply only when EditFlag is False: steel values when no material is named, and
         ' E and Rho alone when a named material left them at 0.
@@ -100,7 +98,6 @@ err_Handler:
 
     '' This routine will distance from the first element to all the elements defined in the shaft
     Public Sub calculateElementDistanceFromFirstElement()
-        On Error GoTo err_Handler
         Dim j, k As Short
         Dim shaftLength As Double
         Dim shaftElementCount As Short
@@ -130,7 +127,6 @@ err_Handler:
 
     ''This routine will distance from the first element to all the loads defined in the shaft
     Public Sub calculateLoadDistanceFromFirstElement()
-        On Error GoTo err_Handler
         Dim i As Short, j As Short, k As Short
         Dim shaftElementCount As Short
         Dim loadCount As Short
@@ -173,7 +169,6 @@ err_Handler:
 
     ''This routine will distance from the first element to all the supports defined in the shaft
     Public Sub calculateSupportDistanceFromFirstElement()
-        On Error GoTo err_Handler
         Dim i As Short, j As Short, k As Short
         Dim shaftElementCount As Short
         Dim supportCout As Short
@@ -213,7 +208,6 @@ err_Handler:
 
     '' This routine performs calculations on shaft elements for section parameters
     Public Sub calculateSectionParameters()
-        On Error GoTo err_Handler
         Dim diameter As Double
         Dim itr As Short
         Dim shaftElementCount As Short
@@ -256,7 +250,6 @@ err_Handler:
 
     ''This routine calculates the weights of every element in the shaft (Kg)
     Public Sub calculateWeight()
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim sectionWeight As Double
         Dim diameter As Double
@@ -304,7 +297,6 @@ err_Handler:
         ' The 1e-9 turns mm² · mm into m³, and the 9.81 turns mass into a weight force, so Rho is
         ' taken per cubic metre. Example: d = 50 mm, length 1000 mm, Rho = 7850 gives 1.9635e-3
         ' m³, 15.41 kg and 151.2.
-        On Error GoTo err_Handler
         ''weight of the element
         calculateSectionWeight = Rho * (3.14159265358979 * sectionDiameter ^ 2 / 4) * sectionLength * (9.81 / 1000000000)
         Exit Function
@@ -313,7 +305,6 @@ err_Handler:
 
     ''This routine calculates the total shaft length
     Private Function calculateShaftLength() As Double
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim shaftLength As Double
         Dim shaftElementCount As Short
@@ -338,7 +329,6 @@ err_Handler:
     ''due to all the loads and weight in the shaft
     '''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Private Sub calculateReactionAtSupports()
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
         Dim shaftElementCount As Short
@@ -469,7 +459,6 @@ err_Handler:
     ''This routine calculates the total radial force in the shaft
     Private Function calculateTotalRadialForce(Plane As Short) As Double
         ' Plane 1 sums the XY forces and plane 2 the XZ forces; any other value returns 0.
-        On Error GoTo err_Handler
         Dim itr As Short, loadCount As Double
         Dim totalRadialForce As Double
 
@@ -498,7 +487,6 @@ err_Handler:
     ''This routine calculates the total bending moment in the shaft
     Private Function calculateTotalBendingMoment(Plane As Short) As Double
         ' Plane 1 sums the XY couples and plane 2 the XZ couples; any other value returns 0.
-        On Error GoTo err_Handler
         Dim itr As Short, loadCount As Double
         Dim totalBendingMoment As Double
 
@@ -528,7 +516,6 @@ err_Handler:
 
     ''This routine initialises the variables required for deflection calculations
     Private Sub calculateRotationAtSupports()
-        On Error GoTo err_Handler
 
         ''initialise the variables
 
@@ -570,7 +557,6 @@ err_Handler:
     Private Sub calculateMomentForRadialForce()
         ' Moments are those of a simply supported span under each in-span radial load, taken at
         ' every element end inside the span and under the load.
-        On Error GoTo err_Handler
         Dim itr As Short, itr1 As Short
         Dim elementCount As Short
         Dim loadCount As Short
@@ -672,7 +658,6 @@ err_Handler:
     ''in X-Y Plane
 
     Private Sub calculateRotationRadialForceXY(loadIndex As Short)
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
         Dim atr As Short
@@ -912,7 +897,6 @@ err_Handler:
     ''' same.
     ''' </summary>
     Private Sub calculateRotationRadialForceXZ(loadIndex As Short)
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
         Dim atr As Short
@@ -1113,7 +1097,6 @@ err_Handler:
 
     ''This routine calculates the moment of bending moments (radial & other-than) between the supports
     Private Sub calculateMomentForBendingMoment()
-        On Error GoTo err_Handler
         Dim elementCount As Short
         Dim loadCount As Short
         Dim momentRowCnt As Short
@@ -1275,7 +1258,6 @@ err_Handler:
         ''This Method calculates axial loading (i.e radial, axial),
         ''bending moment due to these loading
         ''********************************************************
-        On Error GoTo err_Handler
         Dim elementCount As Short
         Dim loadCount As Short
         Dim jitr As Short
@@ -1557,7 +1539,6 @@ err_Handler:
         ''This Method calculates axial loading (i.e radial, axial),
         ''bending moment due to these loading
         ''********************************************************
-        On Error GoTo err_Handler
         ' This mirrors calculateRotationBendingMomentXY using the XZ moments (column 1). It resets
         ' mftRows and MomentForceTable, which the caller then totals for XZ.
         Dim elementCount As Short
@@ -1828,7 +1809,6 @@ err_Handler:
         ' Returns the self-weight moment at xDistance mm from support mSupportNumber. It is
         ' temporaryReaction·x minus the moments of the weight pieces between the support and the
         ' point, divided by 1000.
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
         Dim atr As Short
@@ -1963,9 +1943,8 @@ err_Handler:
     ''This routine calculates and returns the maximum of moment of weight that's defined in between the support points
     Private Function findMaximumMomentDueToWeight(ByVal dist1 As Double, ByVal dist2 As Double, ByVal mSupportNumber As Short, ByVal nSupportNumber As Short) As Double
         ' dist1 and dist2 are offsets in mm from support mSupportNumber and are used as indices
-        ' into the per-millimetre array. itr is Short, so offsets past 32,767 overflow into the
-        ' handler, and the function returns 0.
-        On Error GoTo err_Handler
+        ' into the per-millimetre array. itr is Short, so offsets past 32,767 overflow and the
+        ' error goes on to the caller.
         Dim itr As Short
         Dim maxMoment As Double
 
@@ -1991,7 +1970,6 @@ err_Handler:
 
 
     Private Sub OverHangInitialMoment_RadialForce()
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
         Dim elementCount As Short
@@ -2104,7 +2082,6 @@ err_Handler:
     End Sub
 
     Private Sub calculateOverHangInitialRotation_RadialForceXY(loadDistance As Double, loadIndex As Short, distCnt As Short)
-        On Error GoTo err_Handler
         Dim shaftElementCount As Short
         Dim loadCount As Short
         Dim supportsCount As Short
@@ -2335,7 +2312,6 @@ err_Handler:
     ''' momentSupportXZ and column 1 of MomentLoadCrossSection.
     ''' </summary>
     Private Sub calculateOverHangInitialRotation_RadialForceXZ(loadDistance As Double, loadIndex As Short, distCnt As Short)
-        On Error GoTo err_Handler
         Dim shaftElementCount As Double
         Dim loadCount As Double
         Dim supportsCount As Double
@@ -2557,7 +2533,6 @@ err_Handler:
     End Sub
 
     Private Sub OverHangInitialMoment_BendingMoment()
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
         Dim loadCount As Short
@@ -2664,7 +2639,6 @@ err_Handler:
     ''' single triangle.
     ''' </summary>
     Private Sub calculateOverHangInitialRotation_BendingMomentXY(ByVal loadDistance As Double, ByVal loadCnt As Short, ByVal loadNumber As Short, ByVal distCnt As Short)
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
 
@@ -2858,7 +2832,6 @@ err_Handler:
     ''' momentSupportXZ.
     ''' </summary>
     Private Sub calculateOverHangInitialRotation_BendingMomentXZ(ByVal loadDistance As Double, ByVal loadCnt As Short, ByVal loadNumber As Short, ByVal distCnt As Short)
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
 
@@ -3048,7 +3021,6 @@ err_Handler:
     End Sub
 
     Private Sub OverHangFinalMoment_RadialForce()
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
         Dim loadCount As Short
@@ -3137,7 +3109,6 @@ err_Handler:
     ''' and the rest take two rows each.
     ''' </summary>
     Private Sub calculateOverHangFinalRotation_RadialForceXY(loadDistance As Double, loadIndex As Short, distCnt As Short)
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
         Dim loadCount As Short
@@ -3335,7 +3306,6 @@ err_Handler:
     ''' momentSupportXZ.
     ''' </summary>
     Private Sub calculateOverHangFinalRotation_RadialForceXZ(loadDistance As Double, loadIndex As Short, distCnt As Short)
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
         Dim loadCount As Short
@@ -3527,7 +3497,6 @@ err_Handler:
     End Sub
 
     Private Sub OverHangFinalMoment_BendingMoment()
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
         Dim loadCount As Short
@@ -3621,7 +3590,6 @@ err_Handler:
     ''' triangle.
     ''' </summary>
     Private Sub calculateOverhangFinalRotation_BendingMomentXY(ByVal loadDistance As Double, ByVal loadCnt As Short, ByVal loadNumber As Short, ByVal distCnt As Short)
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
 
@@ -3816,7 +3784,6 @@ err_Handler:
     ''' momentSupportXZ.
     ''' </summary>
     Private Sub calculateOverhangFinalRotation_BendingMomentXZ(ByVal loadDistance As Double, ByVal loadCnt As Short, ByVal loadNumber As Short, ByVal distCnt As Short)
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
 
@@ -4008,7 +3975,6 @@ err_Handler:
 
     ''This method calculates rotation due to UDL between the supports
     Private Sub calculateRotationDueToUDL(ByVal mSupportNumber As Short, ByVal nSupportNumber As Short)
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
         Dim lastRow As Short
@@ -4552,7 +4518,6 @@ err_Handler:
 
     ''This method calculates rotation due to the weight of the overhang before the first support
     Private Sub calculateOverHangInitial_RotationUDL(ByVal mSupportNumber As Short, ByVal nSupportNumber As Short)
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
         Dim jitr As Short
@@ -4845,7 +4810,6 @@ err_Handler:
 
     ''This method calculates rotation due to the weight of the overhang after the second support
     Private Sub calculateOverHangFinal_RotationUDL(ByVal mSupportNumber As Short, ByVal nSupportNumber As Short)
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
         Dim jitr As Short
@@ -5130,7 +5094,6 @@ err_Handler:
 
     ''This function returns the least moment of inertia between the two supports
     Private Function LeastMOI_BetweenSupports(ByVal mSupportNumber As Short, ByVal nSupportNumber As Short) As Double
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim jtr As Short
         Dim shaftElementCount As Short
@@ -5178,7 +5141,6 @@ err_Handler:
     ''This function calculates the moment due to unit weight
     ''and returns the magnitude for X moment
     Private Function calculateMomentDueToUnitWeight(ByVal X_Moment As Double) As Double
-        On Error GoTo err_Handler
         Dim itr As Short
         Dim momentDueWeight As Double
         Dim distance As Double
