@@ -112,6 +112,30 @@ Public Class ResultsTests
             End Sub)
     End Sub
 
+    ' Update of a worm pair with no part selected: the part step stops at the empty selection and
+    ' throws to Create's handler, which reports it, instead of modelling whatever document is active.
+    <Fact>
+    Public Sub WormGearUpdateWithNothingSelectedFails()
+        WormGear.modIOVariables.StdChoosen = 2
+        WormGear.modIOVariables.EditFlag = False
+        Dim Clock As Timer = Answering(Function(Open)
+                                           If Open.GetType().Name <> "MessageBoxForm" Then Return False
+                                           Open.Close()
+                                           Return True
+                                       End Function)
+        WithDialog(New WormGear.frmWormGear(),
+            Sub(f)
+                WormGear.modIOVariables.EditFlag = True
+                Clock.Start()
+                Try
+                    Assert.ThrowsAny(Of Exception)(Sub() CType(f, Object).CreatePart())
+                Finally
+                    Clock.Dispose()
+                    WormGear.modIOVariables.EditFlag = False
+                End Try
+            End Sub)
+    End Sub
+
     ' The default worm pair has a two-start worm (z1 = 2): the worm part gets two thread starts.
     <Fact>
     Public Sub TwoStartWormGivesATwoStartPart()

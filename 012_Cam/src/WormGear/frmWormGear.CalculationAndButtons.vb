@@ -215,9 +215,14 @@ Partial Friend Class frmWormGear
     End Sub
     Private Sub btnCreate_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnCreate.Click
 
-        ' The form is hidden while the part is built. It is closed only after CreatePart returns.
+        ' The form is hidden while the part is built and closed once CreatePart has returned or
+        ' its failure has been shown.
         Me.Hide()
-        Call CreatePart()
+        Try
+            Call CreatePart()
+        Catch ex As Exception
+            MsgBox(errGeneric, MsgBoxStyle.Information, Me.Text)
+        End Try
         Me.Close()
 
     End Sub

@@ -18,14 +18,11 @@ Namespace WormGear
 
         ''' <summary>
         ''' Returns ModelABlock's result as text: "0" once both parts are modelled, or "1" from the
-        ''' first part that failed. On Error Resume Next lets any failing call fall through to the
-        ''' next statement.
+        ''' first part that failed. Any other failing call ends the routine and goes on to the caller.
         ''' </summary>
         Public Function CreatePart() As String
             'The function creates the part files for the worm and the worm gear.
             'It creates the part files each time.
-
-            On Error Resume Next
 
             Dim objOldAssemblyDocument As SolidEdge.Assembly.Interop.AssemblyDocument
             Dim objOldSyncAssemblyDocument As SolidEdge.Assembly.Interop.AssemblyDocument
