@@ -224,11 +224,13 @@ L0:
                 End If
 
                 ' Spring index search. SI starts at the value SetVar gave it and rises in steps of
-                ' 0.1 up to SI_Var. SI is not reset between rows or passes, so each later wire
-                ' diameter picks up the index where the previous one left it. For reference, the
+                ' 0.1 up to SI_Var. Each later wire diameter picks up the index where the previous
+                ' one left it; after a row that ran past SI_Var, SetVar gives the starting value
+                ' again, so the next wire is searched too. For reference, the
                 ' Wahl factor computed in this loop is (4C − 1)/(4C − 4) + 0.615/C. For C = 4 that
                 ' is 1.25 + 0.154 = 1.404, and for C = 8 it is 1.107 + 0.077 = 1.184. C = 1 would
                 ' divide by zero, but SI only rises from its starting value of 3 or 4 here.
+                If SI > SI_Var Then SetVar(Inputs)
                 Do While SI <= SI_Var
                     ' calculate permissible maximum torsional stress and wahls factor
                     WF = (((4 * SI) - 1) / (4 * SI - 4)) + (0.615 / SI)
@@ -606,6 +608,8 @@ L5:
                 End If
 
 
+                ' A row whose index loop ran past SI_Var leaves the next one the starting index.
+                If SI > SI_Var Then SetVar(Inputs)
                 Do While SI <= SI_Var
                     ' calculate permissible maximum torsional stress and wahls factor
                     WF = (((4 * SI) - 1) / (4 * SI - 4)) + (0.615 / SI)

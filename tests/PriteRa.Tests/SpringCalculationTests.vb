@@ -168,4 +168,18 @@ Public Class SpringCalculationTests
         End Using
     End Sub
 
+    ' A light spring of 1 to 2 N whose inside diameter must reach 20 mm: the thin wires run
+    ' through every index short of it, and the search goes on to the thicker ones, static or
+    ' under fatigue, and finds one that passes.
+    <Theory>
+    <InlineData(1S)>
+    <InlineData(2S)>
+    Public Sub ACompressionSpringSearchGoesOnAfterAWireThatRanThroughEveryIndex(ByVal Loading As Short)
+        Dim i As clsCompSpringC.Struct_CompSpgInputs = CompressionInputs(1, 1, 0)
+        i.LOADING = Loading : i.DESIGN_METHOD = 2 : i.optspringdia_1_1 = True : i.txtminimumforce = 1 : i.txtmaximumforce = 2
+        Dim lOut As clsCompSpringC.Struct_CompSpgOutPuts = New clsCompSpringC().Advanced_Calculate(i)
+        Assert.True(lOut.lblstrengthcheck, lOut.FailureString)
+        Assert.True(lOut.txtid >= 20)
+    End Sub
+
 End Class
