@@ -318,9 +318,9 @@ L3:
                         S_Ratio = RegionalObj.FormatNumber((Pitch - lwd) / Pitch, "0.00")
                         D_Ratio = RegionalObj.FormatNumber((Pitch / lsd), "0.00")
                         SD_Ratio = S_Ratio / D_Ratio
-                        If SDL > Inputs.txtfulllength_1 Then
+                        If SDL > FullLength Then
                             GoTo L4
-                        ElseIf SDL < Inputs.txtfulllength_1 And (LN - 2 >= LN_Var) Then
+                        ElseIf SDL < FullLength And (LN - 2 >= LN_Var) Then
                             If (SD_Ratio > 0.95 And SD_Ratio < 1.05) = False Then
                                 GoTo L11
                             Else
@@ -339,7 +339,7 @@ L3:
                         If Inputs.optspringdia_1_1 Then
                             If Pitch >= 0.3 * lsd And Pitch <= 0.6 * lsd Then
                                 If lsd >= Inputs.txtmindia + lwd Then
-                                    If SDL > Inputs.txtfulllength_1 Or (LN - 2 < LN_Var) Then
+                                    If SDL > FullLength Or (LN - 2 < LN_Var) Then
                                         Flag_2 = 1
                                         GoTo L4
                                     Else
@@ -354,7 +354,7 @@ L3:
                         ElseIf Inputs.optspringdia_1_2 Then
                             If Pitch >= 0.3 * lsd And Pitch <= 0.6 * lsd Then
                                 If lsd <= Inputs.txtmaxdia - lwd Then
-                                    If SDL > Inputs.txtfulllength_1 Or (LN - 2 < LN_Var) Then
+                                    If SDL > FullLength Or (LN - 2 < LN_Var) Then
                                         Flag_2 = 1
                                         GoTo L4
                                     Else
@@ -399,7 +399,7 @@ L11:
                 FailureString = FailureString + CStr(FailureNumber) + "##"
             End If
 
-            If SDL > Inputs.txtfulllength_1 Then
+            If SDL > FullLength Then
                 Check_flag = 1
                 FailureNumber = 3
                 FailureString = FailureString + CStr(FailureNumber) + "##"
@@ -438,7 +438,7 @@ L11:
                 FailureString = FailureString + CStr(FailureNumber) + "##"
             End If
 
-            If SDL > Inputs.txtfulllength_1 Then
+            If SDL > FullLength Then
                 Check_flag = 1
                 FailureNumber = 3
                 FailureString = FailureString + CStr(FailureNumber) + "##"
@@ -644,9 +644,9 @@ L5:
                         S_Ratio = RegionalObj.FormatNumber((Pitch - lwd) / Pitch, "0.00")
                         D_Ratio = RegionalObj.FormatNumber((Pitch / lsd), "0.00")
                         SD_Ratio = S_Ratio / D_Ratio
-                        If SDL > Inputs.txtfulllength_1 Then
+                        If SDL > FullLength Then
                             GoTo L4
-                        ElseIf SDL < Inputs.txtfulllength_1 And (LN - 2 >= LN_Var) Then
+                        ElseIf SDL < FullLength And (LN - 2 >= LN_Var) Then
                             If (SD_Ratio > 0.95 And SD_Ratio < 1.05) = False Then
                                 GoTo L2
                             Else
@@ -661,7 +661,7 @@ L5:
                         If Inputs.optspringdia_1_1 Then
                             If lsd >= (Inputs.txtmindia + lwd) Then
                                 If Pitch >= (0.3 * lsd) And Pitch <= (0.6 * lsd) Then
-                                    If SDL > Inputs.txtfulllength_1 Or (LN - 2 < LN_Var) Then
+                                    If SDL > FullLength Or (LN - 2 < LN_Var) Then
                                         Flag_2 = 1
                                         GoTo L4
                                     Else
@@ -677,7 +677,7 @@ L5:
 
                             If lsd <= (Inputs.txtmaxdia - lwd) Then
                                 If Pitch >= (0.3 * lsd) And Pitch <= (0.6 * lsd) Then
-                                    If SDL > Inputs.txtfulllength_1 Or (LN - 2 < LN_Var) Then
+                                    If SDL > FullLength Or (LN - 2 < LN_Var) Then
                                         Flag_2 = 1
                                         GoTo L4
                                     Else
@@ -717,7 +717,7 @@ L2:
             FailureString = FailureString + CStr(FailureNumber) + "##"
 
         End If
-        If SDL > Inputs.txtfulllength_1 Then
+        If SDL > FullLength Then
             Check_flag = 1
             FailureNumber = 3
             FailureString = FailureString + CStr(FailureNumber) + "##"
@@ -1409,7 +1409,7 @@ L4:
             FailureString = FailureString + CStr(FailureNumber) + "##"
 
         End If
-        If SDL > Inputs.txtfulllength_1 Then
+        If SDL > FullLength Then
             Check_flag = 1
             FailureNumber = 3
             FailureString = FailureString + CStr(FailureNumber) + "##"
@@ -2022,7 +2022,7 @@ L4:
                 FailureString = FailureString + CStr(FailureNumber) + "##"
 
             End If
-            If SDL > Inputs.txtfulllength_1 Then
+            If SDL > lFL - DFmin - St Then
                 Check_flag = 1
                 FailureNumber = 3
                 FailureString = FailureString + CStr(FailureNumber) + "##"
@@ -2272,7 +2272,7 @@ L0:
                 FailureNumber = 2
                 FailureString = FailureString + CStr(FailureNumber) + "##"
             End If
-            If SDL > Inputs.txtfulllength_1 Then
+            If SDL > FullLength Then
                 Check_flag = 1
                 FailureNumber = 3
                 FailureString = FailureString + CStr(FailureNumber) + "##"
@@ -2317,7 +2317,7 @@ L0:
                 FailureNumber = 2
                 FailureString = FailureString + CStr(FailureNumber) + "##"
             End If
-            If SDL > Inputs.txtfulllength_1 Then
+            If SDL > FullLength Then
                 Check_flag = 1
                 FailureNumber = 3
                 FailureString = FailureString + CStr(FailureNumber) + "##"

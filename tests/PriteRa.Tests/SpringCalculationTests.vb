@@ -182,4 +182,18 @@ Public Class SpringCalculationTests
         Assert.True(lOut.txtid >= 20)
     End Sub
 
+    ' The given spring with a free length of 70 mm, checked under fatigue (criteria 2) or from its
+    ' length at preload of 66 mm and 9 mm stroke (criteria 3), reaches 56.5 or 57 mm at the
+    ' applied load, under its solid length of 57.78 mm: it fails (code 3), whatever length at
+    ' the applied load an earlier design left in the inputs (77.19 mm).
+    <Theory>
+    <InlineData(2S, 2S, 1S)>
+    <InlineData(3S, 1S, 0S)>
+    <InlineData(3S, 2S, 1S)>
+    Public Sub ACompressionSpringThatGoesSolidBeforeItsDerivedFullLengthFails(ByVal Criteria As Short, ByVal Loading As Short, ByVal Fatigue As Short)
+        Dim i As clsCompSpringC.Struct_CompSpgInputs = CompressionInputs(Criteria, 1, 70)
+        i.LOADING = Loading : i.cboFatigue_1 = Fatigue : i.cboAssemblyInput = 1 : i.txtprelength_1 = 66
+        Assert.Contains("3", New clsCompSpringC().Advanced_Calculate(i).FailureString.Split(New String() {"##"}, StringSplitOptions.None))
+    End Sub
+
 End Class
