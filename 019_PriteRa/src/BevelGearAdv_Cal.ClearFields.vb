@@ -113,7 +113,7 @@ Partial Module BevelGearAdv_Cal
         u = 0 : u_v = 0 : Z_1 = 0 : Z_2 = 0 : ZV_1 = 0 : ZV_2 = 0 : ZV_n1 = 0 : ZV_n2 = 0
         b = 0 : b1 = 0 : b2 = 0 : b_eff = 0
         M_mn = 0 : M_et = 0 : M_mt = 0 : M_en = 0 : P_et = 0
-        h_fo1 = 0 : h_ao1 = 0 : h_am1 = 0 : h_fm1 = 0 : h_am2 = 0 : h_fm2 = 0
+        h_fo1 = 0 : h_ao1 = 0 : h_fo2 = 0 : h_ao2 = 0 : h_am1 = 0 : h_fm1 = 0 : h_am2 = 0 : h_fm2 = 0
         d_a1 = 0 : d_a2 = 0 : d_f1 = 0 : d_f2 = 0 : d_m1 = 0 : d_m2 = 0 : d_e1 = 0 : d_e2 = 0
         d_b1 = 0 : d_b2 = 0 : d_v1 = 0 : d_v2 = 0 : d_vn1 = 0 : d_vn2 = 0 : d_va1 = 0 : d_va2 = 0 : d_van1 = 0 : d_van2 = 0
         d_vb1 = 0 : d_vb2 = 0 : d_vbn1 = 0 : d_vbn2 = 0 : d_vf1 = 0 : d_vf2 = 0

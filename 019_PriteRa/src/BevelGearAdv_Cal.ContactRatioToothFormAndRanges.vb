@@ -93,30 +93,30 @@ Partial Module BevelGearAdv_Cal
 
             ' DC = 1 takes the profile shift from input; otherwise it comes from the virtual tooth
             ' count. Example: ZV_1 = 20 gives (14 − 20) / 17 ≈ −0.353. The gear always gets the
-            ' opposite shift, and each total tooth height stays h_fo1 + h_ao1 whatever the shift.
+            ' opposite shift, and each member's tooth height stays its h_fo + h_ao, whatever shift.
             If inputs.DC = 1 Then
                 x_hm1 = inputs.UnitCorrection
                 x_hm2 = -x_hm1
                 h_am1 = h_fo1 + x_hm1
-                h_am2 = h_fo1 + x_hm2
+                h_am2 = h_fo2 + x_hm2
                 h_fm1 = h_ao1 - x_hm1
-                h_fm2 = h_ao1 - x_hm2
+                h_fm2 = h_ao2 - x_hm2
             Else
                 x_hm1 = (14.0# - ZV_1) / 17.0#
                 x_hm2 = -x_hm1
                 h_am1 = h_fo1 + x_hm1
-                h_am2 = h_fo1 + x_hm2
+                h_am2 = h_fo2 + x_hm2
                 h_fm1 = h_ao1 - x_hm1
-                h_fm2 = h_ao1 - x_hm2
+                h_fm2 = h_ao2 - x_hm2
             End If
 
             ToothHeightP = h_am1 + h_fm1
             ToothHeightG = h_am2 + h_fm2
 
             d_a1 = d_e1 + 2 * (h_ao1 + x_hm1) * Math.Cos(Delta_1 * (Math.PI / 180))
-            d_a2 = d_e2 + 2 * (h_ao1 + x_hm2) * Math.Cos(Delta_2 * (Math.PI / 180))
+            d_a2 = d_e2 + 2 * (h_ao2 + x_hm2) * Math.Cos(Delta_2 * (Math.PI / 180))
             d_f1 = d_e1 - 2 * (h_fo1 + x_hm1) * Math.Cos(Delta_1 * (Math.PI / 180))
-            d_f2 = d_e2 - 2 * (h_fo1 + x_hm2) * Math.Cos(Delta_2 * (Math.PI / 180))
+            d_f2 = d_e2 - 2 * (h_fo2 + x_hm2) * Math.Cos(Delta_2 * (Math.PI / 180))
 
             d_va1 = d_v1 + 2 * h_am1
             d_va2 = d_v2 + 2 * h_am2
@@ -225,9 +225,9 @@ Partial Module BevelGearAdv_Cal
                 x_hm1 = inputs.UnitCorrection
                 x_hm2 = -x_hm1
                 h_am1 = h_fo1 + x_hm1
-                h_am2 = h_fo1 + x_hm2
+                h_am2 = h_fo2 + x_hm2
                 h_fm1 = h_ao1 - x_hm1
-                h_fm2 = h_ao1 - x_hm2
+                h_fm2 = h_ao2 - x_hm2
 
                 ToothHeightP = h_am1 + h_fm1
                 ToothHeightG = h_am2 + h_fm2
@@ -236,17 +236,17 @@ Partial Module BevelGearAdv_Cal
                     x_hm1 = (14.0# - ZV_1) / 17.0#
                     x_hm2 = -x_hm1
                     h_am1 = h_fo1 + x_hm1
-                    h_am2 = h_fo1 + x_hm2
+                    h_am2 = h_fo2 + x_hm2
                     h_fm1 = h_ao1 - x_hm1
-                    h_fm2 = h_ao1 - x_hm2
+                    h_fm2 = h_ao2 - x_hm2
                 Else
                     ' This step needs Theta_a1, Theta_a2, Theta_f1 and Theta_f2 from the lines
                     ' above, so it must stay after them. Example of the shift below: h_am1 = 5,
                     ' h_am2 = 3 and M_mn = 2 give x_hm1 = 0.5 and x_hm2 = −0.5.
                     h_am1 = h_ao1 - (b1 / 2) * Math.Tan(Theta_a1 * (Math.PI / 180))
-                    h_am2 = h_ao1 - (b2 / 2) * Math.Tan(Theta_a2 * (Math.PI / 180))
+                    h_am2 = h_ao2 - (b2 / 2) * Math.Tan(Theta_a2 * (Math.PI / 180))
                     h_fm1 = h_fo1 - (b1 / 2) * Math.Tan(Theta_f1 * (Math.PI / 180))
-                    h_fm2 = h_fo1 - (b2 / 2) * Math.Tan(Theta_f2 * (Math.PI / 180))
+                    h_fm2 = h_fo2 - (b2 / 2) * Math.Tan(Theta_f2 * (Math.PI / 180))
                     x_hm1 = (h_am1 - h_am2) / (2 * M_mn)
                     x_hm2 = (h_am2 - h_am1) / (2 * M_mn)
                 End If
@@ -256,9 +256,9 @@ Partial Module BevelGearAdv_Cal
             ToothHeightG = h_am2 + h_fm2
 
             d_a1 = d_e1 + 2 * (h_ao1 + x_hm1) * Math.Cos(Delta_1 * (Math.PI / 180))
-            d_a2 = d_e2 + 2 * (h_ao1 + x_hm2) * Math.Cos(Delta_2 * (Math.PI / 180))
+            d_a2 = d_e2 + 2 * (h_ao2 + x_hm2) * Math.Cos(Delta_2 * (Math.PI / 180))
             d_f1 = d_e1 - 2 * (h_fo1 + x_hm1) * Math.Cos(Delta_1 * (Math.PI / 180))
-            d_f2 = d_e2 - 2 * (h_fo1 + x_hm2) * Math.Cos(Delta_2 * (Math.PI / 180))
+            d_f2 = d_e2 - 2 * (h_fo2 + x_hm2) * Math.Cos(Delta_2 * (Math.PI / 180))
 
             d_va1 = d_v1 + 2 * h_am1
             d_va2 = d_v2 + 2 * h_am2

@@ -48,7 +48,7 @@ Partial Module BevelGearAdv_Cal
     Private Arr_AlphaInvolute(5000) As Double
     Private u_given, u_Act, GR_act, N_E1, PW, TQ_1, TQ_2, N1, N2, vmt_1, vmt_2, Fmt_1, Fmt_2 As Double
     Private u, u_v, Z_1, Z_2, ZV_1, ZV_2, ZV_n1, ZV_n2, b, b1, b2, b_eff, M_mn, M_et, M_mt, M_en, P_et As Double
-    Private h_fo1, h_ao1, h_am1, h_fm1, h_am2, h_fm2, d_a1, d_a2, d_f1, d_f2, d_m1, d_m2, d_e1, d_e2, d_b1, d_b2 As Double
+    Private h_fo1, h_ao1, h_fo2, h_ao2, h_am1, h_fm1, h_am2, h_fm2, d_a1, d_a2, d_f1, d_f2, d_m1, d_m2, d_e1, d_e2, d_b1, d_b2 As Double
     Private d_v1, d_v2, d_vn1, d_vn2, d_va1, d_va2, d_van1, d_van2, d_vb1, d_vb2, d_vbn1, d_vbn2, d_vf1, d_vf2 As Double
     Private a_v, a_vn, R_m1, R_e1, R_m2, R_e2, Sigma, Delta_1, Delta_2, Delta_a1, Delta_a2, Delta_f1, Delta_f2 As Double
     Private Theta_a1, Theta_a2, Theta_f1, Theta_f2, Alpha_t, Alpha_n, inv_Alpha_n, Alpha_vt, AlphaFa_n1, AlphaFa_n2 As Double
@@ -180,14 +180,16 @@ err:
         'ToothHt_ExternalSpur
         Dim scaleProp = GearScale.Scale(CInt(inputs.Teeth_1))
 
-        ' Addendum and whole depth proportions are looked up by pinion tooth count. Both members
-        ' below use the pinion's addendum and dedendum.
+        ' Addendum and whole depth proportions are looked up by pinion tooth count. Each member
+        ' below takes its own addendum, and the whole depth less it as its dedendum.
         h_ao1 = scaleProp("PinionAddendum") * M_et
         h_fo1 = scaleProp("WholeDepth") * M_et - h_ao1
+        h_ao2 = scaleProp("GearAddendum") * M_et
+        h_fo2 = scaleProp("WholeDepth") * M_et - h_ao2
         d_a1 = d_e1 + 2 * h_ao1 * Math.Cos(Delta_1 * PI / 180)
-        d_a2 = d_e2 + 2 * h_ao1 * Math.Cos(Delta_2 * PI / 180)
+        d_a2 = d_e2 + 2 * h_ao2 * Math.Cos(Delta_2 * PI / 180)
         d_f1 = d_e1 - 2 * h_fo1 * Math.Cos(Delta_1 * PI / 180)
-        d_f2 = d_e2 - 2 * h_fo1 * Math.Cos(Delta_2 * PI / 180)
+        d_f2 = d_e2 - 2 * h_fo2 * Math.Cos(Delta_2 * PI / 180)
 
 
         d_m1 = M_mn * Z1 / Math.Cos(Beta_m * PI / 180)
@@ -364,6 +366,8 @@ err:
             'Pressure Angle and Helix angle outside valve region
             h_fo1 = 1.25 * M_en
             h_ao1 = M_en
+            h_fo2 = h_fo1
+            h_ao2 = h_ao1
             ' This branch uses a fixed addendum of one module and a dedendum of 1.2 modules at the
             ' large end for the tip and root diameters.
             d_a1 = d_e1 + 2 * M_et * Math.Cos(Delta_1 * PI / 180)

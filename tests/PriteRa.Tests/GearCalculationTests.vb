@@ -4,11 +4,11 @@ Imports Xunit
 ' The gear engines called as the calculators call them, on the calculators' default designs.
 Public Class GearCalculationTests
 
-    ' Straight bevel pair of 30 and 30 teeth, module 3 mm, shaft angle 90 degrees, face width
-    ' 22 mm, 1 kW at 1000 rpm, advanced calculation (SC 2) in standard 1.
-    Private Shared Function Bevel(ByVal SC2 As Short, ByVal ContactLimit As Double) As clsBevelGearC.Struct_BevelGearOutPuts
+    ' Straight bevel pair of 30 and 30 teeth (or Teeth_1 and Teeth_2), module 3 mm, shaft angle 90
+    ' degrees, face width 22 mm, 1 kW at 1000 rpm, advanced calculation (SC 2) in standard 1.
+    Private Shared Function Bevel(ByVal SC2 As Short, ByVal ContactLimit As Double, Optional ByVal Teeth_1 As Long = 30, Optional ByVal Teeth_2 As Long = 30) As clsBevelGearC.Struct_BevelGearOutPuts
         Dim i As New clsBevelGearC.Struct_BevelGearInputs With {.Stdchoosen = "1", .SC = 2, .SC2 = SC2, .LC = 1, .DC = 1,
-            .GearRatio = 1, .Teeth_1 = 30, .Teeth_2 = 30, .TanAng = 20, .ShaftAngle = 90, .TanModule = 3, .FaceWidth = 22,
+            .GearRatio = Teeth_2 / Teeth_1, .Teeth_1 = Teeth_1, .Teeth_2 = Teeth_2, .TanAng = 20, .ShaftAngle = 90, .TanModule = 3, .FaceWidth = 22,
             .Power = 1, .Speed1 = 1000, .Speed2 = 1000, .Efficiency = 0.92, .App_Factor = 1.2, .GearAccuracyGrade = 1,
             .ContFatLimt1 = ContactLimit, .ContFatLimt2 = ContactLimit, .BendFatLimt1 = 300, .BendFatLimt2 = 300,
             .Durabiliy = 10000, .YR = 1, .Mat1 = "1", .Mat2 = "1", .Gear1 = True}
@@ -21,6 +21,14 @@ Public Class GearCalculationTests
     Public Sub BevelRequiredContactLimitGivesTheTargetSafetyFactor()
         Dim Required As Double = Bevel(2, 1140).txtMV1_Contact
         Assert.InRange(CDbl(Bevel(1, Required).txtFactRpitting1), 1.39, 1.41)
+    End Sub
+
+    ' Beside a pinion of 8 teeth the proportions give the gear an addendum of 0.325 module: its
+    ' outer diameter is 48 + 2 x 0.975 x cos 63.43 degrees = 48.872 mm, not that of the pinion's
+    ' addendum of 1.285 module.
+    <Fact>
+    Public Sub ABevelGearBesideAShortPinionTakesItsOwnAddendum()
+        Assert.Equal(48.872, CDbl(Bevel(1, 1140, 8, 16).lblOuterDiaG), 3)
     End Sub
 
     ' Spur pair of 30 and 30 teeth, module 3 mm, face width 30 mm, given teeth and module (CG 3),
