@@ -312,7 +312,8 @@ Public Class DBUtility
         ' Exactly one flag ends up True. Explicit (USE...) tags take precedence over content
         ' detection. The content checks run in the order OleDb, ODBC, Oracle, SQL Server, Access
         ' file, Provider=, so a string containing "OleDb" is classed OleDb even if it also names
-        ' Oracle.
+        ' Oracle. A string for the Microsoft OLE DB provider for Oracle (MSDAORA) is classed OleDb
+        ' by its Provider=, since the Oracle client takes no Provider keyword.
         If VBNetUtility.IsTagInString(connstr, "(USEMSORA)") Then
             UseMsOra = True
         ElseIf VBNetUtility.IsTagInString(connstr, "(USEMSSQL)") Then
@@ -327,7 +328,7 @@ Public Class DBUtility
             UseOleDb = True
         ElseIf DBUtility.IsOdbcConnectionString(connstr) Then
             UseOdbc = True
-        ElseIf DBUtility.IsOracleConnString(connstr) Then
+        ElseIf DBUtility.IsOracleConnString(connstr) AndAlso Not DBUtility.IsOracleMSConnString(connstr) Then
             UseMsOra = True
         ElseIf DBUtility.IsSqlServerConnString(connstr) Then
             UseMsSql = True
@@ -944,7 +945,8 @@ Public Class DBUtility
             ElseIf UseMsOra Then            'Try to read specific ORACLE TABLES
                 Return CType(dbConn, OracleClient.OracleConnection).GetSchema("tables")
             ElseIf UseMsSql Then            'Try to read specific SQL-SERVER TABLES
-                Return CType(dbConn, SqlClient.SqlConnection).GetSchema("tables")
+                ' The fourth restriction is TABLE_TYPE: the views are listed by GetDBViewsDataTable.
+                Return CType(dbConn, SqlClient.SqlConnection).GetSchema("tables", New String() {Nothing, Nothing, Nothing, "BASE TABLE"})
             Else                            'Try to read generic OLEDB TABLES
                 ' The fourth restriction is TABLE_TYPE, so views and system tables are excluded
                 ' from the result.
@@ -975,13 +977,19 @@ Public Class DBUtility
             'Create Datatable listing views
             If UseOdbc Then                 'Try to read specific ODBC VIEWS
 10:
-                ' Only an ODBC connection takes this branch. Every other connection, including
-                ' Oracle and SqlClient, is cast to OleDbConnection below.
+                ' Each provider reads its own connection, as in GetDBTablesDataTable.
                 Try
                     Return CType(dbConn, Odbc.OdbcConnection).GetSchema("views")
                 Catch ex As ArgumentNullException
                     Return GetOdbcInformationSchemaTables(CType(dbConn, Odbc.OdbcConnection), "VIEW")
                 End Try
+            ElseIf UseMsOra Then            'Try to read specific ORACLE VIEWS
+                ' The Oracle client names a view in VIEW_NAME; callers read TABLE_NAME, as for tables.
+                Dim dtViews As DataTable = CType(dbConn, OracleClient.OracleConnection).GetSchema("views")
+                dtViews.Columns("VIEW_NAME").ColumnName = "TABLE_NAME"
+                Return dtViews
+            ElseIf UseMsSql Then            'Try to read specific SQL-SERVER VIEWS
+                Return CType(dbConn, SqlClient.SqlConnection).GetSchema("views")
             Else                            'Try to read generic OLEDB views
 20:
                 ' Uses the same Tables schema as GetDBTablesDataTable, filtered on TABLE_TYPE

@@ -1152,15 +1152,18 @@ Module Chains_Cal
                 X = (Out_PitchDiameter_S1 - Out_PitchDiameter_S2) / (2 * Out_CenterDistance_12)
             End If
 
-            ' atan(-X/√(1 - X²)) + π/2 is arccos X, and X must stay below 1 for the root. Because
-            ' the difference is absolute, S1 always gets 2·arccos X ≤ 180° and S2 gets the
-            ' remainder. S1 is formatted to whole degrees first, so the pair always adds to 360°.
-            ' For example d1 = 77.16, d2 = 153.79 and a = 500 give X = 0.0766, hence 171° and
-            ' 189°.
+            ' atan(-X/√(1 - X²)) + π/2 is arccos X, and X must stay below 1 for the root. The
+            ' smaller sprocket gets 2·arccos X ≤ 180° and the larger one the remainder. The arc
+            ' is formatted to whole degrees first, so the pair always adds to 360°. For example
+            ' d1 = 77.16, d2 = 153.79 and a = 500 give X = 0.0766, hence 171° and 189°.
             If (X < 1) Then
                 Out_ArcOfContact_S1 = 2 * ((Math.Atan(-X / Math.Sqrt(-X * X + 1)) + 2 * Math.Atan(1)) * (180 / PI))
                 Out_ArcOfContact_S1 = regionalObj.FormatNumber(Out_ArcOfContact_S1, "0")
                 Out_ArcOfContact_S2 = 360 - Out_ArcOfContact_S1
+                If Out_PitchDiameter_S1 > Out_PitchDiameter_S2 Then
+                    Out_ArcOfContact_S2 = Out_ArcOfContact_S1
+                    Out_ArcOfContact_S1 = 360 - Out_ArcOfContact_S2
+                End If
             Else
                 Out_ArcOfContact_S1 = 0
                 Out_ArcOfContact_S2 = 0
@@ -1217,6 +1220,8 @@ Module Chains_Cal
         Dim Loop_j As Int32
         Dim ratio, ratio13 As Double
         Dim Rnd As Integer
+        ' As in the two-sprocket routine, this must run before any Out_ field is written.
+        ClearAllVariables()
         ' Code 12 follows the same rules per standard as in the two-sprocket routine.
         If StdChoosen = 1 Then
             If cNoOfStrands > 1 Then
@@ -1960,9 +1965,9 @@ Module Chains_Cal
         Dim temp_NoOfTeeth_S1 As Double
 
         tempcpower = bChainPowerRating
-        ' The tooth factor is (19/z)^1.08: 1 at 19 teeth, 0.74 at 25 and 1.29 at 15. A zero tooth
-        ' count makes it infinite.
-        dChainPowerRating = (19 / aNoOfTeeth_S1) ^ 1.08
+        ' The tooth factor is (z/19)^1.08, as in the ANSI tooth factor table: 1 at 19 teeth, 1.35
+        ' at 25 and 0.77 at 15.
+        dChainPowerRating = (aNoOfTeeth_S1 / 19) ^ 1.08
         Out_ToothCorrectionFactor = dChainPowerRating
         If aNoOfStrands = 1 Then
             Out_MultipleStrandFactor = 1

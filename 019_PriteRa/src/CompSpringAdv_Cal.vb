@@ -224,11 +224,13 @@ L0:
                 End If
 
                 ' Spring index search. SI starts at the value SetVar gave it and rises in steps of
-                ' 0.1 up to SI_Var. SI is not reset between rows or passes, so each later wire
-                ' diameter picks up the index where the previous one left it. For reference, the
+                ' 0.1 up to SI_Var. Each later wire diameter picks up the index where the previous
+                ' one left it; after a row that ran past SI_Var, SetVar gives the starting value
+                ' again, so the next wire is searched too. For reference, the
                 ' Wahl factor computed in this loop is (4C − 1)/(4C − 4) + 0.615/C. For C = 4 that
                 ' is 1.25 + 0.154 = 1.404, and for C = 8 it is 1.107 + 0.077 = 1.184. C = 1 would
                 ' divide by zero, but SI only rises from its starting value of 3 or 4 here.
+                If SI > SI_Var Then SetVar(Inputs)
                 Do While SI <= SI_Var
                     ' calculate permissible maximum torsional stress and wahls factor
                     WF = (((4 * SI) - 1) / (4 * SI - 4)) + (0.615 / SI)
@@ -316,9 +318,9 @@ L3:
                         S_Ratio = RegionalObj.FormatNumber((Pitch - lwd) / Pitch, "0.00")
                         D_Ratio = RegionalObj.FormatNumber((Pitch / lsd), "0.00")
                         SD_Ratio = S_Ratio / D_Ratio
-                        If SDL > Inputs.txtfulllength_1 Then
+                        If SDL > FullLength Then
                             GoTo L4
-                        ElseIf SDL < Inputs.txtfulllength_1 And (LN - 2 >= LN_Var) Then
+                        ElseIf SDL < FullLength And (LN - 2 >= LN_Var) Then
                             If (SD_Ratio > 0.95 And SD_Ratio < 1.05) = False Then
                                 GoTo L11
                             Else
@@ -337,7 +339,7 @@ L3:
                         If Inputs.optspringdia_1_1 Then
                             If Pitch >= 0.3 * lsd And Pitch <= 0.6 * lsd Then
                                 If lsd >= Inputs.txtmindia + lwd Then
-                                    If SDL > Inputs.txtfulllength_1 Or (LN - 2 < LN_Var) Then
+                                    If SDL > FullLength Or (LN - 2 < LN_Var) Then
                                         Flag_2 = 1
                                         GoTo L4
                                     Else
@@ -352,7 +354,7 @@ L3:
                         ElseIf Inputs.optspringdia_1_2 Then
                             If Pitch >= 0.3 * lsd And Pitch <= 0.6 * lsd Then
                                 If lsd <= Inputs.txtmaxdia - lwd Then
-                                    If SDL > Inputs.txtfulllength_1 Or (LN - 2 < LN_Var) Then
+                                    If SDL > FullLength Or (LN - 2 < LN_Var) Then
                                         Flag_2 = 1
                                         GoTo L4
                                     Else
@@ -397,7 +399,7 @@ L11:
                 FailureString = FailureString + CStr(FailureNumber) + "##"
             End If
 
-            If SDL > Inputs.txtfulllength_1 Then
+            If SDL > FullLength Then
                 Check_flag = 1
                 FailureNumber = 3
                 FailureString = FailureString + CStr(FailureNumber) + "##"
@@ -436,7 +438,7 @@ L11:
                 FailureString = FailureString + CStr(FailureNumber) + "##"
             End If
 
-            If SDL > Inputs.txtfulllength_1 Then
+            If SDL > FullLength Then
                 Check_flag = 1
                 FailureNumber = 3
                 FailureString = FailureString + CStr(FailureNumber) + "##"
@@ -606,6 +608,8 @@ L5:
                 End If
 
 
+                ' A row whose index loop ran past SI_Var leaves the next one the starting index.
+                If SI > SI_Var Then SetVar(Inputs)
                 Do While SI <= SI_Var
                     ' calculate permissible maximum torsional stress and wahls factor
                     WF = (((4 * SI) - 1) / (4 * SI - 4)) + (0.615 / SI)
@@ -640,9 +644,9 @@ L5:
                         S_Ratio = RegionalObj.FormatNumber((Pitch - lwd) / Pitch, "0.00")
                         D_Ratio = RegionalObj.FormatNumber((Pitch / lsd), "0.00")
                         SD_Ratio = S_Ratio / D_Ratio
-                        If SDL > Inputs.txtfulllength_1 Then
+                        If SDL > FullLength Then
                             GoTo L4
-                        ElseIf SDL < Inputs.txtfulllength_1 And (LN - 2 >= LN_Var) Then
+                        ElseIf SDL < FullLength And (LN - 2 >= LN_Var) Then
                             If (SD_Ratio > 0.95 And SD_Ratio < 1.05) = False Then
                                 GoTo L2
                             Else
@@ -657,7 +661,7 @@ L5:
                         If Inputs.optspringdia_1_1 Then
                             If lsd >= (Inputs.txtmindia + lwd) Then
                                 If Pitch >= (0.3 * lsd) And Pitch <= (0.6 * lsd) Then
-                                    If SDL > Inputs.txtfulllength_1 Or (LN - 2 < LN_Var) Then
+                                    If SDL > FullLength Or (LN - 2 < LN_Var) Then
                                         Flag_2 = 1
                                         GoTo L4
                                     Else
@@ -673,7 +677,7 @@ L5:
 
                             If lsd <= (Inputs.txtmaxdia - lwd) Then
                                 If Pitch >= (0.3 * lsd) And Pitch <= (0.6 * lsd) Then
-                                    If SDL > Inputs.txtfulllength_1 Or (LN - 2 < LN_Var) Then
+                                    If SDL > FullLength Or (LN - 2 < LN_Var) Then
                                         Flag_2 = 1
                                         GoTo L4
                                     Else
@@ -713,7 +717,7 @@ L2:
             FailureString = FailureString + CStr(FailureNumber) + "##"
 
         End If
-        If SDL > Inputs.txtfulllength_1 Then
+        If SDL > FullLength Then
             Check_flag = 1
             FailureNumber = 3
             FailureString = FailureString + CStr(FailureNumber) + "##"
@@ -1405,7 +1409,7 @@ L4:
             FailureString = FailureString + CStr(FailureNumber) + "##"
 
         End If
-        If SDL > Inputs.txtfulllength_1 Then
+        If SDL > FullLength Then
             Check_flag = 1
             FailureNumber = 3
             FailureString = FailureString + CStr(FailureNumber) + "##"
@@ -2018,7 +2022,7 @@ L4:
                 FailureString = FailureString + CStr(FailureNumber) + "##"
 
             End If
-            If SDL > Inputs.txtfulllength_1 Then
+            If SDL > lFL - DFmin - St Then
                 Check_flag = 1
                 FailureNumber = 3
                 FailureString = FailureString + CStr(FailureNumber) + "##"
@@ -2268,7 +2272,7 @@ L0:
                 FailureNumber = 2
                 FailureString = FailureString + CStr(FailureNumber) + "##"
             End If
-            If SDL > Inputs.txtfulllength_1 Then
+            If SDL > FullLength Then
                 Check_flag = 1
                 FailureNumber = 3
                 FailureString = FailureString + CStr(FailureNumber) + "##"
@@ -2313,7 +2317,7 @@ L0:
                 FailureNumber = 2
                 FailureString = FailureString + CStr(FailureNumber) + "##"
             End If
-            If SDL > Inputs.txtfulllength_1 Then
+            If SDL > FullLength Then
                 Check_flag = 1
                 FailureNumber = 3
                 FailureString = FailureString + CStr(FailureNumber) + "##"

@@ -900,7 +900,7 @@ L0:
                         PST = 0.45 * UTS / FS
                         If inputs.cbocoilprocess_1 = 1 Then
                             If PST > 600 Then
-                                GoTo L3
+                                Continue For
                             End If
                         End If
                     ElseIf inputs.stdChoosen = 4 Then
@@ -1195,7 +1195,7 @@ L0:
                         PST = 0.45 * UTS / FS
                         If inputs.cbocoilprocess_1 = 1 Then
                             If PST > 600 Then
-                                GoTo L2
+                                Continue For
                             End If
                         End If
                     ElseIf inputs.stdChoosen = 4 Then
@@ -1450,7 +1450,7 @@ L0:
                         PST = 0.45 * UTS / FS
                         If inputs.cbocoilprocess_1 = 1 Then
                             If PST > 600 Then
-                                GoTo L3
+                                Continue For
                             End If
                         End If
                     ElseIf inputs.stdChoosen = 4 Then
@@ -1562,7 +1562,7 @@ L2:
                     End If
                     If ln >= 4.5 Then
                         Select Case HK
-                            Case 0, 1, 2, 3
+                            Case 0, 1, 2, 3, 5
                                 PL = (CL + DFmin) + (2 * HT)
                                 mHookHeight = HT
                                 GoTo L5
@@ -1748,7 +1748,7 @@ L0:
                         PST = 0.45 * UTS / FS
                         If inputs.cbocoilprocess_1 = 1 Then
                             If PST > 600 Then
-                                GoTo L3
+                                Continue For
                             End If
                         End If
                     ElseIf inputs.stdChoosen = 4 Then
@@ -2095,7 +2095,7 @@ L0:
                     ' The coil threshold here is 2.
                     If ln >= 2 Then
                         Select Case HK
-                            Case 0, 1, 2, 3
+                            Case 0, 1, 2, 3, 5
                                 PL_cal = CL + DFmin + 2 * HT
                                 If PL_cal >= PL Then
                                     Exit Do
@@ -2383,14 +2383,14 @@ L0:
                             DFmax = (Fmax * ln * 8 * lsd ^ 3) / (lwd ^ 4 * G)
                             ST = (DFmax * (Fmax - Fmin)) / Fmax
                             DFmin = DFmax - ST
-                            PL = RegionalObj1.FormatNumber(FL - ST, "0")
+                            PL = RegionalObj1.FormatNumber(FL + DFmin, "0")
                         ElseIf inputs.G_ST = 2 Then
                             PITCH = 0.35 * lsd
-                            CL = 1.03 * (ln + 1) * lwd
+                            CL = (PITCH * ln) + lwd
                             DFmax = (Fmax * ln * 8 * lsd ^ 3) / (lwd ^ 4 * G)
                             ST = (DFmax * (Fmax - Fmin)) / Fmax
                             DFmin = DFmax - ST
-                            PL = RegionalObj1.FormatNumber(FL - ST, "0")
+                            PL = RegionalObj1.FormatNumber(FL + DFmin, "0")
                         End If
                         Lval = RegionalObj1.FormatNumber(1.6 * (lsd - lwd), "0.00")
                         Uval = RegionalObj1.FormatNumber(2.2 * (lsd - lwd), "0.00")
@@ -2643,8 +2643,8 @@ L0:
                     Select Case inputs.cboHookTypeListIndex
                         Case 5 '"Closed Loop 1/2"
                             FL = CL + 2 * HT_given
-                            ' The free length must be below the preload length. Otherwise Flag_1
-                            ' is set and the forces are not derived.
+                            ' The free length must be below the preload length. Otherwise the
+                            ' spring is marked failed and the forces are not derived.
                             If FL < PL Then
                                 DFmin = RegionalObj1.FormatNumber(PL - CL - 2 * HT_given, "")
                                 DFmax = DFmin + ST
@@ -2655,7 +2655,7 @@ L0:
                                 Fmax = (DFmax * lwd ^ 4 * G) / (ln * 8 * lsd ^ 3)
                                 Fmin = (DFmin * Fmax) / (ST + DFmin)
                             Else
-                                Flag_1 = 1
+                                Flag_check = 1
                             End If
                         Case Else
                             If HT_given >= Lval / 2 And HT_given <= Uval / 2 Then
@@ -2666,10 +2666,10 @@ L0:
                                     Fmax = (DFmax * lwd ^ 4 * G) / (ln * 8 * lsd ^ 3)
                                     Fmin = (DFmin * Fmax) / (ST + DFmin)
                                 Else
-                                    Flag_1 = 1
+                                    Flag_check = 1
                                 End If
                             Else
-                                Flag_1 = 1
+                                Flag_check = 1
                             End If
                     End Select
                 ElseIf inputs.G_SL = 2 Then
@@ -2735,6 +2735,8 @@ L0:
                     Fmax = (DFmax * lwd ^ 4 * G) / (ln * 8 * lsd ^ 3)
                     Fmin = (DFmin * Fmax) / (ST + DFmin)
                 End If
+                ' Full-load stress of the derived Fmax, for the stress check (failure 1) below.
+                AST = (8 * SI * Fmax * WF) / (PI * lwd ^ 2)
             End If
 L1:
             SC = (Fmax - Fmin) / ST

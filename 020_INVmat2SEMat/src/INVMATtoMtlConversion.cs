@@ -515,10 +515,14 @@ namespace INVmat2SEMat
                     {
                         askUserPromptToOverwriteMat = MessageBox.Show(Resource1.strINVFileOverwrite, Resource1.strMessageTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Warning);
                     }
+                    // In command-line mode there is no prompt: the run stops and nothing is imported.
+                    else
+                    {
+                        return ErrorCode.SEMatFilePresent;
+                    }
                 }
                 // A new library is created when no file exists, or when the user agreed to
-                // overwrite. In command-line mode no prompt is shown, so an existing file leads to
-                // neither branch.
+                // overwrite.
                 if (!File.Exists(mtlFilePath) || askUserPromptToOverwriteMat == DialogResult.Yes)
                 {
                     if (askUserPromptToOverwriteMat == DialogResult.Yes)

@@ -40,8 +40,7 @@ Public Class QSServer
     End Property
 
     Protected Sub Load()
-        ' The set is cleared first. On a failure Load returns quietly, keeping whatever tables
-        ' were filled before it.
+        ' The set is cleared first. A failure is passed on to the constructor's caller.
         QSList.Clear()
         Dim cn As New SqlClient.SqlConnection("Data Source=(LocalDB)\v11.0;Initial Catalog=" & LocalDbSupport.GetNormalizedNameFromPath(FileSource) & ";Integrated Security=True")
         Dim ad As New SqlClient.SqlDataAdapter(New SqlClient.SqlCommand())
@@ -57,7 +56,7 @@ Public Class QSServer
             Next
 
         Catch ex As Exception
-            Return
+            Throw
         Finally
             cn.Close()
         End Try
@@ -109,10 +108,15 @@ Public Class QSServer
         code = ""
         AddCodeLine("Public Class QuickFunctions")
         For Each rule As QSListSet.RuleRow In QSList.Rule
-            Dim head As String = "Public Shared Function " & rule.Name & "("
-            For Each param As QSListSet.ParameterRow In rule.GetParameterRows
-                head &= "ByVal " & param.Name & " As " & types(param.Type) & ", "
-            Next
+            Dim head As String = ""
+            ' The parameters follow their chain, from LastParamName back through PrevName, which
+            ' is the order QSClient passes the arguments in.
+            Dim param As QSListSet.ParameterRow = QSList.Parameter.FindByNameIDRule(rule.LastParamName, rule.ID)
+            While param IsNot Nothing
+                head = "ByVal " & param.Name & " As " & types(param.Type) & ", " & head
+                param = QSList.Parameter.FindByNameIDRule(param.PrevName, rule.ID)
+            End While
+            head = "Public Shared Function " & rule.Name & "(" & head
             ' This drops the trailing separator. Parameters a and b give "F(ByVal a As T1, ByVal b
             ' As T2) As T". With no parameters it stays "F(", which becomes "F() As T".
             If head.EndsWith(", ") Then head = head.Substring(0, head.Length - ", ".Length)
@@ -296,7 +300,9 @@ Public Class QSServer
                     If charMap.param.RuleRow IsNot rule Then Throw New QSException("Param rule doesn't match.")
                     QSList.InCharOrder.AddInCharOrderRow(outChar, charMap.inCharGUID, charMap.param)
                 Catch ex As Exception
+                    ' The half-mapped output characteristic is taken out and the error passed on.
                     RemoveQSElement(outChar)
+                    Throw
                 End Try
             Next
 

@@ -33,6 +33,81 @@ Public Class SpringCalculationTests
         Assert.Contains("2##", lOut.FailureString)
     End Sub
 
+    ' An ANSI extension spring of music wire with closed half loops (hook 5), outside diameter
+    ' 20 mm, 50 to 150 N, 20 mm stroke to 100 mm: method 4 under a maximum deflection finds its
+    ' preload length, and method 5 its minimum force, as for the other hooks, and the spring passes.
+    <Theory>
+    <InlineData(4S, 1S, 3S)>
+    <InlineData(5S, 0S, 1S)>
+    Public Sub AnExtensionSpringWithClosedHalfLoopsIsFound(ByVal Method As Short, ByVal Constrained As Short, ByVal Constraint As Short)
+        Dim i As New clsTensSpringC.Struct_TensSpgInputs With {.stdChoosen = 1, .G_SSC = 1, .G_DT = Method, .G_DAD = Constrained,
+            .G_DSD = Constraint, .G_ST = 1, .G_IAD = 1, .G_DI = 1, .cboHookTypeListIndex = 5, .startDia = 0.7, .endDia = 6.5,
+            .txtminimumforce = 50, .txtmaximumforce = 150, .txtmodulus = 81700, .cbosafety = 1, .txtmaterial = 1, .cbomaterial = 1,
+            .txtod = 20, .txtWorkStrk = 20, .txtfulllength = 100, .txtprelength = 80, .txtminDeflection = 5, .txtmaxDeflection = 50}
+        Assert.True(New clsTensSpringC().Advanced_Calculate(i).lblSprChkRes)
+    End Sub
+
+    ' A DIN hot-coiled extension spring of patented wire SH (material 4), outside diameter 100 mm,
+    ' 1000 to 3000 N: the wires of 8 to 12 mm, allowed 0.45 × strength over 600 N/mm², are passed
+    ' over and the 13 mm wire is taken.
+    <Theory>
+    <InlineData(3S, 1S)>
+    <InlineData(3S, 0S)>
+    <InlineData(4S, 1S)>
+    <InlineData(4S, 0S)>
+    Public Sub AHotCoiledExtensionSpringPassesOverTheWiresAllowedOver600(ByVal Method As Short, ByVal Constrained As Short)
+        Dim i As New clsTensSpringC.Struct_TensSpgInputs With {.stdChoosen = 3, .G_SSC = 1, .G_DT = Method, .G_DAD = Constrained,
+            .G_DSD = If(Constrained = 1, 2S, 1S), .G_ST = 1, .G_IAD = 1, .G_DI = 1, .txtminimumforce = 1000, .txtmaximumforce = 3000,
+            .txtmodulus = 81500, .cbosafety = 1, .txtmaterial = 4, .cbomaterial = 4, .cbocoilprocess_1 = 1, .txtod = 100,
+            .txtWorkStrk = 50, .txtfulllength = 500, .txtminDeflection = 20, .txtmaxDeflection = 100, .endDia = 20}
+        Assert.Equal(13.0, New clsTensSpringC().Advanced_Calculate(i).cbowiredia)
+    End Sub
+
+    ' A given wire of 2 mm, outside diameter 18 mm and 8 coils, at a pitch of 0.35 × 16 mm, with
+    ' both lengths given: the coiled part is 7 pitches and a wire, 41.2 mm.
+    <Fact>
+    Public Sub APitchedExtensionSpringOfGivenLengthsIsCoiledAtItsPitch()
+        Dim i As New clsTensSpringC.Struct_TensSpgInputs With {.stdChoosen = 1, .G_SSC = 2, .G_SI = 1, .G_DI = 1, .G_ST = 2, .G_SL = 3,
+            .cbowiredia = 2, .txtod = 18, .txtTotCoils = 8, .txtfreelength = 60, .txtminimumforce = 50, .txtmaximumforce = 100,
+            .txtmodulus = 81700, .cbosafety = 1, .txtmaterial = 1, .cbomaterial = 1, .endDia = 6.5}
+        Assert.Equal(41.2, New clsTensSpringC().Advanced_Calculate(i).lblLenCoiledPart, 2)
+    End Sub
+
+    ' A given wire of 2 mm, outside diameter 18 mm, 8 close-wound coils and a free length of 37 mm,
+    ' at 50 to 100 N: the preload length is the free length and the preload deflection of about
+    ' 8.8 mm, rounded to whole millimetres, and the free length is the given one.
+    <Fact>
+    Public Sub AnExtensionSpringOfGivenCoilsAndFreeLengthKeepsItsFreeLength()
+        Dim i As New clsTensSpringC.Struct_TensSpgInputs With {.stdChoosen = 1, .G_SSC = 2, .G_SI = 1, .G_DI = 1, .G_ST = 1, .G_SL = 3,
+            .cbowiredia = 2, .txtod = 18, .txtTotCoils = 8, .txtfreelength = 37, .txtminimumforce = 50, .txtmaximumforce = 100,
+            .txtmodulus = 81700, .cbosafety = 1, .txtmaterial = 1, .cbomaterial = 1, .endDia = 6.5}
+        Assert.Equal(37, New clsTensSpringC().Advanced_Calculate(i).txtfreelength, 0)
+    End Sub
+
+    ' A given spring of 2 mm music wire, outside diameter 18 mm, 60 mm free with hooks of 10 mm,
+    ' drawn to 140 and 160 mm: the 216 N this takes stress the wire to about 1300 N/mm², over the
+    ' 1000 allowed, and the check fails it (code 1).
+    <Fact>
+    Public Sub AnOverdrawnExtensionSpringOfGivenLengthsFailsTheStressCheck()
+        Dim i As New clsTensSpringC.Struct_TensSpgInputs With {.stdChoosen = 1, .G_SSC = 3, .G_SI = 1, .G_DI = 1, .G_ST = 1, .G_SL = 2,
+            .G_IAD = 1, .cbowiredia = 2, .txtod = 18, .txtfreelength = 60, .txtHookH = 10, .txtfulllength = 160, .txtWorkStrk = 20,
+            .txtmodulus = 81700, .cbosafety = 1, .txtmaterial = 1, .cbomaterial = 1, .endDia = 6.5}
+        Dim lOut As clsTensSpringC.Struct_TensSpgOutputs = New clsTensSpringC().Advanced_Calculate(i)
+        Assert.False(lOut.lblSprChkRes)
+        Assert.Contains("1", lOut.FailureString.Split({"##"}, StringSplitOptions.RemoveEmptyEntries))
+    End Sub
+
+    ' A given spring of 2 mm music wire, outside diameter 18 mm and 8 coils, drawn to 80 and 100 mm,
+    ' with full-loop hooks of 3 mm, under the 7.7 mm at least that their window allows: no forces
+    ' are derived, and the spring fails the check.
+    <Fact>
+    Public Sub AnExtensionSpringOfGivenHooksOutsideTheirWindowFails()
+        Dim i As New clsTensSpringC.Struct_TensSpgInputs With {.stdChoosen = 1, .G_SSC = 3, .G_SI = 1, .G_DI = 1, .G_ST = 1, .G_SL = 1,
+            .G_IAD = 1, .cbowiredia = 2, .txtod = 18, .txtTotCoils = 8, .txtHookH = 3, .txtfulllength = 100, .txtWorkStrk = 20,
+            .txtmodulus = 81700, .cbosafety = 1, .txtmaterial = 1, .cbomaterial = 1, .endDia = 6.5}
+        Assert.False(New clsTensSpringC().Advanced_Calculate(i).lblSprChkRes)
+    End Sub
+
     ' An ANSI compression spring of 300 to 900 N with the buckling check asked for. Design
     ' criteria 1 finds the wire (9 mm stroke, 77.19 mm at the applied load); criteria 2 checks
     ' the given spring: wire 6 mm, outside diameter 37.5 mm, 6 active coils, free length FreeLength.
@@ -91,6 +166,34 @@ Public Class SpringCalculationTests
             lCmd.Parameters.AddWithValue("@d", lOut.cbowiredia)
             Assert.Equal(CDbl(lCmd.ExecuteScalar()), lOut.lbltensilestrength)
         End Using
+    End Sub
+
+    ' A light spring of 1 to 2 N whose inside diameter must reach 20 mm: the thin wires run
+    ' through every index short of it, and the search goes on to the thicker ones, static or
+    ' under fatigue, and finds one that passes.
+    <Theory>
+    <InlineData(1S)>
+    <InlineData(2S)>
+    Public Sub ACompressionSpringSearchGoesOnAfterAWireThatRanThroughEveryIndex(ByVal Loading As Short)
+        Dim i As clsCompSpringC.Struct_CompSpgInputs = CompressionInputs(1, 1, 0)
+        i.LOADING = Loading : i.DESIGN_METHOD = 2 : i.optspringdia_1_1 = True : i.txtminimumforce = 1 : i.txtmaximumforce = 2
+        Dim lOut As clsCompSpringC.Struct_CompSpgOutPuts = New clsCompSpringC().Advanced_Calculate(i)
+        Assert.True(lOut.lblstrengthcheck, lOut.FailureString)
+        Assert.True(lOut.txtid >= 20)
+    End Sub
+
+    ' The given spring with a free length of 70 mm, checked under fatigue (criteria 2) or from its
+    ' length at preload of 66 mm and 9 mm stroke (criteria 3), reaches 56.5 or 57 mm at the
+    ' applied load, under its solid length of 57.78 mm: it fails (code 3), whatever length at
+    ' the applied load an earlier design left in the inputs (77.19 mm).
+    <Theory>
+    <InlineData(2S, 2S, 1S)>
+    <InlineData(3S, 1S, 0S)>
+    <InlineData(3S, 2S, 1S)>
+    Public Sub ACompressionSpringThatGoesSolidBeforeItsDerivedFullLengthFails(ByVal Criteria As Short, ByVal Loading As Short, ByVal Fatigue As Short)
+        Dim i As clsCompSpringC.Struct_CompSpgInputs = CompressionInputs(Criteria, 1, 70)
+        i.LOADING = Loading : i.cboFatigue_1 = Fatigue : i.cboAssemblyInput = 1 : i.txtprelength_1 = 66
+        Assert.Contains("3", New clsCompSpringC().Advanced_Calculate(i).FailureString.Split(New String() {"##"}, StringSplitOptions.None))
     End Sub
 
 End Class
