@@ -9,14 +9,15 @@ using SolidEdge.Part.Interop;
 using SolidEdge.PropAuto.Interop;
 using SolidEdge.RevisionManager.Interop;
 
+[assembly: AssemblyFileName("RD_SolidEdge_ClassicAddin.dll")]
+
 namespace DesignConfigAddin
 {
     /// <summary>
-    /// Both attributes are read from metadata; the file name given must match the built output
-    /// file.
+    /// ProjVersion and the assembly's AssemblyFileName are read from metadata; the file name given
+    /// must match the built output file.
     /// </summary>
     [ProjVersion("22.5.2.10")]
-    [AssemblyFileName("RD_SolidEdge_ClassicAddin.dll")]
     public class DesignConfigAddin 
     {
         /// <summary>
