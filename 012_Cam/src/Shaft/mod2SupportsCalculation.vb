@@ -92,8 +92,6 @@ Module mod2SupportsCalculation
         Call calculateReactionAtSupports()
 
         Call calculateRotationAtSupports()
-        Exit Sub
-err_Handler:
     End Sub
 
     '' This routine will distance from the first element to all the elements defined in the shaft
@@ -121,8 +119,6 @@ err_Handler:
             shaftLength = shaftLength + frm.Shaft.Item(j).Length * 1000
         Next
 
-        Exit Sub
-err_Handler:
     End Sub
 
     ''This routine will distance from the first element to all the loads defined in the shaft
@@ -163,8 +159,6 @@ err_Handler:
 
         Next
 
-        Exit Sub
-err_Handler:
     End Sub
 
     ''This routine will distance from the first element to all the supports defined in the shaft
@@ -202,8 +196,6 @@ err_Handler:
 
         Next
 
-        Exit Sub
-err_Handler:
     End Sub
 
     '' This routine performs calculations on shaft elements for section parameters
@@ -244,8 +236,6 @@ err_Handler:
 
         Next itr
 
-        Exit Sub
-err_Handler:
     End Sub
 
     ''This routine calculates the weights of every element in the shaft (Kg)
@@ -288,8 +278,6 @@ err_Handler:
 
         Next itr
 
-        Exit Sub
-err_Handler:
     End Sub
 
     ''This routine calculates the section weight for (Kg)
@@ -299,8 +287,6 @@ err_Handler:
         ' m³, 15.41 kg and 151.2.
         ''weight of the element
         calculateSectionWeight = Rho * (3.14159265358979 * sectionDiameter ^ 2 / 4) * sectionLength * (9.81 / 1000000000)
-        Exit Function
-err_Handler:
     End Function
 
     ''This routine calculates the total shaft length
@@ -320,8 +306,6 @@ err_Handler:
         ' Returns the sum of the raw, unscaled lengths; the caller multiplies by 1000.
         calculateShaftLength = shaftLength
 
-        Exit Function
-err_Handler:
     End Function
 
     '''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -452,8 +436,6 @@ err_Handler:
         frm.Shaft.Supports(1).Reaction_XZPlane = totalRadialReaction_XZPlane - frm.Shaft.Supports(2).Reaction_XZPlane
 
 
-        Exit Sub
-err_Handler:
     End Sub
 
     ''This routine calculates the total radial force in the shaft
@@ -480,8 +462,6 @@ err_Handler:
 
         calculateTotalRadialForce = totalRadialForce
 
-        Exit Function
-err_Handler:
     End Function
 
     ''This routine calculates the total bending moment in the shaft
@@ -510,8 +490,6 @@ err_Handler:
 
         calculateTotalBendingMoment = totalBendingMoment
 
-        Exit Function
-err_Handler:
     End Function
 
     ''This routine initialises the variables required for deflection calculations
@@ -548,8 +526,6 @@ err_Handler:
         Call calculateOverHangInitial_RotationUDL(1, 2)
         Call calculateOverHangFinal_RotationUDL(1, 2)
 
-        Exit Sub
-err_Handler:
     End Sub
 
     ''This routine calculates the moment of radial force
@@ -648,8 +624,6 @@ err_Handler:
         frm.Shaft.Supports(2).Rotation_XZPlane = frm.Shaft.Supports(2).Rotation_XZPlane + rotationSupp2_XZ
 
 
-        Exit Sub
-err_Handler:
     End Sub
 
 
@@ -886,8 +860,6 @@ err_Handler:
         rotationSupp1_XY = rotationSupp1_XY + totRFTCol4
         rotationSupp2_XY = rotationSupp2_XY + totRFTCol5
 
-        Exit Sub
-err_Handler:
     End Sub
 
 
@@ -1091,8 +1063,6 @@ err_Handler:
         rotationSupp1_XZ = rotationSupp1_XZ + totRFTCol4
         rotationSupp2_XZ = rotationSupp2_XZ + totRFTCol5
 
-        Exit Sub
-err_Handler:
     End Sub
 
     ''This routine calculates the moment of bending moments (radial & other-than) between the supports
@@ -1246,8 +1216,6 @@ err_Handler:
         frm.Shaft.Supports(2).Rotation_XZPlane = frm.Shaft.Supports(2).Rotation_XZPlane + reactions(1, 1)
 
 
-        Exit Sub
-err_Handler:
     End Sub
 
 
@@ -1527,8 +1495,6 @@ err_Handler:
             MomentForceTable(itr, 5) = -(MomentForceTable(itr, 1) * MomentForceTable(itr, 3)) / distance
         Next
 
-        Exit Sub
-err_Handler:
     End Sub
 
 
@@ -1800,8 +1766,6 @@ err_Handler:
             MomentForceTable(itr, 5) = -(MomentForceTable(itr, 1) * MomentForceTable(itr, 3)) / distance
         Next
 
-        Exit Sub
-err_Handler:
     End Sub
 
     ''This routine returns total moment due to weight that falls between seat element of support number
@@ -1935,8 +1899,6 @@ err_Handler:
 
         getMomentDueToWeight_InBetweenUDL = finalMoment
 
-        Exit Function
-err_Handler:
     End Function
 
 
@@ -1964,8 +1926,6 @@ err_Handler:
 
         findMaximumMomentDueToWeight = maxMoment
 
-        Exit Function
-err_Handler:
     End Function
 
 
@@ -2077,8 +2037,6 @@ err_Handler:
         frm.Shaft.Supports(2).Rotation_XYPlane = frm.Shaft.Supports(2).Rotation_XYPlane + rotationSupp2_XY
         frm.Shaft.Supports(2).Rotation_XZPlane = frm.Shaft.Supports(2).Rotation_XZPlane + rotationSupp2_XZ
 
-        Exit Sub
-err_Handler:
     End Sub
 
     Private Sub calculateOverHangInitialRotation_RadialForceXY(loadDistance As Double, loadIndex As Short, distCnt As Short)
@@ -2303,8 +2261,6 @@ err_Handler:
         rotationSupp1_XY = rotationSupp1_XY + totRFTCol4
         rotationSupp2_XY = rotationSupp2_XY + totRFTCol5
 
-        Exit Sub
-err_Handler:
     End Sub
 
     ''' <summary>
@@ -2528,8 +2484,6 @@ err_Handler:
 
         rotationSupp1_XZ = rotationSupp1_XZ + totRFTCol4
         rotationSupp2_XZ = rotationSupp2_XZ + totRFTCol5
-        Exit Sub
-err_Handler:
     End Sub
 
     Private Sub OverHangInitialMoment_BendingMoment()
@@ -2629,8 +2583,6 @@ err_Handler:
         frm.Shaft.Supports(2).Rotation_XYPlane = frm.Shaft.Supports(2).Rotation_XYPlane + rotationSupp2_XY
         frm.Shaft.Supports(2).Rotation_XZPlane = frm.Shaft.Supports(2).Rotation_XZPlane + rotationSupp2_XZ
 
-        Exit Sub
-err_Handler:
     End Sub
 
     ''' <summary>
@@ -2822,8 +2774,6 @@ err_Handler:
         rotationSupp1_XY = rotationSupp1_XY + totMFTCol4
         rotationSupp2_XY = rotationSupp2_XY + totMFTCol5
 
-        Exit Sub
-err_Handler:
     End Sub
 
 
@@ -3016,8 +2966,6 @@ err_Handler:
         rotationSupp2_XZ = rotationSupp2_XZ + totMFTCol5
 
 
-        Exit Sub
-err_Handler:
     End Sub
 
     Private Sub OverHangFinalMoment_RadialForce()
@@ -3098,8 +3046,6 @@ err_Handler:
         frm.Shaft.Supports(2).Rotation_XYPlane = frm.Shaft.Supports(2).Rotation_XYPlane + rotationSupp2_XY
         frm.Shaft.Supports(2).Rotation_XZPlane = frm.Shaft.Supports(2).Rotation_XZPlane + rotationSupp2_XZ
 
-        Exit Sub
-err_Handler:
     End Sub
 
 
@@ -3297,8 +3243,6 @@ err_Handler:
         rotationSupp1_XY = rotationSupp1_XY + totRFTCol4
         rotationSupp2_XY = rotationSupp2_XY + totRFTCol5
 
-        Exit Sub
-err_Handler:
     End Sub
 
     ''' <summary>
@@ -3492,8 +3436,6 @@ err_Handler:
         rotationSupp1_XZ = rotationSupp1_XZ + totRFTCol4
         rotationSupp2_XZ = rotationSupp2_XZ + totRFTCol5
 
-        Exit Sub
-err_Handler:
     End Sub
 
     Private Sub OverHangFinalMoment_BendingMoment()
@@ -3580,8 +3522,6 @@ err_Handler:
 
         frm.Shaft.Supports(2).Rotation_XYPlane = frm.Shaft.Supports(2).Rotation_XYPlane + rotationSupp2_XY
         frm.Shaft.Supports(2).Rotation_XZPlane = frm.Shaft.Supports(2).Rotation_XZPlane + rotationSupp2_XZ
-        Exit Sub
-err_Handler:
     End Sub
 
     ''' <summary>
@@ -3775,8 +3715,6 @@ err_Handler:
         rotationSupp1_XY = rotationSupp1_XY + totMFTCol4
         rotationSupp2_XY = rotationSupp2_XY + totMFTCol5
 
-        Exit Sub
-err_Handler:
     End Sub
 
     ''' <summary>
@@ -3969,8 +3907,6 @@ err_Handler:
         rotationSupp1_XZ = rotationSupp1_XZ + totMFTCol4
         rotationSupp2_XZ = rotationSupp2_XZ + totMFTCol5
 
-        Exit Sub
-err_Handler:
     End Sub
 
     ''This method calculates rotation due to UDL between the supports
@@ -4512,8 +4448,6 @@ err_Handler:
         frm.Shaft.Supports(2).Rotation_XYPlane = frm.Shaft.Supports(2).Rotation_XYPlane + totUDLTCol5
 
 
-        Exit Sub
-err_Handler:
     End Sub
 
     ''This method calculates rotation due to the weight of the overhang before the first support
@@ -4804,8 +4738,6 @@ err_Handler:
         frm.Shaft.Supports(1).Rotation_XYPlane = frm.Shaft.Supports(1).Rotation_XYPlane + totUDLTCol4
         frm.Shaft.Supports(2).Rotation_XYPlane = frm.Shaft.Supports(2).Rotation_XYPlane + totUDLTCol5
 
-        Exit Sub
-err_Handler:
     End Sub
 
     ''This method calculates rotation due to the weight of the overhang after the second support
@@ -5087,8 +5019,6 @@ err_Handler:
         frm.Shaft.Supports(1).Rotation_XYPlane = frm.Shaft.Supports(1).Rotation_XYPlane + totUDLTCol4
         frm.Shaft.Supports(2).Rotation_XYPlane = frm.Shaft.Supports(2).Rotation_XYPlane + totUDLTCol5
 
-        Exit Sub
-err_Handler:
     End Sub
 
 
@@ -5134,8 +5064,6 @@ err_Handler:
 
         LeastMOI_BetweenSupports = moi
 
-        Exit Function
-err_Handler:
     End Function
 
     ''This function calculates the moment due to unit weight
@@ -5191,8 +5119,6 @@ err_Handler:
 
         calculateMomentDueToUnitWeight = momentDueWeight
 
-        Exit Function
-err_Handler:
     End Function
 
 End Module
